@@ -1,0 +1,142 @@
+Public Class clsInterface
+    Public USB As clsUSBUCom
+    Private Const ErrModID As String = "clsInterface: "
+    Private RegImage(255) As UShort
+    Friend AddrShifter As UShort = &HF100US   'For USB
+
+    Public Property QSTMaster() As Short
+        Get
+            Return mvarQSTMaster
+        End Get
+        Set(ByVal Value As Short)
+            mvarQSTMaster = Value
+            SetRegBits(16, 3, CType(Value, UShort))
+        End Set
+    End Property
+    Private mvarQSTMaster As Short
+    Private mvarUSBQPSChannel As Short
+    Const DUMMYMASTER = 3S
+    ''' <summary>
+    ''' Channel select lives in bits 6-7 of register 16 and the QST master in bits 0-1. When both
+    ''' would name the same channel, the master field gets DUMMYMASTER instead.
+    ''' </summary>
+    Public Property USBQPSChannel() As Short
+        Get
+            Return mvarUSBQPSChannel
+        End Get
+        Set(ByVal Value As Short)
+            mvarUSBQPSChannel = Value
+            SetRegBits(16, &HC0US, CType(Value, UShort))
+
+            If Value = QSTMaster Then
+                SetRegBits(16S, 3, DUMMYMASTER)
+            Else
+                ' Assigning the property to itself reruns its setter, which rewrites bits 0-1 and
+                ' replaces any earlier dummy master.
+                QSTMaster = QSTMaster
+            End If
+
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Reads the hardware register and right-aligns the masked field. Example: register &amp;H80,
+    ''' mask &amp;HC0 gives 2. Mask must be nonzero or the shift loop never ends.
+    ''' </summary>
+    Public Function GetRegBits(ByVal addr As UShort, ByVal mask As UShort) As UShort
+        Dim Ltmp As UShort
+        Ltmp = CType(GetRegister(addr) And mask, UShort)
+        While (mask And 1) = 0
+            mask >>= 1
+            Ltmp >>= 1
+        End While
+        Return Ltmp
+    End Function
+
+
+    ''' <summary>
+    ''' Every write goes to the device at AddrShifter + addr, so 16 goes to &amp;HF110. Only
+    ''' addresses 0-255 are mirrored in RegImage.
+    ''' </summary>
+    Public Sub SetRegister(ByVal addr As UShort, ByVal data As UShort)
+        If addr <= 255 Then RegImage(addr) = data
+        USB.SingleWrite(CType(AddrShifter + addr, UShort), data)
+    End Sub
+
+    Public Function GetImageBits(ByVal addr As UShort, ByVal mask As UShort) As UShort
+        Dim LTmp As UShort
+
+        LTmp = CType(getImage(addr) And mask, UShort)
+        While ((mask And 1) = 0)
+            mask >>= 1
+            LTmp >>= 1
+        End While
+        Return LTmp
+    End Function
+    ''' <summary>
+    ''' No range check: addresses above 255 throw.
+    ''' </summary>
+    Public Function GetImage(ByVal addr As UShort) As UShort
+        GetImage = CType(RegImage(addr), UShort)
+    End Function
+
+
+    Public Function GetRegister(ByVal addr As UShort) As UShort
+        GetRegister = CType(0, UShort)
+        USB.SingleRead(CType(AddrShifter + addr, UShort), GetRegister)
+    End Function
+
+    ''' <summary>
+    ''' Read-modify-write on the register image, not on the hardware: mask bits are cleared in the
+    ''' image, V is shifted up to the mask's lowest set bit, and the whole image word is written.
+    ''' Example: mask &amp;HC0, V = 2 writes bits 6-7 as &amp;H80. Mask must be nonzero, V must fit
+    ''' the mask width, and addresses above 255 are ignored.
+    ''' </summary>
+    Public Sub SetRegBits(ByVal addr As UShort, ByVal mask As UShort, ByVal V As UShort)
+        Dim maskshift As UShort
+        Dim DatShift As UShort
+
+        If addr <= 255 Then
+            RegImage(addr) = CType((RegImage(addr) And Not mask), UShort)
+            maskshift = mask
+            DatShift = V
+            While ((maskshift And 1) = 0)
+                maskshift >>= 1
+                DatShift <<= 1
+            End While
+            RegImage(addr) = CType(RegImage(addr) Or DatShift, UShort)
+            SetRegister(addr, RegImage(addr))
+        End If
+    End Sub
+    ''' <summary>
+    ''' On failure the error is logged and buffer keeps whatever it held.
+    ''' </summary>
+    Public Sub GetRegBlock(ByVal addr As UShort, ByRef buffer() As UShort)
+        Try
+            USB.BurstFifoRead(CType(AddrShifter + addr, UShort), buffer, 1)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "GetRegBlock")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A burst writes one address, so the image keeps only the last word of the buffer. Errors are
+    ''' logged, not rethrown.
+    ''' </summary>
+    Public Sub SetRegBlock(ByVal addr As UShort, ByRef buffer() As UShort)
+        Try
+            USB.BurstFifoWrite(CType(addr + AddrShifter, UShort), buffer, 1)
+            If addr <= 255 Then
+                'Only mirror FPGA registers
+                RegImage(addr) = buffer(UBound(buffer))
+            End If
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "SetRegBlock")
+        End Try
+    End Sub
+
+    Public Sub New()
+        USB = New clsUSBUCom
+    End Sub
+
+End Class

@@ -1,0 +1,54 @@
+Partial Friend Class frm2xBarCalibration
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents grdFECtlReg As System.Windows.Forms.DataGridView
+    Public WithEvents cmdRegisterRefresh As System.Windows.Forms.Button
+    Public WithEvents cmdRegisterSet As System.Windows.Forms.Button
+    Public WithEvents cmbBarG3 As System.Windows.Forms.ComboBox
+    Public WithEvents cmdReapply As System.Windows.Forms.Button
+    Public WithEvents chkDisableIdleMode As System.Windows.Forms.CheckBox
+    Public WithEvents cmbMuxN As System.Windows.Forms.ComboBox
+    Public WithEvents cmbMuxP As System.Windows.Forms.ComboBox
+    Public WithEvents cmbAdcToUSe As System.Windows.Forms.ComboBox
+    Public WithEvents cmbISOSource As System.Windows.Forms.ComboBox
+    Public WithEvents cmbBarg3Gain As System.Windows.Forms.ComboBox
+    Public WithEvents cmbtestRef As System.Windows.Forms.ComboBox
+    Public WithEvents lblMuxP As System.Windows.Forms.Label
+    Public WithEvents lblMuxN As System.Windows.Forms.Label
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents lblIsoSource As System.Windows.Forms.Label
+    Public WithEvents lblBarG3Gain As System.Windows.Forms.Label
+    Public WithEvents lblTestRef As System.Windows.Forms.Label
+    Public WithEvents fmeMeasureGainOffs As System.Windows.Forms.GroupBox
+    Public WithEvents chkQSTADC As System.Windows.Forms.CheckBox
+    Public WithEvents txtADCAverages As System.Windows.Forms.TextBox
+    Public WithEvents cmbChan As System.Windows.Forms.ComboBox
+    Public WithEvents cmdMEasureV As System.Windows.Forms.Button
+    Public WithEvents txtBarg3I As System.Windows.Forms.TextBox
+    Public WithEvents txtBarg3V As System.Windows.Forms.TextBox
+    Public WithEvents txtVMeasGain As System.Windows.Forms.TextBox
+    Public WithEvents txtVMeasOffs As System.Windows.Forms.TextBox
+    Public WithEvents lblRCharacter As System.Windows.Forms.Label
+    Public WithEvents lblICharacter As System.Windows.Forms.Label
+    Public WithEvents lblVcharacter As System.Windows.Forms.Label
+    Public WithEvents chkUseDefADCCalib As System.Windows.Forms.CheckBox
+    Public WithEvents lblDiagMeasAVG As System.Windows.Forms.Label
+    Public WithEvents lblBarg3Res As System.Windows.Forms.Label
+    Public WithEvents lblDiagChannel As System.Windows.Forms.Label
+    Public WithEvents fmeDACDiagSet As System.Windows.Forms.GroupBox
+    Public WithEvents cmbBiasModeELG As System.Windows.Forms.ComboBox
+    Public WithEvents cmbBiasModeDFH As System.Windows.Forms.ComboBox
+    Public WithEvents cmdG2Dac3 As System.Windows.Forms.Button
+    Public WithEvents cmdG2Dac2 As System.Windows.Forms.Button
+    Public WithEvents cmdG2Dac0 As System.Windows.Forms.Button
+    Public WithEvents cmdG2Dac1 As System.Windows.Forms.Button
+    Public WithEvents txtDacNOffs3 As System.Windows.Forms.TextBox
+    Public WithEvents txtDacNGain3 As System.Windows.Forms.TextBox
+    Public WithEvents txtDacN3 As System.Windows.Forms.TextBox
+    Public WithEvents txtDacNOffs2 As System.Windows.Forms.TextBox
+    Public WithEvents txtDacNGain2 As System.Windows.Forms.TextBox
+    Public WithEvents txtDacN2 As System.Windows.Forms.TextBox
+    Public WithEvents txtDacNOffs1 As System.Windows.Forms.TextBox
+End Class

@@ -1,0 +1,56 @@
+Partial Class frm2xBarCalibration
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents txtDacNOffs0 As System.Windows.Forms.TextBox
+    Public WithEvents txtDacNGain1 As System.Windows.Forms.TextBox
+    Public WithEvents txtDacNGain0 As System.Windows.Forms.TextBox
+    Public WithEvents txtDacN1 As System.Windows.Forms.TextBox
+    Public WithEvents txtDacN0 As System.Windows.Forms.TextBox
+    Public WithEvents lblBiasModeELG As System.Windows.Forms.Label
+    Public WithEvents lblBiasModeDFH As System.Windows.Forms.Label
+    Public WithEvents chkDefDACCAlib As System.Windows.Forms.CheckBox
+    Public WithEvents lblDacNHex3 As System.Windows.Forms.Label
+    Public WithEvents lblDacNHex2 As System.Windows.Forms.Label
+    Public WithEvents lblDacNHex0 As System.Windows.Forms.Label
+    Public WithEvents lblDacNHex1 As System.Windows.Forms.Label
+    Public WithEvents Frame4 As System.Windows.Forms.GroupBox
+    Public WithEvents txtFreq As System.Windows.Forms.TextBox
+    Public WithEvents txtStressBiasCycles As System.Windows.Forms.TextBox
+    Public WithEvents txtStressBiasOFFTime As System.Windows.Forms.TextBox
+    Public WithEvents chkRunStressBiasLoop As System.Windows.Forms.CheckBox
+    Public WithEvents cmdRunStressBias As System.Windows.Forms.Button
+    Public WithEvents txtStressBiasONTime As System.Windows.Forms.TextBox
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Public WithEvents lblStressTotal As System.Windows.Forms.Label
+    Public WithEvents Label41 As System.Windows.Forms.Label
+    Public WithEvents lblcycle As System.Windows.Forms.Label
+    Public WithEvents Label38 As System.Windows.Forms.Label
+    Public WithEvents fmeDACCalibration As System.Windows.Forms.GroupBox
+    Friend WithEvents grdDacCalibration As System.Windows.Forms.DataGridView
+    Public WithEvents cmdFineOffsCalAll As System.Windows.Forms.Button
+    Public WithEvents cmdCalibrateDACall As System.Windows.Forms.Button
+    Public WithEvents cmbDacChan As System.Windows.Forms.ComboBox
+    Public WithEvents cmbVoltCur As System.Windows.Forms.ComboBox
+    Public WithEvents cmdFineOffsCalOne As System.Windows.Forms.Button
+    Public WithEvents txtCurCal As System.Windows.Forms.TextBox
+    Public WithEvents cmdCalibrateDAC As System.Windows.Forms.Button
+    Public WithEvents lblDACGainAtPercent As System.Windows.Forms.Label
+    Public WithEvents fmeADCCalibration As System.Windows.Forms.GroupBox
+    Friend WithEvents grdADCCalibration As System.Windows.Forms.DataGridView
+    Public WithEvents cmdCalibrateAllADC As System.Windows.Forms.Button
+    Public WithEvents cmdCalFineOffsADCAll As System.Windows.Forms.Button
+    Public WithEvents cmbPartForCalibration As System.Windows.Forms.ComboBox
+    Public WithEvents cmdCalFineOffsADCOne As System.Windows.Forms.Button
+    Public WithEvents txtADCRefCur As System.Windows.Forms.TextBox
+    Public WithEvents cmbDeviceSelection As System.Windows.Forms.ComboBox
+    Public WithEvents cmdCalibrateADC As System.Windows.Forms.Button
+    Public WithEvents lblADCOffsetAt As System.Windows.Forms.Label
+    Public WithEvents shpRunStress As System.Windows.Forms.Label
+    Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn3 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn4 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn5 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn6 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn7 As System.Windows.Forms.DataGridViewTextBoxColumn
+End Class

@@ -1,0 +1,67 @@
+Partial Class ucProductionSetup
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents Column2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents OperDataGridViewTextBoxColumn As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column5 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents tbPlot As System.Windows.Forms.TabPage
+    Public WithEvents grfdata As System.Windows.Forms.PictureBox
+    Friend WithEvents tbGradeSummary As System.Windows.Forms.TabPage
+    Friend WithEvents grdGradeSummary As System.Windows.Forms.DataGridView
+    Public WithEvents btnGrading As System.Windows.Forms.Button
+    Public WithEvents cmdCustomRes As System.Windows.Forms.Button
+    Public WithEvents cmdProductionDisplay As System.Windows.Forms.Button
+    Public WithEvents txtCycles As System.Windows.Forms.TextBox
+    Public WithEvents chkBeepOnTestEnd As System.Windows.Forms.CheckBox
+    Public WithEvents chkDisplayPlots As System.Windows.Forms.CheckBox
+    Public WithEvents chkCalibReqd As System.Windows.Forms.CheckBox
+    Public WithEvents chkTestPreamp As System.Windows.Forms.CheckBox
+    Public WithEvents chkAbortonTestFailure As System.Windows.Forms.CheckBox
+    Public WithEvents frmPreTest As System.Windows.Forms.GroupBox
+    Public WithEvents chkPreTestEna As System.Windows.Forms.CheckBox
+    Public WithEvents txtPreTestBias As System.Windows.Forms.TextBox
+    Public WithEvents txtMaxRes As System.Windows.Forms.TextBox
+    Public WithEvents txtMinRes As System.Windows.Forms.TextBox
+    Public WithEvents lblCapBias As System.Windows.Forms.Label
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents lblMaxRes As System.Windows.Forms.Label
+    Public WithEvents lblCycles As System.Windows.Forms.Label
+    Public WithEvents pnlTests As System.Windows.Forms.Panel
+    Friend WithEvents TSeqTestsBindSource As System.Windows.Forms.BindingSource
+    Friend WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents btnAltSeq As System.Windows.Forms.RadioButton
+    Friend WithEvents btnTestSeq As System.Windows.Forms.RadioButton
+    Friend WithEvents grdTests As System.Windows.Forms.DataGridView
+    Friend WithEvents GradeSummaryBindSource As System.Windows.Forms.BindingSource
+    Friend WithEvents HeadDataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents GradeNameDataGridViewTextBoxColumn As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ResNameDataGridViewTextBoxColumn As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ResValueDataGridViewTextBoxColumn As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents StatDataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents OperDataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ValueDataGridViewTextBoxColumn As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ProdDisplayItemBindingSource As System.Windows.Forms.BindingSource
+    Friend WithEvents TSeqParametersBindSource As System.Windows.Forms.BindingSource
+    Friend WithEvents ColResultName As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ColAvg As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colMax As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colMin As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colRange As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colSTD As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colCOD As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colCOV As System.Windows.Forms.DataGridViewTextBoxColumn
+    Public WithEvents chkClampOnContact As System.Windows.Forms.CheckBox
+    Friend WithEvents TableLayoutPanel3 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents DisplayNameDataGridViewTextBoxColumn As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents GaugeValueDataGridViewTextBoxColumn As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents lblOutcome As System.Windows.Forms.Label
+    Friend WithEvents lblProductionTest As System.Windows.Forms.Label
+    Friend WithEvents DataGridViewTextBoxColumn17 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn18 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn19 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn20 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn21 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn22 As System.Windows.Forms.DataGridViewTextBoxColumn
+
+End Class

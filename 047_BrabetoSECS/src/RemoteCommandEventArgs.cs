@@ -1,0 +1,9 @@
+using System;
+
+namespace Brabeto.SECS
+{
+	/// <summary>
+	/// Delegate for remote command event.
+	/// </summary>
+	public delegate void RemoteCommandEventHandler(object sender, RemoteCommandEventArgs e);
+}

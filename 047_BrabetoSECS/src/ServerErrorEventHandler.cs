@@ -1,0 +1,7 @@
+namespace Brabeto.SECS
+{
+	/// <summary>
+	/// Callback for a server error.
+	/// </summary>
+	public delegate void ServerErrorEventHandler(object sender, ServerErrorEventArgs e);
+}
