@@ -1,0 +1,4 @@
+namespace System.Data.OleDb
+{
+    public class OleDbConnection { }
+}
