@@ -70,8 +70,8 @@ Public Class ConfigureDialog
     End Sub
 
     Private Sub bTracing_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bTracing.Click
-        Dim tlc As Brabeto.SECS.TraceAndLoggingConfig
-        tlc = New Brabeto.SECS.TraceAndLoggingConfig(esd)
+        Dim tlc As Brabeto.SECS.TracewinLoggingConfig
+        tlc = New Brabeto.SECS.TracewinLoggingConfig(esd)
         ' Show is modeless, so this dialog stays usable while the tracing window is open.
         tlc.Show()
     End Sub

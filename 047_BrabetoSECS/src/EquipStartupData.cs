@@ -39,6 +39,11 @@ namespace Brabeto.SECS
 		/// </summary>
 		public int connectionType;
 		/// <summary>
+		/// Values of connectionType; hsms and secs1on2 are also the hsms_PROTOCOL numbers stored
+		/// in the startup row.
+		/// </summary>
+		public enum ConnectionTypes {serial = 0, secs1on2 = 1993, hsms = 1995};
+		/// <summary>
 		/// Tcp port of the connection, one element of the socket pair.
 		/// </summary>
 		public int hsmsPort;

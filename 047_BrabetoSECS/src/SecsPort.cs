@@ -108,7 +108,9 @@ namespace Brabeto.SECS
     	    {"OFF-LINE Equipment","OFF-LINE SeekOnline","OFF-LINE Host","ON-LINE LOCAL","ON-LINE REMOTE"};
 
 		public enum ControlStateEnum : int
-            {OfflineEquipment,OfflineAttemptOnline,OfflineHost,OnlineLocal,OnlineRemote};
+            {OfflineEquipment,OfflineAttemptOnline,OfflineHost,OnlineLocal,OnlineRemote,
+            EQ_OFFLINE_EQUIPMENT = OfflineEquipment, EQ_OFFLINE_SEEKING_ONLINE = OfflineAttemptOnline,
+            EQ_OFFLINE_HOST = OfflineHost, EQ_ONLINE_LOCAL = OnlineLocal, EQ_ONLINE_REMOTE = OnlineRemote};
 
         // members shadowing Tcl state for this interface instance
         protected bool p_AlarmsShareEvents = true;
@@ -3471,7 +3473,7 @@ namespace Brabeto.SECS
             // The server-side startup procedure is started before the table is read.
             ServerTclCmd("eq_startup_restore");
             // load and parse the ei_equipment entry, if any
-            string rc = ServerSQLReply("telect * from ei_equipment where spname='" + sql_quote(name) + "'");
+            string rc = ServerSQLReply("select * from ei_equipment where spname='" + sql_quote(name) + "'");
             try
             {
                 string[] rcx = dmh.ListSplit(rc);
