@@ -8,7 +8,6 @@ using Microsoft.VisualBasic; //for VB's INT data type
 using NLog;
 using x12core.EEs;
 using x12core.Properties;
-using x12Parameters;
 
 #endregion
 

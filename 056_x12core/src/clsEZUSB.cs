@@ -599,7 +599,7 @@ namespace x12core
         /// </summary>
         public clsRootCOM()
         {
-            string temppath = Utils.GetAppDataPath();
+            Utils.GetAppDataPath();
             USB = new clsEZUSB();
 
             // simple propertychanged event binding for objects that need to know about 

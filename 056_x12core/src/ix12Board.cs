@@ -38,6 +38,7 @@ namespace x12core {
 			get { return _IO; }
 			set {
 				_IO = value;
+				foreach (var e in EEPROMs) e.IO = value;
 				OnPropertyChanged("IO");
 			}
 		}

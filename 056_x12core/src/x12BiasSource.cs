@@ -1,7 +1,7 @@
 using NLog;
 using x12core.EEs;
-using x12core.FlexInterface;
 using System;
+using System.Linq;
 using System.ComponentModel;
 
 namespace x12core
@@ -78,7 +78,7 @@ namespace x12core
 		/// <summary>
 		/// Frontend IO information; root of connections to external world
 		/// </summary>
-		public x12core.FlexInterface.clsRootCOM IO;
+		public clsRootCOM IO;
 
 		public x12FrontEnd.MuxConfig[] VsenseLUT;
 		public x12FrontEnd.MuxConfig[] IsenseLUT;
@@ -96,9 +96,11 @@ namespace x12core
 
 		public double DacMaxmVolt = 5000; //!< Maximum output DAC amplitude in milliVolts
 	
-		public enum ERange { mVolt, m10th, mFifth, mHalf, mFull };
-		public enum GNDState { Normal, GND, Float };
-		public enum DynBE { OFF, OnInRead, OnInWrite, OnAlways };
+		// The other names are the same ranges as the callers call them (legacy index, bypass and range names).
+		public enum ERange { mVolt, m10th, mFifth, mHalf, mFull, mV5000_ByPass = mVolt, mA20_ByPass = mFull, idx5V = mVolt, idx2mA = m10th, idx5mA = mFifth, idx20mA = mHalf, idx50mA = mFull,
+			RangeV0 = mVolt, Voltage = mVolt, RangeI0 = m10th, RangeI1 = mFifth, RangeI2 = mHalf, RangeI3 = mFull, Default = mVolt, RangeVR = mVolt, Range10V = m10th, Range500 = mHalf };
+		public enum GNDState { Normal, GND, Float, Default = Normal, BiasableSource = Normal, Grounded = GND, ResistiveSource = GND, DisChan = Float };
+		public enum DynBE { OFF, OnInRead, OnInWrite, OnAlways, Off = OFF, Range = OnAlways };
 		protected ERange _BiasRange = ERange.m10th;
 		private GNDState _floatOutput;
 		private DynBE _dynamicBEControl = DynBE.OnAlways;
@@ -165,9 +167,9 @@ namespace x12core
 				// Items are added in EEFields order. Gain and offset for range r land at fields
 				// 4+2r and 5+2r, which get_DACGain and get_DACOffs rely on. Five ranges give 14
 				// fields, within MaxFields.
-				foreach (int e in Enum.GetValues(typeof(ERange)))
+				foreach (int e in Enum.GetValues(typeof(ERange)).Cast<int>().Distinct())
 				{
-					string bndNm = Enum.GetName(typeof(ERange), e);
+					string bndNm = new[] { "mVolt", "m10th", "mFifth", "mHalf", "mFull" }[e]; // ERange also has alias names for the same values
 					// The default gain turns user units into DAC millivolts, e.g. low power m10th
 					// gives 5000 / 2.0 = 2500 and high power mFull gives 5000 / 100 = 50.
 					double gain = (e == (int)ERange.mVolt) ? 1.0 : this.DacMaxmVolt / defaultMax[e];
