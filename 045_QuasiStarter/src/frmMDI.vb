@@ -139,7 +139,7 @@ Partial Public Class frmMDI
                     ctrlMultiTab.OperatorLevel = False
                     ' Pending layout is processed so the child area sizes read next reflect the
                     ' new parent.
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                     gMain.ClientHeight = ctrlMultiTab.ChildAreaHeight
                     gMain.ClientWidth = ctrlMultiTab.ChildAreaWidth
                     Me.PartIDToolStripMenuItem.Visible = True
@@ -634,6 +634,24 @@ Partial Public Class frmMDI
         End Try
     End Sub
 
+    Public Sub mnuTech_Click(eventSender As Object, eventArgs As System.EventArgs) Handles mnuTech.Click
+        Try
+            Dim f As Object = qst.SpecialForm("FRMTECHNICIAN")
+            gMain.AdoptForm(f)
+            Call SelectForm(f)
+        Catch ex As Exception
+            ExceptionHandler("mnuTech ", ex, ErrModID)
+        End Try
+    End Sub
+
+    Public Sub mnuDeviceSetup_Click(eventSender As Object, eventArgs As System.EventArgs) Handles mnuDeviceSetup.Click
+        Try
+            qst.MechanicalDriver.ShowDeviceSetupMenu()
+        Catch ex As Exception
+            ExceptionHandler("mnuDeviceSetup ", ex, ErrModID)
+        End Try
+    End Sub
+
     Public Sub mnuFileNew_Click(eventSender As Object, eventArgs As System.EventArgs) Handles mnuFileNew.Click
         Dim SetupFilePath As String
         Dim OpenForm As New OpenFileDialog
@@ -1024,7 +1042,7 @@ Partial Public Class frmMDI
     ''' mnuPeripheral0 opens the handler's device setup. Every other item calls a method by name on
     ''' the peripheral at the Tag index.
     ''' </summary>
-    Private Sub mnuPeripheral_Click(eventSender As Object, e As EventArgs)
+    Private Sub mnuPeripheral_Click(eventSender As Object, e As EventArgs) Handles mnuPeripheral0.Click
         Try
             If eventSender Is mnuPeripheral0 Then
                 qst.MechanicalDriver.ShowDeviceSetupMenu()
@@ -1214,7 +1232,7 @@ Partial Public Class frmMDI
                 Dim ee As EEPROM = qst.MainBoardParameters.MainEE
                 ' The motherboard serial names the invitation file and is the reference number
                 ' given to the user.
-                Dim ProcessName As String = ee.EEGetReadField(EEFA.MOTHERBD_SERIALNUM)
+                Dim ProcessName As String = ee.EEGetReadField(clsMainBoard.EEMAINFLDS.BoardSN)
                 Dim Process As New System.Diagnostics.Process
                 Dim fn As String = "Invite_" & ProcessName & ".msrcincident"
                 Dim path = System.IO.Path.GetTempPath()
@@ -1234,7 +1252,7 @@ Partial Public Class frmMDI
                 CStopWatchMM.ControlledSleep(3000, False)
                 If UploadFile(My.Resources.ftp, My.Resources.ftpuser, My.Resources.ftppwd, fn, path) Then
                     File.Delete(path & fn)
-                    MessageBox.Show("Please call " & My.Resources.quateza &
+                    MessageBox.Show("Please call " & My.Resources.isisupporttel &
                                    ". Reference Number " & ProcessName &
                                    ". Do not share your desktop until you speak with Contoso representative.",
                                    "Contact Contoso Tech Support",

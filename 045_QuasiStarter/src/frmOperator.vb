@@ -5,8 +5,8 @@ Public Class frmOperator
     Const ErrModID As String = "frmOperator: "
     Private Const BlockEventHandler As String = "block"
     Private Const UnblockEventHandler As String = ""
-    Public Shared RecipeFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments) & "\RenmeMex\Recipies"
-    Public Shared LogfileFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments) & "\RenmeMex\Logfiles"
+    Public Shared RecipeFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments) & "\" & Manufacturer & "\Recipies"
+    Public Shared LogfileFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments) & "\" & Manufacturer & "\Logfiles"
 
     Public WithEvents gMain As Quasi97.clsSubModMain
     Public WithEvents QSTEvents As Quasi97.QuasiCls
@@ -389,7 +389,7 @@ Public Class frmOperator
 
                 If Me.Visible Then
                     txtID.Text = qst.SystemParameters.LotID
-                    If qst.OptionsParameters.PromptUserForPartId Then Application.DoEvents()
+                    If qst.OptionsParameters.PromptUserForPartId Then System.Windows.Forms.Application.DoEvents()
 
                 End If
 
@@ -413,7 +413,7 @@ Public Class frmOperator
             ' The lot ID is stored, and posted to the host, only when part-ID prompting is on.
             If qst.OptionsParameters.PromptUserForPartId Then
                 If qst.SECSGEMInterface Then
-                    sp.ParameterSet(eValueID.ProdLot, txtID.Text)
+                    sp.ParameterSet(ParamID.LotID, txtID.Text)
                 End If
                 qst.SystemParameters.LotID = txtID.Text
             End If

@@ -25,6 +25,15 @@ Module modGEM
     End Enum
 
     ''' <summary>
+    ''' Collection events posted from the operator lot panel: GEM_OFFLINE when a lot is submitted,
+    ''' LOT_FINISHED when it is ended. ucGem registers them next to the login events.
+    ''' </summary>
+    Public Enum GEMCEID
+        GEM_OFFLINE = 5002
+        LOT_FINISHED = 5003
+    End Enum
+
+    ''' <summary>
     ''' Parameter identifiers exchanged with the host; the numbers must stay as they are.
     ''' </summary>
     Public Enum ParamID

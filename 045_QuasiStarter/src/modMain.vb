@@ -51,10 +51,10 @@ Module modMain
     Public AppDataPath As String
     Public AppDataUserPath As String
 
-    Public Const Manufacturer As String = "DalviDor Int'l"
+    Public Const Manufacturer As String = "Northwind Test Systems"
 
-    '-- Find folder "Common Files\DalviDor Int'l". If not, create it
-    ' Usually it's C:\ProgramData\Common Files\DalviDor Int'l folder
+    '-- Find folder "Common Files\Northwind Test Systems". If not, create it
+    ' Usually it's C:\ProgramData\Common Files\Northwind Test Systems folder
     Public Sub GetAppDataPath()
         Dim tPath As String
         tPath = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\"
@@ -310,17 +310,31 @@ Module modMain
         End
     End Sub
 
-    Public Enum eTestSeqUI As Integer
-        EngWDisplay
-        OPWDisplay
+    ''' <summary>
+    ''' The ten cells of gMain.TestSeqUICell; the names are the keys of the TestSeqUI section of
+    ''' quasi.xml.
+    ''' </summary>
+    Public Enum TestSeqUI As Integer
+        EngWDispPane
+        OpWDispPane
         EngWSeq
         EngHParams
         EngHInfo
-        opHinfo
+        OpHInfo
         EngHGrade
-        opHGrade
+        OpHGrade
         EngWDesignPane
         OpWDesignPane
     End Enum
+    Public Const paneSITE As Short = TestSeqUI.EngWDispPane
+    Public Const opSITE As Short = TestSeqUI.OpWDispPane
+    Public Const wsSeqSITE As Short = TestSeqUI.EngWSeq
+    Public Const HdrParamSITE As Short = TestSeqUI.EngHParams
+    Public Const HdrInfoSITE As Short = TestSeqUI.EngHInfo
+    Public Const HdrInfoOpSITE As Short = TestSeqUI.OpHInfo
+    Public Const HdrGradeSITE As Short = TestSeqUI.EngHGrade
+    Public Const HdrGradeOpSITE As Short = TestSeqUI.OpHGrade
+    Public Const designSITE As Short = TestSeqUI.EngWDesignPane
+    Public Const OpDesignSITE As Short = TestSeqUI.OpWDesignPane
 
 End Module

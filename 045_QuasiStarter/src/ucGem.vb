@@ -148,6 +148,8 @@ Public Class ucGem
 
         sp.EventAdd(EventTypeCEID.EngineerLogin.ToString, 5000, True, "Engineer Login")
         sp.EventAdd(EventTypeCEID.OperatorLogin.ToString, 5001, True, "Operator Login")
+        sp.EventAdd(GEMCEID.GEM_OFFLINE.ToString, GEMCEID.GEM_OFFLINE, True, "GEM Offline")
+        sp.EventAdd(GEMCEID.LOT_FINISHED.ToString, GEMCEID.LOT_FINISHED, True, "Lot Finished")
 
         ' Report Process Parameters (read-only Equipment Constants)
         sp.ParameterAdd(ParamID.LotID, ParamID.LotID.ToString, "Lot ID", "A:80", "", "", "", "", "")
