@@ -180,7 +180,7 @@ Module Main
         qst.QstStatus.Message = "Configuring DT Card..."
         ' The loop repeats until the EEPROM reports WRITTEN and field 2 reads ISI. The first pass
         ' only reads the card, and later passes ask the user first.
-        Do While isvalid And ((iSIeeprom.Initialized <> Quasi97.EEPROM.EEPROMINIT.WRITTEN) OrElse (iSIeeprom.EEGetReadField(2).ToUpper.Trim <> "ISI"))
+        Do While isvalid And ((iSIeeprom.Initialized <> [Enum].Parse(iSIeeprom.Initialized.GetType, "WRITTEN")) OrElse (iSIeeprom.EEGetReadField(2).ToUpper.Trim <> "ISI"))
             If cnt > 1 Then
                 ' Start is cleared while the dialog is open and restored afterwards.
                 qst.QuasiParameters.Start = False

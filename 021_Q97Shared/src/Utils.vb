@@ -1,4 +1,4 @@
-Module Utils
+Public Module Utils
 
     Sub ExceptionHandler(ByVal FuncName As String, ByVal ex As Exception, ByVal ErrSource As String)
 

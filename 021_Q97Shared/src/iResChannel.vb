@@ -1,10 +1,9 @@
 Public Interface iResChannel
+    Inherits iChanOutput, iChanDC
 
     Property BiasUnit As String
     Function MeasureR(ch As Short, Avg As Short, Optional bias As Double = 0) As Double
-    Sub DoAutoCal(ch As Short)
     Property ResOffset(ch As Short) As Double
-    ReadOnly Property SRC As iSource
     Property LastMeasuredR(chan As Short) As Double
     ''' <summary>
     ''' Both item and label are ByRef, so an implementation may replace the caller's values.

@@ -381,7 +381,7 @@ Public Class clsPrWriter
            End Set
        End Property
 
-       Public Property BiasUnit() As String Implements iACChannel.BiasUnit
+       Public Property BiasUnit() As String Implements iResChannel.BiasUnit
            Get
                Return "mV"
            End Get
@@ -458,11 +458,11 @@ Public Class clsPrWriter
            RR(ch) = R
        End Sub
 
-       Public Function ValidateBias(ByRef item As Object, Optional ByRef label As String = "") As Boolean Implements iACChannel.ValidateBias
+       Public Function ValidateBias(ByRef item As Object, Optional ByRef label As String = "") As Boolean Implements iResChannel.ValidateBias
            Return BiasSource.ValidateLevel(item, label)
        End Function
 
-       Public Function isVoltageBias(ByVal Bias As Single, Optional ByRef skipBiasSet As Boolean = False) As Boolean Implements iACChannel.IsVoltageBias
+       Public Function isVoltageBias(ByVal Bias As Single, Optional ByRef skipBiasSet As Boolean = False) As Boolean Implements iResChannel.IsVoltageBias
            ' Always True, and skipBiasSet is left as passed.
            Return True
        End Function

@@ -81,6 +81,9 @@ namespace muParserNET2
             return v;
         }
 
+        public Dictionary<string, ParserVariable> GetVar() { return vars; }
+        public void ClearVar() { vars.Clear(); }
+
         public void SetExpr(string expression) { expr = expression ?? ""; }
 
         public double Eval()
