@@ -251,7 +251,7 @@ Friend Class frmMainUI
         File.Copy(AppPath & "\Watlow.mda", AppPath & "\Watlow.mds")
         File.SetAttributes(AppPath & "\Watlow.mds", File.GetAttributes(AppPath & "\Watlow.mds") And Not FileAttributes.ReadOnly)
       Else
-        ADOUtils.SynchronizeDatabases(AppPath & "\Watlow.mda", AppPath & "\Watlow.mds")
+        Quasi97.ADOUtils.SynchronizeDatabases(AppPath & "\Watlow.mda", AppPath & "\Watlow.mds")
       End If
 
     Catch ex As Exception

@@ -487,6 +487,26 @@ Public Class ADOUtils
         dadest.Update(dtdest)
     End Sub
     ''' <summary>
+    ''' An empty settings set: &lt;Configuration&gt; with Section (Name) and Setting (Name, Value,
+    ''' Comment) rows, each Setting nested in its Section through Section_Id, all as attributes.
+    ''' </summary>
+    Public Shared Function initXMLDataSet() As DataSet
+        Dim e As New DataSet("Configuration")
+        Dim tSect As DataTable = e.Tables.Add("Section")
+        With tSect.Columns.Add("Section_Id", GetType(Integer))
+            .AutoIncrement = True
+            .ColumnMapping = MappingType.Hidden
+        End With
+        tSect.Columns.Add("Name", GetType(String)).ColumnMapping = MappingType.Attribute
+        Dim tSett As DataTable = e.Tables.Add("Setting")
+        tSett.Columns.Add("Name", GetType(String)).ColumnMapping = MappingType.Attribute
+        tSett.Columns.Add("Value", GetType(String)).ColumnMapping = MappingType.Attribute
+        tSett.Columns.Add("Comment", GetType(String)).ColumnMapping = MappingType.Attribute
+        tSett.Columns.Add("Section_Id", GetType(Integer)).ColumnMapping = MappingType.Hidden
+        e.Relations.Add("Section_Setting", tSect.Columns("Section_Id"), tSett.Columns("Section_Id")).Nested = True
+        Return e
+    End Function
+    ''' <summary>
     ''' The whole file is read, changed in memory and written back.
     ''' </summary>
     Public Shared Sub SetXMLitem(Of T)(ByVal xmlFile As String, ByVal tName As String, ByVal Row As String, ByVal Value As T)

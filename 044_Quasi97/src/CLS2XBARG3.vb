@@ -808,45 +808,4 @@ Partial Public Class cls2xBarG3
         End Set
     End Property
 
-    Friend ReadOnly Property AuxBiasDACGain(chan As eDACCHAN, Optional lBiasmode As Short = -1, Optional CurnVolt As Short = 0) As Single
-        Get
-            Dim fieldidx As Short
-            Select Case chan And 3
-                Case 0
-                    If CurnVolt = 0 Then
-                        fieldidx = 43
-                    Else
-                        fieldidx = 51
-                    End If
-                Case 1
-                    If CurnVolt = 0 Then
-                        fieldidx = 59
-                    Else
-                        fieldidx = 67
-                    End If
-                Case 2
-                    If CurnVolt = 0 Then
-                        fieldidx = 75
-                    Else
-                        fieldidx = 83
-                    End If
-                Case 3
-                    If CurnVolt = 0 Then
-                        fieldidx = 91
-                    Else
-                        fieldidx = 99
-                    End If
-            End Select
-            If lBiasmode < 0 Then
-                lBiasmode = _AuxBiasMode(chan)
-            End If
-            ' Field index = base + 2 * (DacEEFieldIDX mod 4). Bases are 43, 59, 75 and 91 for
-            ' CurnVolt = 0, and 8 higher otherwise. Channel 2 with CurnVolt nonzero and
-            ' DacEEFieldIDX 5 gives 83 + 2 = 85. A negative lBiasmode uses the channel's
-            ' present mode. CSng parses the text with the current culture.
-            Dim eefld As Short = CShort(fieldidx + 2 * (DacEEFieldIDX(CType(lBiasmode, EAuxMode)) Mod 4))
-            Return CSng(G2EEprom.EEGetField(eefld))
-        End Get
-    End Property
-
 End Class

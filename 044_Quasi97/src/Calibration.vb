@@ -332,10 +332,10 @@ Imports Quasi97.regress
 			res /= CSng(sv)
 			If Math.Abs(res) > 0.001 Then
 				ChanMan.DCChannel.SRC.Level(CurHdw.MRChannel) = CDbl(res)
-				ControlledSleep(500, True)
+				CStopWatchMM.ControlledSleep(500, True)
 				vmeas(N) = ChanMan.DCChannel.SRC.Measure(CurHdw.MRChannel, 500) * 1000
 				If (AutoCal) Then
-					ControlledSleep(2000, True)
+					CStopWatchMM.ControlledSleep(2000, True)
 					tstr = CStr(1000.0 * CDbl(FlukeRead("VAL1?")))
 				Else
 					tstr = InputBox("Measure Current Across Resistor (in mA)")
@@ -345,7 +345,7 @@ Imports Quasi97.regress
 					Exit Sub
 				Else
 					bval(N) = CDbl(tstr)
-					Application.DoEvents()
+					System.Windows.Forms.Application.DoEvents()
 					gStatus.Progress = CSng(12.5 * i)
 				End If
 				N = CShort(N + 1)
@@ -545,7 +545,7 @@ Imports Quasi97.regress
 						CalRawRes(CurHdw.MRChannel, CalBiasRes.Item(c).TargetRes, voffs, ResOffs, c)
 						CalBiasRes.Item(c).VOffs = CSng(voffs)
 						CalBiasRes.Item(c).ResOffs = ResOffs
-						Application.DoEvents()
+						System.Windows.Forms.Application.DoEvents()
 					End If
 					If (ctot > 0) Then gStatus.Progress = CSng((c / ctot * 100))
 
@@ -739,7 +739,7 @@ Imports Quasi97.regress
 						Exit For
 					Else
 						If Quasi.AbortTest Then Exit Sub
-						Application.DoEvents()
+						System.Windows.Forms.Application.DoEvents()
 					End If
 				Next
 			Else 'Buffered Board use standard.
@@ -776,7 +776,7 @@ Imports Quasi97.regress
 
 							If Quasi.AbortTest Then Exit Sub
 							gStatus.Progress = CSng(100 * (N / 10.0))
-							Application.DoEvents()
+							System.Windows.Forms.Application.DoEvents()
 
 						Loop While N < 10 And (startbias + (N * dv)) <= endbias
 					Else

@@ -47,6 +47,10 @@ Public Class EEFrEnd
 	End Sub
 
 	Public MuxID As Short
+	''' <summary>
+	''' Index of the field that holds the image size, or -1 when the image has a fixed layout.
+	''' </summary>
+	Public EESizeFieldidx As Short = -1
 	Private Bitwise As ISIServdotNet.clsBitwise
 
 	Public Sub New()

@@ -688,7 +688,7 @@ Public Class HSAPreampUtils
                         ' Each point is the sum of Iterations readings, scaled by 1000, and
                         ' divided by 2. That is an average only while Iterations is 2, so changing
                         ' one requires changing the other.
-                        curA(index) += 1000 * CSng(CurHdw.HReadLoGain(CurHdw.MRChannel))
+                        curA(index) += 1000 * CSng(CurHdw.HReadLoGain(CurHdw.MRChannel, 10))
                     Next
                     curA(index) /= 2 'Makes c=(a+b)/2
                 Next

@@ -991,7 +991,7 @@ Public Class Options
                                 ' even after the first returns True. With an empty tS no
                                 ' substitute is passed; otherwise matching rows get tS as TestKey
                                 ' through the copy action.
-                                ResolutionRequired = ResolutionRequired Or RemoveOrSubAllMatching(li, Function(o As LogGridItem) o.TestKey = TestKeyRemoving, Sub(a As Options.LogGridItem, b As Options.LogGridItem)
+                                ResolutionRequired = ResolutionRequired Or ADOUtils.RemoveOrSubAllMatching(li, Function(o As LogGridItem) o.TestKey = TestKeyRemoving, Sub(a As Options.LogGridItem, b As Options.LogGridItem)
                                                                                                                                                                a.TestKey = b.TestKey
                                                                                                                                                            End Sub, IIf(tS = "", Nothing, New LogGridItem With {.TestKey = tS}))
                             Next
@@ -1023,7 +1023,7 @@ Public Class Options
         Next
     End Sub
     '*******************************************************
-    Public Function IsTestAvailbleForRawDataLogging(ByRef TShell As TestShell) As Boolean
+    Public Function IsTestAvailbleForRawDataLogging(ByVal TShell As TestShell) As Boolean
 
         Try
             Dim result As LogByTestOption = LogByTestArr.Find(Function(o As LogByTestOption) o.TestKey = TShell.Key)
@@ -1036,7 +1036,7 @@ Public Class Options
         End Try
     End Function
     <Runtime.InteropServices.ComVisible(False)> _
-    Public Function IsTestAvailbleForRawDataLogging(ByRef TShell As clsQSTTestNET) As Boolean
+    Public Function IsTestAvailbleForRawDataLogging(ByVal TShell As clsQSTTestNET) As Boolean
         Try
             Dim result As LogByTestOption = LogByTestArr.Find(Function(o As LogByTestOption) o.TestKey = TShell.Key)
             If result Is Nothing Then Return True
@@ -1045,7 +1045,7 @@ Public Class Options
             Return True
         End Try
     End Function
-    Public Function IsTestAvailbleForPlotLogging(ByRef TShell As TestShell) As Boolean
+    Public Function IsTestAvailbleForPlotLogging(ByVal TShell As TestShell) As Boolean
 
         Try
             Dim result As LogByTestOption = LogByTestArr.Find(Function(o As LogByTestOption) o.TestKey = TShell.Key)
@@ -1056,7 +1056,7 @@ Public Class Options
         End Try
     End Function
     <Runtime.InteropServices.ComVisible(False)> _
-    Public Function IsTestAvailbleForPlotLogging(ByRef TShell As clsQSTTestNET) As Boolean
+    Public Function IsTestAvailbleForPlotLogging(ByVal TShell As clsQSTTestNET) As Boolean
         Try
             Dim result As LogByTestOption = LogByTestArr.Find(Function(o As LogByTestOption) o.TestKey = TShell.Key)
             If result Is Nothing Then Return True
@@ -1193,6 +1193,24 @@ Public Class Options
         Enable = 4
         eFormat = 5
         quotes = 6
+    End Enum
+
+    ''' <summary>
+    ''' Bits of CustomLogVector for the summary log layout. Bit 6: log under the test's user name
+    ''' (test.resultname format).
+    ''' </summary>
+    Public Enum DataLogMode As Integer
+        ShowUserTest = &H40
+    End Enum
+
+    ''' <summary>
+    ''' MiscOptions bits as the logging code names them.
+    ''' </summary>
+    Public Enum LogMiscOptions As Integer
+        ''' <summary>
+        ''' Selective logging: only tests listed by test ID are logged (outside Production).
+        ''' </summary>
+        RequireTestID = eMiscOptions.LogSelectiveInProductionOnly
     End Enum
 
     ''' <summary>

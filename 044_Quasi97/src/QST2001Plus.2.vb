@@ -6,7 +6,6 @@ Imports NLog
 Imports muParserNET2
 
 Partial Public Class QST2001Plus
-	Implements iQST2001Plus, iHOption, iHOptionHdw
 	
 	''' <summary>
 	''' -1 turns queueing off. Otherwise this is the next free slot in HSACTLRegBuffer, and writes
@@ -49,7 +48,7 @@ Partial Public Class QST2001Plus
     <Obsolete>
     Friend _AddDCGain(1) As Single
 
-    Public Sub SetRegBlock(ByVal Addr As Short, ByRef buffer() As Short, ByVal TimeoutSec As Single)
+    Public Sub SetRegBlock(ByVal Addr As Short, ByRef buffer() As Short, ByVal TimeoutSec As Single) Implements iQST2001Plus.SetRegBlock
         If HardwarePresent AndAlso Not (gRandomTestResultsMode And gRunTestInProgress) Then
             Try
                 If SkipIfHSACTLQue(Addr) Then
@@ -71,7 +70,7 @@ Partial Public Class QST2001Plus
         End If
     End Sub
 
-    Public Sub SetRegBits(ByVal Addr As Short, ByVal mask As Short, ByVal val_Renamed As Short)
+    Public Sub SetRegBits(ByVal Addr As Short, ByVal mask As Short, ByVal val_Renamed As Short) Implements iQST2001Plus.SetRegBits
         If HardwarePresent Then
             Try
                 ' This starts from the image, not the hardware, so it does no bus read. val is
@@ -85,11 +84,11 @@ Partial Public Class QST2001Plus
         End If
     End Sub
 
-    Public Function GetRegBits(ByVal Addr As Short, ByVal mask As Short) As Short
+    Public Function GetRegBits(ByVal Addr As Short, ByVal mask As Short) As Short Implements iQST2001Plus.GetRegBits
         Return GetRegWord(Addr) And mask
     End Function
 
-    Public Sub SetRegWord(ByVal Addr As Short, ByVal val_Renamed As Short)
+    Public Sub SetRegWord(ByVal Addr As Short, ByVal val_Renamed As Short) Implements iQST2001Plus.SetRegWord
         If HardwarePresent AndAlso Not (gRandomTestResultsMode And gRunTestInProgress) Then
             Try
                 ' The image is updated before the queue and usb checks, so it shows the write even
@@ -130,7 +129,7 @@ Partial Public Class QST2001Plus
         Return False
     End Function
 
-    Public Function GetRegWord(ByVal Addr As Short) As Short
+    Public Function GetRegWord(ByVal Addr As Short) As Short Implements iQST2001Plus.GetRegWord
         Dim readVal As Short
         GetRegWord = 0
         If Not HardwarePresent Then
@@ -163,18 +162,18 @@ Partial Public Class QST2001Plus
         End If
     End Function
 
-    Public Sub SetSerialRegBits(ByVal Addr As Short, ByVal mask As Short, ByVal val_Renamed As Short)
+    Public Sub SetSerialRegBits(ByVal Addr As Short, ByVal mask As Short, ByVal val_Renamed As Short) Implements iQST2001Plus.SetSerialRegBits
         LastSerialConfigRegister = LastSerialConfigRegister And Not mask
         ' Unlike SetRegBits, val is masked here, so only the bits in mask change.
         LastSerialConfigRegister = LastSerialConfigRegister Or (val_Renamed And mask)
         SetSerialRegWord(Addr, LastSerialConfigRegister)
     End Sub
 
-    Public Function GetSerialRegWord(ByVal Addr As Object) As Short
+    Public Function GetSerialRegWord(ByVal Addr As Object) As Short Implements iQST2001Plus.GetSerialRegWord
         GetSerialRegWord = LastSerialConfigRegister
     End Function
 
-    Public Sub SetSerialRegWord(ByVal Addr As Short, ByVal data As Short)
+    Public Sub SetSerialRegWord(ByVal Addr As Short, ByVal data As Short) Implements iQST2001Plus.SetSerialRegWord
         Dim savedInterface As Short
         Dim dataBits(7) As Short
         If HardwarePresent Then
@@ -226,11 +225,11 @@ Partial Public Class QST2001Plus
         End If
     End Sub
 
-    Public Function GetSerialRegBits(ByVal Addr As Short, ByVal mask As Short) As Short
+    Public Function GetSerialRegBits(ByVal Addr As Short, ByVal mask As Short) As Short Implements iQST2001Plus.GetSerialRegBits
         Return GetSerialRegWord(Addr) And mask
     End Function
 
-    Public Function GetRegBlock(ByVal Addr As Short, ByRef buffer() As Short, ByVal TimeoutSec As Single) As Short
+    Public Function GetRegBlock(ByVal Addr As Short, ByRef buffer() As Short, ByVal TimeoutSec As Single) As Short Implements iQST2001Plus.GetRegBlock
         Try
             If gRandomTestResultsMode And gRunTestInProgress Then
                 For i As Integer = 0 To buffer.GetUpperBound(0)
@@ -255,7 +254,7 @@ Partial Public Class QST2001Plus
         Return buffer(buffer.GetUpperBound(0))
     End Function
 
-    Public Sub SerialWrite(ByRef data() As Short)
+    Public Sub SerialWrite(ByRef data() As Short) Implements iQST2001Plus.SerialWrite
         If Not HardwarePresent Or SkipSerialComm Then Exit Sub
         Try
             Dim i As Integer
@@ -286,7 +285,7 @@ Partial Public Class QST2001Plus
         End Try
     End Sub
 
-    Public Sub SerialRead(ByRef data() As Short)
+    Public Sub SerialRead(ByRef data() As Short) Implements iQST2001Plus.SerialRead
         If Not HardwarePresent Or SkipSerialComm Then Exit Sub
         Try
             GetImg(160)
@@ -306,7 +305,7 @@ Partial Public Class QST2001Plus
         End Try
     End Sub
 
-    Public Sub SerialEnable(ByVal Addr As Short, ByVal val_Renamed As Short)
+    Public Sub SerialEnable(ByVal Addr As Short, ByVal val_Renamed As Short) Implements iQST2001Plus.SerialEnable
         Dim enBit As Short
         If Not HardwarePresent Or SkipSerialComm Then Exit Sub
         Try
@@ -326,7 +325,7 @@ Partial Public Class QST2001Plus
         End Try
     End Sub
 
-    Public Sub GetRegBlockSpecial(ByVal Addr As Short, ByRef buffer() As Short, ByVal Words As Integer, ByVal TimeoutSec As Single, ByRef EndOfTest As Boolean)
+    Public Sub GetRegBlockSpecial(ByVal Addr As Short, ByRef buffer() As Short, ByVal Words As Integer, ByVal TimeoutSec As Single, ByRef EndOfTest As Boolean) Implements iQST2001Plus.GetRegBlockSpecial
         Try
             Dim i As Integer
             Dim bufSize As Integer
@@ -486,7 +485,7 @@ Partial Public Class QST2001Plus
 	
 	
     <Obsolete>
-	Public Sub CheckVitalHardware()
+	Public Sub CheckVitalHardware() Implements iQST2001Plus.CheckVitalHardware
         Dim dummy As Boolean
 		CheckVitalHardware2(dummy)
 	End Sub

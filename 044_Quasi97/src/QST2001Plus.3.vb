@@ -3,12 +3,8 @@ Option Explicit On
 Imports Q97Shared
 
 Partial Public Class QST2001Plus
-    Implements iQST2001Plus, iHOption, iHOptionHdw
 
     'Register Images
-
-    <System.Runtime.InteropServices.ComVisible(False)>
-    Public EEPROMList As List(Of EEPROM)
 
 
 #Region "iciQSTX9 Implementations"
@@ -449,7 +445,7 @@ Partial Public Class QST2001Plus
         SetField(0, 0)
     End Sub
 
-    ReadOnly Property Status() As Int16
+    ReadOnly Property Status() As Int16 Implements iHOption.Status
         Get
             Status = _Status
             If SuspendAll Then
@@ -546,7 +542,7 @@ Partial Public Class QST2001Plus
         End Try
     End Sub
 
-    ReadOnly Property EEPROMS As clsCollection
+    ReadOnly Property EEPROMS As clsCollection Implements iQST2001Plus.EEPROMS
         Get
             Return clsCollection.ToCollection(EEPROMList)
         End Get
@@ -859,7 +855,7 @@ Partial Public Class QST2001Plus
         End Set
     End Property
 
-    Property TesterConfig() As Int16
+    Property TesterConfig() As Int16 Implements iQST2001Plus.TesterConfig
         Get
             ' The base config occupies the low 4 bits (0 to 15) of the extended value. For
             ' example, an extended value of &H23 gives 3, and setting 5 makes it &H25 while

@@ -5,9 +5,6 @@ Imports System.Runtime.InteropServices
 Imports Quasi97.modMain
 
 Partial Public Class QST2001Plus
-    Implements iQST2001Plus
-    Implements iHOption
-    Implements iHOptionHdw
 
     Public ReadOnly Property MaxField As Single Implements iQST2001Plus.MaxField
         Get
@@ -135,7 +132,7 @@ Partial Public Class QST2001Plus
             ExceptionHandler("SetField", ex, ErrModID)
         End Try
     End Sub
-    Public Sub SetFieldNoDelay(ByVal chan As Short, ByVal Field As Single)
+    Public Sub SetFieldNoDelay(ByVal chan As Short, ByVal Field As Single) Implements iQST2001Plus.SetFieldNoDelay
         Dim Fstep As Integer
         Try
             If Not ValidateField(Field) Then Exit Sub
@@ -173,7 +170,7 @@ Partial Public Class QST2001Plus
 
     '''<summary>Load Field FIFO</summary>
     '''<param name="buff">Array holding field DAC values FIFO in uA</param>
-    Public Sub WriteFIFO(ByRef buff() As Double)
+    Public Sub WriteFIFO(ByRef buff() As Double) Implements iQST2001Plus.WriteFIFO
         Dim i As Short, Off As Single
         Dim F2B() As Short, gn As Single, pol As Short, mxfield As Double
         Off = FieldOffset
@@ -484,7 +481,7 @@ Partial Public Class QST2001Plus
 
 
     End Function
-    Public Function HreadPinToPinShortNew(ByVal pin1 As Short, ByVal pin2 As Short, ByVal KnownRes As Single) As Boolean Implements iQST2001Plus.HreadPinToPinShort
+    Public Function HreadPinToPinShortNew(ByVal pin1 As Short, ByVal pin2 As Short, ByVal KnownRes As Single) As Boolean Implements iQST2001Plus.HreadPinToPinShortNew
         Dim ret As Boolean
         If Dut.Present Then
             ret = Dut.HreadPinToPinShortNew(pin1, pin2, KnownRes)
@@ -667,6 +664,14 @@ Partial Public Class QST2001Plus
 
         End If
     End Sub
+
+    'AirActuator positions (register 6 bits &H100 horizontal down, &H800 vertical up)
+    Public Enum AirActuatorState As Short
+        HorizUp = 0
+        HorizDn = 1
+        VertUP = 2
+        VertDN = 3
+    End Enum
 
     Public Property AirActuator As Short Implements iQST2001Plus.AirActuator
         Get

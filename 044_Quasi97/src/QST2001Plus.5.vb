@@ -5,8 +5,6 @@ Imports Q97Shared
 
 Partial Public Class QST2001Plus
 
-    Implements iQST2001Plus, iHOption, iHOptionHdw
-
 #Region "Declarations"
 
     'Offset Adjustment Channel Switching and Scope Points Settings
@@ -20,7 +18,7 @@ Partial Public Class QST2001Plus
 #Region "ADC and Relay Functions and Properites"
 
     'Sets the correct IO modes for the Hydra Chan as well other control lines if needed
-    Public Sub SetIOMode(ByVal mode As Short)
+    Public Sub SetIOMode(ByVal mode As Short) Implements iQST2001Plus.SetIOMode
         Try
             Select Case mode
                 Case 0 'IOMode.NoneMode 'AC or pulse
@@ -272,7 +270,7 @@ Partial Public Class QST2001Plus
 
     'FUnction reads the ADC value of the lowgain amp
     'PARAM:SampleCnt is the number of samples that will be averaged
-    Public Sub HReadADCRet(ByVal SampleCnt As Short, ByVal DelayCnt As Short, ByRef Ret1 As Single, ByRef Ret2 As Single)
+    Public Sub HReadADCRet(ByVal SampleCnt As Short, ByVal DelayCnt As Short, ByRef Ret1 As Single, ByRef Ret2 As Single) Implements iQST2001Plus.HReadADCRet
         '	  Ret1 is first value recorded DBAA
         '	  Ret2 is 2nd value recorded DBBA
 
@@ -441,8 +439,10 @@ Implements iQST2001Plus.HReadADC
 
             Dim adc As New clsADCtwosComplement(MeasADCSteps, MeasADCRes)
             HReadADC = 0
+            ReDim _LastADCSamples((usbBufs.GetUpperBound(0) - scanStart) \ scanFactor)
             'Convert the data 
             For delayCntr = scanStart To usbBufs.GetUpperBound(0) Step scanFactor
+                _LastADCSamples(sampleCounter) = adc.toVolt(usbBufs(delayCntr))
                 HReadADC = HReadADC + adc.toVolt(usbBufs(delayCntr))
                 sampleCounter += 1S
             Next
@@ -515,7 +515,7 @@ Implements iQST2001Plus.HReadADC
     End Property
 
     'Adjust Offsets and in resistance mode updates the resistance value
-    Public Function AdjustOffsetSmart(Optional ByVal locchan As Short = -1, Optional ByVal ForceAdjustOffset As Boolean = False) As Boolean
+    Public Function AdjustOffsetSmart(Optional ByVal locchan As Short = -1, Optional ByVal ForceAdjustOffset As Boolean = False) As Boolean Implements iQST2001Plus.AdjustOffsetSmart
 
         Dim OriginalChan As Short
         Dim TempLocChan As Short
@@ -679,7 +679,7 @@ Implements iQST2001Plus.HReadADC
     End Sub
 
     'Readjusts the offset once after an ADC saturation and reports whether the offset changed
-    Public Function AdjustOffsetandRestart(ByVal chan As Short, ByRef OffsetReadjusted As Boolean) As Boolean
+    Public Function AdjustOffsetandRestart(ByVal chan As Short, ByRef OffsetReadjusted As Boolean) As Boolean Implements iQST2001Plus.AdjustOffsetandRestart
         Dim oldOffsets(1) As Single
         AdjustOffsetandRestart = False
         Dim savedChannel As Short = MRChannel
@@ -904,7 +904,7 @@ Implements iQST2001Plus.HReadADC
 
 #Region "Properities and functions for Exclusive Use of Headboard"
 
-    Public ReadOnly Property Input1() As Short
+    Public ReadOnly Property Input1() As Short Implements iQST2001Plus.Input1
         Get
             ' GetRegBits is nonzero only when bit 0x2 of register B0 is set. CInt(True) is -1 in
             ' VB, so multiplying by -1 gives 1 for set and 0 for clear.
@@ -912,7 +912,7 @@ Implements iQST2001Plus.HReadADC
         End Get
     End Property
 
-    Public ReadOnly Property Input2() As Short
+    Public ReadOnly Property Input2() As Short Implements iQST2001Plus.Input2
         Get
             ' Same conversion as Input1, but for bit 0x20 of register B0. The result is 1 when the
             ' bit is set and 0 otherwise.
@@ -976,6 +976,31 @@ Implements iQST2001Plus.HReadADC
             Optional ByRef R12 As Single = 0) As Single Implements iQST2001Plus.HReadRes
         Return ChanMan.DCChannel.MeasureR(chan, Avg, Bias)
     End Function
+
+    'Resistance without the channel's resistance offset subtracted
+    Public Function HReadRawRes(ByVal chan As Short, ByVal Avg As Short, Optional ByRef R41 As Single = 0, Optional ByRef R34 As Single = 0, Optional ByRef R23 As Single = 0, Optional ByRef R12 As Single = 0) As Single Implements iQST2001Plus.HReadRawRes
+        Return ChanMan.DCChannel.MeasureR(chan, Avg) + ChanMan.DCChannel.ResOffset(chan)
+    End Function
+
+    'Offset of the low gain amp, read as HReadOffset does
+    Public Function HReadLowGainOffs(ByVal chan As Short, ByVal Avg As Short) As Single Implements iQST2001Plus.HReadLowGainOffs
+        Return HReadOffset(chan, Avg)
+    End Function
+
+    'Same read as HReadADC; ValBuf gets each averaged sample in volts
+    Public Function HReadADCRaw(ByVal RdOnce As Short, ByRef ValBuf() As Double, ByVal SampleCnt As Short, ByVal DelayCnt As Short) As Single Implements iQST2001Plus.HReadADCRaw
+        HReadADCRaw = HReadADC(RdOnce, SampleCnt, DelayCnt)
+        ValBuf = _LastADCSamples
+    End Function
+    Private _LastADCSamples() As Double = New Double() {}
 #End Region
 
 End Class
+
+'ADCSource inputs (frmDiag2001 list order): the scope points, or the DUT and PtPt inputs (register 6 bit &H8000)
+Public Enum iSwitch As Short
+    PassThrough = 0
+    PulseModeVg = 1
+    IG = 2
+    ID = 3
+End Enum

@@ -7,7 +7,6 @@ Imports Quasi97Types
 Imports muParserNET2
 
 Partial Public Class QST2001Plus
-    Implements iQST2001Plus, iHOption, iHOptionHdw
 
     '! last measured resistance of channel A and B
 
@@ -94,6 +93,44 @@ Partial Public Class QST2001Plus
     Public Function GetBias(ByVal chan As Short) As Single Implements iQST2001Plus.GetBias
         Return ChanMan.DCChannel.SRC.Level(chan)
     End Function
+
+    'the level the bias source was last programmed to
+    Public Function GetProgrammedBias(ByVal chan As Short) As Single Implements iQST2001Plus.GetProgrammedBias
+        Return GetBias(chan)
+    End Function
+
+    ''' <summary>
+    ''' Measures the bias at zero level and takes the reading (mA) off the channel's bias offset.
+    ''' The level set before is restored.
+    ''' </summary>
+    Public Function CalBiasOffs(ByVal chan As Short, ByVal Avg As Short) As Single Implements iQST2001Plus.CalBiasOffs
+        Dim saved As Single = GetBias(chan)
+        Try
+            SetBias(chan, 0)
+            CalBiasOffs = CSng(ChanMan.DCChannel.SRC.Measure(chan, Avg) * 1000)
+            MainBrd.BiasSource.setOffset.Invoke(chan, MainBrd.BiasSource.Offset.Invoke(chan) - CalBiasOffs)
+        Catch ex As Exception
+            ExceptionHandler("CalBiasOffs", ex, ErrModID)
+        End Try
+        SetBias(chan, saved)
+    End Function
+
+    Public ReadOnly Property BiasSteps() As Single Implements iQST2001Plus.BiasSteps
+        Get
+            Return MainBrd.BiasSteps
+        End Get
+    End Property
+
+    Public Sub SetLowLevelBias(ByVal chan As Short, ByRef Bias As Single) Implements iQST2001Plus.SetLowLevelBias
+        MainBrd.SetLowLevelBias(chan, Bias)
+    End Sub
+
+    'default MR head of the main board EEPROM
+    Public ReadOnly Property PrWrHead() As Short Implements iQST2001Plus.PrWrHead
+        Get
+            Return CShort(MainBrd.MainEE.EEImg(clsMainBoard.EEMAINFLDS.PRWRHD, 1))
+        End Get
+    End Property
 
     Public Function GetReadBias(ByVal chan As Short) As Single Implements iQST2001Plus.GetReadBias
         Dim ReadBias As Single = 0
@@ -188,7 +225,7 @@ Partial Public Class QST2001Plus
 
 #End Region
 
-    Public Property ADCSaturatedFlag As Boolean
+    Public Property ADCSaturatedFlag As Boolean Implements iQST2001Plus.ADCSaturatedFlag
         Get
             Return _ADCSaturatedFlag
         End Get
@@ -197,7 +234,7 @@ Partial Public Class QST2001Plus
         End Set
     End Property
 
-    Public Property DiagnosticVector As Integer
+    Public Property DiagnosticVector As Integer Implements iQST2001Plus.DiagnosticVector
         Get
             Return _DiagnosticVector
         End Get
@@ -206,7 +243,7 @@ Partial Public Class QST2001Plus
         End Set
     End Property
 
-    Public Property StressBothChannels As Boolean
+    Public Property StressBothChannels As Boolean Implements iQST2001Plus.StressBothChannels
         Get
             Return _StressBothChannels
         End Get
@@ -215,7 +252,7 @@ Partial Public Class QST2001Plus
         End Set
     End Property
 
-    Public Property DualChanMode As Boolean
+    Public Property DualChanMode As Boolean Implements iQST2001Plus.DualChanMode
         Get
             Return _DualChanMode
         End Get

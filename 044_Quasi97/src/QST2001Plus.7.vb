@@ -9,9 +9,6 @@ Imports Q97shared
 Imports Q97
 
 Partial Public Class QST2001Plus
-    Implements iQST2001Plus
-    Implements iHOption
-    Implements iHOptionHdw
 
 #Region "Q1.2 code"
 
@@ -28,7 +25,7 @@ Partial Public Class QST2001Plus
     ''' Reads one cycle of raw ADC samples after the pattern run and converts them to volts in
     ''' pdBuffer(channel, step, cycle - 1). Nothing is done in dual channel mode.
     ''' </summary>
-    Public Sub TCSplitCaptureWaveform(ByRef pdBuffer(,,) As Single, cycle As Short, Optional ExtractStepSize As Short = 1)
+    Public Sub TCSplitCaptureWaveform(ByRef pdBuffer(,,) As Single, cycle As Short, Optional ExtractStepSize As Short = 1) Implements iQST2001Plus.TCSplitCaptureWaveform
         Dim b As Integer    'index
 
         'pdBuffer has max Readings, rn, tn, Ntemp, rd? dims
@@ -142,6 +139,14 @@ Partial Public Class QST2001Plus
 
     End Sub
 
+    'DC gain stage of the measured channel, ahead of ChanMan.AmpSource
+    Private Gauge As Object = New iDCSource(Function(ch As Short) TConfig.DCVGain(ch))
+
+    'DiagnosticVector bits
+    Private Enum QuasiDiag As Integer
+        SoftSq = 2
+    End Enum
+
     ''' <summary>
     ''' Scales the volts in column pdColNum by the amp and gauge gains, only for the channels
     ''' selected by MRChannel.
@@ -202,13 +207,13 @@ Partial Public Class QST2001Plus
         End If
     End Sub
     <Obsolete("use TCSplitScaleWaveform2")>
-    Public Sub TCSplitScaleWaveform(ByRef pdBuffer As Single(,,), ByRef pdColNum As Short, Optional ByRef HighGain As Boolean = True)
+    Public Sub TCSplitScaleWaveform(ByRef pdBuffer As Single(,,), ByRef pdColNum As Short, Optional ByRef HighGain As Boolean = True) Implements iQST2001Plus.TCSplitScaleWaveform
         'converts coulomb output to millivoltssecond output
         TCSplitScaleWaveform2(pdBuffer, pdColNum, HighGain)
     End Sub
 
     'this sets up the writing to the PDA without setting the sample rate(Adelay variable which is delay between samples).
-    Public Sub TCSplitSelectInput(Optional ByVal doAmpChan As Boolean = True)
+    Public Sub TCSplitSelectInput(Optional ByVal doAmpChan As Boolean = True) Implements iQST2001Plus.TCSplitSelectInput
         'Sets multiplexers at MeasMainBrd to select voltages across
         'amp and across sense capacitor according to the state of doAmpChan
         If doAmpChan Then
@@ -237,7 +242,7 @@ Partial Public Class QST2001Plus
 
     'This adds wasted samples at the beginning of the step, and also sets the delay between samples(Adelay)
 
-    Public Sub TCSplitSetAvg(Avg As Byte)
+    Public Sub TCSplitSetAvg(Avg As Byte) Implements iQST2001Plus.TCSplitSetAvg
         'sets averaging parameter to Avg, adds wasted samples,
         'sets Am8111 settling time
         'Occurs during patternsetup within the other call
@@ -258,7 +263,7 @@ Partial Public Class QST2001Plus
     ''' <summary>
     ''' Returns the number of samples to discard while the magnet settles, limited to 32767.
     ''' </summary>
-    Public Function TCSplitWastedSamples() As Short
+    Public Function TCSplitWastedSamples() As Short Implements iQST2001Plus.TCSplitWastedSamples
         Dim n As Double
 
         'total usec is MagnetResp + nAvg *(MeasADCConvertTime + MeasADCSettleTime + 1)
@@ -273,7 +278,7 @@ Partial Public Class QST2001Plus
     End Function
 
     'Hopefully, the use of a single callback for two charges will not be a problem
-    Sub CaptureBurst1(ByRef FieldBuf() As Double, ByVal cycle As Short, ByRef pdBuffer(,,) As Single)
+    Sub CaptureBurst1(ByRef FieldBuf() As Double, ByVal cycle As Short, ByRef pdBuffer(,,) As Single) Implements iQST2001Plus.CaptureBurst1
         If Not DualChanMode Then
             'In dual chan mode, do not capture waveform in this call
 
@@ -297,7 +302,7 @@ Partial Public Class QST2001Plus
             End Try
         End If
     End Sub
-    Public Sub WriteACDuration(ByVal usec As Single)
+    Public Sub WriteACDuration(ByVal usec As Single) Implements iQST2001Plus.WriteACDuration
         If HardwarePresent Then
             Try
 
@@ -329,7 +334,7 @@ Partial Public Class QST2001Plus
             OscSwitch = False
         End If
     End Sub
-    Public Sub WriteDCDuration(ByVal usec As Single)
+    Public Sub WriteDCDuration(ByVal usec As Single) Implements iQST2001Plus.WriteDCDuration
         'Replaces write with Write_Level_on_bottom
         If HardwarePresent Then
             Try
@@ -351,7 +356,7 @@ Partial Public Class QST2001Plus
     End Sub
 
     'Hopefully, the use of a single callback for two charges will not be a problem
-    Public Sub CaptureBurst2(ByRef FieldBuf() As Double, ByVal cycle As Short, ByRef pdBuffer(,,) As Single)
+    Public Sub CaptureBurst2(ByRef FieldBuf() As Double, ByVal cycle As Short, ByRef pdBuffer(,,) As Single) Implements iQST2001Plus.CaptureBurst2
         Try
             If Not DualChanMode Then
                 Dim nNewStepSize As Integer
@@ -374,7 +379,7 @@ Partial Public Class QST2001Plus
     End Sub
     'added no-overshoot feature
     'replaced with new full scale
-    Public Sub GenerateTriangleWaveFreq(Cycles As Single, Field As Single, FrequencyHz As Single, phase As Single, SweepFieldPolarity As Short)
+    Public Sub GenerateTriangleWaveFreq(Cycles As Single, Field As Single, FrequencyHz As Single, phase As Single, SweepFieldPolarity As Short) Implements iQST2001Plus.GenerateTriangleWaveFreq
         ' Builds a triangle sweep at the given frequency, lengthening the sample period until the
         ' buffer has at most 8192 points or the period reaches 255.
         Dim iVoltage As Single
@@ -427,7 +432,7 @@ Partial Public Class QST2001Plus
         WriteFIFO(FieldBuf)
     End Sub
 
-    Public Sub GenerateTriangleWave(SweepFrom As Single, SweepTo As Single, SweepInc As Single, SweepSymmetrical As Boolean, SweepFieldPolarity As Short, ByRef VoltBuf() As Double)
+    Public Sub GenerateTriangleWave(SweepFrom As Single, SweepTo As Single, SweepInc As Single, SweepSymmetrical As Boolean, SweepFieldPolarity As Short, ByRef VoltBuf() As Double) Implements iQST2001Plus.GenerateTriangleWave
         'Arguments: Sweep region Descriptors
         '           SweepSymmetrical determines what kind of field to send
         '           SweepFieldPolarity determines the sign of the field
@@ -577,7 +582,7 @@ Partial Public Class QST2001Plus
     End Sub
 
     'this allows for repeated DC steps, programming of a nonsweep bias level
-    Public Sub GenerateLevel(ByRef FldBuf() As Double, Samples As Integer, Field As Single, SweepFieldPolarity As Short)
+    Public Sub GenerateLevel(ByRef FldBuf() As Double, Samples As Integer, Field As Single, SweepFieldPolarity As Short) Implements iQST2001Plus.GenerateLevel
         'Arguments: Fldbuf is the return double array
         '           Samples is number of time samples on doing field
         '           Field is actual field desired
@@ -623,7 +628,7 @@ Partial Public Class QST2001Plus
             ExceptionHandler("GenerateLevel", ex, ErrModID)
         End Try
     End Sub
-    Public Function HReadAmbTemp(Avg As Short) As Double
+    Public Function HReadAmbTemp(Avg As Short) As Double Implements iQST2001Plus.HReadAmbTemp
         Try
             If Not HardwarePresent Then
                 HReadAmbTemp = 0#
@@ -675,6 +680,22 @@ Partial Public Class QST2001Plus
         End With
     End Sub
 #Region "Licensing"
+    'the later of the two maintenance dates the licence validation returned
+    Public ReadOnly Property LicenseExpirationDate() As Date
+        Get
+            Return MainBrd.MaintenanceValidBy
+        End Get
+    End Property
+
+    'True when the assembly carries the same public key token as this one
+    Private Shared Function isAssembliesMatch(asm As Assembly) As Boolean
+        Return asm.GetName.GetPublicKeyToken.SequenceEqual(Assembly.GetExecutingAssembly.GetName.GetPublicKeyToken)
+    End Function
+
+    Private Shared Function BoolToInt16(value As Boolean) As Short
+        Return Convert.ToInt16(value)
+    End Function
+
     Friend Function CheckQuasiDLL() As Boolean
         CheckQuasiDLL = False 'assume failure until pass
         glic = New clsInterface
@@ -756,7 +777,7 @@ Partial Public Class QST2001Plus
 
     End Sub
 #End Region
-    Public Sub Hdelay(ByVal usec As Int32)
+    Public Sub Hdelay(ByVal usec As Int32) Implements iQST2001Plus.Hdelay
         ' Wait receives milliseconds, so 2500 usec becomes 2.5. A Single argument is rounded to an
         ' Int32 first.
         GTimer.Wait(usec / 1000)
@@ -800,19 +821,19 @@ Partial Public Class QST2001Plus
 
 #Region "obsolete"
     <Obsolete("use MagnetResp() instead")>
-    Public Function MagnetResponseTime() As Single
+    Public Function MagnetResponseTime() As Single Implements iQST2001Plus.MagnetResponseTime
         Return MagnetResp
     End Function
 
     <Obsolete()>
-    Public ReadOnly Property ResistanceGain() As Single
+    Public ReadOnly Property ResistanceGain() As Single Implements iQST2001Plus.ResistanceGain
         Get
             Return ResistanceGainNew(MRChannel)
         End Get
     End Property
 
     <Obsolete()>
-    Public Property CalSwitch() As Boolean
+    Public Property CalSwitch() As Boolean Implements iQST2001Plus.CalSwitch
         Get
             Return _CalSwitch
         End Get
@@ -822,11 +843,11 @@ Partial Public Class QST2001Plus
     End Property
 
     <Obsolete()>
-    Public Sub SetOffsetRaw(chan As Short, offset As Single)
+    Public Sub SetOffsetRaw(chan As Short, offset As Single) Implements iQST2001Plus.SetOffsetRaw
     End Sub
 
     <Obsolete()>
-    Public Property WarnUserAboutMaxMinBiasSetting() As Boolean
+    Public Property WarnUserAboutMaxMinBiasSetting() As Boolean Implements iQST2001Plus.WarnUserAboutMaxMinBiasSetting
         Get
             Return _WarnUserAboutMaxMinBiasSetting
         End Get
@@ -836,42 +857,42 @@ Partial Public Class QST2001Plus
     End Property
 
     <Obsolete()>
-    Public Function GetBiasGain(hd As Short) As Single
+    Public Function GetBiasGain(hd As Short) As Single Implements iQST2001Plus.GetBiasGain
         Return MainBrd.BiasSource.Gain.Invoke(hd)
     End Function
 
     <Obsolete()>
-    Public Sub SetBiasGain(hd As Short, val_Renamed As Single)
+    Public Sub SetBiasGain(hd As Short, val_Renamed As Single) Implements iQST2001Plus.SetBiasGain
         MainBrd.BiasSource.setGain.Invoke(hd, val_Renamed)
     End Sub
 
     <Obsolete()>
-    Public Sub SetBiasOffset(hd As Short, offs As Single)
+    Public Sub SetBiasOffset(hd As Short, offs As Single) Implements iQST2001Plus.SetBiasOffset
         MainBrd.BiasSource.setOffset.Invoke(hd, offs)
     End Sub
 
     <Obsolete("MainBrd.BiasSource.Offset(hd)")>
-    Public Function GetBiasOffset(hd As Short) As Single
+    Public Function GetBiasOffset(hd As Short) As Single Implements iQST2001Plus.GetBiasOffset
         Return MainBrd.BiasSource.Offset.Invoke(hd)
     End Function
 
     <Obsolete("TConfig.DCVOffset(hd)")>
-    Public Function GetLowGainOffs(hd As Short) As Single
+    Public Function GetLowGainOffs(hd As Short) As Single Implements iQST2001Plus.GetLowGainOffs
         Return TConfig(hd)
     End Function
 
     <Obsolete("use ChanMan.DCChannel.ResOffset(hd)")>
-    Public Sub SetLowGainOffs(hd As Short, offs As Single)
+    Public Sub SetLowGainOffs(hd As Short, offs As Single) Implements iQST2001Plus.SetLowGainOffs
         ChanMan.DCChannel.ResOffset(hd) = offs
     End Sub
 
     <Obsolete("use  ChanMan.DCChannel.ResOffset(hd) property instead")>
-    Public Sub SetResOffs(hd As Short, offs As Single)
+    Public Sub SetResOffs(hd As Short, offs As Single) Implements iQST2001Plus.SetResOffs
         ChanMan.DCChannel.ResOffset(hd) = offs
     End Sub
 
     <Obsolete("use tconfig.calresoffs(hd)")>
-    Public Function GetResOffs(hd As Short) As Single
+    Public Function GetResOffs(hd As Short) As Single Implements iQST2001Plus.GetResOffs
         Dim resOffset As Single
         resOffset = ChanMan.DCChannel.ResOffset(hd)
         ' Handlers receive the value before it is returned, but they cannot change it because it
@@ -880,7 +901,7 @@ Partial Public Class QST2001Plus
         Return resOffset
     End Function
 
-    Public Property ResOffs(Optional chan As Short = 0) As Single
+    Public Property ResOffs(Optional chan As Short = 0) As Single Implements iQST2001Plus.ResOffs
         Get
             Return 0
         End Get

@@ -3,7 +3,6 @@ Imports NLog
 Imports Quasi97.modMain
 
 Partial Public Class QST2001Plus
-    Implements iQST2001Plus
 
 #Region "Declarations"
 
@@ -43,7 +42,7 @@ Partial Public Class QST2001Plus
     ' extract ave. R and delay R. target
 
     <Obsolete("This function has been unused and untested")>
-    Public Sub ExtractWaveformRMS(ByRef VoltBuf() As Double, ByRef pdBuffer(,) As Single)
+    Public Sub ExtractWaveformRMS(ByRef VoltBuf() As Double, ByRef pdBuffer(,) As Single) Implements iQST2001Plus.ExtractWaveformRMS
         Try
             Dim Delay As Short
             Dim i, x As Integer
@@ -261,7 +260,7 @@ Partial Public Class QST2001Plus
     End Sub
 
     <Obsolete>
-    Public Sub GenerateSquareWave(ByVal SweepFrom As Single, SweepTo As Single, SweepInc As Single, SweepSymmetrical As Boolean, SweepFieldPolarity As Short)
+    Public Sub GenerateSquareWave(ByVal SweepFrom As Single, SweepTo As Single, SweepInc As Single, SweepSymmetrical As Boolean, SweepFieldPolarity As Short) Implements iQST2001Plus.GenerateSquareWave
         Dim phase As Single
         Dim Aa As Single
         Dim i As Integer
@@ -376,11 +375,11 @@ Partial Public Class QST2001Plus
             ' Each sum must be read while its own offset setting is active, so each set and read
             ' stay paired in this order.
             SetOffset(chan, 4)
-            offs1 = HReadOffset(chan)
-            Summ1 = CDbl(HReadLoGain(chan) * TConfig.DCVGain(chan) / 2)
+            offs1 = HReadOffset(chan, 10)
+            Summ1 = CDbl(HReadLoGain(chan, 10) * TConfig.DCVGain(chan) / 2)
             SetOffset(chan, -4)
-            offs2 = HReadOffset(chan)
-            Summ2 = CDbl(HReadLoGain(chan) * TConfig.DCVGain(chan) / 2)
+            offs2 = HReadOffset(chan, 10)
+            Summ2 = CDbl(HReadLoGain(chan, 10) * TConfig.DCVGain(chan) / 2)
             ' The gain is the slope between the two offset settings. Example: offsets 0.4 and -0.4
             ' with sums 1.0 and 0.2 give (0.2 - 1.0) / (-0.8) = 1.0. Equal offset readings divide
             ' by zero in Single arithmetic and give infinity or NaN, not -1. The -1 comes only

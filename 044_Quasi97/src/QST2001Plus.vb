@@ -8,6 +8,7 @@ Imports System.Runtime.InteropServices
 
 <System.Runtime.InteropServices.ComVisible(True), System.Runtime.InteropServices.Guid("353261B3-CAC4-485C-93D0-6A78101CC597"), System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.AutoDispatch), System.Runtime.InteropServices.ComSourceInterfaces(GetType(iQST2001PlusEvents)), System.Runtime.InteropServices.ComDefaultInterface(GetType(iQST2001Plus))> _
 Partial Public Class QST2001Plus
+    Inherits clsSpiderHandler_II
     Implements iQST2001Plus
     Implements iHOption
     Implements iHOptionHdw
@@ -99,7 +100,7 @@ Partial Public Class QST2001Plus
         Next
     End Sub
 
-    Public Sub RunPointToPointTest(ByRef PinArray As Object, ByRef PinExceptArray As Object, ByRef PP As String, ByRef FAILLIST As String, Optional ByRef test As Object = Nothing, Optional ByVal cycle As Short = 1)
+    Public Sub RunPointToPointTest(ByRef PinArray As Object, ByRef PinExceptArray As Object, ByRef PP As String, ByRef FAILLIST As String, Optional ByRef test As Object = Nothing, Optional ByVal cycle As Short = 1) Implements iQST2001Plus.RunPointToPointTest
         Dim pinA, idxExcept, idxA, idxB, excluded As Short
         Try
             Dim pinB As Short
@@ -108,7 +109,7 @@ Partial Public Class QST2001Plus
             ' PP and FAILLIST are only appended to, so the caller must initialize them. Abort is
             ' checked once per outer pin.
             For idxA = 0 To PinArray.UpperBound(1)
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
                 If modMain.Quasi.AbortTest Then Exit Sub
                 pinA = PinArray.Value(idxA, 0)
                 nameA = PinArray.Value(idxA, 1)
@@ -145,7 +146,7 @@ Partial Public Class QST2001Plus
         End Try
     End Sub
 
-    Public Sub RunPointToGndTest(ByRef PinArray As Object, ByRef FAILSHORTRES As Single, ByRef PG As String, ByRef FAILLIST As String)
+    Public Sub RunPointToGndTest(ByRef PinArray As Object, ByRef FAILSHORTRES As Single, ByRef PG As String, ByRef FAILLIST As String) Implements iQST2001Plus.RunPointToGndTest
         Dim idx, pin As Short
         Dim res As Single
         Try
@@ -172,7 +173,7 @@ Partial Public Class QST2001Plus
     End Sub
 
     <Obsolete("use RedimPDBuffer2 instead")>
-    Public Sub ReDimPDBuffer(ByRef aFieldBuf() As Double, ByVal Avg As Short, ByVal TotCycle As Short, ByRef pdBuffercol As Object, ByVal Symmetrical As Boolean, ByVal SetupNum As Short)
+    Public Sub ReDimPDBuffer(ByRef aFieldBuf() As Double, ByVal Avg As Short, ByVal TotCycle As Short, ByRef pdBuffercol As Object, ByVal Symmetrical As Boolean, ByVal SetupNum As Short) Implements iQST2001Plus.ReDimPDBuffer
         ' In dual-channel mode no buffer is created or replaced.
         If Not DualChanMode Then
             Avg = Avg + TCSplitWastedSamples()
@@ -193,7 +194,7 @@ Partial Public Class QST2001Plus
         End If
     End Sub
 
-    Public Property SkipSerialComm() As Boolean
+    Public Property SkipSerialComm() As Boolean Implements iQST2001Plus.SkipSerialComm
         Get
             Return _SkipSerialComm
         End Get
@@ -206,7 +207,7 @@ Partial Public Class QST2001Plus
     ''' Does nothing unless the interface supports config lines; in that case LastPortSelect is also
     ''' left unchanged.
     ''' </summary>
-    Public Sub SerialAddPortSelBlock(ByVal DestinationPort As Short, ByRef Image As Short, ByRef OutBuf() As Short, Optional ByVal SkipIfSelected As Boolean = True)
+    Public Sub SerialAddPortSelBlock(ByVal DestinationPort As Short, ByRef Image As Short, ByRef OutBuf() As Short, Optional ByVal SkipIfSelected As Boolean = True) Implements iQST2001Plus.SerialAddPortSelBlock
         Dim bits(15) As Short
         If modMain.UnivInterf.ConfigLineSupport Then
             ' The port number is unpacked MSB first: bits(15) gets bit 0 and bits(0) gets bit 15.
@@ -236,7 +237,7 @@ Partial Public Class QST2001Plus
         End If
     End Sub
 
-    Public Sub SerialAddWord(ByRef Image As Short, ByRef newImg As Short, ByRef OutBuf() As Short, Optional ByRef StartPacket As Boolean = False)
+    Public Sub SerialAddWord(ByRef Image As Short, ByRef newImg As Short, ByRef OutBuf() As Short, Optional ByRef StartPacket As Boolean = False) Implements iQST2001Plus.SerialAddWord
         Dim n As Short
         ' StartPacket discards whatever OutBuf held; otherwise OutBuf must already be allocated
         ' and the word is appended.
@@ -252,7 +253,7 @@ Partial Public Class QST2001Plus
         Image = newImg
     End Sub
 
-    Public Sub SerialAddBlock(ByRef Image As Short, ByRef data() As Short, ByRef OutBuf() As Short)
+    Public Sub SerialAddBlock(ByRef Image As Short, ByRef data() As Short, ByRef OutBuf() As Short) Implements iQST2001Plus.SerialAddBlock
         Dim count As Short
         ' OutBuf must already hold at least one element, because the block is appended after its
         ' current upper bound.

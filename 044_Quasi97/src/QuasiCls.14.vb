@@ -6,8 +6,6 @@ Imports Utilities.myUtils
 
 Partial Public Class QuasiCls
 
-    <System.Runtime.InteropServices.ComVisible(False)> Public TestListLegacy As SortedList(Of String, TestShell)
-
 #Region " Events "
 #Region " TestActionPending "
 

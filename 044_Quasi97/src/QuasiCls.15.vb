@@ -189,7 +189,7 @@ Partial Public Class QuasiCls
             If OptParams.IsTestAvailbleForPlotLogging(TestNet) And OptParams.LogPlots And ((CustomLogVector And LogVector.NOPLOT) = 0) And CBool(TestNet.ContainsGraph) Then
 
                 'Log Plots
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
                 Call SetStatusMessage("Logging Plots")
                 ' The picture covers 27 rows by 11 columns and a shape fills no cells, so a "*" is
                 ' written in column 1 of each of those 27 rows to push the next last-row lookup

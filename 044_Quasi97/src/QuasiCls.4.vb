@@ -15,7 +15,6 @@ Partial Public Class QuasiCls
     '-----------------------------------
     ' THE TEST LIST ITSELF
     '-----------------------------------
-    <System.Runtime.InteropServices.ComVisible(False)> Public TestListLegacy As SortedList(Of String, TestShell)
     '-------------------------------
     ' A short list of events CoreApi
     ' must raise in order for QuasiTestApi
@@ -49,12 +48,6 @@ Partial Public Class QuasiCls
     ' THESE PROPERTIES WERE FORMERLY IN QUASIOBJ
     '------------------------------------------
 
-    '-------------------------
-    Public Property ProdPlotFileName() As String
-        'APPEARS TO HAVE NEVER BEEN DEFINED
-    '-------------------------------
-    Public Property ResetAutoRunTest() As Boolean
-        'Boolean Autorun mapping
     '-------------------------------
     Public Property SetupFileName() As String
         'setup file name or concatenation of file and part name

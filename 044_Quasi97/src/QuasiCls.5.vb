@@ -26,14 +26,7 @@ Partial Public Class QuasiCls
     <ComVisible(False)>
     Public TestListLegacy As SortedList(Of String, TestShell) = New SortedList(Of String, TestShell)
     <ComVisible(False)>
-    Public TestList As SortedList(Of String, clsQSTTestNET) = New SortedList(Of String, clsQSTTestNET)
-    <ComVisible(False)>
-    Public TestControls As SortedList(Of String, iQSTUserControl) = New SortedList(Of String, iQSTUserControl)
-    <ComVisible(False)>
-    Public RegisteredTestControls As SortedList(Of String, TestGuiType) = New SortedList(Of String, TestGuiType)
-    <ComVisible(False)>
     Public AutoOpenSetup As Boolean = False
-    Private TestNamesLookUp As Dictionary(Of TestIDSetup, AboutTest) = New Dictionary(Of TestIDSetup, AboutTest)
     Public TestsSub As Object = New clsCollection
     Public CurInfo As New InfoCols
 
@@ -46,14 +39,14 @@ Partial Public Class QuasiCls
         ' One header row with 11 columns, indices 0 to 10, to match the headers set below.
         ReDim _FailGradeHeaderArray(0, 10)
         Dim dsQuasi As New DataSet
-        dsQuasi.ReadXml(AppDataPath & "\Quasi.xml", XmlReadMode.Auto)
+        dsQuasi.ReadXml(AppDataPath & "\quasi.xml", XmlReadMode.Auto)
         LOGEXCELSAVETIMECONST = ADOUtils.GetXMLItem(Of Integer)(dsQuasi, "Quasi", "LOGEXCELSAVETIMECONST", 300, True)
         ' A value of 0 turns off the too-fast check in AirActuator.
         NormalAirActuatorMinTime = ADOUtils.GetXMLItem(Of Single)(dsQuasi, "Quasi", "NORMALAIRACTUATORMOVEDURATION", 0, True)
         ForceQuasiIntoFocus = CBool(ADOUtils.GetXMLItem(Of Short)(dsQuasi, "Quasi", "ForceQuasiIntoFocus", 1, True))
         ' The file is rewritten after the reads, so any change the reads made to the DataSet is
         ' saved.
-        dsQuasi.WriteXml(AppDataPath & "\Quasi.xml")
+        dsQuasi.WriteXml(AppDataPath & "\quasi.xml")
         _Start = False
         gModMain.EnableUIComponents(clsSubModMain.UIComp_Results, False)
         _FailGradeHeaderArray(0, 0) = "Part ID"

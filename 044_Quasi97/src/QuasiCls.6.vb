@@ -14,7 +14,7 @@ Partial Public Class QuasiCls
     ''' Generic types cannot be exposed to COM, so this member is hidden from it.
     ''' </summary>
     <System.Runtime.InteropServices.ComVisible(False)>
-    Public TestControls As SortedList(Of String, iQSTUserControl)
+    Public TestControls As SortedList(Of String, iQSTUserControl) = New SortedList(Of String, iQSTUserControl)
 
     Public Function VerifyPreampCommunication() As Boolean
         '**************************************************************************

@@ -12,26 +12,22 @@ Imports System.ComponentModel
 ''' </summary>
 ''' <remarks>The key component of Quasi97. Only one copy connects to qst? databases.</remarks>
 Partial Public Class QuasiCls
-    Const AssyName As String = "Quasi97"
-    Const ErrModID = "QuasiCls: "
     ''' <summary>
     ''' While this is set, AddTest does not raise NotifyTestUpdate.
     ''' </summary>
     Private OpeningSetupFile As Boolean
-    <ComVisible(False)> Public TestListLegacy As SortedList(Of String, TestShell)
     ''' <summary>
     ''' Keyed by the same shell keys as TestListLegacy.
     ''' </summary>
-    <ComVisible(False)> Public TestList As SortedList(Of String, clsQSTTestNET)
-    <ComVisible(False)> Public TestControls As SortedList(Of String, iQSTUserControl)
+    <ComVisible(False)> Public TestList As SortedList(Of String, clsQSTTestNET) = New SortedList(Of String, clsQSTTestNET)
     ''' <summary>
     ''' Keyed by upper-case test ID.
     ''' </summary>
-    <ComVisible(False)> Public RegisteredTestControls As SortedList(Of String, TestGuiType)
+    <ComVisible(False)> Public RegisteredTestControls As SortedList(Of String, TestGuiType) = New SortedList(Of String, TestGuiType)
     ''' <summary>
     ''' Per test ID and setup, holds the user name and channel applied by AddTest.
     ''' </summary>
-    Private TestNamesLookUp As Dictionary(Of TestIDSetup, AboutTest)
+    Private TestNamesLookUp As Dictionary(Of TestIDSetup, AboutTest) = New Dictionary(Of TestIDSetup, AboutTest)
 
     ''' <summary>
     ''' Diagnostic objects are late-bound. Adding keys them by TestID in DiagTestsCol. Removing
@@ -65,19 +61,19 @@ Partial Public Class QuasiCls
             ' "Diagnostics", then it is restored.
             curmod = Mods.CurModuleID
             Mods.CurModuleID = "Diagnostics"
-            obj = New Diag2001.frmDiag2001
+            obj = New frmDiag2001
             AddDiagTest(obj, True, diagmode)
-            obj = New Popcorn.frm2xBarCalibration
+            obj = New frm2xBarCalibration
             AddDiagTest(obj, True, diagmode)
-            obj = New Popcorn.frm2xBarG3LL
+            obj = New frm2xBarG3LL
             AddDiagTest(obj, True, diagmode)
-            obj = New Popcorn.frmHSADiag
+            obj = New frmHSADiag
             AddDiagTest(obj, True, diagmode)
-            obj = New Popcorn.frmPopcorn2Diag
+            obj = New frmPopcorn2Diag
             AddDiagTest(obj, True, diagmode)
-            obj = New Popcorn.frmPopcornLL
+            obj = New frmPopcornLL
             AddDiagTest(obj, True, diagmode)
-            obj = New Popcorn.frm6xMux
+            obj = New frm6xMux
             AddDiagTest(obj, True, diagmode)
             Mods.CurModuleID = curmod
         Else
@@ -239,7 +235,6 @@ Partial Public Class QuasiCls
     ''' </summary>
     Private Sub RegisterTestClass2(ByVal TestID As String, ByVal ClassName As String)
         Dim comp As Char = "."
-        ClassName = ClassName.ToUpper
         Dim setup As Short
         Dim prevsetups As List(Of Short)
         Dim tst As TestShell = Nothing
@@ -255,7 +250,8 @@ Partial Public Class QuasiCls
                     Dim s2() As String = ClassName.Split(comp)
                     ' The text before the first dot names the assembly, and the type name is built
                     ' from the first two segments. "Asm.Cls" loads type Asm.Cls from assembly Asm,
-                    ' and any further segments are ignored. ClassName is already upper case here.
+                    ' and any further segments are ignored. ClassName keeps the caller's case, as the
+                    ' type lookup is case-sensitive.
                     tst.TestPtr = TryCast(Activator.CreateInstance(s2(0), s2(0) & comp & s2(1)).Unwrap, clsQSTTestNET)
                     prevsetups = CType(tst.TestPtr, clsQSTTestNET).CheckRecords(SetupTmpFileName)
                     ' With no stored records the test ID is still listed, as a setup-0 entry.

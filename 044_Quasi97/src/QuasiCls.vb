@@ -23,7 +23,6 @@ Partial Public Class QuasiCls
     Private _FailGradeEmptyRow As Integer
     Dim ExcelWBEAllowClose As Boolean
     Dim ClosingSetupFile As Boolean
-    Dim OpeningSetupFile As Boolean
     Private LOGEXCELSAVETIMECONST As Integer
     Private EngineeringModeAccessed As Boolean
     Private NormalAirActuatorMinTime As Single

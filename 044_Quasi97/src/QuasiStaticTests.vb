@@ -769,7 +769,7 @@ Public Class QuasiStaticTests
                     NotCurChan = 0
             End Select
 
-            Dim TCfg As ITesterConfig = CurHdw.TesterConfig
+            Dim TCfg As eTConfig = CType(CurHdw.TesterConfig, eTConfig)
             FCCh = CurHdw.FieldChannel
             UseDualChMode = CurHdw.DualChanMode
             ' When the two heads have different field polarity, dual-channel mode is switched off

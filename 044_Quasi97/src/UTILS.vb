@@ -385,9 +385,9 @@ Module UTILS
     Public Sub DoPaintEvents()
 
         debugSW.Reset()
-        Application.AddMessageFilter(PaintMessageFilter.Instance)
-        Application.DoEvents()
-        Application.RemoveMessageFilter(PaintMessageFilter.Instance)
+        System.Windows.Forms.Application.AddMessageFilter(PaintMessageFilter.Instance)
+        System.Windows.Forms.Application.DoEvents()
+        System.Windows.Forms.Application.RemoveMessageFilter(PaintMessageFilter.Instance)
     End Sub
 
     Private Class PaintMessageFilter

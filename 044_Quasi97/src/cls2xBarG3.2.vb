@@ -1,4 +1,4 @@
-Partial Public Class cls2xBarG3 : Inherits clsDefTConfig
+Partial Public Class cls2xBarG3
 
 #Region "Declarations"
 

@@ -5,7 +5,6 @@ Imports System.Runtime.InteropServices
 Imports System.Threading
 
 Partial Public Class cls2xBarG3
-    Inherits clsDefTConfig
 
     ' ******************************************************************
     ' A voltage register is stored

@@ -1,7 +1,6 @@
 Imports Q97SharedDLL
 
 Partial Public Class cls2xBarG3
-    Inherits clsDefTConfig
 
 #Region "EEPROMs Section"
 

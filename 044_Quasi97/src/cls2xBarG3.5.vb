@@ -6,9 +6,6 @@ Imports Q97Def
 Imports x12core
 
 Partial Public Class cls2xBarG3
-Inherits clsDefTConfig
-
-    Private Const VCLAMPDACSTEPS As Integer = ((2 ^ 8) - 1)
 
 
 
@@ -51,22 +48,22 @@ Inherits clsDefTConfig
 
                 'Turn on ELL power monitor
                 If Me.Gen3B Then
-                    SetRegBits(Page:=72, Bitmask:=&H4, SetToValue:=&H4)
+                    SetRegBits(Addr:=72, mask:=&H4, data:=&H4)
                 End If
             End If
             'clear fansink one
-            SetRegBits(Page:=60, Bitmask:=-32768, SetToValue:=-HGAVersion * -32768)
-            SetRegBits(Page:=56, Bitmask:=-32768, SetToValue:=-Gen3B * -32768)
+            SetRegBits(Addr:=60, mask:=-32768, data:=-HGAVersion * -32768)
+            SetRegBits(Addr:=56, mask:=-32768, data:=-Gen3B * -32768)
             'POR UART reset
-            SetRegBits(Page:=61, Bitmask:=&H1000, SetToValue:=4096)
+            SetRegBits(Addr:=61, mask:=&H1000, data:=4096)
 
             'set default clamp voltage
             ClampVoltage = SysParams.ClampVoltage
             'set default aux readings
-            AuxClampVoltage(0) = SysParams.AuxClampVoltage(0)
+            AuxClampVoltage(0) = SysParams.AuxClampV(0)
             ' The second configured aux clamp goes to index 2. Indices 0-1 and 2-3 form the two
             ' channel groups, as in AuxBiasEnableReg.
-            AuxClampVoltage(2) = SysParams.AuxClampVoltage(1)
+            AuxClampVoltage(2) = SysParams.AuxClampV(1)
 
             'set all other hardware parameters
             _ResGainSelect = SysParams.ResGain
@@ -85,7 +82,7 @@ Inherits clsDefTConfig
                 ISOGroundReturns = 6 Or (6 << 3)
             End If
             'set mode
-            SetRegBits(Page:=61, Bitmask:=&H30, SetToValue:=0)
+            SetRegBits(Addr:=61, mask:=&H30, data:=0)
 
             MuxAddr = VCLAMPDACSTEPS
             If (_SliderType = SliderMode.UP) Then
@@ -194,16 +191,16 @@ Inherits clsDefTConfig
 
 
         If doground Then
-            SetRegBits(Page:=61, Bitmask:=&H300, SetToValue:=0)
+            SetRegBits(Addr:=61, mask:=&H300, data:=0)
 
         ElseIf (ChannelEnabled(0) And ChannelEnabled(1)) Then
-            SetRegBits(Page:=61, Bitmask:=&H300, SetToValue:=&H300)
+            SetRegBits(Addr:=61, mask:=&H300, data:=&H300)
 
         ElseIf ChannelEnabled(0) Then
-            SetRegBits(Page:=61, Bitmask:=RdGNDBit(0), SetToValue:=RdGNDBit(0))
+            SetRegBits(Addr:=61, mask:=RdGNDBit(0), data:=RdGNDBit(0))
 
         ElseIf ChannelEnabled(1) Then
-            SetRegBits(Page:=61, Bitmask:=RdGNDBit(1), SetToValue:=RdGNDBit(1))
+            SetRegBits(Addr:=61, mask:=RdGNDBit(1), data:=RdGNDBit(1))
         End If
 
     End Sub

@@ -1,7 +1,6 @@
 Imports System.Runtime.InteropServices
 Imports QMTMgr
 Partial Public Class cls2xBarG3
-    Inherits clsDefTConfig
     'this is for the legacy probes, like the first three titans
 
     'G3B stress Params

@@ -5,7 +5,6 @@ Imports System.IO
 Imports Microsoft.VisualBasic.FileSystem
 
 Partial Public Class cls2xBarG3
-    Inherits clsDefTConfig
 
     ' performs a self calibration of the multiplexed bias channels offsets
     ' bmode is the EAuxmode that should be calibrated
@@ -137,7 +136,7 @@ Partial Public Class cls2xBarG3
                 ' Equal nonzero readings stand in as +1 or -1. Two zero readings abort the
                 ' calibration.
                 If Meas(0) <> Meas(1) Then
-                    RegressionLin2(iscale, Meas, 1, 0, iMeas, 0)
+                    regress.RegressionLin2(iscale, Meas, 1, 0, iMeas, 0)
                 ElseIf Meas(0) > 0.0# Then
                     iMeas = 1.0#
                 ElseIf Meas(0) < 0.0# Then
@@ -176,7 +175,7 @@ Partial Public Class cls2xBarG3
                         If FileOption = True Then tf.WriteLine(gwatch.ElapsedTime.ToString & "," & iMeas.ToString)
                     Next
                     If Meas(0) <> Meas(1) Then
-                        RegressionLin2(iscale, Meas, 1, 0, iMeas, 0)
+                        regress.RegressionLin2(iscale, Meas, 1, 0, iMeas, 0)
                     ElseIf (Meas(0) > 0.0#) Then
                         iMeas = 1.0#
                     ElseIf (Meas(0) < 0.0#) Then
@@ -285,7 +284,7 @@ Partial Public Class cls2xBarG3
                 If FileOption = True Then tf.WriteLine("")
                 ' The intercept is the DAC voltage where the measurement crosses zero. It is
                 ' stored x1000, matching the /1000 applied when OrigDCGain is loaded.
-                RegressionLin2(Res, XData, xn - 1, intercept, RDiff, 0)
+                regress.RegressionLin2(Res, XData, xn - 1, intercept, RDiff, 0)
 
                 intercept = CDbl(FormatEENum(1000.0# * intercept, 8))
                 If lstFeedBack IsNot Nothing Then
@@ -477,7 +476,7 @@ Partial Public Class cls2xBarG3
                 AuxBias(g0 + chan) = bias(1)
                 vmeas = 1000 * MeasureV(chan Mod 2, 10)
                 meas(1) = vmeas
-                Call RegressionLin2(meas, bias, 1, intercept, ddm, 0)
+                Call regress.RegressionLin2(meas, bias, 1, intercept, ddm, 0)
                 ' The next bias is the fitted line evaluated at TargetBias. If a bias of 100 read
                 ' 90 mV, a line through (0,0) and (90,100) gives 111.1.
                 bias(1) = ddm * TargetBias + intercept

@@ -4,7 +4,6 @@ Imports Q97Shared
 Imports Q97Shared.CalibEEPROM
 
 Partial Public Class cls2xBarG3
-    Inherits clsDefTConfig
 
     Public Sub AutoLoGainCal(Optional ChanNum As Short = 2, Optional ByRef devicenum As Short = -1)
         Dim oldMux As Short
@@ -286,7 +285,7 @@ Partial Public Class cls2xBarG3
     Public Overrides Function MeasureBias(chan As Short, Avg As Short) As Single
         Try
             ' Scales by 0.001 and rounds to 8 decimals.
-            Return CSng(Math.Round(Bias(chan) * 0.001, 8))
+            Return CSng(Math.Round(ChanMan.DCChannel.Bias(chan) * 0.001, 8))
         Catch ex As Exception
             ExceptionHandler("HReadBias ", ex, ErrModID)
             Return 0

@@ -8,7 +8,6 @@ Imports Q97Shared.g3Shared
 Imports System.IO
 Imports Q97Shared.EnumShared
 Partial Public Class cls2xBarG3
-    Inherits clsDefTConfig
 
 #Region "Public Variables"
 
@@ -192,6 +191,13 @@ Partial Public Class cls2xBarG3
         BiasPulseOffTime = 75
         BiasPulseCycleCNT = 76
         BiasPulseSTART = 77
+
+        'names the register code uses
+        VClampDACREG = &H28S      'register 40, clamp DAC value in the low byte
+        Gen3Regstr2 = &H39S       'register 57, mode/ground bits of aux channels 0/1
+        Gen3Regstr3 = &H3AS       'register 58, mode/ground bits of channels 2/3
+        ISOBIAS2REG = &H3CS       'register 60, ISO mux address and ground outputs
+        DACGainSelectRegister = &H3DS 'register 61, head select bits 2-3 as in ServoMode
     End Enum
 
     ''' <summary>
@@ -334,7 +340,14 @@ Partial Public Class cls2xBarG3
         DOWN = 0
         UP = 1
         Down2PT = 2
+        IndivSlider = 3 'set when no EEPROM tells which slider is fitted
 
+    End Enum
+
+    'enable (config register) and status bits of the two bias stress channels
+    Public Enum eStrTestBits As Short
+        ALStressEn0 = 1
+        ALStressEn1 = 2
     End Enum
 
     Public Enum EAuxMode As Short
@@ -343,6 +356,43 @@ Partial Public Class cls2xBarG3
         mode50ma
         mode5ma
         mode2ma
+        'states AuxBiasModeReg reads back from the register; no caller selects them
+        zround
+        Off
+        Writer
+        ELGalways
+        ReadInvert
+        Vcurrent
+        'AuxBiasMaxVal takes -1 as "use the channel's stored mode"
+        Unset = -1
+        'other names callers use for the ranges above (50, 20, 5, 2 mA and the voltage mode)
+        VbiasR = mode50ma
+        Vcontrol = mode20ma
+        Vmode1 = mode5ma
+        Vmode2 = mode2ma
+        I = mode50ma
+        Current20mA = mode50ma
+        Current = mode20ma
+        Current5mA = mode5ma
+        Current1mA = mode2ma
+        ELG20uAPos = mode50ma
+        ELG5uAPos = mode20ma
+        Bias2mA = mode5ma
+        Bias10mA = mode2ma
+        eRange20mA = mode50ma
+        eFullRange = mode20ma
+        eRange2mA = mode5ma
+        eRange0_5mA = mode2ma
+        _20MA = mode50ma
+        _16BIT = mode20ma
+        _21MA = mode5ma
+        _100MA = mode2ma
+        V = mode5V
+        Voltage = mode5V
+        eBridge = mode5V
+        BRIDGECIRCUITmVPos = mode5V
+        CurrentBias = mode5V
+        ebytIsoAmplifier = mode5V
     End Enum
 #End Region
 
@@ -598,6 +648,24 @@ Partial Public Class cls2xBarG3
         ELGD = 5
         Aux = 1
         AuxWR = 2 'aux write as temporary measure during development
+        'other names callers use for the pins above
+        A = ELGA
+        B = ELGB
+        C = ELGC
+        D = ELGD
+        AELG = ELGA
+        BELG = ELGB
+        CELG = ELGC
+        DELG = ELGD
+        Reader = RD
+        eELGA_OUT = RD
+        SINGLEENDED = Aux
+        eAUXA = Aux
+        NOISE = ELGB
+        eAUXB = ELGB
+        GND = ELGC
+        eAUXC = ELGC
+        eAUXBISO = ELGD
     End Enum
 
     Public Enum eDACCHAN As Short
@@ -605,6 +673,31 @@ Partial Public Class cls2xBarG3
 		dfh1
 		elg0
 		elg1
+		'other names callers use: 0/1 the aux pair, 2/3 the ELG (shield, ISO) pair
+		aux0 = dfh0
+		aux1 = dfh1
+		aux2 = elg0
+		aux3 = elg1
+		aux = dfh0
+		I = dfh0
+		chAUX1 = dfh0
+		biasScr = dfh0
+		biasExt = dfh1
+		DAC0 = dfh0
+		DAC1 = dfh1
+		DAC4 = dfh0
+		DAC6 = elg0
+		elga = elg0
+		chELG1 = elg0
+		FEDAC0 = elg0
+		bias1 = elg0
+		bias2 = elg1
+		biasAux = elg0
+		BiasRef = elg1
+		ISO0 = elg0
+		ISO1 = elg1
+		VB3_DAC2 = elg0
+		VB4_DAC3 = elg1
 	End Enum
 
     ''' <summary>

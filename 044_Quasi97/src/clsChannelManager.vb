@@ -4,6 +4,14 @@ Public Class clsPreampBar
     Inherits clsPreampHSA
 
 End Class
+
+'A DC gain stage: Gain(ch) gives the gain of the stage for a channel.
+Public Class iDCSource
+    Inherits LinCal
+    Public Sub New(ByVal chanGain As ByChanGet)
+        Gain = chanGain
+    End Sub
+End Class
 Public Class clsChannelManager
     Public Class commonCHTags
         Public Shared RA As String = "Reader"
@@ -49,6 +57,8 @@ Public Class clsChannelManager
             Return _WRSrc
         End Get
     End Property
+    'main board amplifier that follows the DC channel's gain stage
+    Public AmpSource As New iDCSource(Function(ch As Short) MainBrd.AmpGain(ch))
     Public Class BaseChannel
         Private _CHName As String = ""
         Public Property CHName() As String

@@ -47,6 +47,18 @@ Public Class clsCollection
     End Property
 
     ''' <summary>
+    ''' The default property under the name callers use.
+    ''' </summary>
+    Property Item(ByVal varIndex As Object) As Object
+        Get
+            Return ByObjVar(varIndex)
+        End Get
+        Set(ByVal Value As Object)
+            ByObjVar(varIndex) = Value
+        End Set
+    End Property
+
+    ''' <summary>
     ''' Items are copied in enumeration order without keys. The enumerator is disposed even if an
     ''' Add throws.
     ''' </summary>

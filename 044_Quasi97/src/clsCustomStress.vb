@@ -160,6 +160,37 @@ Public Class clsCustomStress
         End Set
     End Property
 
+    ''' <summary>
+    ''' IsEnabled under the names callers use: an enabled stress is applied and shown in the logged
+    ''' parameters.
+    ''' </summary>
+    Public Property Item(ByVal idx As Short) As Boolean
+        Get
+            Return IsEnabled(idx)
+        End Get
+        Set(ByVal Value As Boolean)
+            IsEnabled(idx) = Value
+        End Set
+    End Property
+
+    Public ReadOnly Property Enabled(ByVal idx As Short) As Boolean
+        Get
+            Return IsEnabled(idx)
+        End Get
+    End Property
+
+    Public ReadOnly Property IsVisible(ByVal idx As Short) As Boolean
+        Get
+            Return IsEnabled(idx)
+        End Get
+    End Property
+
+    Public ReadOnly Property IsInternal(ByVal idx As Short) As Boolean
+        Get
+            Return IsEnabled(idx)
+        End Get
+    End Property
+
     '
     Public ReadOnly Property IsExternal(ByVal idx As Short) As Boolean
         Get
@@ -922,7 +953,7 @@ Public Class clsCustomStress
 
     Public Sub GetDescriptionFromName(ByVal StressParam As String, <System.Runtime.InteropServices.Out()> ByRef ModuleName As String, ByRef EventName As String, _
                                       <System.Runtime.InteropServices.Out()> ByRef StressValue As String, ByRef IsEnabled As Boolean, _
-                                       ByRef StressID As Short)
+                                       Optional ByRef StressID As Short = 0)
         Dim StressList As String
         Dim InxList() As String
         ReDim InxList(0)
@@ -1028,4 +1059,10 @@ Public Class clsCustomStress
 
 
 End Class
+
+'RunStress modes: the parameter store (StartOptions, mode 0) and a stress event
+Public Enum CSCeventMode As Short
+    CSEStartOptions = 0
+    CSEEventStress = clsStress.StressMode.strRunStress
+End Enum
 #End Region

@@ -8,6 +8,10 @@ Option Explicit On
 <System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.AutoDual), System.Runtime.InteropServices.ComVisible(True)> Public Class clsDUT
 
     Private Const ErrModID As String = "clsDUT: "
+    ''' <summary>
+    ''' DutInterface code while the 6x multiplexer boards are addressed over the DUT serial link.
+    ''' </summary>
+    Public Const DUTINTF6XMUX As Short = 5
     ' PtPt Related Variables
     Public DutEE As EEPROM
 
@@ -1596,3 +1600,11 @@ Option Explicit On
     Public Property ExtendedCapGNDRange As Boolean = False
 
 End Class
+
+'DutInterface values naming the serial (NORMALUNGND) interface of the board EEPROMs and registers
+Public Enum HW_INTERFACE As Short
+    DH2000_EXTENTSION_FRAME_SERIAL = clsDUT.DUTINTERFMODE.NORMALUNGND
+End Enum
+Public Enum eInterface As Short
+    QuadHistoG3 = clsDUT.DUTINTERFMODE.NORMALUNGND
+End Enum

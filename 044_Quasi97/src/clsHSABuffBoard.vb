@@ -1064,14 +1064,14 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
                         ' The bias switch state is saved only on the first entry into write mode,
                         ' so repeated write calls cannot overwrite it with the already-forced
                         ' False.
-                        Me.CurHdw.LastBiasSwitchVal = BiasSwitch
+                        CurHdw.LastBiasSwitchVal = BiasSwitch
                         bWtRdBiasSaved = True
                     End If
                     BiasSwitch = False      ''If BeMethod = BeCntrl.Pin
                 ElseIf value <> 0 And Not BiasOnDuringWrite And bWtRdBiasSaved Then
                     ' On leaving write mode, the saved switch state is restored and the next write
                     ' entry may save again.
-                    BiasSwitch = Me.CurHdw.LastBiasSwitchVal
+                    BiasSwitch = CurHdw.LastBiasSwitchVal
                     bWtRdBiasSaved = False
                 End If
 

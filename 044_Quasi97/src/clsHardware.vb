@@ -8,6 +8,15 @@ Option Explicit On
 <System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.AutoDual)> _
 <System.Runtime.InteropServices.ComVisible(True)> _
 Public Class clsHardware
+	''' <summary>
+	''' Licence states of QST2001Plus.LicenseValid; any state above NotActivated lets tests run.
+	''' </summary>
+	Public Enum LicenseValidEnum As Short
+		NotActivated = 0
+		Licensed = 1
+		Trial = 2
+		Factory = 3
+	End Enum
 	
 	'event raising system to be used to call Form
 	Public Event HardwareReInitialized()

@@ -14,6 +14,12 @@ Imports System.Runtime.InteropServices
         SkipCheckHealth = 1 << 3 ' Set by applications, that do not support CheckHeath()
         AppBusy = 1 << 4         ' Set by CheckHealth()
     End Enum
+    ''' <summary>
+    ''' Status bits that call for Recover: the device has been lost.
+    ''' </summary>
+    Enum eStatus
+        eError = HDWOptStat.Missing
+    End Enum
     Private _Channels() As Short
 
     Private ObjHandle As Object
@@ -83,7 +89,7 @@ Imports System.Runtime.InteropServices
         ' Recovery runs only for a Suspended device; otherwise it returns 0.
         If ObjHandle IsNot Nothing And (_LastStatus And HDWOptStat.Suspended) <> 0 Then
             ' DoEvents lets the splash paint before the blocking Recover call.
-            Show(oFrmSplash) : Application.DoEvents() : oFrmSplash.BringToFront() : oFrmSplash.Focus()
+            Show(oFrmSplash) : System.Windows.Forms.Application.DoEvents() : oFrmSplash.BringToFront() : oFrmSplash.Focus()
             Recover = ObjHandle.Recover(usrDescr)
             CurrentStatus()
             oFrmSplash.Hide()

@@ -4,6 +4,9 @@ Imports Quasi97.UTILS
 
 <ComVisible(True)> <ClassInterface(ClassInterfaceType.AutoDual)> Partial Public Class clsMainBoard
     Const ErrModid As String = "clsMainBoard: "
+    Private Const Chan0 As Short = 0    'offset DAC / read channel 1
+    Private Const Chan1 As Short = 1    'offset DAC / read channel 2
+    Private Const Trial_Flag As Byte = 1    'version bits 10-15 of a trial record
 
     ''' <summary>
     ''' Two dates. MaintenanceValidBy with no index returns the later one.
@@ -613,6 +616,13 @@ Imports Quasi97.UTILS
             Dim tmpstr As String
             tmpstr = MainEE.EEImg(EEMAINFLDS.BoardRev, 1)
             MainBoardRev = ParseNext(tmpstr, "-")
+        End Get
+    End Property
+
+    'MainBrd(idx) is MaintenanceValidBy(idx)
+    <ComVisible(False)> Default Public ReadOnly Property MaintenanceValidByIdx(ByVal idx As Short) As Date
+        Get
+            Return MaintenanceValidBy(idx)
         End Get
     End Property
 

@@ -905,7 +905,7 @@ Public Class clsPopTest
             'also, if an image is saved then at this point the legend and title are re-positioned
             grfdata.PeFunction.ReinitializeResetImage()
             ' Lets the control repaint immediately. Other queued UI events can also run here.
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         End If
 
     End Sub

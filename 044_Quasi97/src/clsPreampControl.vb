@@ -372,6 +372,27 @@ Public MustInherit Class clsPreampControl
         RaiseEvent Initialized()
     End Sub
 
+    ''' <summary>
+    ''' Loads the preamp driver named by the chip's PreampDLL column: progID is "&lt;name&gt;.Preamp".
+    ''' A .NET driver is &lt;name&gt;.dll in the Preamps.NET folder beside the program (NetPreampPath);
+    ''' otherwise the driver is a COM class created by its ProgID.
+    ''' </summary>
+    Protected Sub SetPreampDLL(ByVal progID As String)
+        Try
+            _PreampdllName = progID.Substring(0, progID.LastIndexOf("."c))
+            If IO.File.Exists(NetPreampPath & _PreampdllName & ".dll") Then
+                PreampDll = Reflection.Assembly.LoadFile(NetPreampPath & _PreampdllName & ".dll").CreateInstance(progID, True)
+                NETPreamp = True
+            Else
+                PreampDll = UTILS.CreateObjectWithWarning(progID)
+                NETPreamp = False
+            End If
+        Catch ex As Exception
+            PreampDll = Nothing
+            ExceptionHandler("SetPreampDLL " & progID, ex, ErrModID)
+        End Try
+    End Sub
+
     Public Sub InitExtraModules(ByRef InitnotDestroy As Boolean)
 
         If PreampDll Is Nothing Or AutoDetectWatch <> "" Then Exit Sub

@@ -6,6 +6,13 @@ Imports Q97Shared
 
 Partial Public Class clsPreampHSA
     Inherits clsPreampControl
+    ''' <summary>
+    ''' The preamp feature bits this class checks.
+    ''' </summary>
+    Public Enum FuncBits As Long
+        HSAACBiasControl = PreampFBits.ACBIASCAPABLE
+        BoardControl = PreampFBits.HSABOARDSOFTCONTROL
+    End Enum
 #Region "Events"
 
 

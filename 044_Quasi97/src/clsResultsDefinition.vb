@@ -212,7 +212,7 @@ Public Class clsResultsDefinition
                                     ByVal rsltname As String, _
                                     ByVal rsltValue As Object, _
                                     ByVal cycle As Short, _
-                                    Optional ByRef fmt = Nothing) As Short
+                                    Optional ByRef fmt As Object = Nothing) As Short
 
         Dim rn As NativeResult = NativeResults.Find(Function(o) o.rsName = rsltname)
         Dim colidx As Short = -1

@@ -106,7 +106,7 @@ Public Class clsStatus
             Me.ProgressDual(Nothing) = Value / 100
         End Set
     End Property
-    Property ProgressDual(Optional ByVal TestObj As Object = Nothing) As Single
+    Default Property ProgressDual(ByVal TestObj As Object) As Single
         Get
             If TestObj Is Nothing Then
                 ProgressDual = _Progress / 100
@@ -141,7 +141,7 @@ Public Class clsStatus
         Message = ""
         _Progress = 0
         _ProgressOverall = 0
-        ProgressDual = 0
+        ProgressDual(Nothing) = 0
     End Sub
     Sub Clear()
         Message = ""

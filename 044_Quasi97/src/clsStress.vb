@@ -17,6 +17,7 @@ Public Class clsStress
         strStoreParams = &H1
         strrestoreparams = &H2
         strRunStress = &H3
+        strStoreStress = strStoreParams
     End Enum
     Private RestoreHead As Short
     Private CustomStressItemsAdded As Boolean
@@ -738,7 +739,7 @@ Public Class clsStress
                 ' Setting AbortTest ends it at once.
                 While stopwatch.ElapsedMilliseconds < myCDbl(StressParam) - 4 And Not Quasi.AbortTest
                     If (1000 * myCDbl(StressParam) - stopwatch.ElapsedMilliseconds) > 25 Then
-                        Application.DoEvents()
+                        System.Windows.Forms.Application.DoEvents()
                     End If
 
                 End While
@@ -922,7 +923,7 @@ Public Class clsStress
         End If
 
     End Sub
-    Public Sub SetDBase(ByVal DbStr As String, ByRef AllSetups As Object)
+    Public Sub SetDBase(ByVal DbStr As String, Optional ByRef AllSetups As Object = Nothing)
         ' Call the dbase
 
         Dim dbs1 As New System.Data.OleDb.OleDbConnectionStringBuilder

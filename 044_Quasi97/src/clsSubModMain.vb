@@ -15,7 +15,28 @@ Imports Quasi97.Quasi97Shared
         Toolbar
         OperatorIntrf
         menues
+        Results
+        Report
+        Production
+        OperatorComp
+        MinorLoops
+        TesterConfigMenu
+        Cal
+        DAQWindows
+        Gauges
+        Others
+        Modules
+        eEngineeringMenues
+        eMainMenu
+        eOperatorMenues
+        eSetupDependents
+        ucMinCleaning
+        ucSummary
     End Enum
+    Public Const UIComp_Results As eUIComp = eUIComp.Results
+    Public Const UIComp_Report As eUIComp = eUIComp.Report
+    Public Const UIComp_Production As eUIComp = eUIComp.Production
+    Public Const UIComp_Operator As eUIComp = eUIComp.OperatorComp
 
     ' for calling with CallByname
     <ComVisible(False)> Public Enum erunoptions As Long
@@ -636,7 +657,7 @@ Imports Quasi97.Quasi97Shared
 
             ' Lets pending window messages from the opened controls be processed before the
             ' previous selection is restored.
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             ' Restoring Nothing raises evCurTestChanged(Nothing).
             CurTestNet = saveCurTest

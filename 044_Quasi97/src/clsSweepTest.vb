@@ -249,12 +249,12 @@ Partial Public Class clsSweepTest
                             ' A parameter named "[]" is never written to or read from the
                             ' test, so sv keeps the requested value.
                             If SweepArray(SwpIdx).GenParameter <> "[]" Then
-                                set_TestParameter(CurTest, SweepArray(SwpIdx).GenParameter, sv)
+                                TestParameter(CurTest, SweepArray(SwpIdx).GenParameter) = sv
                             End If
                             If SweepArray(SwpIdx).GenParameter <> "[]" Then
                                 ' Reads the value back after setting it, so the table records
                                 ' what the test holds rather than what was asked for.
-                                sv = get_TestParameter(CurTest, SweepArray(SwpIdx).GenParameter)
+                                sv = TestParameter(CurTest, SweepArray(SwpIdx).GenParameter)
                             End If
                         End If
                 End Select
@@ -272,7 +272,7 @@ Partial Public Class clsSweepTest
                         Case Else
                             If (Not CustomStress.IsStressByName(SweepArray(1 - SwpIdx).GenParameter)) Then
                                 If SweepArray(1 - SwpIdx).GenParameter <> "[]" Then
-                                    sw2 = get_TestParameter(CurTest, SweepArray(1 - SwpIdx).GenParameter)
+                                    sw2 = TestParameter(CurTest, SweepArray(1 - SwpIdx).GenParameter)
                                 End If
                             End If
                     End Select
@@ -396,7 +396,7 @@ Partial Public Class clsSweepTest
                             Case Else
                                 If Not (CustomStress.IsStressByName(SweepArray(pIdx).GenParameter)) Then
                                     If SweepArray(pIdx).GenParameter <> "[]" Then
-                                        set_TestParameter(Quasi.TestListLegacy(Test), SweepArray(pIdx).GenParameter, SavedParamValues(pIdx))
+                                        TestParameter(Quasi.TestListLegacy(Test), SweepArray(pIdx).GenParameter) = SavedParamValues(pIdx)
                                     End If
                                 End If
                         End Select
@@ -415,7 +415,7 @@ Partial Public Class clsSweepTest
                             Case Else
                                 If Not (CustomStress.IsStressByName(SweepArray(pIdx).GenParameter)) Then
                                     If SweepArray(pIdx).GenParameter <> "[]" Then
-                                        SavedParamValues(pIdx) = get_TestParameter(Quasi.TestListLegacy(Test), SweepArray(pIdx).GenParameter)
+                                        SavedParamValues(pIdx) = TestParameter(Quasi.TestListLegacy(Test), SweepArray(pIdx).GenParameter)
                                     Else
                                         ' "[]" saves a placeholder 0, and the restore path
                                         ' skips "[]" so it is never written back.

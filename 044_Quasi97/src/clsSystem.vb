@@ -1811,7 +1811,7 @@ Public Class clsSystem
     End Sub
 
     <Obsolete("use application.curpreampparameters")>
-    Public ReadOnly Property PreampDllObj As PreampBaseNET.clsPreampControl
+    Public ReadOnly Property PreampDllObj As clsPreampControl
         Get
             Return HSABuffBrd.PreampIC
         End Get

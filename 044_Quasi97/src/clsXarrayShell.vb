@@ -51,6 +51,18 @@ Public Class clsXarrayShell
     End Property
 
     ''' <summary>
+    ''' Value under the name callers use.
+    ''' </summary>
+    Public Property Item(r As Short, c As Short) As Object
+        Get
+            Return Table.Rows(r)(c)
+        End Get
+        Set(value As Object)
+            Table.Rows(r)(c) = value
+        End Set
+    End Property
+
+    ''' <summary>
     ''' set a value. Does not implement iXarray, but useful in VBScript context.
     ''' </summary>
     ''' <param name="r">Zero-based row index</param>

@@ -1,5 +1,4 @@
 Partial Friend Class frm2xBarCalibration
-    Inherits System.Windows.Forms.Form
 
     Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage2 As System.Windows.Forms.TabPage

@@ -1,5 +1,4 @@
 Partial Friend Class frm2xBarCalibration
-    Inherits System.Windows.Forms.Form
 
     Private Sub tmrToggleGains_Tick(sender As Object, e As EventArgs) Handles tmrToggleGains.Tick
         Try
@@ -82,23 +81,23 @@ Partial Friend Class frm2xBarCalibration
                 RemoveHandler tmr1.Tick, teout
                 toggler.Checked = False
                 toggler.Enabled = True
-                BarG3.DACOutput(BarG3.pELG0) = OldCFG
+                BarG3.ELGPins(cls2xBarG3.eDACCHAN.elg0) = OldCFG
                 ep1.SetError(toggler, "")
                 toggler = Nothing
             Else
                 If tmr1.Tag = -1 Then
-                    OldCFG = BarG3.DACOutput(BarG3.pELG0)
+                    OldCFG = BarG3.ELGPins(cls2xBarG3.eDACCHAN.elg0)
                     tmr1.Tag = 0
                 End If
                 ' The first tick moves Tag from -1 to 0, so output starts at ELGA. The sequence
                 ' then runs to RD and wraps back to none.
                 Dim c As Short = tmr1.Tag + 1
                 If c >= arr.Length Then c = 0
-                BarG3.DACOutput(BarG3.pELG0) = arr(c)
+                BarG3.ELGPins(cls2xBarG3.eDACCHAN.elg0) = arr(c)
                 ' The bias properties are set to their own values so both channels write their
                 ' bias again after the output changes.
-                BarG3.AuxBias(BarG3.pELG0) = BarG3.AuxBias(BarG3.pELG0)
-                BarG3.AuxBias(BarG3.pELG1) = BarG3.AuxBias(BarG3.pELG1)
+                BarG3.AuxBias(cls2xBarG3.eDACCHAN.elg0) = BarG3.AuxBias(cls2xBarG3.eDACCHAN.elg0)
+                BarG3.AuxBias(cls2xBarG3.eDACCHAN.elg1) = BarG3.AuxBias(cls2xBarG3.eDACCHAN.elg1)
                 tmr1.Tag = c
             End If
         End If
@@ -117,19 +116,19 @@ Partial Friend Class frm2xBarCalibration
                 RemoveHandler tmr1.Tick, teout
                 toggler.Checked = False
                 toggler.Enabled = True
-                BarG3.DACOutput(BarG3.pDFH0) = OldCFG
+                BarG3.ELGPins(cls2xBarG3.eDACCHAN.dfh0) = OldCFG
                 ep1.SetError(toggler, "")
                 toggler = Nothing
             Else
                 If tmr1.Tag = -1 Then
-                    OldCFG = BarG3.DACOutput(BarG3.pDFH0)
+                    OldCFG = BarG3.ELGPins(cls2xBarG3.eDACCHAN.dfh0)
                     tmr1.Tag = 0
                 End If
                 Dim c As Short = tmr1.Tag + 1
                 If c >= arr.Length Then c = 0
-                BarG3.DACOutput(BarG3.pDFH0) = arr(c)
-                BarG3.AuxBias(BarG3.pDFH0) = BarG3.AuxBias(BarG3.pDFH0)
-                BarG3.AuxBias(BarG3.pDFH1) = BarG3.AuxBias(BarG3.pDFH1)
+                BarG3.ELGPins(cls2xBarG3.eDACCHAN.dfh0) = arr(c)
+                BarG3.AuxBias(cls2xBarG3.eDACCHAN.dfh0) = BarG3.AuxBias(cls2xBarG3.eDACCHAN.dfh0)
+                BarG3.AuxBias(cls2xBarG3.eDACCHAN.dfh1) = BarG3.AuxBias(cls2xBarG3.eDACCHAN.dfh1)
                 tmr1.Tag = c
             End If
         End If
@@ -253,5 +252,43 @@ Partial Friend Class frm2xBarCalibration
         ''' </summary>
         Public AllVals(3) As Single
     End Class
+
+    'writer calibration polynomial term (WriteCalibrationFactor Npolynom): CalA, CalB, CalC
+    Private Enum RefType As Short
+        RESREF = 0
+        RESNEG = 1
+        RESPOS = 2
+    End Enum
+
+    'BarG3.SliderType values (cls2xBarG3.SliderMode)
+    Private Enum SliderTypes As Short
+        DN = cls2xBarG3.SliderMode.DOWN
+        UP = cls2xBarG3.SliderMode.UP
+    End Enum
+
+    'bias mode argument of AuxBiasDACGain/Offs: -1 uses the channel's current mode
+    Private Enum eSIGN As Short
+        dummy = -1
+    End Enum
+
+    'bar interface EEPROM fields of the test reference sources, 0 = 2 V, 1 = 200 mV, 2 = 20 mV
+    Private Enum eEETypes As Short
+        eeEE2XBARREFSRC0POS = 7
+        eeEE2XBARREFSRC0NEG = 8
+        eeEE2XBARREFSRC1POS = 9
+        eeEE2XBARREFSRC1NEG = 10
+        eeEE2XBARREFSRC2POS = 11
+        eeEE2XBARREFSRC2NEG = 12
+    End Enum
+
+    'the same fields named by the source that the reference measurement writes
+    Private Enum eEEnum As Short
+        eTEST_REF_GAIN_2 = eEETypes.eeEE2XBARREFSRC0POS
+        eTEST_REF_NEG_GAIN_2 = eEETypes.eeEE2XBARREFSRC0NEG
+        eTEST_REF_GAIN_1 = eEETypes.eeEE2XBARREFSRC1POS
+        eTEST_REF_NEG_GAIN_1 = eEETypes.eeEE2XBARREFSRC1NEG
+        eTEST_REF_DIRECT = eEETypes.eeEE2XBARREFSRC2POS
+        eTEST_REF_NEG_DIRECT = eEETypes.eeEE2XBARREFSRC2NEG
+    End Enum
 
 End Class

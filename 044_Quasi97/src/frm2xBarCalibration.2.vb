@@ -1,7 +1,6 @@
 Imports System.ComponentModel
 
 Partial Friend Class frm2xBarCalibration
-    Inherits System.Windows.Forms.Form
 
     'Required by the Windows Form Designer
 
@@ -45,8 +44,6 @@ Partial Friend Class frm2xBarCalibration
 
     Public Setup As Short = 1
     Public TestID As String = "2xBar Gen3"
-
-    Public Property TestNotAvailable As Boolean = False
 
     ''' <summary>
     ''' Built once per form, so the same delegate instance is available wherever ToggleELGOut is

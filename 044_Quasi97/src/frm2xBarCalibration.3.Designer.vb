@@ -1,5 +1,4 @@
 Partial Class frm2xBarCalibration
-    Inherits System.Windows.Forms.Form
 
     Public WithEvents txtDacNOffs0 As System.Windows.Forms.TextBox
     Public WithEvents txtDacNGain1 As System.Windows.Forms.TextBox

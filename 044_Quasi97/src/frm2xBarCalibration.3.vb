@@ -1,5 +1,4 @@
 Partial Class frm2xBarCalibration
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' These Public fields can be reached and reassigned from outside the assembly, unlike the

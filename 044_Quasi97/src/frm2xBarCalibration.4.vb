@@ -4,7 +4,6 @@ Imports System.ComponentModel
 
 
 Partial Friend Class frm2xBarCalibration
-    Inherits System.Windows.Forms.Form
 
 
     Public Overridable Function TestActionPending(ByRef TestUniqueKey As String) As Boolean

@@ -5,7 +5,6 @@ Imports DALLAS1WIRE
 Imports StringFormatting
 Imports Qdatatypes.Qdt
 Partial Friend Class frm2xBarCalibration
-    Inherits System.Windows.Forms.Form
 
 #Region "Controls"
 #End Region
@@ -58,7 +57,7 @@ Partial Friend Class frm2xBarCalibration
             BarG3.AuxBias(ShieldChan + cls2xBarG3.eDACCHAN.FEDAC0) = 100.0
             BarG3.ResistanceGainSelect = 0 'only option
 
-            BarG3.ISOMuxAddr = IIf(BarG3.SliderType = cls2xBarG3.esldTYPE.WPDMain, 2, 7) 'select ISO Measurement. The actual value must be overwritten.
+            BarG3.ISOMuxAddr = IIf(BarG3.SliderType = cls2xBarG3.SliderMode.UP, 2, 7) 'select ISO Measurement. The actual value must be overwritten.
             BarG3.ISOGroundOutputs = 0 'no grounding modifications.
             gStatus.Progress = 60
             ISOCurrentLeakage = Math.Abs(BarG3.ReadADC(ShieldChan, VCLAMPDACSTEPS, True))
@@ -272,7 +271,7 @@ Partial Friend Class frm2xBarCalibration
             ' one of those three reference-range bits set.
             tRegVal = 28672
             BarG3.SetRegBits(60, tRegVal, 4096)
-            BarG3.MuxAddr = cls2xBarG3.eMuxAddr.test_Write ' make sure the test reference is setup for a test
+            BarG3.MuxAddr = cls2xBarG3.MUXCOMBO.TSTREFpGND ' make sure the test reference is setup for a test
 
             Temp = "Enter positive Voltage in mV (~2000)"
             Reply = GetInputValue(Temp, 1)
@@ -326,7 +325,7 @@ Partial Friend Class frm2xBarCalibration
             ' ones.
             Temp = "Connect the voltmeter to NEGATIVE (-) Test Reference output"
             Retval = gUserMsgBox(Temp, MsgBoxStyle.OkCancel, "Quasi 97", 0)
-            BarG3.MuxAddr = cls2xBarG3.eMuxAddr.test_Write - 1 ' setup a test for negative voltages
+            BarG3.MuxAddr = cls2xBarG3.MUXCOMBO.TSTREFpGND - 1 ' setup a test for negative voltages
 
             Temp = "Enter negative Voltage in mV (~ -20)"
             Reply = GetInputValue(Temp, 1)
@@ -407,7 +406,7 @@ Partial Friend Class frm2xBarCalibration
             ' neither box checked, both bits are written as 0.
             If chkCh0.Checked = True Then runStressTestBit = runStressTestBit Or cls2xBarG3.eStrTestBits.ALStressEn0
             If chkCh1.Checked = True Then runStressTestBit = runStressTestBit Or cls2xBarG3.eStrTestBits.ALStressEn1
-            BarG3.SetRegBits(cls2xBarG3.eV2XRegs.STRESS_TEST_EN, cls2xBarG3.eStrTestBits.ALStressEn0 Or cls2xBarG3.eStrTestBits.ALStressEn1, runStressTestBit)
+            BarG3.SetRegBits(cls2xBarG3.REGS.BiasPulseConfig, cls2xBarG3.eStrTestBits.ALStressEn0 Or cls2xBarG3.eStrTestBits.ALStressEn1, runStressTestBit)
             cmdRunStressBias.Enabled = False
             ' The abort flag is cleared first so that an abort raised during DoEvents in the poll
             ' loop is the only thing that stops a run early.
@@ -420,15 +419,15 @@ Partial Friend Class frm2xBarCalibration
                 ' The register counts are (time - 5) * txtFreq. For example, an ON time of 105 and
                 ' a frequency of 10 give 1000. Only 16 bits are kept, and a time below 5 gives a
                 ' negative count.
-                BarG3.SetRegBits(cls2xBarG3.eV2XRegs.STRESS_BIAS_ON, &HFFFF, CInt((CDbl(txtStressBiasONTime.Text) - 5) * phase))
-                BarG3.SetRegBits(cls2xBarG3.eV2XRegs.STRESS_BIAS_OFF, &HFFFF, CInt((CDbl(txtStressBiasOFFTime.Text) - 5) * phase))
-                BarG3.SetRegBits(cls2xBarG3.eV2XRegs.STRESS_BIAS_CYCLES, &HFFFF, CInt(CDbl(txtStressBiasCycles.Text)))
+                BarG3.SetRegBits(cls2xBarG3.REGS.BiasPulseOnTime, &HFFFF, CInt((CDbl(txtStressBiasONTime.Text) - 5) * phase))
+                BarG3.SetRegBits(cls2xBarG3.REGS.BiasPulseOffTime, &HFFFF, CInt((CDbl(txtStressBiasOFFTime.Text) - 5) * phase))
+                BarG3.SetRegBits(cls2xBarG3.REGS.BiasPulseCycleCNT, &HFFFF, CInt(CDbl(txtStressBiasCycles.Text)))
                 Cursor.Current = System.Windows.Forms.Cursors.Default
                 ' VCLAMPDACSTEPS (255) serves here only as an 8-bit mask, and writing 0 under it
                 ' clears the whole low byte.
-                BarG3.SetRegBits(cls2xBarG3.eV2XRegs.STRESS_TEST_EN_CLR, VCLAMPDACSTEPS, 0)
+                BarG3.SetRegBits(cls2xBarG3.REGS.BiasPulseSTART, VCLAMPDACSTEPS, 0)
                 Do
-                    regV = BarG3.GetRegister(cls2xBarG3.eV2XRegs.STRESS_TEST_STATUS, False)
+                    regV = BarG3.GetRegister(cls2xBarG3.REGS.BiasPulseStatus, False)
                     ALStressEnable = CShort(regV And cls2xBarG3.eStrTestBits.ALStressEn1)
                     ALStressStatus = CShort(regV And cls2xBarG3.eStrTestBits.ALStressEn0)
                     ' The indicator is repainted only when the status register value changes, not
@@ -458,7 +457,7 @@ Partial Friend Class frm2xBarCalibration
         End Try
         ' Both stress enables are cleared after the loop ends or an exception is handled. The
         ' early exits at the top return before this line.
-        BarG3.SetRegBits(cls2xBarG3.eV2XRegs.STRESS_TEST_EN, cls2xBarG3.eStrTestBits.ALStressEn0 Or cls2xBarG3.eStrTestBits.ALStressEn1, 0)
+        BarG3.SetRegBits(cls2xBarG3.REGS.BiasPulseConfig, cls2xBarG3.eStrTestBits.ALStressEn0 Or cls2xBarG3.eStrTestBits.ALStressEn1, 0)
     End Sub
 
     Private Sub cmdSetClampV_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSetClampV.Click

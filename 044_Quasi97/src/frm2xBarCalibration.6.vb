@@ -2,7 +2,6 @@ Imports System.ComponentModel
 Imports Gigasoft.ProEssentials.Enums
 
 Partial Friend Class frm2xBarCalibration
-	Inherits System.Windows.Forms.Form
 
 	Private Sub initControls()
         Try

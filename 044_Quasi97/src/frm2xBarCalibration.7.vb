@@ -5,7 +5,6 @@ Imports System.Globalization
 Imports Q97Shared.UTILS
 
 Partial Friend Class frm2xBarCalibration
-	Inherits System.Windows.Forms.Form
 
 #Region "Bar G3 Testing"
     ''' <summary>

@@ -4,7 +4,6 @@ Option Explicit On
 Imports System.ComponentModel
 Imports System.IO
 Partial Friend Class frm2xBarCalibration
-    Inherits System.Windows.Forms.Form
 
 #Region "Members"
 
@@ -261,7 +260,7 @@ Partial Friend Class frm2xBarCalibration
                         ' time to settle before the zero check; DoEvents keeps the window
                         ' responsive meanwhile.
                         Do While SW.ElapsedTime < 3000
-                            Application.DoEvents()
+                            System.Windows.Forms.Application.DoEvents()
                         Loop
 
                         ' A reading of exactly 0 aborts with a result of 0, which is neither Ok
@@ -338,7 +337,7 @@ Partial Friend Class frm2xBarCalibration
         DACVolts(1) = 0.05 * CDbl(txtCurCal.Text)
         resgainselect(1) = 0
 
-        BarG3.AuxBiasOutputPin(cls2xBarG3.eDACCHAN.dfh0) = cls2xBarG3.eELGPins.ELGA
+        BarG3.ELGPins(cls2xBarG3.eDACCHAN.dfh0) = cls2xBarG3.eELGPins.ELGA
         ' All four aux outputs are zeroed first so only the channel under test drives the meter.
         BarG3.AuxBias(cls2xBarG3.eDACCHAN.dfh0) = 0 : BarG3.AuxBias(cls2xBarG3.eDACCHAN.dfh1) = 0
         BarG3.AuxBias(cls2xBarG3.eDACCHAN.elg0) = 0 : BarG3.AuxBias(cls2xBarG3.eDACCHAN.elg1) = 0
@@ -357,7 +356,7 @@ Partial Friend Class frm2xBarCalibration
             BarG3.SetRegBits(&H39S, &H40S, 0)
             BarG3.MuxAddr = &HFC
         Else
-            BarG3.AuxBiasOutputPin(dacchan) = cls2xBarG3.eELGPins.ELGA
+            BarG3.ELGPins(dacchan) = cls2xBarG3.eELGPins.ELGA
             BarG3.SetRegBits(&H3AS, &H40S, 0)
             BarG3.MuxAddr = &HFDS
         End If

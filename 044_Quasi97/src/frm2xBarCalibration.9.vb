@@ -3,7 +3,6 @@ Imports Q97Shared
 
 
 Partial Friend Class frm2xBarCalibration
-    Inherits System.Windows.Forms.Form
 
 #Region "Declarations"
 
@@ -211,7 +210,7 @@ Partial Friend Class frm2xBarCalibration
         Next
 
         Dim res As Short
-        RegressionQ(y, x, CShort(UBound(x)), x0, x1, x2, yhat, res)
+        regress.RegressionQ(y, x, CShort(UBound(x)), x0, x1, x2, yhat, res)
 
         gUserMsgBox("The calibration for row " & j.ToString() & " showed R = " & FormatEENum(100 * yhat, 8),
                     MsgBoxStyle.OkOnly, "Quasi 97", 0)
@@ -325,7 +324,7 @@ Partial Friend Class frm2xBarCalibration
                         AddToLstStatus(lstFeedBack, Sign & fSetVoltage.ToString & "V AUX_1: " &
                                         .ReadADC(1, 10, True).ToString("F2") & "V")
 
-                        ControlledSleep(SleepTime, True)
+                        CStopWatchMM.ControlledSleep(SleepTime, True)
 
                         .MuxAddr = CShort(&HFD)
                         AddToLstStatus(lstFeedBack, Sign & fSetVoltage.ToString & "V ELGA_0: " &
@@ -333,7 +332,7 @@ Partial Friend Class frm2xBarCalibration
                         AddToLstStatus(lstFeedBack, Sign & fSetVoltage.ToString & "V ELGA_1: " &
                                             .ReadADC(1, 10, True).ToString("F2") & "V")
 
-                        ControlledSleep(SleepTime, True)
+                        CStopWatchMM.ControlledSleep(SleepTime, True)
                     Next
                 Next
                 ' Start is turned off and back on once all readings are done. The "-" line
@@ -380,20 +379,20 @@ Partial Friend Class frm2xBarCalibration
                 AddToLstStatus(lstFeedBack, "F AUX_0: " & .ReadADC(0, 10, True).ToString("F2") & "V")
                 AddToLstStatus(lstFeedBack, "F AUX_1: " & .ReadADC(1, 10, True).ToString("F2") & "V")
 
-                ControlledSleep(SleepTime, True)
+                CStopWatchMM.ControlledSleep(SleepTime, True)
 
                 .ISOGroundOutputs = 4
 
                 AddToLstStatus(lstFeedBack, "G AUX_0: " & .ReadADC(0, 10, True).ToString("F2") & "V")
                 AddToLstStatus(lstFeedBack, "G AUX_1: " & .ReadADC(1, 10, True).ToString("F2") & "V")
 
-                ControlledSleep(SleepTime, True)
+                CStopWatchMM.ControlledSleep(SleepTime, True)
 
                 .MuxAddr = CShort(&HFD)
                 AddToLstStatus(lstFeedBack, "F ELGA_0: " & .ReadADC(0, 10, True).ToString("F2") & "V")
                 AddToLstStatus(lstFeedBack, "F ELGA_1: " & .ReadADC(1, 10, True).ToString("F2") & "V")
 
-                ControlledSleep(SleepTime, True)
+                CStopWatchMM.ControlledSleep(SleepTime, True)
 
                 .ISOGroundOutputs = 16
 
@@ -402,7 +401,7 @@ Partial Friend Class frm2xBarCalibration
 
                 .ISOGroundOutputs = 0
 
-                ControlledSleep(SleepTime, True)
+                CStopWatchMM.ControlledSleep(SleepTime, True)
 
                 ' Only elg0 is moved to the next pin. dfh0 stays on ELGA from the setup above.
                 .SafeSwitch(cls2xBarG3.eDACCHAN.elg0, cls2xBarG3.eELGPins.ELGB,
@@ -412,14 +411,14 @@ Partial Friend Class frm2xBarCalibration
                 AddToLstStatus(lstFeedBack, "F ELGB_0: " & .ReadADC(0, 10, True).ToString("F2") & "V")
                 AddToLstStatus(lstFeedBack, "F ELGB_1: " & .ReadADC(1, 10, True).ToString("F2") & "V")
 
-                ControlledSleep(SleepTime, True)
+                CStopWatchMM.ControlledSleep(SleepTime, True)
 
                 .ISOGroundOutputs = 32
 
                 AddToLstStatus(lstFeedBack, "G ELGB_0: " & .ReadADC(0, 10, True).ToString("F2") & "V")
                 AddToLstStatus(lstFeedBack, "G ELGB_1: " & .ReadADC(1, 10, True).ToString("F2") & "V")
 
-                ControlledSleep(SleepTime, True)
+                CStopWatchMM.ControlledSleep(SleepTime, True)
 
                 .ISOGroundOutputs = 0
 
@@ -432,14 +431,14 @@ Partial Friend Class frm2xBarCalibration
                 AddToLstStatus(lstFeedBack, "F ELGC_0: " & -CDbl(.ReadADC(0, 10, True).ToString("F2")) & "V")
                 AddToLstStatus(lstFeedBack, "F ELGC_1: " & -CDbl(.ReadADC(1, 10, True).ToString("F2")) & "V")
 
-                ControlledSleep(SleepTime, True)
+                CStopWatchMM.ControlledSleep(SleepTime, True)
 
                 .ISOGroundOutputs = 2
 
                 AddToLstStatus(lstFeedBack, "G ELGC_0: " & -CDbl(.ReadADC(0, 10, True).ToString("F2")) & "V")
                 AddToLstStatus(lstFeedBack, "G ELGC_1: " & -CDbl(.ReadADC(1, 10, True).ToString("F2")) & "V")
 
-                ControlledSleep(SleepTime, True)
+                CStopWatchMM.ControlledSleep(SleepTime, True)
 
                 .ISOGroundOutputs = 0
 
@@ -452,14 +451,14 @@ Partial Friend Class frm2xBarCalibration
                 AddToLstStatus(lstFeedBack, "F ELGD_0: " & .ReadADC(0, 10, True).ToString("F2") & "V")
                 AddToLstStatus(lstFeedBack, "F ELGD_1: " & .ReadADC(1, 10, True).ToString("F2") & "V")
 
-                ControlledSleep(SleepTime, True)
+                CStopWatchMM.ControlledSleep(SleepTime, True)
 
                 .ISOGroundOutputs = 64
 
                 AddToLstStatus(lstFeedBack, "G ELGD_0: " & .ReadADC(0, 10, True).ToString("F2") & "V")
                 AddToLstStatus(lstFeedBack, "G ELGD_1: " & .ReadADC(1, 10, True).ToString("F2") & "V")
 
-                ControlledSleep(SleepTime, True)
+                CStopWatchMM.ControlledSleep(SleepTime, True)
 
                 .ISOGroundOutputs = 0
                 Quasi.Start = False
@@ -476,9 +475,9 @@ Partial Friend Class frm2xBarCalibration
         Handles chkAuxWR.CheckedChanged
         If chkAuxWR.Checked Then
             ' Checked routes dfh0 to ELGB, and unchecked routes it back to ELGA.
-            BarG3.ELGSwitch(cls2xBarG3.eDACCHAN.dfh0) = cls2xBarG3.eELGPins.ELGB
+            BarG3.ELGPins(cls2xBarG3.eDACCHAN.dfh0) = cls2xBarG3.eELGPins.ELGB
         Else
-            BarG3.ELGSwitch(cls2xBarG3.eDACCHAN.dfh0) = cls2xBarG3.eELGPins.ELGA
+            BarG3.ELGPins(cls2xBarG3.eDACCHAN.dfh0) = cls2xBarG3.eELGPins.ELGA
         End If
     End Sub
 

@@ -3,7 +3,6 @@ Imports System.ComponentModel
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Friend Class frm2xBarCalibration
-    Inherits System.Windows.Forms.Form
 
     Private components As System.ComponentModel.IContainer
     Public ToolTip1 As System.Windows.Forms.ToolTip

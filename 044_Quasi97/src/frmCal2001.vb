@@ -436,7 +436,7 @@ Partial Public Class frmCal2001
                 measVals(meas) = CurHdw.HReadLoGain(Ch, 250, 0)
 
             Next
-            RegressionLin2(measVals, injiVals, NumMeas - 1, SlopeBiasSource, biasOffset, 0)
+            regress.RegressionLin2(measVals, injiVals, NumMeas - 1, SlopeBiasSource, biasOffset, 0)
             AOffsetSource = CSng(FormatEENum(SlopeBiasSource, 8))
             CalParams.CalBias(Ch).BOffs = AOffsetSource
 
@@ -460,7 +460,7 @@ Partial Public Class frmCal2001
     Private Sub cmdRefreshWriter_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles cmdRefreshWriter.Click
         lblWriteCalChan.Text = "Channel " & CStr(CurHdw.MRChannel)
         If TConfig Is BarG3 Then
-            If BarG3.SliderType = SliderMode.UP Then
+            If BarG3.SliderType = cls2xBarG3.SliderMode.UP Then
                 lblWriteCalType.Text = "UP"
             Else
                 lblWriteCalType.Text = "DOWN"

@@ -23,7 +23,7 @@ Friend Class frmCustomRes
         If (e.RowIndex > -1) Then
             Dim row As DataGridViewRow = CType(sender, DataGridView).Rows(e.RowIndex)
             Try
-                Dim item As CustVarItem = CType(row.DataBoundItem, CustVarItem)
+                Dim item As clsTestSeqNET.CustVarItem = CType(row.DataBoundItem, clsTestSeqNET.CustVarItem)
                 ' Columns 0 and 1 are colValid and colLinked by their order in the designer's
                 ' AddRange, so reordering grdVariable's columns breaks this check.
                 If (e.ColumnIndex = 0) Then
@@ -130,7 +130,7 @@ Friend Class frmCustomRes
             Else
                 Try
                     Dim rsl As New ArrayList
-                    Dim row As CustVarItem = CType(grdVariable.CurrentRow.DataBoundItem, CustVarItem)
+                    Dim row As clsTestSeqNET.CustVarItem = CType(grdVariable.CurrentRow.DataBoundItem, clsTestSeqNET.CustVarItem)
                     With row
                         ' With no test picked the suggestion list stays empty.
                         If (.TestKey <> "") Then FillResultValueItems(rsl, .TestKey, True, True)

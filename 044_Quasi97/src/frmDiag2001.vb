@@ -672,7 +672,7 @@ Partial Class frmDiag2001
             ' pumps messages.
             cmdDriveMagnet.Enabled = False
             m = 0.00393
-            mdead = MainBrd.MainEE.EEGetField(EEMAP.RMAGDEAD)
+            mdead = MainBrd.MainEE.EEGetField(clsMainBoard.EEMAINFLDS.HMAGRES)
             ' A zero EE value would divide by zero in the temperature formula, so 1 is used
             ' instead.
             If mdead = 0 Then mdead = 1

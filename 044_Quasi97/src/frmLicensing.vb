@@ -86,7 +86,7 @@ Public Class frmLicensing
 
             Dim timestamp As Date = Date.MinValue
             Try
-                timestamp = RetrieveLinkerTimestamp(New Uri(glic.GetType().Assembly.CodeBase).LocalPath)
+                timestamp = ADOUtils.RetrieveLinkerTimestamp(New Uri(glic.GetType().Assembly.CodeBase).LocalPath)
             Catch ex As Exception
                 gUserMsgBox("Licensing Error 4C. Please contact Contoso.", MsgBoxStyle.Information, "Quasi 97", 0)
                 'prevent licensing time bomb
@@ -94,7 +94,7 @@ Public Class frmLicensing
             End Try
             ' This call has no inner handler, so a failure here goes to the outer handler and
             ' skips the rest of the load.
-            Dim timestampExec As Date = RetrieveLinkerTimestamp(New Uri(System.Reflection.Assembly.GetExecutingAssembly().CodeBase).LocalPath)
+            Dim timestampExec As Date = ADOUtils.RetrieveLinkerTimestamp(New Uri(System.Reflection.Assembly.GetExecutingAssembly().CodeBase).LocalPath)
             txtSoftwareReleaseDate.Text = timestampExec.ToString("D")
             txtBuildDate2.Text = timestamp.ToString("yyyy.MM")
 

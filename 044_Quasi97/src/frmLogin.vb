@@ -75,3 +75,8 @@ Friend Class frmLogin
 		txtPassword.Focus()
 	End Sub
 End Class
+
+'Quasi.SecurityLevel values set by ValidatePassword: NONE is the operator level (no engineer rights)
+Public Enum Security As Byte
+	NONE = 0
+End Enum

@@ -256,7 +256,7 @@ Public Class frmPopcorn2Diag
         frac = (xvals(i) - xvals(i - 1)) / (yvals(i) - yvals(i - 1))
         ThrSweep = (ExactCount - yvals(i - 1)) * frac + xvals(i - 1)
         lstComMonitor.Items.Insert(0, lbl & " Result = " & ThrSweep)
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
     End Function
 
     Private Sub cmdCheckAddr_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCheckAddr.Click
@@ -338,7 +338,7 @@ Public Class frmPopcorn2Diag
                 .PeLegend.SubsetsToLegend(-1) = 0
                 .PeData.RandomSubsetsToGraph(-1) = 0
                 .PeFunction.ReinitializeResetImage()
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
             End With
         End If
     End Sub

@@ -273,7 +273,7 @@ Partial Friend Class frmSelectSetup
                 S = Setup.SetupFile
                 Me.Hide()
                 ' Lets the hide repaint before the setup file is opened.
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
 
                 SetupListParams.SelectedSetup = S
                 ' The choice is stored before opening so it persists even if opening takes a

@@ -297,6 +297,38 @@ Imports System.Runtime.InteropServices
     Sub SetRegWord(ByVal Addr As Short, ByVal val_Renamed As Short)
     Sub SetRegBits(ByVal Addr As Short, ByVal mask As Short, ByVal val_Renamed As Short)
     Sub SetRegBlock(ByVal Addr As Short, ByRef buffer() As Short, ByVal TimeoutSec As Single)
+    ' Members QST2001Plus implements for this interface; appended so earlier vtable slots keep
+    ' their positions.
+    ReadOnly Property EventInterests() As Integer
+    Sub ConnectHead(ByRef doConnect As Byte)
+    Sub GetChannels(ByRef Channels() As Short)
+    Function GetNewProperties2(ByRef propDetails(,) As String) As Object
+    WriteOnly Property NetHostCallBack() As Object
+    Sub SetChannels(ByRef Channels() As Short)
+    Sub SetupOpenClose(ByVal DoOpen As Boolean)
+    Sub StartStop(ByRef doStart As Boolean)
+    ReadOnly Property UserControl() As String
+    Sub CurrentHeadInitiate(ByRef hdnum As Short)
+    Sub CurrentHeadTerminate(ByVal hdNum As Short)
+    ReadOnly Property LicenseValid() As Short
+    Property MagnetResp() As Single
+    ReadOnly Property AmpGainNew(ByVal ChanNum As Short) As Single
+    Sub ResetDCGain(ByRef forHighGain As Boolean)
+    ReadOnly Property DCVGain(ByVal chan As Short) As Double
+    Function ExePreampGainFormula(ByVal formulastr As String) As Double
+    Sub ReDimPDBuffer2(ByVal Avg As Short, ByVal TotCycle As Short, ByRef pdBuffer(,,) As Single)
+    Event VerifyMagnetResistanceInitiate As QST2001Plus.OnVerifyMagnetResistance
+    Event SetFieldInitiate As QST2001Plus.OnSetField
+    Event CaptureWaveFormInitiate As QST2001Plus.OnHReadAmp
+    Event CaptureWaveFormTerminate As QST2001Plus.OnHReadAmp
+    Event HReadAmpInitiate As QST2001Plus.OnHReadAmp
+    Event HReadAmpTerminate As QST2001Plus.OnHReadAmp
+    Event PreampABHVEvent As QST2001Plus.OnPreampABHVEvent
+    Event PreampBiasOnDuringWrite As QST2001Plus.OnPreampBiasOnDuringWrite
+    Event SetBiasInitiate As QST2001Plus.OnBias
+    Event SetBiasTerminate As QST2001Plus.OnBias
+    Event GetBiasInitiate As QST2001Plus.OnBias
+    Event GetBiasTerminate As QST2001Plus.OnBias
 End Interface
 ''' <summary>
 ''' Event source interface, dispatch-only, so sinks are invoked by DispId. Keep every DispId

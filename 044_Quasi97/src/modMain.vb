@@ -445,7 +445,7 @@ Friend Module modMain
         End If
 
         FileList.Add(preampsmds)
-        FileList.Add("SetupDefs2K.mds")
+        FileList.Add("SetupDefs2k.mds")
         FileList.Add("ISIHDWDiag.mdb")
         FileList.Add("PopcornBoard.mdb")
 
@@ -724,7 +724,7 @@ Friend Module modMain
 
         NetPreampPath = IO.Path.GetFullPath(IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location) & "\..\Preamps.NET\")
 
-        Application.EnableVisualStyles()
+        System.Windows.Forms.Application.EnableVisualStyles()
         Dim lMainLeft As Long = CLng(myCDbl(GetSetting(My.Application.Info.Title, "Settings", "MainLeft", CStr(0))))
         Dim lMainTop As Long = CLng(myCDbl(GetSetting(My.Application.Info.Title, "Settings", "MainTop", CStr(0))))
         ' The splash is centred on the screen that contains the saved main-window position, so it
@@ -739,7 +739,7 @@ Friend Module modMain
                                 (scnSize.Left + scnSize.Width \ 2 - oFrmSplash.Width \ 2, _
                                 scnSize.Top + scnSize.Height \ 2 - oFrmSplash.Height \ 2)
         Show(oFrmSplash)
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         oFrmSplash.BringToFront()
         oFrmSplash.Focus()
 
@@ -1115,6 +1115,29 @@ Friend Module modMain
         Return ValidateItem(gValidateOption, item, label, Subsets)
 
     End Function
+    ''' <summary>
+    ''' The range given as min and max, of any numeric type; compared as Double.
+    ''' </summary>
+    Public Function ValidateItem(ByRef item As Object, ByRef label As String, ByVal min As Object, ByVal max As Object) As Boolean
+        Return ValidateItem(item, label, New Object() {min, max})
+    End Function
+
+    ''' <summary>
+    ''' Pairs of any numeric type, compared as Double. A clamped value (eQuiet) goes back to item in
+    ''' item's own type.
+    ''' </summary>
+    Public Function ValidateItem(ByRef item As Object, ByRef label As String, ByVal Subsets() As Object) As Boolean
+        Dim d As Double = CDbl(item)
+        Dim ds() As Double = Array.ConvertAll(Subsets, Function(o) CDbl(o))
+        ValidateItem = ValidateItem(Of Double)(gValidateOption, d, label, ds)
+        item = Convert.ChangeType(d, item.GetType())
+    End Function
+
+    Public Function ValidateItemExcep(ByVal item As Object, ByVal Min As Object, ByVal max As Object, ByRef label As String) As Boolean
+        Dim d As Double = CDbl(item)
+        Return ValidateItemExcep(Of Double)(d, label, New Double() {CDbl(Min), CDbl(max)})
+    End Function
+
     Public Function ValidateItem(Of T As IComparable)(valoption As ValidateOptions, ByRef item As T, label As String, subsets() As T) As Boolean
 
         '' Example:  ValidateItem(acceptableFieldValues, Field, "Field", 0, SysParams.MaximumField)
@@ -1188,6 +1211,13 @@ Friend Module modMain
 
     End Sub
 
+
+    ''' <summary>
+    ''' The argument order ADOUtils uses.
+    ''' </summary>
+    Public Sub ExceptionHandler(ByVal ex As System.Exception, ByVal ErrSource As String, ByVal FuncName As String)
+        ExceptionHandler(FuncName, ex, ErrSource)
+    End Sub
 
     Public Sub ExceptionHandler(ByVal FuncName As String, ByVal ex As System.Exception, ByVal ErrSource As String)
         Dim s As String
@@ -1452,7 +1482,7 @@ Friend Module modMain
         vCollection.Add(ItemPtr, ItemID)
     End Sub
 
-    Public Sub FillTestValueItems(ByRef dt As DataTable, ByRef ExcludeTestID As String)
+    Public Sub FillTestValueItems(ByRef dt As DataTable, Optional ByRef ExcludeTestID As String = "")
         'Fill Value Items with all tests in the current setup...
         Dim i As Short
 
@@ -1942,10 +1972,19 @@ Friend Module modMain
 
     End Enum
 
+    ''' <summary>
+    ''' QST2001Plus.PrWrRdMode: 0 puts the preamp in write mode, 1 in read mode.
+    ''' </summary>
+    Public Enum PrWrModes As Short
+        prmWrite = 0
+        prmRead = 1
+    End Enum
+
     Public Enum SecLevel As Byte
         LOperator = 0
         LEngineer = 1
         denied = 2
+        LUser = LOperator ' the operator (user) level, as OperatorLoginUpdateGUI names it
     End Enum
 
     Public Enum CustomLogEnum As Short
@@ -2018,6 +2057,13 @@ Friend Module modMain
         strHeadRestore = 14
         strFrequency = 15
         maxitems = 15
+        ' Other names of the stresses above.
+        strWrAC = StrWriteAC
+        strWrDC = StrWriteDC
+        strDCwriteCurrentSwitch = StrWritedCSwitch
+        strACwriteCurrentSwitch = StrWriteACSwitch
+        strSelectHead = strHeadSelect
+        strRestoreHead = strHeadRestore
     End Enum
 
     Public Class clsMathFunc

@@ -401,7 +401,7 @@ Public Class regress
 		v(3) = Pxy
 		v(4) = Sy
 		
-		Call ludecomp.Matsol(mat, v, 4)
+		Call x12core.Utils.Matsol(mat, v, 4)
 		
 		A = v(1)
 		B = v(2)
@@ -531,7 +531,7 @@ Public Class regress
 		v(4) = Pxy
 		v(5) = Sy
 		
-		Call ludecomp.Matsol(mat, v, 5)
+		Call x12core.Utils.Matsol(mat, v, 5)
 		
 		A = v(1)
 		B = v(2)
@@ -627,7 +627,7 @@ Public Class regress
 		Next 
 		
 		' Solve simultaneous equations by Gaussian Elimination
-		Call ludecomp.Matsol(Wmat, wwc, NumParameters)
+		Call x12core.Utils.Matsol(Wmat, wwc, NumParameters)
 		
 		For i = 1 To NumParameters
 			' Reversing the index leaves A(k) as the coefficient of x^k, which the Horner loop
@@ -712,7 +712,7 @@ Public Class regress
 		Next 
 		
 		' Solve simultaneous equations by Gaussian Elimination
-		Call ludecomp.Matsol(Wmat, wwc, NumParameters)
+		Call x12core.Utils.Matsol(Wmat, wwc, NumParameters)
 		
 		For i = 1 To NumParameters
 			A(i - 1) = wwc(NumParameters - i)
@@ -829,7 +829,7 @@ Public Class regress
 		v(1) = Pxcy
 		v(2) = Pxy
 		v(3) = y_Renamed
-		Call ludecomp.Matsol(mat, v, 3)
+		Call x12core.Utils.Matsol(mat, v, 3)
 		
 		A = v(1) : B = v(2) : C = v(3)
 		
@@ -1037,7 +1037,7 @@ Public Class regress
 		v(1) = Px1y
 		v(2) = Pxy
 		v(3) = Py
-		Call ludecomp.Matsol(mat, v, 3)
+		Call x12core.Utils.Matsol(mat, v, 3)
 		
 		A = v(1) : B = v(2) : C = v(3)
 		
@@ -1229,7 +1229,7 @@ Public Class regress
 		Sw = Su
 		Su = 0
 		
-		Call ludecomp.Matsol(A, v, Nvar + 1)
+		Call x12core.Utils.Matsol(A, v, Nvar + 1)
 		
 		For m = 1 To Nvar
 			C(m) = v(m)

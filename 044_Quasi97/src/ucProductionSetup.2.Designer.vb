@@ -1,5 +1,4 @@
 Partial Class ucProductionSetup
-    Inherits System.Windows.Forms.UserControl
 
     Friend WithEvents AVGToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents GradesBindSource As System.Windows.Forms.BindingSource

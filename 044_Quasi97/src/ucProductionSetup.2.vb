@@ -7,8 +7,6 @@ Imports System.Data
 Imports System.Windows.Forms
 
 Partial Public Class ucProductionSetup
-    Inherits System.Windows.Forms.UserControl
-    Implements iQSTUserControl
 
     Const ErrModId As String = "ucProductionSetup: "
     Private ResultColors() As Short 'result color in the row level grading display
@@ -512,7 +510,7 @@ Partial Public Class ucProductionSetup
                 End If
                 ' This processes pending messages so the marker repaints mid-run, but other queued
                 ' UI events can also run re-entrantly here.
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
             End If
         Catch ex As Exception
         End Try

@@ -1,5 +1,4 @@
 Partial Class ucProductionSetup
-    Inherits System.Windows.Forms.UserControl
 
     Friend WithEvents Column2 As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents OperDataGridViewTextBoxColumn As System.Windows.Forms.DataGridViewTextBoxColumn

@@ -1,5 +1,4 @@
 Partial Public Class ucProductionSetup
-    Inherits System.Windows.Forms.UserControl
     Implements iQSTUserControl
 
     Friend WithEvents DataGridViewTextBoxColumn23 As System.Windows.Forms.DataGridViewTextBoxColumn
@@ -91,7 +90,7 @@ Partial Public Class ucProductionSetup
         Next
         ' Pending window messages are handled before the original test is made current again, so
         ' every test selected above is dealt with first.
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         gModMain.CurTestNet = gCTN
     End Sub
     Public Sub ClearResults(Optional ByVal DoRefreshMenu As Boolean = False)

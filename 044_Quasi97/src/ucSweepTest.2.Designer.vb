@@ -1,5 +1,4 @@
 Partial Class ucSweepTest
-    Inherits UserControl
 
     Friend WithEvents grfdata2d As Gigasoft.ProEssentials.Pesgo
     Friend WithEvents grdStats As System.Windows.Forms.DataGridView

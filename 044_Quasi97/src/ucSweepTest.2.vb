@@ -6,8 +6,6 @@ Imports Quasi97.Q97SharedUserControls
 Imports ISI_HDD_Diag
 
 Partial Public Class ucSweepTest
-    Inherits System.Windows.Forms.UserControl
-    Implements iQSTUserControl
 
     Public Sub New()
         InitializeComponent()
@@ -168,7 +166,6 @@ Partial Public Class ucSweepTest
     Private NumberOfPointsChanged As Boolean = False
 
     ' add the data to the form
-    Private OwnerTestKey As String = ""
     Public Sub DisplayInfo()
         'bind the Test Run list to the itemsource list and done
         ClsTestResultBindingSource.DataSource = lOwnerTest.colResults
@@ -636,7 +633,7 @@ Partial Public Class ucSweepTest
 
         ' Let pending messages, such as a repaint queued by Invalidate, run before the image is
         ' taken.
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         Dim oMemoryStream As IO.MemoryStream
         If lOwnerTest.TwoDPlot Then
@@ -666,10 +663,6 @@ Partial Public Class ucSweepTest
     Private Sub btnPreconditioning_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnPreconditioning.Click
         lOwnerTest.PreConditioning.ShowForm()
         RefreshStressBTNs()
-    End Sub
-
-    Private Sub btnRefreshPlot_Click() Handles btnRefreshPlot.Click
-
     End Sub
 
     Private Sub btnStress_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnStress.Click

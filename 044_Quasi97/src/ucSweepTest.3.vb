@@ -2,8 +2,6 @@ Imports System.Drawing.Drawing2D
 Imports Gigasoft.ProEssentials.Enums
 Partial Public Class ucSweepTest
 
-    Inherits System.Windows.Forms.UserControl
-    Implements iQSTUserControl
 
     Private InternalUpdate As Boolean
     Private Const ErrModID As String = "ucSweepTest: "

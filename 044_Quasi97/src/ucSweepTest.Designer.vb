@@ -1,6 +1,8 @@
 Partial Class ucSweepTest
     Inherits System.Windows.Forms.UserControl
 
+    Private components As System.ComponentModel.IContainer
+
     'NOTA: la procedura che segue è richiesta da Progettazione Windows Form
     'Può essere modificata in Progettazione Windows Form.  
     'Non modificarla nell'editor del codice.

@@ -1,7 +1,6 @@
 #Region "ucSweepTest.vb"
 
 Partial Public Class ucSweepTest
-    Inherits System.Windows.Forms.UserControl
     Implements iQSTUserControl
 
     Friend WithEvents grdInfo As System.Windows.Forms.DataGridView
@@ -55,7 +54,7 @@ Partial Public Class ucSweepTest
     ' The parent test that owns the subtest
     Public WithEvents lOwnerTest As clsSweepTest
 
-    Public Property OwnerTestKey As String _
+    Public Property OwnerTestKey As String = "" _
     Implements iQSTUserControl.OwnerTestKey
 
 
@@ -76,7 +75,7 @@ Partial Public Class ucSweepTest
         End If
         ' DoEvents can run other queued UI handlers here, including ones that re-enter this
         ' control.
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         gModMain.CurTestNet = _currTest
 
     End Sub

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Imports PreampBaseNET.clsSystem
+Imports Quasi97.clsSystem
 Imports x12core.modCompute
 
 Public Class ucSysELGCtrl

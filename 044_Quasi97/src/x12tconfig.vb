@@ -148,8 +148,8 @@ Namespace x12tconfig
             Ipos
         End Enum
 
-        Private Const iVpos As Integer = 0
-        Private Const iI As Integer = 1
+        Protected Const iVpos As Integer = 0
+        Protected Const iI As Integer = 1
 
         ''' <summary>
         ''' Rows are indexed by SubType (0 aux, 1 elgd) and columns by sense pair (0 Vpos, 1
