@@ -89,7 +89,7 @@ Partial Public Class QuasiCls
         End Get
     End Property
     '------------------------------------------
-    Public Property PartReference(Optional ByVal chnum As Byte = 0) As String
+    Default Public Property PartReference(ByVal chnum As Byte) As String
         Get
             ' Mod 2 folds every channel onto slot 0 or 1, so even and odd channels share a
             ' reference: chnum 0, 2 and 4 read slot 0, and chnum 3 reads slot 1. The array must

@@ -109,7 +109,7 @@ Imports VB = Microsoft.VisualBasic
             test.info(infoIDX, TestInfoCol.colFailCode) = CStr(FailCode)
             DataReference = Quasi.CurrentDataReference()
             test.info(infoIDX, TestInfoCol.coldataref) = DataReference
-            test.info(infoIDX, TestInfoCol.colPartRef) = Quasi.Part(CurHdw.MRChannel).PartRef
+            test.info(infoIDX, TestInfoCol.colPartRef) = Quasi(CurHdw.MRChannel)
         Catch ex As Exception
             ExceptionHandler("AddInfo2", ex, ErrModID)
         End Try

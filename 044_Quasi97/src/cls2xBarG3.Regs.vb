@@ -53,7 +53,7 @@ Partial Public Class cls2xBarG3
 
     ''' <summary>
     ''' Applies the system parameters to the board. With UnGRNDHeads 0 the aux and shield biases
-    ''' are switched with their enable off.
+    ''' are switched with their enable off; with 1 the enabled read heads are ungrounded.
     ''' </summary>
     Public Sub ActivateBoard(sys As clsSystem, Optional ByRef UnGRNDHeads As Short = 1)
         Try
@@ -61,6 +61,7 @@ Partial Public Class cls2xBarG3
             sysResetWrite(sys)
             sysResetAux(sys, UnGRNDHeads <> 0)
             sysResetELG(sys, UnGRNDHeads <> 0)
+            If UnGRNDHeads = 1 Then FastReadHeadGround(False)
         Catch ex As Exception
             ExceptionHandler("ActivateBoard", ex, ErrModID)
         End Try

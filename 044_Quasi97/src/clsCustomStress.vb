@@ -1060,9 +1060,9 @@ Public Class clsCustomStress
 
 End Class
 
-'RunStress modes: the parameter store (StartOptions, mode 0) and a stress event
+'RunStress modes: the parameter store (StartOptions) and a stress event
 Public Enum CSCeventMode As Short
-    CSEStartOptions = 0
+    CSEStartOptions = clsStress.StressMode.strStoreStress
     CSEEventStress = clsStress.StressMode.strRunStress
 End Enum
 #End Region

@@ -15,10 +15,11 @@ Imports System.Runtime.InteropServices
         AppBusy = 1 << 4         ' Set by CheckHealth()
     End Enum
     ''' <summary>
-    ''' Status bits that call for Recover: the device has been lost.
+    ''' Status bits that call for Recover: the device is suspended, waiting for recovery (the only
+    ''' state Recover acts on).
     ''' </summary>
     Enum eStatus
-        eError = HDWOptStat.Missing
+        eError = HDWOptStat.Suspended
     End Enum
     Private _Channels() As Short
 

@@ -1116,7 +1116,7 @@ Public Class clsSystem
     ''' <remarks>Read value from database into variable and maintained there.
     ''' On input range check value. Call Instrument object to set channel auxiliary bias.</remarks>
     ''' Used by PARAMS.Write, range checking and Curve/Scan/Loop Test
-    Property AuxBiasCurrent(chan As Short) As Single
+    Property AuxBiasCurrent(Optional chan As Short = 0) As Single
         Get
             ' Valid channels are 0 and 1. Neither this property nor ShieldVolt raises a change
             ' notification.
@@ -1134,7 +1134,7 @@ Public Class clsSystem
     ''' <remarks>Read value from database into variable and maintained there.
     ''' On input range check value. Call Instrument object to set shield voltage.</remarks>
     ''' Used by Instrum.Write and Range Checking and Curve/Scan/Loop Test
-    Property ShieldVolt(chan As Short) As Single
+    Property ShieldVolt(Optional chan As Short = 0) As Single
         Get
             Return _ShieldVolt(chan)
         End Get

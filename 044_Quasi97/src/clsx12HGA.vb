@@ -263,6 +263,99 @@ Partial Public Class clsx12HGA
 		Me.ED_ch.Src.Level(1) = 0
 	End Sub
 
+	''' <summary>
+	''' Head channel (0 or 1) of the current head within its pair, set by QuickCurrentHead.
+	''' </summary>
+	Private mvarChannel As Short
+
+	''' <summary>
+	''' Writes the system write current to both preamps of the current pair.
+	''' </summary>
+	Friend Sub sysResetWrite(sys As clsSystem)
+		Me.WR_CH.bsource(0) = sys.DefaultWriteCurrent
+		Me.WR_CH.bsource(1) = sys.DefaultWriteCurrent
+	End Sub
+
+	''' <summary>
+	''' Applies the reader settings (clamp voltage, bias during write) and reapplies the read bias
+	''' if it is on; bias that is off stays off.
+	''' </summary>
+	Friend Sub sysResetRead(sys As clsSystem, Optional ByVal unused As Object = Nothing)
+		Me.ClampVoltage = sys.ClampVoltage
+		For Each ch As x12tconfig.rdChannel In {Me.RA_CH, Me.RB_CH, Me.RC_CH}
+			ch.RWMode = Me.LegacytoRWMode(1, sys.BiasOnInWriteMode)
+		Next
+		If Quasi.ReadBias Then
+			Quasi.ReadBias = True
+		End If
+	End Sub
+
+	''' <summary>
+	''' Applies the aux bias settings of the system parameters to the current pair. The outputs are
+	''' on only when AuxBiasEnable is set and the pair's bias is enabled.
+	''' </summary>
+	Friend Sub sysResetAux(sys As clsSystem)
+		Me.SetAuxSource(Me.X_ch, sys.AuxBiasMode, sys.AuxBiasOnInReadMode, sys.AuxBiasCurrent(0), sys.AuxBiasCurrent(1), sys.AuxBiasEnable)
+	End Sub
+
+	''' <summary>
+	''' Applies the shield (ELG) settings: ELG output selection, range, read mode, the two levels
+	''' and the enable.
+	''' </summary>
+	Friend Sub sysResetELGA(sys As clsSystem)
+		Me.EA_ch.OutMux = Me.x12ELGoutByLegacyIDX(sys.ShieldDefault)
+		Me.SetAuxSource(Me.EA_ch, sys.ShieldBiasMode, sys.ShieldBiasOnInReadMode, sys.ShieldVolt(0), sys.ShieldVolt(1), sys.ShieldVoltEnable)
+	End Sub
+
+	''' <summary>
+	''' Applies the ELG D settings; its read/write mode comes directly from ELGDRWMode.
+	''' </summary>
+	Friend Sub sysResetELGD(sys As clsSystem)
+		Me.SetAuxSource(Me.ED_ch, sys.ELGDBiasMode, 0, sys.ELGDBias, sys.ELGDBias, sys.ELGDRWMode <> 0)
+		Me.ED_ch.RWMode = sys.ELGDRWMode
+	End Sub
+
+	Private Sub SetAuxSource(ch As x12tconfig.auxChannel, legacyRange As Integer, onInRead As Short, level0 As Double, level1 As Double, enable As Boolean)
+		ch.BiasRange = CShort(Me.x12RangeByLegacyIDX(legacyRange))
+		ch.RWMode = Me.LegacytoRWMode(onInRead, True)
+		ch.bSource(0) = level0
+		ch.bSource(1) = level1
+		ch.bSource.Output(0) = enable And Me._EnableBias
+		ch.bSource.Output(1) = enable And Me._EnableBias
+	End Sub
+
+	''' <summary>
+	''' Switches the bias of the current pair: off for every source, or on as the system
+	''' parameters enable them.
+	''' </summary>
+	Public Sub EnableBias(enable As Boolean, sys As clsSystem)
+		Me._EnableBias = enable
+		If enable Then
+			Me.sysResetAux(sys)
+			Me.sysResetELGA(sys)
+			Me.sysResetELGD(sys)
+			Me.sysResetRead(sys)
+		Else
+			For Each src As x12tconfig.x12chPairBias In {Me.RA_CH.bSource, Me.RB_CH.bSource, Me.RC_CH.bSource, Me.X_ch.bSource, Me.EA_ch.bSource, Me.ED_ch.bSource}
+				src.Output(0) = False
+				src.Output(1) = False
+			Next
+		End If
+	End Sub
+
+	''' <summary>
+	''' Brings the shield (ELG) voltage of the current pair to vBias; with disable set its outputs
+	''' are also switched off, as before the preamps are powered down.
+	''' </summary>
+	Friend Sub takeCareOfAdjustVBias(sys As clsSystem, vBias As Double, disable As Boolean)
+		Me.EA_ch.bSource(0) = vBias
+		Me.EA_ch.bSource(1) = vBias
+		If disable Then
+			Me.EA_ch.bSource.Output(0) = False
+			Me.EA_ch.bSource.Output(1) = False
+		End If
+	End Sub
+
 	Public Overrides Property BiasOnDuringWrite As Boolean
 		Get
 			Return MyBase.BiasOnDuringWrite
