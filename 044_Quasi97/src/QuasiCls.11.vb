@@ -11,6 +11,8 @@ Imports Excel = Microsoft.Office.Interop.Excel
 
 Partial Public Class QuasiCls
 
+    ' Time of LogExcelResults' last automatic save of the workbook.
+    Private LastExcelSave As Date
 
     ''' <summary>
     ''' Writes result rsltidx of TShell's test to the open workbook: system settings, then the Stat,

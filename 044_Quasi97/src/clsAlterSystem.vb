@@ -473,7 +473,7 @@ Public Overrides Sub RunTest()
                    1, False)
 
 
-    RaiseNewResultsAvailable(0)
+    RaiseNewResultsAvailable(New Integer() {0})
     res.AddInfo2(Me, 0, Quasi.CurInfo)
     ' In production mode results are raised and info is attached, but nothing is logged.
     If Quasi.ProductionMode Then Exit Sub

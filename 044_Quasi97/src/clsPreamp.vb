@@ -9,6 +9,10 @@ Public Class clsPreampSrc
 	Private Const ErrModID As String = "clsPreampSRC"
 
 	Public Pr As clsPreampHSA	 'ParentPreamp
+	''' <summary>
+	''' Number of subchannels (heads) the source drives at once.
+	''' </summary>
+	Public NumChannels As Short = 1
     Public Overrides ReadOnly Property Max() As Double
         Get
             ' Rounded to 7 decimals, then narrowed to Single.

@@ -95,6 +95,8 @@ Partial Public Class clsTestSeqNET
         everystart = 4
         everyminute = 8
         everyhour = 16
+        ' All triggers at once: every gauge on the display is refreshed.
+        OnActivate = everyhd Or everycycle Or everystart Or everyminute Or everyhour
     End Enum
 
     ''' <summary>

@@ -61,7 +61,7 @@ Public Class frmOptions
 
             ' A VB True converts to -1. Abs makes it 1, which is CheckState.Checked, and False
             ' stays 0, which is Unchecked.
-            chk2ndSite.CheckState = Math.Abs(OptParams.SecondTestSite)
+            chk2ndSite.CheckState = Math.Abs(CInt(OptParams.SecondTestSite))
         Catch ex As Exception
             ExceptionHandler("form_load ", ex, ErrModID)
         End Try

@@ -89,7 +89,7 @@ Public Class paramContainer
         Return True
     End Function
 
-    Public Sub addCTRLassociation(ct As Control, v As String, dV As String, Optional pi() As Object = Nothing)
+    Public Sub addCTRLassociation(ct As Control, v As String, dV As String, ParamArray pi() As Object)
         CTRLList.Add(New CtPropAssoc(ct, v, dV, pi))
         ' Validated fires after an edit is accepted, refreshing that control's marker.
         AddHandler ct.Validated, AddressOf genericValidated

@@ -982,8 +982,8 @@ Partial Public Class frmMDI
         ds.ReadXml(AppDataPath & "\quasi.xml", XmlReadMode.Auto)
         ' The stored text is parsed as hex, so "1E" reads back as 30. StoreMainMenuViewSettings
         ' writes it with format "X" to keep the two in step.
-        Me.ViewSettings = Integer.Parse(GetXMLItem(Of String)(ds, "QSTEvents", NameOf(ViewSettings), Hex(DefViewSettings), rjustify:=True), System.Globalization.NumberStyles.HexNumber)
-        AutoStartPartIDKeyEnter = GetXMLItem(Of Int16)(ds, "Quasi", "AutoStartPartIDKeyEnter", 0, rjustify:=True)
+        Me.ViewSettings = Integer.Parse(GetXMLItem(Of String)(ds, "QSTEvents", NameOf(ViewSettings), Hex(DefViewSettings), addIfDoesNotExist:=True), System.Globalization.NumberStyles.HexNumber)
+        AutoStartPartIDKeyEnter = GetXMLItem(Of Int16)(ds, "Quasi", "AutoStartPartIDKeyEnter", 0, addIfDoesNotExist:=True)
         mnuViewTestToolBar.Checked = (Me.ViewSettings And 16) <> 0
         Me.mnuViewTestTree.Checked = (Me.ViewSettings And 2) <> 0
         Me.mnuViewStatusBar.Checked = (Me.ViewSettings And 4) <> 0
@@ -1002,16 +1002,16 @@ Partial Public Class frmMDI
 
 
         'engineering workspace design
-        gMain.TestSeqUICell(paneSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.EngWDispPane), 3000, rjustify:=True)
-        gMain.TestSeqUICell(opSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.OpWDispPane), 3000, rjustify:=True)
-        gMain.TestSeqUICell(HdrInfoSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.EngHInfo), 1250, rjustify:=True)
-        gMain.TestSeqUICell(HdrInfoOpSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.OpHInfo), 1250, rjustify:=True)
-        gMain.TestSeqUICell(HdrGradeSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.EngHGrade), 900, rjustify:=True)
-        gMain.TestSeqUICell(HdrGradeOpSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.OpHGrade), 900, rjustify:=True)
-        gMain.TestSeqUICell(wsSeqSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.EngWSeq), 4000, rjustify:=True)
-        gMain.TestSeqUICell(designSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.EngWDesignPane), 0, rjustify:=True)
-        gMain.TestSeqUICell(OpDesignSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.OpWDesignPane), 3000, rjustify:=True)
-        gMain.TestSeqUICell(HdrParamSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.EngHParams), 1800, rjustify:=True)
+        gMain.TestSeqUICell(paneSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.EngWDispPane), 3000, addIfDoesNotExist:=True)
+        gMain.TestSeqUICell(opSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.OpWDispPane), 3000, addIfDoesNotExist:=True)
+        gMain.TestSeqUICell(HdrInfoSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.EngHInfo), 1250, addIfDoesNotExist:=True)
+        gMain.TestSeqUICell(HdrInfoOpSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.OpHInfo), 1250, addIfDoesNotExist:=True)
+        gMain.TestSeqUICell(HdrGradeSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.EngHGrade), 900, addIfDoesNotExist:=True)
+        gMain.TestSeqUICell(HdrGradeOpSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.OpHGrade), 900, addIfDoesNotExist:=True)
+        gMain.TestSeqUICell(wsSeqSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.EngWSeq), 4000, addIfDoesNotExist:=True)
+        gMain.TestSeqUICell(designSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.EngWDesignPane), 0, addIfDoesNotExist:=True)
+        gMain.TestSeqUICell(OpDesignSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.OpWDesignPane), 3000, addIfDoesNotExist:=True)
+        gMain.TestSeqUICell(HdrParamSITE) = GetXMLItem(Of Integer)(ds, "TestSeqUI", NameOf(TestSeqUI.EngHParams), 1800, addIfDoesNotExist:=True)
 
     End Sub
     ''' <summary>
@@ -1142,9 +1142,9 @@ Partial Public Class frmMDI
             If QSTEvents.AutoOpenSetup Then
                 Dim ds As New DataSet
                 ds.ReadXml(AppDataPath & "\quasi.xml", XmlReadMode.Auto)
-                Dim setupfn As String = GetXMLItem(Of String)(ds, "Setups", "SelectedSetup", "", rjustify:=True)
+                Dim setupfn As String = GetXMLItem(Of String)(ds, "Setups", "SelectedSetup", "", addIfDoesNotExist:=True)
                 ' AutoOpenSetup is reloaded from quasi.xml after it has been checked.
-                QSTEvents.AutoOpenSetup = GetXMLItem(Of Boolean)(ds, "Quasi", NameOf(QSTEvents.AutoOpenSetup), False, rjustify:=True)
+                QSTEvents.AutoOpenSetup = GetXMLItem(Of Boolean)(ds, "Quasi", NameOf(QSTEvents.AutoOpenSetup), False, addIfDoesNotExist:=True)
                 If setupfn <> "" AndAlso File.Exists(setupfn) Then qst.QuasiParameters.OpenSetupFile(setupfn)
                 ' A missing or unopenable file leaves a different SetupFileName and reports the
                 ' failure. With no saved setup, both names are empty and nothing is shown.
