@@ -593,7 +593,7 @@ Public Class clsPrWriter
            ' skipBiasSet is worked out on every call, from any branch. It is True when bit 0 of
            ' the hex config field is clear. A field that is not valid hex makes Integer.Parse
            ' throw.
-           skipBiasSet = (Integer.Parse(Bar.PREEprom1.EEGetField(PreampIC.eEEFields.ccPreampConfig11), Globalization.NumberStyles.HexNumber) And &H1) = 0
+           skipBiasSet = (Integer.Parse(Bar.PREEprom1.EEGetField(cls2xBarG3.EEPROBECARDFLDS.brdFeatures), Globalization.NumberStyles.HexNumber) And &H1) = 0
            Return toReturn
        End Function
 

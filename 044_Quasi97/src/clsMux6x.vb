@@ -23,6 +23,16 @@ Public Class clsMux6x
     ''' </summary>
     Dim preamble(7) As Short
     Private Const MYSERIALPORT As Short = 1
+    ' ReadBias channel index that addresses both read channels.
+    Private Const chRB As Short = 2
+    ''' <summary>
+    ''' hdSelect columns: the head's enable, its channel and its dual-channel flag.
+    ''' </summary>
+    Private Enum HeadSelection As Short
+        column = Options.HDSelEnum.hdenablenew
+        headA = Options.HDSelEnum.HDChanNum
+        headB = Options.HDSelEnum.HDDualChanCapable
+    End Enum
     ''' <summary>
     ''' Re-applies settings only while read bias is on and only for property names registered in
     ''' the constructor; other property changes are ignored.
@@ -167,7 +177,7 @@ Public Class clsMux6x
                 If init Then
                     If (Not tmpinit) Then
                         SetRegBits(Regs.BiasPulseConfig, RegBits.bpc_powerMon, RegBits.bpc_powerMon)
-                        BarG3.ReprogramRegisters() = True
+                        BarG3.ReprogramRegisters = True
                     Else
                         BarG3.SettingsProgrammed() = True
                     End If
@@ -181,7 +191,7 @@ Public Class clsMux6x
                 BarG3.ReadBias(chRb) = False
 
                 If init Then
-                    BarG3.ReprogramRegisters() = False
+                    BarG3.ReprogramRegisters = False
                     BarG3.SettingsProgrammed() = False
                     If Not tmpinit Then
                         SetRegBits(Regs.BiasPulseConfig, RegBits.bpc_powerMon, 0)
@@ -395,7 +405,7 @@ Public Class clsMux6x
                         If BarG3 IsNot Nothing Then
                             BarG3.ConnectEventHandlers(False)
                         End If
-                        BarG3.curpage() = -1
+                        BarG3.curpage = -1
                     End If
                 End If
                 ' IntfSEL is a 3-bit field (mask 7), so only the low three bits of Value reach
@@ -418,7 +428,7 @@ Public Class clsMux6x
                             BarG3 = MuxedBarG3(brd)
                             TConfig = BarG3
                         End If
-                        BarG3.curpage() = -1
+                        BarG3.curpage = -1
 
                         MuxedBRDNum = Value
                         If BarG3 IsNot Nothing Then BarG3.ConnectEventHandlers(True)
@@ -719,11 +729,11 @@ Public Class clsMux6x
                         ' on another one.
                         SetRegBits(Regs.MuxConfig, RegBits.MuxConfig_IntfSEL, MuxedBRDNum)
                         BarG3.PowerOn2(True)
-                        PowerOn = BarG3.DetectCartridge()
+                        PowerOn = BarG3.DetectCartridge(False)
                         ' Every slot is marked powered, whether or not a board is present
                         ' there.
                         For i = SelectBoard + 1 To SelectBoard + 6
-                            MuxedBarG3(i Mod 6).PowerIsOn() = True
+                            MuxedBarG3(i Mod 6).PowerIsOn = True
                         Next
                     Case Else
                         PowerOn = True
@@ -736,7 +746,7 @@ Public Class clsMux6x
         SetRegBits(Regs.TestEnable, RegBits.TestEnable_5S, 0)
         Dim i As Integer
         For i = SelectBoard + 1 To SelectBoard + 6
-            MuxedBarG3(i Mod 6).PowerIsOn() = False
+            MuxedBarG3(i Mod 6).PowerIsOn = False
         Next
     End Sub
     Public Sub InitHSA()
@@ -897,7 +907,7 @@ Public Class clsMux6x
             CurHdw.SerialAddWord(Image, Image And Not (ConfigSelectMask), serBuf, False)
 
             CurHdw.SetRegBlock(&HA0, serBuf, 0.1F)
-            If BarG3 IsNot Nothing Then BarG3.curpage() = -1
+            If BarG3 IsNot Nothing Then BarG3.curpage = -1
             ' The cache is written only after a hardware write and holds all 16 bits.
             RegImage(Addr) = (data And &H7FFF) + (msb * &H8000)
         End If
@@ -965,7 +975,7 @@ Public Class clsMux6x
             For i = 0 To UBound(data)
                 GetRegister = (GetRegister << 1) + data(i)
             Next i
-            If BarG3 IsNot Nothing Then BarG3.curpage() = -1
+            If BarG3 IsNot Nothing Then BarG3.curpage = -1
         Else
             GetRegister = RegImage(Addr)
         End If

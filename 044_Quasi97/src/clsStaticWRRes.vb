@@ -30,5 +30,17 @@ Public Class clsStaticWRRes
         test.RegisterResult(myNV.WRCur)
         test.RegisterResult(myNV.WRRes)
     End Sub
+    ''' <summary>
+    ''' Each cycle records the calibrated write current and the writer resistance measured at it
+    ''' on the current head's write channel; the read channel is selected again afterwards.
+    ''' </summary>
+    Sub Execute(ByRef test As Object) Implements iPreampTest.Execute
+        x12HGA.WR_CH.SelectMe()
+        For I As Integer = 1 To test.Cycles
+            test.colResults.Item(1).AddResult(myNV.WRCur, x12HGA.WR_CH.bsource.wrDTC.CalibratedWC, I)
+            test.colResults.Item(1).AddResult(myNV.WRRes, x12HGA.WR_CH.MeasureR(x12HGA._curhead.ch, 10), I)
+        Next I
+        x12HGA.RA_CH.SelectMe()
+    End Sub
 
 End Class

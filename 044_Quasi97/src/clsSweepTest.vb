@@ -580,6 +580,45 @@ Partial Public Class clsSweepTest
             ValidateSweepParameters = False
         End Try
     End Function
+    ''' <summary>
+    ''' The discrete counterpart of ValidateSweepParameters: each ";"-separated value of a discrete
+    ''' sweep is checked like a fixed-step end point, and the list is written back with any value
+    ''' the validator changed.
+    ''' </summary>
+    Public Function ValidateDiscreteParameters() As Boolean
+        Dim ftVal As Object
+        Try
+            ValidateDiscreteParameters = True
+            For swpi As Integer = 0 To 1
+                If SweepArray(swpi).GenSweepOption = swArrayItem.SwOption.Discrete Then
+                    Dim vals() As String = CStr(SweepArray(swpi).GenDiscrete).Split(";"c)
+                    For i As Integer = 0 To vals.Length - 1
+                        If vals(i).Trim = "" Then Continue For
+                        ftVal = vals(i).Trim
+                        Select Case SweepArray(swpi).GenParameter
+                            Case BiasString
+                                ftVal = myCDbl(CStr(ftVal))
+                                If Not ChanMan.DCChannel.ValidateBias(ftVal, "clsSweepTest: Discrete") Then
+                                    ValidateDiscreteParameters = False
+                                End If
+                            Case PreampRegString
+                            Case Else
+                                If CustomStress.IsStressByName(SweepArray(swpi).GenParameter) Then
+                                    If Not CustomStress.ValidateStressParameter(0, ftVal, SweepArray(swpi).GenParameter, "") Then
+                                        ValidateDiscreteParameters = False
+                                    End If
+                                End If
+                        End Select
+                        vals(i) = CStr(ftVal)
+                    Next
+                    SweepArray(swpi).GenDiscrete = String.Join(";", vals)
+                End If
+            Next
+        Catch ex As Exception
+            ExceptionHandler("ValidateDiscreteParameters", ex, ErrModId)
+            ValidateDiscreteParameters = False
+        End Try
+    End Function
     Public Function ValidateTestParameters() As Boolean
         Dim myTest As String
         Dim OKtoRunTest As Boolean
