@@ -27,6 +27,9 @@ Public Class CWAnalysis
         Flattop
         FourTermBlackmanHarris
         SevenTermBlackmanHarris
+        ' Names the spectrum tests use for the same windows.
+        None = Uniform
+        HANN_2P = Hanning
     End Enum
 #End Region
 #Region "Auto and Cross-Power spectrum calculation"
@@ -38,12 +41,16 @@ Public Class CWAnalysis
         Power = 0
         Amplitude = 1
         Gain = 2
+        ' Names the spectrum tests use.
+        FREQUENCY_SPECTRUM = Power
+        AmplitudeSpectrum = Amplitude
     End Enum
 
     Public Enum eScaleMode As Byte
         Linear = 0
         dB = 1
         dBm = 2
+        RMSScale = Linear
     End Enum
 
     Public Enum eDispUnit As Byte
@@ -55,6 +62,7 @@ Public Class CWAnalysis
         vpeakperhz
         vrms2perhz
         Vpk2perHz
+        uV = Vrms
     End Enum
 #End Region
 #End Region

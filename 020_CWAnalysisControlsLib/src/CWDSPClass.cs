@@ -512,6 +512,9 @@ namespace CWAnalysisControlsLib {
         /// -552 is the standard COM dispatch id for the About box, which is why it is negative and
         /// outside the numbering used above.
         /// </summary>
+        [DispId(88)]
+        public virtual extern CWLicenseLevel LicenseLevel { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] set; }
+
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         [DispId(-552)]
         public virtual extern void AboutBox();

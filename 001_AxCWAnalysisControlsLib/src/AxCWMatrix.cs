@@ -1,0 +1,33 @@
+using System;
+using System.ComponentModel;
+using System.Windows.Forms;
+using AxHost = System.Windows.Forms.AxHost;
+
+namespace AxCWAnalysisControlsLib
+{
+	/// <summary>
+	/// Container control for CWMatrix, hosted on the analysis form. The program calls none of its
+	/// methods, so none is wrapped; ocx is set in AttachInterfaces as in AxCWDSP.
+	/// </summary>
+	[AxHost.Clsid("{bc58d7cb-51d4-11d0-8b74-0020af31cef9}")]
+	[DesignTimeVisible(true)]
+	public class AxCWMatrix : AxHost
+	{
+		private CWAnalysisControlsLib._DCWMatrix ocx = null;
+
+		public AxCWMatrix() : base("bc58d7cb-51d4-11d0-8b74-0020af31cef9")
+		{
+		}
+
+		protected override void AttachInterfaces()
+		{
+			try
+			{
+				this.ocx = (CWAnalysisControlsLib._DCWMatrix)GetOcx();
+			}
+			catch (Exception)
+			{
+			}
+		}
+	}
+}
