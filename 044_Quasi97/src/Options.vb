@@ -66,6 +66,8 @@ Public Class Options
     Public AdaptiveEngReuseExisting As Boolean
     Public Property SecondTestSite As Boolean
     Public DisableHdSelectRestore As Boolean
+    ' True while the program runs without its network connection.
+    Public Property NetworkOffline As Boolean
     Public Property PromptLogin As Boolean
     Public Property AdaptiveParameters As Boolean
     Public Property PromptUserForPartId As Boolean

@@ -393,6 +393,11 @@ Partial Public Class cls2xBarG3
         BRIDGECIRCUITmVPos = mode5V
         CurrentBias = mode5V
         ebytIsoAmplifier = mode5V
+        'the four aux ranges by index (50, 20, 5, 2 mA)
+        nAuxBiasLohBy100 = mode50ma
+        nAuxBiasLohBy10000 = mode20ma
+        nAuxBiasHiHBy100 = mode5ma
+        nAuxBiasHiHBy10000 = mode2ma
     End Enum
 #End Region
 
@@ -666,6 +671,13 @@ Partial Public Class cls2xBarG3
         GND = ELGC
         eAUXC = ELGC
         eAUXBISO = ELGD
+        Reader14 = RD
+        __READER = RD
+        __NC = none
+        __DFH = Aux
+        __DFH_Writer = AuxWR
+        __SHLD = ELGC
+        __10K = ELGD
     End Enum
 
     Public Enum eDACCHAN As Short
@@ -698,6 +710,11 @@ Partial Public Class cls2xBarG3
 		ISO1 = elg1
 		VB3_DAC2 = elg0
 		VB4_DAC3 = elg1
+		'connector pin names: B19/B11 the aux pair, B13/B12 the ELG pair
+		B19 = dfh0
+		B11 = dfh1
+		B13 = elg0
+		B12 = elg1
 	End Enum
 
     ''' <summary>

@@ -218,9 +218,9 @@ Public MustInherit Class clsPreampControl
         If Not PreampInitialized Or AutoDetectWatch <> "" Then Exit Sub
 
         ' Only the default -1 triggers the lookup, and any explicit value is left untouched. The
-        ' Normal method with BiasOnDuringWrite yields biason, which is 2.
+        ' Bit method (the normal one) with BiasOnDuringWrite yields biason, which is 2.
         If data <> -1 Then Exit Sub
-        If modMain.SysParams.BEMethod = SysParams_.BEMethods.Normal Then
+        If modMain.SysParams.BEMethod = clsSystem.BECtrl.Bit Then
             If (CurHdw.BiasOnDuringWrite) Then
                 data = SoftBECtrl.biason
             Else

@@ -18,6 +18,20 @@ Public Class clsStress
         strrestoreparams = &H2
         strRunStress = &H3
         strStoreStress = strStoreParams
+        'other names callers use: before the test (store), during it (run), after it (restore)
+        SINIT = strStoreParams
+        Load = strStoreParams
+        Ramp = strStoreParams
+        StressBias = strStoreParams
+        Production = strStoreParams
+        Run = strRunStress
+        Stress = strRunStress
+        Check = strRunStress
+        SpecifiedStressBeginning = strRunStress
+        Unload = strrestoreparams
+        Undo = strrestoreparams
+        Done = strrestoreparams
+        NoStress = strrestoreparams
     End Enum
     Private RestoreHead As Short
     Private CustomStressItemsAdded As Boolean

@@ -211,7 +211,7 @@ Partial Public Class clsSweepTest
 
         OrigProdMode = Quasi.ProductionMode
         Try
-            OrigNetState = ProgOptions.NetworkOffline
+            OrigNetState = OptParams.NetworkOffline
 
             ci = 0
             ' Throws if _Test is not in the list. The catch below then ends the whole sweep.

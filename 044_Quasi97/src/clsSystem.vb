@@ -980,7 +980,7 @@ Public Class clsSystem
                 _PreampChip = value
                 If TConfig.Feat.PreampSelectable Then TConfig.PreampIC.InitExtraModules(True)
                 ' Assigning the stored bias applies it to the newly selected preamp. The setter
-                ' returns without any change when that preamp's ACTestBiasMode is None.
+                ' returns without any change when that preamp's ACTestBiasMode is bmSystem.
                 ACTestBias = _ACTestBias ' call set bias with current value
             Catch ex As Exception
                 ExceptionHandler("PreampChip2 ", ex, ErrModID)
@@ -1063,9 +1063,9 @@ Public Class clsSystem
             ACTestBias = _ACTestBias
         End Get
         Set(value As Double)
-            ' When the current preamp has no AC test bias mode, the value is neither stored nor
-            ' announced.
-            If HSABuffBrd._curPreamp.ACTestBiasMode = BiasModeE.Modes.None Then Exit Property
+            ' When the current preamp is in System mode (its AC test bias follows the read bias),
+            ' the value is neither stored nor announced.
+            If HSABuffBrd._curPreamp.ACTestBiasMode = clsPreampHSA.ACBIASMODE.bmSystem Then Exit Property
             HSABuffBrd._curPreamp.ACTestBias = value
             ' The stored value is the one read back from the preamp, which can differ from the
             ' value requested.

@@ -1579,6 +1579,147 @@ Partial Public Class clsTestSeqNET
     End Function
 
     ''' <summary>
+    ''' Runs the site's part of FullTS on one device: list entry i and, with dual = 1, the paired
+    ''' entry i + 1, test by test on both heads. A head new to this pass (site 0, or site 1 when
+    ''' site 0 is off) is validated and gets its own result in colResults; at site 1 a head adds to
+    ''' the result it got at site 0. BiasState(d) is True while head d of the device is to be run.
+    ''' Each head's result then gets the custom results, its grade and its log line. A
+    ''' RerunSliderNeeded handler may set ReRunDevice, and the caller then runs the device again.
+    ''' </summary>
+    Private Sub RunAllTestsOnDevice(ByRef ReRunDevice As Short, ByVal dual As Short, ByVal i As Integer, ByRef BiasState() As Boolean,
+                                    ByVal site As Short, ByVal RunAtEnabled() As Boolean, ByRef FullTS As List(Of TestSeqItem),
+                                    ByRef RsltPtrs(,) As Object, ByRef lastHead As Boolean, ByRef j As Short,
+                                    ByRef HSAIntGrade As Short, ByVal InnerSensorOn As Boolean)
+        Dim d As Short
+        Dim n As Integer
+        Dim hnum(1) As Short
+        Dim rslts(1) As ResultNet
+        Dim ReRanFlag() As String = {"", ""}
+        Dim sw As New CStopWatchMM
+        Dim newHead As Boolean = (site = 0) Or Not RunAtEnabled(0)
+
+        Try
+            ReRunDevice = 0
+            ' Site 0 runs the main sequence, the first entries of FullTS; site 1 the entries after it.
+            Dim firstTest As Integer = CInt(IIf(site = 0, 0, TestSequence.Count))
+            Dim lastTest As Integer = CInt(IIf(site = 0, TestSequence.Count, FullTS.Count)) - 1
+            If HeadStates Is Nothing OrElse HeadStates.Length < NumOfHeads Then ReDim Preserve HeadStates(NumOfHeads - 1)
+
+            lastHead = True
+            For n = i + dual + 1 To NumOfHeads - 1
+                If ListOfHeads(n).Enable Then lastHead = False : Exit For
+            Next
+
+            For d = 0 To dual
+                j = CShort(i + d)
+                hnum(d) = ListOfHeads(j).HDNum
+                BiasState(d) = False
+                If Not ListOfHeads(j).Enable Then Continue For
+                If Quasi.CurrentHead <> hnum(d) Then TConfig.QuickCurrentHead = hnum(d)
+                If newHead Then
+                    Dim state As Short = HeadValidState.GOOD
+                    ValidateHd(state)
+                    ' A head that senses the clamp voltage at its contact is skipped.
+                    If SkipOnClampActive AndAlso BarG3.isBadContact(CurHdw.MRChannel) Then state = HeadValidState.SKIPPED
+                    BiasState(d) = (state = HeadValidState.GOOD)
+                    HeadStates(j).Initialize(hnum(d), New ResultNet)
+                    HeadStates(j).hsRunFlag = BiasState(d)
+                    SynchGrades(HeadStates(j).hsGradeAssist, "", True)
+                    rslts(d) = New ResultNet
+                    If PreTestEna Then rslts(d).AddResult2(myNV.PretestRes & " - " & TestID, PretestHeadResistance(CurHdw.MRChannel And 1S), 1, True)
+                    If SysParams.EnabPreampAutoDetect Then rslts(d).AddResult2(myNV.PreampAD & " - " & TestID, SysParams.PreampChip, 1)
+                    If SkipOnClampActive Then rslts(d).AddResult2(myNV.VoltSensed & " - " & TestID, BarG3.VoltageSensedatContact(CurHdw.MRChannel And 1S), 1, True)
+                    colResults.Add(rslts(d))
+                Else
+                    ' Only a head run at site 0 is run here, on the result it got there.
+                    Dim hd As Short = hnum(d)
+                    rslts(d) = colResults.FindLast(Function(r) r.HeadNumber = hd)
+                    BiasState(d) = HeadStates(j).hsRunFlag And rslts(d) IsNot Nothing
+                    If rslts(d) Is Nothing Then Continue For
+                End If
+            Next
+
+            For n = firstTest To lastTest
+                If AbortTest Then Exit For
+                RaiseEvent StartingNextTest(site, CShort(n - firstTest))
+                Dim TestRanDual As Boolean = False
+                For d = 0 To dual
+                    If rslts(d) Is Nothing Then Continue For
+                    ' The part was taken out of the fixture.
+                    If InnerSensorOn AndAlso Not CurHdw.ReadInnerSensor() Then
+                        Quasi.AbortTest = True
+                        Exit For
+                    End If
+                    j = CShort(i + d)
+                    CurResult = rslts(d)
+                    RestoreAdaptiveVarsState(j)
+                    ' A head not run (bad, skipped or failed early) has the test's results cleared,
+                    ' so its grades fail.
+                    If RunSingleTestItem(BiasState(d), FullTS(n), TestRanDual, hnum(d), d, dual = 1, ReRanFlag(d), RsltPtrs(site, n)) Then
+                        SynchGrades(HeadStates(j).hsGradeAssist, FullTS(n).TestKey)
+                    End If
+                    StoreAdaptiveVarsState(j, ListOfHeads(j).ChanNum)
+                Next
+            Next
+            RaiseEvent StartingNextTest(-1S, 0S)
+
+            For d = 0 To dual
+                If rslts(d) Is Nothing Then Continue For
+                j = CShort(i + d)
+                CurResult = rslts(d)
+                ' Both heads of a device share its time; site 1 adds to the time of site 0.
+                HeadStates(j).hsTimerOffset += CSng(sw.ElapsedTimems / 1000)
+                CurResult.AddInfo2(Me, HeadStates(j).hsTimerOffset, Quasi.CurInfo)
+                CurResult.HeadNumber = hnum(d)
+                If newHead Or ReRanFlag(d) <> "" Then CurResult.AddResult2(myNV.RetestHead & " - " & TestID, ReRanFlag(d), 1)
+                ExeCustomFormula(CurResult)
+                If newHead Then FillOutParameters(CurResult)
+                FillInTheBlanks(CurResult, FirstHeadRunning)
+
+                ' Grading and logging work on colResults(0), so the head's result is moved there
+                ' for them and put back afterwards.
+                Dim ridx As Short = CShort(colResults.IndexOf(CurResult))
+                SwapResult(ridx, True)
+                GradeParams.GradeTestNet2(Me, 0)
+                If Key <> "" Then SynchGrades(HeadStates(j).hsGradeAssist, Key)
+                CurResult.Grade = GradeHead(HeadStates(j).hsGradeAssist)
+                Quasi.LogResults2(Me, 0, 1, 1, True)
+                SwapResult(ridx, False)
+                RaiseNewResultsAvailable(New Integer() {ridx})
+
+                ' Consecutive failed heads are counted; a passing head starts the count again.
+                If OptParams.Grading And Not TConfig.Feat.SinglePartID Then
+                    OptParams.FailureCount(site) = CShort(IIf(CurResult.PASSLIST.Count = 0, OptParams.FailureCount(site) + 1, 0))
+                End If
+            Next
+
+            ' With a single part ID the whole part is graded after its last head, and a failed part
+            ' counts as a failure.
+            If lastHead Then
+                HSAIntGrade = GetGradePerPart(HSAGrade)
+                If HSAIntGrade < -1 Then OptParams.FailureCount(site) += 1S
+            End If
+            If OptParams.EnabConsecutiveFailure AndAlso OptParams.FailureCount(site) >= OptParams.ConsecutiveFailureThresh Then
+                RaiseEvent FailureThresholdFlag(OptParams.FailureCount(site))
+                OptParams.FailureThreshFlag = True
+            End If
+
+            RaiseEvent RerunSliderNeeded(ReRunDevice)
+            ' A device run again replaces the results it got in this pass.
+            If ReRunDevice <> 0 And newHead Then
+                For d = 0 To dual
+                    If rslts(d) IsNot Nothing Then colResults.Remove(rslts(d))
+                Next
+            End If
+
+        Catch ex As Exception
+            ExceptionHandler("RunAllTestsOnDevice ", ex, ErrModID)
+            ReRunDevice = 0
+        End Try
+
+    End Sub
+
+    ''' <summary>
     ''' Runs one sequence entry on head hnum and copies its first result into CurResult. It returns
     ''' True when the test left results, or when an enabled test was skipped and its results
     ''' cleared. It returns False when the key is unknown, the entry is off, or no result was

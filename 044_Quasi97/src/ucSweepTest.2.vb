@@ -164,6 +164,7 @@ Partial Public Class ucSweepTest
 
     Private FirstSubsetIDX As List(Of Integer) = New List(Of Integer)
     Private NumberOfPointsChanged As Boolean = False
+    Private EnhGrid As clsGridCopyPaste
 
     ' add the data to the form
     Public Sub DisplayInfo()
