@@ -140,7 +140,7 @@ Friend Module modMain
     Public gRootForm As Form
 
     Public WPFdispatcher As Dispatcher
-    Public WPFApp As System.Windows.Application
+    Public WPFApp As Object ' a System.Windows.Application; typed Object because Mono has no WPF assembly to load the type from
 
     'Add public intances of Forms here..
 
