@@ -144,6 +144,9 @@ Public Class Application
         elgc = 4
         elgd = 5
         TypeName = 6
+        ' No entry of the channel list (BaseChnlTypes or the pin-mux channels) is an anisotropy
+        ' device, so DeviceType never takes this value.
+        Anisotropy = -1
     End Enum
 
 

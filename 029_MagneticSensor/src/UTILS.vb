@@ -273,7 +273,7 @@ Module UTILS
         'always probe channel
         Select Case probe    ' lookup values for mux
             Case eDevices.Reader
-                If qst.Barx2G3Parameters.SliderType = cls2xBarG3.eSliderType.Down Then
+                If qst.Barx2G3Parameters.SliderType = cls2xBarG3.SliderMode.DOWN Then
                     GetMuxCombo = MUXCOMBO.rddown And myMask
                 Else
                     GetMuxCombo = MUXCOMBO.rdup And myMask
@@ -318,7 +318,7 @@ Module UTILS
             savedISO = .ISOMuxAddr
             Select Case devtype    ' lookup values for mux
                 Case eDevices.Reader
-                    If .SliderType = cls2xBarG3.eSliderType.Down Then
+                    If .SliderType = cls2xBarG3.SliderMode.DOWN Then
                         ' 84, 50, 153, 186, 219 and 102 are the decimal values of MUXCOMBO rddown,
                         ' rdup, DFH4PT, ELGA4PT, ELGb4PT and ELGC4PT.
                         .MuxAddr = 84
@@ -399,7 +399,7 @@ Module UTILS
                 Select Case devtype
                     Case eDevices.Reader
                         'set to measure top pad
-                        If .SliderType = cls2xBarG3.eSliderType.Down Then
+                        If .SliderType = cls2xBarG3.SliderMode.DOWN Then
                             .ISOMuxAddr = 2
                         Else
                             .ISOMuxAddr = 7

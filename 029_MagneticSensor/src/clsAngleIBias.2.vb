@@ -77,7 +77,7 @@ Partial Public Class clsAngleIBias
 
                     ' Here PkPkMult receives the maximum output and DjumpMax the minimum; the rest
                     ' of the method uses them that way.
-                    gFrCW.MaxMin1D(voltArr, PkPkMult, , DjumpMax)
+                    gFrCW.MaxMin1D(voltArr, PkPkMult, 0, DjumpMax, 0)
                     ResultDefs.AddNativeResult(rslt, myNVdual.Min_0, System.Math.Round(DjumpMax, 3), sweepDir)
                     ResultDefs.AddNativeResult(rslt, myNVdual.Max_0, System.Math.Round(PkPkMult, 3), sweepDir)
 
@@ -152,7 +152,7 @@ Partial Public Class clsAngleIBias
                     If ResultDefs.NativeResultsEnabled(myNVdual.MaxHyst_0, myNVdual.MaxHystAt_0) Then
                         ' Reuses absAddUpDown from the hysteresis block above, so this block must
                         ' stay after it.
-                        gFrCW.MaxMin1D(absAddUpDown, MaxHystVal, MaxHystAtIndex, , )
+                        gFrCW.MaxMin1D(absAddUpDown, MaxHystVal, MaxHystAtIndex, 0, 0)
                         ' The index comes from the up-half array, so ampArr gives the up-sweep
                         ' field at that point.
                         MaxHystAt = ampArr(MaxHystAtIndex)
@@ -182,7 +182,7 @@ Partial Public Class clsAngleIBias
                             DjumpBuf(j) = voltArr(ict) - voltArr(j)
                         Next j
                         sortAbsDiffU_D = gFrCW.AbsArray(DjumpBuf)
-                        gFrCW.MaxMin1D(sortAbsDiffU_D, BJumpVal, BJumpAtIndex)
+                        gFrCW.MaxMin1D(sortAbsDiffU_D, BJumpVal, BJumpAtIndex, 0, 0)
 
                         BJumpUp = BJumpVal
                         ' This is the field at the start of the largest jump, not a voltage.
@@ -205,7 +205,7 @@ Partial Public Class clsAngleIBias
                     End If
 
                     Select Case _AmpUnits
-                        Case UnitsEnum.Res
+                        Case UnitsEnum.mV
                             ' Res units: the amplitude is turned into a resistance change and
                             ' taken as a percent of the DC resistance workingAmp.
                             Drr_Res = (100 * RemoveBleedOff.Invoke(PkPkAmp / IBias)) / workingAmp
@@ -286,7 +286,7 @@ Partial Public Class clsAngleIBias
                     ' second channel's sweep before this call.
                     UTILS.ConvertTC_2Dto1D(fBuf, dualChanVoltBuf, ampArr, voltArr)
 
-                    gFrCW.MaxMin1D(voltArr, PkPkMult, , DjumpMax)
+                    gFrCW.MaxMin1D(voltArr, PkPkMult, 0, DjumpMax, 0)
                     ResultDefs.AddNativeResult(rslt, myNVdual.Min_1, System.Math.Round(DjumpMax, 3), sweepDir)
                     ResultDefs.AddNativeResult(rslt, myNVdual.Max_1, System.Math.Round(PkPkMult, 3), sweepDir)
 
@@ -343,7 +343,7 @@ Partial Public Class clsAngleIBias
                     End If
 
                     If ResultDefs.NativeResultsEnabled(myNVdual.MaxHyst_1, myNVdual.MaxHystAt_1) Then
-                        gFrCW.MaxMin1D(absAddUpDown, MaxHystVal, MaxHystAtIndex, , )
+                        gFrCW.MaxMin1D(absAddUpDown, MaxHystVal, MaxHystAtIndex, 0, 0)
                         MaxHystAt = ampArr(MaxHystAtIndex)
                         ResultDefs.AddNativeResult(rslt, myNVdual.MaxHyst_1, MaxHystVal.ToString("F3"), sweepDir)
                         ResultDefs.AddNativeResult(rslt, myNVdual.MaxHystAt_1, System.Math.Round(MaxHystAt, 2), sweepDir)
@@ -361,7 +361,7 @@ Partial Public Class clsAngleIBias
                             DjumpBuf(j) = voltArr(ict) - voltArr(j)
                         Next j
                         sortAbsDiffU_D = gFrCW.AbsArray(DjumpBuf)
-                        gFrCW.MaxMin1D(sortAbsDiffU_D, BJumpVal, BJumpAtIndex)
+                        gFrCW.MaxMin1D(sortAbsDiffU_D, BJumpVal, BJumpAtIndex, 0, 0)
 
                         BJumpUp = BJumpVal
                         BJumpDown = ampArr(BJumpAtIndex)
@@ -381,7 +381,7 @@ Partial Public Class clsAngleIBias
                     End If
 
                     Select Case _AmpUnits
-                        Case UnitsEnum.Res
+                        Case UnitsEnum.mV
                             Drr_Res = (100 * RemoveBleedOff.Invoke(PkPkAmp / IBias)) / workingAmp
                             Drr_Ohm = (100 * ((0.001 * PkPkMult) - (0.001 * (DjumpMax)))) / (0.001F * DjumpMax + tv.MRV(iOther))
                         Case UnitsEnum.Ohm

@@ -55,15 +55,6 @@ Partial Public Class clsAngleIBias
     Dim ChartOptAr() As String = New String() {"All", "AvgCurve", "RangeCurve"}
 
 
-    Public PreconAfterDeviceSelect As Boolean = False
-    ''' <summary>
-    ''' Registered as the "Pretest offset (deg)" parameter. The value is in degrees.
-    ''' </summary>
-    Public OvrsAngle_deg As Single = 0.0
-    Public OffsetField As Single = 0
-
-    Public SweepPlane As eSweepPlane = eSweepPlane.XY
-    Public ChartOption As eChartOptions = eChartOptions.Multi
 
     Dim _BridgeCircuit As Boolean = False
 

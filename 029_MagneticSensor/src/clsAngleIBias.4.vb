@@ -187,7 +187,7 @@ Partial Public Class clsAngleIBias
             End If
             If ((chan + 1) And &H1) <> 0 Then qst.Barx2G3Parameters.AuxBias(cls2xBarG3.eDACCHAN.biasScr) = bias(0)
             If ((chan + 1) And &H2) <> 0 Then qst.Barx2G3Parameters.AuxBias(cls2xBarG3.eDACCHAN.biasExt) = bias(1)
-        ElseIf DeviceType = eDevices.qst Then
+        ElseIf DeviceType = eDevices.Reader Then
             If doRestore = False Then
                 SavedBias(0) = qst.QSTHardware.GetReadBias(0)
                 SavedBias(1) = qst.QSTHardware.GetReadBias(1)

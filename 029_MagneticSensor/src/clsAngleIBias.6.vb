@@ -202,7 +202,7 @@ Partial Public Class clsAngleIBias
             Else
                 MRFieldAmp = tv.MRV(chnl) / IBias
             End If
-            If _AmpUnits = UnitsEnum.Percent Then
+            If _AmpUnits = UnitsEnum.mV Then
                 drr = 100 * (pp / IBias) / MRFieldAmp
             Else
                 drr = 100 * (pp / MRFieldAmp)

@@ -125,8 +125,8 @@ Partial Public Class clsAngleIBias
                 If Not qst.QSTHardware.DualChanMode Then
                     ' turns on current (remember the most recent in the ResultNames tell which dominate for current xducers and which for volt)
                     If PrecondEnabled And Not (PreconAfterDeviceSelect) Then
-                        Precond.RunStress2(clsStress.StressMode.Start)
-                        Precond.RunStress2(clsStress.StressMode.ActiveDuringTest)
+                        Precond.RunStress2(clsStress.StressMode.strStoreParams)
+                        Precond.RunStress2(clsStress.StressMode.strRunStress)
                     End If
 
                     ' TempMR = -1 makes SelectMeasRange pick the gain from MeasureRange and
@@ -152,8 +152,8 @@ Partial Public Class clsAngleIBias
                         If FSPresent Then FieldSplit.SetFieldandAngle(0, NewSweepCent, NewOffset)
                     End If
                     If PrecondEnabled And PreconAfterDeviceSelect Then
-                        Precond.RunStress2(clsStress.StressMode.Start)
-                        Precond.RunStress2(clsStress.StressMode.ActiveDuringTest)
+                        Precond.RunStress2(clsStress.StressMode.strStoreParams)
+                        Precond.RunStress2(clsStress.StressMode.strRunStress)
                     End If
                     Iterator.SaveState()
                     ' When this callback is set, it runs once after setup, and the test is
@@ -163,7 +163,7 @@ Partial Public Class clsAngleIBias
                         AbortTest = True
                     End If
 
-                    If StressEnabled Then Stress.RunStress2(clsStress.StressMode.Start)
+                    If StressEnabled Then Stress.RunStress2(clsStress.StressMode.strStoreParams)
 
 
                 End If
@@ -177,7 +177,7 @@ Partial Public Class clsAngleIBias
                     If AbortTest Then Exit For
                     .Cycle = i
 
-                    If StressEnabled Then Stress.RunStress2(clsStress.StressMode.ActiveDuringTest)
+                    If StressEnabled Then Stress.RunStress2(clsStress.StressMode.strRunStress)
 
                     PrevHrdwrState.PreampABHV(True)
 
@@ -255,13 +255,13 @@ Partial Public Class clsAngleIBias
             ' The flag is cleared once stress is stopped, so the Finally block does not stop
             ' it a second time.
             If StressEnabled Then
-                Stress.RunStress2(clsStress.StressMode.Stop)
+                Stress.RunStress2(clsStress.StressMode.strrestoreparams)
                 StressEnabled = False
             End If
             ' PostCycles runs after stress stops but before preconditioning stops.
             Iterator.IterateAction(AddressOf PostCycles, True)
             If PrecondEnabled Then
-                Precond.RunStress2(clsStress.StressMode.Stop)
+                Precond.RunStress2(clsStress.StressMode.strrestoreparams)
                 PrecondEnabled = False
             End If
             ' The gain and device are restored only in single-channel mode, matching the
@@ -279,8 +279,8 @@ Partial Public Class clsAngleIBias
             ' settings captured before the Try.
             Iterator.RestoreState()
             '' Clean up.
-            If StressEnabled Then Stress.RunStress2(clsStress.StressMode.Stop)
-            If PrecondEnabled Then Precond.RunStress2(clsStress.StressMode.Stop)
+            If StressEnabled Then Stress.RunStress2(clsStress.StressMode.strrestoreparams)
+            If PrecondEnabled Then Precond.RunStress2(clsStress.StressMode.strrestoreparams)
             If FSPresent Then
                 FieldSplit.SetFieldandAngle(StoredFieldChan, sv(0), sv(1))
                 FieldSplit.StaticField(OfsFldAxis(SweepPlane)) = StaticFieldStored

@@ -227,7 +227,7 @@ Partial Public Class clsAngleIBias
             Average = _Average
         End Get
         Set(ByVal Value As Short)
-            If ValidateItem(Value, 1, 100, TestID & ": Averages") Then _Average = Value
+            If ValidateItem(Of Short)(Value, 1, 100, TestID & ": Averages") Then _Average = Value
         End Set
     End Property
 
@@ -250,7 +250,7 @@ Partial Public Class clsAngleIBias
             SweepCenter = _SweepCenter
         End Get
         Set(ByVal Value As Single)
-            If ValidateItem(Value, -360.0, 360.0, "") Then _SweepCenter = Value
+            If ValidateItem(Of Single)(Value, -360.0, 360.0, "") Then _SweepCenter = Value
         End Set
     End Property
 
@@ -581,7 +581,7 @@ Partial Public Class clsAngleIBias
             If AbortTest Then Exit Sub
 
             ConvertTC_2Dto1D(fBuf, tv.VoltBuf, FieldVals, voltVal)
-            gFrCW.MaxMin1D(voltVal, FrAmpMax, , FrAmpMin, , 0, -1)
+            gFrCW.MaxMin1D(voltVal, FrAmpMax, 0, FrAmpMin, 0, 0, -1)
 
             ResultDefs.AddNativeResult(rslt, myNV.Min, CStr(Math.Round(FrAmpMin, 3)), myCycle)
             ResultDefs.AddNativeResult(rslt, myNV.Max, CStr(Math.Round(FrAmpMax, 3)), myCycle)
@@ -656,7 +656,7 @@ Partial Public Class clsAngleIBias
             ' absXYArray is filled only in the hysteresis block above, so these results depend
             ' on that block running. MaxHcInd indexes the first half of FieldVals.
             If ResultDefs.NativeResultsEnabled(myNV.MaxHyst, myNV.MaxHystAt) Then
-                gFrCW.MaxMin1D(absXYArray, hmax, MaxHcInd, , , 0, -1)
+                gFrCW.MaxMin1D(absXYArray, hmax, MaxHcInd, 0, 0, 0, -1)
                 HmaxLoc = FieldVals(MaxHcInd)
                 ResultDefs.AddNativeResult(rslt, myNV.MaxHyst, hmax.ToString("F3"), myCycle)
                 ResultDefs.AddNativeResult(rslt, myNV.MaxHystAt, CStr(Math.Round(CDbl(HmaxLoc), 2)), myCycle)
@@ -679,7 +679,7 @@ Partial Public Class clsAngleIBias
                     VoltJump(Index) = voltVal(Index2) - voltVal(Index)
                 Next
                 jumpAbs = gFrCW.AbsArray(VoltJump)
-                gFrCW.MaxMin1D(jumpAbs, drPkMax, idxArR, , , 0, -1)
+                gFrCW.MaxMin1D(jumpAbs, drPkMax, idxArR, 0, 0, 0, -1)
                 DrPkPos = drPkMax
                 FR2 = FieldVals(idxArR)
                 If PkpKAmp > 0 Then
@@ -703,7 +703,7 @@ Partial Public Class clsAngleIBias
 
             ' Units other than PercentFR and Ohm leave DRR and drrMin at 0.
             Select Case _AmpUnits
-                Case UnitsEnum.PercentFR
+                Case UnitsEnum.mV
                     DRR = 100 * RemoveBleedOff.Invoke(PkpKAmp / IBias) / resist
                     drrMin = 100 * (0.001 * FrAmpMax - 0.001 * FrAmpMin) / (0.001! * FrAmpMin + tv.MRV(MRChannel))
                 Case UnitsEnum.Ohm

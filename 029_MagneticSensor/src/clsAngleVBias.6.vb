@@ -597,8 +597,8 @@ Partial Public Class clsAngleVBias
 
                     If Not qst.QSTHardware.DualChanMode Then
                         If _PreCondChecked Then
-                            Precond.RunStress2(clsStress.StressMode.PreCondition)
-                            Precond.RunStress2(clsStress.StressMode.BtwTestPreCond)  'to heal
+                            Precond.RunStress2(clsStress.StressMode.strStoreParams)
+                            Precond.RunStress2(clsStress.StressMode.strRunStress)  'to heal
                         End If
 
                         Iterator.SaveState()
@@ -631,7 +631,7 @@ Partial Public Class clsAngleVBias
 
                         'hold the stress on the hrest
                         If _PreHeatChecked Then
-                            Stress.RunStress2(clsStress.StressMode.Heat)
+                            Stress.RunStress2(clsStress.StressMode.strStoreParams)
                         End If
 
                     End If
@@ -653,7 +653,7 @@ Partial Public Class clsAngleVBias
                         algStep.Cycle = i
                         'Pre-conditioning:  if checked, preconditiong will be run before each cycle
                         If _PreHeatChecked Then
-                            Stress.RunStress2(clsStress.StressMode.BtwTestHeat)
+                            Stress.RunStress2(clsStress.StressMode.strRunStress)
                         End If
 
                         .PreampABHV(True)
@@ -716,7 +716,7 @@ Partial Public Class clsAngleVBias
 
                     'hold the stress on the hrest
                     If _PreHeatChecked Then
-                        Stress.RunStress2(clsStress.StressMode.BtwTestHold)
+                        Stress.RunStress2(clsStress.StressMode.strrestoreparams)
                         ' Clearing the flag keeps the Finally from applying the hold a second
                         ' time. After an exception the Finally applies it instead.
                         _PreHeatChecked = False
@@ -725,7 +725,7 @@ Partial Public Class clsAngleVBias
                     Iterator.IterateAction(AddressOf postCycles, True)
 
                     If _PreCondChecked Then
-                        Precond.RunStress2(clsStress.StressMode.BtwTestHold) 'to hold heat
+                        Precond.RunStress2(clsStress.StressMode.strrestoreparams) 'to hold heat
                         _PreCondChecked = False
                     End If
 
@@ -747,10 +747,10 @@ Partial Public Class clsAngleVBias
                 Finally
                     Iterator.RestoreState()
                     If _PreHeatChecked Then
-                        Stress.RunStress2(clsStress.StressMode.BtwTestHold)
+                        Stress.RunStress2(clsStress.StressMode.strrestoreparams)
                     End If
                     If _PreCondChecked Then
-                        Precond.RunStress2(clsStress.StressMode.BtwTestHold)
+                        Precond.RunStress2(clsStress.StressMode.strrestoreparams)
                     End If
                     If locFSPresent Then
                         FieldSplit.SetFieldandAngle(tmpFieldAmp, locRestFieldStr(0), locRestFieldStr(1))
@@ -772,4 +772,10 @@ Partial Public Class clsAngleVBias
 
     End Sub
 
+    ''' <summary>
+    ''' The subset calculations above add their user results through this test's ResultDefs.
+    ''' </summary>
+    Private Function AddUserResult(ByRef rslt As Quasi97.ResultNet, ByVal Func As String, ByVal usrPrefix As String, ByVal rsItem As String, ByVal rsltValue As String, ByVal Cycle As Short, Optional numRes As Boolean = True) As Integer
+        Return ResultDefs.AddUserResult(rslt, Func, usrPrefix, rsItem, rsltValue, Cycle, numRes)
+    End Function
 End Class

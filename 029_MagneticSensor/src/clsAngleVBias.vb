@@ -149,11 +149,11 @@ Partial Public Class clsAngleVBias
             ' FineInc must have the same sign as CoarseInc, with a magnitude from 0.01 up to
             ' |CoarseInc|. For CoarseInc -2, the allowed range is -2 to -0.01.
             If _CoarseInc > 0 Then
-                If UTILS.ValidateItem(Value, 0.01, _CoarseInc, TestID & ": Fine Inc") Then
+                If UTILS.ValidateItem(Of Single)(Value, 0.01, _CoarseInc, TestID & ": Fine Inc") Then
                     _FineInc = Value
                 End If
             Else
-                If UTILS.ValidateItem(Value, _CoarseInc, -0.01, TestID & ": Fine Inc") Then
+                If UTILS.ValidateItem(Of Single)(Value, _CoarseInc, -0.01, TestID & ": Fine Inc") Then
                     _FineInc = Value
                 End If
             End If
@@ -202,13 +202,13 @@ Partial Public Class clsAngleVBias
     End Property
 
 
-    Public ReadOnly Property ChannelTypes() As String()
+    Public ReadOnly Property ChannelTypes() As String() Implements iMultiChannel.ChannelTypes
         Get
             Return mvarChnlTypes
         End Get
     End Property
 
-    Public Function DeviceTypeStr(ByVal dt) As String
+    Public Function DeviceTypeStr(ByVal dt) As String Implements iMultiChannel.DeviceTypeStr
 
         Return mvarChnlTypes(CInt(dt))
     End Function
@@ -241,7 +241,7 @@ Partial Public Class clsAngleVBias
             Return _Average
         End Get
         Set(ByVal Value As Short)
-            If UTILS.ValidateItem(Value, 1, 100, TestID & ": Averages") Then
+            If UTILS.ValidateItem(Of Short)(Value, 1, 100, TestID & ": Averages") Then
                 _Average = Value
             End If
         End Set

@@ -23,7 +23,7 @@ Public Class clsDCNoiseIBias
     Public Shared SharedTestID As String = "DC Noise IBias"
 
     Public Stress As New clsStress With {.ID = "Stress"}
-    Public WithEvents ResultDefs As clsResultsDefinition
+    Public WithEvents ResultDefs As Quasi97.clsResultsDefinition
 
     Private Class NV
         Public amp As String = "Amp"
@@ -299,7 +299,7 @@ Public Class clsDCNoiseIBias
             colParameters.Add(New clsTestParam("VBias (mV)", "VBias", Me, Me.VBias.GetType, True, True, Nothing, New clsTestParam.iValConverter(AddressOf vbiasCond)))
 
             'results write-up
-            ResultDefs = New clsResultsDefinition
+            ResultDefs = New Quasi97.clsResultsDefinition
             With ResultDefs
                 .RegisterNativeResult(myNV.amp, "Noise statistics", False)
                 .RegisterNativeResult(myNV.ampRMS, "Noise RMS", True)
@@ -983,7 +983,7 @@ Public Class clsDCNoiseIBias
                 stwatch.Reset()
                 qst.Normalization.InitTest2(TestID)
                 'will get the adaptive param for all possible sweep field polarities
-                qst.Normalization.GetAdaptParam2(TestID, Setup)
+                qst.Normalization.GetAdaptParam2(TestID, Setup, "", 0)
 
                 ' Both channels are captured only when CaptureBothChannels is set and the hardware
                 ' is not in dual-channel mode. Tester configuration 1 always captures one channel.
@@ -1037,8 +1037,8 @@ Public Class clsDCNoiseIBias
                 End If
                 If qst.OptionsParameters.AutoClearResults Then ClearResults()
 
-                Stress.RunStress2(clsStress.StressMode.smContinuous) 'perform a continuous stress 
-                Fic = qst.Hardware.GetField()
+                Stress.RunStress2(clsStress.StressMode.strStoreParams) 'perform a continuous stress 
+                Fic = qst.Hardware.GetField(0)
 
                 SavedMRChannel = qst.Hardware.MRChannel
 
@@ -1063,7 +1063,7 @@ Public Class clsDCNoiseIBias
                 ' after, the device is switched and biased.
                 If StressAfterDeviceSelect = False Then
                     'wait here for stress to complete
-                    Stress.RunStress2(clsStress.StressMode.smRestored)
+                    Stress.RunStress2(clsStress.StressMode.strRunStress)
                 End If
 
                 Dim F1ic As Single
@@ -1087,7 +1087,7 @@ Public Class clsDCNoiseIBias
 
                     If StressAfterDeviceSelect = True Then
                         'wait here for stress to complete
-                        Stress.RunStress2(clsStress.StressMode.smRestored)
+                        Stress.RunStress2(clsStress.StressMode.strRunStress)
                     End If
 
 
@@ -1214,11 +1214,11 @@ Public Class clsDCNoiseIBias
                 End If
 
                 With ResultDefs
-                    .AddNativeResult(rn, myNV.amp, 0)
+                    .AddNativeResult(rn, myNV.amp, 0, 1)
                 End With
 
                 rn.CalcStats2(True, 2)
-                RaiseNewDataAvailable(colResults.Count, 2)
+                RaiseNewDataAvailable(colResults.Count, 2, -1)
 
                 Dim rmsVal As Double
 
@@ -1231,9 +1231,9 @@ Public Class clsDCNoiseIBias
                 End If
 
                 With ResultDefs
-                    .AddNativeResult(rn, myNV.Voltage, Math.Round(MRV(SlctChan), 3))
-                    .AddNativeResult(rn, myNV.Current, Math.Round(_IBias, 3))
-                    .AddNativeResult(rn, myNV.Res, RemoveBleedOff(BaseRes(SlctChan)).ToString("F2"))
+                    .AddNativeResult(rn, myNV.Voltage, Math.Round(MRV(SlctChan), 3), 1)
+                    .AddNativeResult(rn, myNV.Current, Math.Round(_IBias, 3), 1)
+                    .AddNativeResult(rn, myNV.Res, RemoveBleedOff(BaseRes(SlctChan)).ToString("F2"), 1)
 
 
                     If ResultDefs.NativeResultsEnabled(myNV.Skew) = True Then
@@ -1248,25 +1248,25 @@ Public Class clsDCNoiseIBias
                         rn.AddResult2(myNV.Ksl, Math.Round(modMain.CalculateKSL(VoltBuf, CDbl(rn.Results.Rows(0)(1)), CDbl(rn.Results.Rows(0)(5))), 3), 1, False)
                     End If
 
-                    .AddNativeResult(rn, myNV.OF, CheckOverflow(MRV(SlctChan)))
+                    .AddNativeResult(rn, myNV.OF, CheckOverflow(MRV(SlctChan)), 1)
 
                     ResultDefs.TrimResults(rn)
-                    qst.Normalization.AddResultforRecordNET2(TestID, Setup, , rn)
+                    qst.Normalization.AddResultforRecordNET2(TestID, Setup, "", rn)
 
                 End With
 
-                RaiseNewResultsAvailable()
-                qst.GradingParameters.GradeTestNet2(Me)
+                RaiseNewResultsAvailable(New Integer() {0})
+                qst.GradingParameters.GradeTestNet2(Me, 0)
                 rn.AddInfo2(Me, stwatch.ElapsedTimems / 1000, qst.QuasiParameters.CurInfo)
                 RaiseNewInfoAvailable()
 
-                If Not qst.QuasiParameters.AbortTest AndAlso Not qst.QuasiParameters.ProductionMode Then qst.QuasiParameters.LogResults2(Me)
+                If Not qst.QuasiParameters.AbortTest AndAlso Not qst.QuasiParameters.ProductionMode Then qst.QuasiParameters.LogResults2(Me, 0)
 
             Catch ex As Exception
                 ExceptionHandler("RunTest", ex, ErrModID)
             Finally
 
-                Stress.RunStress2(clsStress.StressMode.smOff)
+                Stress.RunStress2(clsStress.StressMode.strrestoreparams)
                 'in the case of fast field the field may not be left as the reference field
                 'changing that to the fic in case of exit by  user or an error code
                 qst.Hardware.SetField(0, Fic)

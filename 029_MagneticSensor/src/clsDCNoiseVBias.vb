@@ -826,7 +826,7 @@ Public Class clsDCNoiseVBias
             End Select
 
             If qst.OptionsParameters.AutoClearResults Then ClearResults(False)
-            Stress.RunStress2()
+            Stress.RunStress2(clsStress.StressMode.strStoreParams)
 
             lCurrField = qst.Hardware.GetField(0)
             lMRChan = qst.Hardware.MRChannel
@@ -847,7 +847,7 @@ Public Class clsDCNoiseVBias
             SetStatusMessage("Running " & TestID)
 
             Dim lFld() As String, lFldVal As Single
-            Stress.RunStress2(clsStress.StressMode.eByCh)
+            Stress.RunStress2(clsStress.StressMode.strRunStress)
             Dim VBsetup As Short = -1
             lFld = _Field.Split(";")
             lFldVal = ParseNext(lFld(0), "/")
@@ -1030,7 +1030,7 @@ Public Class clsDCNoiseVBias
 
             qst.Normalization.AddResultforRecordNET2(TestID, Setup, "", lres)
 
-            RaiseNewResultsAvailable(0)
+            RaiseNewResultsAvailable(New Integer() {0})
 
 
             qst.GradingParameters.GradeTestNet2(Me, 0)
@@ -1049,7 +1049,7 @@ Public Class clsDCNoiseVBias
         Catch ex As Exception
             ExceptionHandler("RunTest", ex, ErrModID)
         Finally
-            Stress.RunStress2(clsStress.StressMode.eVBias)
+            Stress.RunStress2(clsStress.StressMode.strrestoreparams)
             If _YAxis = eYAxis.mV4Pt Then
                 qst.Barx2G3Parameters.MuxAddr = ISOPAmuxAddr
                 qst.Barx2G3Parameters.ISOMuxAddr = ISOPAmsipin

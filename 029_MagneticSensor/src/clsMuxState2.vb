@@ -22,10 +22,10 @@ Public Class clsMuxState2
                                                           clsDCNoiseVBias.ISOCOMBO.S_ELGB,
                                                           clsDCNoiseVBias.ISOCOMBO.S_ELGC
                                                          }
-    Public Shared GndRet() As Quasi97.cls2xBarG3.eISOGrounds = {Quasi97.cls2xBarG3.eISOGrounds.S_DFH,
-                                            Quasi97.cls2xBarG3.eISOGrounds.S_ELGA,
-                                            Quasi97.cls2xBarG3.eISOGrounds.S_ELGB,
-                                            Quasi97.cls2xBarG3.eISOGrounds.S_ELGC
+    Public Shared GndRet() As Quasi97.cls2xBarG3.eISOGrounds = {Quasi97.cls2xBarG3.eISOGrounds.aux,
+                                            Quasi97.cls2xBarG3.eISOGrounds.elga,
+                                            Quasi97.cls2xBarG3.eISOGrounds.elgb,
+                                            Quasi97.cls2xBarG3.eISOGrounds.elgC
                                            }
     Public Shared DevOut() As Application.eDevices = {Application.eDevices.aux,
                                                       Application.eDevices.elga,

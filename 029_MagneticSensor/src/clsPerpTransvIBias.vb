@@ -290,12 +290,12 @@ Public Class clsPerpTransvIBias
         End Set
     End Property
 
-    Public ReadOnly Property ChannelTypes() As String()
+    Public ReadOnly Property ChannelTypes() As String() Implements iMultiChannel.ChannelTypes
         Get
             Return mvarChnlTypes
         End Get
     End Property
-    Public Function DeviceTypeStr(ByVal dt) As String
+    Public Function DeviceTypeStr(ByVal dt) As String Implements iMultiChannel.DeviceTypeStr
         Return mvarChnlTypes(dt)
     End Function
     Public Property iBias() As Single
@@ -322,7 +322,7 @@ Public Class clsPerpTransvIBias
             Return _Average
         End Get
         Set(ByVal Val As Short)
-            If UTILS.ValidateItem(Val, 1, 100, TestID & ": Averages") Then _Average = Val
+            If UTILS.ValidateItem(Of Short)(Val, 1, 100, TestID & ": Averages") Then _Average = Val
         End Set
     End Property
     Public Property AmpUnits() As UnitsEnum
@@ -1993,8 +1993,8 @@ Public Class clsPerpTransvIBias
                     End If
                     If Not qstHw.DualChanMode Then
                         If havePrecond And Not PreconAfterDeviceSelect Then
-                            Precond.RunStress2(Quasi97.clsStress.StressMode.Setup)
-                            Precond.RunStress2(Quasi97.clsStress.StressMode.Execute)
+                            Precond.RunStress2(Quasi97.clsStress.StressMode.strStoreParams)
+                            Precond.RunStress2(Quasi97.clsStress.StressMode.strRunStress)
                         End If
                         Rtr = -1
                         ' The order matters: route the device with zero bias, then set the gain
@@ -2010,15 +2010,15 @@ Public Class clsPerpTransvIBias
                             SetIBias(algStep.CurChan)
                         End If
                         If havePrecond And PreconAfterDeviceSelect Then
-                            Precond.RunStress2(Quasi97.clsStress.StressMode.Setup)
-                            Precond.RunStress2(Quasi97.clsStress.StressMode.Execute)
+                            Precond.RunStress2(Quasi97.clsStress.StressMode.strStoreParams)
+                            Precond.RunStress2(Quasi97.clsStress.StressMode.strRunStress)
                         End If
 
                         Iterator.SaveState()
                         ' An iterator callback ends the run right after the state is saved.
                         If AbortAfterStartTestFunc IsNot Nothing Then AbortAfterStartTestFunc.Invoke() : AbortTest = True
                         If haveStress Then
-                            Stress.RunStress2(Quasi97.clsStress.StressMode.Setup)
+                            Stress.RunStress2(Quasi97.clsStress.StressMode.strStoreParams)
                         End If
 
 
@@ -2032,7 +2032,7 @@ Public Class clsPerpTransvIBias
                     For cycle = 1 To _Cycles
                         If AbortTest Then Exit Sub
                         algStep.Cycle = cycle
-                        If haveStress Then Stress.RunStress2(Quasi97.clsStress.StressMode.Execute)
+                        If haveStress Then Stress.RunStress2(Quasi97.clsStress.StressMode.strRunStress)
 
 
                         .PreampABHV(True)
@@ -2100,11 +2100,11 @@ Public Class clsPerpTransvIBias
                         UTILS.QSTProgress(Me) = cycle / _Cycles
                     Next cycle
                     If haveStress Then
-                        Stress.RunStress2(Quasi97.clsStress.StressMode.Cleanup)
+                        Stress.RunStress2(Quasi97.clsStress.StressMode.strrestoreparams)
                         haveStress = False
                     End If
                     If havePrecond Then
-                        Precond.RunStress2(Quasi97.clsStress.StressMode.Cleanup)
+                        Precond.RunStress2(Quasi97.clsStress.StressMode.strrestoreparams)
                         havePrecond = False
                     End If
                     Iterator.IterateAction(AddressOf endoftest, True)
@@ -2128,8 +2128,8 @@ Public Class clsPerpTransvIBias
                     Iterator.RestoreState()
                     'restore the Iterator state.
 
-                    If haveStress Then Stress.RunStress2(Quasi97.clsStress.StressMode.Cleanup)
-                    If havePrecond Then Precond.RunStress2(Quasi97.clsStress.StressMode.Cleanup)
+                    If haveStress Then Stress.RunStress2(Quasi97.clsStress.StressMode.strrestoreparams)
+                    If havePrecond Then Precond.RunStress2(Quasi97.clsStress.StressMode.strrestoreparams)
                     If FSPresent Then
                         FieldSplit.SetFieldAngle(af(0), af(1))
                         FieldSplit.StaticFieldX = vr(0)
@@ -2648,7 +2648,7 @@ Public Class clsPerpTransvIBias
         rslt.CalcStats2(False, 1)
 
         qst.Normalization.AddResultforRecordNET2(TestID, Setup, "", rslt)
-        RaiseNewResultsAvailable(CInt(rsltIDX))
+        RaiseNewResultsAvailable(New Integer() {rsltIDX})
         qst.GradingParameters.GradeTestNet2(Me, rsltIDX)
 
 

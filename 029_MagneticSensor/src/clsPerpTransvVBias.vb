@@ -205,13 +205,13 @@ Public Class clsPerpTransvVBias
         End Set
     End Property
 
-    Public ReadOnly Property ChannelTypes As String()
+    Public ReadOnly Property ChannelTypes As String() Implements iMultiChannel.ChannelTypes
         Get
             Return mvarChnlTypes
         End Get
     End Property
 
-    Public Function DeviceTypeStr(dt As Object) As String
+    Public Function DeviceTypeStr(dt As Object) As String Implements iMultiChannel.DeviceTypeStr
         Return mvarChnlTypes(CInt(dt))
     End Function
 
@@ -1511,8 +1511,8 @@ Public Class clsPerpTransvVBias
                         ' Preconditioning runs before the iterator state is saved and before the
                         ' bias is applied.
                         If PrecondFlag Then
-                            Precond.RunStress2(clsStress.StressMode.PreTest)
-                            Precond.RunStress2(clsStress.StressMode.PreStep)
+                            Precond.RunStress2(clsStress.StressMode.strStoreParams)
+                            Precond.RunStress2(clsStress.StressMode.strRunStress)
                         End If
                         Iterator.SaveState()
                         VBiasSelectDeviceUnderTest(_DeviceType, SavedVals, False)
@@ -1528,7 +1528,7 @@ Public Class clsPerpTransvVBias
                             AbortAfterStartTestFunc.Invoke()
                             AbortTest = True
                         End If
-                        If StressFlag Then Stress.RunStress2(clsStress.StressMode.PreTest)
+                        If StressFlag Then Stress.RunStress2(clsStress.StressMode.strStoreParams)
                     End If
 
                     ' Both sweep ends must be valid fields. Exit Sub here still runs Finally.
@@ -1541,7 +1541,7 @@ Public Class clsPerpTransvVBias
                     For curCycle = 1 To _Cycles
                         If AbortTest Then Exit Sub
                         algStep.Cycle = curCycle
-                        If StressFlag Then Stress.RunStress2(clsStress.StressMode.PreStep)
+                        If StressFlag Then Stress.RunStress2(clsStress.StressMode.strRunStress)
 
                         .PreampABHV(True)
                         ' last element in fieldBuf
@@ -1598,13 +1598,13 @@ Public Class clsPerpTransvVBias
                     ' The flags are cleared after post-test stress so Finally does not run it
                     ' again. Finally only runs it after an early exit or an exception.
                     If StressFlag Then
-                        Stress.RunStress2(clsStress.StressMode.PostTest)
+                        Stress.RunStress2(clsStress.StressMode.strrestoreparams)
                         StressFlag = False
                     End If
                     Iterator.IterateAction(AddressOf postCycles, True)
 
                     If PrecondFlag Then
-                        Precond.RunStress2(clsStress.StressMode.PostTest)
+                        Precond.RunStress2(clsStress.StressMode.strrestoreparams)
                         PrecondFlag = False
                     End If
 
@@ -1630,11 +1630,11 @@ Public Class clsPerpTransvVBias
                     Iterator.RestoreState()
 
                     If StressFlag Then
-                        Stress.RunStress2(clsStress.StressMode.PostTest)
+                        Stress.RunStress2(clsStress.StressMode.strrestoreparams)
                     End If
 
                     If PrecondFlag Then
-                        Precond.RunStress2(clsStress.StressMode.PostTest)
+                        Precond.RunStress2(clsStress.StressMode.strrestoreparams)
                     End If
                     .SetField(.FieldChannel, FieldStored)
                     If FSPresent Then

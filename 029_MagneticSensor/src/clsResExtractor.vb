@@ -40,17 +40,17 @@ Public Class clsResExtractor
             ' CType throws InvalidCastException when TestPtr holds a different test type.
             Dim ts = .TestObj(subTID, subTSetup)
             Dim sortest = CType(ts.TestPtr, clsQSTTestNET)
-        End With
         colResults.Clear()
-        For i As Integer = 0 To colResults.Count - 1
+        For i As Integer = 0 To sortest.colResults.Count - 1
             ' Channel results carry their label under clsIterator.ParameterName, and a match
             ' needs the exact string, case included.
-            If colResults(i).GetParameter(clsIterator.ParameterName).ToString = ChannelLabel Then
-                Dim rr = colResults(i)
+            If sortest.colResults(i).GetParameter(clsIterator.ParameterName).ToString = ChannelLabel Then
+                Dim rr = sortest.colResults(i)
                 colResults.Add(rr)
                 Exit For
             End If
         Next
+        End With
         MyBase.RaiseNewInfoAvailable()
         ' New Integer(0) {} is a one-element array holding index 0.
         MyBase.RaiseNewResultsAvailable(New Integer(0) {})

@@ -510,14 +510,14 @@ Public Class clsTransverseIBias
             _DevicelName = value
         End Set
     End Property
-    Public ReadOnly Property ChannelTypes As String()
+    Public ReadOnly Property ChannelTypes As String() Implements iMultiChannel.ChannelTypes
         Get
             ChannelTypes = mvarChnlTypes
 
         End Get
     End Property
 
-    Public Function DeviceTypeStr(ByVal dt As Object) As String
+    Public Function DeviceTypeStr(ByVal dt As Object) As String Implements iMultiChannel.DeviceTypeStr
         Return mvarChnlTypes(dt)
     End Function
 	Public Property iBias() As Single
@@ -2383,8 +2383,8 @@ Public Class clsTransverseIBias
                         'Need to apply the stress immediately BEFORE
                         ' going to the batch select
                         If StressNeeedPrecond And Not PreconAfterDeviceSelect Then
-                            Precond.RunStress2(clsStress.StressMode.AutoGo2Start)
-                            Precond.RunStress2(clsStress.StressMode.Go)
+                            Precond.RunStress2(clsStress.StressMode.strStoreParams)
+                            Precond.RunStress2(clsStress.StressMode.strRunStress)
                         End If
                         ' i = -1 makes SelectMeasRange save the current gain select into i. The
                         ' restore after the cycles passes it back, so i must not be reused in
@@ -2401,8 +2401,8 @@ Public Class clsTransverseIBias
                             SetIBias(algStep.CurChan, False)
                         End If
                         If StressNeeedPrecond And PreconAfterDeviceSelect Then
-                            Precond.RunStress2(clsStress.StressMode.AutoGo2Start)
-                            Precond.RunStress2(clsStress.StressMode.Go)
+                            Precond.RunStress2(clsStress.StressMode.strStoreParams)
+                            Precond.RunStress2(clsStress.StressMode.strRunStress)
                         End If
 
                         ' The iterator state is saved after the hardware is configured and
@@ -2419,7 +2419,7 @@ Public Class clsTransverseIBias
                         ' Stress is moved to its start once here, applied before every cycle, and
                         ' stopped after the loop. The flags are then cleared so the Finally does
                         ' not stop it a second time.
-                        If StressNeedStress Then Stress.RunStress2(clsStress.StressMode.AutoGo2Start)
+                        If StressNeedStress Then Stress.RunStress2(clsStress.StressMode.strStoreParams)
 
                     End If
                     ' Both ends of the coarse sweep must be valid fields. Otherwise the test exits
@@ -2434,7 +2434,7 @@ Public Class clsTransverseIBias
 
                         'Go stress between cycles
                         If StressNeedStress Then
-                            Stress.RunStress2(clsStress.StressMode.Go)
+                            Stress.RunStress2(clsStress.StressMode.strRunStress)
                         End If
 
                         qst2001.PreampABHV(True)
@@ -2532,11 +2532,11 @@ Public Class clsTransverseIBias
 
                     'Go stress between cycles
                     If StressNeedStress Then
-                        Stress.RunStress2(clsStress.StressMode.StopStart)
+                        Stress.RunStress2(clsStress.StressMode.strrestoreparams)
                         StressNeedStress = False
                     End If
                     If StressNeeedPrecond Then
-                        Precond.RunStress2(clsStress.StressMode.StopStart)
+                        Precond.RunStress2(clsStress.StressMode.strrestoreparams)
                         StressNeeedPrecond = False
                     End If
                     Iterator.IterateAction(AddressOf endoftest, True)
@@ -2557,11 +2557,11 @@ Public Class clsTransverseIBias
                     Iterator.RestoreState()
 
                     If StressNeedStress Then
-                        Stress.RunStress2(clsStress.StressMode.StopStart)
+                        Stress.RunStress2(clsStress.StressMode.strrestoreparams)
                     End If
 
                     If StressNeeedPrecond Then
-                        Precond.RunStress2(clsStress.StressMode.StopStart)
+                        Precond.RunStress2(clsStress.StressMode.strrestoreparams)
                     End If
                     qst2001.DualChanMode = BridgeSave
                     qst2001.SensorsEnabled = savedCh
@@ -3072,7 +3072,7 @@ Public Class clsTransverseIBias
 
         ' Multi charting plots each cycle as it arrives, except under the iterator, where
         ' endoftest plots all cycles at the end.
-        If Not Iterator.Active() AndAlso ChartOption = eChartOptions.Multi Then
+        If Not Iterator.Active AndAlso ChartOption = eChartOptions.Multi Then
             Dim rcnt As Integer = Iterator.colResultCount(rsltIDX)
 
             RaiseNewDataAvailable(rcnt, idxF, -1, idxF - 1)

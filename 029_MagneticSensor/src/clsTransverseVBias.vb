@@ -107,7 +107,7 @@ Public Class clsTransverseVBias
                 value *= -1
             End If
             If value < 10 Then
-                qst.UserMsgBox("Sweep must be larger than 10.", MsgBoxStyle.OkOnly, "Magnetic Sensor: " + SharedTestID)
+                qst.UserMsgBox("Sweep must be larger than 10.", MsgBoxStyle.OkOnly, "Magnetic Sensor: " + SharedTestID, 0)
             End If
             Dim f As Single
             If ValidateSweepPlaneField(eGSweepPlane.XY, value, f) Then
@@ -222,12 +222,12 @@ Public Class clsTransverseVBias
             Return _DevicelName
         End Get
     End Property
-    Public ReadOnly Property ChannelTypes As String()
+    Public ReadOnly Property ChannelTypes As String() Implements iMultiChannel.ChannelTypes
         Get
             Return mvarChnlTypes
         End Get
     End Property
-    Public Function DeviceTypeStr(dt As Object) As String
+    Public Function DeviceTypeStr(dt As Object) As String Implements iMultiChannel.DeviceTypeStr
         Return mvarChnlTypes(CInt(dt))
     End Function
     Public Property VBias As Single
@@ -254,7 +254,7 @@ Public Class clsTransverseVBias
     End Property
     Public Property Average As Short
         Set(value As Short)
-            If ValidateItem(value, 1, 100, TestID + ": Averages") = True Then
+            If ValidateItem(Of Short)(value, 1, 100, TestID + ": Averages") = True Then
                 _Average = value
             End If
 
@@ -613,7 +613,7 @@ Public Class clsTransverseVBias
 
             If ResultDefs.NativeResultsEnabled(myNV.MaxHyst, myNV.MaxHystAt) Then
                 ' calc MaxHyst
-                gFrCW.MaxMin1D(HystOnlyPt, MaxH, maxIdx)
+                gFrCW.MaxMin1D(HystOnlyPt, MaxH, maxIdx, 0, 0)
                 FldAtMaxH = ForwardField(maxIdx)
                 ResultDefs.AddNativeResult(rslt, myNV.MaxHyst, MaxH.ToString("F3"), CurCycl)
                 ResultDefs.AddNativeResult(rslt, myNV.MaxHystAt, CStr(Math.Round(FldAtMaxH, 2)), CurCycl)
@@ -635,7 +635,7 @@ Public Class clsTransverseVBias
                     fv(i) = InterLeavedVoltage(k) - InterLeavedVoltage(i)
                 Next
                 Dim AbsFv() As Double = gFrCW.AbsArray(fv)
-                gFrCW.MaxMin1D(AbsFv, minO1, c1Idx)
+                gFrCW.MaxMin1D(AbsFv, minO1, c1Idx, 0, 0)
                 BJ = minO1
                 BJAt = ForwardField(c1Idx)
 
@@ -1343,7 +1343,7 @@ Public Class clsTransverseVBias
             Next
 
             AbsFv = gFrCW.AbsArray(fv)
-            gFrCW.MaxMin1D(AbsFv, minO1, c1Idx)
+            gFrCW.MaxMin1D(AbsFv, minO1, c1Idx, 0, 0)
 
             ' The reverse window uses the forward field array for spacing, which relies on the
             ' alignment made above.
@@ -1358,7 +1358,7 @@ Public Class clsTransverseVBias
                 fv(i) = ReverseDeriv(tmpI1) - ReverseDeriv(i)
             Next
             AbsFv = gFrCW.AbsArray(fv)
-            gFrCW.MaxMin1D(AbsFv, minO2, c2Idx)
+            gFrCW.MaxMin1D(AbsFv, minO2, c2Idx, 0, 0)
 
             If Math.Abs(minO1) > Math.Abs(minO2) Then
                 BJ = minO1
@@ -1547,7 +1547,7 @@ Public Class clsTransverseVBias
 
         If ThermalComp And ForwardCurveOption = eForwCurveOpt.Continuous Then
             qst.UserMsgBox("Thermal Compensation cannot be used with Continuous FORW Curve option." + vbNewLine + "Please disable one of them and restart the test.", MsgBoxStyle.OkOnly,
-                           "Magnetic Sensor: " + SharedTestID)
+                           "Magnetic Sensor: " + SharedTestID, 0)
             Return
         End If
 
@@ -1577,7 +1577,7 @@ Public Class clsTransverseVBias
                         ClearResults()
                     End If
                     qst.Normalization.InitTest2(TestID, Setup)
-                    qst.Normalization.GetAdaptParam2(TestID, Setup, "")
+                    qst.Normalization.GetAdaptParam2(TestID, Setup, "", 0)
                     Stress.EnableDualChannel = DualChannelCapable
                     Precond.EnableDualChannel = DualChannelCapable
                     runStress1 = Stress.HasEnabledStressItems()
@@ -1655,8 +1655,8 @@ Public Class clsTransverseVBias
 
                     If Not (qst.QSTHardware.DualChanMode) Then
                         If runPrecond Then
-                            Precond.RunStress2(Quasi97.clsStress.StressMode.BiasBeforeAlgo)
-                            Precond.RunStress2(Quasi97.clsStress.StressMode.BiasDuringAlgo)
+                            Precond.RunStress2(Quasi97.clsStress.StressMode.strStoreParams)
+                            Precond.RunStress2(Quasi97.clsStress.StressMode.strRunStress)
                         End If
 
                         ' apply forward VBias while measuring slope or +/- 10% to 10% of the range.
@@ -1676,7 +1676,7 @@ Public Class clsTransverseVBias
                             AbortTest = True
                         End If
                         If runStress1 Then
-                            Stress.RunStress2(Quasi97.clsStress.StressMode.BiasBeforeAlgo)
+                            Stress.RunStress2(Quasi97.clsStress.StressMode.strStoreParams)
                         End If
                     End If
 
@@ -1692,7 +1692,7 @@ Public Class clsTransverseVBias
                         If AbortTest Then Return
                         algStep.Cycle = cycle
                         If runStress1 Then
-                            Stress.RunStress2(Quasi97.clsStress.StressMode.BiasDuringAlgo)
+                            Stress.RunStress2(Quasi97.clsStress.StressMode.strRunStress)
                         End If
                         .PreampABHV(True)
                         If Not (qst.QSTHardware.DualChanMode) Then
@@ -1762,12 +1762,12 @@ Public Class clsTransverseVBias
                     ' The flag is cleared after the after-algorithm stress has run, so the Finally
                     ' block does not run it a second time.
                     If runStress1 Then
-                        Stress.RunStress2(Quasi97.clsStress.StressMode.AfterAlgo)
+                        Stress.RunStress2(Quasi97.clsStress.StressMode.strrestoreparams)
                         runStress1 = False
                     End If
                     Iterator.IterateAction(AddressOf postCycles, True)
                     If runPrecond Then
-                        Precond.RunStress2(Quasi97.clsStress.StressMode.AfterAlgo)
+                        Precond.RunStress2(Quasi97.clsStress.StressMode.strrestoreparams)
                         runPrecond = False
                     End If
 
@@ -1789,10 +1789,10 @@ Public Class clsTransverseVBias
                     FieldSplit.SetCustom("SweepFieldMode", False, QPSSplitLib.iSweepFieldIntrf.SweepMode.HoldLast)
                     Iterator.RestoreState()
                     If runStress1 Then
-                        Stress.RunStress2(Quasi97.clsStress.StressMode.AfterAlgo)
+                        Stress.RunStress2(Quasi97.clsStress.StressMode.strrestoreparams)
                     End If
                     If runPrecond Then
-                        Precond.RunStress2(Quasi97.clsStress.StressMode.AfterAlgo)
+                        Precond.RunStress2(Quasi97.clsStress.StressMode.strrestoreparams)
                     End If
                     .SetField(.FieldChannel, FieldSave)
                     FieldSplit.SetFieldAngle(AngleSave(0), AngleSave(1))
@@ -1958,16 +1958,16 @@ Public Class clsTransverseVBias
         Try
             With ResultDefs
                 Dim lst As List(Of String)
-                .RegisterResultType(myRsType.slp, "Enter a single value for +/- Oe range (around Sweep Center Oe) for measuring slope; or two values separated by ',' From_Field, To_Field around center field; or three values From_Field,To_Field,CenterField.", AllFields(GetType(gurSlope)))
-                .RegisterResultType(myRsType.atTest, "Enter a single value for +/- Oe range where to generate subset results. Or two values separate by ',' - this will be measured around Sweep Center.", AllFields(GetType(GurAtTest)))
-                .RegisterResultType(myRsType.HcMax, "Enter a single value for +/- Oe range (from Sweep Center Oe) for measuring slope; or two values separated by ','.", AllFields(GetType(gurHCMax)))
-                .RegisterResultType(myRsType.HSAt, "no parameters are required", AllFields(GetType(gurHSAT)))
-                .RegisterResultType(myRsType.CycleRep, "Analyzes Repeatability of results. Enter a single value for +/- Oe range (from Sweep Center Oe) for measuring slope; or two values separated by ','.", AllFields(GetType(gurCycleRep)))
-                .RegisterResultType(myRsType.MaxSlope, "Enter 3 values separated by ',': (1) +/- range in Oe around Sweep Center, (2) window size in Oe and (3) step size in Oe", AllFields(GetType(gUrMaxSlope)))
-                .RegisterResultType(myRsType.HSf, "Determines the spin flop (field location of Rmax rolloff) at user defined threshold: specify %PkPk for example 2.5", AllFields(GetType(gurHSF)))
-                .RegisterResultType(myRsType.AmpAtoe, "Returns amplitude at specified field. Two parameters separated by ',' FieldRange and ['CENTER','HOFFS' or 0]", AllFields(GetType(gurAmpat)))
-                .RegisterResultType(myRsType.STTMRAM, "Returns the same set of results calculated by STTMRAM.HTransfer Test", AllFields(GetType(gurSTTParams)))
-                .RegisterResultType(myRsType.PeakAveraging, "Additional calculation of crest and trough values. No parameters are required", AllFields(GetType(gurPeakAveraging)))
+                .RegisterResultType(myRsType.slp, "Enter a single value for +/- Oe range (around Sweep Center Oe) for measuring slope; or two values separated by ',' From_Field, To_Field around center field; or three values From_Field,To_Field,CenterField.", AllFields(gurSlope))
+                .RegisterResultType(myRsType.atTest, "Enter a single value for +/- Oe range where to generate subset results. Or two values separate by ',' - this will be measured around Sweep Center.", AllFields(GurAtTest))
+                .RegisterResultType(myRsType.HcMax, "Enter a single value for +/- Oe range (from Sweep Center Oe) for measuring slope; or two values separated by ','.", AllFields(gurHCMax))
+                .RegisterResultType(myRsType.HSAt, "no parameters are required", AllFields(gurHSAT))
+                .RegisterResultType(myRsType.CycleRep, "Analyzes Repeatability of results. Enter a single value for +/- Oe range (from Sweep Center Oe) for measuring slope; or two values separated by ','.", AllFields(gurCycleRep))
+                .RegisterResultType(myRsType.MaxSlope, "Enter 3 values separated by ',': (1) +/- range in Oe around Sweep Center, (2) window size in Oe and (3) step size in Oe", AllFields(gUrMaxSlope))
+                .RegisterResultType(myRsType.HSf, "Determines the spin flop (field location of Rmax rolloff) at user defined threshold: specify %PkPk for example 2.5", AllFields(gurHSF))
+                .RegisterResultType(myRsType.AmpAtoe, "Returns amplitude at specified field. Two parameters separated by ',' FieldRange and ['CENTER','HOFFS' or 0]", AllFields(gurAmpat))
+                .RegisterResultType(myRsType.STTMRAM, "Returns the same set of results calculated by STTMRAM.HTransfer Test", AllFields(gurSTTParams))
+                .RegisterResultType(myRsType.PeakAveraging, "Additional calculation of crest and trough values. No parameters are required", AllFields(gurPeakAveraging))
 
                 .RegisterNativeResult(myNV.OF, "1 if measuring close or over the channel saturation limit", True)
                 .RegisterNativeResult(myNV.volt, "Voltage measured across the device", True)

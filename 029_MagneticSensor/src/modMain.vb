@@ -8,7 +8,7 @@ Module modMain
     Public qst As Quasi97.Application
     Public FieldSplit As QPSSplitLib.iSplitIntrf
     Public FSPresent As Boolean
-    Public Const Manufacturer As String = "Example Test Systems Ltd"
+    Public Const Manufacturer As String = "Northwind Test Systems"
     Private Const ErrModID As String = "ModMain:"
     Friend Const SplitterModName As String = "QPS Splitter"
     Public AssyTitle As String = "MagneticSensor"
@@ -163,7 +163,7 @@ Module modMain
 
     Public Function ValidateSweepPlane(ByRef sp As eGSweepPlane) As Byte
         ' Without a Z axis only XY is allowed, and sp itself is never changed.
-        If Not CBool(FieldSplit.GetCustom("ZAvailable")) Then
+        If Not CBool(FieldSplit.GetCustom("ZAvailable", Nothing)) Then
             Return eGSweepPlane.XY
         End If
         Return CByte(sp)
@@ -332,7 +332,7 @@ Module modMain
                 End If
                 fInc = setup.FineInc
                 If setup.CoarseSweep < setup.FineSweep Then
-                    qst.UserMsgBox("Coarse sweep must be wider than then fine sweep", MsgBoxStyle.OkOnly, AssyTitle)
+                    qst.UserMsgBox("Coarse sweep must be wider than then fine sweep", MsgBoxStyle.OkOnly, AssyTitle, 0)
                     Return False
                 End If
                 ReDim pSweep(1)
@@ -375,7 +375,7 @@ Module modMain
                     pSweep(3) = setup.CoarseSweep     'end point for +coarse
                     pInc(3) = cInc  'cInc reuse
                 ElseIf setup.CoarseSweep < setup.FineSweep Then
-                    qst.UserMsgBox("Coarse sweep must be wider than then fine sweep", MsgBoxStyle.OkOnly, AssyTitle)
+                    qst.UserMsgBox("Coarse sweep must be wider than then fine sweep", MsgBoxStyle.OkOnly, AssyTitle, 0)
                     Return False
                 End If
             End If
@@ -524,7 +524,7 @@ Module modMain
                     Dim smx As Single = qst.QSTHardware.MaxField
                     If cSweep > smx Then cSweep = smx
                     If cSweep < fSweep Then
-                        qst.UserMsgBox("Coarse sweep must be wider than the fine sweep", MsgBoxStyle.OkOnly, AssyTitle)
+                        qst.UserMsgBox("Coarse sweep must be wider than the fine sweep", MsgBoxStyle.OkOnly, AssyTitle, 0)
                         Return False
                     End If
                     ReDim pInc(1)
@@ -574,7 +574,7 @@ Module modMain
                         pInc(3) = cInc  'cInc reuse
                     ElseIf cSweep < fSweep Then
                         'maybe coarse angle asked in the UI was wider than the availabel sweep of the system.
-                        qst.UserMsgBox("Coarse sweep must be wider than the fine sweep", MsgBoxStyle.OkOnly, AssyTitle)
+                        qst.UserMsgBox("Coarse sweep must be wider than the fine sweep", MsgBoxStyle.OkOnly, AssyTitle, 0)
                         Return False
                     End If
                 End If
@@ -693,7 +693,7 @@ Module modMain
         'These fields are derived by the application from the XY field anlges the the field magnitudes.
         'These field are not the fields used in the inverse transform of angle sweep. Only the field magnitude(lower bound) are drived at the QPS level
         Dim Config As New QPSSplitLib.iSweepFieldIntrf.TransConfig
-        Dim FS As QPSSplitLib.iSweepFieldIntrf = FieldSplit
+        Dim FS As QPSSplitLib.iSweepFieldIntrf = CType(FieldSplit, QPSSplitLib.iSweepFieldIntrf)
         Config.ZAngle_Deg = 0
         Config.SweepingZAxis = False
         If XYEnb Then
@@ -801,7 +801,7 @@ Module modMain
         'These field are not the fields used in the inverse transform of angle sweep. Only the field magnitude(lower bound) are drived at the QPS level
         If (FieldSplit.Features And QPSSplitLib.iSweepFieldIntrf.SplitterFeature.FieldSweep) = 0 Then Return QPSSplitLib.iSweepFieldIntrf.SweepMode.NoSweepMode
         Dim Config As New QPSSplitLib.iSweepFieldIntrf.TransConfig
-        Dim FS As QPSSplitLib.iSweepFieldIntrf = FieldSplit
+        Dim FS As QPSSplitLib.iSweepFieldIntrf = CType(FieldSplit, QPSSplitLib.iSweepFieldIntrf)
         Config.SweepingZAxis = True
         Config.XYAngle_Deg = XYAngle
         Config.XYSideField = XYField

@@ -91,8 +91,8 @@ Partial Public Class ucPerpTransvIB
                 .PePlot.PointSize = PointSize.Micro
                 .PeGrid.Configure.ManualScaleControlX = ManualScaleControl.None
                 .PeGrid.Configure.ManualScaleControlY = ManualScaleControl.None
-                .PeGrid.Configure.XAxisScaleControl = ScaleControl.Normal
-                .PeGrid.Configure.YAxisScaleControl = ScaleControl.Normal
+                .PeGrid.Configure.XAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
+                .PeGrid.Configure.YAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
                 .PeUserInterface.Allow.Zooming = AllowZooming.HorzAndVert
                 .PeGrid.Configure.AutoMinMaxPadding = 1
 

@@ -60,8 +60,8 @@ Partial Public Class ucPerpTransvVB
                 .PePlot.PointSize = PointSize.Micro
                 .PeGrid.Configure.ManualScaleControlX = ManualScaleControl.None  'set none for auto scale Min/Max
                 .PeGrid.Configure.ManualScaleControlY = ManualScaleControl.None
-                .PeGrid.Configure.XAxisScaleControl = ScaleControl.Normal
-                .PeGrid.Configure.YAxisScaleControl = ScaleControl.Normal
+                .PeGrid.Configure.XAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
+                .PeGrid.Configure.YAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
                 .PeUserInterface.Allow.Zooming = AllowZooming.HorzAndVert
                 .PeGrid.Configure.AutoMinMaxPadding = 1
                 .PeConfigure.PrepareImages = True
