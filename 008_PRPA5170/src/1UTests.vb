@@ -11,6 +11,95 @@ Public Class VCCTests
         End Get
     End Property
 
+    ''' <summary>
+    ''' Supply currents and powers in each mode (rows 1-5 of ResultArray), then the low-frequency
+    ''' fault check and the lowest Vcc / highest Vee at which the supply fault flag clears (row 0).
+    ''' </summary>
+    Sub Execute(ByRef test As Object) Implements PreampBaseNET.iPreampTest.Execute
+        Dim Hdw As Object = Main.Hdw
+        Dim M(5, 3) As Double, VoltageR As Double
+        Dim VccLow As Double, VeeLow As Double, VccResult As String, VeeResult As String, LowFreq As String
+        Try
+            For c As Integer = 1 To test.Cycles
+                If Main.qst.QuasiParameters.AbortTest = True Then Exit For
+                Main.Pr.Fault_BHV_Mode(1)
+                Main.Pr.PowerDown()
+                VCCVoltMeter(Hdw, M(1, 0), M(1, 1), M(1, 2), M(1, 3))
+                Main.Pr.PowerUp()
+                Main.Pr.Fault_BHV_Mode(1)
+                Main.Pr.IdleMode(-1)
+                VCCVoltMeter(Hdw, M(2, 0), M(2, 1), M(2, 2), M(2, 3))
+                Main.Pr.IdleMode(0)
+                Hdw.PrWrRdMode = 1
+                VCCVoltMeter(Hdw, M(3, 0), M(3, 1), M(3, 2), M(3, 3))
+                Hdw.OscSwitch = True
+                Hdw.PrWrRdMode = 0
+                VCCVoltMeter(Hdw, M(4, 0), M(4, 1), M(4, 2), M(4, 3))
+                Hdw.OscSwitch = False
+                VCCVoltMeter(Hdw, M(5, 0), M(5, 1), M(5, 2), M(5, 3))
+                Hdw.PrWrRdMode = 1
+                LowFreq = LowFrequencyPass()
+
+                ' The supplies are lowered in 0.1 V steps until the supply fault flag clears.
+                VccResult = "Fail" : VccLow = V1_VOLT
+                Main.Pr.ClearFaultRegister()
+                If Hdw.PrFault <> 0 Then
+                    For VoltageR = V1_VOLT To 1 Step -0.1
+                        Hdw.SetVoltReg(1, VoltageR)
+                        Hdw.SetVoltReg(2, VoltageR)
+                        If Hdw.PrFault = 0 Then VccLow = VoltageR : VccResult = "OK" : Exit For
+                    Next
+                End If
+                Hdw.SetVoltReg(1, V1_VOLT)
+                Hdw.SetVoltReg(2, V2_VOLT)
+                VeeResult = "Fail" : VeeLow = V4_VOLT
+                Main.Pr.ClearFaultRegister()
+                If Hdw.PrFault <> 0 Then
+                    For VoltageR = V4_VOLT To -1 Step 0.1
+                        Hdw.SetVoltReg(4, VoltageR)
+                        If Hdw.PrFault = 0 Then VeeLow = VoltageR : VeeResult = "OK" : Exit For
+                    Next
+                End If
+                Hdw.SetVoltReg(4, V4_VOLT)
+
+                For i As Integer = 1 To 5
+                    For j As Integer = 0 To 3
+                        test.colResults.Item(1).AddResult(ResultArray(i, j), 1000 * M(i, j), c)
+                    Next
+                Next
+                test.colResults.Item(1).AddResult(ResultArray(0, 0), VccLow, c)
+                test.colResults.Item(1).AddResult(ResultArray(0, 1), VeeLow, c)
+                test.colResults.Item(1).AddResult(ResultArray(0, 2), VccResult, c)
+                test.colResults.Item(1).AddResult(ResultArray(0, 3), VeeResult, c)
+                test.colResults.Item(1).AddResult("Low Freq. Fault Detection", LowFreq, c)
+            Next
+        Catch ex As Exception
+            ExceptionHandler("Execute", ex, ID)
+        Finally
+            Hdw.SetVoltReg(1, V1_VOLT)
+            Hdw.SetVoltReg(2, V2_VOLT)
+            Hdw.SetVoltReg(4, V4_VOLT)
+            Hdw.OscSwitch = False
+            Main.Pr.PowerUp()
+        End Try
+    End Sub
+
+    Sub Initialize(ByRef test As Object) Implements PreampBaseNET.iPreampTest.Initialize
+        HelpInitialize("Sleep", ResultArray, 1)
+        HelpInitialize("Idle", ResultArray, 2)
+        HelpInitialize("Read", ResultArray, 3)
+        HelpInitialize("Write", ResultArray, 4)
+        HelpInitialize("Write Osc Off", ResultArray, 5)
+        ResultArray(0, 0) = "Vcc Low (V)"
+        ResultArray(0, 1) = "Vee Low (V)"
+        ResultArray(0, 2) = "Vcc Low Fault Detection"
+        ResultArray(0, 3) = "Vee Low Fault Detection"
+        For Each n As String In ResultArray
+            test.RegisterResult(n)
+        Next
+        test.RegisterResult("Low Freq. Fault Detection")
+    End Sub
+
     Sub HelpInitialize(ByVal name As String, ByVal ArrayNx4(,) As String, ByVal curidx As Integer)
         ' Fills the four columns of row curidx, so ArrayNx4 needs at least four columns.
         ArrayNx4(curidx, 0) = "Icc " & name & " (mA)"
@@ -97,7 +186,7 @@ Public Class WriteRes
         End Get
     End Property
 
-    Sub Execute(ByRef test As Object)
+    Sub Execute(ByRef test As Object) Implements PreampBaseNET.iPreampTest.Execute
 
         Dim j As Integer
         Dim k As Integer
@@ -182,7 +271,7 @@ NextIter:
 
     End Sub
 
-    Sub Initialize(ByRef test As Object)
+    Sub Initialize(ByRef test As Object) Implements PreampBaseNET.iPreampTest.Initialize
 
         test.RegisterResult("Write Resistance (Ohm)")
 

@@ -16,7 +16,7 @@ Public Class clsPreampIO
         Next
     End Sub
 
-    Public Sub ReadRegImgNET(ByRef RegImg As DataTable)
+    Public Sub ReadRegImgNET(ByRef RegImg As DataTable) Implements iPreampIO.ReadRegImgNET
         Dim i As Short
         ' Existing rows are cleared, so the table ends with exactly 64 rows, one per address 0-3F.
         ' Each row costs one serial read, plus a bank switch for addresses above 15.
@@ -32,7 +32,7 @@ Public Class clsPreampIO
         SetRegister(Addr, IntrfExt.SetRegBits(Addr, mask, Value))
     End Sub
 
-    Public Sub SetRegister(ByVal addr As Short, ByVal data As Short)
+    Public Sub SetRegister(ByVal addr As Short, ByVal data As Short) Implements iPreampIO.SetRegister
         ' setRegister turns on WriteMode and writes serial data to the pins designated as the preamps serial inputs.
         Dim sdata(20) As Short
         Dim j As Short
@@ -108,7 +108,7 @@ Public Class clsPreampIO
     End Function
 
 
-    Public Function GetRegister(ByVal Addr As Short) As Short
+    Public Function GetRegister(ByVal Addr As Short) As Short Implements iPreampIO.GetRegister
         'Returns register data
         Dim regData As Short
         Dim sdata(5) As Short

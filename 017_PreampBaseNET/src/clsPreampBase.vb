@@ -379,6 +379,28 @@ Public MustInherit Class clsPreampBase
         End Get
     End Property
 
+    ''' <summary>
+    ''' Registers each entry of the driver's own ExternalEventNames with the host's stress parameters
+    ''' under the driver's ID and keeps the event ID the host returns; DoRegister False only zeroes the
+    ''' IDs. The array and the host (qst of the driver's Main module) belong to the driver, so they are
+    ''' found by name.
+    ''' </summary>
+    Public Sub RegisterMyStressEvents(Optional ByRef DoRegister As Boolean = True)
+        Dim evts As Array = Me.GetType.GetField("ExternalEventNames", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Me)
+        Dim host As Object = Me.GetType.Assembly.GetType(Me.GetType.Namespace & ".Main").GetField("qst").GetValue(Nothing)
+        For I As Integer = 0 To evts.Length - 1
+            Dim ev As Object = evts.GetValue(I)
+            Dim fID = ev.GetType.GetField("eventID", Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.IgnoreCase)
+            If DoRegister Then
+                ev.ModID = ID
+                fID.SetValue(ev, Convert.ChangeType(host.CurPreampParameters.RegisterStressParameter(ev.ModID, ev.EventName, ev.AvailList, True, ev.RestrictedChoice), fID.FieldType))
+            Else
+                fID.SetValue(ev, Convert.ChangeType(0, fID.FieldType))
+            End If
+            evts.SetValue(ev, I)
+        Next
+    End Sub
+
     <ComVisible(False)> _
     Public Function PowerUpValidateDTCard() As Boolean
         Dim NewCode, SavedCode, LastWrite, ConfigFile As String

@@ -141,7 +141,7 @@ Public Class clsPreampIO
         SetRegister(addr, temp)
     End Sub
 
-    Public Sub SetShadowRegister(ByVal addr As Integer) Implements PreampBaseNET.iPreampIO.SetShadowRegister
+    Public Sub SetShadowRegister(ByVal addr As Integer)
         ' Page is the 16-register block of addr: 0-15 gives 0, 16-31 gives 1, 32-47 gives 2, 48
         ' and up gives 3; e.g. 37 selects page 2. Negative values select page 0.
         If addr > 47 Then

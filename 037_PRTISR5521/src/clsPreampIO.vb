@@ -78,7 +78,7 @@ Public Class clsPreampIO
         End If
     End Sub
 
-    Public Sub ReadRegImg(ByRef RegImg As Object)
+    Public Sub ReadRegImg(ByRef RegImg As Object) Implements iPreampIO.ReadRegImg
         Dim i As Integer
         RegImg.ReDim(0, 25, 0, 1)
 
@@ -92,7 +92,7 @@ Public Class clsPreampIO
     ''' Clears the rows, then reads addresses 0 to 25 from the chip. The table needs two columns,
     ''' for the hex address and the hex value.
     ''' </summary>
-    Public Sub ReadRegImgNET(ByRef RegImg As DataTable)
+    Public Sub ReadRegImgNET(ByRef RegImg As DataTable) Implements iPreampIO.ReadRegImgNET
         Dim addr As Short
         RegImg.Rows.Clear()
         For addr = 0 To 25

@@ -1,0 +1,44 @@
+Imports Xunit
+
+''' <summary>
+''' The ESD module as the program joins it: ESDApp.Application loaded by clsModules finds no ESD
+''' option on the hardware list (the pulse module is absent) and registers "ESD System Control",
+''' which is added, stored and restored, and swept with its fail-on test run after each voltage.
+''' </summary>
+<Collection("Quasi")>
+Public Class ESDAppTests
+    Private ReadOnly F As QuasiFixture
+
+    Public Sub New(ByVal fixture As QuasiFixture)
+        F = fixture
+    End Sub
+
+    <Fact>
+    Public Sub EsdSweepStoresRestoresAndRunsEachVoltage()
+        Dim em = ElectroAppTests.AddShortTest(F)
+        F.LoadModule("ESDApp.Application")
+        Dim t = CType(F.AddTest("ESD System Control"), ESDApp.ESDTest)
+        t.Polarity = ESDApp.ESDTest.ePolarity.POLPOS
+        t.SweepFrom = 1
+        t.SweepIntermed = 2
+        t.SweepTo = 3
+        t.LowInc = 1
+        t.HighInc = 1
+        t.PulseCnt = 1
+        t.FailOnParams.Clear()
+        t.FailOnParams.Add(New ESDApp.ESDTest.FailOnItem With {.TestKey = em.Key, .TestID = em.TestID, .TestSetup = em.Setup, .eResult = "Final Resist (Ohm)"})
+        t.StoreParameters()
+
+        Dim back = F.Reload(t)
+        Assert.Equal(ESDApp.ESDTest.ePolarity.POLPOS, back.Polarity)
+        Assert.Equal({1.0!, 2.0!, 3.0!, 1.0!, 1.0!}, {back.SweepFrom, back.SweepIntermed, back.SweepTo, back.LowInc, back.HighInc})
+        Assert.Equal(em.Key, back.FailOnParams.Single.TestKey)
+
+        F.Qst.QuasiParameters.AbortTest = False
+        t.RunTest()
+        ' The baseline at 0 V, then one row per voltage of the sweep.
+        Dim r = t.colResults(0)
+        Assert.Equal({0.0, 1.0, 2.0, 3.0}, r.Data.Rows.Cast(Of DataRow).Select(Function(x) CDbl(x(0))).ToArray)
+        Assert.Equal("Completed", CStr(r.GetResult("Result")))
+    End Sub
+End Class

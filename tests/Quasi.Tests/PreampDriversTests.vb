@@ -1,0 +1,90 @@
+Imports System.IO
+Imports Xunit
+
+''' <summary>
+''' Preamp drivers chosen as the program chooses them: the driver DLL sits in the Preamps.NET folder
+''' beside the program, a PreampChips row of preamps2k names it, and setting the chip in System loads
+''' its &lt;name&gt;.Preamp. Its system and head tests then appear under Static Tests and run there with
+''' no tester attached.
+''' </summary>
+<Collection("Quasi")>
+Public Class PreampDriversTests
+    ' The drivers refuse a host older than 7.21, and Quasi97 reports its file version (1.0.0 as built).
+    Private Const Blocked As String = "needs Quasi97's file version at 7.21 or later; the drivers refuse older hosts"
+    Private ReadOnly Qst As Quasi97.Application
+    Private ReadOnly Q As QuasiFixture
+
+    Public Sub New(ByVal Fixture As QuasiFixture)
+        Q = Fixture
+        Qst = Fixture.Qst
+    End Sub
+
+    ''' <summary>
+    ''' Installs the driver beside the program as its setup does (the copy built for this test
+    ''' project goes to the Preamps.NET folder next to Quasi97's folder), then chooses the chip.
+    ''' </summary>
+    Private Function Choose(ByVal Chip As String, ByVal Dll As String) As List(Of String)
+        Dim built = Path.Combine(Path.GetDirectoryName(New Uri(GetType(PreampDriversTests).Assembly.CodeBase).LocalPath), Dll & ".dll")
+        Dim folder = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(Quasi97.Application).Assembly.Location), "..", "Preamps.NET"))
+        Directory.CreateDirectory(folder)
+        File.Copy(built, Path.Combine(folder, Dll & ".dll"), True)
+        Qst.QSTHardware.TesterConfigExt = 1 ' the HSA tester configuration (eTConfig.CONFIGHSA), which owns the preamp chip
+        Qst.SystemParameters.PreampChip = Chip
+        Assert.True(Qst.CurPreampParameters.NETPreamp)
+        ' The tests the chip offers, as Static Tests lists them in a new setup.
+        Return CType(Q.AddTest(Quasi97.StaticTests.sharedtestid), Quasi97.StaticTests).Tests.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToList
+    End Function
+
+    ''' <summary>
+    ''' Adds Static Tests to a new setup with only TestName enabled, runs it, and returns the names of
+    ''' the results it produced.
+    ''' </summary>
+    Private Function RunStatic(ByVal TestName As String) As List(Of String)
+        Dim st = CType(Q.AddTest(Quasi97.StaticTests.sharedtestid), Quasi97.StaticTests)
+        ' A new setup's system write frequency is 0, which Static Tests cannot restore after its run.
+        Qst.SystemParameters.DefaultWriteFrequency = 12.5
+        ' Head tests run on the selected head; system tests take the headless pass themselves.
+        Qst.QuasiParameters.CurrentHead = 0
+        st.Tests.Rows.Clear()
+        st.Tests.Rows.Add(TestName, True)
+        st.RunTest()
+        Return st.colResults(0).Results.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToList
+    End Function
+
+    <Fact(Skip:=Blocked)>
+    Public Sub PRPA5170_ChosenRunsItsFHDTest()
+        Assert.Contains("AutoCal Test", Choose("PRPA5170", "PRPA5170"))
+        Assert.Contains("FHD Resistance (Ohm)", RunStatic("FHD Test"))
+    End Sub
+
+    <Fact(Skip:=Blocked)>
+    Public Sub Prpa5171_ChosenRunsItsFHDTest()
+        Assert.Contains("Fault Tests", Choose("PRPA5171", "prpa5171"))
+        Assert.Contains("FHD Resistance (Ohm)", RunStatic("FHD Test"))
+    End Sub
+
+    <Fact(Skip:=Blocked)>
+    Public Sub Diagnostics_ChosenRunsItsSystemChecks()
+        Assert.Contains("Bias Sweep", Choose("Diagnostics", "Diagnostics"))
+        Assert.Contains("GND Ref Value Ch 0", RunStatic("SanityCheck"))
+    End Sub
+
+    <Fact(Skip:=Blocked)>
+    Public Sub PRTC5275_ChosenAfterItsNoticeRunsFaultTests()
+        ' The driver shows its notice modally when chosen; the fixture answers it with OK.
+        Assert.Contains("Sensor Tests", Choose("PRTC5275", "PRTC5275"))
+        Assert.Contains("Low Supply Fault", RunStatic("Fault Tests"))
+    End Sub
+
+    <Fact(Skip:=Blocked)>
+    Public Sub PRTISR5521_ChosenRunsIdentification()
+        Assert.Contains("VCC Head Tests", Choose("PRTISR5521", "PRTISR5521"))
+        Assert.Contains("Chip ID", RunStatic("Identification Tests"))
+    End Sub
+
+    <Fact(Skip:=Blocked)>
+    Public Sub PRTISR7580_ChosenRunsItsFHDTest()
+        Assert.Contains("Writer Resistance", Choose("PRTISR7580", "PRTISR7580"))
+        Assert.Contains("FHD Read Voltage (V)", RunStatic("FHD Test"))
+    End Sub
+End Class

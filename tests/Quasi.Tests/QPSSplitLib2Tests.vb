@@ -1,0 +1,49 @@
+Imports Xunit
+Imports QPSSplitLib
+
+''' <summary>
+''' The second field splitter's option (QPSSplitLib2.clsHOption), created by its class name as the
+''' option manager does, and the field-sweep rules its hardware class offers the test modules
+''' (iSweepFieldIntrf). No splitter is attached: the USB stand-in answers "no device".
+''' </summary>
+Public Class QPSSplitLib2Tests
+    <Fact>
+    Public Sub OptionCreatedByNameDetectsNoSplitter()
+        Dim opt = QPSSplitLibTests.CreateOption("QPSSplitLib2.clsHOption")
+        Assert.Equal("QPSSplitLib2.clsHOption", opt.iD)
+        Dim found() As String = Nothing
+        opt.DetectAllNew(found)
+        Assert.Equal(0, UBound(found))
+        Assert.Null(found(0))
+    End Sub
+
+    <Fact>
+    Public Sub ThreeAxisMagnetStepsTheFieldLocallyForAZAngle()
+        Dim hdw As New QPSSplitLib2.clsHardware
+        hdw.InitEEPROM()
+        Dim sweep As iSweepFieldIntrf = hdw
+        Dim config As New iSweepFieldIntrf.TransConfig
+        hdw.MagnetConfig = QPSSplitLib2.clsHardware.MagConf.Perp_15K
+        config.ZAngle_Deg = 30
+        Assert.Equal(iSweepFieldIntrf.SweepMode.SweepOutput, sweep.ModeToUse(config))
+        hdw.MagnetConfig = QPSSplitLib2.clsHardware.MagConf.Axis_3
+        Assert.Equal(iSweepFieldIntrf.SweepMode.LocalOutput, sweep.ModeToUse(config))
+        config.ZAngle_Deg = 0
+        Assert.Equal(iSweepFieldIntrf.SweepMode.SweepOutput, sweep.ModeToUse(config))
+        config.XYSideField = 10
+        Assert.Equal(iSweepFieldIntrf.SweepMode.LocalOutput, sweep.ModeToUse(config))
+        config.SweepingZAxis = True
+        Assert.Equal(iSweepFieldIntrf.SweepMode.SweepOutput, sweep.ModeToUse(config))
+    End Sub
+
+    <Fact>
+    Public Sub LocalSweepSessionRestoresTheOutputSource()
+        Dim hdw As New QPSSplitLib2.clsHardware
+        Dim sweep As iSweepFieldIntrf = hdw
+        hdw.UseLocalFieldOutput = False
+        Dim session = sweep.BeginTest(iSweepFieldIntrf.SweepMode.LocalOutput)
+        Assert.True(hdw.UseLocalFieldOutput)
+        sweep.EndTest(session)
+        Assert.False(hdw.UseLocalFieldOutput)
+    End Sub
+End Class

@@ -1,0 +1,93 @@
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+
+''' <summary>
+''' The Watlow controller option (Watlow96Lib.clsHOption) as a HardwareConfiguration row serving
+''' "TempController", its menus, and the rules its controller class rests on: the Modbus RTU frame
+''' with its CRC, and the settle rule. No controller is attached: its port is absent.
+''' </summary>
+<Collection("Quasi")>
+Public Class Watlow96LibTests
+    Private ReadOnly F As QuasiFixture
+
+    Public Sub New(ByVal fixture As QuasiFixture)
+        F = fixture
+    End Sub
+
+    ''' <summary>
+    ''' Adds and activates the option as Tester > Hardware Configuration does (once), with the
+    ''' option's template installed in its data folder as its setup does.
+    ''' </summary>
+    Friend Shared Function AddOption(ByVal F As QuasiFixture) As Quasi97.clsHardwareOption
+        Dim opt = CType(F.Qst.HOptionManager.GetPointerByFunctionNET("TempController"), Quasi97.clsHardwareOption)
+        If opt IsNot Nothing Then Return opt
+        Dim company = FileVersionInfo.GetVersionInfo(GetType(Watlow96Lib.clsWatlow).Assembly.Location).CompanyName
+        Dim appPath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), company, "Watlow96Lib")
+        Directory.CreateDirectory(appPath)
+        Dim quasiData = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Northwind Test Systems", "Quasi97")
+        File.Copy(Path.Combine(quasiData, "Watlow.mda"), Path.Combine(appPath, "Watlow.mda"), True)
+        Assert.True(F.Qst.HOptionManager.AddModule("Watlow96Lib.clsHOption", "COM1", "TempController", "0"))
+        Return CType(F.Qst.HOptionManager.GetPointerByFunctionNET("TempController"), Quasi97.clsHardwareOption)
+    End Function
+
+    <Fact>
+    Public Sub OptionFoundByFunctionHasNoControllerAndOpensItsMenus()
+        Dim opt = AddOption(F)
+        Assert.Equal("Watlow96Lib.clsHOption", opt.ClassName)
+        Dim hdw = CType(opt.GetHandle().Hardware, Q97Shared.iTempController)
+        Assert.False(hdw.Present)
+        Assert.False(opt.Present)
+
+        opt.ShowUserMenu()
+        opt.ShowDiagnostics()
+        Windows.Forms.Application.DoEvents()
+        Dim open = Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList
+        Dim ui = open.Single(Function(w) w.GetType.Name = "frmMainUI")
+        Assert.Equal("Watlow96Lib QHC-000", ui.Text)
+        Assert.Contains(open, Function(w) w.GetType.Name = "frmDiagnostics")
+        For Each w In open.Where(Function(x) x.GetType.Name = "frmMainUI" Or x.GetType.Name = "frmDiagnostics")
+            w.Hide()
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ModbusFrameEndsWithItsCrcLowByteFirst()
+        Dim bus As New Watlow96Lib.clsModBus
+        Dim crc = GetType(Watlow96Lib.clsModBus).GetMethod("CalculateCRC", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Assert.Equal(&H4B37US, CUShort(crc.Invoke(bus, New Object() {Text.Encoding.ASCII.GetBytes("123456789"), -1})))
+
+        ' Read one holding register at &H0100 from address 1.
+        Dim build = GetType(Watlow96Lib.clsModBus).GetMethod("BuildModbusMessage", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim args As Object() = {CByte(3), CByte(1), CUShort(&H100), New UShort() {1}, Nothing}
+        Assert.Equal("", build.Invoke(bus, args))
+        Dim frame = CType(args(4), Byte())
+        Assert.Equal(New Byte() {1, 3, 1, 0, 0, 1}, frame.Take(6).ToArray)
+        Dim c = CUShort(crc.Invoke(bus, New Object() {frame, 5}))
+        Assert.Equal(New Byte() {CByte(c And &HFF), CByte(c >> 8)}, frame.Skip(6).ToArray)
+
+        ' An address above 247 is refused and no frame is built.
+        args = {CByte(3), CByte(248), CUShort(0), New UShort() {1}, Nothing}
+        Assert.Equal("Bad ADDRESS entered.", build.Invoke(bus, args))
+        Assert.Equal(0, UBound(CType(args(4), Byte())))
+    End Sub
+
+    <Fact>
+    Public Sub SettledOnlyAfterStayingInTheBandForTheThresholdTime()
+        Dim w As New Watlow96Lib.clsWatlow
+        Dim settled As New List(Of Boolean)
+        AddHandler w.SettleChanged, Sub(s) settled.Add(s)
+        Assert.True(w.SetTemperature(50))
+        Assert.True(w.NeedsSettling)
+        Dim t0 = New Date(2026, 1, 1, 12, 0, 0)
+        Dim band = w.ThresholdTemperature, hold = w.ThresholdTime
+        Assert.False(w.CheckSettled(50 + 2 * band, t0))
+        Assert.False(w.CheckSettled(50 + band / 2, t0.AddSeconds(hold / 2)))
+        ' Leaving the band restarts the clock.
+        Assert.False(w.CheckSettled(50 - band, t0.AddSeconds(hold)))
+        Assert.False(w.CheckSettled(50, t0.AddSeconds(1.5 * hold)))
+        Assert.True(w.CheckSettled(50, t0.AddSeconds(2 * hold)))
+        Assert.False(w.NeedsSettling)
+        Assert.Equal({False, True}, settled.ToArray)
+    End Sub
+End Class
