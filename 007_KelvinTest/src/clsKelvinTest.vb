@@ -629,7 +629,7 @@ Public Class clsKelvinTest
         Dim x As Integer, xx1 As Integer, xx2 As Integer
 
         With qst.Barx2G3Parameters
-            Dim sliderType As cls2xBarG3.ESliderTypes
+            Dim sliderType As cls2xBarG3.SliderMode
             sliderType = .SliderType
             MRChan = qst.QSTHardware.MRChannel
             If forwConfig Then
@@ -707,13 +707,13 @@ Public Class clsKelvinTest
                     Case ELGPaths.isoDFH
                         .ISOMuxAddr = ISOMUXCOMBO.S_DFH
                     Case ELGPaths.isoELGA
-                        .ISOMuxAddr = cls2xBarG3.EIsoMuxCombos.S_ELG1
+                        .ISOMuxAddr = cls2xBarG3.ISOMUXCOMBO.S_ELG1
                     Case ELGPaths.isoELGb
-                        .ISOMuxAddr = cls2xBarG3.EIsoMuxCombos.S_ELG2
+                        .ISOMuxAddr = cls2xBarG3.ISOMUXCOMBO.S_ELG2
                     Case ELGPaths.isoELGc
-                        .ISOMuxAddr = cls2xBarG3.EIsoMuxCombos.S_SHIELD
+                        .ISOMuxAddr = cls2xBarG3.ISOMUXCOMBO.S_SHIELD
                     Case ELGPaths.isoELGd
-                        .ISOMuxAddr = cls2xBarG3.EIsoMuxCombos.S_10K
+                        .ISOMuxAddr = cls2xBarG3.ISOMUXCOMBO.S_10K
                     Case ELGPaths.isoreader
                         .ISOMuxAddr = IIf(.SliderType = 0, ISOMUXCOMBO.S_WRITERup, ISOMUXCOMBO.S_WRITERdn)
                     Case ELGPaths.isoWriter

@@ -443,7 +443,7 @@ Public Class clsIVTest
 					myAuxBiasOnInReadMode(0) = qst.Barx2G3Parameters.AuxBiasOnInReadMode(hN32Chnl)
 					myAuxBiasOnInReadMode(1) = qst.Barx2G3Parameters.AuxBiasOnInReadMode(lN32Chnl)
 				End If
-				PreConditioning.RunStress2()	' preconditioning for precondition time
+				PreConditioning.RunStress2(clsStress.StressMode.strStoreParams)	' preconditioning for precondition time
 				qst.Normalization.InitTest2(TestID, -1)
 				qst.Normalization.GetAdaptParam2(TestID, Setup, "", 0)
 				' An invalid sweep end sets AbortTest and leaves, and the Finally block still
@@ -748,7 +748,7 @@ Public Class clsIVTest
 		Select Case qst.SystemParameters.TesterConfig
 			Case 1
 				If Not qst.CurPreampParameters Is Nothing Then
-					If (CLng(qst.CurPreampParameters.FeatureVector) And 1) Then
+					If (CLng(qst.CurPreampParameters.FeatureVectorL) And 1) Then
 						Return ValidateItem(item, qst.QuasiParameters.MinReadBias, qst.QuasiParameters.MaxReadBias, label)
 					Else
 						Try
@@ -849,7 +849,7 @@ Public Class clsIVTest
 				repeat += 1
 				' Progress runs over all cycles. For example, point 5 of 17 in cycle 1 of 1
 				' shows 5/17.
-				If numPts > 0 Then qst.QstStatus.set_ProgressDual(Me, CSng(((cycle - 1) * numPts + repeat) / (mvarCycles * numPts)))
+				If numPts > 0 Then qst.QstStatus.ProgressDual(Me) = CSng(((cycle - 1) * numPts + repeat) / (mvarCycles * numPts))
 				' The next value is computed from the start plus index times step, not by
 				' adding the step each time. This keeps Single rounding from piling up and
 				' dropping the end point; for example, 2 + 16 * 0.5 still compares equal to

@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 
 Module modMain
     Public AssyTitle As String = "HAMRApp"
-    Public Const Manufacturer As String = "DalviDor Int'l"
+    Public Const Manufacturer As String = "Northwind Test Systems"
     Public Const CRNTSNS As Long = 1            'Do we have the current sense option
     Private Const ErrModID As String = "Utils: "
     Public gTimer As New CStopWatchMM
@@ -63,7 +63,7 @@ Module modMain
 
 
     Public Sub GetAppDataPath()
-        AppDataPath = String.Concat(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\", "DalviDor Int'l\Quasi97")
+        AppDataPath = String.Concat(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\", Manufacturer & "\Quasi97")
     End Sub
 
     Public Sub ExceptionHandler(ByVal FuncName As String, ByVal ex As Exception, ByVal ErrSource As String)

@@ -42,7 +42,7 @@ Module modMain
 
     'Module specific functions
     Public AppDataPath As String
-    Public Const Manufacturer As String = "DalviDor Int'l"
+    Public Const Manufacturer As String = "Northwind Test Systems"
 
 
     'Common Code

@@ -600,7 +600,7 @@ OLDREADBIAS:
         End If
     End Sub
 
-    Private Function RegisterStressParameter(ByRef ModuleName As String,
+    Public Function RegisterStressParameter(ByRef ModuleName As String,
                                           ByRef EventName As String,
                                           ByRef Availlist() As String,
                                  Optional ByRef ImEventProcessor As Boolean = True,

@@ -157,7 +157,7 @@ Public Class BiasAngleTest
 
             Do Until AbortTest Or (UserBiasDir And dt > mvarSweepTo) Or (Not UserBiasDir And dt < mvarSweepTo)
 
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
 
                 ' When either sweep end exceeds 20 mA in magnitude, points within ±21 mA are
                 ' skipped, but i still advances so the progress bar and later bias steps stay on
@@ -346,7 +346,7 @@ nextloop:
 
         Try
             qst.Normalization.InitTest2(TestID, -1)
-            qst.Normalization.GetAdaptParam2(TestID, Setup)
+            qst.Normalization.GetAdaptParam2(TestID, Setup, "", 0)
             ' Same reason: values restored from the database never passed through the SweepFrom
             ' and SweepTo setters.
             If Not ValidateBias(mvarSweepFrom, SharedTestID & "Sweep From") Or Not ValidateBias(mvarSweepTo, SharedTestID & "Sweep To") Then
@@ -360,7 +360,7 @@ nextloop:
                 If qst.OptionsParameters.AutoClearResults Then ClearResults()
                 ' Waits for the preheat timer to finish before measuring.
                 Do Until Not qst.GetMainModNew.tmrPreHeatEnabled
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                 Loop
 
                 qst.QstStatus.Message = "Running " & TestID
@@ -394,11 +394,11 @@ nextloop:
 
                 rsltA.GetRawAvg(1)
 
-                RaiseNewDataAvailable(colResults.Count, 1)
+                RaiseNewDataAvailable(colResults.Count, 1, -1)
 
-                qst.Normalization.AddResultforRecordNET2(TestID, Setup, , rsltA)
+                qst.Normalization.AddResultforRecordNET2(TestID, Setup, "", rsltA)
 
-                qst.GradingParameters.GradeTestNet2(Me)
+                qst.GradingParameters.GradeTestNet2(Me, 0)
 
                 rsltA.AddInfo2(Me, sw.ElapsedMilliseconds / 1000, qst.QuasiParameters.CurInfo)
                 RaiseNewResultsAvailable(New Integer() {0})

@@ -273,7 +273,7 @@ Public Class BreakDownVoltageTest
             ' test.
             If qst.OptionsParameters.LogIndividualInProduction Then
               ToggleLoggingParams(logArray, elogparamopt.restore)
-              qst.QuasiParameters.LogResults2(CurTestPtr)
+              qst.QuasiParameters.LogResults2(CurTestPtr, 0)
               ToggleLoggingParams(logArray, elogparamopt.off)
             End If
           Else
@@ -300,7 +300,7 @@ Public Class BreakDownVoltageTest
             End Try
             If qst.OptionsParameters.LogIndividualInProduction Then
               ToggleLoggingParams(logArray, elogparamopt.restore)
-              qst.QuasiParameters.LogResults2(CurTestPtr)
+              qst.QuasiParameters.LogResults2(CurTestPtr, 0)
               ToggleLoggingParams(logArray, elogparamopt.off)
             End If
           End If
@@ -490,7 +490,7 @@ Public Class BreakDownVoltageTest
             Exit Function
           End If
         End If
-        RaiseNewResultsAvailable(0)
+        RaiseNewResultsAvailable(New Integer() {0})
 
         ' For example, i = 3 of 30 points gives 10%.
         If RunArray.Count > 0 Then qst.QstStatus.Progress = ((100 * i) / RunArray.Count)
@@ -713,30 +713,30 @@ Public Class BreakDownVoltageTest
   Private MFRResVolt As Single              '<<Res Pulse Voltage
   Private Sub AddResults(ByVal rslt As ResultNet)
 
-    rslt.AddResult2(myNV.StressTime, mvarStressTime)
+    rslt.AddResult2(myNV.StressTime, mvarStressTime, 1)
     If FailPtFlag Then
-      rslt.AddResult2(myNV.FailPoint, FailPt)
+      rslt.AddResult2(myNV.FailPoint, FailPt, 1)
     Else
-      rslt.AddResult2(myNV.FailPoint, "N\A")
+      rslt.AddResult2(myNV.FailPoint, "N\A", 1)
     End If
     If Math.Abs(MFRAmpVolt) > 0 Then
-      rslt.AddResult2(myNV.MFRAmp, MFRAmpVolt)
+      rslt.AddResult2(myNV.MFRAmp, MFRAmpVolt, 1)
     Else
-      rslt.AddResult2(myNV.MFRAmp, "N\A")
+      rslt.AddResult2(myNV.MFRAmp, "N\A", 1)
     End If
 
     If Math.Abs(MFRResVolt) > 0 Then
-      rslt.AddResult2(myNV.MFRRes, MFRResVolt)
+      rslt.AddResult2(myNV.MFRRes, MFRResVolt, 1)
     Else
-      rslt.AddResult2(myNV.MFRRes, "N\A")
+      rslt.AddResult2(myNV.MFRRes, "N\A", 1)
     End If
 
     ' For example, an amplitude volt of 80 and a resistance volt of 100 report 80%. Any missing
     ' value reports "N\A".
     If (Math.Abs(MFRResVolt) > 0) And (Math.Abs(MFRAmpVolt) > 0) Then
-      rslt.AddResult2(myNV.MFRPerc, MFRAmpVolt / MFRResVolt * 100.0)
+      rslt.AddResult2(myNV.MFRPerc, MFRAmpVolt / MFRResVolt * 100.0, 1)
     Else
-      rslt.AddResult2(myNV.MFRPerc, "N\A")
+      rslt.AddResult2(myNV.MFRPerc, "N\A", 1)
     End If
   End Sub
 
@@ -751,7 +751,7 @@ Public Class BreakDownVoltageTest
         ' With no current preamp, every bias is rejected. With preamp feature bit 0 set, the
         ' read-bias limits apply. Any exception during validation rejects the value.
         If qst.CurPreampParameters IsNot Nothing Then
-          If CLng(qst.CurPreampParameters.FeatureVector) And 1 Then
+          If CLng(qst.CurPreampParameters.FeatureVectorL) And 1 Then
             Return ValidateItem(item, qst.QuasiParameters.MinReadBias, qst.QuasiParameters.MaxReadBias, label)
           Else
             Try
@@ -1011,7 +1011,7 @@ Public Class BreakDownVoltageTest
       TestFailedFlag = False
       'Initialize Normalization
       qst.Normalization.InitTest2(TestID, -1S)
-      qst.Normalization.GetAdaptParam2(TestID, Setup, "")
+      qst.Normalization.GetAdaptParam2(TestID, Setup, "", 0)
       Call ClearResults(True)
 
       'While we are waiting for prompt response... Lets check for Pre-Heat
@@ -1093,14 +1093,14 @@ Public Class BreakDownVoltageTest
         MyDevice.SetBias(_TestBias)
         Dim SeedBiasCurrent As Single
         MyDevice.GetBias(SeedBiasCurrent)
-        cResult.AddResult2(myNV.Bias, Math.Round(SeedBiasCurrent, 2))
+        cResult.AddResult2(myNV.Bias, Math.Round(SeedBiasCurrent, 2), 1)
       Else
         ' SetAuxBias uses seedIBias as its probe current when converting a voltage target.
         MyDevice.seedIBias = _TestBias
       End If
 
       ' Ambient temperature is stored as text.
-      cResult.AddResult2(myNV.AmbTemp, CStr(qst.Hardware.HReadAmbTemp(10)))
+      cResult.AddResult2(myNV.AmbTemp, CStr(qst.Hardware.HReadAmbTemp(10)), 1)
       cResult.CalcStats2(False)
       '------First Data Point Run
       rslt = DoFirstDataPoint(cResult)
@@ -1122,20 +1122,20 @@ Public Class BreakDownVoltageTest
       qst.Hardware.SetField(qst.SystemParameters.FieldChannel, qst.SystemParameters.DefaultField)
       AddResults(cResult)
 
-      cResult.AddResult2(myNV.Outcome, rslt)
+      cResult.AddResult2(myNV.Outcome, rslt, 1)
       cResult.CalcStats2(False)
 
       'Attempt to add result to normalization array
       qst.Normalization.AddResultforRecordNET2(Me.TestID, Setup, "", cResult)
-      qst.GradingParameters.GradeTestNet2(Me)
+      qst.GradingParameters.GradeTestNet2(Me, 0)
 
       cResult.AddInfo2(Me, sw.ElapsedMilliseconds / 1000.0F, qst.QuasiParameters.CurInfo)
-      RaiseNewResultsAvailable(0)
+      RaiseNewResultsAvailable(New Integer() {0})
       RaiseNewInfoAvailable()
 
       ' Whole-test logging happens only outside production mode.
       If Not qst.QuasiParameters.ProductionMode Then
-        qst.QuasiParameters.LogResults2(Me)
+        qst.QuasiParameters.LogResults2(Me, 0)
       End If
 
     Catch ex As Exception
@@ -1375,7 +1375,7 @@ Public Class BreakDownVoltageTest
 
       ' With preamp feature bit 0 set, StressMode is ignored. The bias is held for StressTime
       ' and the value returned is the bias read back, not MeasureV.
-      If CType(qst.CurPreampParameters.FeatureVector, Long) And 2 ^ 0 Then
+      If CType(qst.CurPreampParameters.FeatureVectorL, Long) And 2 ^ 0 Then
         MyDevice.SetBias(stressVal)
         Do
           System.Windows.Forms.Application.DoEvents()

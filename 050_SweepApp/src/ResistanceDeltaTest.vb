@@ -253,7 +253,7 @@ Public Class ResistanceDeltaTest
             Case ECurveFitSelection.Parabolla
                 ' With NONE selected, A, B and C stay 0, the trendline column is left
                 ' untouched, and the coefficients are still reported as 0.
-                RegressionQ(xvalues, yvalues, nRows, A, B, C)
+                regress.RegressionQ(xvalues, yvalues, nRows, A, B, C, 0, 0)
                 For iRow = 1 To nRows
                     ' Trendline value = A*x^2 + B*x + C. For example, A = 0.01, B = 0.2, C =
                     ' 50 at x = 4 gives 0.16 + 0.8 + 50 = 50.96.
@@ -383,7 +383,7 @@ Public Class ResistanceDeltaTest
                         End If
 
                         ' Do Events so the live plot will update
-                        Application.DoEvents()
+                        System.Windows.Forms.Application.DoEvents()
                         ' The first measured point, and the first one after a skipped stretch,
                         ' waits an extra skippointdelay before reading.
                         If bforcal Then
@@ -471,16 +471,16 @@ Public Class ResistanceDeltaTest
                         ' mode instead of NewBiasRange.
                         If BiasRange = 0 Then 'For Auto
                             ' Aux limits are read from DAC4, all other types from DAC6.
-                            maxResBias = qst.Barx2G3Parameters.AuxBiasMaxVal(clsQSTParameters.cls2xBarG3.eDACCHAN.DAC4, CType(qst.SystemParameters.AuxBiasMode, cls2xBarG3.EAuxMode))
+                            maxResBias = qst.Barx2G3Parameters.AuxBiasMaxVal(Quasi97.cls2xBarG3.eDACCHAN.DAC4, CType(qst.SystemParameters.AuxBiasMode, cls2xBarG3.EAuxMode))
                         Else
-                            maxResBias = qst.Barx2G3Parameters.AuxBiasMaxVal(clsQSTParameters.cls2xBarG3.eDACCHAN.DAC4, NewBiasRange(BiasRange))
+                            maxResBias = qst.Barx2G3Parameters.AuxBiasMaxVal(Quasi97.cls2xBarG3.eDACCHAN.DAC4, NewBiasRange(BiasRange))
                         End If
                         resDeltaValidateBias = ValidateItem(item, -maxResBias, maxResBias, label)
                     Case Else
                         If BiasRange = 0 Then 'For Auto
-                            maxvalue = qst.Barx2G3Parameters.AuxBiasMaxVal(clsQSTParameters.cls2xBarG3.eDACCHAN.DAC6, CType(qst.SystemParameters.ShieldBiasMode, cls2xBarG3.EAuxMode))
+                            maxvalue = qst.Barx2G3Parameters.AuxBiasMaxVal(Quasi97.cls2xBarG3.eDACCHAN.DAC6, CType(qst.SystemParameters.ShieldBiasMode, cls2xBarG3.EAuxMode))
                         Else
-                            maxvalue = qst.Barx2G3Parameters.AuxBiasMaxVal(clsQSTParameters.cls2xBarG3.eDACCHAN.DAC6, NewBiasRange(BiasRange))
+                            maxvalue = qst.Barx2G3Parameters.AuxBiasMaxVal(Quasi97.cls2xBarG3.eDACCHAN.DAC6, NewBiasRange(BiasRange))
                         End If
                         resDeltaValidateBias = ValidateItem(item, -maxvalue, +maxvalue, label)
                 End Select
@@ -654,7 +654,7 @@ Public Class ResistanceDeltaTest
                     SelectAuxCh = CType(0 + curhdw.MRChannel, cls2xBarG3.eDACCHAN)
                 Case clsChannelManager.eChannelTypes.Reader, clsChannelManager.eChannelTypes.ELGA, clsChannelManager.eChannelTypes.ELGB, clsChannelManager.eChannelTypes.ELGC, clsChannelManager.eChannelTypes.ELGD
                     SelectAuxCh = CType(2 + curhdw.MRChannel, cls2xBarG3.eDACCHAN)
-                Case clsQSTParameters.cls2xBarG3.eChannelTypes.Hall
+                Case Quasi97.cls2xBarG3.eChannelTypes.Hall
             End Select
             Dim otherbias As cls2xBarG3.eDACCHAN
             ' This picks the base of the DAC pair whose biases are saved. For example,
@@ -799,7 +799,7 @@ Public Class ResistanceDeltaTest
                         If refres <> 0 Then
                             qst.Barx2G3Parameters.SetRegBits(&H3AS, 64, 0)
                         End If
-                    Case clsQSTParameters.cls2xBarG3.eChannelTypes.Hall
+                    Case Quasi97.cls2xBarG3.eChannelTypes.Hall
 
                 End Select
 
@@ -839,7 +839,7 @@ Public Class ResistanceDeltaTest
             qst.Normalization.AddResultforRecordNET2(TestID, Me.Setup, "", rslt)
             qst.GradingParameters.GradeTestNet2(Me, 0)
             rslt.AddInfo2(Me, stopwatch.ElapsedMilliseconds / 1000.0F, qst.QuasiParameters.CurInfo)
-            RaiseNewResultsAvailable(0)
+            RaiseNewResultsAvailable(New Integer() {0})
             RaiseNewInfoAvailable()
             If Not qst.QuasiParameters.ProductionMode Then
                 qst.QuasiParameters.LogResults2(Me, 0, 1, 1, True)
@@ -855,7 +855,7 @@ Public Class ResistanceDeltaTest
                 qst.Barx2G3Parameters.ResistanceGainSelect = PreviousGainSelect
                 ' Only aux-type devices have their switch, bias mode, biases and enable put
                 ' back.
-                If DeviceType >= clsQSTParameters.cls2xBarG3.eChannelTypes.Aux Then
+                If DeviceType >= Quasi97.cls2xBarG3.eChannelTypes.Aux Then
                     qst.Barx2G3Parameters.SafeSwitch(SelectAuxCh, PreviousELGPins, PreviousAuxBiasMode, PreviousSweepBias(0), PreviousSweepBias(1), PrevAuxBiasEnable)
                     qst.Barx2G3Parameters.AuxBiasOnInReadMode(SelectAuxCh) = PrevAuxBiasOnInReadMode
                 End If

@@ -121,7 +121,7 @@ Public Class StabilityTest
         Try
             ' initialize required parameters
             qst.Normalization.InitTest2(TestID, -1)
-            qst.Normalization.GetAdaptParam2(TestID, Setup)
+            qst.Normalization.GetAdaptParam2(TestID, Setup, "", 0)
 
             ' validate parameters
             If Not ValidateBias(mvarBiasCurrent, "StabilityTest: BiasCurrent") Or _
@@ -161,7 +161,7 @@ Public Class StabilityTest
 
             ' add minimal result entries for statistics display
             For BiasIDX = 1 To newres.Data.Columns.Count - 1
-                newres.AddResult2(newres.Data.Columns(BiasIDX).ColumnName)
+                newres.AddResult2(newres.Data.Columns(BiasIDX).ColumnName, Nothing, 1)
             Next BiasIDX
 
             ' Save parameters and stress information with result
@@ -180,18 +180,18 @@ Public Class StabilityTest
 
             ' calculate statistics add data to database
             '-----------------------------------------------
-            newres.CalcStats2()
+            newres.CalcStats2(True)
             qst.Normalization.AddResultforRecordNET2(TestID, Setup, "", newres)
 
             ' grade the result
             '-------------------
-            qst.GradingParameters.GradeTestNet2(Me)
+            qst.GradingParameters.GradeTestNet2(Me, 0)
 
-            RaiseNewResultsAvailable()
+            RaiseNewResultsAvailable(New Integer() {0})
             newres.AddInfo2(Me, myWatch.ElapsedMilliseconds / 1000, qst.QuasiParameters.CurInfo)
             RaiseNewInfoAvailable()
 
-            If qst.QuasiParameters.ProductionMode = False Then qst.QuasiParameters.LogResults2(Me)
+            If qst.QuasiParameters.ProductionMode = False Then qst.QuasiParameters.LogResults2(Me, 0)
 
         Catch ex As Exception
             ExceptionHandler("RunTest", ex, ErrModID)

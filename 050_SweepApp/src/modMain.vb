@@ -38,7 +38,7 @@ Module modMain
     End Enum
     Public GValidateOption As validateOptions
     Public AppDataPath As String
-    Public Const Manufacturer As String = "Acme Instruments Ltd"
+    Public Const Manufacturer As String = "Northwind Test Systems"
     Public Const QPRINT As Short = 0
     Private Const ErrModID As String = "Utils: "
     Public m_nRealTimeCounter As Short
@@ -114,7 +114,7 @@ Module modMain
             End If
 
         Catch ex As Exception
-            qst.UserMsgBox("Entered Bias is invalid. " & ex.Message, Base.StdMsgButtonsEnum.MB_OK, label, 1)
+            qst.UserMsgBox("Entered Bias is invalid. " & ex.Message, MsgBoxStyle.OkOnly, label, 1)
             Return False
         End Try
     End Function
@@ -132,6 +132,13 @@ Module modMain
         ValidateItem = ValidateItem(tmp, Min, max, label)
         ' The result is narrowed through CShort, so a value or clamped limit outside -32768..32767
         ' throws OverflowException.
+        item = CShort(tmp)
+    End Function
+
+    Public Function ValidateItem(ByRef item As Short, ByVal Min As Integer, ByVal max As Integer,
+                                 Optional ByRef label As String = "") As Boolean
+        Dim tmp As Double = item
+        ValidateItem = ValidateItem(tmp, Min, max, label)
         item = CShort(tmp)
     End Function
 
@@ -291,7 +298,7 @@ Module modMain
         ' Falls back to a plain MessageBox when no host application is attached.
         If Not qst Is Nothing Then 'if there are no dependencies
             qst.UserMsgBox("[" & FuncName & "] " & ex.Message & Chr(13) & ex.StackTrace & Chr(13), _
-                       Base.StdMsgButtonsEnum.MB_OK, ErrSource, 0)
+                       MsgBoxStyle.OkOnly, ErrSource, 0)
         Else
             MessageBox.Show("[" & FuncName & "] " & ex.Message & Chr(13) & ex.StackTrace & Chr(13), _
                            ErrSource, MessageBoxButtons.OK)

@@ -27,9 +27,9 @@ namespace Gigasoft.ProEssentials.Enums
     public enum LegendLocation { Top = 0, Bottom = 1, Left = 2, Right = 3, None = 4 }
     public enum LegendStyle { TwoLine = 0, OneLine = 1, OneLineInsideAxis = 2 }
     public enum LegendAnnotationType { LineAndText = 0 }
+    public enum AnnotationType { None = 0, TextColor = 1 }
     public enum ShowAxis { All = 0 }
     public enum RenderEngine { GDI = 0, HiQualityAA = 1, Direct2D = 2 }
-    public enum Palette { Default = 0 }
     public enum GridLineControl { Both = 0, YAxis = 1, XAxis = 2, None = 3 }
     public enum BestFitDegree { None = 0, Linear = 1 }
     public enum AllowUserInterface { YesKeyboard = 0, ZoomSubsetsOnly = 1 }
@@ -50,6 +50,8 @@ namespace Gigasoft.ProEssentials.Structs
 
 namespace Gigasoft.ProEssentials.EventArg
 {
+    public class TableAnnotationEventArgs : System.EventArgs { }
+
     public class DataHotSpotEventArgs : System.EventArgs
     {
         public int SubsetIndex { get; set; }

@@ -429,6 +429,38 @@ namespace Gigasoft.ProEssentials
             return PEvsetEx(hObject, property, start, count, (Array)null, ref filler);
         }
 
+        public static int PEvsetEx(int hObject, int property, int start, int count, Array data)
+        {
+            float filler = 0;
+            return PEvsetEx(hObject, property, start, count, data, ref filler);
+        }
+
+        public const int PEP_faAPPENDYDATA = 3276, PEP_faAPPENDXDATAII = 3659;
+
+        private static void Append<T>(PeArray<T> target, int subsets, int points, Array data, int count)
+        {
+            for (int s = 0; s < subsets; s++)
+            {
+                for (int p = 0; p + count < points; p++) target[s, p] = target[s, p + count];
+                for (int k = 0; k < count; k++)
+                    target[s, points - count + k] = (T)Convert.ChangeType(data.GetValue(s * count + k), typeof(T));
+            }
+        }
+
+        /// <summary>Appends count points to every subset (data holds count values per subset, subset by subset):
+        /// the older points move count places left and the new ones fill the last places.</summary>
+        public static int PEvsetW(int hObject, int property, Array data, int count)
+        {
+            var d = PEBase.FromHObject(hObject).PeData;
+            switch (property)
+            {
+                case PEP_faAPPENDYDATA: Append(d.Y, d.Subsets, d.Points, data, count); break;
+                case PEP_faAPPENDXDATAII: Append(d.Xii, d.Subsets, d.Points, data, count); break;
+                default: return 0;
+            }
+            return 1;
+        }
+
         /// <summary>Copies the property's flat array into data.</summary>
         public static int PEvgetW(int hObject, int property, Array data)
         {
