@@ -51,6 +51,6 @@ Module modMain
     ''' </summary>
     ''' <returns>Short</returns>
     Function InstancesRunning() As Short
-        InstancesRunning = Diagnostics.Process.GetProcessesByName(Diagnostics.Process.GetCurrentProcess.ProcessName).Length
+        InstancesRunning = System.Diagnostics.Process.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess.ProcessName).Length
     End Function
 End Module

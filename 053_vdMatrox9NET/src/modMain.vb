@@ -100,6 +100,7 @@ Friend Module modMain
         If fls.Length <> 0 Then
             For i = 0 To UBound(fls)
                 bmpFriendlyName = System.IO.Path.GetFileName(fls(i))
+                bestmatchSN = "" ' GlobalReadString reads a non-empty string as a count
                 gMIL.LoadImage(path & "\" & bmpFriendlyName)
                 gMIL.GlobalReadString(bestmatchSN, ocrscore)
                 ' One record is logged for each bitmap, with its score formatted to two decimals.
