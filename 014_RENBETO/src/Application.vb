@@ -8,9 +8,9 @@ Public Class Application
 
     Private Const ErrModID As String = "Application: "
     Private Const MYDBASETABLE As String = "\RENBETO.mda"
-    Property ModuleID As String = "RENBETO"
-    Public ModuleDescr As String = "TISR1984 Special Settings"
-    ReadOnly Property QuasiAddIn As Boolean
+    Property ModuleID As String = "RENBETO" Implements iAddin.ModuleID
+    Public Property ModuleDescr As String = "TISR1984 Special Settings" Implements iAddin.ModuleDescr
+    ReadOnly Property QuasiAddIn As Boolean Implements iAddin.QuasiAddIn
         Get
             Return True
         End Get

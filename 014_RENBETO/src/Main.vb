@@ -26,10 +26,30 @@ Module Main
     Public Const PREAMPCS As Short = &H0
     Public Const BHVEN As Short = &H0
     Public Const FLTEN As Short = &H1
+    ' Voltage sense mux inputs for RDX and RDY (the sources above), read unscaled.
+    Public Const RDXsense_deny As Short = SRCRDX
+    Public Const RDYsense_deny As Short = SRCRDY
+    Public Const DCsense_div As Single = 1
     Public V1_VOLT As Single
     Public V2_VOLT As Single
     Public V4_VOLT As Single
     Public DACAddr As Short
+
+    ' Tester configurations the driver serves: the HSA (zener) tester and the 2xBar G3 tester.
+    Enum activeDut As Short
+        DUTzener = CONFIGHSA
+        DUTG3 = CONFIG2XBARG3
+    End Enum
+
+    ' Preamp read/write mode line: 0 write (write resistance is measured), 1 read.
+    Enum PrWrRdMode As Short
+        PR_WRITE_RESISTANCE = 0
+        PR_NONE_SESS = 1
+    End Enum
+
+    Public Sub QuasiSleep(ByVal ms As Integer)
+        CStopWatchMM.ControlledSleep(ms)
+    End Sub
 
     Enum SoftBECtrl
         off = &H0
@@ -63,7 +83,7 @@ Module Main
 
     Public lpPrevWndProc As Integer
     Public AppDataPath As String
-    Public Const Manufacturer As String = "Sample Test Systems"
+    Public Const Manufacturer As String = "Northwind Test Systems"
 
     ''' <summary>
     ''' In each register enum, addr is the register address and the other members are bit masks

@@ -49,7 +49,7 @@ Public Sub Execute(ByRef test As Object) Implements iPreampTest.Execute
     ' PreampABHV stays off for every cycle and is switched back on only after the loop ends.
     Pr.PreampABHV(False)
     For i = 1 To test.Cycles
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         ' The mux selects the line the next HReadADC reads, so each select must come before its
         ' read.
         Hdw.VoltSenseMux = RDXsense_deny

@@ -1,6 +1,6 @@
 Option Strict Off
 Option Explicit On
-Imports PreampBaseNET.iExtIO
+Imports PreampBaseNET
 
 Public Class clsG3IO
     Implements PreampBaseNET.iExtIO
@@ -91,7 +91,7 @@ Public Class clsG3IO
     ''' Extracts a field and shifts it down to bit 0; e.g. mask &amp;H0C with Regval &amp;H0B gives
     ''' 2. A zero mask returns 0 because the shift loop would never end.
     ''' </summary>
-    Public Function GetRegBits(ByVal mask As Short, ByVal Regval As Short) As Short
+    Public Function GetRegBits(ByVal mask As Short, ByVal Regval As Short) As Short Implements PreampBaseNET.iExtIO.GetRegBits
 
         If (mask = 0) Then
             GetRegBits = 0

@@ -1,5 +1,5 @@
 Imports System.Runtime.InteropServices
-Imports PreampBaseNET.iPreampTest
+Imports PreampBaseNET
 
 <ComVisible(True), ClassInterface(ClassInterfaceType.AutoDual)> _
 Public Class clsHeadDetection

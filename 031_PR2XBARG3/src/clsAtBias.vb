@@ -34,6 +34,7 @@ Public Class clsAtBias : Inherits clsQSTTestNET
         mA = 0
         mV
         mW
+        VI
     End Enum
     Public TestTypes() As String
     Public BiasRanges() As String
@@ -207,9 +208,9 @@ Public Class clsAtBias : Inherits clsQSTTestNET
                             ' Zero and magnitudes below 0.1 are rejected. The sign of Value picks
                             ' the positive or the negative window.
                             If Value > 0 Then
-                                If ValidateItem(Value, 0.1, MaxVoltage) Then mvarBias = Value
+                                If ValidateItem(Value, 0.1F, MaxVoltage) Then mvarBias = Value
                             Else
-                                If ValidateItem(Value, -MaxVoltage, -0.1) Then mvarBias = Value
+                                If ValidateItem(Value, -MaxVoltage, -0.1F) Then mvarBias = Value
                             End If
                         Else
                             If BiasUnits = eBiasUnits.mW Then
@@ -249,7 +250,8 @@ Public Class clsAtBias : Inherits clsQSTTestNET
             MeasureGain = mvarMeasureGain
         End Get
         Set(ByVal Value As Byte)
-            If ValidateItem(Value, 0, 5) Then mvarMeasureGain = Value
+            Dim v As Short = Value
+            If ValidateItem(v, 0, 5) Then mvarMeasureGain = v
         End Set
     End Property
 

@@ -206,21 +206,21 @@ Public Class clsIsolation
         Select Case vdata
             Case 0
 
-                Return Main.QSTIsoNodes.S_NC
+                Return ISOMUXCOMBO.S_NC
             Case 1
-                Return Main.QSTIsoNodes.S_DFH
+                Return ISOMUXCOMBO.S_DFH
             Case 2
-                If Barx2G3Parameters.SliderType = 1 Then
-                    Return Main.QSTIsoNodes.S_10K
+                If QST.Barx2G3Parameters.SliderType = 1 Then
+                    Return ISOMUXCOMBO.S_10K
                 Else
-                    Return Main.QSTIsoNodes.S_WRITERup
+                    Return ISOMUXCOMBO.S_WRITERup
                 End If
             Case 3
-                Return Main.QSTIsoNodes.S_ELG1
+                Return ISOMUXCOMBO.S_ELG1
             Case 4
-                Return Main.QSTIsoNodes.S_ELG2
+                Return ISOMUXCOMBO.S_ELG2
             Case Else
-                Return Main.QSTIsoNodes.S_SHIELD
+                Return ISOMUXCOMBO.S_SHIELD
 
         End Select
 
@@ -473,7 +473,7 @@ Public Class clsIsolation
         Do
             DoRunTest()
             If RunContinuous Then
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
                 rTimer.Wait(msWait)
                 rTimer.Reset()
             Else

@@ -616,7 +616,7 @@ Public Class ucIsolation
             Return Me
         End Get
     End Property
-    Public Overridable Sub RunTimeInit(ByRef OwnerTestptr As Quasi97.clsQSTTestNET)
+    Public Overridable Sub RunTimeInit(ByRef OwnerTestptr As Quasi97.clsQSTTestNET) Implements Quasi97.iQSTUserControl.RunTimeInit
         lOwnerTest = OwnerTestptr
         OwnerTestKey = lOwnerTest.Key
 
@@ -703,7 +703,7 @@ Public Class ucIsolation
             Return Me.Invoke(ptrGetChart, SizeXmm, SizeYmm)
         Else
             ' Lets queued BeginInvoke updates and paints run before the chart is exported.
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             ' Sizes are scaled by 100, so a 150 mm request is passed as 15000.
             Dim mystream As System.IO.MemoryStream = grfData.PeFunction.Image.EmfToStream(100 * SizeXmm, 100 * SizeYmm, CType(0, EmfType), CType(1, EmfDC), True)
             Dim imgout As Image = Image.FromStream(mystream)

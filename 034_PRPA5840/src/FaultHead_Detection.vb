@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
-Imports PreampBaseNET.iPreampIO
-Imports PreampBaseNET.iPreampTest
+Imports PreampBaseNET
 ''' <summary>
 ''' Write-mode fault detection test. Each cycle reads a fault register value and records it as a
 ''' resistance. WFHDV and FHDEN are saved first and written back in Finally.

@@ -15,6 +15,24 @@ Public Class DBHVRATest
 
     Dim myNV As New nv
 
+    ''' <summary>
+    ''' Reader A is selected and measured at its bias; the channel in use before is selected again
+    ''' afterwards. Ohm times mA gives mV.
+    ''' </summary>
+    Public Sub Execute(ByRef test As Object) Implements PreampBaseNET.iPreampTest.Execute
+        Dim saveChan As Q97Shared.MeasChannel = Pr.CurChannel
+        Dim R, I As Double
+        Pr.CurChannel = ReadCHA.SelectMe()
+        For j As Short = 1 To test.Cycles
+            I = ReadCHA.Src.Level(0)
+            R = ReadCHA.MeasureR(0, 10)
+            test.colResults.Item(1).AddResult(myNV.v, R * I, j)
+            test.colResults.Item(1).AddResult(myNV.i, I, j)
+            test.colResults.Item(1).AddResult(myNV.R, R, j)
+        Next
+        Pr.CurChannel = saveChan.SelectMe()
+    End Sub
+
     Public Sub Initialize(ByRef test As Object) Implements PreampBaseNET.iPreampTest.Initialize
         test.RegisterResult(myNV.v)
         test.RegisterResult(myNV.i)

@@ -16,6 +16,23 @@ Public Class DBHVRBTest
     End Class
     Private myNV As New nv
     Private mvarID As String = "DBHV RB Test"
+
+    ''' <summary>
+    ''' As the RA test, on reader B.
+    ''' </summary>
+    Public Sub Execute(ByRef test As Object) Implements PreampBaseNET.iPreampTest.Execute
+        Dim saveChan As Q97Shared.MeasChannel = Pr.CurChannel
+        Dim R, I As Double
+        Pr.CurChannel = ReadCHB.SelectMe()
+        For j As Short = 1 To test.Cycles
+            I = ReadCHB.Src.Level(0)
+            R = ReadCHB.MeasureR(0, 10)
+            test.colResults.Item(1).AddResult(myNV.RB_HV, R * I, j)
+            test.colResults.Item(1).AddResult(myNV.RB_Read_I, I, j)
+            test.colResults.Item(1).AddResult(myNV.RB_Resistance, R, j)
+        Next
+        Pr.CurChannel = saveChan.SelectMe()
+    End Sub
     Public Sub Initialize(ByRef test As Object) Implements PreampBaseNET.iPreampTest.Initialize
         ' Registers three results, in the order HV, read current, resistance.
         test.RegisterResult(myNV.RB_HV)

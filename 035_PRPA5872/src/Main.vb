@@ -726,25 +726,26 @@ Module Main
     Public Sub InitPinArray(ByRef PinArray As List(Of PinArrayItem), ByRef PinExceptArray As List(Of PinArrayExceptItem))
         PinArray.Clear()
         PinExceptArray.Clear()
-        PinArray.Add(New PinArrayItem(18, RDAyconst, qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.RDAy)))
-        PinArray.Add(New PinArrayItem(17, RDAxconst, qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.RDAx)))
-        PinArray.Add(New PinArrayItem(19, "VCC", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.VCC)))
-        PinArray.Add(New PinArrayItem(23, "VEE", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.VEE)))
-        PinArray.Add(New PinArrayItem(30, "AMUX", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.AMUX)))
-        PinArray.Add(New PinArrayItem(16, "FLT", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.FLT)))
-        PinArray.Add(New PinArrayItem(7, "SDAT", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.SDAT)))
-        PinArray.Add(New PinArrayItem(25, "SCLK", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.SCLK)))
-        PinArray.Add(New PinArrayItem(26, "SDEN", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.SDEN)))
-        PinArray.Add(New PinArrayItem(28, "RNW", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.RNW)))
+        ' PTPTPOINTS names the tester points by number; the labels carry this chip's pin names.
+        PinArray.Add(New PinArrayItem(18, RDAyconst, qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.Rdy)))
+        PinArray.Add(New PinArrayItem(17, RDAxconst, qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.Rdx)))
+        PinArray.Add(New PinArrayItem(19, "VCC", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.V1A)))
+        PinArray.Add(New PinArrayItem(23, "VEE", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.V4A)))
+        PinArray.Add(New PinArrayItem(30, "AMUX", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.EXTPT6)))
+        PinArray.Add(New PinArrayItem(16, "FLT", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.UNSF)))
+        PinArray.Add(New PinArrayItem(7, "SDAT", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.SDATADAT1)))
+        PinArray.Add(New PinArrayItem(25, "SCLK", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.EXTPT1)))
+        PinArray.Add(New PinArrayItem(26, "SDEN", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.EXTPT2)))
+        PinArray.Add(New PinArrayItem(28, "RNW", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.EXTPT4)))
         PinArray.Add(New PinArrayItem(2, "WDX", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.WDX)))
         PinArray.Add(New PinArrayItem(1, "WDY", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.WDY)))
-        PinArray.Add(New PinArrayItem(27, "MODE", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.Mode)))
+        PinArray.Add(New PinArrayItem(27, "MODE", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.EXTPT3)))
         ' The series resistance comes from the same board table as every other point.
-        PinArray.Add(New PinArrayItem(13, "Therm", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.Thermister)))   ' Thermister load is common for the 556 and the kit, but 556 meas is referred to the circuit block. So 95ohm is taken into account.
-        PinArray.Add(New PinArrayItem(5, "VCM-", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.VCMn)))
-        PinArray.Add(New PinArrayItem(4, "VCM+", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.VCMp)))
-        PinArray.Add(New PinArrayItem(31, "HMA+", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.HMAp)))
-        PinArray.Add(New PinArrayItem(10, "HMA-", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.HMAn)))
+        PinArray.Add(New PinArrayItem(13, "Therm", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.INPUT2DAT7)))   ' Thermister load is common for the 556 and the kit, but 556 meas is referred to the circuit block. So 95ohm is taken into account.
+        PinArray.Add(New PinArrayItem(5, "VCM-", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.VC2)))
+        PinArray.Add(New PinArrayItem(4, "VCM+", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.VC1)))
+        PinArray.Add(New PinArrayItem(31, "HMA+", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.EXTPT7)))
+        PinArray.Add(New PinArrayItem(10, "HMA-", qst.UniversalBoardParameters.PointInSeriesRes(clsPrTemplate.PTPTPOINTS.HS2DAT4)))
 
         ' The exception pairs name pins by the same label strings used in PinArray, so a label
         ' changed in one place must be changed in the other. The read pins use the shared

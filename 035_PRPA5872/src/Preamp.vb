@@ -201,6 +201,27 @@ Public Class Preamp
 
     End Sub
 
+    Public Overrides Sub PowerUp()
+        ' On a failed card check the power bit is cleared and daughterCardCheckFlag goes false, so
+        ' StartStopDeviceTerminateCleanup vetoes starts until PowerDown detaches it.
+        If Not MyBase.PowerUpValidateDTCard() Then
+            AddHandler CType(qst, Quasi97.Application).QuasiParameters.StartStopDeviceTerminate, AddressOf StartStopDeviceTerminateCleanup
+            pIO.SetRegBits(Reg4.addr, Reg4.xSLP, 0)
+            daughterCardCheckFlag = False
+            MsgBox("There was a problem configuring your daughter card. If the problem persists, contact Example Support.")
+            Exit Sub
+        End If
+        daughterCardCheckFlag = True
+        Hdw.PrWrRdMode = CShort(1)
+        Hdw.BiasEnable = 0
+        pIO.SetRegBits(Reg4.addr, Reg4.xSLP, 1)
+        ' The cached settings are written again so the chip matches them after power-up.
+        HeadSelect = mvarHeadSelect
+        WriteCurrent = mvarWriteCurrent
+        If mvarPreampRdxRdyGain <> 0 Then PreampRdxRdyGain = mvarPreampRdxRdyGain
+        Fault_BHV_Mode(0)
+    End Sub
+
     Public Overrides Sub PowerDown()
         pIO.SetRegBits(4, 1, 0)
 

@@ -103,6 +103,29 @@ Public Class clsHeaterBias
             Pr.heateroutput = value
         End Set
     End Property
+    ''' <summary>
+    ''' One layer's heater setting (write or read) as a stress parameter "level;unit", so that
+    ''' DecodeAndSetHTRBias puts back both the level and the unit it was in.
+    ''' </summary>
+    Public Function EncodeBiasStressValue(ByVal WriteLayer As Boolean) As String
+        Return CDbl(IIf(WriteLayer, _levelInWriteMode, _level)).ToString(Globalization.CultureInfo.InvariantCulture) & ";" & CInt(_BiasUnit)
+    End Function
+
+    ''' <summary>
+    ''' Sets one layer's heater from a stress parameter given in Unit (0 V, 1 mW); a value made by
+    ''' EncodeBiasStressValue carries its own unit.
+    ''' </summary>
+    Public Sub DecodeAndSetHTRBias(ByVal StressParam As String, ByVal WriteLayer As Boolean, ByVal Unit As Short)
+        Dim parts() As String = StressParam.Split(";"c)
+        If parts.Length > 1 Then Unit = CShort(parts(1))
+        If BiasUnit <> Unit Then BiasUnit = Unit
+        If WriteLayer Then
+            LevelInWriteMode(0) = Val(parts(0))
+        Else
+            Level(0) = Val(parts(0))
+        End If
+    End Sub
+
     Private Function SetHeaterDAC(ByVal RnW As Boolean, ByVal value As Double) As Double
         Dim count As Short
         Dim OutVal As Double

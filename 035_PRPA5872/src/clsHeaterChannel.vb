@@ -65,7 +65,7 @@ Public Class clsHeaterChannel
         MyBase.FullConfigure(dAPIs)
         DoAutoCal(0)
     End Sub
-    Public Sub SelectDiagMux(ByVal abhvmode As Boolean)
+    Public Sub SelectDiagMux(ByVal abhvmode As Boolean) Implements iPreampChannel.SelectDiagMux
         If abhvmode = True Then
             ' Mux codes used here: heater 4, read 2, TA 17, and 0 to deselect.
             pio.SetRegBits(24, BitConverter.ToInt16(BitConverter.GetBytes(&HFC00S), CShort(0)), 4)

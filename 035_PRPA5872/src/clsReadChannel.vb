@@ -12,7 +12,7 @@ Public Class clsReadChannel
     Public pIO As clsPreampIO
     Public Overrides Sub FullConfigure(ByVal dAPIs As System.Collections.Generic.Dictionary(Of String, DiscoveredAPI))
 
-        Pr.CurChannel = SelectMe()
+        Main.Pr.CurChannel = SelectMe()
         MyBase.FullConfigure(dAPIs)
         DoAutoCal(0)
 
@@ -35,17 +35,17 @@ Public Class clsReadChannel
 
         qst.HSABuffBoardParams.RDXRDYInput = 1 + DirectCast(Src, PRPA5872.clsReadBias).ChanNumber ' look at the selected imaging channel in the reading amplifier
         qst.QSTHardware.PrWrRdMode = 1S
-        qst.CurPreampParameters.ABufGain = Pr.abufgainreader
-        qst.CurPreampParameters.HSABoardConfiguration = Pr.hsabrdconfigreader
+        qst.CurPreampParameters.ABufGain = Main.Pr.abufgainreader
+        qst.CurPreampParameters.HSABoardConfiguration = Main.Pr.hsabrdconfigreader
         qst.HSABuffBoardParams.ProgramCPLD()
-        qst.QSTHardware.CurrentSenseMode = Pr.CurSenseModeRDChan
+        qst.QSTHardware.CurrentSenseMode = Main.Pr.CurSenseModeRDChan
         ' Enabling the read bias routes the preamp selector from the bias source's ChanNumber.
         Src.Output(0) = True
         SelectDiagMux(True)
         qst.CurPreampParameters.ABHVOffsetFromChannel = False
         Return Me
     End Function
-    Sub SelectDiagMux(ByVal abhvmode As Boolean)
+    Sub SelectDiagMux(ByVal abhvmode As Boolean) Implements iPreampChannel.SelectDiagMux
         If abhvmode = True Then
             ' Mux code 2 for the read path. The heater uses 4 and TA uses 17.
             pIO.SetRegBits(CType(24, Int16), BitConverter.ToInt16(BitConverter.GetBytes(&HFC00S), CShort(0)), 2)

@@ -71,7 +71,7 @@ Public Class clsTAChannel
         MyBase.FullConfigure(dAPIs)
         DoAutoCal(0)
     End Sub
-    Public Sub SelectDiagMux(ByVal abhvmode As Boolean)
+    Public Sub SelectDiagMux(ByVal abhvmode As Boolean) Implements iPreampChannel.SelectDiagMux
         If abhvmode = True Then
             ' Mux code 17 for the TA path. The heater uses 4 and read uses 2.
             pio.SetRegBits(24, BitConverter.ToInt16(BitConverter.GetBytes(&HFC00S), CShort(0)), 17)

@@ -69,7 +69,7 @@ Implements iPreampChannel
         MyBase.FullConfigure(dAPIs)
         Me.DoAutoCal(0)
     End Sub
-    Sub SelectDiagMux(ByVal abhvmode As Boolean)
+    Sub SelectDiagMux(ByVal abhvmode As Boolean) Implements iPreampChannel.SelectDiagMux
         If abhvmode Then
             ' Saves the register 16 bits under mask &HC000 so that UndoModifications can put them
             ' back.
@@ -86,7 +86,7 @@ Implements iPreampChannel
     End Sub
 
 
-    Property ABHVGain() As Single = 5.0F
+    Property ABHVGain() As Single = 5.0F Implements iPreampChannel.ABHVGain
 
     Public Overrides Function SelectMe() As Q97Shared.MeasChannel
 
@@ -119,7 +119,7 @@ Implements iPreampChannel
         MyBase.UndoModifications(dAPIs)
     End Sub
 
-    <UserAPI()> Overrides Property AutoCal() As Boolean
+    <UserAPI()> Overrides Property AutoCal() As Boolean Implements iPreampChannel.AutoCal
         Get
             Return m_AutoCal
         End Get

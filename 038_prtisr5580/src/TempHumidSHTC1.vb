@@ -27,7 +27,7 @@ Public Class TempHumidSHTC1 : Implements iPreampTest
     ''' Each array holds one byte as eight 0/1 values for Hdw.SerialWrite. Both result names
     ''' registered here must match the names passed to AddResult in Execute exactly.
     ''' </summary>
-    Public Sub Initialize(ByRef test As Object)
+    Public Sub Initialize(ByRef test As Object) Implements iPreampTest.Initialize
         SENSORADDRWR(0) = 1
         SENSORADDRWR(1) = 1
         SENSORADDRWR(2) = 1

@@ -15,6 +15,7 @@ namespace Gigasoft.ProEssentials.Enums
     public enum SGraphPlottingMethods { Line = 0 }
     public enum SGraphPlottingMethodII { None = 0, Line = 1, Lines = 1, Points = 2, Scatter = 2, PointsPlusLine = 3 }
     public enum PSGraphPlottingMethod { Line = 0, Point = 1 }
+    public enum GraphPlottingMethod { Line = 0 }
     public enum ThreeDGraphPlottingMethod { Zero = 0, One = 1, Two = 2 }
     public enum CursorPromptStyle { None = 0, XValue = 1, YValue = 2, XYValues = 3 }
     public enum PointSize { Medium = 0, Large = 1, Small = 2, Micro = 3 }
@@ -22,9 +23,9 @@ namespace Gigasoft.ProEssentials.Enums
     public enum LineType { ThinSolid = 0, Dash = 1 }
     public enum EmfType { EmfOnly = 0, EmfPlusOnly = 1, EmfPlusDual = 2, Metafileplus = 2, Disk = 3 }
     public enum EmfDC { Create = 0, Display = 1, AutoInches = 2, SameAsGraph = 3, HIENGLISH = 4 }
-    public enum MultiAxesSeparators { Thin = 0, Thick = 1, ThinPlusGridLine = 2 }
+    public enum MultiAxesSeparators { Thin = 0, Thick = 1, ThinPlusGridLine = 2, None = 3 }
     public enum MultiAxisStyle { SeparateAxes = 0, GroupAllAxes = 1 }
-    public enum LegendLocation { Top = 0, Bottom = 1, Left = 2, Right = 3, None = 4 }
+    public enum LegendLocation { Top = 0, Bottom = 1, Left = 2, Right = 3, None = 4, InsideLeftTop = 5 }
     public enum LegendStyle { TwoLine = 0, OneLine = 1, OneLineInsideAxis = 2 }
     public enum LegendAnnotationType { LineAndText = 0 }
     public enum AnnotationType { None = 0, TextColor = 1 }

@@ -35,10 +35,13 @@ Public Class ESDAppTests
         Assert.Equal(em.Key, back.FailOnParams.Single.TestKey)
 
         F.Qst.QuasiParameters.AbortTest = False
-        t.RunTest()
+        F.Qst.QuasiParameters.TestListLegacy(t.Key).RunTest()
         ' The baseline at 0 V, then one row per voltage of the sweep.
         Dim r = t.colResults(0)
         Assert.Equal({0.0, 1.0, 2.0, 3.0}, r.Data.Rows.Cast(Of DataRow).Select(Function(x) CDbl(x(0))).ToArray)
         Assert.Equal("Completed", CStr(r.GetResult("Result")))
+        ' Its screen, opened as the program opens a test's menu, takes the test.
+        F.Qst.GetMainModNew.CurTestNet = t
+        Assert.IsType(Of ESDApp.ucESD)(F.Qst.QuasiParameters.TestControls(t.Key))
     End Sub
 End Class

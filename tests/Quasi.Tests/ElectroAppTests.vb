@@ -39,10 +39,13 @@ Public Class ElectroAppTests
         Assert.Equal(500.0!, back.MaxResistance)
 
         F.Qst.QuasiParameters.AbortTest = False
-        t.RunTest()
+        F.Qst.QuasiParameters.TestListLegacy(t.Key).RunTest()
         Dim r = t.colResults(0)
         Assert.Equal({"Time (s)", "Res (Ohm)", "MR Temp", "Amb. Temp (Deg)"}, r.Data.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).ToArray)
         Assert.NotNull(r.Results.Rows.Find("Test Result"))
         Assert.NotNull(r.Results.Rows.Find("Final Resist (Ohm)"))
+        ' Its screen, opened as the program opens a test's menu, takes the test.
+        F.Qst.GetMainModNew.CurTestNet = t
+        Assert.IsType(Of ElectroApp.ucElectro)(F.Qst.QuasiParameters.TestControls(t.Key))
     End Sub
 End Class

@@ -9,8 +9,6 @@ Imports Xunit
 ''' </summary>
 <Collection("Quasi")>
 Public Class PreampDriversTests
-    ' The drivers refuse a host older than 7.21, and Quasi97 reports its file version (1.0.0 as built).
-    Private Const Blocked As String = "needs Quasi97's file version at 7.21 or later; the drivers refuse older hosts"
     Private ReadOnly Qst As Quasi97.Application
     Private ReadOnly Q As QuasiFixture
 
@@ -51,38 +49,38 @@ Public Class PreampDriversTests
         Return st.colResults(0).Results.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToList
     End Function
 
-    <Fact(Skip:=Blocked)>
+    <Fact>
     Public Sub PRPA5170_ChosenRunsItsFHDTest()
         Assert.Contains("AutoCal Test", Choose("PRPA5170", "PRPA5170"))
         Assert.Contains("FHD Resistance (Ohm)", RunStatic("FHD Test"))
     End Sub
 
-    <Fact(Skip:=Blocked)>
+    <Fact>
     Public Sub Prpa5171_ChosenRunsItsFHDTest()
         Assert.Contains("Fault Tests", Choose("PRPA5171", "prpa5171"))
         Assert.Contains("FHD Resistance (Ohm)", RunStatic("FHD Test"))
     End Sub
 
-    <Fact(Skip:=Blocked)>
+    <Fact>
     Public Sub Diagnostics_ChosenRunsItsSystemChecks()
         Assert.Contains("Bias Sweep", Choose("Diagnostics", "Diagnostics"))
         Assert.Contains("GND Ref Value Ch 0", RunStatic("SanityCheck"))
     End Sub
 
-    <Fact(Skip:=Blocked)>
+    <Fact>
     Public Sub PRTC5275_ChosenAfterItsNoticeRunsFaultTests()
         ' The driver shows its notice modally when chosen; the fixture answers it with OK.
         Assert.Contains("Sensor Tests", Choose("PRTC5275", "PRTC5275"))
         Assert.Contains("Low Supply Fault", RunStatic("Fault Tests"))
     End Sub
 
-    <Fact(Skip:=Blocked)>
+    <Fact>
     Public Sub PRTISR5521_ChosenRunsIdentification()
         Assert.Contains("VCC Head Tests", Choose("PRTISR5521", "PRTISR5521"))
         Assert.Contains("Chip ID", RunStatic("Identification Tests"))
     End Sub
 
-    <Fact(Skip:=Blocked)>
+    <Fact>
     Public Sub PRTISR7580_ChosenRunsItsFHDTest()
         Assert.Contains("Writer Resistance", Choose("PRTISR7580", "PRTISR7580"))
         Assert.Contains("FHD Read Voltage (V)", RunStatic("FHD Test"))

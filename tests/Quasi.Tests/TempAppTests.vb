@@ -39,13 +39,16 @@ Public Class TempAppTests
         Assert.Equal(em.Key, back.FailOnParams.Single.TestKey)
 
         F.Qst.QuasiParameters.AbortTest = False
-        t.RunTest()
+        F.Qst.QuasiParameters.TestListLegacy(t.Key).RunTest()
         ' One row per temperature step: the set point (no controller to read back), the time, the
         ' bias and the fail-on statistic.
         Dim data = t.colResults(0).Data
         Assert.Equal({25.0, 45.0}, data.Rows.Cast(Of DataRow).Select(Function(r) CDbl(r(0))).ToArray)
         Assert.Equal("Final Resist (Ohm)-AVG", data.Columns(3).ColumnName)
         Assert.False(IsDBNull(data.Rows(1)(3)))
+        ' Its screen, opened as the program opens a test's menu, takes the test.
+        F.Qst.GetMainModNew.CurTestNet = t
+        Assert.IsType(Of TempApp.ucTempCont)(F.Qst.QuasiParameters.TestControls(t.Key))
     End Sub
 
     <Fact>

@@ -1,0 +1,117 @@
+Imports System.IO
+Imports Xunit
+
+''' <summary>
+''' Preamp drivers II chosen as the program chooses them: the driver DLL sits in the Preamps.NET
+''' folder beside the program, a PreampChips row of preamps2k names it, and setting the chip in
+''' System loads its &lt;name&gt;.Preamp; its tests then appear under Static Tests and run there with
+''' no tester attached. RENBETO's extra module is loaded through the driver's ModuleInterfaceClass.
+''' </summary>
+<Collection("Quasi")>
+Public Class PreampDriversIITests
+    Private ReadOnly Qst As Quasi97.Application
+    Private ReadOnly Q As QuasiFixture
+
+    Public Sub New(ByVal Fixture As QuasiFixture)
+        Q = Fixture
+        Qst = Fixture.Qst
+    End Sub
+
+    Private Shared ReadOnly Property PreampsFolder As String
+        Get
+            Return Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(Quasi97.Application).Assembly.Location), "..", "Preamps.NET"))
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Installs the driver beside the program as its setup does, chooses the tester configuration
+    ''' and the chip, and returns the tests Static Tests lists for it in a new setup.
+    ''' </summary>
+    Private Function Choose(ByVal Chip As String, ByVal Dll As String, Optional ByVal TConfig As Short = 1) As List(Of String)
+        Dim built = Path.Combine(Path.GetDirectoryName(New Uri(GetType(PreampDriversIITests).Assembly.CodeBase).LocalPath), Dll & ".dll")
+        Directory.CreateDirectory(PreampsFolder)
+        File.Copy(built, Path.Combine(PreampsFolder, Dll & ".dll"), True)
+        Qst.QSTHardware.TesterConfigExt = TConfig
+        Qst.SystemParameters.PreampChip = Chip
+        Assert.True(Qst.CurPreampParameters.NETPreamp)
+        Return CType(Q.AddTest(Quasi97.StaticTests.sharedtestid), Quasi97.StaticTests).Tests.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToList
+    End Function
+
+    ''' <summary>
+    ''' Runs Static Tests of a new setup with only TestName enabled on head 0 and returns the names of
+    ''' the results it produced.
+    ''' </summary>
+    Private Function RunStatic(ByVal TestName As String) As List(Of String)
+        Dim st = CType(Q.AddTest(Quasi97.StaticTests.sharedtestid), Quasi97.StaticTests)
+        Qst.SystemParameters.DefaultWriteFrequency = 12.5
+        Qst.QuasiParameters.CurrentHead = 0
+        st.Tests.Rows.Clear()
+        st.Tests.Rows.Add(TestName, True)
+        st.RunTest()
+        Return st.colResults(0).Results.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToList
+    End Function
+
+    <Fact>
+    Public Sub RENBETO_ChosenRunsWriteResistance()
+        Assert.Contains("Head Detection Tests", Choose("TISR1984", "RENBETO"))
+        Assert.Contains("Write Resistance (Ohm)", RunStatic("Write Resistance Test"))
+    End Sub
+
+    <Fact>
+    Public Sub PRPA5872_ChosenRunsFaultTests()
+        Assert.Contains("DBHV RB Test", Choose("PA5872", "PRPA5872"))
+        Assert.Contains("Reader RB Short Fault", RunStatic("Fault Tests"))
+    End Sub
+
+    <Fact>
+    Public Sub Prtisr5580_ChosenRunsVCCTests()
+        Assert.Contains("Temp-Humid-SHTC1", Choose("TISR5580A8", "prtisr5580"))
+        Assert.Contains("Icc Write DFH (mA)", RunStatic("VCC Tests"))
+    End Sub
+
+    <Fact>
+    Public Sub PRPA5840_ChosenRunsWFHDTest()
+        Assert.Contains("RFHA Test", Choose("PA5840", "PRPA5840"))
+        Assert.Contains("WFHD Resistance (Ohm)", RunStatic("WFHD Test"))
+    End Sub
+
+    <Fact>
+    Public Sub PRVM5640_ChosenRunsDBHVTest()
+        Assert.Contains("Head Detection Tests", Choose("VM5640", "PRVM5640"))
+        Assert.Contains("Resistance (Ohm)", RunStatic("DBHV Test"))
+    End Sub
+
+    ''' <summary>
+    ''' On the 2xBar G3 tester RENBETO names its extra module; the program creates it from the
+    ''' driver's DLL, which syncs RENBETO.mda into the setup and registers Write Profile. Its rows are
+    ''' set, stored and read back.
+    ''' </summary>
+    <Fact>
+    Public Sub RENBETO_G3ExtraModuleStoresWriteProfile()
+        Dim data = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Northwind Test Systems", "Quasi97")
+        File.Copy(Path.Combine(PreampsFolder, "RENBETO.mda"), Path.Combine(data, "RENBETO.mda"), True)
+        Dim saved = Qst.QSTHardware.TesterConfigExt
+        Choose("TISR1984", "RENBETO", 8)
+        Try
+            Qst.CurPreampParameters.InitExtraModules(True)
+            ' Write Profile is registered as one test object, which the setup's test list holds.
+            Dim wp As Object = Qst.QuasiParameters.TestListLegacy.Values.Cast(Of Object).First(Function(t) t.TestID = "Write Profile").TestPtr
+            Dim rows = CType(wp.GetType.Assembly.GetType("RENBETO.Main").GetField("WriteCurrentControl").GetValue(Nothing), IList)
+            Dim row = Activator.CreateInstance(wp.GetType.Assembly.GetType("RENBETO.clsWriteProfile+WCC"))
+            row.eFrom = 20
+            row.eto = 45
+            row.eOSCAmp = 3
+            rows.Clear()
+            rows.Add(row)
+            wp.StoreParameters()
+            rows.Clear()
+            wp.RestoreParameters()
+            Assert.Equal(1, rows.Count)
+            Assert.Equal(45.0F, CSng(rows(0).eto))
+            Assert.Equal(CByte(3), CByte(rows(0).eOSCAmp))
+        Finally
+            Qst.CurPreampParameters.InitExtraModules(False)
+            Qst.QSTHardware.TesterConfigExt = saved
+        End Try
+    End Sub
+End Class

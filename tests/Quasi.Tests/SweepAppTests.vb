@@ -1,0 +1,187 @@
+Imports Xunit
+
+''' <summary>
+''' SweepApp joined as the program joins it: SweepApp.Application enabled under Selected Modules
+''' registers its six test types, each added to a setup by its test ID, its parameters stored and
+''' restored, run with no tester and shown on its screen.
+''' </summary>
+<Collection("Quasi")>
+Public Class SweepAppTests
+    Private ReadOnly F As QuasiFixture
+
+    Public Sub New(ByVal fixture As QuasiFixture)
+        F = fixture
+        F.LoadModule("SweepApp.Application")
+        ' The main window, which 045 hands the program as RootForm; SR Sweep and BreakDown open
+        ' their listed tests' screens through it.
+        If F.Qst.GetMainModNew.RootForm Is Nothing Then
+            Dim main As New System.Windows.Forms.Form
+            main.Handle.ToString()
+            F.Qst.GetMainModNew.RootForm = main
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Runs the test as the program's Run button does, through its test shell.
+    ''' </summary>
+    Private Sub Run(ByVal t As Quasi97.clsQSTTestNET)
+        F.Qst.QuasiParameters.TestListLegacy(t.Key).RunTest()
+    End Sub
+
+    Private Function Screen(ByVal t As Quasi97.clsQSTTestNET) As String
+        Return F.Qst.GetMainModNew.OpenTestUI(t).GetType.FullName
+    End Function
+
+    <Fact>
+    Public Sub Asymmetry_StoresRestoresAndRuns()
+        Dim t = CType(F.AddTest("Asymmetry"), SweepApp.clsAsymmetryTest)
+        t.SweepFrom = 3
+        t.SweepTo = 6
+        t.SweepInc = 1.5!
+        t.Field = 80
+        t.StoreParameters()
+
+        Dim back = F.Reload(t)
+        Assert.Equal(3.0!, back.SweepFrom)
+        Assert.Equal(6.0!, back.SweepTo)
+        Assert.Equal(1.5!, back.SweepInc)
+        Assert.Equal(80.0!, back.Field)
+
+        Run(t)
+        ' One row per bias from 3 to 6 in steps of 1.5.
+        Assert.Equal(3, t.colResults.Single.Data.Rows.Count)
+        Assert.Equal("SweepApp.ucAsymmet", Screen(t))
+    End Sub
+
+    <Fact>
+    Public Sub BiasAngle_StoresRestoresAndRuns()
+        Dim t = CType(F.AddTest("Bias Angle"), SweepApp.BiasAngleTest)
+        t.SweepFrom = 2
+        t.SweepTo = 4
+        t.SweepInc = 1
+        t.Field = 60
+        t.StoreParameters()
+
+        Dim back = F.Reload(t)
+        Assert.Equal(2.0!, back.SweepFrom)
+        Assert.Equal(4.0!, back.SweepTo)
+        Assert.Equal(60.0!, back.Field)
+
+        Run(t)
+        ' Without a tester the transfer curve run at each bias computes no angle (its hardware-
+        ' absent path), so the sweep stops after its first point, which is kept.
+        Assert.Single(t.colResults)
+        Assert.Single(t.colResults(0).Data.Rows)
+        Assert.Equal("SweepApp.ucBiasAngle", Screen(t))
+    End Sub
+
+    <Fact>
+    Public Sub ResistanceDelta_StoresRestoresAndRuns()
+        Dim t = CType(F.AddTest("Resistance Delta"), SweepApp.ResistanceDeltaTest)
+        t.SweepFrom = 2
+        t.SweepTo = 5
+        t.SweepInc = 1
+        t.Average = 4
+        t.StoreParameters()
+
+        Dim back = F.Reload(t)
+        Assert.Equal(2.0!, back.SweepFrom)
+        Assert.Equal(5.0!, back.SweepTo)
+        Assert.Equal(4S, back.Average)
+
+        Run(t)
+        Assert.Single(t.colResults)
+        Assert.Equal(4, t.colResults(0).Data.Rows.Count)
+        Assert.Equal("SweepApp.ucResDelta", Screen(t))
+    End Sub
+
+    <Fact>
+    Public Sub Stability_StoresRestoresAndRuns()
+        Dim t = CType(F.AddTest("Stability"), SweepApp.StabilityTest)
+        t.TestDuration = 3
+        t.BiasCurrent = 4
+        t.Field = 40
+        t.StoreParameters()
+
+        Dim back = F.Reload(t)
+        Assert.Equal(3S, back.TestDuration)
+        Assert.Equal(4.0!, back.BiasCurrent)
+        Assert.Equal(40.0!, back.Field)
+
+        Run(t)
+        Assert.Single(t.colResults)
+        Assert.Equal("SweepApp.ucStability", Screen(t))
+    End Sub
+
+    <Fact>
+    Public Sub BreakDownVoltage_StoresFailOnRowsAndRuns()
+        Dim watched = F.AddTest("Asymmetry")
+        Dim t = CType(F.AddTest("BreakDown Voltage"), SweepApp.BreakDownVoltageTest)
+        t.SweepFrom = 1
+        t.SweepTo = 100
+        t.SweepInc = 50
+        t.StressTime = 0.2!
+        t.FailOnParams.Add(New SweepApp.FailOnItem With {.TestKey = watched.Key, .Result = watched.colResultNames(0).ResultID, .Max = 5})
+        t.StoreParameters()
+
+        Dim back = F.Reload(t)
+        Assert.Equal(100.0!, back.SweepTo)
+        ' A row names its test by ID and setup; the program links it to the test's key again.
+        Dim row = back.FailOnParams.Single
+        Assert.Equal(watched.TestID, row.TName)
+        Assert.Equal(watched.Setup, row.TSetup)
+        Assert.Equal(5.0!, row.Max)
+        Assert.Equal(0.2!, back.StressTime)
+        back.QuasiTestsUpdated("", "")
+        Assert.Equal(watched.Key, row.TestKey)
+
+        Run(t)
+        ' The watched result's statistic is a column of the sweep's data.
+        Assert.Contains(t.colResults.Single.Data.Columns.Cast(Of System.Data.DataColumn), Function(c) c.ColumnName.StartsWith(row.Result & "-"))
+        Assert.Equal("SweepApp.ucBreakV", Screen(t))
+    End Sub
+
+    <Fact>
+    Public Sub SRSweep_RunsItsTestsAtEachPoint()
+        Dim inner = F.AddTest("Asymmetry")
+        Dim t = CType(F.AddTest("SR Sweep"), SweepApp.clsSRSweep)
+        t.SweepFrom = 2
+        t.SweepTo = 4
+        t.SweepInc = 1
+        t.TestOrder.Add(New SweepApp.clsSRSweep.TestItem With {.TestKey = inner.Key, .TestID = inner.TestID, .testsetup = inner.Setup, .Prefix = "a_"})
+        t.StoreParameters()
+
+        Dim back = F.Reload(t)
+        Assert.Equal(4.0!, back.SweepTo)
+        Assert.Equal(inner.TestID, back.TestOrder.Single.TestID)
+        Assert.Equal("a_", back.TestOrder.Single.Prefix)
+
+        Dim before = inner.colResults.Count
+        Run(t)
+        Assert.Single(t.colResults)
+        ' The listed test ran once per sweep point (2, 3, 4).
+        Assert.Equal(3, t.colResults(0).Data.Rows.Count)
+        Assert.Equal("SweepApp.ucSRSweep", Screen(t))
+    End Sub
+
+    <Fact>
+    Public Sub ResistanceDelta_OnTheBarTesterOffersItsChannelsAndStoresTheDeviceType()
+        Dim t = CType(F.AddTest("Resistance Delta"), SweepApp.ResistanceDeltaTest)
+        ' The new setup's tester is the 2x bar G3; without a pin-mux board no custom channels follow.
+        Assert.Equal({"Channel", "Reader 16-Bit", "Aux Point", "ELG A", "ELG B", "ELG C", "ELG D(Gen3B)"}, t.ChannelTypes)
+        t.DeviceType = 3
+        Assert.Equal("ELG A", t.DeviceName)
+        t.StoreParameters()
+        Dim back = F.Reload(t)
+        Assert.Equal(3S, back.DeviceType)
+        Assert.Equal("ELG A", back.DeviceName)
+    End Sub
+
+    <Fact>
+    Public Sub BreakDownVoltage_OnADeviceMissingFromTheChannelsDoesNotRun()
+        Dim t = CType(F.AddTest("BreakDown Voltage"), SweepApp.BreakDownVoltageTest)
+        t.DeviceType = "Probe 9"
+        Run(t)
+        Assert.Empty(t.colResults)
+    End Sub
+End Class
