@@ -19,6 +19,10 @@ Public Class EEFrEnd
     ''' <summary>
     ''' Only 0 and 1 raise an event; any other value does nothing.
     ''' </summary>
+    Protected Enum BEGEND As Integer
+        beg = 0
+        fin = 1
+    End Enum
     Protected Sub Raise_Event(ByVal evnttype As Integer)
         Select Case evnttype
             Case 0

@@ -75,6 +75,7 @@ Public Class EEPROM
         ereset
     End Enum
     Public Enum EEINIT As Short
+        none = 0
         SUCCESS = 1
         FAILED
     End Enum

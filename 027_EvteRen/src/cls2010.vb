@@ -451,7 +451,7 @@ Public Class cls2010
                 If Not Channels.Contains(MeasCh) Then
                     Channels.Add(MeasCh)
                 End If
-            Case iMeasChannel.ChannelStates.doShutDown
+            Case iMeasChannel.ChannelStates.doUnregister
                 If Channels.Contains(MeasCh) Then
                     Channels.Remove(MeasCh)
                 End If

@@ -50,6 +50,11 @@ Partial Public Class cls2xBarHighLev
     ''' </summary>
     Public AvailableGains() As Single = New Single() {6500, 3000, 1000, 300, 100} ' Resistance Gains 
     Public EChans() As cls2xBarG3.clsELGChan = New cls2xBarG3.clsELGChan(3) {}
+    ' The card's read, 16-bit read, write and aux channels (made in New).
+    Public RDChan As cls2xBarG3.clsReadChannelInt
+    Public RDChan16 As cls2xBarG3.clsReadChannelDC
+    Public WrChan As cls2xBarG3.clsWriteChannel
+    Public AuxChan As cls2xBarG3.clsAuxChan
     '  - Enable to clamp the Write Triggers during write mode
     Private _MRClampDuringWrite As Boolean
     Public Property MRClampDuringWrite() As Boolean

@@ -6,6 +6,19 @@ Imports Quasi97
 <ComVisible(True), ClassInterface(ClassInterfaceType.AutoDual)>
 Partial Public Class cls2xMB16
     Inherits clsUnknownDevice
+
+    ''' <summary>
+    ''' EEPROM layouts: the I2C board EEPROM (EEMBI2CFLDS) and the SPI calibration EEPROM (EEMBSPIFLDS).
+    ''' </summary>
+    Private Sub InitEEPROM()
+        EEMBI2C = NewEEPROM(EEPROM.EETYPE.EEI2C, EEMBI2CFLDS.BRDCRC, "Board ID", BRDIDs(BoardType, 0), "CRC", "0", "Board SN.", "001", "Board Rev.", "A-A")
+        EEMBI2C.ID = BRDIDs(BoardType, 1) & " I2C"
+        EEMBI2C.Address = CUShort(clsRootCOM.I2CEEStartAddr + 32 + SlotNumber)
+        EEMBSPI = NewEEPROM(EEPROM.EETYPE.SPI, EEMBSPIFLDS.BRDCRC, "Board ID", BRDIDs(BoardType, 0), "CRC", "0", _
+            "Bias Gain 0", "1", "Bias Gain 1", "1", "Bias Gain 2", "1", "Bias Gain 3", "1", _
+            "Bias Offs 0", "0", "Bias Offs 1", "0", "Bias Offs 2", "0", "Bias Offs 3", "0", "ADC Gain", "1", "ADC Offs", "0")
+        EEMBSPI.ID = BRDIDs(BoardType, 1) & " SPI"
+    End Sub
     Const ErrModID = "cls2xMB16: "
 
     Private Enum MB16DC As UShort

@@ -2,6 +2,18 @@
 <System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.AutoDual)> _
 Public Class clsBackPlane
     Inherits clsUnknownDevice
+
+    ''' <summary>
+    ''' EEPROM layouts: the I2C backplane EEPROM (header, then the tester's serial number at field 4)
+    ''' and the SPI EEPROM.
+    ''' </summary>
+    Private Sub InitEEPROM()
+        EEI2C = NewEEPROM(EEPROM.EETYPE.EEI2C, EEBRDFLDS.BRDCRC, "Board ID", BRDIDs(0, 0), "CRC", "0", "Board SN.", "001", "Board Rev.", "A-A", "QST SN.", "")
+        EEI2C.ID = BRDIDs(0, 1) & " I2C"
+        EEI2C.Address = clsRootCOM.I2CEEStartAddr
+        EESPI = NewEEPROM(EEPROM.EETYPE.SPI, EEBRDFLDS.BRDCRC, "Board ID", BRDIDs(0, 0), "CRC", "0", "Board SN.", "001", "Board Rev.", "A-A")
+        EESPI.ID = BRDIDs(0, 1) & " SPI"
+    End Sub
     Private Const ErrModID As String = "clsBackPlane: "
 
     Public Enum Regs As UShort

@@ -7,6 +7,19 @@ Imports System.Globalization
 <System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.AutoDual)> _
 Partial Public Class clsDigitizer2010
     Inherits clsUnknownDevice
+
+    ''' <summary>
+    ''' EEPROM layouts: the I2C board EEPROM (EEMBI2CFLDS) and the SPI calibration EEPROM (SPIFLDS).
+    ''' </summary>
+    Private Sub InitEEPROM()
+        EEMBI2C = NewEEPROM(EEPROM.EETYPE.EEI2C, EEMBI2CFLDS.BRDCRC, "Board ID", BRDIDs(0, 0), "CRC", "0", "Board SN.", "001", "Board Rev.", "A-A")
+        EEMBI2C.ID = BRDIDs(0, 1) & " I2C"
+        EEMBI2C.Address = clsRootCOM.I2CEEStartAddr
+        EESPI = NewEEPROM(EEPROM.EETYPE.SPI, SPIFLDS.BRDCRC, "Board ID", BRDIDs(0, 0), "CRC", "0", "ADC Offs (counts)", "0", _
+            "ADC Gain (counts/V)", "1", "Input Set Gain", "1", "Front End Gain", "1")
+        EESPI.ID = BRDIDs(0, 1) & " SPI"
+        EESPI.Address = clsRootCOM.SPIEEStartAddr
+    End Sub
     Private Const ErrModID As String = "clsDigitizer: "
 
     Enum ACQCTRL_ As UShort
@@ -109,6 +122,17 @@ Partial Public Class clsDigitizer2010
                 Exit Property
             End If
             EESPI.EESetField(CShort(2 + factorNum), FormatEENum(Value))
+        End Set
+    End Property
+    ''' <summary>
+    ''' dev(0) and dev(1) are the ADC counts offset and counts/Volt (ADCCalibration).
+    ''' </summary>
+    Default Public Shadows Property Item(ByVal factorNum As Short) As Single
+        Get
+            Return ADCCalibration(factorNum)
+        End Get
+        Set(ByVal Value As Single)
+            ADCCalibration(factorNum) = Value
         End Set
     End Property
     Public Overrides ReadOnly Property FABNum() As String

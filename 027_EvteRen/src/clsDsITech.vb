@@ -6,6 +6,17 @@ Imports Gigasoft.ProEssentials
 <System.Runtime.InteropServices.ComVisible(True), System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.AutoDual)> _
 Partial Public Class clsIntrfBoard
     Inherits EvteRen.clsUnknownDevice
+    ''' <summary>
+    ''' EEPROM layouts: the I2C board EEPROM (EEBRDFLDS) and the SPI EEPROM, which carries the same board ID.
+    ''' </summary>
+    Private Sub InitEEPROM()
+        EEMBI2C = NewEEPROM(EEPROM.EETYPE.EEI2C, EEBRDFLDS.BRDCRC, "Board ID", BRDIDs(0, BRDIDEnum.BRDID_NUM), "CRC", "0", "Board SN.", "001", "Board Rev.", "A-A")
+        EEMBI2C.ID = BRDIDs(0, BRDIDEnum.BRDID_NAME) & " I2C"
+        EEMBI2C.Address = clsRootCOM.I2CEEStartAddr
+        EEMBSPI = NewEEPROM(EEPROM.EETYPE.SPI, EEBRDFLDS.BRDCRC, "Board ID", BRDIDs(0, BRDIDEnum.BRDID_NUM), "CRC", "0", "Board SN.", "001", "Board Rev.", "A-A")
+        EEMBSPI.ID = BRDIDs(0, BRDIDEnum.BRDID_NAME) & " SPI"
+        EEMBSPI.Address = clsRootCOM.SPIEEStartAddr
+    End Sub
     Const ErrModID As String = "clsParentBdBoard: "
 
     Public BoardType As Short
@@ -163,6 +174,14 @@ End Class
 Partial Public Class clsNoiseSource
     Inherits clsUnknownDevice
     Implements iSerialCom
+
+    ''' <summary>
+    ''' EEPROM layout of the noise source DT card (EEFields).
+    ''' </summary>
+    Private Sub InitEEPROM()
+        EEI2C = NewEEPROM(EEPROM.EETYPE.EEI2C, EEFields.CRCField, "Board ID", BRDIDs(0, BRDIDEnum.BRDID_NUM), "CRC", "0", "Board SN.", "001", "Board Rev.", "A-A")
+        EEI2C.ID = BRDIDs(0, BRDIDEnum.BRDID_NAME)
+    End Sub
     Const ErrModID As String = "clsNoiseSource: "
     Public EEI2C As EEPROM
     Public MotherBoard As New cls2xMB16
@@ -268,7 +287,7 @@ Partial Public Class clsNoiseSource
         End If
     End Sub
 
-    Sub SetRegB(ByVal RegAddr As UShort, ByVal Mask As UShort, ByVal data As UShort)
+    Sub SetRegB(ByVal RegAddr As UShort, ByVal Mask As UShort, ByVal data As UShort) Implements iSerialCom.SetRegB
         Dim NewVal As UShort
         MotherBoard.SelectDtCard(SlotNumber)
         ' Data is not masked here, so it must already lie inside Mask or it sets bits outside it.
@@ -279,12 +298,12 @@ Partial Public Class clsNoiseSource
         RegImg(RegAddr) = NewVal
     End Sub
 
-    Function GetRegB(ByVal RegAddr As UShort, ByVal Mask As UShort) As UShort
+    Function GetRegB(ByVal RegAddr As UShort, ByVal Mask As UShort) As UShort Implements iSerialCom.GetRegB
         MotherBoard.SelectDtCard(SlotNumber)
         GetRegB = MotherBoard.objIF.GetRegWord(mvarBaseAddr + RegAddr) And Mask
     End Function
 
-    ReadOnly Property RegValue(ByVal RegAddr As UShort, ByVal Mask As UShort) As UShort
+    ReadOnly Property RegValue(ByVal RegAddr As UShort, ByVal Mask As UShort) As UShort Implements iSerialCom.RegValue
         Get
             ' Reads the shadow, not the card; a register reads 0 until SetRegB writes it.
             RegValue = RegImg(RegAddr) And Mask

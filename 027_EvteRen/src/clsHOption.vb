@@ -378,7 +378,7 @@ Public Class clsHOption
         If DoOpen Then
             For Each s As cls2xBarG3 In obj2010.HdwModules.Where(Function(u) TypeOf u Is cls2xBarG3)
                 ' Every open gives each crossbar a new preamp control object.
-                s.CurPreamp = New clsPreampControl
+                s.CurPreamp = New clsPreampHSA
             Next
         End If
     End Sub

@@ -5,7 +5,6 @@ Imports System.Drawing
 Imports System.IO
 Imports System.Threading
 Imports Quasi97
-Imports Quasi97.iPopTest
 Imports Microsoft.VisualBasic.DateAndTime
 Imports Microsoft.VisualBasic.Information
 Imports Microsoft.VisualBasic.Interaction
@@ -68,6 +67,10 @@ Partial Public Class clsHSD500
     ''' AddItem order defines the field indexes and must match eeFields. CRCField 17 is the "CRC"
     ''' item (eeFields.BRDCRC). The values given are defaults.
     ''' </summary>
+    Public Function SerialNumber() As String Implements iSerialCom.SerialNumber
+        Return Me.EE.EEGetField(eeFields.BoardSN)
+    End Function
+
     Public Sub InitEEPROM()
         Try
             Me.EE = New EEPROM
@@ -722,7 +725,7 @@ Partial Public Class clsHSD500
     ''' ORed in without being masked, so callers must keep it inside Mask or stray bits get set.
     ''' RegAddr bits 7..4 pick the page and bits 3..0 the word, so 0x39 writes word 9 of page 3.
     ''' </summary>
-    Public Sub SetRegB(ByVal RegAddr As UInt16, ByVal Mask As UInt16, ByVal data As UInt16)
+    Public Sub SetRegB(ByVal RegAddr As UInt16, ByVal Mask As UInt16, ByVal data As UInt16) Implements iSerialCom.SetRegB
         Dim wordtoWrite As UInt16
 
         wordtoWrite = (Pop2RegImg(RegAddr) And Not Mask) Or data
@@ -748,7 +751,7 @@ Partial Public Class clsHSD500
     ''' Returns the masked bits unshifted. Compare against masked constants or shift them, as
     ''' LFCutoff does with &gt;&gt; 8.
     ''' </summary>
-    Public Function GetRegB(ByVal RegAddr As UInt16, ByVal Mask As UInt16) As UInt16
+    Public Function GetRegB(ByVal RegAddr As UInt16, ByVal Mask As UInt16) As UInt16 Implements iSerialCom.GetRegB
         Dim wordRead As UInt16
         If RegAddr <> PageAddr Then 'Special case
             Me.SetPage(RegAddr)
@@ -768,7 +771,7 @@ Partial Public Class clsHSD500
     ''' <param name="addr"></param>
     ''' <param name="mask"></param>
     ''' <returns>regvalue</returns>
-    Public ReadOnly Property RegValue(ByVal addr As UInt16, ByVal mask As UInt16) As UInt16
+    Public ReadOnly Property RegValue(ByVal addr As UInt16, ByVal mask As UInt16) As UInt16 Implements iSerialCom.RegValue
         Get
             ' Reads the shadow, so it only reflects values written through SetRegB.
             Return (Pop2RegImg(addr) And mask)

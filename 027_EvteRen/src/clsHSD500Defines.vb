@@ -1,5 +1,4 @@
 Imports Quasi97.clsPopTest
-Imports Quasi97.iPopTest
 Imports Quasi97.regress
 Partial Public Class clsHSD500
     Inherits clsUnknownDevice

@@ -1,6 +1,17 @@
 Partial Public Class clsQMSFiber
     Inherits clsSeqDT
+
     Implements IDisposable
+    ''' <summary>
+    ''' EEPROM layout of the QMS fiber board (eeFields).
+    ''' </summary>
+    Private Sub InitEEPROM()
+        EE = NewEEPROM(EEPROM.EETYPE.EEI2C, eeFields.BRDCRC, "Board ID", BRDIDs(0, BRDIDEnum.BRDID_NUM), "CRC", "0", "Board Rev.", "A-A", "Board SN.", "001")
+        EE.ID = "[" & SlotNumber & "] " & BRDIDs(0, BRDIDEnum.BRDID_NAME)
+        EE.objIF = objIF
+        EE.Address = clsRootCOM.I2CEEStartAddr
+        EE.SubAddress = SlotNumber
+    End Sub
 
     Const ErrModId As String = "clsQMSFiber: "
     Private myParent As clsUnknownDevice

@@ -1,7 +1,18 @@
 Partial Public Class clsQSTG5
     Inherits clsUnknownDevice
+
     Implements IDisposable
     Implements iStartStop
+    ''' <summary>
+    ''' EEPROM layouts: the I2C board EEPROM (I2CFLDS) and the SPI amplifier gains (eespiFields).
+    ''' </summary>
+    Private Sub InitEEPROM()
+        EEI2C = NewEEPROM(EEPROM.EETYPE.EEI2C, I2CFLDS.BRDCRC, "Board ID", BRDIDs(0, 0), "CRC", "0", "Board Rev.", "A-A", "Board SN.", "001")
+        EEI2C.ID = BRDIDs(0, 1) & " I2C"
+        EEI2C.Address = CUShort(clsRootCOM.I2CEEStartAddr + 48)
+        EESPI = NewEEPROM(EEPROM.EETYPE.SPI, eespiFields.crc, "CRC", "0", "Amp Gain 1", "1", "Amp Gain 2", "1")
+        EESPI.ID = BRDIDs(0, 1) & " SPI"
+    End Sub
     Private Const ErrModID As String = "clsQSTG5: "
 
     ''' <summary>
@@ -997,6 +1008,14 @@ Partial Public Class clsQSTG5
     ''' accepts 4.7 to 5.3 V. A miss counts only while ReadInnerSensor() is True, and then it
     ''' grounds the interface and tells the user.
     ''' </summary>
+    ''' <summary>
+    ''' The tester's inner (head-in-place) sensor, as the host's tester board reads it; True with no host.
+    ''' </summary>
+    Private Function ReadInnerSensor() As Boolean
+        If QST Is Nothing OrElse QST.QSTHardware Is Nothing Then Return True
+        Return QST.QSTHardware.ReadInnerSensor()
+    End Function
+
     Public Function VerifyVoltReg() As Boolean
         If Not Present Or Not RelaysSwitch Or mvarPtPtMode Then Return False
 

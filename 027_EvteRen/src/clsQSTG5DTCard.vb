@@ -5,7 +5,7 @@ Public Class clsQSTG5DTCard
     ''' <summary>
     ''' Keeps the parent board and hands its communication interface to the base device.
     ''' </summary>
-    Public Overridable Sub Initialize(ByRef mb As clsQSTG5, slotnum As Short)
+    Public Overridable Overloads Sub Initialize(ByRef mb As clsQSTG5, slotnum As Short)
         QSTBrd = mb
         With mb
             MyBase.Initialize(.objIF, slotnum)

@@ -6,6 +6,15 @@ Imports Quasi97.modInterface
 <System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.AutoDual)> _
 Partial Public Class clsRFAmplifier
     Inherits clsUnknownDevice
+
+    ''' <summary>
+    ''' EEPROM layout of the RF amplifier DT card (EEFields): header, then its AC gains and probe amplitude.
+    ''' </summary>
+    Private Sub InitEEPROM()
+        EEI2C = NewEEPROM(EEPROM.EETYPE.EEI2C, EEFields.CRCField, "Board ID", BRDIDs(0, 0), "CRC", "0", "Board SN.", "001", "Board Rev.", "A-A", _
+            "AC Gain", "1", "Probe Amp", "1", "AC Gain Low Power", "1")
+        EEI2C.ID = BRDIDs(0, 1)
+    End Sub
     Private Const ErrModID As String = "clsRFAmplifier: "
     Public EEI2C As EEPROM
     Private Enum EEFields As Short

@@ -7,7 +7,17 @@ Imports EvteRen.modMain
 <ComVisible(True), ClassInterface(ClassInterfaceType.AutoDual)> _
 Partial Public Class clsRIA
     Inherits clsDTCard
+
     Implements iConnectHead
+    ''' <summary>
+    ''' EEPROM layout of the RIA DT card (EEFields): header, then its inductance and resistance calibration.
+    ''' </summary>
+    Private Sub InitEEPROM()
+        EEI2C = NewEEPROM(EEPROM.EETYPE.EEI2C, EEFields.CRCField, "Board ID", BRDIDs(0, 0), "CRC", "0", "Board SN.", "001", "Board Rev.", "A-A", _
+            "Inductance Offset", "0", "Inductance Gain", "1", "VCO Bias Delay", "0", "V Offs", "0", _
+            "Resistance Offset", "0", "RIA Module SN.", "001", "Enable DC Only", "0")
+        EEI2C.ID = BRDIDs(0, 1)
+    End Sub
 
     'To support enhanced error handling
     Private Const ErrModID As String = "clsRIA: "
@@ -81,6 +91,18 @@ Partial Public Class clsRIA
         End Set
     End Property
 
+    ''' <summary>
+    ''' dev(0) and dev(1) are the inductance offset and gain (InductanceCalFactors).
+    ''' </summary>
+    Default Public Shadows Property Item(ByVal factorNum As Short) As Double
+        Get
+            Return InductanceCalFactors(factorNum)
+        End Get
+        Set(ByVal Value As Double)
+            InductanceCalFactors(factorNum) = Value
+        End Set
+    End Property
+
     Public Property ResistanceCalFactors(Optional ByVal factorNum As Short = 0) As Double
         Get
             ' Factor 0 reads VOffs and factor 1 reads ResistanceOffset, the field after it.
@@ -127,7 +149,7 @@ Partial Public Class clsRIA
         End Set
     End Property
 
-    Private Property iConnectHead_Connect(Optional ByVal objsys As Object = Nothing) As Boolean Implements iConnectHead.Connect
+    Private Property iConnectHead_Connect(Optional ByVal objsys As Object = Nothing) As Boolean Implements iConnectHead.ConnectHead
         Get
             iConnectHead_Connect = BiasEna
         End Get

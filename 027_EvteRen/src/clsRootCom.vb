@@ -51,20 +51,27 @@ Public Class clsRootCOM
         End Get
     End Property
 
-    Public ReadOnly Property RegValue(ByVal Addr As UShort, ByVal Mask As UShort) As UShort
+    Public ReadOnly Property RegValue(ByVal Addr As UShort, ByVal Mask As UShort) As UShort Implements iSerialCom.RegValue
         Get
             RegValue = RegImg(Addr) And Mask
         End Get
     End Property
 
-    Public Sub SetRegB(ByVal RegAddr As UShort, ByVal Mask As UShort, ByVal data As UShort)
+    Public Sub SetRegB(ByVal RegAddr As UShort, ByVal Mask As UShort, ByVal data As UShort) Implements iSerialCom.SetRegB
         ' Bits outside Mask come from the local image, not from the board. Example: image 1234h,
         ' Mask 00FFh, data 0056h gives 1256h. Data is not masked here, so callers pass it already
         ' within Mask.
         SetRegWord(RegAddr, (RegImg(RegAddr) And (Not Mask)) Or (data))
     End Sub
-    Public Function GetRegB(ByVal RegAddr As UShort, ByVal Mask As UShort) As UShort
+    Public Function GetRegB(ByVal RegAddr As UShort, ByVal Mask As UShort) As UShort Implements iSerialCom.GetRegB
         Return GetRegWord(RegAddr) And Mask
+    End Function
+
+    ''' <summary>
+    ''' The root board is known by its TAG (the serial number ScanFor2010 found).
+    ''' </summary>
+    Public Function SerialNumber() As String Implements iSerialCom.SerialNumber
+        Return TAG
     End Function
 
     ' "Normal" USB read/write

@@ -1,7 +1,23 @@
 Imports System.IO
 Partial Public Class clsSequencer
     Inherits clsUnknownDevice
+
     Implements IDisposable
+    ''' <summary>
+    ''' EEPROM layouts: the I2C board EEPROM, the USB SPI EEPROM and the pattern generator's SPI
+    ''' calibration (EESPIFields: CRC, then the offsets and gains of the three axes).
+    ''' </summary>
+    Private Sub InitEEPROM()
+        EEI2C = NewEEPROM(EEPROM.EETYPE.EEI2C, EEBRDFLDS.BRDCRC, "Board ID", BRDIDs(0, 0), "CRC", "0", "Board SN.", "001", "Board Rev.", "A-A")
+        EEI2C.ID = BRDIDs(0, 1) & " I2C"
+        EEI2C.Address = clsRootCOM.I2CEEStartAddr
+        eeSPIusb = NewEEPROM(EEPROM.EETYPE.SPI, EEBRDFLDS.BRDCRC, "Board ID", BRDIDs(0, 0), "CRC", "0", "Board SN.", "001", "Board Rev.", "A-A")
+        eeSPIusb.ID = BRDIDs(0, 1) & " USB SPI"
+        eeSPIusb.Address = clsRootCOM.SPIEEStartAddr
+        eeSPIPG = NewEEPROM(EEPROM.EETYPE.SPI, EESPIFields.CRC, "CRC", "0", "Offs X", "0", "Offs Y", "0", "Offs Z", "0", "Gain X", "1", "Gain Y", "1", "Gain Z", "1")
+        eeSPIPG.ID = BRDIDs(0, 1) & " PG SPI"
+        eeSPIPG.Address = CUShort(clsRootCOM.SPIEEStartAddr + 1)
+    End Sub
 
     Private Const ErrModID As String = "clsSequencer: "
 
@@ -426,7 +442,7 @@ Partial Public Class clsSequencer
             ' The burst address must be selected before the block write, or the data lands at the
             ' previous address.
             StatMem.MemBurstSelAddr(StartCell, False)
-            objIF.SetRegBlock(StatMem.BaseAddr + clsStatMem.Regs.statmem, HexVals, 1)
+            objIF.SetRegBlock(StatMem.BaseAddr + clsStatMem.Regs.dataWR, HexVals, 1)
 
         Catch ex As Exception
             ExceptionHandler("ProgramMagFieldProfile", ex, ErrModID)

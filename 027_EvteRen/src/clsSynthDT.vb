@@ -1,6 +1,17 @@
 Partial Public Class clsSynthDT
     Inherits clsSeqDT
 
+    ''' <summary>
+    ''' EEPROM layout of the synthesizer DT card (eeFields).
+    ''' </summary>
+    Private Sub InitEEPROM()
+        EE = NewEEPROM(EEPROM.EETYPE.EEI2C, eeFields.BRDCRC, "Board ID", BRDIDs(0, 0), "CRC", "0", "Board Rev.", "A-A", "Board SN.", "001")
+        EE.ID = "[" & SlotNumber & "] " & BRDIDs(0, 1)
+        EE.objIF = objIF
+        EE.Address = clsRootCOM.I2CEEStartAddr
+        EE.SubAddress = SlotNumber
+    End Sub
+
     Public Overrides Sub Initialize(ByRef pObj As clsRootCOM, ByRef slotnum As Short)
         Try
             objIF = pObj
@@ -18,11 +29,11 @@ Partial Public Class clsSynthDT
 
             ' VB's And evaluates both sides, so the board ID is read even when EEPROM init failed.
             ' Both checks must pass for the board to count as present.
-            If EE.EEGetReadField(EEPROM.Fields.BRDID) = BRDIDs(0, 0) And EE.Initialized = EEPROM.EEINIT.SUCCESS Then
+            If EE.EEGetReadField(eeFields.BRDID) = BRDIDs(0, 0) And EE.Initialized = EEPROM.EEINIT.SUCCESS Then
                 ' The read image is copied to the write image only for a detected board.
                 EE.EEImageCopyReadToWrite()
                 mvarPresent = True
-                objIF.UpdateUserStatus(Me.BRDIDs(0, 1) & " was detected " & "[" & EE.EEGetReadField(EEPROM.Fields.BRDSN) & "]")
+                objIF.UpdateUserStatus(Me.BRDIDs(0, 1) & " was detected " & "[" & EE.EEGetReadField(eeFields.BRDSN) & "]")
             Else
                 objIF.UpdateUserStatus(Me.BRDIDs(0, 1) & " was NOT detected")
                 mvarPresent = False
@@ -106,13 +117,13 @@ Partial Public Class clsSynthDT
 
     Public Overrides ReadOnly Property FABNum() As String
         Get
-            Return EE.EEGetField(EEPROM.Fields.BRDID)
+            Return EE.EEGetField(eeFields.BRDID)
         End Get
     End Property
     Public Overrides ReadOnly Property FABRev() As String
         Get
             '801-8782_04-0052-03_C or 801-8782_04-0052-03
-            Dim tempStr As String = EE.EEGetField(EEPROM.Fields.brdRev).ToString
+            Dim tempStr As String = EE.EEGetField(eeFields.brdRev).ToString
             Return modMain.ParseNext(tempStr, "-")
         End Get
     End Property

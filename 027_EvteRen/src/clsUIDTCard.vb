@@ -5,7 +5,7 @@ Public Class clsUIDTCard
     ''' <summary>
     ''' Stores the interface board as parent and gives its interface to the base.
     ''' </summary>
-    Public Overridable Sub Initialize(ByRef mb As clsUnivInterf, slotnum As Short)
+    Public Overridable Overloads Sub Initialize(ByRef mb As clsUnivInterf, slotnum As Short)
         UIParent = mb
         With mb
             MyBase.Initialize(.objIF, slotnum)

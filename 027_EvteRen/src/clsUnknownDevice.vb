@@ -14,6 +14,58 @@ Public Class clsUnknownDevice
         ' assigns its own table.
         ReDim BRDIDs(0, 1)
     End Sub
+    ''' <summary>
+    ''' What DeviceName returns: the slot and name, or the class name.
+    ''' </summary>
+    Public Enum ID_PURPOSE As Byte
+        FULLNAME = 0
+        CLASSNAME = 1
+    End Enum
+    Public Enum DevNameMode As Byte
+        Name = ID_PURPOSE.FULLNAME
+        [Class] = ID_PURPOSE.CLASSNAME
+    End Enum
+    ''' <summary>
+    ''' Columns of BRDIDs: the board's fab number and its name.
+    ''' </summary>
+    Public Enum BRDIDEnum As Short
+        BRDID_NUM = 0
+        BRDID_NAME = 1
+    End Enum
+    Public Enum eDeviceName_Purpose As Byte
+        UserInterface = ID_PURPOSE.FULLNAME
+        HardwareConfig = ID_PURPOSE.CLASSNAME
+    End Enum
+    ''' <summary>
+    ''' The fields most board EEPROMs start with.
+    ''' </summary>
+    Public Enum EEBRDFLDS As Short
+        BRDID = 0
+        BRDCRC = 1
+        BRDSN = 2
+        brdRev = 3
+    End Enum
+    ''' <summary>
+    ''' A board EEPROM image of the given kind: fields holds name and default value pairs in field
+    ''' order, and the CRC sits at crcField.
+    ''' </summary>
+    Protected Shared Function NewEEPROM(ByVal eeType As EEPROM.EETYPE, ByVal crcField As Short, ByVal ParamArray fields() As String) As EEPROM
+        Dim ee As New EEPROM
+        ee.AddressType = eeType
+        ee.CRCField = crcField
+        For i As Integer = 0 To UBound(fields) Step 2
+            ee.AddItem(fields(i), fields(i + 1))
+        Next
+        Return ee
+    End Function
+    ''' <summary>
+    ''' dev(purpose) is the device's name for that purpose, as DeviceName.
+    ''' </summary>
+    Default Public ReadOnly Property Item(ByVal purpose As Byte) As String
+        Get
+            Return DeviceName(purpose)
+        End Get
+    End Property
     Protected mvarPresent As Boolean = False
     Public Overridable ReadOnly Property Present() As Boolean
         Get

@@ -7,15 +7,16 @@
  Public Class clsWrap6xQMS
     Inherits clsUnknownDevice
 
-    Private mvarHOpt As QPSSplitLib2.clsHOption
-    Private mvar6xQMS As QPSSplitLib2.clsHardware
+    ' QPSSplitLib2 references this library, so its objects are made by name and reached late-bound.
+    Private mvarHOpt As Object
+    Private mvar6xQMS As Object
 
     Public Sub New()
-        mvar6xQMS = New QPSSplitLib2.clsHardware
-        mvarHOpt = New QPSSplitLib2.clsHOption
+        mvar6xQMS = NewByName("QPSSplitLib2.clsHardware")
+        mvarHOpt = NewByName("QPSSplitLib2.clsHOption")
     End Sub
 
-    Public ReadOnly Property Hardware() As QPSSplitLib2.clsHardware
+    Public ReadOnly Property Hardware() As Object
         Get
             Hardware = mvar6xQMS
         End Get

@@ -1,4 +1,3 @@
-Imports STTPulserLib3.iQSTPulser3
 
 ''' <summary>
 ''' COM-visible adapter for an STTPulserLib3 pulser. Unlike the other wrappers, it hands the slot

@@ -62,7 +62,7 @@ Public Class ctrlRegSet
                 Next
 
                 ' The &HFFFF mask covers all 16 bits, so every bit is written from the grid.
-                Intrf.SetRegB(cmdReg, &HFFFFS, cmdVal)
+                Intrf.SetRegB(cmdReg, &HFFFFUS, cmdVal)
 
             Catch ex As Exception
                 ExceptionHandler(ex, errModID, "cmdRegisterSet")
@@ -86,7 +86,7 @@ Public Class ctrlRegSet
                 ' and no write happens.
                 cmdVal = UShort.Parse(txtWriteReg.Text, Globalization.NumberStyles.HexNumber)
 
-                Intrf.SetRegB(cmdReg, &HFFFFS, cmdVal)
+                Intrf.SetRegB(cmdReg, &HFFFFUS, cmdVal)
 
             Catch ex As Exception
                 ExceptionHandler(ex, errModID, "cmdWriteReg_Click")
@@ -230,11 +230,11 @@ Public Class ctrlRegSet
             If chkRegImage.CheckState = CheckState.Unchecked Then
 
 
-                inputVal = Intrf.GetRegB(cmdReg, &HFFFFS)
+                inputVal = Intrf.GetRegB(cmdReg, &HFFFFUS)
 
 
             Else    'if RegImage is checked get the value from the computer
-                inputVal = Intrf(cmdReg, &HFFFFS)
+                inputVal = Intrf(cmdReg, &HFFFFUS)
             End If
 
             ' Hex does not pad, so &H0009 shows as "9".

@@ -332,14 +332,14 @@ Partial Friend Class frm2xBar
             ReDim ActualAnalog(UBound(Analogout))
             For offcha = 0 To UBound(Analogout)
                 DeviceObj.AuxBias(2 + ISOCHAN) = Analogout(offcha)
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
                 ' Waits 500 ms after each bias step so the output settles before the reading.
                 ' DoEvents keeps the screen responsive during the sweep.
                 System.Threading.Thread.Sleep(500)
                 ActualAnalog(offcha) = (curHDW.ReadVoltLowGain(ISOCHAN, VCLAMPDACSTEPS) * 1000 - offsetstats)
                 RaiseEvent UpdateProgress(100 * offcha / Analogout.Length)
             Next
-            Call regress.RegressionLin2(Analogout, ActualAnalog, UBound(Analogout), offsetstats, Regress, Qvalue)
+            Call Quasi97.regress.RegressionLin2(Analogout, ActualAnalog, UBound(Analogout), offsetstats, Regress, Qvalue)
             DeviceObj.ISOMeasureGain(ISOCHAN) = FormatEENum(Regress, 8)
 
             RaiseEvent UpdateProgress(50)

@@ -40,8 +40,6 @@ Partial Friend Class frm2xBar
     End Class
     Private FECtlReg As New BindingList(Of ERegs)
     Partial Private Class eWrCal
-        Public Property CH As Byte
-        Public Property CFG As String
     End Class
     Private WrCal As New BindingList(Of eWrCal)
     Private wrCalVals As New BindingList(Of eWrCalVals)

@@ -19,8 +19,8 @@ Friend Class frm2xMB16
     ''' </summary>
     Dim AgilentTool As Object
 
-    Public Event UpdateStatus As frmMain.subForm.UpdateStatusEventHandler
-    Public Event UpdateProgress As frmMain.subForm.UpdateProgressEventHandler
+    Public Event UpdateStatus As frmMain.subForm.UpdateStatusEventHandler Implements frmMain.subForm.UpdateStatus
+    Public Event UpdateProgress As frmMain.subForm.UpdateProgressEventHandler Implements frmMain.subForm.UpdateProgress
 
     Private _reg As New ctrlRegSet
     Public Property reg() As ctrlRegSet
@@ -588,7 +588,7 @@ Friend Class frm2xMB16
                         ' The stopwatch starts before the prompt, so time spent in the dialog
                         ' counts toward the 3000 ms.
                         Do While myStopWatcher.ElapsedTime < 3000
-                            Application.DoEvents()
+                            System.Windows.Forms.Application.DoEvents()
                         Loop
 
                         ' A zero reading shows the warning and returns Ok, replacing the prompt's

@@ -2,8 +2,8 @@ Public Class frmBackplane : Implements frmMain.subForm
     Private Const ErrModID As String = "frmBackPlane: "
     Public Property ee As New ctrlEEPROM Implements frmMain.subForm.ee 'holds all the controls specific to the eeprom
     Public Property reg As New ctrlRegSet 'holds all the registers common to all of the devices
-    Friend Event UpdateProgress As frmMain.subForm.UpdateProgressEventHandler
-    Friend Event UpdateStatus As frmMain.subForm.UpdateStatusEventHandler
+    Friend Event UpdateProgress As frmMain.subForm.UpdateProgressEventHandler Implements frmMain.subForm.UpdateProgress
+    Friend Event UpdateStatus As frmMain.subForm.UpdateStatusEventHandler Implements frmMain.subForm.UpdateStatus
 
     Private _RootObj As cls2010
     Public Property RootObj As cls2010 Implements frmMain.subForm.RootObj

@@ -272,7 +272,7 @@ Friend Class frmHSD500
         ThrSweep = (ExactCount - yvals(irni - 1)) * slope + xvals(irni - 1)
 
         lstComMonitor.Items.Insert(0, lbl & " Result = " & ThrSweep)
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
     End Function
 
@@ -351,7 +351,7 @@ Friend Class frmHSD500
         grfdata.PeLegend.SubsetsToLegend(-1) = 0
         grfdata.PeData.RandomSubsetsToGraph(-1) = 0
         grfdata.PeFunction.ReinitializeResetImage()
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
     End Sub
 
     Private Sub cmdI2CCom_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdI2CCom.Click

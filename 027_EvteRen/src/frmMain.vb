@@ -221,9 +221,9 @@ Friend Class frmMain
 
                 Try
                     EEOCtrl = c1Dock.SelectedTab.Controls(0)
-                    EEOCtrl.reg.Parent = Me.splEE.Panel2
-                    EEOCtrl.reg.Dock = DockStyle.Fill
-                    EEOCtrl.reg.Show()
+                    CObj(EEOCtrl).reg.Parent = Me.splEE.Panel2
+                    CObj(EEOCtrl).reg.Dock = DockStyle.Fill
+                    CObj(EEOCtrl).reg.Show()
                 Catch ex As Exception
                     ExceptionHandler(ex, ErrModID, "chkeeproms")
                 End Try

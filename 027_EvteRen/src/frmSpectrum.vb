@@ -36,8 +36,8 @@ Partial Friend Class frmSpectrum
     ''' </summary>
     Private ChildNoiseCal As New frmNoiseSourceDiag
 #Region "Events to MDI"
-    Public Event UpdateProgress As frmMain.subForm.UpdateProgressEventHandler
-    Public Event UpdateStatus As frmMain.subForm.UpdateStatusEventHandler
+    Public Event UpdateProgress As frmMain.subForm.UpdateProgressEventHandler Implements frmMain.subForm.UpdateProgress
+    Public Event UpdateStatus As frmMain.subForm.UpdateStatusEventHandler Implements frmMain.subForm.UpdateStatus
 #End Region
 #Region "RegControl"
     'sub forms implement these to do property get and let that shares a common controlRegSet

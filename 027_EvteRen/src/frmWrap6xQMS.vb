@@ -1,5 +1,7 @@
 Friend Class frmWrap6xQMS
-    Inherits QPSSplitLib2.frmDiag
+    ' QPSSplitLib2 references this library, so its diagnostics form (frmDiag) is made by name and
+    ' fills this form.
+    Inherits System.Windows.Forms.Form
     Implements frmMain.subForm
 
     Public Property RootObj As cls2010 Implements frmMain.subForm.RootObj
@@ -18,10 +20,22 @@ Friend Class frmWrap6xQMS
 
         ee = New ctrlEEPROM
         reg = New ctrlRegSet
-        ' Relays the base form's status messages to the host.
-        AddHandler MyBase.UpdateStatus, AddressOf UpdateStatusRelay
+        Diag = CType(NewByName("QPSSplitLib2.frmDiag"), System.Windows.Forms.Form)
+        ClientSize = Diag.ClientSize : Text = Diag.Text
+        Diag.TopLevel = False : Diag.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None : Diag.Dock = System.Windows.Forms.DockStyle.Fill
+        Controls.Add(Diag) : Diag.Show()
+        ' Relays the diagnostics form's status messages to the host.
+        Dim ev As System.Reflection.EventInfo = Diag.GetType().GetEvent("UpdateStatus")
+        ev.AddEventHandler(Diag, [Delegate].CreateDelegate(ev.EventHandlerType, Me, Me.GetType().GetMethod("UpdateStatusRelay", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic)))
 
     End Sub
+    Private Diag As System.Windows.Forms.Form
+    ''' <summary>The QPSSplitLib2 hardware the diagnostics form works on.</summary>
+    Public WriteOnly Property curHDW As Object
+        Set(ByVal value As Object)
+            CObj(Diag).curHDW = value
+        End Set
+    End Property
 
     Private Sub UpdateStatusRelay(ByVal St As String)
         RaiseEvent UpdateStatusLocal(St)

@@ -5,6 +5,8 @@ Imports System.IO.Ports
 
 Module modMain
     Private Const ErrModID = "ModMain: "
+    ''' <summary>What an EEPROM transfer returns when it worked (EEPROM.EESend/EEReceive).</summary>
+    Public Const EESUCCESS As Short = 1
 
     Public QST As Quasi97.Application
 
@@ -163,6 +165,19 @@ Module modMain
     End Function
 
 
+    ''' <summary>
+    ''' The host's message box features (Quasi97 gUserMsgBox's features argument); 0 is its plain box.
+    ''' </summary>
+    Public Enum MsgQstMsgBoxStyle As Integer
+        eMsgBoxDefault = 0
+    End Enum
+    ''' <summary>
+    ''' A new object of a class of another library of the program, by its full name (the library is
+    ''' the name's first part), for libraries that reference this one.
+    ''' </summary>
+    Public Function NewByName(ByVal fullName As String) As Object
+        Return Activator.CreateInstance(Type.GetType(fullName & ", " & fullName.Split("."c)(0), True))
+    End Function
     Public Function gUserMsgBox(ByRef Prompt As String, Optional ByRef style As MsgBoxStyle = vbOKOnly, Optional ByRef title As String = "EvteRen") As MsgBoxResult
         If QST Is Nothing Then
             gUserMsgBox = MsgBox(Prompt, style, title)

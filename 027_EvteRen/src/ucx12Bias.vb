@@ -68,6 +68,26 @@ Public Class ucx12Bias
         RaiseEvent DisplayMyEEorReg(dataContext, False)
     End Sub
 
+    ''' <summary>
+    ''' Shows the source's address, output enable, range and DAC level.
+    ''' </summary>
+    Private Sub RefreshState()
+        If dataContext Is Nothing Then Exit Sub
+        grpName.Text = dataContext.EE.ID
+        txtBaseAddr.Text = Hex(dataContext.CtrlAddr)
+        If Not dataContext.Present Then Exit Sub
+        chkEnable.Checked = dataContext.Output(0)
+        If cmbRange.Items.Count = 0 Then cmbRange.Items.AddRange(New Object() {"0", "1", "2", "3"})
+        cmbRange.SelectedIndex = dataContext.BiasRange
+        txtBiasHex.Text = Hex(dataContext.Bias)
+    End Sub
+
+    Private Sub cmdSetBisa_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        If dataContext Is Nothing Then Exit Sub
+        dataContext.Bias = CUShort(Val("&H" & txtSetBias.Text))
+        RefreshState()
+    End Sub
+
     Private Sub grpName_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles grpName.Enter
 
     End Sub

@@ -1,0 +1,148 @@
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+
+''' <summary>
+''' The modular instrument rack's library (EvteRen): its hardware option added as Tester > Hardware
+''' Configuration does, on the code's own SIMULATION path (no rack is attached: the USB stand-in
+''' answers "no device"), its menus, and the jobs whose logic runs without the rack: a board's EEPROM
+''' layout encoded to its image and decoded back, a register set stored and restored through the
+''' register-set control, and the Si570 synthesizer's frequency computation.
+''' </summary>
+<Collection("Quasi")>
+Public Class EvteRenTests
+    Private ReadOnly F As QuasiFixture
+
+    Public Sub New(ByVal fixture As QuasiFixture)
+        F = fixture
+    End Sub
+
+    ''' <summary>The library's data folder, as the option sets it up when it is created.</summary>
+    Private Shared Function LibDataPath() As String
+        Dim unused As New EvteRen.clsHOption
+        Dim p = CStr(GetType(EvteRen.clsHOption).Assembly.GetType("EvteRen.modMain").GetField("AppDataPath").GetValue(Nothing))
+        Return p.Replace("\", Path.DirectorySeparatorChar)
+    End Function
+
+    <Fact>
+    Public Sub SimulatedRackOptionOpensItsDiagnosticsAndBoardMenus()
+        Dim opt = CType(F.Qst.HOptionManager.GetPointerByFunctionNET("OBSARIA"), Quasi97.clsHardwareOption)
+        If opt Is Nothing Then
+            Assert.True(F.Qst.HOptionManager.AddModule("EvteRen.clsHOption", "SIMULATION", "OBSARIA", "0"))
+            opt = CType(F.Qst.HOptionManager.GetPointerByFunctionNET("OBSARIA"), Quasi97.clsHardwareOption)
+        End If
+        Assert.Equal("EvteRen.clsHOption", opt.ClassName)
+        Dim rack = CType(opt.GetHandle().Hardware(), EvteRen.cls2010)
+        Assert.Equal("SIMULATION", rack.SerialNumber)
+        Assert.False(rack.Present)
+        Assert.Equal({"clsBackPlane", "clsSequencer", "clsHSD500", "clsQSTG5", "clsUnivInterf", "cls2xBarG3"},
+                     rack.HdwModules.Select(Function(m) m.GetType.Name).ToArray)
+
+        opt.ShowDiagnostics()
+        opt.ShowUserMenu()
+        rack.ShowControlMenu(rack.HdwModules.FindIndex(Function(m) TypeOf m Is EvteRen.cls2xBarG3) & ",0")
+        Windows.Forms.Application.DoEvents()
+        Dim open = Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList
+        Assert.Contains(open, Function(w) w.GetType.FullName = "EvteRen.frmMain")
+        Assert.Contains(open, Function(w) w.GetType.FullName = "EvteRen.frm2xBar")
+        For Each w In open.Where(Function(x) x.GetType.Namespace = "EvteRen")
+            w.Close()
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub CalibrationWrittenThroughTheBoardLayoutIsDecodedFromItsEepromImage()
+        LibDataPath()
+        Dim card As New EvteRen.cls2xBarG3 With {.DisableSenseRescompforCalibration = True}
+        card.DCGain(1, 1, 2) = 31.5F
+        card.ISOMeasureGain(1) = 20500
+        card.AuxBiasDACGain(2, EvteRen.cls2xBarG3.EAuxMode.mode5ma, 1) = 0.75F
+        card.WriteCalibrationFactor(1, 0) = 0.125F
+        ' Each value lands in the field its layout names.
+        Dim g2 = card.G2EEprom.EEImg
+        Assert.Equal("BAR 1 ADC Gain 3", g2.Rows(40)(0))
+        Assert.Equal(31.5, Val(g2.Rows(40)(1)))
+        Assert.Equal("ISO Gain 1", g2.Rows(109)(0))
+        Assert.Equal("DAC3 C Gain 2", g2.Rows(87)(0))
+        Assert.Equal("WR UP 1 C0", card.Bar2xWriterEE.EEImg.Rows(12)(0))
+        For Each ee In card.EEPROMS
+            ee.EEReadFromFile = True
+            Assert.Equal(1S, ee.EESend())
+        Next
+
+        Dim other As New EvteRen.cls2xBarG3 With {.DisableSenseRescompforCalibration = True}
+        For Each ee In other.EEPROMS
+            ee.EEReadFromFile = True
+            ee.EEReceive()
+            ee.EEImageCopyReadToWrite()
+        Next
+        Assert.Equal(31.5F, other.DCGain(1, 1, 2))
+        Assert.Equal(20500.0F, other.ISOMeasureGain(1))
+        Assert.Equal(0.75F, other.AuxBiasDACGain(2, EvteRen.cls2xBarG3.EAuxMode.mode5ma, 1))
+        Assert.Equal(0.125F, other.WriteCalibrationFactor(1, 0))
+        ' The stored voltage-range gain sets the largest bias: 5 V over 0.75 V/mA.
+        other.AuxBiasMode(2) = EvteRen.cls2xBarG3.EAuxMode.mode5ma
+        Assert.Equal(7.0F, other.AuxBiasMaxVal(2))
+    End Sub
+
+    <Fact>
+    Public Sub RegisterSetStoredFromTheBitGridIsRestoredFromTheRegisterImage()
+        Dim data = LibDataPath()
+        Directory.CreateDirectory(data)
+        Dim db = Path.Combine(data, "velvovo2010.mda")
+        ' The library's register database template, from the data the program's setup installed.
+        Dim quasiData = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Northwind Test Systems", "Quasi97")
+        File.Copy(Path.Combine(quasiData, "velvovo2010.mda"), db, True)
+        Using cn As New OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & db)
+            cn.Open()
+            Const BITS As String = "INSERT INTO RegBits (AddrNum, BitNum, BitShortName) VALUES (?, ?, ?)"
+            Dim rows = {("INSERT INTO Registers (FabNum, Rev, Addr, AddrEnum, AddrDescription, ReadOnly) VALUES (?, ?, ?, ?, ?, ?)", New Object() {"-", "A", "3A", 1, "ELG control", False}),
+                        (BITS, New Object() {1, 0, "ENA"}), (BITS, New Object() {1, 3, "RDINV"})}
+            For Each r In rows
+                Using cmd As New OleDb.OleDbCommand(r.Item1, cn)
+                    For Each v In r.Item2
+                        cmd.Parameters.AddWithValue("?", v)
+                    Next
+                    cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+
+        Dim root As New EvteRen.clsRootCOM
+        Dim ctrl As New EvteRen.ctrlRegSet With {.RegSetDevice = New EvteRen.clsUnknownDevice, .Intrf = root}
+        ctrl.InitControl()
+        Dim T = GetType(EvteRen.ctrlRegSet)
+        Dim flags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim grid = CType(T.GetField("FECtlReg", flags).GetValue(ctrl), DataTable)
+        Assert.Equal("ENA", grid.Rows(0)(0))
+        Assert.Equal("RDINV", grid.Rows(3)(0))
+
+        ' Store: the WR column's bits 0 and 3 are written to the register.
+        grid.Rows(0)(1) = True
+        grid.Rows(3)(1) = True
+        T.GetMethod("cmdRegisterSet_Click", flags).Invoke(ctrl, {Nothing, EventArgs.Empty})
+        Assert.Equal(&H9US, root.RegValue(&H3AUS, &HFFFFUS))
+
+        ' Restore: with the register image chosen, refresh fills the RD column back from it.
+        grid.Rows(0)(1) = False
+        grid.Rows(3)(1) = False
+        CType(ctrl.Controls.Find("chkRegImage", True).Single, Windows.Forms.CheckBox).Checked = True
+        T.GetMethod("cmdRegisterRefresh_Click", flags).Invoke(ctrl, {Nothing, EventArgs.Empty})
+        Assert.Equal("9", ctrl.Controls.Find("lblValRead", True).Single.Text)
+        Assert.Equal({True, False, False, True}, Enumerable.Range(0, 4).Select(Function(i) CBool(grid.Rows(i)(2))).ToArray)
+        Assert.True(CBool(grid.Rows(3)(1)))
+    End Sub
+
+    <Fact>
+    Public Sub Si570IsTunedToTheNearestFrequencyItsDividersAndFractionGive()
+        Dim synth As New EvteRen.clsSynthDT
+        synth.Initialize(New EvteRen.clsRootCOM, 0)
+        ' 4850 / 10 MHz = 485: the smallest HS x N1 divider product at or above it is 9 x 54 = 486,
+        ' so the DCO runs at 4860 MHz and RFREQ = 4860 / 114.285 keeps 28 fraction bits.
+        synth.WDFrequency = 10
+        Dim rfreq = 486 * 10 / 114.285
+        Dim expected = 114.285 * (Fix(rfreq) + CInt((rfreq - Fix(rfreq)) * 2 ^ 28) / 2 ^ 28) / 486
+        Assert.Equal(expected, synth.WDFrequency, 12)
+        Assert.InRange(Math.Abs(synth.WDFrequency - 10), 0, 0.000001)
+    End Sub
+End Class
