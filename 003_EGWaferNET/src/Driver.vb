@@ -1,5 +1,4 @@
 Public Class Driver
-    Implements Quasi97.iHOption
 
     ''' <summary>
     ''' Holds references to the module-level tester, prober and wafer description objects as
@@ -203,7 +202,7 @@ Public Class Driver
         End Try
     End Sub
 
-    Public Sub NotifyOptionsUpdated() Implements Quasi97.iHOption.NotifyOptionsUpdated
+    Public Sub NotifyOptionsUpdated()
 
         ' Currently Not used
     End Sub
@@ -211,20 +210,20 @@ Public Class Driver
     ''' <summary>
     ''' Always reports healthy, whatever the part state.
     ''' </summary>
-    Public Function CheckHealth(ByRef usrdescr As String, ByVal PartLoadedState As Byte) As Short Implements Quasi97.iHOption.CheckHealth
+    Public Function CheckHealth(ByRef usrdescr As String, ByVal PartLoadedState As Byte) As Short
 
         Dim stat As Short = 0
         Return stat
 
     End Function
 
-    Public Function Recover(ByRef usrdescr As String) As Short Implements Quasi97.iHOption.Recover
+    Public Function Recover(ByRef usrdescr As String) As Short
 
         Return 0
 
     End Function
 
-    Public Sub ShowUserMenu() Implements Quasi97.iHOption.ShowUserMenu
+    Public Sub ShowUserMenu()
         If gfrmMain Is Nothing OrElse gfrmMain.IsDisposed Then gfrmMain = New frmMain()
 
         gfrmMain.Show()
@@ -234,7 +233,7 @@ Public Class Driver
 
 
 #Region "Framework not implemented button under Options-> Diagnostics Menu and click on (...)"
-    Public Sub ShowDiagnostics() Implements Quasi97.iHOption.ShowDiagnostics
+    Public Sub ShowDiagnostics()
         If gFrmDiag Is Nothing OrElse gFrmDiag.IsDisposed Then gFrmDiag = New frmDiagnostics()
 
         gFrmDiag.Show()
@@ -243,45 +242,45 @@ Public Class Driver
 #End Region
 
 
-    Public Sub FillOutPartIDTerminate(ByRef HeadNum As Short, ByRef partid As String) Implements Quasi97.iHOption.FillOutPartIDTerminate
+    Public Sub FillOutPartIDTerminate(ByRef HeadNum As Short, ByRef partid As String)
 
         ' Currently Not Used
     End Sub
 
 
 
-    Public Sub SetBiasInitiate(ByRef chan As Short, ByRef Bias As Single) Implements Quasi97.iHOption.SetBiasInitiate
+    Public Sub SetBiasInitiate(ByRef chan As Short, ByRef Bias As Single)
 
         ' Currently Not Used
     End Sub
 
-    Public Sub GetBiasTerminate(ByRef chan As Short, ByRef Bias As Single) Implements Quasi97.iHOption.GetBiasTerminate
+    Public Sub GetBiasTerminate(ByRef chan As Short, ByRef Bias As Single)
 
         ' Currently Not Used
     End Sub
 
-    Public Sub DisplayResultsInitiate(ByRef FuncPTR As Object) Implements Quasi97.iHOption.DisplayResultsInitiate
+    Public Sub DisplayResultsInitiate(ByRef FuncPTR As Object)
 
         ' Currently Not Used
     End Sub
 
-    Public Sub FailureThresholdFlag(ByRef state As Short) Implements Quasi97.iHOption.FailureThresholdFlag
+    Public Sub FailureThresholdFlag(ByRef state As Short)
 
         ' Currently Not Used
     End Sub
 
-    Public Sub ProductionFormKeyDown(ByRef KeyCode As Short, ByRef Shift As Short) Implements Quasi97.iHOption.ProductionFormKeyDown
+    Public Sub ProductionFormKeyDown(ByRef KeyCode As Short, ByRef Shift As Short)
 
         ' Currently Not Used
     End Sub
 
-    Public Sub ValidateHeadNew(ByRef state As Short, ByRef res As Single) Implements Quasi97.iHOption.ValidateHeadNew
+    Public Sub ValidateHeadNew(ByRef state As Short, ByRef res As Single)
 
         ' Currently Not Used
 
     End Sub
     
-    Public Sub ProductionTestEvents_RunTestInitiate() Implements Quasi97.iHOption.ProductionTestEvents_RunTestInitiate
+    Public Sub ProductionTestEvents_RunTestInitiate()
 
         ' Currently Not Used
     End Sub
@@ -291,7 +290,7 @@ Public Class Driver
     ''' Called after each head test. It handles magnet cooling, then picks the next enabled die
     ''' at security level 0.
     ''' </summary>
-    Public Sub ProductionTestEvents_RunTestTerminate() Implements Quasi97.iHOption.ProductionTestEvents_RunTestTerminate
+    Public Sub ProductionTestEvents_RunTestTerminate()
 
         Dim newblk, newrw, newcol As Short
         Dim mtstp As New Quasi97.CStopWatchMM
@@ -459,7 +458,7 @@ Public Class Driver
     ''' blocks (no children) with a non-empty user name are listed. With none, an empty array is
     ''' returned.
     ''' </summary>
-    Public Sub GetMechDriverBlockNames(ByVal SetupFilename As String, ByRef BlockNames As String()) Implements Quasi97.iHOption.GetMechDriverBlockNames
+    Public Sub GetMechDriverBlockNames(ByVal SetupFilename As String, ByRef BlockNames As String())
 
         Dim nwd As New clsWaferDesc()
         nwd.SetDBase(SetupFilename)
@@ -485,7 +484,7 @@ Public Class Driver
     ''' WaferMode 0 selects the block whose user name equals SingleBlockName. If none matches,
     ''' block 0 is used.
     ''' </summary>
-    Public Sub OpenMechDriverSetup(ByVal SetupFilename As String, ByVal WaferMode As Short, ByVal SingleBlockName As String, ByRef retState As Boolean) Implements Quasi97.iHOption.OpenMechDriverSetup
+    Public Sub OpenMechDriverSetup(ByVal SetupFilename As String, ByVal WaferMode As Short, ByVal SingleBlockName As String, ByRef retState As Boolean)
 
         objWaferDesc.SetDBase(SetupFilename)
         objTester.WaferSetupFile = SetupFilename
@@ -523,20 +522,20 @@ Public Class Driver
 
     End Sub
 
-    Public Sub SetMechDriverIgnoreEvents(ByVal isOn As Boolean) Implements Quasi97.iHOption.SetMechDriverIgnoreEvents
+    Public Sub SetMechDriverIgnoreEvents(ByVal isOn As Boolean)
         IgnoreQSTEvents = isOn
     End Sub
 
     ''' <summary>
     ''' Re-arms the temperature question at each production start.
     ''' </summary>
-    Public Sub OperatorModeProduction(ByVal started As Boolean) Implements Quasi97.iHOption.OperatorModeProduction
+    Public Sub OperatorModeProduction(ByVal started As Boolean)
         If started Then
             SuppressTempMsg = False
         End If
     End Sub
 
-    Public Sub GetMechDriverIgnoreEvents(ByRef isOn As Boolean) Implements Quasi97.iHOption.GetMechDriverIgnoreEvents
+    Public Sub GetMechDriverIgnoreEvents(ByRef isOn As Boolean)
         isOn = IgnoreQSTEvents
     End Sub
 
@@ -544,19 +543,19 @@ Public Class Driver
     ''' An aborted level-0 run restores the default map at the next stop and ends the
     ''' multi-block sequence.
     ''' </summary>
-    Public Sub AbortTestInitiate(ByRef aborted As Boolean) Implements Quasi97.iHOption.AbortTestInitiate
+    Public Sub AbortTestInitiate(ByRef aborted As Boolean)
         If QST.QuasiParameters.SecurityLevel = 0 And aborted Then
             restoreMap = True
             multipleSequences = False
         End If
     End Sub
 
-    Public Sub CloseLogFileInitiate(ByRef Filename As String, ByRef Abort As Boolean) Implements Quasi97.iHOption.CloseLogFileInitiate
+    Public Sub CloseLogFileInitiate(ByRef Filename As String, ByRef Abort As Boolean)
 
         ' Currently Not Used
     End Sub
 
-    Public Sub LogResultsInitiate(ByRef Abort As Boolean) Implements Quasi97.iHOption.LogResultsInitiate
+    Public Sub LogResultsInitiate(ByRef Abort As Boolean)
 
         ' Currently Not Used
     End Sub
@@ -565,7 +564,7 @@ Public Class Driver
     ''' Called before each head is tested. It does nothing when events are ignored, no start is
     ''' in progress, hd is past hdSelect's upper bound, or one-slider mode is on.
     ''' </summary>
-    Public Sub CurrentHeadInitiate(ByRef hd As Short) Implements Quasi97.iHOption.CurrentHeadInitiate
+    Public Sub CurrentHeadInitiate(ByRef hd As Short)
 
         Dim hd_off As Short
         Dim hd_locotn As PointF
@@ -584,7 +583,7 @@ Public Class Driver
 
             'Within production so check that magnet resistance is within limits
             If objTester.CheckForMagnetOverheat = True Then
-                mrt = QST.PSBoardParameters.MagnetResistance
+                mrt = QST.PSBoardParameters.MagnetResistance(0.5)
                 If gfrmMain.SBar IsNot Nothing Then gfrmMain.SBar.Panels(0).Text = "Magnet Resistance (Ohms) = { " & mrt & " }"
 
                 ' If magnet resistance is 0 then we extremely hot, abort test
@@ -606,7 +605,7 @@ Public Class Driver
                             Application.DoEvents()
                         Loop
 
-                        mrt = (QST.PSBoardParameters.MagnetResistance)
+                        mrt = (QST.PSBoardParameters.MagnetResistance(0.5))
                         i += 1
 
                         If i = 10 Then
@@ -813,7 +812,7 @@ Public Class Driver
 
     End Sub
 
-    Public Sub LoginInitiate() Implements Quasi97.iHOption.LoginInitiate
+    Public Sub LoginInitiate()
         ' Currently Not Used
     End Sub
 
@@ -823,7 +822,7 @@ Public Class Driver
     ''' already there, the entry with that ID is removed (the collection is 1-based) and added
     ''' again.
     ''' </summary>
-    Public Sub OpenSetupFileTerminate(ByRef Filename As String, ByRef DB As Object) Implements Quasi97.iHOption.OpenSetupFileTerminate
+    Public Sub OpenSetupFileTerminate(ByRef Filename As String, ByRef DB As Object)
 
         Try
 
@@ -856,11 +855,11 @@ Public Class Driver
 
     End Sub
 
-    Public Sub OpenLogFileTerminate(ByRef Filename As String) Implements Quasi97.iHOption.OpenLogFileTerminate
+    Public Sub OpenLogFileTerminate(ByRef Filename As String)
         ' Currently Not Used
     End Sub
 
-    Public Sub OpenTextLogFileInitiate(ByRef Filename As String, ByRef Abort As Boolean) Implements Quasi97.iHOption.OpenTextLogFileInitiate
+    Public Sub OpenTextLogFileInitiate(ByRef Filename As String, ByRef Abort As Boolean)
 
         ' Currently Not Used
 
@@ -870,7 +869,7 @@ Public Class Driver
     ''' state is ByRef. Setting it False vetoes the start, and any exception caught below also
     ''' vetoes it.
     ''' </summary>
-    Public Sub StartStopDeviceInitiate(ByRef state As Boolean) Implements Quasi97.iHOption.StartStopDeviceInitiate
+    Public Sub StartStopDeviceInitiate(ByRef state As Boolean)
 
         Dim HeadCount As Integer
         Dim tHead As Short ' testhead
@@ -1186,7 +1185,7 @@ Public Class Driver
     ''' <summary>
     ''' Only shows a message. The ByRef arguments are left unchanged.
     ''' </summary>
-    Public Sub FindNextEnabledSlider(ByRef startB As Short, ByRef startR As Short, ByRef startDie As Short) Implements Quasi97.iHOption.FindNextEnabledSlider
+    Public Sub FindNextEnabledSlider(ByRef startB As Short, ByRef startR As Short, ByRef startDie As Short)
         Dim msg = "Driver.cls FindNextEnabledSlider is Obsolete"
         Dim styleUsed As MsgBoxStyle = MsgBoxStyle.OkOnly
         Dim titleUsed As String = "EGWafer"
@@ -1197,7 +1196,7 @@ Public Class Driver
     ''' On stop, the probes are lifted, and StartInProgress is cleared so CurrentHeadInitiate
     ''' stops moving.
     ''' </summary>
-    Public Sub StartStopDeviceTerminate(ByRef state As Boolean) Implements Quasi97.iHOption.StartStopDeviceTerminate
+    Public Sub StartStopDeviceTerminate(ByRef state As Boolean)
         If IgnoreQSTEvents = True Then Exit Sub
 
         If BlnLogErrors Then LogErrors("Driver:StartStopDeviceTerminate (" & state.ToString & ") >>>>>", False)
@@ -1229,7 +1228,7 @@ Public Class Driver
 
     End Sub
 
-    Public Sub ShowDeviceSetupMenu() Implements Quasi97.iHOption.ShowDeviceSetupMenu
+    Public Sub ShowDeviceSetupMenu()
 
         Try
 
@@ -1244,7 +1243,7 @@ Public Class Driver
     ''' <summary>
     ''' An exception at any step skips the remaining steps.
     ''' </summary>
-    Public Sub Terminate() Implements Quasi97.iHOption.Terminate
+    Public Sub Terminate()
         Try
 
             If InfoTest IsNot Nothing And QST IsNot Nothing AndAlso _
@@ -1305,7 +1304,7 @@ Public Class Driver
     End Sub
 
     Private _ModuleInterfaceClass As String = ""
-    Public Property ModuleInterfaceClass() As String Implements Quasi97.iHOption.ModuleInterfaceClass
+    Public Property ModuleInterfaceClass() As String
         Set(ByVal value As String)
             _ModuleInterfaceClass = value
         End Set
@@ -1318,7 +1317,7 @@ Public Class Driver
     ''' Records the grade at the die whose head coordinate is CurrentHead: the column in
     ''' ColThenRow order, the row otherwise.
     ''' </summary>
-    Public Sub GradeHeadTerminate(ByRef GradeHead As String) Implements Quasi97.iHOption.GradeHeadTerminate
+    Public Sub GradeHeadTerminate(ByRef GradeHead As String)
         If IgnoreQSTEvents = True Then Exit Sub
 
         If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Then
@@ -1328,54 +1327,54 @@ Public Class Driver
         End If
 
     End Sub
-    Public Sub SingleTestGradeTestInitiate(ByRef TestObj As Object, ByRef RsltIDX As Short) Implements Quasi97.iHOption.SingleTestGradeTestInitiate
+    Public Sub SingleTestGradeTestInitiate(ByRef TestObj As Object, ByRef RsltIDX As Short)
 
         ' Currently Not Used
 
     End Sub
 
-    Public Sub SingleTestGradeTestTerminate(ByRef TestObj As Object, ByRef RsltIDX As Short) Implements Quasi97.iHOption.SingleTestGradeTestTerminate
+    Public Sub SingleTestGradeTestTerminate(ByRef TestObj As Object, ByRef RsltIDX As Short)
 
     End Sub
 
 
     ''We implement the interface members just to stop the host from complaining
 #Region " Empty Interface Methods "
-    Public Sub LoadOnTest() Implements Quasi97.iHOption.LoadOnTest
+    Public Sub LoadOnTest()
     End Sub
 
-    Public Sub LoadOnStress() Implements Quasi97.iHOption.LoadOnStress
+    Public Sub LoadOnStress()
     End Sub
 
 
 
-    Public Sub RetestSlider() Implements Quasi97.iHOption.RetestSlider
+    Public Sub RetestSlider()
     End Sub
 
-    Public Sub ConnectHead(ByRef doConnect As Byte) Implements Quasi97.iHOption.ConnectHead
+    Public Sub ConnectHead(ByRef doConnect As Byte)
     End Sub
 
-    Public Sub CurrentHeadTerminate(ByVal hdNum As Short) Implements Quasi97.iHOption.CurrentHeadTerminate
+    Public Sub CurrentHeadTerminate(ByVal hdNum As Short)
 
     End Sub
 
-    Public Sub GetChannels(ByRef Channels() As Short) Implements Quasi97.iHOption.GetChannels
+    Public Sub GetChannels(ByRef Channels() As Short)
     End Sub
 
-    Public Function GetNewProperties2(ByRef propDetails(,) As String) As Object Implements Quasi97.iHOption.GetNewProperties2
+    Public Function GetNewProperties2(ByRef propDetails(,) As String) As Object
         Return Nothing
     End Function
 
-    Public Sub SetChannels(ByRef Channels() As Short) Implements Quasi97.iHOption.SetChannels
+    Public Sub SetChannels(ByRef Channels() As Short)
     End Sub
 
-    Public Sub SetupOpenClose(ByVal DoOpen As Boolean) Implements Quasi97.iHOption.SetupOpenClose
+    Public Sub SetupOpenClose(ByVal DoOpen As Boolean)
     End Sub
 
-    Public Sub StartStop(ByRef doStart As Boolean) Implements Quasi97.iHOption.StartStop
+    Public Sub StartStop(ByRef doStart As Boolean)
     End Sub
 
-    Public ReadOnly Property UserControl() As String Implements Quasi97.iHOption.UserControl
+    Public ReadOnly Property UserControl() As String
         Get
             Return ""
         End Get
@@ -1498,7 +1497,7 @@ Public Class Driver
         End Try
     End Sub
 
-    Public ReadOnly Property WaferSetupFile() As String Implements Quasi97.iHOption.WaferSetupFile
+    Public ReadOnly Property WaferSetupFile() As String
         Get
             Return objWaferDesc.SetupName
         End Get

@@ -156,6 +156,24 @@ Public Class clsBlock
             DieSkipMap(DieVector.X, DieVector.Y) = Not Value
         End Set
     End Property
+    Public ReadOnly Property Item(ByVal DieVector As Point) As Boolean
+        Get
+            Return DieON(DieVector)
+        End Get
+    End Property
+
+    Public Function DiePass(ByVal DieVector As Point) As Boolean
+        Return DieON(DieVector)
+    End Function
+
+    Public Property Die(ByVal DieVector As Point) As Boolean
+        Get
+            Return DieON(DieVector)
+        End Get
+        Set(ByVal Value As Boolean)
+            DieON(DieVector) = Value
+        End Set
+    End Property
     Public Property TestOutcome(ByVal DieVector As Point) As Short
         Get
             ' Reading outside the map gives 0. The setter does no range check.

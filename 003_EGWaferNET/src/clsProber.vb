@@ -249,7 +249,7 @@ Public Class clsProber
 
                 GpibDevice.Clear()
                 Do
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                     spr = CShort(GpibDevice.SerialPoll())
                     If spr = 0 Then Exit Do
 
@@ -344,7 +344,7 @@ Public Class clsProber
         If BlnLogErrors Then LogErrors("Start waiting...", False, "")
 
         Do
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             spr = CInt(GpibDevice.SerialPoll())
             If stpWatch.ElapsedTimems() >= nextLogTime Then
                 If BlnLogErrors Then LogErrors("ElapsedTimems: " & stpWatch.ElapsedTimems().ToString, False, "")
@@ -431,7 +431,7 @@ Public Class clsProber
                 stpWatch.Reset()
                 nextLogTime = stpWatch.ElapsedTimems() + 20000
                 Do
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                     spr = CInt(GpibDevice.SerialPoll())
                     If stpWatch.ElapsedTimems() >= nextLogTime Then
                         If BlnLogErrors Then LogErrors("ElapsedTimems: " & stpWatch.ElapsedTimems().ToString, False, "")
@@ -483,7 +483,7 @@ Public Class clsProber
                 stpWatch.Reset()
                 nextLogTime = stpWatch.ElapsedTimems() + 20000
                 Do
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                     spr = CInt(GpibDevice.SerialPoll())
                     If stpWatch.ElapsedTimems() >= nextLogTime Then
                         If BlnLogErrors Then LogErrors("ElapsedTimems: " & stpWatch.ElapsedTimems().ToString, False, "")
@@ -530,7 +530,7 @@ Public Class clsProber
                 stpWatch.Reset()
                 nextLogTime = stpWatch.ElapsedTimems() + 20000
                 Do
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                     spr = CInt(GpibDevice.SerialPoll())
                     If stpWatch.ElapsedTimems() >= nextLogTime Then
                         If BlnLogErrors Then LogErrors("ElapsedTimems: " & stpWatch.ElapsedTimems().ToString, False, "")

@@ -716,7 +716,7 @@ Public Class clsWaferDesc
 
                 ' An existing file is synchronised against the template before the connection
                 ' string is built.
-                Quasi97.ADOUtils.SynchronizeDatabases(AppDataPath & "\WFSetups.MDT", dbName)
+                Quasi97.ADOUtils.SynchronizeDatabases(AppDataPath & "\WFSetups.mdt", dbName)
             End If
 
 

@@ -516,7 +516,7 @@ Friend Class frmMain
                     objWaferDesc = New clsWaferDesc
                     ' The new setup starts as a copy of the wfsetups.mdt template. The copy must
                     ' exist before SetDBase opens it.
-                    FileCopy(AppDataPath & "\wfsetups.mdt", strTempDbFja)
+                    FileCopy(AppDataPath & "\WFSetups.mdt", strTempDbFja)
                     objWaferDesc.SetDBase(strTempDbFja)
                     objTester.WaferSetupFile = strTempDbFja
                     ' Tester parameters are saved so the new file is reopened next session.

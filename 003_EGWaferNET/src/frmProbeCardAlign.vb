@@ -206,7 +206,7 @@ Friend Class frmProbeCardAlign
             Me.Refresh()
 
             'allow any other events to be processed
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             'abort soak if requested
             If AbortSoak Then Exit For

@@ -111,7 +111,7 @@ Friend Class frmTesterOptions
             objTester.GPIBaddress = CType(Val(txtGPIBAddress.Text), Short)
             ' With no selection (-1), the previous timeout is kept.
             If cmbGPIBTimeout.SelectedIndex >= 0 Then
-                objTester.GPIBTimeout() = CType(cmbGPIBTimeout.SelectedIndex, System.Int16)
+                objTester.GPIBTimeout = CType(cmbGPIBTimeout.SelectedIndex, System.Int16)
             End If
             objProber.Connect(objTester.GPIBaddress)
         Catch ex As Exception
@@ -157,7 +157,7 @@ Friend Class frmTesterOptions
 
             txtGPIBAddress.Text = CType(objTester.GPIBaddress, String)
             ' GPIBTimeout holds the list position, not a time. 0 is "None" and 17 is "1000 Sec".
-            cmbGPIBTimeout.SelectedIndex = objTester.GPIBTimeout()
+            cmbGPIBTimeout.SelectedIndex = objTester.GPIBTimeout
             ' Index 0 is "0 - Enabled", so CompForAngle 0 turns angle compensation on.
             cmbAngComp.SelectedIndex = objTester.CompForAngle
             Dim i As Int16
@@ -347,7 +347,7 @@ Friend Class frmTesterOptions
 
     Private Sub cmbGPIBTimeout_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbGPIBTimeout.SelectedIndexChanged
         If cmbGPIBTimeout.SelectedIndex >= 0 Then
-            objTester.GPIBTimeout() = cmbGPIBTimeout.SelectedIndex
+            objTester.GPIBTimeout = cmbGPIBTimeout.SelectedIndex
         End If
 
     End Sub

@@ -207,6 +207,11 @@ Partial Public Class QuasiCls
             End Try
         End Set
     End Property
+    ''' <summary>Set by a mechanical driver when its wafer block ends: the production run stops after the current cycle.</summary>
+    Public Property BreakProduction As Boolean
+    ''' <summary>Set by a mechanical driver while it restarts the production run through its own timer.</summary>
+    Public Property ExecutionPending As Boolean
+
     Public Property AbortTest() As Boolean
         Get
             Return _AbortTest

@@ -1328,6 +1328,7 @@ Partial Public Class clsTestSeqNET
             ' The previous polling state is kept here and restored by PostRunTest.
             DoPoll = HOptManager.PausePolling(True)
 
+            Quasi.BreakProduction = False
             For i = 1 To _Cycles
                 FirstHeadRunning = True
                 CurHdw.VerifyMagnetResistance(0, 1.4, True)
@@ -1380,7 +1381,7 @@ Partial Public Class clsTestSeqNET
                 DoProductionDisplay(GaugeUpdateFreqE.everycycle)
 
                 RaiseEvent RunTestTerminate()  'show the completed test
-
+                If Quasi.BreakProduction Then Exit For
 
             Next 'i
         Catch ex As Exception

@@ -2,25 +2,24 @@ Imports System.Runtime.InteropServices
 Imports Quasi97
 
 Public Class Driver
-    Implements iHOption
     Private InfoTest As clsInfoTest
     Private Notifier As New Collections.Generic.List(Of Object)
     Private Const ErrModId As String = "Driver: "
 
     Public TelCls As New Application
-    Public WriteOnly Property NetHostCallBack() Implements Quasi97.iHOption.NetHostCallBack
+    Public WriteOnly Property NetHostCallBack()
         Set(ByVal Value)
         End Set
     End Property
 
-    Public ReadOnly Property EventInterests() As Integer Implements Quasi97.iHOption.EventInterests
+    Public ReadOnly Property EventInterests() As Integer
         Get
             ' 0 asks QST for no event notifications.
             Return 0
         End Get
     End Property
 
-    Public ReadOnly Property Initialized() As Boolean Implements Quasi97.iHOption.Initialized
+    Public ReadOnly Property Initialized() As Boolean
         Get
             Initialized = clsDriverInitialized
         End Get
@@ -40,7 +39,7 @@ Public Class Driver
             ExceptionHandler(System.Reflection.MethodInfo.GetCurrentMethod.Name, ex, ErrModId)
         End Try
     End Sub
-    Public Sub Initialize3(ByVal str As String, ByRef q As Object) Implements Quasi97.iHOption.Initialize3
+    Public Sub Initialize3(ByVal str As String, ByRef q As Object)
         ''Instantiate object
         Dim dstr As String
         Dim prg As Single
@@ -103,25 +102,25 @@ Public Class Driver
             ExceptionHandler(System.Reflection.MethodInfo.GetCurrentMethod.Name, ex, ErrModId)
         End Try
     End Sub
-    Public ReadOnly Property Status() As Short Implements Quasi97.iHOption.Status
+    Public ReadOnly Property Status() As Short
         Get
         End Get
     End Property
 
-    Public Sub AddNotifier(ByRef notobj As Object) Implements Quasi97.iHOption.AddNotifier
+    Public Sub AddNotifier(ByRef notobj As Object)
         ' A notifier added twice is kept once.
         If Not Notifier.Contains(notobj) Then
             Notifier.Add(notobj)
         End If
     End Sub
 
-    Public Sub RemoveNotifier(ByRef notobj As Object) Implements Quasi97.iHOption.RemoveNotifier
+    Public Sub RemoveNotifier(ByRef notobj As Object)
         If Notifier.Contains(notobj) Then
             Notifier.Remove(notobj)
         End If
     End Sub
 
-    Public Sub DetectAllNew(ByRef DevAr() As String) Implements Quasi97.iHOption.DetectAllNew
+    Public Sub DetectAllNew(ByRef DevAr() As String)
         Try
             ' Always reports a single device, "Main".
             ReDim DevAr(0)
@@ -131,19 +130,19 @@ Public Class Driver
         End Try
     End Sub
 
-    Public Sub NotifyOptionsUpdated() Implements Quasi97.iHOption.NotifyOptionsUpdated
+    Public Sub NotifyOptionsUpdated()
     End Sub
 
     ''' <summary>
     ''' Returns 0, the Short default, since nothing is assigned.
     ''' </summary>
-    Public Function CheckHealth(ByRef usrdescr As String, ByVal PartLoadedState As Byte) As Short Implements Quasi97.iHOption.CheckHealth
+    Public Function CheckHealth(ByRef usrdescr As String, ByVal PartLoadedState As Byte) As Short
     End Function
 
-    Public Function Recover(ByRef usrdescr As String) As Short Implements Quasi97.iHOption.Recover
+    Public Function Recover(ByRef usrdescr As String) As Short
     End Function
 
-    Public Sub ShowUserMenu() Implements Quasi97.iHOption.ShowUserMenu
+    Public Sub ShowUserMenu()
         If gfrmMain Is Nothing OrElse gfrmMain.IsDisposed Then
             gfrmMain = New frmMain
         End If
@@ -151,7 +150,7 @@ Public Class Driver
         gfrmMain.BringToFront()
     End Sub
 
-    Public Sub ShowDiagnostics() Implements Quasi97.iHOption.ShowDiagnostics
+    Public Sub ShowDiagnostics()
         If gFrmDiag Is Nothing OrElse gFrmDiag.IsDisposed Then
             gFrmDiag = New frmDiagnostics
         End If
@@ -159,7 +158,7 @@ Public Class Driver
         gFrmDiag.BringToFront()
     End Sub
 
-    Public Sub ProductionTestEvents_RunTestTerminate() Implements Quasi97.iHOption.ProductionTestEvents_RunTestTerminate
+    Public Sub ProductionTestEvents_RunTestTerminate()
         Try
             ' With overheat checking on, a magnet resistance that rounds to 0 aborts the test
             ' before any next die is chosen, so the prober is not advanced.
@@ -250,7 +249,7 @@ errexit:
         End Try
     End Sub
 
-    Public Sub GetMechDriverBlockNames(ByVal SetupFilename As String, ByRef BlockNames() As String) Implements Quasi97.iHOption.GetMechDriverBlockNames
+    Public Sub GetMechDriverBlockNames(ByVal SetupFilename As String, ByRef BlockNames() As String)
         ' A separate wafer description is read so the global objWaferDesc and its database stay
         ' untouched.
         Dim tmpWdsc As New clsWaferDesc
@@ -274,7 +273,7 @@ errexit:
         BlockNames = blkNames.ToArray
     End Sub
 
-    Public Sub OpenMechDriverSetup(ByVal SetupFilename As String, ByVal WaferMode As Short, ByVal SingleBlockName As String, ByRef retState As Boolean) Implements Quasi97.iHOption.OpenMechDriverSetup
+    Public Sub OpenMechDriverSetup(ByVal SetupFilename As String, ByVal WaferMode As Short, ByVal SingleBlockName As String, ByRef retState As Boolean)
         objWaferDesc.SetDBase(SetupFilename)
         objTester.WaferSetupFile = SetupFilename
         objWaferDesc.RestoreParameters() ''restore parameters from the database for dbindx (i.e. beginBlock1)
@@ -311,15 +310,15 @@ errexit:
         End If
     End Sub
 
-    Public Sub SetMechDriverIgnoreEvents(ByVal isOn As Boolean) Implements Quasi97.iHOption.SetMechDriverIgnoreEvents
+    Public Sub SetMechDriverIgnoreEvents(ByVal isOn As Boolean)
         IgnoreQSTEvents = isOn
     End Sub
 
-    Public Sub GetMechDriverIgnoreEvents(ByRef isOn As Boolean) Implements Quasi97.iHOption.GetMechDriverIgnoreEvents
+    Public Sub GetMechDriverIgnoreEvents(ByRef isOn As Boolean)
         isOn = IgnoreQSTEvents
     End Sub
 
-    Public Sub OperatorModeProduction(ByVal started As Boolean) Implements Quasi97.iHOption.OperatorModeProduction
+    Public Sub OperatorModeProduction(ByVal started As Boolean)
         ''NB: Can not get event for resume
         If started Then
             ' Re-arms the one-time temperature prompt for the next production start.
@@ -445,7 +444,7 @@ erxit:
     End Sub
 
 #Region "Reserved Methods"
-    Public Sub OpenSetupFileTerminate(ByRef Filename As String, ByRef DB As Object) Implements Quasi97.iHOption.OpenSetupFileTerminate
+    Public Sub OpenSetupFileTerminate(ByRef Filename As String, ByRef DB As Object)
         Try
             Dim Indx As Short
             Dim NumItems As Short
@@ -485,7 +484,7 @@ erxit:
     End Sub
 #End Region
 
-    Public Sub StartStopDeviceInitiate(ByRef state As Boolean) Implements Quasi97.iHOption.StartStopDeviceInitiate
+    Public Sub StartStopDeviceInitiate(ByRef state As Boolean)
         Dim SliderSetting As Integer
         Dim blk, sldr, hd As Short
         Dim tstpos As System.Drawing.PointF
@@ -758,7 +757,7 @@ errexit:
         End Try
     End Sub
 
-    Public Sub StartStopDeviceTerminate(ByRef state As Boolean) Implements Quasi97.iHOption.StartStopDeviceTerminate
+    Public Sub StartStopDeviceTerminate(ByRef state As Boolean)
         If IgnoreQSTEvents Then Exit Sub
         ' On stop the probe is lifted only when the prober reports a probe state and probing, and
         ' a die map loaded per wafer ID is replaced by the default map.
@@ -778,7 +777,7 @@ errexit:
         End If
     End Sub
 
-    Public Sub ShowDeviceSetupMenu() Implements Quasi97.iHOption.ShowDeviceSetupMenu
+    Public Sub ShowDeviceSetupMenu()
         Try
             gfrmMain.ToggleForm(True)
         Catch ex As Exception
@@ -786,7 +785,7 @@ errexit:
         End Try
     End Sub
 
-    Public Sub Terminate() Implements Quasi97.iHOption.Terminate
+    Public Sub Terminate()
         Dim NumItems As Short
         Dim Indx As Short
         ''Method not executed when QST exits.
@@ -840,7 +839,7 @@ errexit:
 
 #Region "New Interfaces"
     Private _ModuleInterfaceClass As String = ""
-    Public Property ModuleInterfaceClass() As String Implements Quasi97.iHOption.ModuleInterfaceClass
+    Public Property ModuleInterfaceClass() As String
         Get
             Return _ModuleInterfaceClass
         End Get
@@ -853,7 +852,7 @@ errexit:
     ''' The grade is stored at the die of the current head: in row-column order X comes from
     ''' CurDieVector and Y is the head index, and in column order the reverse.
     ''' </summary>
-    Public Sub GradeHeadTerminate(ByRef GradeHead As String) Implements Quasi97.iHOption.GradeHeadTerminate
+    Public Sub GradeHeadTerminate(ByRef GradeHead As String)
         If IgnoreQSTEvents Then Exit Sub
         If objWaferDesc.ProductionOrder = 0 Then 'row column order
             objWaferDesc.Blocks(objProber.CurrentBlock).TestOutcome(New Point(objProber.CurDieVector.X, QST.QuasiParameters.CurrentHead)) = GetGradePurposeNumber(GradeHead)
@@ -862,95 +861,95 @@ errexit:
         End If
     End Sub
 
-    Public ReadOnly Property WaferSetupFile() As String Implements Quasi97.iHOption.WaferSetupFile
+    Public ReadOnly Property WaferSetupFile() As String
         Get
             WaferSetupFile = objWaferDesc.SetupName
         End Get
     End Property
 
-    Public Sub SingleTestGradeTestInitiate(ByRef TestObj As Object, ByRef RsltIDX As Short) Implements Quasi97.iHOption.SingleTestGradeTestInitiate
+    Public Sub SingleTestGradeTestInitiate(ByRef TestObj As Object, ByRef RsltIDX As Short)
     End Sub
 #End Region
 
-    Public Sub FillOutPartIDTerminate(ByRef HeadNum As Short, ByRef partid As String) Implements Quasi97.iHOption.FillOutPartIDTerminate
+    Public Sub FillOutPartIDTerminate(ByRef HeadNum As Short, ByRef partid As String)
     End Sub
 
 
-    Public Sub SetBiasInitiate(ByRef chan As Short, ByRef Bias As Single) Implements Quasi97.iHOption.SetBiasInitiate
+    Public Sub SetBiasInitiate(ByRef chan As Short, ByRef Bias As Single)
     End Sub
 
 
-    Public Sub GetBiasTerminate(ByRef chan As Short, ByRef Bias As Single) Implements Quasi97.iHOption.GetBiasTerminate
+    Public Sub GetBiasTerminate(ByRef chan As Short, ByRef Bias As Single)
     End Sub
 
-    Public Sub DisplayResultsInitiate(ByRef FuncPTR As Object) Implements Quasi97.iHOption.DisplayResultsInitiate
+    Public Sub DisplayResultsInitiate(ByRef FuncPTR As Object)
     End Sub
 
-    Public Sub FailureThresholdFlag(ByRef state As Short) Implements Quasi97.iHOption.FailureThresholdFlag
+    Public Sub FailureThresholdFlag(ByRef state As Short)
     End Sub
 
-    Public Sub ProductionFormKeyDown(ByRef KeyCode As Short, ByRef Shift As Short) Implements Quasi97.iHOption.ProductionFormKeyDown
+    Public Sub ProductionFormKeyDown(ByRef KeyCode As Short, ByRef Shift As Short)
     End Sub
 
-    Public Sub ValidateHeadNew(ByRef state As Short, ByRef res As Single) Implements Quasi97.iHOption.ValidateHeadNew
+    Public Sub ValidateHeadNew(ByRef state As Short, ByRef res As Single)
     End Sub
 
-    Public Sub ProductionTestEvents_RunTestInitiate() Implements Quasi97.iHOption.ProductionTestEvents_RunTestInitiate
+    Public Sub ProductionTestEvents_RunTestInitiate()
     End Sub
 
-    Public Sub SingleTestGradeTestTerminate(ByRef TestObj As Object, ByRef RsltIDX As Short) Implements Quasi97.iHOption.SingleTestGradeTestTerminate
+    Public Sub SingleTestGradeTestTerminate(ByRef TestObj As Object, ByRef RsltIDX As Short)
     End Sub
 
-    Public Sub LoadOnTest() Implements Quasi97.iHOption.LoadOnTest
+    Public Sub LoadOnTest()
     End Sub
 
-    Public Sub LoadOnStress() Implements Quasi97.iHOption.LoadOnStress
+    Public Sub LoadOnStress()
     End Sub
 
-    Public Sub RetestSlider() Implements Quasi97.iHOption.RetestSlider
+    Public Sub RetestSlider()
     End Sub
 
-    Public Sub OpenLogFileTerminate(ByRef Filename As String) Implements Quasi97.iHOption.OpenLogFileTerminate
+    Public Sub OpenLogFileTerminate(ByRef Filename As String)
     End Sub
 
-    Public Sub OpenTextLogFileInitiate(ByRef Filename As String, ByRef Abort As Boolean) Implements Quasi97.iHOption.OpenTextLogFileInitiate
+    Public Sub OpenTextLogFileInitiate(ByRef Filename As String, ByRef Abort As Boolean)
     End Sub
 
-    Public Sub LoginInitiate() Implements Quasi97.iHOption.LoginInitiate
+    Public Sub LoginInitiate()
     End Sub
 
-    Public Sub CloseLogFileInitiate(ByRef Filename As String, ByRef Abort As Boolean) Implements Quasi97.iHOption.CloseLogFileInitiate
+    Public Sub CloseLogFileInitiate(ByRef Filename As String, ByRef Abort As Boolean)
     End Sub
 
-    Public Sub AbortTestInitiate(ByRef aborted As Boolean) Implements Quasi97.iHOption.AbortTestInitiate
+    Public Sub AbortTestInitiate(ByRef aborted As Boolean)
     End Sub
 
-    Public Sub ConnectHead(ByRef doConnect As Byte) Implements Quasi97.iHOption.ConnectHead
+    Public Sub ConnectHead(ByRef doConnect As Byte)
     End Sub
 
-    Private Sub iHOption_CurrentHeadInitiate(ByRef hdnum As Short) Implements Quasi97.iHOption.CurrentHeadInitiate
+    Private Sub iHOption_CurrentHeadInitiate(ByRef hdnum As Short)
     End Sub
 
-    Public Sub CurrentHeadTerminate(ByVal hdNum As Short) Implements Quasi97.iHOption.CurrentHeadTerminate
+    Public Sub CurrentHeadTerminate(ByVal hdNum As Short)
     End Sub
 
-    Public Sub GetChannels(ByRef Channels() As Short) Implements Quasi97.iHOption.GetChannels
+    Public Sub GetChannels(ByRef Channels() As Short)
     End Sub
 
-    Public Function GetNewProperties2(ByRef propDetails(,) As String) As Object Implements Quasi97.iHOption.GetNewProperties2
+    Public Function GetNewProperties2(ByRef propDetails(,) As String) As Object
         Return Nothing
     End Function
 
-    Public Sub SetChannels(ByRef Channels() As Short) Implements Quasi97.iHOption.SetChannels
+    Public Sub SetChannels(ByRef Channels() As Short)
     End Sub
 
-    Public Sub SetupOpenClose(ByVal DoOpen As Boolean) Implements Quasi97.iHOption.SetupOpenClose
+    Public Sub SetupOpenClose(ByVal DoOpen As Boolean)
     End Sub
 
-    Public Sub StartStop(ByRef doStart As Boolean) Implements Quasi97.iHOption.StartStop
+    Public Sub StartStop(ByRef doStart As Boolean)
     End Sub
 
-    Public ReadOnly Property UserControl() As String Implements Quasi97.iHOption.UserControl
+    Public ReadOnly Property UserControl() As String
         Get
             Return ""
         End Get

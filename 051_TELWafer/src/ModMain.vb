@@ -6,7 +6,6 @@ Imports LorsaTro
 Module ModMain
 
     Public BoardIndex As Short
-    Public PrimaryAddress As Short
     Public SecondaryAddress As Short
     ''' <summary>
     ''' These forms are created when the module loads; GShowForm replaces any that have been
@@ -248,7 +247,7 @@ Module ModMain
             End If
 
             If QST IsNot Nothing And objTester.UseProberLightPoleToAlert Then
-                If QST.QSTHardware.isPowerOn = False Then
+                If QST.QSTHardware.PowerOn = False Then
                     objProber.AlarmBuzzer("Tester Power is Off", Nothing)
                 End If
             End If

@@ -111,6 +111,23 @@ Public Class clsBlock
         End Set
     End Property
 
+    Public Property Item(ByVal DieVector As Point) As Boolean
+        Get
+            Return DieON(DieVector)
+        End Get
+        Set(ByVal Value As Boolean)
+            DieON(DieVector) = Value
+        End Set
+    End Property
+
+    Public Function IsDieEnabled(ByVal DieVector As Point) As Boolean
+        Return DieON(DieVector)
+    End Function
+
+    Public Function DieAvailable(ByVal DieVector As Point) As Boolean
+        Return DieON(DieVector)
+    End Function
+
     Public Property TestOutcome(ByVal DieVector As Point) As Short
         Get
             If ArrayIndexValid2D(TestOutcomes, DieVector.X, DieVector.Y) Then

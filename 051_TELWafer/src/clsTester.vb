@@ -73,7 +73,7 @@ Public Class clsTester
                     ' VidHandlr as Nothing, so the video object is left untouched.
                     If retval = MsgBoxResult.Yes Then
                         QST.HOptionManager.AddModule(
-                            "vdMatrox9Opt.Driver", "*", "AlignVideo", "")
+                            "vdMatrox9NET.Driver", "*", "AlignVideo", "")
                         VidHandlr = QST.HOptionManager.GetPointerByFunction("AlignVideo")
                         VidInitializedNow = True
                     End If

@@ -522,7 +522,7 @@ Public Class clsWaferDesc
                 ' and never reaches 100.
                 fwatch.ProgressBar1.Value = CInt(100 * (1.0F * i / Blocks.Length))
                 ' Lets the progress form repaint during the loop.
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
             Next
         Catch ex As Exception
             ExceptionHandler("MigrateToNewDAtaFormat", ex, ErrModId)
@@ -886,7 +886,7 @@ Public Class clsWaferDesc
                 dbName = AppDataPath & "\generic.mdb"
             End If
             If File.Exists(dbName) Then
-                set1fn = AppDataPath & "\WFSetups.MDT"
+                set1fn = AppDataPath & "\WFSetups.mdt"
                 ' An existing setup file is synchronized against the template before use.
                 Quasi97.ADOUtils.SynchronizeDatabases(set1fn, dbName)
             End If

@@ -623,7 +623,7 @@ Partial Friend Class frmMain
                 CmDlg = Nothing
                 objWaferDesc = Nothing
                 objWaferDesc = New clsWaferDesc
-                FileCopy(AppDataPath & "\wfsetups.mdt", filenameS)
+                FileCopy(AppDataPath & "\WFSetups.mdt", filenameS)
                 objWaferDesc.SetDBase(filenameS)
                 objTester.WaferSetupFile = filenameS
                 objTester.StoreParameters()

@@ -1,0 +1,224 @@
+Imports System.IO
+Imports Xunit
+
+''' <summary>
+''' The wafer prober drivers (051_TELWafer, 003_EGWaferNET): each joined as the program's mechanical
+''' driver (a HardwareConfiguration row with Functions "MechDriver", Instance "-1" = the driver's own
+''' simulation, as no prober is on the GPIB bus), its main form, a wafer setup made from the
+''' WFSetups.mdt template, saved and reopened, and the die order the next-die search steps in.
+''' </summary>
+Public MustInherit Class WaferProberTestsBase
+    Protected ReadOnly F As QuasiFixture
+    Protected ReadOnly Driver As String
+
+    Protected Sub New(ByVal fixture As QuasiFixture, ByVal DriverName As String)
+        F = fixture
+        Driver = DriverName
+    End Sub
+
+    ''' <summary>The driver's built template Driver/WFSetups.mdt (the newest in out/ or obj/out-*).</summary>
+    Protected Function Template() As String
+        Dim dir = Path.GetDirectoryName(New Uri(GetType(WaferProberTestsBase).Assembly.CodeBase).LocalPath)
+        Dim root = dir
+        Do While root IsNot Nothing AndAlso Not File.Exists(Path.Combine(root, "Quasi.sln"))
+            root = Path.GetDirectoryName(root)
+        Loop
+        Dim dirs As New List(Of String) From {dir, Path.Combine(root, "out")}
+        dirs.AddRange(Directory.GetDirectories(Path.Combine(root, "obj"), "out-*"))
+        Return dirs.Select(Function(d) Path.Combine(d, Driver, "WFSetups.mdt")).Where(AddressOf File.Exists).
+            OrderByDescending(Function(f) File.GetLastWriteTimeUtc(f)).First
+    End Function
+
+    ''' <summary>Installs the template in the driver's data folder, as its setup does.</summary>
+    Protected Sub InstallTemplate(ByVal AppDataPath As String)
+        Dim d = AppDataPath.Replace("\", Path.DirectorySeparatorChar)
+        Directory.CreateDirectory(d)
+        File.Copy(Template(), Path.Combine(d, "WFSetups.mdt"), True)
+    End Sub
+
+    ''' <summary>The driver's row, added in Tester > Hardware Configuration when missing.</summary>
+    Protected Function JoinDriver(ByVal ClassName As String) As Quasi97.clsHardwareOption
+        Dim opt = CType(F.Qst.HOptionManager.GetPointerByNameNET(ClassName, "-1"), Quasi97.clsHardwareOption)
+        If opt Is Nothing Then
+            Assert.True(F.Qst.HOptionManager.AddModule(ClassName, "-1", "MechDriver", ""))
+            opt = CType(F.Qst.HOptionManager.GetPointerByNameNET(ClassName, "-1"), Quasi97.clsHardwareOption)
+        End If
+        Return opt
+    End Function
+
+    Protected Function NewSetupFile() As String
+        Dim f = Path.Combine(Path.GetTempPath(), "wafer-" & Guid.NewGuid.ToString("N") & ".mdb")
+        File.Copy(Template(), f)
+        Return f
+    End Function
+
+    Protected Sub CloseForms()
+        Windows.Forms.Application.DoEvents()
+        For Each w In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList.Where(Function(x) x.GetType.Namespace = Driver)
+            w.Hide()
+        Next
+    End Sub
+End Class
+
+<Collection("Quasi")>
+Public Class TELWaferTests
+    Inherits WaferProberTestsBase
+
+    Public Sub New(ByVal fixture As QuasiFixture)
+        MyBase.New(fixture, "TELWafer")
+        TELWafer.ModMain.GetAppDataPath()
+        InstallTemplate(TELWafer.ModMain.AppDataPath)
+    End Sub
+
+    <Fact>
+    Public Sub JoinedAsMechanicalDriverInSimulationOpensItsMainForm()
+        Dim opt = JoinDriver("TELWafer.Driver")
+        Assert.Contains("TELWafer.Driver", F.Qst.HOptionManager.GetAddInsbyFunction("MechDriver").Cast(Of Quasi97.clsHardwareOption).Select(Function(o) o.ClassName))
+        Dim drv = opt.GetHandle()
+        Assert.True(CBool(drv.Initialized))
+        Assert.True(TELWafer.modGPIB.Simulate)
+        opt.ShowUserMenu()
+        Windows.Forms.Application.DoEvents()
+        Assert.True(TELWafer.ModMain.gfrmMain.Visible)
+        ' Describe Wafer and Die Map from its menu (the shapes of the wafer picture are drawn).
+        TELWafer.ModMain.gfrmMain.mnuDescribeWafer.PerformClick()
+        TELWafer.ModMain.gfrmMain.mnuDieMap.PerformClick()
+        Windows.Forms.Application.DoEvents()
+        Assert.True(TELWafer.ModMain.gFrmWaferDescr.Visible)
+        Assert.True(TELWafer.ModMain.gFrmWaferSM.Visible)
+        CloseForms()
+    End Sub
+
+    <Fact>
+    Public Sub WaferSetupMadeSavedAndReopened()
+        Dim file = NewSetupFile()
+        Dim w As New TELWafer.clsWaferDesc
+        w.SetDBase(file)
+        w.RestoreParameters(-1)
+        w.WaferDiameter = 200
+        w.OperatorDescription = "lot A"
+        With w.GetWaferStructure(0)
+            .Rows = 3
+            .Columns = 4
+            .ColPitch = 1000
+            .RowPitch = 2000
+        End With
+        w.BuildWaferMap()
+        w.Blocks(0).DieON(New Drawing.Point(1, 2)) = False
+        w.StoreParameters(-1)
+
+        Dim r As New TELWafer.clsWaferDesc
+        r.SetDBase(file)
+        r.RestoreParameters(-1)
+        Assert.Equal(200.0F, r.WaferDiameter)
+        Assert.Equal("lot A", r.OperatorDescription)
+        Assert.Equal({3S, 4S}, {r.GetWaferStructure(0).Rows, r.GetWaferStructure(0).Columns})
+        Assert.False(r.Blocks(0).DieON(New Drawing.Point(1, 2)))
+        Assert.True(r.Blocks(0).DieON(New Drawing.Point(1, 1)))
+    End Sub
+
+    <Fact>
+    Public Sub NextDieSkipsDisabledAndTestedDiesInProductionOrder()
+        Dim w As New TELWafer.clsWaferDesc
+        w.SetDBase(NewSetupFile())
+        w.RestoreParameters(-1)
+        With w.GetWaferStructure(0)
+            .Rows = 2
+            .Columns = 3
+        End With
+        w.BuildWaferMap()
+        w.Blocks(0).DieON(New Drawing.Point(0, 1)) = False
+        w.Blocks(0).TestOutcome(New Drawing.Point(0, 2)) = 5
+        Dim b, r, d As Short
+        w.ProductionOrder = TELWafer.clsWaferDesc.ProdOrder.ColThenRow
+        b = 0 : r = 0 : d = 1
+        Assert.True(w.FindNextEnabledSlider(b, r, d))
+        Assert.Equal({0S, 1S, 0S}, {b, r, d})
+        w.ProductionOrder = TELWafer.clsWaferDesc.ProdOrder.RowThenCol
+        b = 0 : r = 1 : d = 0
+        Assert.True(w.FindNextEnabledSlider(b, r, d))
+        Assert.Equal({0S, 1S, 0S}, {b, r, d})
+        r = 0 : d = 1
+        Assert.True(w.FindNextEnabledSlider(b, r, d))
+        Assert.Equal({0S, 1S, 1S}, {b, r, d})
+    End Sub
+End Class
+
+<Collection("Quasi")>
+Public Class EGWaferNETTests
+    Inherits WaferProberTestsBase
+
+    Public Sub New(ByVal fixture As QuasiFixture)
+        MyBase.New(fixture, "EGWaferNET")
+        EGWaferNET.modMain.GetAppDataPath()
+        InstallTemplate(EGWaferNET.modMain.AppDataPath)
+    End Sub
+
+    <Fact>
+    Public Sub JoinedAsMechanicalDriverInSimulationOpensItsMainForm()
+        Dim opt = JoinDriver("EGWaferNET.Driver")
+        Assert.Contains("EGWaferNET.Driver", F.Qst.HOptionManager.GetAddInsbyFunction("MechDriver").Cast(Of Quasi97.clsHardwareOption).Select(Function(o) o.ClassName))
+        Dim drv = opt.GetHandle()
+        Assert.True(CBool(drv.Initialized))
+        Assert.True(EGWaferNET.modGPIB.Simulate)
+        opt.ShowUserMenu()
+        Windows.Forms.Application.DoEvents()
+        Assert.True(EGWaferNET.modMain.gfrmMain.Visible)
+        ' Describe Wafer and Die Map from its menu (the shapes of the wafer picture are drawn).
+        EGWaferNET.modMain.gfrmMain.mnuDescribeWafer.PerformClick()
+        EGWaferNET.modMain.gfrmMain.mnuDieMap.PerformClick()
+        Windows.Forms.Application.DoEvents()
+        Assert.True(EGWaferNET.modMain.gFrmWaferDescr.Visible)
+        Assert.True(EGWaferNET.modMain.gFrmWaferSM.Visible)
+        CloseForms()
+    End Sub
+
+    <Fact>
+    Public Sub WaferSetupMadeSavedAndReopened()
+        Dim file = NewSetupFile()
+        Dim w As New EGWaferNET.clsWaferDesc
+        w.SetDBase(file)
+        w.RestoreParameters(-1)
+        w.WaferDiameter = 200
+        w.OperatorDescription = "lot A"
+        With w.GetWaferStructure(0)
+            .Rows = 3
+            .Columns = 4
+            .Radius = 7
+        End With
+        w.BuildWaferMap()
+        w.Blocks(0).Die(New Drawing.Point(1, 2)) = False
+        w.StoreParameters(-1)
+
+        Dim r As New EGWaferNET.clsWaferDesc
+        r.SetDBase(file)
+        r.RestoreParameters(-1)
+        Assert.Equal(200.0F, r.WaferDiameter)
+        Assert.Equal("lot A", r.OperatorDescription)
+        Assert.Equal({3S, 4S}, {r.GetWaferStructure(0).Rows, r.GetWaferStructure(0).Columns})
+        Assert.Equal(7.0F, r.GetWaferStructure(0).Radius)
+        Assert.False(r.Blocks(0).Die(New Drawing.Point(1, 2)))
+        Assert.True(r.Blocks(0).Die(New Drawing.Point(1, 1)))
+    End Sub
+
+    <Fact>
+    Public Sub SimulatedProberStepsToTheNextEnabledDie()
+        Dim w As New EGWaferNET.clsWaferDesc
+        w.SetDBase(NewSetupFile())
+        w.RestoreParameters(-1)
+        With w.GetWaferStructure(0)
+            .Rows = 2
+            .Columns = 3
+        End With
+        w.BuildWaferMap()
+        w.Blocks(0).Die(New Drawing.Point(0, 1)) = False
+        Dim b, r, d As Short
+        w.ProductionOrder = EGWaferNET.clsWaferDesc.ProdOrder.ColThenRow
+        b = 0 : r = 0 : d = 1
+        Assert.True(w.FindNextEnabledSlider(b, r, d))
+        Assert.Equal({0S, 0S, 2S}, {b, r, d})
+        ' The simulated prober answers each move with "MC" (GoToDie returns True on error).
+        EGWaferNET.modGPIB.Simulate = True
+        Assert.False(EGWaferNET.modMain.objProber.GoToDie(r, d))
+    End Sub
+End Class
