@@ -61,6 +61,8 @@ namespace System.Data.OleDb
                 else sb.Append(c);
             }
             var s = sb.ToString();
+            // Jet names may start with a digit (2xBarG3_Contact); SQLite reads those only in brackets
+            s = Regex.Replace(s, @"(?<![\w.\u0001])\d+[A-Za-z_]\w*", m => Regex.IsMatch(m.Value, @"^\d+[eE]\d*$") ? m.Value : "[" + m.Value + "]");
             // Jet wildcards in a LIKE pattern: * -> %, ? -> _
             foreach (Match m in Regex.Matches(s, "\\bLIKE\\s+\u0001(\\d+)\u0001", I))
             {
@@ -70,6 +72,9 @@ namespace System.Data.OleDb
             s = Regex.Replace(s, @"^\s*DELETE\s+\*\s+FROM\b", "DELETE FROM", I);
             s = Regex.Replace(s, @"^\s*SELECT\s+(.+?)\s+INTO\s+(\S+)\s+FROM\b", "CREATE TABLE $2 AS SELECT $1 FROM", I);
             s = Regex.Replace(s, @"\bNow\s*\(\s*\)", "datetime('now','localtime')", I);
+            // Access stores Yes as -1: True / Yes in a statement is -1, False / No is 0.
+            s = Regex.Replace(s, @"(?<![\w.\u0001])(True|Yes)(?![\w.\u0001])", "-1", I);
+            s = Regex.Replace(s, @"(?<![\w.\u0001])(False|No)(?![\w.\u0001])", "0", I);
             for (Match m; (m = Regex.Match(s, @"\bSELECT\s+(DISTINCT\s+)?TOP\s+(\d+)\s+", I)).Success;)
             {
                 int start = m.Index + m.Length, end = ScopeEnd(s, start);
@@ -78,13 +83,17 @@ namespace System.Data.OleDb
             }
             if (Regex.IsMatch(s, @"^\s*(CREATE|ALTER)\s+TABLE\b", I))
             {
-                s = Regex.Replace(s, @"\bDEFAULT\s+(Yes|True|On)\b", "DEFAULT 1", I);
-                s = Regex.Replace(s, @"\bDEFAULT\s+(No|False|Off)\b", "DEFAULT 0", I);
+                s = Regex.Replace(s, @"\bDEFAULT\s+(On)\b", "DEFAULT -1", I);
+                s = Regex.Replace(s, @"\bDEFAULT\s+(Off)\b", "DEFAULT 0", I);
                 s = Regex.Replace(s, @"\bDEFAULT\s+(\w+\s*\([^()]*\))", "DEFAULT ($1)", I);
                 // An AutoNumber column becomes SQLite's auto-numbered rowid column.
                 bool ownKey = Regex.IsMatch(s, @"^\s*CREATE\b", I) && !Regex.IsMatch(s, @"PRIMARY\s+KEY", I);
                 s = Regex.Replace(s, @"(?<!KEY\s+)\b(COUNTER|AUTOINCREMENT)\b(\s*\(\s*\d+\s*,\s*\d+\s*\))?",
                     m => ownKey ? "INTEGER PRIMARY KEY AUTOINCREMENT" : "INTEGER", I);
+                // Memo / Note / String have no text affinity in SQLite (digit strings would turn into numbers):
+                // they are declared LONGTEXT / TEXT, which SQLite stores as text and the schema lists as Access's types.
+                s = Regex.Replace(s, @"((\(|,|\bADD\s+(COLUMN\s+)?)\s*(\u0001\d+\u0001|\w+)\s+)(MEMO|NOTE)\b", "$1LONGTEXT", I);
+                s = Regex.Replace(s, @"((\(|,|\bADD\s+(COLUMN\s+)?)\s*(\u0001\d+\u0001|\w+)\s+)STRING\b", "$1TEXT", I);
                 // Access compares and sorts text without regard to case.
                 s = Regex.Replace(s, @"((\(|,|\bADD\s+(COLUMN\s+)?)\s*(\u0001\d+\u0001|\w+)\s+(" + TextTypes + @")\b(\s*\(\s*\d+\s*\))?)(?!\s*(\(|COLLATE))",
                     "$1 COLLATE NOCASE", I);
@@ -335,17 +344,17 @@ namespace System.Data.OleDb
             return Convert.ChangeType(v, t, Inv);
         }
 
-        // A parameter value as SQLite stores it (Yes/No as 1/0, enums as numbers), converted first to the
+        // A parameter value as SQLite stores it (Yes/No as -1/0, enums as numbers), converted first to the
         // parameter's OleDbType when one was given.
         internal static object ToSqlite(object v, OleDbType? type)
         {
             if (v == null || v is DBNull) return DBNull.Value;
             if (type.HasValue && ClrTypeOf(type.Value) != typeof(object)) v = ToClr(v is Enum ? Convert.ChangeType(v, Enum.GetUnderlyingType(v.GetType()), Inv) : v, ClrTypeOf(type.Value));
             if (v is Enum) return Convert.ChangeType(v, Enum.GetUnderlyingType(v.GetType()), Inv);
-            if (v is bool flag) return flag ? 1 : 0;
+            if (v is bool flag) return flag ? -1 : 0;
             if (v is char ch) return ch.ToString();
             if (v is decimal m) return (double)m;
-            if (v is float f) return (double)f;
+            if (v is float f) return double.Parse(f.ToString("R", Inv), Inv); // as Access shows it: 0.1f is 0.1
             return v;
         }
 
