@@ -10,9 +10,9 @@ Module Main
     'Extracted from original MainMenu.vb
     'Main environment variables and function(s)
 
-    Public AssyTitle As String = "PR2xBarG3"
+    Public AssyTitle As String = "PR2XBARG3"
 
-    Public Const Manufacturer As String = "RenmeMex"  'default for most app.config files
+    Public Const Manufacturer As String = "Northwind Test Systems"  'default for most app.config files
     '
     'For the FORMS based PR program AppDataPath is defined elsewhere
     ' in the present multi document environment define AppDataPath here
@@ -280,7 +280,7 @@ L0:
         With QST.Barx2G3Parameters
             ' Corrects only HGA devices with a nonzero read resistor. With RDSenseResistor 100,
             ' SenseResistor 50 and 1.0 V, the result is 1.0 * 1100 / 1050, about 1.048.
-            If .DeviceType = Quasi97.cls2xBarG3.btDevicetypes.btHGA AndAlso .RDSenseResistor > 0 Then
+            If .DeviceType = Quasi97.DeviceType.RD AndAlso .RDSenseResistor > 0 Then
                 Return MeasuredV * (.RDSenseResistor + 1000.0) / (.SenseResistor + 1000.0)
             End If
         End With

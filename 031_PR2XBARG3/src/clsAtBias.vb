@@ -587,12 +587,12 @@ Public Class clsAtBias : Inherits clsQSTTestNET
                     Else
                         HR /= vTmp
                     End If
-                    lrslt(i).AddResult2(nvResObj.Res, Math.Round(HR, 3))
+                    lrslt(i).AddResult2(nvResObj.Res, Math.Round(HR, 3), 1)
                     ' Ohm × mA gives mV, so 10 Ω at 5 mA is 50.
-                    lrslt(i).AddResult2(nvResObj.Volt, Math.Round(HR * vTmp, 3))
-                    lrslt(i).AddResult2(nvResObj.Curr, Math.Round(vTmp, 3))
+                    lrslt(i).AddResult2(nvResObj.Volt, Math.Round(HR * vTmp, 3), 1)
+                    lrslt(i).AddResult2(nvResObj.Curr, Math.Round(vTmp, 3), 1)
                     ' Power in mW. Example: 1000 × 10 × (5 / 1000)² = 0.25.
-                    lrslt(i).AddResult2(nvResObj.Pwr, 1000 * HR * (vTmp / 1000) ^ 2)
+                    lrslt(i).AddResult2(nvResObj.Pwr, 1000 * HR * (vTmp / 1000) ^ 2, 1)
                 Next
             Catch err As Exception
 
@@ -652,18 +652,18 @@ Public Class clsAtBias : Inherits clsQSTTestNET
                     gTimer.Wait(mvarSoakTimems)
                     v = Main.QST.QSTHardware.GetBias(tmpch)
                     r = Main.QST.ChannelManager.DCChannel.MeasureR(tmpch, Averages, 0)
-                    lrslt(i).AddResult2(nvResObj.Res, Math.Round(r, 3))
+                    lrslt(i).AddResult2(nvResObj.Res, Math.Round(r, 3), 1)
                     ' In current-sense mode v is a voltage in mV, so current is v / r and power is
                     ' v² / r. Example: 100 mV on 50 Ω gives 2 mA and 0.2 mW. Otherwise v is the
                     ' current in mA. The voltage is rounded to a whole number.
                     If Main.QST.QSTHardware.CurrentSenseMode Then
-                        lrslt(i).AddResult2(nvResObj.Volt, Math.Round(v))
-                        lrslt(i).AddResult2(nvResObj.Curr, Math.Round(v / r, 3))
-                        lrslt(i).AddResult2(nvResObj.Pwr, 1000 * (v / 1000) ^ 2 / r)
+                        lrslt(i).AddResult2(nvResObj.Volt, Math.Round(v), 1)
+                        lrslt(i).AddResult2(nvResObj.Curr, Math.Round(v / r, 3), 1)
+                        lrslt(i).AddResult2(nvResObj.Pwr, 1000 * (v / 1000) ^ 2 / r, 1)
                     Else
-                        lrslt(i).AddResult2(nvResObj.Volt, Math.Round(r * v))
-                        lrslt(i).AddResult2(nvResObj.Curr, Math.Round(v, 3))
-                        lrslt(i).AddResult2(nvResObj.Pwr, r * 1000 * (v / 1000) ^ 2)
+                        lrslt(i).AddResult2(nvResObj.Volt, Math.Round(r * v), 1)
+                        lrslt(i).AddResult2(nvResObj.Curr, Math.Round(v, 3), 1)
+                        lrslt(i).AddResult2(nvResObj.Pwr, r * 1000 * (v / 1000) ^ 2, 1)
                     End If
                 Next
             Catch err As Exception
@@ -709,7 +709,7 @@ Public Class clsAtBias : Inherits clsQSTTestNET
                     oldoutencab = .AuxBiasEnable(cls2xBarG3.eDACCHAN.dacxr2)
                     'AuxBiasON not addressed.
                     If (BiasRange > 0) Then iresAUXMode = NewBiasRange(BiasRange) Else iresAUXMode = 0
-                    .SafeSwitch(eAuxDAC, cls2xBarG3.eELGPins.auxout, iresAUXMode, , , 1)
+                    .SafeSwitch(eAuxDAC, cls2xBarG3.eELGPins.auxout, iresAUXMode, 0, 0, 1)
                     p2ptMode = True
                 End If
 
@@ -760,10 +760,10 @@ Public Class clsAtBias : Inherits clsQSTTestNET
                     gTimer.Wait(mvarSoakTimems)
                     vtmp = Main.QST.QSTHardware.GetBias(tmpch)
                     r = Main.QST.ChannelManager.DCChannel.MeasureR(tmpch, Averages, 0)
-                    lrslt(i).AddResult2(nvResObj.Res, Math.Round(r, 3))
-                    lrslt(i).AddResult2(nvResObj.Volt, Math.Round(r * vtmp))
-                    lrslt(i).AddResult2(nvResObj.Curr, Math.Round(vtmp, 3))
-                    lrslt(i).AddResult2(nvResObj.Pwr, r * 1000 * (vtmp / 1000) ^ 2)
+                    lrslt(i).AddResult2(nvResObj.Res, Math.Round(r, 3), 1)
+                    lrslt(i).AddResult2(nvResObj.Volt, Math.Round(r * vtmp), 1)
+                    lrslt(i).AddResult2(nvResObj.Curr, Math.Round(vtmp, 3), 1)
+                    lrslt(i).AddResult2(nvResObj.Pwr, r * 1000 * (vtmp / 1000) ^ 2, 1)
                 Next
             Catch err As Exception
 
@@ -848,7 +848,7 @@ Public Class clsAtBias : Inherits clsQSTTestNET
                 ClearResults()
             End If
             With Main.QST
-                .Normalization.GetAdaptParam2(TestID, Setup, , 0)
+                .Normalization.GetAdaptParam2(TestID, Setup, "", 0)
                 zeit.Reset()
                 ' In DualChanMode nothing is measured. The ch2Result filled by the previous run is
                 ' published as this run's result and then dropped.
@@ -882,11 +882,11 @@ Public Class clsAtBias : Inherits clsQSTTestNET
                             DoRunTestELG(rslts, CurChan)
                     End Select
                 End If
-                RaiseNewDataAvailable(colResults.Count)
-                .Normalization.AddResultforRecordNET2(TestID, Setup, , rslts)
+                RaiseNewDataAvailable(colResults.Count, 1, -1, 0)
+                .Normalization.AddResultforRecordNET2(TestID, Setup, "", rslts)
                 ' Grading runs only for a nonzero Setup.
                 If Setup Then
-                    .GradingParameters.GradeTestNet2(Me)
+                    .GradingParameters.GradeTestNet2(Me, 0)
                 End If
                 rslts.AddInfo2(Me, CSng(zeit.ElapsedTime / 1000), .QuasiParameters.CurInfo)
                 If Not .QuasiParameters.AbortTest Then

@@ -211,16 +211,16 @@ Public Class clsContactTest
                 Next
             End With
             If TestEnable(0) Then
-                R.AddResult2(myNV.Rd, 0)
+                R.AddResult2(myNV.Rd, 0, 1)
             End If
             If TestEnable(1) Then
-                R.AddResult2(myNV.aux, 0)
+                R.AddResult2(myNV.aux, 0, 1)
             End If
             If TestEnable(2) Then
-                R.AddResult2(myNV.ea, 0)
+                R.AddResult2(myNV.ea, 0, 1)
             End If
             If TestEnable(3) Then
-                R.AddResult2(myNV.eb, 0)
+                R.AddResult2(myNV.eb, 0, 1)
             End If
 
             ' Hardware state saved here is put back later: mux and gain in Finally, ELG pins after
@@ -300,7 +300,7 @@ Public Class clsContactTest
             ' reported unchanged.
             Dim minc As Single = 1.0E+08, maxc As Single = -1.0E+08
 
-            R.CalcStats2()
+            R.CalcStats2(True, 1)
             With R.Data.Rows
                 ' Starts at 1 to skip Cycle; min and max span all paths and cycles together.
                 For cnt = 1 To R.Data.Columns.Count - 1
@@ -315,7 +315,7 @@ Public Class clsContactTest
             R.AddResult2(myNV.maxc, System.Math.Round(maxc, 2), 1, False)
 
             QST.Normalization.AddResultforRecordNET2(TestID, Setup, "", R)
-            If Setup <> 0 Then QST.GradingParameters.GradeTestNet2(Me)
+            If Setup <> 0 Then QST.GradingParameters.GradeTestNet2(Me, 0)
             R.AddInfo2(Me, MeasureTime.ElapsedTime / 1000, QST.QuasiParameters.CurInfo)
             If Setup <> 0 Then QST.QSTHardware.SetField(0, QST.SystemParameters.DefaultField)
             ' Results are raised and logged only for a real setup on a run that was not aborted.
@@ -323,7 +323,7 @@ Public Class clsContactTest
                 RaiseNewInfoAvailable()
                 RaiseNewResultsAvailable(New Integer() {0})
                 If Setup <> 0 Then
-                    If Not QST.QuasiParameters.ProductionMode Then QST.QuasiParameters.LogResults2(Me)
+                    If Not QST.QuasiParameters.ProductionMode Then QST.QuasiParameters.LogResults2(Me, 0)
                 End If
             End If
 

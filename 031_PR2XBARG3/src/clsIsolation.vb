@@ -443,19 +443,19 @@ Public Class clsIsolation
                     ' Aux and ELG bias come back only if they were on when saved and field 11
                     ' reports the feature. ELG1 is also turned on whenever its pin setting is 3.
                     If (objSystem.AuxBiasEnable <> 0) And (sinst And &H4) <> 0 Then .AuxBiasEnable(eDACCHAN.Aux) = eAuxBias.Enabled
-                    If (objSystem.ELGBiasEnable <> 0 And (sinst And &H38) <> 0) Or (.ELGPins(eDACCHAN.ELG1) = 3) Then .AuxBiasEnable(eDACCHAN.ELG1) = eAuxBias.Enabled
+                    If (objSystem.ELGBiasEnable <> 0 And (sinst And &H38) <> 0) Or (.ELGPins(eDACCHAN.elg0) = 3) Then .AuxBiasEnable(eDACCHAN.elg0) = eAuxBias.Enabled
 
                 Else
                     objSystem.DefaultReadBias(0) = QST.QSTHardware.GetBias(0)
                     objSystem.DefaultReadBias(1) = QST.QSTHardware.GetBias(1)
 
                     objSystem.AuxBiasEnable = .AuxBiasEnable(eDACCHAN.Aux)
-                    objSystem.ELGBiasEnable = .AuxBiasEnable(eDACCHAN.ELG1)
+                    objSystem.ELGBiasEnable = .AuxBiasEnable(eDACCHAN.elg0)
 
                     ' Saving clears the reg61 &H300 bits that restoring sets.
                     If (sinst And &H1) Then .SetRegBits(eREG.reg61, &H300, &H0)
                     If (sinst And &H4) Then .AuxBiasEnable(eDACCHAN.Aux) = eAuxBias.Disabled
-                    If (sinst And &H38) Then .AuxBiasEnable(eDACCHAN.ELG1) = eAuxBias.Disabled
+                    If (sinst And &H38) Then .AuxBiasEnable(eDACCHAN.elg0) = eAuxBias.Disabled
                 End If
             End With
         Catch ex As Exception
@@ -589,15 +589,15 @@ Public Class clsIsolation
 
                 'set DACs aux
 
-                eTempMode = .AuxBiasMode(eDACCHAN.ELG1 + chan)
+                eTempMode = .AuxBiasMode(eDACCHAN.elg0 + chan)
                 ' Holds the ELG1+chan enable, which is handed to SafeSwitch in Finally.
-                eSaveAuxEnable = .AuxBiasEnable(eDACCHAN.ELG1 + chan)
+                eSaveAuxEnable = .AuxBiasEnable(eDACCHAN.elg0 + chan)
                 ' Holds the Aux+chan enable, which Finally writes back to the same channel.
                 eSaveElgEnable = .AuxBiasEnable(eDACCHAN.Aux + chan)
-                bSaveBias(0) = .AuxBias(eDACCHAN.ELG1)
-                bSaveBias(1) = .AuxBias(eDACCHAN.ELG2)
-                eTempPin = .ELGPins(eDACCHAN.ELG1 + chan)
-                SaveElgEnable = .AuxBiasOnInReadMode(eDACCHAN.ELG1 + chan)
+                bSaveBias(0) = .AuxBias(eDACCHAN.elg0)
+                bSaveBias(1) = .AuxBias(eDACCHAN.elg1)
+                eTempPin = .ELGPins(eDACCHAN.elg0 + chan)
+                SaveElgEnable = .AuxBiasOnInReadMode(eDACCHAN.elg0 + chan)
 
                 ' In Finally, bias is reapplied only when this channel was enabled before the
                 ' test.
@@ -617,10 +617,10 @@ Public Class clsIsolation
 
                 ' The ELG1 DAC of the MR channel becomes a fixed-voltage source with no ELG pin
                 ' connected, and it stays on in read mode. Each test then sets its own voltage.
-                .ELGPins(eDACCHAN.ELG1 + chan) = eELGPins.noconnect
-                .AuxBiasMode(eDACCHAN.ELG1 + chan) = eAuxMode.FixedVoltage
-                .AuxBiasEnable(eDACCHAN.ELG1 + chan) = eAuxBias.Enabled
-                .AuxBiasOnInReadMode(eDACCHAN.ELG1 + chan) = eAuxBias.Enabled
+                .ELGPins(eDACCHAN.elg0 + chan) = eELGPins.noconnect
+                .AuxBiasMode(eDACCHAN.elg0 + chan) = eAuxMode.FixedVoltage
+                .AuxBiasEnable(eDACCHAN.elg0 + chan) = eAuxBias.Enabled
+                .AuxBiasOnInReadMode(eDACCHAN.elg0 + chan) = eAuxBias.Enabled
                 If .Gen3B Then
                     .SetRegBits(eREG.reg58, &H8000, &H8000)
                 End If
@@ -639,7 +639,7 @@ Public Class clsIsolation
 
                     If cTest.Enable Then
                         'set the voltage
-                        .AuxBias(eDACCHAN.ELG1 + chan) = cTest.Voltage
+                        .AuxBias(eDACCHAN.elg0 + chan) = cTest.Voltage
 
 
                         'set the resistor
@@ -935,8 +935,8 @@ Public Class clsIsolation
                 .ISOGroundReturns = dwSaveGroundReturns
                 .ISOGroundOutputs = dwSaveGroundOutputs
 
-                .SafeSwitch(eDACCHAN.ELG1, eTempPin, eTempMode, bSaveBias(0), bSaveBias(1), eSaveAuxEnable)
-                .AuxBiasOnInReadMode(eDACCHAN.ELG1 + chan) = SaveElgEnable
+                .SafeSwitch(eDACCHAN.elg0, eTempPin, eTempMode, bSaveBias(0), bSaveBias(1), eSaveAuxEnable)
+                .AuxBiasOnInReadMode(eDACCHAN.elg0 + chan) = SaveElgEnable
 
                 .MuxAddr = eSaveMuxAddr
                 .ResistanceGainSelect = eSaveResScale

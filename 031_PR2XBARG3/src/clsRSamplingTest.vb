@@ -44,6 +44,17 @@ Public Class clsRSamplingTest
         extr10 = r5
         extr4 = r2
     End Enum
+    ''' <summary>
+    ''' Setup and MeasureGain values of the static writer resistance test: setup 0 keeps no record and
+    ''' skips grading and logging; gain 3 (+/- 1000 mV) is the ResistanceGainSelect 1 that
+    ''' MeasureWriterResistance selects.
+    ''' </summary>
+    Public Enum eSetup As Int16
+        SingleSided = 0
+    End Enum
+    Public Enum eGain As Int16
+        G150u = 3
+    End Enum
     Private Const ErrModID As String = "clsRSampling: "
     ''' <summary>
     ''' These strings serve as column headers and result names. RegisterResults2, the column setup
@@ -563,7 +574,7 @@ Public Class clsRSamplingTest
                 UseAuxMode = .AuxBiasMode(AuxAddr)
                 'For AuxBias = False, BiasRan is only 100 or 50mA, not both at the same time
                 If BiasRange > 0 Then
-                    .SafeSwitch(AuxAddr, UseNormalELGSwitch, NewBiasRange(mvarBiasRange))
+                    .SafeSwitch(AuxAddr, UseNormalELGSwitch, NewBiasRange(mvarBiasRange), 0, 0, 1)
                     PinMuxOverride = True
                     If voltcurSelect = 1 Then
                         MeasVolt = Bias
@@ -578,9 +589,9 @@ Public Class clsRSamplingTest
                     If .AuxBiasMode(AuxAddr) = 1 Then
                         PinMuxOverride = True
                         MeasVolt = .AuxBias(AuxAddr)
-                        .SafeSwitch(AuxAddr, UseNormalELGSwitch, 2)
+                        .SafeSwitch(AuxAddr, UseNormalELGSwitch, 2, 0, 0, 1)
                     Else
-                        .SafeSwitch(AuxAddr, UseNormalELGSwitch, .AuxBiasMode(AuxAddr))
+                        .SafeSwitch(AuxAddr, UseNormalELGSwitch, .AuxBiasMode(AuxAddr), 0, 0, 1)
                         PinMuxOverride = True 'bias not present immediately - switch on with mux for instant current ?
                         AppVolt = avolt(AuxAddr Mod 2)
                     End If
@@ -801,7 +812,7 @@ Public Class clsRSamplingTest
                 ' Reader16 biases through the ELG A aux DAC of CurChan on pins ReadERes, in the
                 ' selected range or mode 0 for system default. The saved pins, mode, pair voltages
                 ' and enable are put back in Finally.
-                Main.QST.Barx2G3Parameters.SafeSwitch(AuxAddr, ELGPinsOverride, tmpMode)
+                Main.QST.Barx2G3Parameters.SafeSwitch(AuxAddr, ELGPinsOverride, tmpMode, 0, 0, 1)
                 NewAuxMode = True
             ElseIf TestType = eTestTypes.reader14 Then
                 Main.QST.Barx2G3Parameters.DeviceType = 0

@@ -50,7 +50,7 @@ Partial Public Class clsStaticCustom1Test
                 q2.ISOMuxAddr = 48
             Case eChnlTypes.reader14, eChnlTypes.reader16
                 elgp = cls2xBarG3.eELGPins.pinNC_REV
-                mAddr = IIf(q2.SliderType = 1, cls2xBarG3.MUXCOMBO.mcIR1Bar, cls2xBarG3.MUXCOMBO.mcOR1Bar)
+                mAddr = IIf(q2.SliderType = 1, cls2xBarG3.MUXCOMBO.rdup, cls2xBarG3.MUXCOMBO.rddown)
                 q2.DeviceType = 0
         End Select
         q2 = Nothing

@@ -49,7 +49,7 @@ Public Class clsStaticShieldRes
         IsolationTest.ExcludeWR = False
         IsolationTest.TrimResistance = 500000
         IsolationTest.Tests.Clear()
-        IsolationTest.Tests.Add(New clsIsolation.clsISOTest(Quasi97.eSingleDev.RD, Quasi97.eSingleDev.RD, True, 100, 1))
+        IsolationTest.Tests.Add(New clsIsolation.clsISOTest(Quasi97.DeviceType.RD, Quasi97.DeviceType.RD, True, 100, 1))
     End Sub
 
     Public ReadOnly Property ID() As String Implements PreampBaseNET.iPreampTest.ID

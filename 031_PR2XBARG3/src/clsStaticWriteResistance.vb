@@ -49,7 +49,7 @@ Imports PreampBaseNET
         
         RSampleTest.Setup = clsRSamplingTest.eSetup.SingleSided
 		RSampleTest.Bias = 0
-		RSampleTest.BiasRange = PR2XBARG3.clsRSamplingTest.eBiasRange.M0
+		RSampleTest.BiasRange = PR2XBARG3.clsRSamplingTest.eBiasranges.rSystem
 		RSampleTest.CycleDelay = 0
 		RSampleTest.DontChangeField = True
 		RSampleTest.MeasureGain = PR2XBARG3.clsRSamplingTest.eGain.G150u

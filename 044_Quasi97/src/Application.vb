@@ -4,6 +4,7 @@ Imports System.Runtime.Remoting
 <ComVisible(True), ClassInterface(ClassInterfaceType.AutoDual)> _
 Public Class Application
     Private TSeq As TestSequencer
+    Public Resistors As New clsResistors
 
     ''' <summary>
     ''' HostForm is set first so it is already in place when MainNew runs.

@@ -316,6 +316,19 @@ Partial Public Class cls2xBarG3
         End Set
     End Property
 
+    ''' <summary>
+    ''' While True, ELGPins writes its register bits at once instead of going through SafeSwitch, so
+    ''' the pair's bias stays on while its pins are switched.
+    ''' </summary>
+    Public Property DirectMode As Boolean
+        Get
+            Return SafeSwitchrunning
+        End Get
+        Set(value As Boolean)
+            SafeSwitchrunning = value
+        End Set
+    End Property
+
     Private _ISOMuxAddr As Short
 
 
@@ -430,6 +443,16 @@ Partial Public Class cls2xBarG3
         ' True only when every bit of fbit is set, so fbit 0 always returns True.
         Return (Int64.Parse(_BarInterfEE.EEGetField(4), NumberStyles.HexNumber) And fbit) = fbit
     End Function
+
+    ''' <summary>
+    ''' The pin multiplexer board, set by the option that drives it; Nothing when the bar has none.
+    ''' </summary>
+    <ComVisible(False)> Public PinMux As iPinMuxControl
+    Public ReadOnly Property PinMuxPresent() As Boolean
+        Get
+            Return PinMux IsNot Nothing
+        End Get
+    End Property
 
     Public Property MuxAddr() As Short
         Get

@@ -593,6 +593,26 @@ Partial Public Class QST2001Plus
 
 #End Region
 
+    ''' <summary>
+    ''' The magnet's field normalisation (the field splitter's look-up tables, its iNormMagCtrl),
+    ''' set by the option that owns it; Nothing when there is none.
+    ''' </summary>
+    <ComVisible(False)> Public Property FieldNormCtrl As Object
+
+    ''' <summary>
+    ''' The field to program for the wanted field: corrected through FieldNormCtrl when one is set.
+    ''' </summary>
+    <ComVisible(False)> Public Function NormMagField(ByVal Field As Double) As Double
+        If FieldNormCtrl Is Nothing Then Return Field
+        Return FieldNormCtrl.AdjX(Field)
+    End Function
+
+    'main board feature vector bits (CheckFeatureBit): frmFeatures' "Fast Transfer Curve" (4) limits the
+    'transfer current, so TransferFunctionTest allows steps up to 5 Oe (50 with the high field magnet)
+    Public Enum Feature As Long
+        LimitTransferCurrentTo22mA = 4
+    End Enum
+
     Public Enum HardwareVersionEnum As Byte
         HVer2001 = 0
         HVer2001Plus = 1

@@ -140,6 +140,23 @@ Public Enum eTestGraph As Short
 End Enum
 
 ''' <summary>
+''' ContainsGraph value of a test whose graph is its test form's chart (as -1 in the other tests).
+''' </summary>
+Public Enum TestGraphCodes As Short
+    CodeIndexNotAvail = -1
+End Enum
+
+''' <summary>
+''' FeatureVector bits naming the hardware a test needs; above the TestFeatures bits, so they add
+''' no sweep, static, adaptive or abort feature.
+''' </summary>
+Public Enum ECNFeatureCodes As UInteger
+    Probe = &H200
+    Preamp = &H400
+    BarG3 = &H800
+End Enum
+
+''' <summary>
 ''' Bits of QST2001Plus.DiagnosticVector beyond the modMain INTTRANSFERCURVE .. DISABLEDRIFTCOMP bits.
 ''' </summary>
 Public Enum QuasiDiag As Integer

@@ -4,9 +4,20 @@ Imports System.Text
 Imports System.Runtime.InteropServices
 Imports Quasi97.Q97
 
-Module UTILS
+Public Module UTILS
 
     Private Const ErrModID As String = "Utils:"
+
+    ''' <summary>
+    ''' Puts the main window's menus in the state the current login gives them, as a test screen
+    ''' becomes active: engineers get the main and engineering menus, other levels the operator's.
+    ''' </summary>
+    Public Sub GetActiveQSTMenus()
+        Dim eng As Boolean = (Quasi.SecurityLevel = SecLevel.LEngineer)
+        gModMain.EnableUIComponents(clsSubModMain.UIComp_Results, eng)
+        gModMain.EnableUIComponents(clsSubModMain.UIComp_Report, eng)
+        gModMain.EnableUIComponents(IIf(eng, clsSubModMain.UIComp_Operator, clsSubModMain.UIComp_Production), True)
+    End Sub
 
     Public Declare Auto Function GetModuleHandle Lib "kernel32.dll" (ByVal lpModuleName As String) As IntPtr
     Public Declare Function GetModuleFileName Lib "kernel32.dll" (<[In]> ByVal hModule As IntPtr, <Out()> ByVal lpFilename As StringBuilder, <[In], MarshalAs(UnmanagedType.U4)> ByVal nSize As Integer) As UInteger

@@ -723,7 +723,7 @@ Partial Public Class cls2xBarG3
                 If Quasi.TestListLegacy.Count = 0 Then
                     Exit Sub
                 End If
-                Mods.EnableHDWDepTests("PR2xBarG3.Application")
+                Mods.EnableHDWDepTests("PR2XBARG3.Application")
 
             End If
 

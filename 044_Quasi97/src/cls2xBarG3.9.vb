@@ -398,6 +398,14 @@ Partial Public Class cls2xBarG3
         nAuxBiasLohBy10000 = mode20ma
         nAuxBiasHiHBy100 = mode5ma
         nAuxBiasHiHBy10000 = mode2ma
+        'PR2xBarG3 (031) names: the four current ranges, the static Custom1 bias range (its twin
+        'Custom2 passes mode 2 for the same switch) and the fixed-voltage source of the isolation test
+        rangeirg50 = mode50ma
+        rangeirg20 = mode20ma
+        rangeirg5 = mode5ma
+        rangeirg2 = mode2ma
+        aux6mA = mode50ma
+        FixedVoltage = mode5V
     End Enum
 #End Region
 
@@ -678,6 +686,19 @@ Partial Public Class cls2xBarG3
         __DFH_Writer = AuxWR
         __SHLD = ELGC
         __10K = ELGD
+        'PR2xBarG3 (031) names; its static Custom2 test passes the same pins as numbers (1, 2, 4, 5, 0)
+        pinA_TGL = ELGA
+        pinB_TGH = ELGB
+        pinC_TSH = ELGC
+        pinD_TSL = ELGD
+        pinNC_REV = none
+        WriteC = ELGC
+        noconnect = none
+        auxin = Aux
+        auxout = RD
+        ReadERes = RD
+        PreA_Bar = ELGA
+        PreB_Bar = ELGB
     End Enum
 
     Public Enum eDACCHAN As Short
@@ -715,7 +736,27 @@ Partial Public Class cls2xBarG3
 		B11 = dfh1
 		B13 = elg0
 		B12 = elg1
+		'PR2xBarG3 (031) names: the aux (head) DAC pair and the ELG DAC pair, first channel
+		dacxr1 = dfh0
+		dacxr2 = elg0
+		HeadACoarse = dfh0
+		ELGACoarse = elg0
 	End Enum
+
+    'registers by number (see REGS)
+    Public Enum eREG As Short
+        reg58 = REGS.ELG1REG
+        reg61 = REGS.acch
+    End Enum
+
+    'AuxBiasEnable / AuxBiasOnInReadMode values
+    Public Enum eAuxBias As Short
+        Disabled = 0
+        Enabled = 1
+    End Enum
+
+    'ELG DAC of read channel 0; ELGPins(DACCHAN0 + MR channel) is the channel's ELG pin setting
+    Public Const DACCHAN0 As eDACCHAN = eDACCHAN.elg0
 
     ''' <summary>
     ''' Each flag is one bit (1 to 32), so several features combine into one value and are tested

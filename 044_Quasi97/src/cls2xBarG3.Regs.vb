@@ -155,6 +155,21 @@ Partial Public Class cls2xBarG3
         _32Quasi = 0                'first board of a muxed system
     End Enum
 
+    'ResistanceGainSelect/AmplitudeGainSelect values by measure range (ohms)
+    Public Enum eGainSelect As Short
+        g3k = 0
+        g1k = 1
+        g300 = 2
+        g100 = 3
+        g6k5 = 4
+    End Enum
+
+    'device types of the bar beyond clsChannelManager.eChannelTypes, numbered with them
+    Public Enum eChannelTypes As Short
+        Aux = clsChannelManager.eChannelTypes.Aux
+        Hall = clsChannelManager.eChannelTypes.ELGD + 1
+    End Enum
+
 End Class
 
 'DC channel selected by cls2xBarG3.DeviceType (the "DC Measure" list order)

@@ -196,6 +196,35 @@ Public Class clsChannelManager
         End Sub
     End Class
 
+    ''' <summary>
+    ''' Device types of the tests' channel lists: the current channel, then the bar's channels in
+    ''' "DC Measure" order. Custom pin-mux channels follow ELGD.
+    ''' </summary>
+    Public Enum eChannelTypes As Short
+        Channel = 0
+        Reader = 1
+        Aux = 2
+        ELGA = 3
+        ELGB = 4
+        ELGC = 5
+        ELGD = 6
+    End Enum
+
+    ''' <summary>
+    ''' The enabled custom channel with this user name, else Nothing.
+    ''' </summary>
+    Public Function GetChannel(ByVal name As String) As CustomChannel
+        Return CustomChannels.Find(Function(p) p.UserName = name And p.Enable)
+    End Function
+
+    ''' <summary>
+    ''' The enabled custom channels, in list order, whose registered base object is of type t
+    ''' (a class or an interface such as iPinMuxChannel).
+    ''' </summary>
+    Public Function GetCustomChannels(ByVal t As Type) As List(Of CustomChannel)
+        Return CustomChannels.FindAll(Function(p) p.Enable AndAlso Not p.BaseUnknown AndAlso t.IsInstanceOfType(p.Base.objPtr))
+    End Function
+
     Const MyTable As String = "TestChannels"
     Public Const DefaultChannelConstant As String = "SingleRD"
     Private _CurrentCustomChannel As String = DefaultChannelConstant

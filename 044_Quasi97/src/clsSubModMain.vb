@@ -15,10 +15,6 @@ Imports Quasi97.Quasi97Shared
         Toolbar
         OperatorIntrf
         menues
-        Results
-        Report
-        Production
-        OperatorComp
         MinorLoops
         TesterConfigMenu
         Cal
@@ -33,10 +29,12 @@ Imports Quasi97.Quasi97Shared
         ucMinCleaning
         ucSummary
     End Enum
-    Public Const UIComp_Results As eUIComp = eUIComp.Results
-    Public Const UIComp_Report As eUIComp = eUIComp.Report
-    Public Const UIComp_Production As eUIComp = eUIComp.Production
-    Public Const UIComp_Operator As eUIComp = eUIComp.OperatorComp
+    ' The components QuasiCls switches at login are the main window's menus it names: user level gets the operator
+    ' menus, engineer level the main menu.
+    Public Const UIComp_Results As eUIComp = eUIComp.eSetupDependents
+    Public Const UIComp_Report As eUIComp = eUIComp.eMainMenu
+    Public Const UIComp_Production As eUIComp = eUIComp.eOperatorMenues
+    Public Const UIComp_Operator As eUIComp = eUIComp.eEngineeringMenues
 
     ' for calling with CallByname
     <ComVisible(False)> Public Enum erunoptions As Long
@@ -380,7 +378,7 @@ Imports Quasi97.Quasi97Shared
 
     'returns the latest used setup file init dir
     Public Function GetSetupFileInitDir() As String
-        Return GetSetting(My.Application.Info.Title & "\InitDirs", "SetupFile", AppDataUserPath, "")
+        Return myGetSetting(My.Application.Info.Title & "\InitDirs", "SetupFile", AppDataUserPath)
     End Function
 
     Public Sub Quit()

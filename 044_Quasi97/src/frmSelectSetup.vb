@@ -355,6 +355,8 @@ Partial Friend Class frmSelectSetup
             ParentNode = tv.Nodes.Add("~0", "Quasi97 MDS Setup Files", eImages.eroot, eImages.eroot)
             ParentNode.Name = "~0"
             Dim oldnodeselect = Me.AddChildren(ParentNode, SetupListParams.SetupsCollection, oldsetupselect)
+            ' Windows' tree control selects its first node when it takes focus with none selected; Mono's does not.
+            If oldnodeselect Is Nothing Then oldnodeselect = ParentNode
 
             If oldnodeselect IsNot Nothing Then
                 tv.SelectedNode = oldnodeselect

@@ -111,6 +111,7 @@ Partial Class ucGenericTestForm
         Me.pnlInfoPlot.Name = "pnlInfoPlot"
         Me.pnlInfoPlot.Orientation = System.Windows.Forms.Orientation.Horizontal
         Me.pnlInfoPlot.Panel1.Controls.Add(Me.grdInfo)
+        Me.pnlInfoPlot.Panel2.Controls.Add(Me.grfdata)
         Me.pnlInfoPlot.Panel2.Controls.Add(Me.tbChartButtons)
         Me.pnlInfoPlot.Size = New System.Drawing.Size(388, 560)
         Me.pnlInfoPlot.SplitterDistance = 110
@@ -134,20 +135,18 @@ Partial Class ucGenericTestForm
         Me.tbChartButtons.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 33.3!))
         Me.tbChartButtons.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 33.3!))
         Me.tbChartButtons.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 33.4!))
-        Me.tbChartButtons.Controls.Add(Me.grfdata, 0, 0)
-        Me.tbChartButtons.Controls.Add(Me.btnClearResults, 0, 1)
-        Me.tbChartButtons.Controls.Add(Me.btnReset, 1, 1)
-        Me.tbChartButtons.Controls.Add(Me.btnShowAll, 2, 1)
-        Me.tbChartButtons.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.tbChartButtons.Controls.Add(Me.btnClearResults, 0, 0)
+        Me.tbChartButtons.Controls.Add(Me.btnReset, 1, 0)
+        Me.tbChartButtons.Controls.Add(Me.btnShowAll, 2, 0)
+        Me.tbChartButtons.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.tbChartButtons.Name = "tbChartButtons"
-        Me.tbChartButtons.RowCount = 2
-        Me.tbChartButtons.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+        Me.tbChartButtons.RowCount = 1
         Me.tbChartButtons.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 30.0!))
+        Me.tbChartButtons.Size = New System.Drawing.Size(388, 30)
         Me.tbChartButtons.TabIndex = 0
         '
         'grfdata
         '
-        Me.tbChartButtons.SetColumnSpan(Me.grfdata, 3)
         Me.grfdata.Dock = System.Windows.Forms.DockStyle.Fill
         Me.grfdata.Name = "grfdata"
         Me.grfdata.TabIndex = 0

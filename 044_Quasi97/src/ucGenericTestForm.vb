@@ -19,6 +19,13 @@ Public Class ucGenericTestForm
     Protected NumberOfPointsChanged As Boolean = False
     Protected grfDataRefreshed As Boolean = False
 
+    ''' <summary>
+    ''' Set by whoever wants a result's data columns plotted other than the screen's default: the
+    ''' plotting method of data column datacolIDX of result rowidx. Left Nothing, the default is used.
+    ''' </summary>
+    Public Delegate Function dGetPlottingMethod(ByVal rowidx As Integer, ByVal datacolIDX As Integer) As Gigasoft.ProEssentials.Enums.SGraphPlottingMethods
+    Public GetPlottingMethod As dGetPlottingMethod
+
     Private ptrGetChart As New iQSTUserControl.dGetChart(AddressOf GetChart)
     Private ptrDisplayInfo As New MethodInvoker(AddressOf DisplayInfo)
     Private ptrDisplayResult As New clsQSTTestNET.dDisplayResult(AddressOf DisplayResults)

@@ -6,14 +6,14 @@
 CREATE TABLE [Quasi] ([ID] COUNTER, [CurrentHead] LONG DEFAULT 0, [Version] LONG DEFAULT 0);
 CREATE TABLE [Description] ([ID] COUNTER, [Description] MEMO);
 
-CREATE TABLE [System] ([ID] COUNTER, [MRChan] LONG NOT NULL, [FieldChan] LONG DEFAULT 0,
+CREATE TABLE [System] ([ID] COUNTER, [MRChan] LONG NOT NULL DEFAULT 0, [FieldChan] LONG DEFAULT 0,
   [TesterConfig] LONG DEFAULT 8, [TConfigExt] LONG DEFAULT 0, [PreampChip] TEXT(50) DEFAULT '',
   [VIBiasTMR] SINGLE DEFAULT 0, [MaxBias] SINGLE DEFAULT 0, [BiasMode] LONG DEFAULT 0,
   [FieldPolarityEven] LONG DEFAULT 0, [FieldPolarityOdd] LONG DEFAULT 0, [Field] SINGLE DEFAULT 0,
   [PartID] TEXT(255) DEFAULT '', [OperatorID] TEXT(255) DEFAULT '', [TesterID] TEXT(255) DEFAULT '',
   [SpecID] TEXT(255) DEFAULT '', [LotID] TEXT(255) DEFAULT '', [Comments] MEMO DEFAULT '',
   [MaxField] SINGLE DEFAULT 700, [PreHeatTime] SINGLE DEFAULT 0, [HdType] LONG DEFAULT 0, [KBeta] SINGLE DEFAULT 0,
-  [NumberOfHeads] LONG DEFAULT 1, [HGAPreampGainFormula] TEXT(255) DEFAULT '', [WriteFrequency] SINGLE DEFAULT 0,
+  [NumberOfHeads] LONG DEFAULT 1, [HGAPreampGainFormula] TEXT(255) DEFAULT '', [WriteFrequency] SINGLE DEFAULT 100,
   [WriteStop] LONG DEFAULT 0, [ClampVoltage] SINGLE DEFAULT 0, [StartupPreheatTime] SINGLE DEFAULT 0,
   [ABHVOffsetRes1] SINGLE DEFAULT 0, [ABHVOffsetRes2] SINGLE DEFAULT 0, [EnabCalcABHVOffset] YESNO DEFAULT No,
   [ABHVOffsetMaxResChange] SINGLE DEFAULT 0, [ABHVOffsetMinBias] SINGLE DEFAULT 0, [ABHVOffsetCalcMode] TEXT(50) DEFAULT '',
@@ -52,8 +52,15 @@ CREATE TABLE [Options] ([ID] COUNTER, [PromptPartID] YESNO DEFAULT No, [LogStati
   [HdSelProductionAvail] YESNO DEFAULT No, [HdSelByPartID] YESNO DEFAULT No, [UseDefaultInfoParamLogging] YESNO DEFAULT No,
   [UseDefaultSummaryLogging] YESNO DEFAULT No, [UseDefaultSystemLogging] YESNO DEFAULT No,
   [NormalizeByTesterSN] YESNO DEFAULT No, [AdaptiveParameters] YESNO DEFAULT No, [AdaptiveEngReuseExisting] YESNO DEFAULT No,
-  [MiscOptions] LONG DEFAULT 0, [AlternativeTestSite] YESNO DEFAULT No, [OperatorPassword] TEXT(255) DEFAULT '');
+  [MiscOptions] LONG DEFAULT 0, [AlternativeTestSite] YESNO DEFAULT No, [OperatorPassword] TEXT(255) DEFAULT '',
+  [LogFileNameItem1] BYTE DEFAULT 0, [LogFileNameItem2] BYTE DEFAULT 0, [LogFileNameItem3] BYTE DEFAULT 0, [LogFileNameItem4] BYTE DEFAULT 0,
+  [LoginFieldName1] TEXT(255) DEFAULT 'SpecID', [LoginFieldRequired1] YESNO DEFAULT No, [LoginFieldEnabled1] YESNO DEFAULT Yes,
+  [LoginFieldName2] TEXT(255) DEFAULT 'SpecID', [LoginFieldRequired2] YESNO DEFAULT No, [LoginFieldEnabled2] YESNO DEFAULT Yes,
+  [LoginFieldName3] TEXT(255) DEFAULT 'SpecID', [LoginFieldRequired3] YESNO DEFAULT No, [LoginFieldEnabled3] YESNO DEFAULT Yes,
+  [LoginFieldName4] TEXT(255) DEFAULT 'SpecID', [LoginFieldRequired4] YESNO DEFAULT No, [LoginFieldEnabled4] YESNO DEFAULT Yes);
 CREATE TABLE [Heads] ([ID] COUNTER, [Ch] LONG, [Enable] YESNO DEFAULT Yes, [Name] TEXT(255), [DisplayOrder] LONG);
+-- One row per head of the default head count (System.NumberOfHeads), as Options.RestoreParameters reads them.
+INSERT INTO [Heads] ([Ch], [Enable], [Name], [DisplayOrder]) VALUES (0, True, 'Hd 0', 0);
 CREATE TABLE [LogResults] ([ID] COUNTER, [Test] TEXT(255), [TestSetup] LONG, [Result] TEXT(255), [Label] TEXT(255),
   [Stat] TEXT(50), [Enable] YESNO DEFAULT No, [Format] TEXT(255), [Quotes] YESNO DEFAULT No, [LogFilePlacement] LONG,
   [SortIndex] LONG);
