@@ -98,7 +98,7 @@ namespace x12core
 	
 		// The other names are the same ranges as the callers call them (legacy index, bypass and range names).
 		public enum ERange { mVolt, m10th, mFifth, mHalf, mFull, mV5000_ByPass = mVolt, mA20_ByPass = mFull, idx5V = mVolt, idx2mA = m10th, idx5mA = mFifth, idx20mA = mHalf, idx50mA = mFull,
-			RangeV0 = mVolt, Voltage = mVolt, RangeI0 = m10th, RangeI1 = mFifth, RangeI2 = mHalf, RangeI3 = mFull, Default = mVolt, RangeVR = mVolt, Range10V = m10th, Range500 = mHalf };
+			RangeV0 = mVolt, Voltage = mVolt, RangeI0 = m10th, RangeI1 = mFifth, RangeI2 = mHalf, RangeI3 = mFull, Default = mVolt, RangeVR = mVolt, Range10V = m10th, Range500 = mHalf, range600ma = mFull };
 		public enum GNDState { Normal, GND, Float, Default = Normal, BiasableSource = Normal, Grounded = GND, ResistiveSource = GND, DisChan = Float };
 		public enum DynBE { OFF, OnInRead, OnInWrite, OnAlways, Off = OFF, Range = OnAlways };
 		protected ERange _BiasRange = ERange.m10th;

@@ -27,7 +27,7 @@ namespace x12TestsApp
         {
             public string TestKey { get; set; } = "";
             public string Result { get; set; } = "";
-            public Quasi97.Result.ResultStats Stat { get; set; } = Quasi97.Result.ResultStats.IVGT;
+            public Quasi97.Result.ResultStats Stat { get; set; } = Quasi97.Result.ResultStats.AVG;
             public bool Plot { get; set; } = true;
             public bool Check { get; set; } = true;
             public float Min { get; set; }

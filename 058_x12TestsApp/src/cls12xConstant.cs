@@ -842,13 +842,13 @@ namespace x12TestsApp
 
 						EnHead[0] =
 							System.Convert.ToBoolean(
-								modMain.qst.OptionsParameters.hdSelect.get_Value(
-									System.Convert.ToInt16(hdindex), (short)1));
+								modMain.qst.OptionsParameters.hdSelect[
+									System.Convert.ToInt16(hdindex), (short)1]);
 
 						EnHead[1] =
 							System.Convert.ToBoolean(
-								modMain.qst.OptionsParameters.hdSelect.get_Value(
-									System.Convert.ToInt16(hdindex + 1), (short)1));
+								modMain.qst.OptionsParameters.hdSelect[
+									System.Convert.ToInt16(hdindex + 1), (short)1]);
 
 						// Results for this pair are rebuilt from scratch on every start. Only the
 						// rows added below and during measurement remain.
@@ -1332,7 +1332,7 @@ namespace x12TestsApp
 
 						// Keeps the user interface responsive and lets the abort flag change
 						// during the wait.
-						Application.DoEvents();
+						System.Windows.Forms.Application.DoEvents();
 						if (ReAdjustStressVBias
 							&& lWatch.ElapsedTimems() - qq + (3 * 20) < w)
 						{
@@ -1639,7 +1639,7 @@ namespace x12TestsApp
 				// Heads not selected in the head options are skipped entirely, so their working
 				// biases keep their previous values.
 				if (System.Convert.ToBoolean(
-					modMain.qst.OptionsParameters.hdSelect.get_Value(idx, (short)1)))
+					modMain.qst.OptionsParameters.hdSelect[idx, (short)1]))
 				{
 					clsx12HGA.clsHeadCtrlIDX ihc =
 						new clsx12HGA.clsHeadCtrlIDX
@@ -2729,18 +2729,18 @@ namespace x12TestsApp
 			{
 				stresshdsel = Convert.ToInt16((LastReadjustStressHd + i) % modMain.qst.OptionsParameters.hdSelect.Count((short)1));
 				if (Convert.ToBoolean(
-					modMain.qst.OptionsParameters.hdSelect.get_Value(stresshdsel, (short)1)))
+					modMain.qst.OptionsParameters.hdSelect[stresshdsel, (short)1]))
 				{ break; }
 			}
 
 			// The pair index is half the head number, so heads 2k and 2k+1 share a pair.
 			hdindex = (stresshdsel >> 1);
 			EnHead[0] = Convert.ToBoolean(
-				modMain.qst.OptionsParameters.hdSelect.get_Value(
-					Convert.ToInt16(hdindex << 1), (short)1));
+				modMain.qst.OptionsParameters.hdSelect[
+					Convert.ToInt16(hdindex << 1), (short)1]);
 			EnHead[1] = Convert.ToBoolean(
-				modMain.qst.OptionsParameters.hdSelect.get_Value(
-					Convert.ToInt16((hdindex << 1) + 1), (short)1));
+				modMain.qst.OptionsParameters.hdSelect[
+					Convert.ToInt16((hdindex << 1) + 1), (short)1]);
 			modMain.qst.x12HGA.AssignHeadPairToChannels(
 				System.Convert.ToInt32(hdindex << 1));
 
@@ -2865,8 +2865,8 @@ namespace x12TestsApp
 				// Only selected heads are programmed. Unselected heads keep whatever their sources
 				// last had.
 				if (System.Convert.ToBoolean(
-					modMain.qst.OptionsParameters.hdSelect.get_Value(
-						System.Convert.ToInt16(head), (short)1)))
+					modMain.qst.OptionsParameters.hdSelect[
+						System.Convert.ToInt16(head), (short)1]))
 				{
 					clsx12HGA.clsHeadCtrlIDX ihc =
 						new clsx12HGA.clsHeadCtrlIDX
@@ -2901,7 +2901,7 @@ namespace x12TestsApp
 			// Start with current given on that head, so that SeekSet can be different.
 
 			modMain.qst.x12HGA.X_ch.Src.set_Level(ch, 0);
-			modMain.qst.x12HGA.X_ch.BiasRange = sysGhost.AuxBiasMode;
+			modMain.qst.x12HGA.X_ch.BiasRange = (short)sysGhost.AuxBiasMode;
 
 			modMain.qst.x12HGA.X_ch.RWMode = LegacytoRWMode(
 				sysGhost.AuxBiasOnInReadMode,

@@ -664,7 +664,7 @@ namespace x12TestsApp
                         #region Aux
                         if (NeedsBiasAdjust(Device.Aux) && newStart)
                         {
-                            mvarauxbias[i] = modMain.qst.x12HGA.X_ch.Src.Min;
+                            mvarauxbias[i] = (float)modMain.qst.x12HGA.X_ch.Src.Min;
                         }
                         else
                             mvarauxbias[i] = BiasAux;
@@ -672,7 +672,7 @@ namespace x12TestsApp
                         #region ELGD
                         if (NeedsBiasAdjust(Device.ELGD) && newStart)
                         {
-                            mvarElgDbias[i] = modMain.qst.x12HGA.X_ch.Src.Min;
+                            mvarElgDbias[i] = (float)modMain.qst.x12HGA.X_ch.Src.Min;
                         }
                         else
                             mvarElgDbias[i] = BiasELGD;
@@ -680,7 +680,7 @@ namespace x12TestsApp
                         #region ELG
                         if (NeedsBiasAdjust(Device.ELG) && newStart)
                         {
-                            mvarelgbias[i] = modMain.qst.x12HGA.EA_ch.Src.Min;
+                            mvarelgbias[i] = (float)modMain.qst.x12HGA.EA_ch.Src.Min;
                         }
                         else
                             mvarelgbias[i] = BiasELG;
@@ -731,8 +731,8 @@ namespace x12TestsApp
                         RWmodeReset[i%2,1] = modMain.qst.x12HGA.RB_CH.RWMode;
                         RWmodeReset[i%2,2] = modMain.qst.x12HGA.RC_CH.RWMode;
 
-                        active[0] = Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect.get_Value(i, 1));
-                        active[1] = Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect.get_Value((short)(i + 1), 1));
+                        active[0] = Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect[i, 1]);
+                        active[1] = Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect[(short)(i + 1), 1]);
 
                         AllResults[i].Results.Rows.Clear();
                         AllResults[1 + i].Results.Rows.Clear();
@@ -917,7 +917,7 @@ namespace x12TestsApp
                         if (UpdateElapsedTimeEvent != null)
                             this.UpdateElapsedTimeEvent((clock.ElapsedTimems() / 1000).ToString("F2"));
                         if ((clock.ElapsedTimems() * 1000) > ((onTimeUs + offTimeUs) * Cycles))
-                          Application.DoEvents();
+                          System.Windows.Forms.Application.DoEvents();
                     }
                     if (UpdateElapsedTimeEvent != null)
                         this.UpdateElapsedTimeEvent((clock.ElapsedTimems() / 1000).ToString("F2"));
@@ -1015,7 +1015,7 @@ namespace x12TestsApp
             float newBias = 0;
             try
             {
-                if (Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect.get_Value(idx, 1)))
+                if (Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect[idx, 1]))
                 {
                     clsx12HGA.clsHeadCtrlIDX curhead = new clsx12HGA.clsHeadCtrlIDX(); curhead.Head = idx;
 
@@ -1696,7 +1696,7 @@ namespace x12TestsApp
         {
             try
             {
-                if (Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect.get_Value((short)head, 1)))
+                if (Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect[(short)head, 1]))
                 {
                     clsx12HGA.clsHeadCtrlIDX curhead = new clsx12HGA.clsHeadCtrlIDX(); curhead.Head = head;
 

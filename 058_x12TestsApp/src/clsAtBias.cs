@@ -419,7 +419,7 @@ namespace x12TestsApp
                     if (ch2Result != null) { ch2Result.AddParameters(colParameters); }
                     DoRunTestChannel(ref curRslt, ref myChan);
                 }
-                RaiseNewDataAvailable(this.colResults.Count);
+                RaiseNewDataAvailable(this.colResults.Count, 1, -1);
                 modMain.qst.Normalization.AddResultforRecordNET2(TestID, Setup, "", curRslt);
                 if (Setup != 0)
                 {

@@ -350,7 +350,7 @@ namespace x12TestsApp
         {
             try
             {
-                return Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect.get_Value((short)(RsltIDX - 1), 1));
+                return Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect[(short)(RsltIDX - 1), 1]);
             }
             catch (Exception e)
             {
@@ -476,7 +476,7 @@ namespace x12TestsApp
                 i = modMain.qst.OptionsParameters.hdSelect.Upperbound(1);
                 while (i >= 0)
                 {
-                    if (Convert.ToBoolean((modMain.qst.OptionsParameters.hdSelect.get_Value((short)i, 1))))
+                    if (Convert.ToBoolean((modMain.qst.OptionsParameters.hdSelect[(short)i, 1])))
                     {
                         csr = i;
                         break;
@@ -488,7 +488,7 @@ namespace x12TestsApp
                 i = 0;
                 while (i <= modMain.qst.OptionsParameters.hdSelect.Upperbound(1))
                 {
-                    if (Convert.ToBoolean((modMain.qst.OptionsParameters.hdSelect.get_Value((short)i, 1))))
+                    if (Convert.ToBoolean((modMain.qst.OptionsParameters.hdSelect[(short)i, 1])))
                     {
                         if (LastRun)
                         {
@@ -526,7 +526,7 @@ namespace x12TestsApp
                 {
                     ResultNet RowRslt = new ResultNet();
                     RowRslt.Grades.Clear();
-                    if (Convert.ToBoolean((modMain.qst.OptionsParameters.hdSelect.get_Value(i, 1))))
+                    if (Convert.ToBoolean((modMain.qst.OptionsParameters.hdSelect[i, 1])))
                     {
                         colResults.Add(RowRslt);
                         ColRSLTCrossRef[i] = j;
@@ -875,7 +875,7 @@ namespace x12TestsApp
                 for (x = 0; x <= (ColRSLTCrossRef.Length - 1); x++)
                 {
                     if (ColRSLTCrossRef[x] >= 0)
-                        modMain.qst.OptionsParameters.hdSelect.set_Value((short)x, 1, true);
+                        modMain.qst.OptionsParameters.hdSelect[(short)x, 1] = true;
                 }
                 ShowTreeSpecial?.Invoke(this, false);
                 stoppingTest?.Invoke(this, new EventArgs());
@@ -1266,13 +1266,13 @@ namespace x12TestsApp
                 Rw = 0;
                 while (Rw <= (ColRSLTCrossRef.Length - 1))
                 {
-                    if ((ColRSLTCrossRef[Rw] >= 0) && Convert.ToBoolean((modMain.qst.OptionsParameters.hdSelect.get_Value(Rw, 1))))
+                    if ((ColRSLTCrossRef[Rw] >= 0) && Convert.ToBoolean((modMain.qst.OptionsParameters.hdSelect[Rw, 1])))
                     {
                         Row = colResults[ColRSLTCrossRef[Rw]];
                         grd = TestOneResult(Row.Data, TestsAr);
                         if (grd.Length != 0)
                         {
-                            modMain.qst.OptionsParameters.hdSelect.set_Value(Rw, 1, false);
+                            modMain.qst.OptionsParameters.hdSelect[Rw, 1] = false;
                             Row.Grades.Clear();
                             Col = 0;
                             while (Col <= (grd.Length - 1))
@@ -1857,7 +1857,7 @@ namespace x12TestsApp
                 Idx = 0;
                 do
                 {
-                    if (ColRSLTCrossRef[Idx] >= 0 && Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect.get_Value(Idx, 1)))
+                    if (ColRSLTCrossRef[Idx] >= 0 && Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect[Idx, 1]))
                     {
                         // check whether the next head is captured together with this one
                         TmpInt4 = 0;
@@ -1865,9 +1865,9 @@ namespace x12TestsApp
                         // running order, the next head is selected, this head's column 4 flag is
                         // false and the next head's column 4 flag is true. TmpInt4 then becomes 1
                         // and both heads are handled in one pass, so Idx advances by 2 at the end.
-                        if (Idx < RunningOrder.Count - 1 && Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect.get_Value((short)(Idx + 1), 1)) && !Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect.get_Value(Idx, 4)))
+                        if (Idx < RunningOrder.Count - 1 && Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect[(short)(Idx + 1), 1]) && !Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect[Idx, 4]))
                         {
-                            if (Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect.get_Value(RunningOrder[Idx + 1].Key, 4)))
+                            if (Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect[RunningOrder[Idx + 1].Key, 4]))
                             {
                                 TmpInt4 = 1;
                             }

@@ -196,7 +196,7 @@ public class clsPreTest : clsQSTTestNET, iStressModule
                                 tstTest = (clsQSTTestNET)(object)tptr.TestPtr;
                                 if (modMain.qst.OptionsParameters.LogIndividualInProduction)
                                 {
-                                    modMain.qst.QuasiParameters.LogResults2(tstTest, 0, 1, 1, bForceLogResultRows: true);
+                                    modMain.qst.QuasiParameters.LogResults2(tstTest, 0, 1, 1);
                                 }
 
                                 // Only the first result set of each sub-test is copied into this
@@ -316,7 +316,7 @@ public class clsPreTest : clsQSTTestNET, iStressModule
                         HeadEnableArray[col].TestOutcome = "FAIL";
                         // A failing head is deselected in the head selection table, so later tests
                         // skip it.
-                        modMain.qst.OptionsParameters.hdSelect.set_Value(col, 1, false);
+                        modMain.qst.OptionsParameters.hdSelect[col, 1] = false;
                         colResults[ColRSLTCrossRef[col]].Grades.Clear();
                         for (int i = 0, loopTo1 = tTestGrade.Length - 1; i <= loopTo1; i++)
                         {
@@ -349,8 +349,8 @@ public class clsPreTest : clsQSTTestNET, iStressModule
                 col = (short)tempLoopVar_col;
                 // Name and user enable are read back after grading, so EnabByUser already reflects
                 // any deselection made above.
-                HeadEnableArray[col].HeadName = modMain.qst.OptionsParameters.hdSelect.get_Value(col, 2).ToString();
-                HeadEnableArray[col].EnabByUser = Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect.get_Value(col, 1));
+                HeadEnableArray[col].HeadName = modMain.qst.OptionsParameters.hdSelect[col, 2].ToString();
+                HeadEnableArray[col].EnabByUser = Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect[col, 1]);
             }
         }
         catch (Exception ex)
@@ -574,7 +574,7 @@ public class clsPreTest : clsQSTTestNET, iStressModule
         RunTest();
         // This blocks with a message pump until a head selection happens or the run is aborted.
         while (!HeadSelectionOccured && !modMain.qst.QuasiParameters.AbortTest)
-            Application.DoEvents();
+            System.Windows.Forms.Application.DoEvents();
 
         if (DoneWithTheFormEvent is object)
         {
@@ -796,7 +796,7 @@ public class clsPreTest : clsQSTTestNET, iStressModule
             modMain.qst.GetMainModNew.RootForm.Invoke(new clsSubModMain.dOpenTestMenus(modMain.qst.GetMainModNew.OpenTestMenus),(object)strArr);
 
             modMain.qst.CurTestParameters = this;
-            Application.DoEvents();
+            System.Windows.Forms.Application.DoEvents();
             ClearResults(false);
 
 
@@ -821,7 +821,7 @@ public class clsPreTest : clsQSTTestNET, iStressModule
             // 0, and that index then holds the set inserted last.
             for (cn = 0; cn <= nh - 1; cn++)
             {
-                if (Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect.get_Value(cn, 1)))
+                if (Convert.ToBoolean(modMain.qst.OptionsParameters.hdSelect[cn, 1]))
                 {
                     colResults.Insert(0, new ResultNet());
 

@@ -331,7 +331,7 @@ namespace x12TestsApp
 				if (!modMain.qst.QSTHardware.DualChanMode) {
 					//Perform pre-test stress
 					if (performStress) {
-						Stress.RunStress2(clsStress.StressMode.CallTestLevel);
+						Stress.RunStress2(clsStress.StressMode.strStoreParams);
 					}
 
 					//Add parameter info columns
@@ -343,7 +343,7 @@ namespace x12TestsApp
 					}
 
 					if (performStress) {
-						Stress.RunStress2(clsStress.StressMode.Psuedo_Pass);
+						Stress.RunStress2(clsStress.StressMode.strRunStress);
 					}
 
 					DoRunTestChannel(ref rslt, ref CurChan);
@@ -353,7 +353,7 @@ namespace x12TestsApp
 				}
 
 				//Force thread to allow UI to refresh
-				RaiseNewDataAvailable(colResults.Count, 1);
+				RaiseNewDataAvailable(colResults.Count, 1, -1);
 				rslt.CalcStats2();
 
 				//Normalize the result, if required
@@ -381,7 +381,7 @@ namespace x12TestsApp
 
 				//Test level post-test stress
 				if (performStress) {
-					Stress.RunStress2(clsStress.StressMode.AllPass);
+					Stress.RunStress2(clsStress.StressMode.strrestoreparams);
 				}
 
 			}

@@ -78,7 +78,7 @@ namespace x12TestsApp
 				// abort ends the soak early, but the method still returns the full SoakTime.
 				while ((!modMain.qst.QuasiParameters.AbortTest && (SWI.ElapsedTimems() < SoakTime * 1000)))
 				{
-					Application.DoEvents();
+					System.Windows.Forms.Application.DoEvents();
 				}
 
 				function = SoakTime;
@@ -177,7 +177,7 @@ namespace x12TestsApp
 				var startedT = DateTime.Now;
 				do
 				{
-					Application.DoEvents();
+					System.Windows.Forms.Application.DoEvents();
 					startedT = DateTime.Now;
 
 					// With no event connected, settling is polled each pass; otherwise only

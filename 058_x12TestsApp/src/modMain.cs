@@ -112,7 +112,7 @@ namespace x12TestsApp
 
         public static void GetAppDataPath()
         {
-            AppDataPath = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + @"\Integral Solutions Int'l\Quasi97";
+            AppDataPath = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + @"\Northwind Test Systems\Quasi97";
         }
 
         // opens from x12Config
@@ -400,9 +400,9 @@ namespace x12TestsApp
 
             try
             {
-                qst.GetMainModNew.EnableUIComponents(clsSubModMain.eUIComp.MenuStripNet, ref DoEnable);
-                qst.GetMainModNew.EnableUIComponents(clsSubModMain.eUIComp.StatusStrip, ref DoEnable);
-                qst.GetMainModNew.EnableUIComponents(clsSubModMain.eUIComp.ToolbarNet, ref DoEnable);
+                qst.GetMainModNew.EnableUIComponents(clsSubModMain.eUIComp.menues, ref DoEnable);
+                qst.GetMainModNew.EnableUIComponents(clsSubModMain.eUIComp.Others, ref DoEnable);
+                qst.GetMainModNew.EnableUIComponents(clsSubModMain.eUIComp.Toolbar, ref DoEnable);
             }
             catch (Exception ex)
             {
@@ -780,11 +780,11 @@ namespace x12TestsApp
                                         .SetValue(dgv, setting, null);
         }
 
-        public static bool ValidateItem<T>(ref T item, string label, T[] Subsets) where T : IComparable
+        public static bool ValidateItem<T>(ref T item, string label, params T[] Subsets) where T : IComparable
         {
             return ValidateItem<T>(GValidateOption, ref item, label, Subsets);
         }
-        public static bool ValidateItem<T>(modMain.ValidateOptions valoption, ref T item, string label, T[] subsets) where T : IComparable
+        public static bool ValidateItem<T>(modMain.ValidateOptions valoption, ref T item, string label, params T[] subsets) where T : IComparable
         {
             bool retval = false;
             string mesg = null;

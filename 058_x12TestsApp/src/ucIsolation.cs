@@ -493,7 +493,7 @@ namespace x12TestsApp
             if (InvokeRequired)
                 return (Image)Invoke(ptrGetChart, SizeXmm, SizeYmm);
             // Lets queued chart updates run before the image is taken.
-            Application.DoEvents();
+            System.Windows.Forms.Application.DoEvents();
             // The EMF size is in hundredths of a millimetre: 50 mm becomes 5000.
             var ImageStream = grfData.PeFunction.Image.EmfToStream(100 * SizeXmm, 100 * SizeYmm, (EmfType)0, (EmfDC)1, true);
             Image img = Image.FromStream(ImageStream);

@@ -75,7 +75,7 @@ namespace x12TestsApp
 				Invoke(new dHeadChanged(OwnerTest_HeadChanged), new object[] { sender, e });
 				return;
 			}
-			_lblHeadNum_0.Text = modMain.qst.OptionsParameters.hdSelect[modMain.qst.QuasiParameters.CurrentHead, Quasi97.QSToptionsParms.hslot(Quasi97.QSToptionsParms.hs.LGRP)].ToString();
+			_lblHeadNum_0.Text = modMain.qst.OptionsParameters.hdSelect[modMain.qst.QuasiParameters.CurrentHead, (short)Quasi97.Options.HDSelEnum.HDLabelNew].ToString();
 			_lblHeadNum_1.Text = modMain.qst.SystemParameters.PartID;
 		}
 
@@ -849,7 +849,7 @@ namespace x12TestsApp
 			{
 				if (hd >= 0 & hd <= modMain.qst.OptionsParameters.hdSelect.Upperbound(1))
 				{
-					_lblHeadNum_0.Text = modMain.qst.OptionsParameters.hdSelect[hd, Quasi97.QSToptionsParms.hslot(Quasi97.QSToptionsParms.hs.LGRP)].ToString();
+					_lblHeadNum_0.Text = modMain.qst.OptionsParameters.hdSelect[hd, (short)Quasi97.Options.HDSelEnum.HDLabelNew].ToString();
 					_lblHeadNum_1.Text = modMain.qst.SystemParameters.PartID;
 				}
 			}
@@ -3067,7 +3067,7 @@ namespace x12TestsApp
             // 
             // TestsArEBindingSource
             // 
-            this.TestsArEBindingSource.DataSource = typeof(global::Application.TestsArE);
+            this.TestsArEBindingSource.DataSource = typeof(global::x12TestsApp.Application.TestsArE);
             // 
             // tbElapsed
             // 

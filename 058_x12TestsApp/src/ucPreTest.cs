@@ -92,7 +92,7 @@ namespace x12TestsApp
             {
                 // Pending messages are pumped first so the chart has painted its latest state
                 // before the image is exported.
-                Application.DoEvents();
+                System.Windows.Forms.Application.DoEvents();
                 // The EMF size is given in hundredths of a millimetre. For example, 150 mm by 100
                 // mm is requested as 15000 by 10000.
                 MemoryStream mem =
@@ -209,7 +209,7 @@ namespace x12TestsApp
             // Index i matches the head order in HeadEnableArray.
             for (int i = 0; i <= Convert.ToInt16(OwnerTest.HeadEnableArray.Count - 1); i++)
             {
-                modMain.qst.OptionsParameters.hdSelect[i, 1] = OwnerTest.HeadEnableArray[i].EnabByUser;
+                modMain.qst.OptionsParameters.hdSelect[(short)i, 1] = OwnerTest.HeadEnableArray[i].EnabByUser;
             }
             modMain.qst.OptionsParameters.StoreParameters();
 

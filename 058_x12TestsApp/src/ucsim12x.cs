@@ -1,6 +1,5 @@
 using Quasi97;
 using x12core;
-using ModLibrary;
 using System.Windows.Forms;
 
 

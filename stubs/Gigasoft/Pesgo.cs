@@ -284,6 +284,7 @@ namespace Gigasoft.ProEssentials
             lock (Objects) { PeSpecial.HObject = nextHObject++; Objects[PeSpecial.HObject] = this; }
             DoubleBuffered = true;
         }
+        protected PEBase(PePlot plot) : this() { PePlot = plot; }
 
         internal static PEBase FromHObject(int hObject) { lock (Objects) return Objects[hObject]; }
         internal static int ToPixels(int hundredthsMm) { return (int)Math.Round(hundredthsMm / 2540.0 * 96.0); }
@@ -397,7 +398,12 @@ namespace Gigasoft.ProEssentials
     public class Pesgo : PEBase { }
     public class Pepso : PEBase { }
     public class Pe3do : PEBase { }
-    public class Pego : PEBase { }
+    public class Pego : PEBase
+    {
+        public Pego() : base(new PegoPlot()) { }
+        public new PegoPlot PePlot => (PegoPlot)base.PePlot;
+    }
+    public class PegoPlot : PePlot { public new GraphPlottingMethod Method { get; set; } }
 
     /// <summary>The library's flat property calls on a chart's HObject.</summary>
     public static class Api

@@ -4,12 +4,8 @@ using System.ComponentModel;
 using System.Windows;
 using System.Windows.Input;
 using x12core;
-using x12core.Experiments;
-using static x12core.experimentBase;
 using x12DiagLib;
 using GalaSoft.MvvmLight.CommandWpf;
-using x12core.ExpFractional;
-using x12core.Algorithms;
 using System.Windows.Media.Media3D;
 
 namespace x12DiagLib.ViewModel
@@ -32,7 +28,24 @@ namespace x12DiagLib.ViewModel
             }
         }
 
-        public override INotifyPropertyChanged BModel => base.BModel;
+        public override INotifyPropertyChanged BModel
+        {
+            get { return base.BModel; }
+            set
+            {
+                base.BModel = value;
+                // one view model per bias source of the board; their EEPROM and clone requests come here
+                var l = new List<x12BiasSourceVM>();
+                if (value != null)
+                    foreach (var bs in ((x12BiasDTC)value).BiasSource)
+                    {
+                        var vm = new x12BiasSourceVM { BModel = bs };
+                        vm.AttentionNeeded += Vm_AttentionNeeded;
+                        l.Add(vm);
+                    }
+                BiasSrcList = l;
+            }
+        }
 
         private void Vm_AttentionNeeded(AttnType atp, unTypedViewModelBase sender, object objPTR)
         {
@@ -151,7 +164,7 @@ namespace x12DiagLib.ViewModel
                     if (!suppressFB)
                         B.Model.IO.UpdateUserStatus($"Measuring on {ELG_SENS}");
 
-                    foreach (x12BiasSource.ERange range in Enum.GetValues(typeof(x12BiasSource.ERange)))
+                    foreach (x12BiasSource.ERange range in System.Linq.Enumerable.Distinct(System.Linq.Enumerable.Cast<x12BiasSource.ERange>(Enum.GetValues(typeof(x12BiasSource.ERange)))))
                     {
                         // Cancellation is checked before every range. Returning here ends the
                         // whole pass, not just this source, so a loop run stops within one range.

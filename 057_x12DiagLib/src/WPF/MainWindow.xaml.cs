@@ -350,7 +350,7 @@ namespace x12DiagLib.WPF
         private void Vm_AttentionNeeded(unTypedViewModelBase.AttnType atp, unTypedViewModelBase sender, object objPTR)
         {
             // objPTR must be an EEPROM for this request. Other request types are ignored.
-            if (atp == unTypedViewModelBase.AttnType.OpenEE0)
+            if (atp == unTypedViewModelBase.AttnType.showEE)
             {
                 var brd = (ix12Board)sender.BModel;
                 var x = (x12eeVM)eeCtrl.DataContext;

@@ -1,0 +1,2 @@
+-- lifecycle_data.accdb: the Life Cycle test's data-point file in the program's data folder. It starts empty;
+-- the test makes its per-user Data_<user> table itself (CREATE TABLE in clsLifeCycle).

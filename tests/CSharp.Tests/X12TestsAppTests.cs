@@ -1,0 +1,97 @@
+using System;
+using System.Linq;
+using Xunit;
+using x12TestsApp;
+
+namespace CSharp.Tests
+{
+    /// <summary>
+    /// x12TestsApp as the program joins it: the module is enabled, each test type it registers is added to the
+    /// setup, a parameter is set, stored and restored, the test runs with no tester, and its screen opens.
+    /// </summary>
+    [Collection("Quasi")]
+    public class X12TestsAppTests
+    {
+        private readonly QuasiFixture F;
+        public X12TestsAppTests(QuasiFixture f)
+        {
+            F = f;
+            // The main window, which 045 hands the program as RootForm (Life Cycle opens its tests' menus through it).
+            if (F.Qst.GetMainModNew.RootForm == null)
+            {
+                var main = new System.Windows.Forms.Form();
+                main.Handle.ToString();
+                F.Qst.GetMainModNew.RootForm = main;
+                // and it adopts each test screen the program opens, so the screen takes its test's events.
+                F.Qst.GetMainModNew.evSetParent += (ref object ui) => ((System.Windows.Forms.Control)ui).Handle.ToString();
+            }
+        }
+
+        private T AddStoreRun<T>(string testID, Action<T> set, Action<T> check, Type screen) where T : Quasi97.clsQSTTestNET
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var t = (T)F.AddTest(testID);
+            set(t);
+            t.StoreParameters();
+            var back = (T)F.Reload(t);
+            check(back);
+            F.Qst.QuasiParameters.AbortTest = false;
+            F.Qst.QuasiParameters.TestListLegacy[back.Key].RunTest();
+            F.Qst.GetMainModNew.CurTestNet = back;
+            Assert.IsType(screen, F.Qst.QuasiParameters.TestControls[back.Key]);
+            return back;
+        }
+
+        [Fact]
+        public void Constant12x() { AddStoreRun<cls12xConstant>(cls12xConstant.SharedTestID, t => t.StressTime = 7, b => Assert.Equal(7f, b.StressTime), typeof(uc12xConstant)); }
+
+        [Fact]
+        public void Pulsed12x() { AddStoreRun<cls12xPulsed>(cls12xPulsed.SharedTestID, t => t.OnTime = 50, b => Assert.Equal(50f, b.OnTime), typeof(ucPulsedBias)); }
+
+        [Fact]
+        public void AtBias() { AddStoreRun<clsAtBias>(clsAtBias.SharedTestID, t => { }, b => { }, typeof(ucAtBias)); }
+
+        [Fact]
+        public void Isolation() { AddStoreRun<clsIsolation>(clsIsolation.SharedTestID, t => { }, b => { }, typeof(ucIsolation)); }
+
+        [Fact]
+        public void LifeCycle()
+        {
+            var back = AddStoreRun<clsLifeCycle>(clsLifeCycle.SharedTestID,
+                t => t.NodeAr.Add(new clsLifeCycle.NodeArE { UniqueID = "~1", LoopOption = clsLifeCycle.LoopOptions.lRepeat, LoopValue = "2" }),
+                b => Assert.Equal("2", b.NodeAr.Single().LoopValue), typeof(ucLifeCycle));
+            // The run itself starts on the test's timer; it ends with AbortTest set and production mode off.
+            var sw = System.Diagnostics.Stopwatch.StartNew();
+            while (sw.ElapsedMilliseconds < 1500) System.Windows.Forms.Application.DoEvents();
+            Assert.True(F.Qst.QuasiParameters.AbortTest);
+            Assert.False(F.Qst.QuasiParameters.ProductionMode);
+        }
+
+        [Fact]
+        public void PreTest()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var iso = F.AddTest(clsIsolation.SharedTestID);
+            AddStoreRun<clsPreTest>(clsPreTest.SharedTestID,
+                t => { t.PauseOption = true; t.TestsAr.Add(new clsPreTest.PreTestTe { pTestkey = iso.Key }); },
+                b => { Assert.True(b.PauseOption); Assert.Equal(clsIsolation.SharedTestID, b.TestsAr.Single().pTestID); }, typeof(ucPreTest));
+        }
+
+        [Fact]
+        public void RSampling() { AddStoreRun<clsRSamplingTest>(clsRSamplingTest.SharedTestID, t => { }, b => { }, typeof(ucRSampling)); }
+
+        [Fact]
+        public void Temperature() { AddStoreRun<clsTemperature>(clsTemperature.SharedTestID, t => { }, b => { }, typeof(ucTemperature)); }
+
+        [Fact]
+        public void Sim12xRunsAsAStressStep()
+        {
+            // Not registered by the module: Life Cycle reaches it as a stress module through iStressModule.
+            F.LoadModule("x12TestsApp.Application");
+            var sim = (iStressModule)Activator.CreateInstance(Type.GetType("x12TestsApp.Sim12x, x12TestsApp", true));
+            Assert.Equal(1f, sim.RunStress(0));
+            int ms = Convert.ToInt32(((Quasi97.clsQSTTestNET)sim).colResults[0].Results.Rows[1][1]);
+            Assert.InRange(ms, 0, 499);
+        }
+    }
+}
