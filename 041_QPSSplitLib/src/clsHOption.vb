@@ -48,7 +48,7 @@ Public Class clsHOption
     ''' <summary>
     ''' Valid only after Initialize3 has created curHDW.
     ''' </summary>
-    Public ReadOnly Property Present() As Boolean Implements iHOptionHdw.Present
+    Public ReadOnly Property Present() As Boolean
         Get
             Return CBool(curHDW.Present)
         End Get
@@ -115,7 +115,7 @@ Public Class clsHOption
         Return curHDW
     End Function
 
-    Public Function GetUserControlClass() As String Implements iHOptionHdw.GetUserControlClass
+    Public Function GetUserControlClass() As String
         Return ""
     End Function
 
@@ -123,13 +123,13 @@ Public Class clsHOption
     ''' A closed form is disposed, so a new one is made, and it is given the current hardware each
     ''' time.
     ''' </summary>
-    Public Sub ShowUserMenu()
+    Public Sub ShowUserMenu() Implements iHOption.ShowUserMenu
         If objfrmUser.IsDisposed Then objfrmUser = New frmFieldCtrl
         objfrmUser.curHDW = curHDW
         objfrmUser.Show()
     End Sub
 
-    Public Sub ShowDiagnostics()
+    Public Sub ShowDiagnostics() Implements iHOption.ShowDiagnostics
         If objFrmDiag.IsDisposed Then objFrmDiag = New frmDiag
         objFrmDiag.curHDW = curHDW
         objFrmDiag.Show()
@@ -174,7 +174,7 @@ Public Class clsHOption
     End Sub
 
     'Replaces the messaging functionality of Quasi
-    Public Sub UpdateUserFeedback(ByRef lastUserFeeback As String, ByRef prg As Single) Implements iHOptionHdw.UpdateUserFeedback
+    Public Sub UpdateUserFeedback(ByRef lastUserFeeback As String, ByRef prg As Single)
         Try
             Dim x As Object
             For Each x In Notifier
@@ -251,7 +251,7 @@ Public Class clsHOption
         End Try
     End Sub
 
-    Public Sub Initialize(Optional ByRef currentapp As String = "") Implements iHOption.Initialize
+    Public Sub Initialize(Optional ByRef currentapp As String = "")
         Initialize3(currentapp, CreateObject("Quasi97.application", ""))
     End Sub
 
@@ -275,9 +275,11 @@ Public Class clsHOption
 
     End Sub
 
-    Public Function ID() As String
-        Return "QPSSplitLib.clsHOption"
-    End Function
+    Public ReadOnly Property ID() As String Implements iHOption.iD
+        Get
+            Return "QPSSplitLib.clsHOption"
+        End Get
+    End Property
 
     ''' <summary>
     ''' Power loss is checked first and overrides status polling. Its state is DeadUnrec, which
@@ -476,7 +478,7 @@ Public Class clsHOption
         End Get
     End Property
 
-    Public ReadOnly Property GetHandle() As Object Implements iHOptionHdw.GetHandle
+    Public ReadOnly Property GetHandle() As Object
         Get
             Return curHDW
         End Get

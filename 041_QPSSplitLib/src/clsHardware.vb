@@ -198,7 +198,7 @@ Imports Quasi97
 
     Private ConfigFile As String = "QPSSplitter"
 
-    ReadOnly Property Present() As Boolean
+    ReadOnly Property Present() As Boolean Implements iSplitIntrf.Present
         Get
             Present = mvarPresent
         End Get
@@ -243,7 +243,7 @@ Imports Quasi97
         End Set
     End Property
 
-    Public Property StaticField(ByVal axsNum As Short) As Single
+    Public Property StaticField(ByVal axsNum As Short) As Single Implements iSplitIntrf.StaticField
         Get
             StaticField = mvarStaticField(Me.PoleAssignment(axsNum))
         End Get
@@ -284,7 +284,7 @@ Imports Quasi97
         End Set
     End Property
 
-    Property StaticFieldX() As Single
+    Property StaticFieldX() As Single Implements iSplitIntrf.StaticFieldX
         Get
             Dim tXPoleNum As Short = XQPS
             StaticFieldX = StaticField(tXPoleNum)
@@ -302,7 +302,7 @@ Imports Quasi97
         End Set
     End Property
 
-    Property StaticFieldY() As Single ' associated workbench PDM document
+    Property StaticFieldY() As Single Implements iSplitIntrf.StaticFieldY ' associated workbench PDM document
         Get
             Dim tYPoleNum As Short = YQPS
             StaticFieldY = StaticField(tYPoleNum)
@@ -318,7 +318,7 @@ Imports Quasi97
         End Set
     End Property
 
-    Property StaticFieldZ() As Single ' associated workbench PDM document
+    Property StaticFieldZ() As Single Implements iSplitIntrf.StaticFieldZ ' associated workbench PDM document
         Get
             Dim tZPoleNum As Short = ZQPS
             StaticFieldZ = StaticField(tZPoleNum)
@@ -393,7 +393,7 @@ Imports Quasi97
 #End Region
 
 #Region "..."
-    ReadOnly Property MaxField360() As Single
+    ReadOnly Property MaxField360() As Single Implements iSplitIntrf.MaxField360
         Get
             ' Smallest saturation over the three axes times the smallest gain among present
             ' supplies. Channel 0 always seeds the gain, even when its supply is absent.
@@ -419,7 +419,7 @@ Imports Quasi97
     End Property
 
     'Get QPS Number
-    ReadOnly Property MaxQPSNumber() As Short
+    ReadOnly Property MaxQPSNumber() As Short Implements iSplitIntrf.MaxQPSNumber
         Get
             MaxQPSNumber = 3
         End Get
@@ -444,19 +444,19 @@ Imports Quasi97
         End Get
     End Property
 
-    ReadOnly Property MaxFieldVoltage() As Single
+    ReadOnly Property MaxFieldVoltage() As Single Implements iSplitIntrf.MaxFieldVoltage
         Get
             MaxFieldVoltage = MAINEE.EEGetField(EEMAINFLDS.FieldVMax)
         End Get
     End Property
 
-    ReadOnly Property MinFieldVoltage() As Single
+    ReadOnly Property MinFieldVoltage() As Single Implements iSplitIntrf.MinFieldVoltage
         Get
             MinFieldVoltage = MAINEE.EEGetField(EEMAINFLDS.FieldVMin)
         End Get
     End Property
 
-    Public Property FieldDirection(ByVal chan As Short) As Short
+    Public Property FieldDirection(ByVal chan As Short) As Short Implements iSplitIntrf.FieldDirection
         Get
             If chan > 2 Or chan < 0 Then
                 FieldDirection = 0
@@ -488,7 +488,7 @@ Imports Quasi97
     ''' Reads or writes the 16-bit DAC word of one physical channel as a percent of full scale
     ''' divided by FieldZoom. Channels outside 0..2 read as 0 and ignore writes.
     ''' </summary>
-    Public Property FieldPercent(ByVal chan As Short) As Single
+    Public Property FieldPercent(ByVal chan As Short) As Single Implements iSplitIntrf.FieldPercent
         Get
             Dim lrbval As Integer
             Dim regAddr As UInt16
@@ -550,13 +550,13 @@ Imports Quasi97
         End Get
     End Property
 
-    ReadOnly Property MaxAngle() As Double
+    ReadOnly Property MaxAngle() As Double Implements iSplitIntrf.MaxAngle
         Get
             MaxAngle = 360
         End Get
     End Property
 
-    ReadOnly Property MinAngle() As Double
+    ReadOnly Property MinAngle() As Double Implements iSplitIntrf.MinAngle
         Get
             MinAngle = -360
         End Get
@@ -843,7 +843,7 @@ Imports Quasi97
         End If
     End Function
 
-    Public Sub GetFieldAngle(ByRef XY_Degree As Single, ByRef XZ_Degree As Single)
+    Public Sub GetFieldAngle(ByRef XY_Degree As Single, ByRef XZ_Degree As Single) Implements iSplitIntrf.GetFieldAngle
         XY_Degree = mvarXY
         XZ_Degree = mvarXZ
     End Sub
@@ -1037,7 +1037,7 @@ Imports Quasi97
         Dim AllInstances() As String = Nothing
         Dim currentinstance As Short
         ScanForDevice = False
-        mvarReg.USB.DetectAll(AllInstances)
+        mvarReg.USB.DetectAll(AllInstances, QPSProdID)
         ' Device list entries start at index 1, so UBound 0 means none were found.
         If UBound(AllInstances) = 0 Then 'none discovered
             RaiseEvent UserFeedbackChanged("No compatible USB Devices were found", 0)
@@ -1050,7 +1050,7 @@ Imports Quasi97
             ' Each instance is opened and its EEPROM read. AllSplitters collects every SN read, up
             ' to and including the match.
             For currentinstance = 1 To UBound(AllInstances)
-                mvarReg.USB.Initialize(AllInstances(currentinstance))
+                mvarReg.USB.Initialize(AllInstances(currentinstance), QPSProdID)
                 VerifyBus()
                 MAINEE.EEReceive()
                 If Not (AllSplitters Is Nothing) Then
@@ -1071,13 +1071,13 @@ Imports Quasi97
             If Not ScanForDevice Then 'NO need to do any hardware operations on unit
                 RaiseEvent UserFeedbackChanged("Could not find device with SN=" & targetSN, 0)
                 ' With no match, the USB link is reinitialized with an empty name.
-                mvarReg.USB.Initialize("")
+                mvarReg.USB.Initialize("", QPSProdID)
             Else
                 RaiseEvent UserFeedbackChanged("QPSSPlitter SN" & targetSN & " Detected", 0)
             End If
         ElseIf UBound(AllInstances) > 0 Then 'only the simplest case where there is a unique USB splitter
             ' Without a target SN, only the first instance is tried.
-            mvarReg.USB.Initialize(AllInstances(1))
+            mvarReg.USB.Initialize(AllInstances(1), QPSProdID)
             VerifyBus()
             MAINEE.EEReceive()
             If MAINEE.Initialized And _
@@ -1589,7 +1589,7 @@ Imports Quasi97
         End If
     End Function
 
-    Public Sub SetField(ByVal fieldval As Single)
+    Public Sub SetField(ByVal fieldval As Single) Implements iSplitIntrf.SetField
         Dim ReserveCurrentOutput() As Single = Nothing
         Dim fastGain As Single
         Dim StabilizationDDelay As Single
@@ -1614,7 +1614,7 @@ Imports Quasi97
         End If
     End Sub
 
-    Public Function MaximumFieldMagnitude() As Single
+    Public Function MaximumFieldMagnitude() As Single Implements iSplitIntrf.MaximumFieldMagnitude
         MaximumFieldMagnitude = 0
         ' FieldGain returns 1 for a zero EEPROM gain, so a gain of 1 or less is treated as no
         ' magnet on that channel. The result is the length of the vector made of the three
@@ -1626,7 +1626,7 @@ Imports Quasi97
     End Function
 
     'This function determines the time required to stabilise flux and also sets the angle
-    Public Sub SetFieldAngle(ByVal xy As Single, ByVal xz As Single)
+    Public Sub SetFieldAngle(ByVal xy As Single, ByVal xz As Single) Implements iSplitIntrf.SetFieldAngle
         ' A snapshot is taken before the angle changes. The axes are then written, the QST field
         ' is restored without its own delay, and this method waits once for the longest settling
         ' time.
@@ -1658,7 +1658,7 @@ Imports Quasi97
 
 #Region "..."
 
-    Public Sub SetFieldandAngle(ByVal fieldval As Single, ByVal xy As Single, ByVal xz As Single)
+    Public Sub SetFieldandAngle(ByVal fieldval As Single, ByVal xy As Single, ByVal xz As Single) Implements iSplitIntrf.SetFieldandAngle
         Dim ReserveCurrentOutput() As Single = Nothing
         Dim StabilizationDDelay As Single
         Dim fromFieldAmp As Single

@@ -3,6 +3,22 @@ Public Class clsInterface
     Private Const ErrModID As String = "clsInterface: "
     Private RegImage(255) As UShort
     Friend AddrShifter As UShort = &HF100US   'For USB
+    ''' <summary>
+    ''' Register pages of the EEPROM transfers: Page0 is the configuration register that holds the
+    ''' chip selects, Page1 the main board's EEPROM port, Page3 the power supplies' EEPROM port
+    ''' (its chip is picked by USBQPSChannel).
+    ''' </summary>
+    Public Enum QPSPAGES As UShort
+        Page0 = &H10US
+        Page1 = &H1US
+        Page3 = &H11US
+    End Enum
+    ''' <summary>
+    ''' Chip-select bits in register Page0: NOCS is the power-supply EEPROM select.
+    ''' </summary>
+    Public Enum ChipSelects As UShort
+        NOCS = &H10US
+    End Enum
 
     Public Property QSTMaster() As Short
         Get

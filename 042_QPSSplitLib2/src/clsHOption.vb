@@ -16,7 +16,7 @@ Public Class clsHOption
         skipcheckhealth = 8
         appbusy = 16
     End Enum
-    Public WriteOnly Property NetHostCallBack As Object
+    Public WriteOnly Property NetHostCallBack As Object Implements iHOption.NetHostCallBack
         Set(value As Object)
         End Set
     End Property
@@ -25,7 +25,7 @@ Public Class clsHOption
             Return curHDW.Present
         End Get
     End Property
-    Public ReadOnly Property EventInterests As Integer
+    Public ReadOnly Property EventInterests As Integer Implements iHOption.EventInterests
         Get
             EventInterests = 19
         End Get
@@ -77,14 +77,14 @@ Public Class clsHOption
     Function GetUserControlClass() As String
         Return ""
     End Function
-    Sub ShowDiagnostics()
+    Sub ShowDiagnostics() Implements iHOption.ShowDiagnostics
         ' Forms closed by the user are disposed, so they are rebuilt here. Each one gets the
         ' current hardware before it is shown.
         If objFrmDiag.IsDisposed Then objFrmDiag = New frmDiag
         objFrmDiag.curHDW = curHDW
         ShowMenu(objFrmDiag)
     End Sub
-    Sub ShowUserMenu()
+    Sub ShowUserMenu() Implements iHOption.ShowUserMenu
         If objfrmUser.IsDisposed Then objfrmUser = New frmFieldCtrl2
         objfrmUser.curHDW = curHDW
         ShowMenu(objfrmUser)
@@ -142,7 +142,7 @@ Public Class clsHOption
     Dim PeriphName As String = ""
     Dim oldFieldGain As Single = 1
     Private PSPresent As Boolean
-    Public Sub Initialize3(ByVal currentapp As String, ByRef qs As Object)
+    Public Sub Initialize3(ByVal currentapp As String, ByRef qs As Object) Implements iHOption.Initialize3
         Dim PSInd As Short
         Try
             mvarCurrentApp = currentapp
@@ -237,9 +237,11 @@ Public Class clsHOption
         Dim ModID As String
     End Structure
     Private ExternalEventNames(4) As ExternalEvent
-    Function ID() As String Implements iHOption.ID
-        Return "QPSSplitLib2.clsHOption"
-    End Function
+    ReadOnly Property ID() As String Implements iHOption.iD
+        Get
+            Return "QPSSplitLib2.clsHOption"
+        End Get
+    End Property
     Private mvarLastStatus As UInteger = 0
     Private mvarCurrentApp As String
     Function CheckHealth(ByRef usrDescr As String, ByVal PartLoadedState As Byte) As Short Implements iHOption.CheckHealth
@@ -426,7 +428,7 @@ Public Class clsHOption
         Call GetAppDataPath()
     End Sub
 
-    Public ReadOnly Property GetHandle() As Object Implements iHOption.GetHandle
+    Public ReadOnly Property GetHandle() As Object
         Get
             Return curHDW
         End Get

@@ -5,7 +5,7 @@ Imports QPSSplitLib
 Imports System.Runtime.InteropServices
 <ClassInterface(ClassInterfaceType.AutoDual), _
 ComVisible(True)> _
-Public Class clsHardware
+Partial Public Class clsHardware
     Implements iSplitIntrf, iCooling, iSplitSweepIntrf, iSweepFieldIntrf
 
     Public Event UserFeedbackChanged(ByRef laststatus As String, ByRef prg As Single)
@@ -1481,7 +1481,7 @@ Public Class clsHardware
         Return fld
     End Function
 
-    Public Sub SetField(ByVal fieldval As Single)
+    Public Sub SetField(ByVal fieldval As Single) Implements iSplitIntrf.SetField
         SetField(fieldval, Nothing)
     End Sub
 
@@ -1489,7 +1489,7 @@ Public Class clsHardware
     ''' Root-sum-square of the single-axis maxima. Axes whose gain is not above 1, FieldGain's
     ''' fallback value, are left out.
     ''' </summary>
-    Public Function MaximumFieldMagnitude() As Single
+    Public Function MaximumFieldMagnitude() As Single Implements iSplitIntrf.MaximumFieldMagnitude
         MaximumFieldMagnitude = 0.0!
 
         If FieldGain(0) > 1 Then  'Polarity 1 present
@@ -1511,7 +1511,7 @@ Public Class clsHardware
     ''' Indexed by axis, stored per master channel. The setter estimates settling from the old to
     ''' the new static field, reapplies the angle, then spins until the timer passes the estimate.
     ''' </summary>
-    Public Property StaticField(ByVal axisChan As Short) As Single
+    Public Property StaticField(ByVal axisChan As Short) As Single Implements iSplitIntrf.StaticField
         Get
             Return mvarStaticField(PoleAssignment(axisChan))
         End Get
@@ -1590,7 +1590,7 @@ Public Class clsHardware
     ''' delay so that the new gain takes effect. It then waits out the settling estimate between the
     ''' old and new outputs.
     ''' </summary>
-    Public Sub SetFieldAngle(ByVal xy As Single, ByVal xz As Single)
+    Public Sub SetFieldAngle(ByVal xy As Single, ByVal xz As Single) Implements iSplitIntrf.SetFieldAngle
         Dim fromfield() As Single = Nothing, delayus As Single
         Dim tf As Single = GetField()
         RememberFieldOutput(tf / MinFieldGainValue(), fromfield)
@@ -1798,7 +1798,7 @@ Public Class clsHardware
         End If
     End Sub
 
-    Public Sub GetFieldAngle(ByRef XY_Degree As Single, ByRef XZ_Degree As Single)
+    Public Sub GetFieldAngle(ByRef XY_Degree As Single, ByRef XZ_Degree As Single) Implements iSplitIntrf.GetFieldAngle
         XY_Degree = mvarXY
         XZ_Degree = mvarXZ
     End Sub
@@ -1810,7 +1810,7 @@ Public Class clsHardware
     ''' LocalInputFieldValOe. The settling wait covers the largest per-axis change.
     ''' </summary>
     Public Sub SetFieldandAngle(ByVal fieldval As Single, _
-    ByVal xy As Single, ByVal xz As Single)
+    ByVal xy As Single, ByVal xz As Single) Implements iSplitIntrf.SetFieldandAngle
         Dim fromfield() As Single = Nothing, delayus As Single, tf As Single
         If (Not UseLocalFieldOutput) Then
             If Not HQST Is Nothing Then _
@@ -1917,7 +1917,7 @@ Public Class clsHardware
             AbortOpr = False
             For i As Integer = 1 To c
                 avg += VMon_ADC_DAC
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
                 If AbortOpr Then
                     c = i
                     Exit For
@@ -1954,7 +1954,7 @@ Public Class clsHardware
     End Function
 
     Public Function SubChannelToMasterChannel(ByVal axisChan As Short, _
-      ByVal subChan As Short) As Short
+      ByVal subChan As Short) As Short Implements iSplitIntrf.SubChannelToMasterChannel
         Return (axisChan * ChannelsPerAxis + subChan)
 
     End Function
@@ -3405,6 +3405,8 @@ Public Class clsHardware
         Inplane_Mask = &HF0
         Axis_3 = 256
         Axis_Mask = &HF00
+        Inp_3K = Inplane_3K
+        ThreeD = Axis_3
     End Enum
 
     Enum MagFeatBits As UInt32

@@ -1,4 +1,4 @@
-Imports Quasi97.iNormMagCtrl
+Imports eDataType = QPSSplitLib.iNormMagCtrl.eDataType
 
 ''' <summary>
 ''' Holds one field axis's calibration read from a calibration file. An XY section also builds a

@@ -36,7 +36,7 @@ Public Class clsNormMagCtrl4
             Return m_Core.Keys.Contains(ndx)
         End Get
     End Property
-    Public ReadOnly Property LinearNormMagFld(ndx As iNormMagCtrl.eDataType) As clsNormMagFld3 Implements iNormMagCtrl.LinearNormMagFld
+    Public ReadOnly Property LinearNormMagFld(ndx As iNormMagCtrl.eDataType) As clsNormMagFld3
         Get
             Return GetProp(Of clsNormMagFld3)(ndx, Function() m_Core(ndx).LinearNormMagFld, Nothing)
         End Get
@@ -312,7 +312,7 @@ Public Class clsNormMagCtrl4
     ''' <summary>
     ''' Returns X uncorrected when no table exists for ndx.
     ''' </summary>
-    Public Function AdjX(ndx As iNormMagCtrl.eDataType, X As Double) As Double
+    Public Function AdjX(ndx As iNormMagCtrl.eDataType, X As Double) As Double Implements iNormMagCtrl.AdjX
         If m_Core.Keys.Contains(ndx) AndAlso
            m_Core(ndx) IsNot Nothing Then
             Return m_Core(ndx).AdjX(X)

@@ -83,6 +83,15 @@ Public Class clsPowerSupply
         End Set
     End Property
 
+    ''' <summary>
+    ''' Master channel of the board's first sub-channel.
+    ''' </summary>
+    Public ReadOnly Property DeviceIndex() As Short
+        Get
+            Return CShort(Channel * SubChannelCount)
+        End Get
+    End Property
+
     Private _Axis As String
     Private _Present As Boolean
     Private _Channel As Short

@@ -33,7 +33,7 @@ Public Class frmCalibration
         Dim ps1 As Short, ps2 As Short
         curHDW.MasterChan2SubChan(masterChan, ps1, ps2)
 
-        curHDW.PSCol(ps1).psEE(ps2).EESetField(clsPowerSupply.EEPOWERFLDS.PSMagResistance, res.ToString)
+        curHDW.PSCol(ps1).psEE(ps2).EESetField(clsPowerSupply.EEPSFLDS.MAGRES, res.ToString)
 
     End Sub
 
@@ -322,7 +322,7 @@ Public Class frmCalibration
                 val = CSng(txtRes(ndx).Text)
                 UpdateMagRegToEEP(CShort(ndx), val)
                 If ndx = firstMagResNdx Then
-                    HQST.MainBoardParameters.MainEE.EESetField(clsHardware.EEMAINFLDS.HMAGR0, val.ToString("F2"))
+                    HQST.MainBoardParameters.MainEE.EESetField(Quasi97.clsMainBoard.EEMAINFLDS.HMAGRES, val.ToString("F2"))
                 End If
             Next
 

@@ -328,7 +328,7 @@ Public Class frmDiag
 						' 2 and 4. The Leave and CheckedChanged handlers use the same mapping.
 						Dim n As Integer = i * 2
 						chkSWEnb(i).Checked = .Enable(CShort(n))
-						txtSwStart(i).Text = .Item(CShort(n)).ToString("0.##")
+						txtSwStart(i).Text = .StartPercent(CShort(n)).ToString("0.##")
 						txtSwStep(i).Text = .StepPercent(CShort(n)).ToString("0.##")
 					Next i
 					' Prepare needs HQST and its Hardware to be present.
@@ -646,7 +646,7 @@ Public Class frmDiag
     Private Sub txtSwStart_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles _txtSwStart_2.Leave, _txtSwStart_1.Leave, _txtSwStart_0.Leave
         If curHDW Is Nothing Then Return
         Dim i As Integer = Array.IndexOf(txtSwStart, sender) * 2
-        mvarFieldSweep.Item(CShort(i)) = CSng(CType(sender, TextBox).Text)
+        mvarFieldSweep.StartPercent(CShort(i)) = CSng(CType(sender, TextBox).Text)
     End Sub
 
     Private Sub txtSwStep_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles _txtSwStep_2.KeyDown, _txtSwStep_1.KeyDown, _txtSwStep_0.KeyDown

@@ -544,7 +544,7 @@ Public Class clsTransfAngle
             colResults.Insert(0, Rslt)
             ' This waits for the preheat timer. DoEvents keeps the UI responsive meanwhile.
             While QST.GetMainModNew.tmrPreHeatEnabled
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
             End While
 
             ' The field, angle and magnitude in use before the test are saved so they can be put

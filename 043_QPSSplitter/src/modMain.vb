@@ -48,7 +48,7 @@ Module modMain
     End Enum
     Public AppDataPath As String
     Public curHDW As clsHardware
-    Public Const Manufacturer As String = "RenmeMex"
+    Public Const Manufacturer As String = "Northwind Test Systems"
 
     Public QST As Quasi97.Application
 
@@ -91,7 +91,7 @@ Module modMain
         End Try
     End Function
     ''' <summary>
-    ''' Same rules as the Integer overload; Single arguments resolve to this one.
+    ''' Same rules as the Integer overload.
     ''' </summary>
     Public Function ValidateItem(ByRef item As Double, ByVal Min As Double, ByVal max As Double, _
                                  Optional ByRef label As String = "") As Boolean
@@ -116,6 +116,15 @@ Module modMain
             Modmain.ExceptionHandler("ValidateItem", ex, ErrModID)
             Return False
         End Try
+    End Function
+    ''' <summary>
+    ''' Single arguments: checked as Double, and the (possibly clamped) value is copied back.
+    ''' </summary>
+    Public Function ValidateItem(ByRef item As Single, ByVal Min As Double, ByVal max As Double, _
+                                 Optional ByRef label As String = "") As Boolean
+        Dim d As Double = item
+        ValidateItem = ValidateItem(d, Min, max, label)
+        item = CSng(d)
     End Function
     ''' <summary>
     ''' With the event log on, operator-level users see nothing and get Ok back. Without it, a plain

@@ -51,8 +51,8 @@ Friend Class ucTransfAngle
 
             .PeGrid.Configure.ManualScaleControlX = ManualScaleControl.None
             .PeGrid.Configure.ManualScaleControlY = ManualScaleControl.None 'Y scale is auto
-            .PeGrid.Configure.XAxisScaleControl = ScaleControl.Normal
-            .PeGrid.Configure.YAxisScaleControl = ScaleControl.Normal
+            .PeGrid.Configure.XAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
+            .PeGrid.Configure.YAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
             .PeUserInterface.Allow.Zooming = AllowZooming.HorzAndVert
 
             .PeFunction.ReinitializeResetImage() 'overlay the above changes instantly.

@@ -30,7 +30,7 @@ Public Class clsHOption
 
     Public ReadOnly Property EventInterests() As Integer Implements iHOption.EventInterests
         Get
-            Dim mask As HOptionEventInterests
+            Dim mask As clsOptionManager.eEventInt
 
             ' 60 is binary 111100, so the 4, 8, 16 and 32 bits of the interest mask are set.
             mask = 60
@@ -38,7 +38,7 @@ Public Class clsHOption
         End Get
     End Property
 
-    ReadOnly Property Initialized() As Boolean Implements Quasi97.iHOption.Initialized
+    ReadOnly Property Initialized() As Boolean
         Get
             Initialized = clsHOptionInitialized
         End Get
@@ -111,14 +111,14 @@ Public Class clsHOption
             ' Check for evidence of the most common configuration mistake.
             If QST.HOptionManager.GetPointerByFunction("MechDriver") Is Nothing Then
                 If gUserMSGBox("Wafer Mechdriver module was not found in the hardware configuration table - would you like to add it?", vbOKCancel + vbQuestion + vbAbortRetryIgnore, "EGWafer") = vbYes Then
-                    QST.HOptionManager.AddModule("EGWaferNet.Driver", "*", "MechDriver", "")
+                    QST.HOptionManager.AddModule("EGWaferNET.Driver", "*", "MechDriver", "")
                     WaferLinkOpt = CType(QST.HOptionManager.GetPointerByFunction("MechDriver"), Quasi97.clsHardwareOption)
                 End If
             Else
                 ' When the function exists, a link is made only if an enabled module of class
                 ' EGWaferNet.Driver is present. Otherwise WaferLinkOpt stays Nothing.
                 For i = 0 To QST.HOptionManager.ModuleList.Count - 1
-                    If QST.HOptionManager.ModuleList(i).eClassName = "EGWaferNet.Driver" And QST.HOptionManager.ModuleList(i).eEnable = True Then
+                    If QST.HOptionManager.ModuleList(i).eClassName = "EGWaferNET.Driver" And QST.HOptionManager.ModuleList(i).eEnable = True Then
                         WaferMechDriverIsInConfig = True
                         WaferLinkOpt = CType(QST.HOptionManager.GetPointerByFunction("MechDriver"), Quasi97.clsHardwareOption)
                         Exit For
@@ -135,13 +135,13 @@ Public Class clsHOption
             ' Check for evidence of the most common configuration mistake.
             If QST.HOptionManager.GetPointerByFunction("QPS Splitter") Is Nothing Then
                 If gUserMSGBox("QPSSPlitLib.clsHOption module was not found in the hardware configuration table - would you like to add it?", vbOKCancel + vbQuestion + vbAbortRetryIgnore, "EGWafer") = vbYes Then
-                    QST.HOptionManager.AddModule("QPSSPlitLib.clsHOption", "*", "QPS Splitter", "")
+                    QST.HOptionManager.AddModule("QPSSplitLib.clsHOption", "*", "QPS Splitter", "")
                     FieldLinkOpt = CType(QST.HOptionManager.GetPointerByFunction("QPS Splitter"), Quasi97.clsHardwareOption)
                 End If
 
             Else
                 For i = 0 To QST.HOptionManager.ModuleList.Count - 1
-                    If QST.HOptionManager.ModuleList(i).eClassName = "QPSSPlitLib.clsHOption" And QST.HOptionManager.ModuleList(i).eEnable = True Then
+                    If QST.HOptionManager.ModuleList(i).eClassName = "QPSSplitLib.clsHOption" And QST.HOptionManager.ModuleList(i).eEnable = True Then
                         FieldLinkIsInConfig = True
 
                         FieldLinkOpt = CType(QST.HOptionManager.GetPointerByFunction("QPS Splitter"), Quasi97.clsHardwareOption)
@@ -250,7 +250,7 @@ Public Class clsHOption
 
     End Sub
 
-    Public Sub StartStopDeviceInitiate(ByRef State As Boolean) Implements iHOption.StartStopDeviceInitiate
+    Public Sub StartStopDeviceInitiate(ByRef State As Boolean)
 
     End Sub
 
@@ -333,6 +333,12 @@ Public Class clsHOption
     ReadOnly Property iHOption_UserControl() As String Implements Quasi97.iHOption.UserControl
         Get
             Return ""
+        End Get
+    End Property
+
+    ReadOnly Property iD() As String Implements iHOption.iD
+        Get
+            Return "WaferAutoSet.clsHOption"
         End Get
     End Property
 

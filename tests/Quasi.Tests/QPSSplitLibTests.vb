@@ -1,26 +1,73 @@
+Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' The first field splitter's option (QPSSplitLib.clsHOption), created by its class name as the
-''' option manager does, and the register rules its hardware class rests on. No splitter is
-''' attached: the USB stand-in answers "no device".
+''' The first field splitter (QPSSplitLib.clsHOption) as a HardwareConfiguration row serving "QPS
+''' Splitter", its menus and Add-Ins entry, and the register rules its hardware class rests on. No
+''' splitter is attached: the USB stand-in answers "no device", and the start-up prompt "Could not
+''' locate QPSSplitter" is answered Cancel, the hardware-absent path.
 ''' </summary>
+<Collection("Quasi")>
 Public Class QPSSplitLibTests
+    Private ReadOnly F As QuasiFixture
+
+    Public Sub New(ByVal fixture As QuasiFixture)
+        F = fixture
+    End Sub
+
     ''' <summary>
-    ''' As clsOptionManager.ActivateModule: the assembly is the text before the first dot.
+    ''' Runs an action that shows a modal message box and answers it with the named button (or the
+    ''' only button a box has) from inside the box's own message loop.
     ''' </summary>
-    Friend Shared Function CreateOption(ByVal className As String) As Quasi97.iHOption
-        Return CType(Activator.CreateInstance(className.Split("."c)(0), className).Unwrap, Quasi97.iHOption)
+    Friend Shared Sub Answering(ByVal button As String, ByVal action As Action)
+        Dim answer As New Timer With {.Interval = 100}
+        AddHandler answer.Tick, Sub()
+                                    For Each box In Application.OpenForms.Cast(Of Form).Where(Function(w) w.Visible AndAlso w.Modal)
+                                        Dim bs = box.Controls.OfType(Of Button).ToList
+                                        Dim b = bs.FirstOrDefault(Function(c) c.Text.Replace("&", "") = button)
+                                        If b Is Nothing AndAlso bs.Count = 1 Then b = bs(0)
+                                        If b IsNot Nothing Then b.PerformClick()
+                                    Next
+                                End Sub
+        answer.Start()
+        Try
+            action()
+        Finally
+            answer.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Adds and activates the option as Tester > Hardware Configuration does (once).
+    ''' </summary>
+    Friend Shared Function AddOption(ByVal F As QuasiFixture) As Quasi97.clsHardwareOption
+        Dim opt = CType(F.Qst.HOptionManager.GetPointerByFunctionNET("QPS Splitter"), Quasi97.clsHardwareOption)
+        If opt IsNot Nothing Then Return opt
+        Answering("Cancel", Sub() Assert.True(F.Qst.HOptionManager.AddModule("QPSSplitLib.clsHOption", "", "QPS Splitter", "")))
+        Return CType(F.Qst.HOptionManager.GetPointerByFunctionNET("QPS Splitter"), Quasi97.clsHardwareOption)
     End Function
 
     <Fact>
-    Public Sub OptionCreatedByNameDetectsNoSplitter()
-        Dim opt = CreateOption("QPSSplitLib.clsHOption")
-        Assert.Equal("QPSSplitLib.clsHOption", opt.iD)
-        Dim found() As String = Nothing
-        opt.DetectAllNew(found)
-        ' Detected devices start at index 1 (clsHardwareOption.DetectAll skips 0): none here.
-        Assert.Equal(0, UBound(found))
+    Public Sub OptionFoundByFunctionHasNoSplitterAndOpensItsMenus()
+        Dim opt = AddOption(F)
+        Assert.Equal("QPSSplitLib.clsHOption", opt.ClassName)
+        Dim hdw = CType(opt.GetHandle().Hardware, QPSSplitLib.clsHardware)
+        Assert.False(hdw.Present)
+        ' Missing, so the program's status shows the option absent.
+        Assert.Equal(1S, CShort(opt.CurrentStatus()) And 1S)
+        ' The setup opening registers the field control under Add-Ins.
+        F.SaveAndReopen()
+        Assert.Contains(F.Qst.PeripheralsProcs.Rows.Cast(Of DataRow), Function(r) CStr(r(0)) = "QPS Splitter Option N/A")
+
+        opt.ShowUserMenu()
+        opt.ShowDiagnostics()
+        Application.DoEvents()
+        Dim open = Application.OpenForms.Cast(Of Form).ToList
+        Assert.Contains(open, Function(w) w.GetType.FullName = "QPSSplitLib.frmFieldCtrl")
+        Assert.Contains(open, Function(w) w.GetType.FullName = "QPSSplitLib.frmDiag")
+        For Each w In open.Where(Function(x) x.GetType.Namespace = "QPSSplitLib")
+            w.Hide()
+        Next
     End Sub
 
     <Fact>
