@@ -20,6 +20,8 @@ Partial Public Class QST2001Plus
     Private HSACTLRegBuffer() As Short
     Private _SkipSerialComm As Boolean
     Public Event evSensorsEnabled As OnevSensorsEnabled
+    ''' <summary>Air cooling of the magnet around a measurement: phase 0 saves the cooling state, 1 switches it (OnOff), 2 restores it.</summary>
+    Public Event AirCoolMagnet(ByVal Phase As Integer, ByVal OnOff As Boolean)
 
     Private _CheckTesterConfigRunOnce As Boolean   '5/27/11
     Friend SuspendAll As Short

@@ -2332,6 +2332,7 @@ Public Class TransferFunctionTest
         uV = 0
         Ohm = 1
         mV = 2
+        Volts = uV 'the reading as a voltage (in uV), as against a resistance
     End Enum
 
     ''' <summary>

@@ -32,6 +32,9 @@ Public Class clsStress
         Undo = strrestoreparams
         Done = strrestoreparams
         NoStress = strrestoreparams
+        Start = strStoreParams
+        During = strRunStress
+        End_Measure = strrestoreparams
     End Enum
     Private RestoreHead As Short
     Private CustomStressItemsAdded As Boolean

@@ -9,7 +9,8 @@ Imports QPSSplitLib
 Public Class QPSSplitLib2Tests
     <Fact>
     Public Sub OptionCreatedByNameDetectsNoSplitter()
-        Dim opt = QPSSplitLibTests.CreateOption("QPSSplitLib2.clsHOption")
+        ' Created by its class name as clsOptionManager.ActivateModule does.
+        Dim opt = CType(Activator.CreateInstance("QPSSplitLib2", "QPSSplitLib2.clsHOption").Unwrap, Quasi97.iHOption)
         Assert.Equal("QPSSplitLib2.clsHOption", opt.iD)
         Dim found() As String = Nothing
         opt.DetectAllNew(found)
