@@ -18,6 +18,7 @@ Public Class ConfigureDialog
 
         ' This call is required by the designer.
         InitializeComponent()
+        SPlocal = sp
 
         ' Read the saved startup information and display it in the dialog.
         esd = Brabeto.SECS.SecsPort.StartupLoad(sp.Name)

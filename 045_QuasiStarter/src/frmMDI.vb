@@ -1196,7 +1196,7 @@ Partial Public Class frmMDI
     Private Sub hoptEvents_CheckHealthAlarm(optIdx As Short, usrDescr As String) Handles hoptEvents.CheckHealthAlarm
         If sp Is Nothing Then Exit Sub
         sp.VariableSet(3001, usrDescr)
-        sp.AlarmSet(UcGem1.hardwareAlarms(optIdx), True)
+        sp.AlarmSet(1001 + optIdx, True) ' the ALID ucGem.AddMyAlarms gave this option (its key in hardwareAlarms)
     End Sub
 
     Private Sub hoptEvents_RecoverInitiate(optIdx As Short) Handles hoptEvents.RecoverInitiate

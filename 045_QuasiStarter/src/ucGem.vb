@@ -535,7 +535,7 @@ Public Class ucGem
                     ' do own parameter verification and setting for this cpname.
                 Else
                     Dim StringB2 As New System.Text.StringBuilder
-                    RcmdErrString = "B " & RcmdAck.ParameterErr.ToString '' string encoding binary value
+                    RcmdErrString = "B " & RcmdAck.ParameterErr.ToString("D") '' string encoding binary value
                     Dim CpAckString As String = "B" & " 1"  'Not found 1 
                     sp.ListAppend(StringB2, "L:2", fields2(1), CpAckString)
                     sp.ListAppend(ReplyE, "L:2", RcmdErrString, StringB2.ToString)
@@ -550,8 +550,8 @@ Public Class ucGem
             If rc = 73 Or rc = 74 Then
                 Dim StringB2 As New System.Text.StringBuilder
                 Dim CpAckString As String = "B" & " 2"   ' CPACK 2= DOES NOT EXISTS, info in GEM standard.
-                If rc = 74 Then CpAckString = "B" & " " & RcmdAck.InvalidRecipeData.ToString
-                RcmdErrString = "B " & RcmdAck.ParameterErr.ToString '' string encoding binary value
+                If rc = 74 Then CpAckString = "B" & " " & RcmdAck.InvalidRecipeData.ToString("D")
+                RcmdErrString = "B " & RcmdAck.ParameterErr.ToString("D") '' string encoding binary value
                 sp.ListAppend(StringB2, "L:2", "A PPExecName", CpAckString)
                 sp.ListAppend(ReplyE, "L:2", RcmdErrString, StringB2.ToString)
                 If replyWanted Then
