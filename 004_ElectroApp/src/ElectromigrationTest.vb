@@ -234,7 +234,7 @@ Public Class ElectromigrationTest
                 End If
                 ' Keeps the form responsive during a run that can last hours, and gives AbortTest
                 ' a chance to change.
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
             Loop While DateDiff(DateInterval.Second, Start, Now) < 3600 * mvarTestDuration
         Catch ex As Exception
             ExceptionHandler("DoRunTest", ex, ErrMOdId)
@@ -366,7 +366,7 @@ Public Class ElectromigrationTest
             Dim CounterP As New CStopWatchMM()
             ClearResults()
             qst.Normalization.InitTest(TestID)
-            qst.Normalization.GetAdaptParam(TestID, Setup)
+            qst.Normalization.GetAdaptParam(TestID, Setup, "", 0)
 
             If ValidateBias(mvarBiasCurrent) = False Then
                 qst.QuasiParameters.AbortTest = True
@@ -392,9 +392,9 @@ Public Class ElectromigrationTest
             qst.Hardware.SetBias(qst.SystemParameters.MRChannel, mvarBiasCurrent)
             Dim proc As Short
             proc = DoRunTest(rslt, RE, [ME], DR, MxR)
-            rslt.AddResult(rslt.Data.Columns.Item(1).ColumnName, 0)
-            rslt.AddResult(rslt.Data.Columns.Item(2).ColumnName, 0)
-            rslt.AddResult(rslt.Data.Columns.Item(3).ColumnName, 0)
+            rslt.AddResult(rslt.Data.Columns.Item(1).ColumnName, 0, ResGroup)
+            rslt.AddResult(rslt.Data.Columns.Item(2).ColumnName, 0, ResGroup)
+            rslt.AddResult(rslt.Data.Columns.Item(3).ColumnName, 0, ResGroup)
             rslt.CalcStats("Data", 1)
             ' Multiplied by 1000 to match the mA unit in the result name.
             rslt.AddResult(myNV.BCur, CStr(qst.Hardware.HReadBias(qst.SystemParameters.MRChannel, mvarAverage) * 1000), ResGroup, False)

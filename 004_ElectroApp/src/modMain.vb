@@ -72,7 +72,7 @@ Module modMain
         Dim CADF As String
         CADF = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\"
         ' No trailing backslash, so callers must add one before a file name.
-        AppDataPath = CADF & "Example Instruments Ltd\Quasi97"
+        AppDataPath = CADF & "Northwind Test Systems\Quasi97"
 
     End Sub
 
@@ -181,6 +181,21 @@ Module modMain
             ValidateItem = False
         End Try
 
+    End Function
+
+    ''' <summary>
+    ''' Same rules for Single and Short settings, through the Double and Integer forms.
+    ''' </summary>
+    Public Function ValidateItem(ByRef item As Single, Min As Double, max As Double, Optional label As String = "") As Boolean
+        Dim d As Double = item
+        ValidateItem = ValidateItem(d, Min, max, label)
+        item = CSng(d)
+    End Function
+
+    Public Function ValidateItem(ByRef item As Short, Min As Integer, max As Integer, Optional label As String = "") As Boolean
+        Dim i As Integer = item
+        ValidateItem = ValidateItem(i, Min, max, label)
+        item = CShort(i)
     End Function
 
     ''' <summary>

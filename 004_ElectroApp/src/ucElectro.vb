@@ -76,8 +76,8 @@ Partial Public Class ucElectro
             .PeGrid.Configure.ManualScaleControlX = ManualScaleControl.None
             .PeGrid.Configure.ManualScaleControlY = ManualScaleControl.None
 
-            .PeGrid.Configure.XAxisScaleControl = ScaleControl.Normal
-            .PeGrid.Configure.YAxisScaleControl = ScaleControl.Normal
+            .PeGrid.Configure.XAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
+            .PeGrid.Configure.YAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
 
             .PeUserInterface.Allow.Zooming = AllowZooming.HorzAndVert
             .PeGrid.Configure.AutoMinMaxPadding = 5

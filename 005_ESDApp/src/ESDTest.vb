@@ -131,7 +131,7 @@ Public Class ESDTest
         Try
             ' On the baseline run, results start from empty. The setting is turned off afterwards
             ' so later steps add to them.
-            If FirstRun Then Me.qst.OptionsParameters.AutoClearResults = True
+            If FirstRun Then qst.OptionsParameters.AutoClearResults = True
             qst.OptionsParameters.LogTransferRawData = False
             qst.OptionsParameters.LogRawData = False
             qst.OptionsParameters.LogRawResults = False
@@ -182,7 +182,7 @@ Public Class ESDTest
                     TransferDone.Add(tmpFO.TestKey)
                 End If
             Next
-            If FirstRun Then Me.qst.OptionsParameters.AutoClearResults = False
+            If FirstRun Then qst.OptionsParameters.AutoClearResults = False
         Catch ex As Exception
             ExceptionHandler(ex, "RunAllTests", ErrModID)
         Finally
@@ -245,7 +245,7 @@ Public Class ESDTest
                     With tmpTestPtr
                         ' Only the sign of the baseline transfer data is kept. If several transfer
                         ' entries exist, the last one sets it.
-                        If .colResults(0).GetData() >= 0 Then baseAmp0 = 1 Else baseAmp0 = -1
+                        If .colResults(0).GetData(0) >= 0 Then baseAmp0 = 1 Else baseAmp0 = -1
                     End With
                 End If
             Next
@@ -299,7 +299,7 @@ Public Class ESDTest
             Iterations(0, True)
             For ESDKeyH = 0 To RunArray.Count - 1
                 PulseVolts = RunArray(ESDKeyH)
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
 
                 qst.Hardware.SensorsEnabled = False
                 qst.QstStatus.Message = "Running ESD Stress"
@@ -337,7 +337,7 @@ Public Class ESDTest
                     WaitPulseDelay(mvarPulseDelay) 'This should be done Before the generic pulse delay
                     qst.QstStatus.Message = "Firing " & PulseVolts & " V ESD Pulse"
                     If Not spESDCont Is Nothing Then
-                        Application.DoEvents()
+                        System.Windows.Forms.Application.DoEvents()
                         spESDCont.Fire_Pulse(PulseVolts, 1)
                     End If
 
@@ -367,7 +367,7 @@ Public Class ESDTest
                     If TypeOf tmpTestPtr Is TransferFunctionTest And TestResult <> ESDVolt Then
 
                         isTransferFunction = True
-                        RSLT2 = tmpTestPtr.colResults(0).GetData()
+                        RSLT2 = tmpTestPtr.colResults(0).GetData(0)
                     End If
 
                     ' The delta below is computed from LastV before any sign flip further down, so
@@ -472,10 +472,10 @@ Public Class ESDTest
                 If gfrmWaitDelay.IsDisposed Then
                     gfrmWaitDelay = New frmWaitDelay
                 End If
-                gfrmWaitDelay.Show(Me.qst.GetMainModNew.RootForm)
+                gfrmWaitDelay.Show(qst.GetMainModNew.RootForm)
                 gfrmWaitDelay.TopLevel = True
                 Do
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                 Loop Until UserIsReady
                 ' delay is ByRef, so an operator-changed value overwrites the caller's field, and
                 ' later pulses use the new delay.
@@ -565,7 +565,7 @@ Public Class ESDTest
         End Get
         Set(ByVal Value As Int16)
             ' The upper bound of 30000 keeps the count inside Int16.
-            If ValidateItem(Value, 1, 30000) Then mvarPulseCnt = Value
+            If ValidateItem(Value, 1S, 30000S) Then mvarPulseCnt = Value
         End Set
     End Property
 
@@ -575,7 +575,7 @@ Public Class ESDTest
         End Get
         Set(ByVal Value As Int16)
             ' -1 selects the operator-confirmed wait in WaitPulseDelay.
-            If ValidateItem(Value, -1, 1000) Then mvarPulseDelay = Value
+            If ValidateItem(Value, -1S, 1000S) Then mvarPulseDelay = Value
         End Set
     End Property
 
@@ -584,7 +584,7 @@ Public Class ESDTest
             Return mvarAfterPulseDelay
         End Get
         Set(ByVal Value As Int16)
-            If ValidateItem(Value, -1, 1000) Then mvarAfterPulseDelay = Value
+            If ValidateItem(Value, -1S, 1000S) Then mvarAfterPulseDelay = Value
         End Set
     End Property
 
@@ -803,6 +803,55 @@ Public Class ESDTest
 
         Me.StoreParameters()
         RaiseRestoreParams()
+    End Sub
+
+    ''' <summary>
+    ''' Runs the ESD sweep into a new result: data column 0 is the pulse voltage, column 1 the pulse
+    ''' number and column 2 + i fail-on entry i (the layout DoRunTest and RunTestSweep fill). The
+    ''' sweep stops at the first fail-on limit broken; the test's status goes into the "Result"
+    ''' result.
+    ''' </summary>
+    Public Overrides Sub RunTest()
+        If qst.QuasiParameters.CurrentHead = -1 Then Exit Sub
+        Try
+            Dim rslt As New ResultNet
+            Dim CounterP As New CStopWatchMM()
+            ClearResults()
+            qst.Normalization.InitTest(TestID, -1)
+            qst.Normalization.GetAdaptParam(TestID, Setup, "", 0)
+            TestFailedFlag = False
+            MFRAmpVolt = 0
+            MFRResVolt = 0
+            GenerateRunTestArray()
+            With rslt.Data.Columns
+                .Clear()
+                .Add(myNV.esdAmp, GetType(Single))
+                .Add(myNV.Iter, GetType(Short))
+                For Each fo As FailOnItem In FailOnParams
+                    .Add(fo.eResult & "-" & ResultNet.GetStatColumnNameByIDX(fo.eStat))
+                Next
+            End With
+            rslt.AddParameters(colParameters)
+            rslt.AddStressParameters(Stress, Stress.ID)
+            colResults.Insert(0, rslt)
+            RaiseEvent StartingTest()
+            Stress.RunStress2(clsStress.StressMode.strStoreParams)
+            SetStatusMessage("Running " & TestID)
+
+            rslt.AddResult(myNV.Res, DoRunTest(rslt), 1)
+
+            qst.GradingParameters.GradeTestNet(Me, 0)
+            rslt.AddInfo(Me, CounterP.ElapsedMilliseconds / 1000.0F, qst.QuasiParameters.CurInfo)
+            RaiseNewResultsAvailable(New Integer() {0})
+            RaiseNewInfoAvailable()
+            If AbortTest = False AndAlso qst.QuasiParameters.ProductionMode = False Then
+                qst.QuasiParameters.LogResults(Me, 1, 1, 1)
+            End If
+        Catch ex As Exception
+            ExceptionHandler(ex, "RunTest", ErrModID)
+        Finally
+            qst.QstStatus.Clear()
+        End Try
     End Sub
 
     Public Overrides Function CheckRecords(ByVal NewDBase As String) As List(Of Short)

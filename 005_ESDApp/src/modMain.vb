@@ -8,7 +8,7 @@ Module modMain
     Public spESDCont As Q97Shared.iESDOption
 
     Public AssyName As String = "ESDApp"
-    Public Const Manufacturer As String = "Contoso Test Systems"
+    Public Const Manufacturer As String = "Northwind Test Systems"
 
     Public Const ESDENAB As Int32 = &H2
     Public gHardwarePresent As Boolean
@@ -161,7 +161,7 @@ Module modMain
 
             ' Pending messages run while the last assigned test is still current, before the
             ' original is restored.
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             qst.GetMainModNew.CurTestNet = origTestNet   'reset the value to original value
             d = Nothing
 

@@ -223,9 +223,6 @@ Public MustInherit Class clsQSTTestNET
             ' Close runs even when Open or the delete fails.
             dbPTR.Close()
         End Try
-        ' The caller's connection variable is cleared, so it must be set again before the next
-        ' database call.
-        dbPTR = Nothing
     End Sub
 #Region "IDisposable Support"
     Private disposedValue As Boolean ' To detect redundant calls

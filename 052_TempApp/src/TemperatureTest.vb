@@ -167,7 +167,7 @@ Public Class TemperatureTest
         Set(ByVal Value As Single)
             ' The upper limit is _ConstantTotalTestTimeA, so the total time must be set before the
             ' interval.
-            If UTILS.ValidateItem(Value, 0.00027, _ConstantTotalTestTimeA) Then
+            If UTILS.ValidateItem(Value, 0.00027!, _ConstantTotalTestTimeA) Then
                 _ConstantSampleIntervalA = Value
             End If
         End Set
@@ -191,7 +191,7 @@ Public Class TemperatureTest
             ConstantTotalTestTimeA = _ConstantTotalTestTimeA
         End Get
         Set(ByVal Value As Single)
-            If UTILS.ValidateItem(Value, 0.00027, 1000, "ConstantTotalTestTime") Then
+            If UTILS.ValidateItem(Value, 0.00027!, 1000, "ConstantTotalTestTime") Then
                 _ConstantTotalTestTimeA = Value
             End If
         End Set
@@ -241,7 +241,7 @@ Public Class TemperatureTest
             PulsedSampleInterval = _PulsedSampleInterval
         End Get
         Set(ByVal Value As Single)
-            If UTILS.ValidateItem(Value, 0.00027, 1000) Then
+            If UTILS.ValidateItem(Value, 0.00027!, 1000) Then
                 _PulsedSampleInterval = Value
             End If
         End Set
@@ -399,7 +399,7 @@ Public Class TemperatureTest
             Average = _Average
         End Get
         Set(ByVal Value As Short)
-            If UTILS.ValidateItem(Value, 1, 1000) Then
+            If UTILS.ValidateItem(Value, 1S, 1000S) Then
                 _Average = Value
             End If
         End Set
@@ -465,7 +465,7 @@ Public Class TemperatureTest
             SweepInc = V(_TestMode)
         End Get
         Set(ByVal Value As Single)
-            If UTILS.ValidateItem(Value, 0.1, 250) Then
+            If UTILS.ValidateItem(Value, 0.1!, 250) Then
                 Select Case _TestMode
                     Case etestModes.TempSweep : _SweepSweepInc = Value
                     Case etestModes.Pulsed : _PulsedSweepInc = Value
@@ -536,7 +536,7 @@ Public Class TemperatureTest
         End Enum
         Public Property eMax As Double = 0
         Public Property eMin As Double = 0
-        Public Property eStat As Result.ResultStats = Result.ResultStats.ctMean
+        Public Property eStat As Result.ResultStats = Result.ResultStats.AVG
         Public Property eRetry As Short = 1
         Public MeasVals() As Double
         Public InitVals() As Double
@@ -866,6 +866,7 @@ Public Class TemperatureTest
             AD.InsertCommand = DBcmd.GetInsertCommand
             If DT.Rows.Count = 0 Then DT.Rows.Add()
             With DT.Rows(0)
+                .Item("Setup") = Setup
                 .Item("Mode") = _TestMode
                 .Item("KeepBiasOn") = KeepBiasOn
                 .Item("RunAllHeads") = RunAllHeads
@@ -1254,7 +1255,7 @@ Public Class TemperatureTest
                 Do
                     If AbortTest Then Exit Sub
                     ' DoEvents keeps the UI responsive and lets AbortTest be set while waiting.
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                     ' Status is updated only when the elapsed whole second changes, not on every
                     ' DoEvents pass.
                     If tscr <> DateDiff(DateInterval.Second, ST, Now) Then
@@ -1292,7 +1293,7 @@ Public Class TemperatureTest
                 tscr = DateDiff(DateInterval.Second, ST, Now)
                 Do
                     If AbortTest Then Throw New Exception("Test Aborted")
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                     If tscr <> DateDiff(DateInterval.Second, ST, Now) Then
                         QST.QstStatus.Progress = DateDiff(DateInterval.Second, ST, Now) / 60 / _BiasDelay * 100
                         SetStatusMessage("Bias Settling Delay For " & _BiasDelay.ToString & " Minutes")
@@ -1303,6 +1304,39 @@ Public Class TemperatureTest
         Catch ex As Exception
             UTILS.ExceptionHandler(ex, "WaitBiasDelay", ErrModID)
 
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Runs the profile of the current TestMode (sweep, pulsed, constant or ramping) on the heads of
+    ''' GenerateListOfHeads. Results start empty each run, because DoRunAllHeads indexes colResults
+    ''' by bias pass and head of this run only. The preconditioning stress runs first and its saved
+    ''' parameters are put back at the end.
+    ''' </summary>
+    Public Overrides Sub RunTest()
+        If QST.QuasiParameters.CurrentHead = -1 Then Exit Sub
+        Try
+            ClearResults()
+            QST.Normalization.InitTest(TestID, -1)
+            QST.Normalization.GetAdaptParam(TestID, Setup, "", 0)
+            If Preconditioning.HasEnabledStressItems Then
+                Preconditioning.RunStress2(clsStress.StressMode.strStoreParams)
+                Preconditioning.RunStress2(clsStress.StressMode.strRunStress)
+            End If
+            If gTempContPresent AndAlso spTempCont IsNot Nothing Then spTempCont.HeaterOn()
+            SetStatusMessage("Running " & TestID)
+            Select Case _TestMode
+                Case etestModes.TempSweep : DoRunSweepTemperature()
+                Case etestModes.Pulsed : DoRunPulseTemperature()
+                Case etestModes.Constant : DoRunConstTemperature()
+                Case etestModes.Ramping : DoRunSweepTempBias()
+            End Select
+        Catch ex As Exception
+            UTILS.ExceptionHandler(ex, "RunTest", ErrModID)
+        Finally
+            If Preconditioning.HasEnabledStressItems Then Preconditioning.RunStress2(clsStress.StressMode.strrestoreparams)
+            If BiasOffAtEnd Then QST.Hardware.BiasSwitch = False
+            SetStatusMessage("")
         End Try
     End Sub
 
@@ -1430,7 +1464,7 @@ Public Class TemperatureTest
                     ' The dwell is in hours. For example, 0.5 gives 1800 s. Progress is the
                     ' elapsed part as a percentage.
                     Do Until DateDiff(DateInterval.Second, StartInterval, Now) >= 3600 * pulseperiod(i)
-                        Application.DoEvents()
+                        System.Windows.Forms.Application.DoEvents()
                         If AbortTest Then Throw New Exception("Test Aborted")
                         If DateDiff(DateInterval.Second, StartInterval, Now) <> delta Then
                             QST.QstStatus.Progress = DateDiff(DateInterval.Second, StartInterval, Now) / 3600 / pulseperiod(i) * 100
@@ -1587,7 +1621,7 @@ Public Class TemperatureTest
                 ' Intervals are in hours, so the wait is 3600 * samplingRate seconds. For example,
                 ' 0.25 h is 900 s.
                 Do Until src = numsamples Or DateDiff(DateInterval.Second, StartInterval, Now) >= 3600 * samplingRate 'loop for time offset of sampling rate
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                     ' Abort returns without the final return-to-start point. The Finally block
                     ' still clears the status.
                     If AbortTest Then Return
@@ -1803,7 +1837,7 @@ Public Class TemperatureTest
 
             spTempCont.SetTemperature(temp) ' issues command to temp controller
             Do
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
                 If AbortTest Then
                     ' The controller is told to abort so that it stops moving toward the set
                     ' point.

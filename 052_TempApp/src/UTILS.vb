@@ -47,7 +47,7 @@ Module UTILS
     Public VividColors() As System.Drawing.Color
     Public AppDataPath As String
 
-    Public Const Manufacturer As String = "DalviDor Int'l"
+    Public Const Manufacturer As String = "Northwind Test Systems"
     Public Function MyMesgBox(ByRef Prompt As String, Optional ByRef style As MsgBoxStyle = MsgBoxStyle.OkOnly, Optional ByRef title As String = "TempApp") As MsgBoxResult
         If QST Is Nothing Then
             MyMesgBox = MsgBox(Prompt, style, title)

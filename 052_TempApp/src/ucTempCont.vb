@@ -515,13 +515,13 @@ Public Class ucTempCont
                     OwnerTest.GetSeriesColor(1 + y, 0, color, p2)
                     .PeColor.SubsetColors.Item(cnt) = color
                     .PePlot.SubsetLineTypes.Item(cnt) = CType(p2, LineType)
-                    .PeString.SubsetLabels.Item(cnt) = QST.OptionsParameters.hdSelect.Value(OwnerTest.ListOfHeads(y).HdNum, eHN.HEADNAME).ToString() & res.eResult
+                    .PeString.SubsetLabels.Item(cnt) = QST.OptionsParameters.hdSelect.Value(OwnerTest.ListOfHeads(y).HdNum, Options.HDSelEnum.HDLabelNew).ToString() & res.eResult
 
                     ' Head legend entries are taken from row 0 only, one per head. If row 0 has
                     ' ePlot off, none are added.
                     If x = 0 Then
                         .PeLegend.AnnotationType(leggendcount) = AnnotationType.TextColor
-                        .PeLegend.AnnotationText(leggendcount) = QST.OptionsParameters.hdSelect.Value(OwnerTest.ListOfHeads(y).HdNum, eHN.HEADNAME).ToString()
+                        .PeLegend.AnnotationText(leggendcount) = QST.OptionsParameters.hdSelect.Value(OwnerTest.ListOfHeads(y).HdNum, Options.HDSelEnum.HDLabelNew).ToString()
                         .PeLegend.AnnotationColor(leggendcount) = .PeColor.SubsetColors.Item(cnt)
                         leggendcount += 1
                     End If

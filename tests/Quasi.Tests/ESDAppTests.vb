@@ -32,16 +32,19 @@ Public Class ESDAppTests
         Dim back = F.Reload(t)
         Assert.Equal(ESDApp.ESDTest.ePolarity.POLPOS, back.Polarity)
         Assert.Equal({1.0!, 2.0!, 3.0!, 1.0!, 1.0!}, {back.SweepFrom, back.SweepIntermed, back.SweepTo, back.LowInc, back.HighInc})
-        Assert.Equal(em.Key, back.FailOnParams.Single.TestKey)
+        Assert.Equal("Electromigration", back.FailOnParams.Single.TestID)
 
         F.Qst.QuasiParameters.AbortTest = False
-        F.Qst.QuasiParameters.TestListLegacy(t.Key).RunTest()
+        F.Qst.QuasiParameters.CurrentHead = 0
+        ' Run as the program runs a test: through its shell in the setup's test list.
+        Dim shell = F.Qst.QuasiParameters.TestObj(back.TestID, back.Setup)
+        shell.RunTest()
+        Dim ran = CType(shell.TestPtr, ESDApp.ESDTest)
         ' The baseline at 0 V, then one row per voltage of the sweep.
-        Dim r = t.colResults(0)
+        Dim r = ran.colResults(0)
         Assert.Equal({0.0, 1.0, 2.0, 3.0}, r.Data.Rows.Cast(Of DataRow).Select(Function(x) CDbl(x(0))).ToArray)
         Assert.Equal("Completed", CStr(r.GetResult("Result")))
-        ' Its screen, opened as the program opens a test's menu, takes the test.
-        F.Qst.GetMainModNew.CurTestNet = t
-        Assert.IsType(Of ESDApp.ucESD)(F.Qst.QuasiParameters.TestControls(t.Key))
+        ' Its screen, opened as the program opens a test's menu.
+        Assert.Equal("ucESD", F.Qst.GetMainModNew.OpenTestUI(ran).GetType.Name)
     End Sub
 End Class

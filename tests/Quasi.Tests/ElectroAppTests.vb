@@ -39,13 +39,16 @@ Public Class ElectroAppTests
         Assert.Equal(500.0!, back.MaxResistance)
 
         F.Qst.QuasiParameters.AbortTest = False
-        F.Qst.QuasiParameters.TestListLegacy(t.Key).RunTest()
-        Dim r = t.colResults(0)
+        F.Qst.QuasiParameters.CurrentHead = 0
+        ' Run as the program runs a test: through its shell in the setup's test list.
+        Dim shell = F.Qst.QuasiParameters.TestObj(back.TestID, back.Setup)
+        shell.RunTest()
+        Dim ran = CType(shell.TestPtr, ElectroApp.ElectromigrationTest)
+        Dim r = ran.colResults(0)
         Assert.Equal({"Time (s)", "Res (Ohm)", "MR Temp", "Amb. Temp (Deg)"}, r.Data.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).ToArray)
         Assert.NotNull(r.Results.Rows.Find("Test Result"))
         Assert.NotNull(r.Results.Rows.Find("Final Resist (Ohm)"))
-        ' Its screen, opened as the program opens a test's menu, takes the test.
-        F.Qst.GetMainModNew.CurTestNet = t
-        Assert.IsType(Of ElectroApp.ucElectro)(F.Qst.QuasiParameters.TestControls(t.Key))
+        ' Its screen, opened as the program opens a test's menu.
+        Assert.Equal("ucElectro", F.Qst.GetMainModNew.OpenTestUI(ran).GetType.Name)
     End Sub
 End Class

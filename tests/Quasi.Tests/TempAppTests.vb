@@ -36,19 +36,22 @@ Public Class TempAppTests
         Assert.Equal(45.0!, back.SweepSweepTo)
         Assert.Equal(20.0!, back.SweepSweepInc)
         Assert.Equal("Final Resist (Ohm)", back.FailOnParams.Single.eResult)
-        Assert.Equal(em.Key, back.FailOnParams.Single.TestKey)
+        Assert.Equal("Electromigration", back.FailOnParams.Single.TestID)
 
         F.Qst.QuasiParameters.AbortTest = False
-        F.Qst.QuasiParameters.TestListLegacy(t.Key).RunTest()
+        F.Qst.QuasiParameters.CurrentHead = 0
+        ' Run as the program runs a test: through its shell in the setup's test list.
+        Dim shell = F.Qst.QuasiParameters.TestObj(back.TestID, back.Setup)
+        shell.RunTest()
+        Dim ran = CType(shell.TestPtr, TempApp.TemperatureTest)
         ' One row per temperature step: the set point (no controller to read back), the time, the
         ' bias and the fail-on statistic.
-        Dim data = t.colResults(0).Data
+        Dim data = ran.colResults(0).Data
         Assert.Equal({25.0, 45.0}, data.Rows.Cast(Of DataRow).Select(Function(r) CDbl(r(0))).ToArray)
         Assert.Equal("Final Resist (Ohm)-AVG", data.Columns(3).ColumnName)
         Assert.False(IsDBNull(data.Rows(1)(3)))
-        ' Its screen, opened as the program opens a test's menu, takes the test.
-        F.Qst.GetMainModNew.CurTestNet = t
-        Assert.IsType(Of TempApp.ucTempCont)(F.Qst.QuasiParameters.TestControls(t.Key))
+        ' Its screen, opened as the program opens a test's menu.
+        Assert.Equal("ucTempCont", F.Qst.GetMainModNew.OpenTestUI(ran).GetType.Name)
     End Sub
 
     <Fact>

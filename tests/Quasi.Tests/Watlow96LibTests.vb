@@ -27,7 +27,18 @@ Public Class Watlow96LibTests
         Directory.CreateDirectory(appPath)
         Dim quasiData = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Northwind Test Systems", "Quasi97")
         File.Copy(Path.Combine(quasiData, "Watlow.mda"), Path.Combine(appPath, "Watlow.mda"), True)
+        ' With no controller on COM1 the program reports the failed initialization; the operator's OK is
+        ' given here.
+        Dim ok As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler ok.Tick, Sub()
+                                For Each w In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(x) x.Modal).ToList
+                                    Dim b = w.Controls.OfType(Of Windows.Forms.Button).FirstOrDefault(Function(x) x.Text = "OK")
+                                    If b IsNot Nothing Then b.PerformClick()
+                                Next
+                            End Sub
+        ok.Start()
         Assert.True(F.Qst.HOptionManager.AddModule("Watlow96Lib.clsHOption", "COM1", "TempController", "0"))
+        ok.Stop()
         Return CType(F.Qst.HOptionManager.GetPointerByFunctionNET("TempController"), Quasi97.clsHardwareOption)
     End Function
 
