@@ -125,7 +125,7 @@ Public Class BiasAngleTest
 
             Dim BitasAngleOptimal As Single
             ' The optimal bias angle is 45 degrees for linear heads and 90 degrees otherwise.
-            If qst.SystemParameters.HeadType = iHdType.Linear Then
+            If qst.SystemParameters.HeadType = HDTYPEAMR Then
                 BitasAngleOptimal = 45
             Else
                 BitasAngleOptimal = 90

@@ -157,7 +157,7 @@ Public Class BreakDownVoltageTest
     Set(ByVal Value As Single)
       ' For non-channel devices on BARX2GIII, any bias up to 20 in magnitude is accepted. A
       ' larger value is replaced by 1, not rejected; for example, 25 becomes 1.
-      If DeviceType = clsDevice.SupportedDevStr(0) Or qst.QSTHardware.TesterConfig <> Q97Defs.eTstrType.BARX2GIII Then
+      If DeviceType = clsDevice.SupportedDevStr(0) Or qst.QSTHardware.TesterConfig <> config2xBarG3 Then
         If BreakdownValidateBias(Value, SharedTestID & "TestBias", False) Then _TestBias = Value
       Else
         If (Math.Abs(Value) <= 20) Then _TestBias = Value Else _TestBias = 1
@@ -746,7 +746,7 @@ Public Class BreakDownVoltageTest
   Private Function BreakdownValidateBias(ByRef item As Single, ByRef label As String, Optional ByRef useStressPreamp As Boolean = False) As Boolean
 
     Select Case qst.SystemParameters.TesterConfig
-      Case Q97Defs.eTstrType.BARXCAL
+      Case CONFIGHSA
 
         ' With no current preamp, every bias is rejected. With preamp feature bit 0 set, the
         ' read-bias limits apply. Any exception during validation rejects the value.
@@ -765,7 +765,7 @@ Public Class BreakDownVoltageTest
           Return False
         End If
 
-      Case Q97Defs.eTstrType.BARX2GIII
+      Case config2xBarG3
         Try
           Dim msgArray() As Single = {-qst.SystemParameters.MaximumBiasCurrent, qst.SystemParameters.MaximumBiasCurrent, -1000, -21, 21, 1000}
           Return ValidateItemExcep(item, label, msgArray)
@@ -1368,7 +1368,7 @@ Public Class BreakDownVoltageTest
       ' On BARX2GIII, a stress above the range of the current resistance gain switches to gain 4
       ' for this point. MaxVoltage returns 0 for an unknown gain, so any positive stress forces
       ' the switch. The Finally block puts the old gain back.
-      If curhdw.TesterConfig = Q97Defs.eTstrType.BARX2GIII And stressVal > MaxVoltage() Then
+      If curhdw.TesterConfig = config2xBarG3 And stressVal > MaxVoltage() Then
         GSave = qst.Barx2G3Parameters.ResistanceGainSelect
         qst.Barx2G3Parameters.ResistanceGainSelect = 4S
       End If

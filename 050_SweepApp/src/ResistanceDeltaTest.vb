@@ -460,9 +460,9 @@ Public Class ResistanceDeltaTest
         Dim maxResBias As Single
         Dim maxvalue As Single
         Select Case qst.SystemParameters.TesterConfig
-            Case clsQSTParameters.eTesterOptionBits.MODULAR
+            Case CONFIGHSA
                 resDeltaValidateBias = ValidateBias(item, label)
-            Case clsQSTParameters.eTesterOptionBits.XBARX2
+            Case config2xBarG3
                 Select Case Me.DeviceType
                     Case clsChannelManager.eChannelTypes.Channel
                         resDeltaValidateBias = ValidateBias(item, label)
@@ -497,7 +497,7 @@ Public Class ResistanceDeltaTest
     End Function
     Private Sub SelectBiasRange(ByRef Channel As Quasi97.cls2xBarG3.eDACCHAN, ByRef BiasVal As Single, _
                                Optional ByVal biasmode As Int16 = -1)
-        If curhdw.TesterConfig = clsQSTParameters.eTesterOptionBits.XBARX2 Then
+        If curhdw.TesterConfig = config2xBarG3 Then
             With qst.Barx2G3Parameters
                 If biasmode >= 0 Then
                     .AuxBiasMode(Channel) = CType(biasmode, cls2xBarG3.EAuxMode)
@@ -507,7 +507,7 @@ Public Class ResistanceDeltaTest
     End Sub
 
     Private Sub SelectProperGain(ByRef Channel As Int16, Optional ByRef Gainselect As Int16 = -1)
-        If curhdw.TesterConfig = clsQSTParameters.eTesterOptionBits.XBARX2 Then
+        If curhdw.TesterConfig = config2xBarG3 Then
             With qst.Barx2G3Parameters
                 If Gainselect >= 0 Then
                     .ResistanceGainSelect = Gainselect
@@ -638,7 +638,7 @@ Public Class ResistanceDeltaTest
         PrevAuxBiasVal(0) = qst.QSTHardware.GetReadBias(cls2xBarG3.eDACCHAN.DAC0)
         PrevAuxBiasVal(1) = qst.QSTHardware.GetReadBias(cls2xBarG3.eDACCHAN.DAC1)
         PreviousIsoMuxAddr = qst.Barx2G3Parameters.ISOMuxAddr
-        If qst.SystemParameters.TesterConfig = clsQSTParameters.eTesterOptionBits.XBARX2 Then
+        If qst.SystemParameters.TesterConfig = config2xBarG3 Then
             PreviousMuxAddr = qst.Barx2G3Parameters.MuxAddr
             PreviousELGPins = qst.Barx2G3Parameters.ELGPins(CType(2 + curhdw.MRChannel, cls2xBarG3.eDACCHAN))
             PreviousGainSelect = qst.Barx2G3Parameters.ResistanceGainSelect
@@ -710,7 +710,7 @@ Public Class ResistanceDeltaTest
             rslt.AddResult2(myNV.TrendOhm, 0, 1, True)
             rslt.AddResult2(myNV.mrTemp, 0, 1, True)
             If RawBiasTCNeeded Then mvarDevicetype = clsChannelManager.eChannelTypes.Aux
-            If qst.SystemParameters.TesterConfig = clsQSTParameters.eTesterOptionBits.XBARX2 Then
+            If qst.SystemParameters.TesterConfig = config2xBarG3 Then
                 PreviousMuxAddr = qst.Barx2G3Parameters.MuxAddr
                 PreviousELGPins = qst.Barx2G3Parameters.ELGPins(CType(2 + curhdw.MRChannel, cls2xBarG3.eDACCHAN))
                 PreviousGainSelect = qst.Barx2G3Parameters.ResistanceGainSelect
@@ -849,7 +849,7 @@ Public Class ResistanceDeltaTest
             ExceptionHandler("RunTest", ex, ErrModID)
         Finally
             'Restore channel parameters
-            If qst.SystemParameters.TesterConfig = clsQSTParameters.eTesterOptionBits.XBARX2 Then
+            If qst.SystemParameters.TesterConfig = config2xBarG3 Then
                 qst.Barx2G3Parameters.ISOMuxAddr = PreviousIsoMuxAddr
                 qst.Barx2G3Parameters.MuxAddr = PreviousMuxAddr
                 qst.Barx2G3Parameters.ResistanceGainSelect = PreviousGainSelect
@@ -959,7 +959,7 @@ Public Class ResistanceDeltaTest
     Public Sub RebuildChannels()
         Dim muxedTypes As New List(Of String)
         muxedTypes.Add("Channel")
-        If qst.SystemParameters.TesterConfig = clsQSTParameters.eTesterOptionBits.XBARX2 Then
+        If qst.SystemParameters.TesterConfig = config2xBarG3 Then
             muxedTypes.Add("Reader 16-Bit")
             muxedTypes.Add("Aux Point")
             muxedTypes.Add("ELG A")

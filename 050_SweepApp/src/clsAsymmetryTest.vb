@@ -127,7 +127,11 @@ Public Class clsAsymmetryTest
             Transfer.Average = mvarAverage
             Transfer.SweepFrom = -mvarField
             Transfer.SweepTo = mvarField
-            Transfer.SweepInc = 10
+            If curhdw.CheckFeatureBit(curhdw.Feature.LimitTransferCurrentTo22mA) Then
+                Transfer.SweepInc = 2.0!
+            Else
+                Transfer.SweepInc = 10
+            End If
             Transfer.Symmetrical = True
 
             dt = mvarSweepFrom
@@ -139,7 +143,8 @@ Public Class clsAsymmetryTest
                 Transfer.RunTest()
 
                 Dim pos, neg, pkpk, asym As Double
-                If Transfer.colResults.Count > 0 Then
+                ' Without a tester the transfer curve gives no amplitude results: the row keeps zeros.
+                If Transfer.colResults.Count > 0 AndAlso Transfer.colResults(0).Results.Rows.Find("Pk-Pk Asym (%)") IsNot Nothing Then
                     With Transfer.colResults(0)
                         pos = CDbl(.GetResult("Max (uV)"))
                         neg = CDbl(.GetResult("Min (uV)"))

@@ -130,7 +130,7 @@ Partial Public Class ucBreakV
     Private Sub myactivate()
         Try
             ' The device type can only be changed on a PA tester.
-            Me.cmbDeviceType.Enabled = ((qst.SystemParameters.TesterConfig = TesterConfig.PA))
+            Me.cmbDeviceType.Enabled = ((qst.SystemParameters.TesterConfig = config2xBarG3))
             Me.Text = OwnerTest.TestID & "." & OwnerTest.UserName
             Call SetOptDisplay(OwnerTest.curTest)
 
@@ -305,7 +305,7 @@ Partial Public Class ucBreakV
 
     Private Sub UpdateBiasFields()
         ' The preamp read-bias range is shown only on a QC tester; other configurations show "-".
-        If qst.SystemParameters.TesterConfig = TesterConfig.QC Then
+        If qst.SystemParameters.TesterConfig = CONFIGHSA Then
             Me._lblStressPreampBias_0.Text = CStr(qst.CurPreampParameters.ReadBiasMax)
             Me._lblStressPreampBias_1.Text = CStr(qst.CurPreampParameters.ReadBiasMin)
             Me._lblStressPreampBias_2.Text = CStr(qst.CurPreampParameters.ReadBiasRes)

@@ -283,7 +283,7 @@ Friend Class ucResDelta
             .PeData.Subsets = 3
             .PeGrid.MultiAxesSubsets(0) = 2
             .PeGrid.MultiAxesSubsets(1) = 1
-            .PeGrid.Option.MultiAxesSeparators = (Quasi97.clsQSTTestNET.MULTIAXESSEPARATORS.eBlankLine)
+            .PeGrid.Option.MultiAxesSeparators = (Gigasoft.ProEssentials.Enums.MultiAxesSeparators.None)
             .PeLegend.SubsetsToLegend(0) = -1
 
             .PeGrid.WorkingAxis = 0
@@ -308,20 +308,20 @@ Friend Class ucResDelta
 
             .PeAnnotation.Graph.Show = True
             .PeAnnotation.Show = True 'for banner
-            .PePlot.Method = Quasi97.clsQSTTestNET.GraphPlot.eLightBarGraph
-            .PePlot.PointSize = Quasi97.clsQSTTestNET.SIZETYPE.eSixeLarge
-            .PeGrid.Configure.ManualScaleControlX = Quasi97.clsQSTTestNET.MANUALSCALE.eAutoMinMax
-            .PeGrid.Configure.ManualScaleControlY = Quasi97.clsQSTTestNET.MANUALSCALE.eAutoMinMax
-            .PeGrid.Configure.XAxisScaleControl = Quasi97.clsQSTTestNET.WHICHSCALE.eAutomatic
-            .PeGrid.Configure.YAxisScaleControl = Quasi97.clsQSTTestNET.WHICHSCALE.eAutomatic
-            .PeUserInterface.Allow.Zooming = Quasi97.clsQSTTestNET.ALLOWZOOMING.eHorizontalVertical
-            .PeLegend.Location = Quasi97.clsQSTTestNET.LegendLocation.eInsideLeftTop
+            .PePlot.Method = Gigasoft.ProEssentials.Enums.SGraphPlottingMethod.Bar
+            .PePlot.PointSize = Gigasoft.ProEssentials.Enums.PointSize.Large
+            .PeGrid.Configure.ManualScaleControlX = Gigasoft.ProEssentials.Enums.ManualScaleControl.None
+            .PeGrid.Configure.ManualScaleControlY = Gigasoft.ProEssentials.Enums.ManualScaleControl.None
+            .PeGrid.Configure.XAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Automatic
+            .PeGrid.Configure.YAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Automatic
+            .PeUserInterface.Allow.Zooming = Gigasoft.ProEssentials.Enums.AllowZooming.HorzAndVert
+            .PeLegend.Location = Gigasoft.ProEssentials.Enums.LegendLocation.InsideLeftTop
             .PeAnnotation.Show = True 'for banner
             .PeAnnotation.Graph.Show = True
             .PeGrid.Configure.ManualMaxY = 0.1
             .PeGrid.Configure.ManualMinY = -0.1
             .PeUserInterface.Cursor.PromptTracking = True
-            .PeUserInterface.Cursor.PromptStyle = Quasi97.clsQSTTestNET.PROMPTSTYLE.eDatumOnly
+            .PeUserInterface.Cursor.PromptStyle = Gigasoft.ProEssentials.Enums.CursorPromptStyle.YValue
             .PeGrid.Configure.AutoMinMaxPadding = 5
             .PeConfigure.PrepareImages = True
             .PeData.SubsetByPoint = True
@@ -329,8 +329,8 @@ Friend Class ucResDelta
             ' changes what the graph treats as empty.
             .PeData.NullDataValueX = -9999
             .PeData.NullDataValue = 0
-            .PePlot.Option.CurveGranularity = Quasi97.clsQSTTestNET.ePEgranularity.eGoodSpeed
-            .PePlot.DataShadows = Quasi97.clsQSTTestNET.DATASHADOWS.eNoShadows
+            .PePlot.Option.CurveGranularity = Gigasoft.ProEssentials.Enums.CurveGranularity.Low
+            .PePlot.DataShadows = Gigasoft.ProEssentials.Enums.DataShadows.None
             .PeString.MainTitle = OwnerTest.TestID & "." & OwnerTest.UserName
             .PeLegend.SubsetsToLegend(0) = -1
             .PeFunction.ReinitializeResetImage()
@@ -413,7 +413,7 @@ Friend Class ucResDelta
                 cmbDevice.Items.Add(s)
             Next
 
-            If qst.SystemParameters.TesterConfig = QSTTESTERCONFIGS.TwoGig3_Type Then
+            If qst.SystemParameters.TesterConfig = config2xBarG3 Then
                 If qst.Barx2G3Parameters.CheckFeatureBit(16) Then
                     cmbBiasRange.Items.Add("100mA")
                     cmbBiasRange.Items.Add("40mA")

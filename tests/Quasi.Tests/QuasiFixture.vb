@@ -1,12 +1,24 @@
 Imports System.IO
 Imports Xunit
 
+' Quasi97 keeps its state in module-wide variables, so one running program serves the whole test run.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
-''' One running Quasi97.Application for the tests, started as 045_QuasiStarter starts it: the
-''' working folder is the program's folder and FullInit runs with no tester attached, where the
-''' program's own hardware-absent path is taken (Ignore at the USB check, OK to go on without the
-''' failed main module). The setup templates the build made (quasi2k.mda and the modules' X.mda)
-''' are installed in the program's data folder first, and a new setup file is opened.
+''' A running Quasi97.Application with a new setup open, started as 045_QuasiStarter's Sub Main starts it
+''' but without the window's message loop. Use it in a test class marked &lt;Collection("Quasi")&gt; that
+''' takes a QuasiFixture in its constructor.
+''' - The data the installer puts in the machine-wide folder is installed first, by the README's install
+'''   step (install-data.sh, from the built out/).
+''' - FullInit gets the program's own switches: /OPTIONLESS activates no hardware option, so the tester
+'''   comes up in edit mode (the USB prompt's Ignore path) without asking; /SETUP= names the setup to
+'''   open, which opens it at user level, so closing or reopening it asks nothing. Messages the code
+'''   shows as OK-only go to its message pane and do not wait.
+''' - The new setup is made as Select Test Setup's Create New makes it: a copy of quasi2k.mda.
+''' - Some prompts are modal boxes that no switch of the code skips (activating a hardware option whose
+'''   device is absent, in Tester > Hardware Configuration; plug-ins' own notices): message boxes and the
+'''   plug-ins' modal forms are answered Ignore or OK, as a user goes on. Quasi97's own dialogs (login,
+'''   setup selection) are left to the test.
 ''' </summary>
 Public Class QuasiFixture
     Implements IDisposable
@@ -16,106 +28,84 @@ Public Class QuasiFixture
     Private ReadOnly Answerer As Threading.Timer
 
     Public Sub New()
+        Dim here = Path.GetDirectoryName(New Uri(GetType(QuasiFixture).Assembly.CodeBase).LocalPath)
+        Dim install = Process.Start(New ProcessStartInfo("sh", """" & Path.GetFullPath(Path.Combine(here, "..", "..", "install-data.sh")) & """") With {.UseShellExecute = False})
+        install.WaitForExit()
+        Assert.Equal(0, install.ExitCode)
+
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US", False)
-        Dim progDir = Path.GetDirectoryName(New Uri(GetType(Quasi97.Application).Assembly.CodeBase).LocalPath)
-        InstallProgram(progDir)
-        Directory.SetCurrentDirectory(progDir)
-        ' WinForms starts on this thread before the answering timer looks at its forms.
-        System.Windows.Forms.Application.DoEvents()
-        Answerer = New Threading.Timer(AddressOf AnswerDialogs, Nothing, 300, 300)
+        ' 045 runs in its own folder, where the modules' X.dll are found.
+        Directory.SetCurrentDirectory(here)
+        SetupFile = Path.Combine(Path.GetTempPath(), "quasi-" & Guid.NewGuid.ToString("N") & ".mds")
         Qst = New Quasi97.Application
-        Qst.FullInit("")
-        SetupFile = Path.Combine(Path.GetTempPath(), "QuasiTests_" & Process.GetCurrentProcess.Id & ".stp")
-        If File.Exists(SetupFile) Then File.Delete(SetupFile)
-        Qst.QuasiParameters.CreateSetupFile(SetupFile)
+        Qst.FullInit("/OPTIONLESS" & vbCrLf & "/SETUP=" & SetupFile & vbCrLf)
+        Assert.False(Qst.StartFailed)
+        ' Started once WinForms runs on this thread (FullInit showed the splash).
+        Answerer = New Threading.Timer(AddressOf AnswerOK, Nothing, 300, 300)
+        File.Copy(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Northwind Test Systems", "Quasi97", "quasi2k.mda"), SetupFile)
+        Open()
     End Sub
 
-    ''' <summary>
-    ''' Installs the build's output as the program's setup does: the data templates go to the
-    ''' program's data folder, and the program files the test folder lacks (late-bound assemblies,
-    ''' the native stand-ins) beside the program. Each comes from the test folder, else the newest
-    ''' copy in the repository's out/ or obj/out-*/ folders.
-    ''' </summary>
-    Private Shared Sub InstallProgram(ByVal progDir As String)
-        Dim target = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Northwind Test Systems", "Quasi97")
-        Directory.CreateDirectory(target)
-        Dim dirs As New List(Of String) From {progDir}
-        Dim root = progDir
-        Do While root IsNot Nothing AndAlso Not File.Exists(Path.Combine(root, "Quasi.sln"))
-            root = Path.GetDirectoryName(root)
-        Loop
-        If root IsNot Nothing Then
-            If Directory.Exists(Path.Combine(root, "out")) Then dirs.Add(Path.Combine(root, "out"))
-            If Directory.Exists(Path.Combine(root, "obj")) Then dirs.AddRange(Directory.GetDirectories(Path.Combine(root, "obj"), "out-*"))
-        End If
-        Dim files = dirs.SelectMany(Function(d) Directory.GetFiles(d)).
-            Where(Function(f) {".mda", ".mdb", ".xml"}.Contains(Path.GetExtension(f).ToLower)).
-            GroupBy(Function(f) Path.GetFileName(f)).
-            Select(Function(g) g.OrderByDescending(Function(f) File.GetLastWriteTimeUtc(f)).First)
-        For Each f In files
-            File.Copy(f, Path.Combine(target, Path.GetFileName(f)), True)
-        Next
-        Dim progFiles = dirs.Skip(1).SelectMany(Function(d) Directory.GetFiles(d)).
-            Where(Function(f) {".dll", ".so"}.Contains(Path.GetExtension(f).ToLower) AndAlso Not File.Exists(Path.Combine(progDir, Path.GetFileName(f)))).
-            GroupBy(Function(f) Path.GetFileName(f)).
-            Select(Function(g) g.OrderByDescending(Function(f) File.GetLastWriteTimeUtc(f)).First)
-        For Each f In progFiles
-            File.Copy(f, Path.Combine(progDir, Path.GetFileName(f)), True)
-        Next
+    ''' <summary>Saves the open setup and opens it again, as File > Save Setup does.</summary>
+    Public Sub SaveAndReopen()
+        Qst.QuasiParameters.CloseSetupFile(-1)
+        Open()
     End Sub
 
-    ''' <summary>
-    ''' Answers the program's modal message boxes as a user with no tester would: Ignore, else OK.
-    ''' </summary>
-    Private Shared Sub AnswerDialogs(ByVal state As Object)
-        For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).ToList
-            If Not f.Modal OrElse Not f.IsHandleCreated Then Continue For
-            For Each want In {"Ignore", "OK"}
-                Dim b = f.Controls.OfType(Of System.Windows.Forms.Button).FirstOrDefault(Function(x) x.Text = want)
-                If b IsNot Nothing Then
-                    f.BeginInvoke(New Action(AddressOf b.PerformClick))
-                    Exit For
-                End If
+    Private Shared Sub AnswerOK(ByVal state As Object)
+        For Each f In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList
+            If Not f.Modal OrElse Not f.IsHandleCreated OrElse f.GetType.Assembly Is GetType(Quasi97.Application).Assembly Then Continue For
+            For Each answer In {"Ignore", "OK"}
+                Dim b = f.Controls.OfType(Of Windows.Forms.Button).FirstOrDefault(Function(x) x.Text = answer)
+                If b IsNot Nothing Then f.BeginInvoke(New Action(AddressOf b.PerformClick)) : Exit For
             Next
         Next
     End Sub
 
-    ''' <summary>
-    ''' Enables the module X.Application under Selected Modules and activates the modules, as
-    ''' clsModules does; returns the running module.
-    ''' </summary>
-    Public Function LoadModule(ByVal ClassName As String) As Object
-        If Not Qst.AddIns.colModules.Contains(ClassName) Then
-            Qst.AddIns.lstAddIns.Add(New Quasi97.clsModules.lAddIn With {.ClassName = ClassName, .Enabled = True})
-            Qst.AddIns.ActivateModules()
-        End If
-        Return Qst.AddIns.colModules.Item(ClassName)
-    End Function
-
-    ''' <summary>
-    ''' Adds a new setup of a registered test type, by its test ID, to the open setup file.
-    ''' </summary>
-    Public Function AddTest(ByVal TestID As String) As Quasi97.clsQSTTestNET
-        Dim key = Qst.QuasiParameters.AddTest(TestID)
-        Assert.True(key <> "", TestID & " is not registered")
-        Return CType(Qst.QuasiParameters.TestListLegacy(key).TestPtr, Quasi97.clsQSTTestNET)
-    End Function
-
-    ''' <summary>
-    ''' Reads a test's stored parameters back into a second object of its type, as the program
-    ''' does when a setup is opened.
-    ''' </summary>
-    Public Function Reload(Of T As Quasi97.clsQSTTestNET)(ByVal test As T) As T
-        Dim copy = CType(Activator.CreateInstance(test.GetType), T)
-        copy.Setup = test.Setup
-        copy.SetDBase(Qst.QuasiParameters.SetupTmpFileName, Nothing)
-        copy.RestoreParameters()
-        Return copy
-    End Function
-
     Public Sub Dispose() Implements IDisposable.Dispose
         Answerer.Dispose()
     End Sub
+
+    Private Sub Open()
+        ' An empty answer means the setup did not open.
+        Assert.NotEqual("", Qst.QuasiParameters.OpenSetupFile(SetupFile))
+        Assert.Equal(SetupFile, Qst.QuasiParameters.SetupFileName)
+    End Sub
+
+    ''' <summary>
+    ''' Enables a test module ("X.Application") as Add-Ins > Selected Modules does and returns it.
+    ''' </summary>
+    Public Function LoadModule(ByVal ClassName As String) As Object
+        With Qst.AddIns
+            If Not .lstAddIns.Exists(Function(a) a.ClassName = ClassName) Then
+                .lstAddIns.Add(New Quasi97.clsModules.lAddIn With {.ClassName = ClassName})
+                .StoreParameters()
+            End If
+            .ActivateModules()
+            Return .colModules.Item(ClassName)
+        End With
+    End Function
+
+    ''' <summary>Adds a new setup of a registered test to the open setup and returns the test.</summary>
+    Public Function AddTest(ByVal TestID As String) As Quasi97.clsQSTTestNET
+        Dim setup As Short = -1
+        Assert.NotEqual("", Qst.QuasiParameters.AddTest(TestID, setup))
+        Return Qst.QuasiParameters.Test(TestID, setup)
+    End Function
+
+    ''' <summary>
+    ''' Returns a new object of the test's class restored from the open setup, as AddTest builds a test of
+    ''' a stored setup (store the test's parameters first).
+    ''' </summary>
+    Public Function Reload(Of T)(ByVal Test As T) As T
+        Dim src As Object = Test
+        Dim back As Object = Activator.CreateInstance(src.GetType)
+        back.Key = src.Key
+        back.Setup = src.Setup
+        back.SetDBase(Qst.QuasiParameters.SetupTmpFileName, Nothing)
+        back.RestoreParameters()
+        Return CType(back, T)
+    End Function
 End Class
 
 <CollectionDefinition("Quasi")>

@@ -18,6 +18,8 @@ Public Class SweepAppTests
             Dim main As New System.Windows.Forms.Form
             main.Handle.ToString()
             F.Qst.GetMainModNew.RootForm = main
+            ' and it adopts each test screen the program opens, so the screen takes its test's events.
+            AddHandler F.Qst.GetMainModNew.evSetParent, Sub(ByRef ui As Object) CType(ui, System.Windows.Forms.Control).Handle.ToString()
         End If
     End Sub
 

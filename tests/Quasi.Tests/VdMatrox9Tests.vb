@@ -118,4 +118,19 @@ Public Class VdMatrox9Tests
         Assert.InRange(y, 139, 140)
         Assert.InRange(SavedPMScore, 99, 100)
     End Sub
+    <Fact>
+    Public Sub ImageFolderIsKeptInTheSettingsFile()
+        ' The settings file (an INI file, through the kernel32 profile stand-in) lies in the documents folder.
+        modMain.DocPath = Dir
+        ' No file yet: the documents folder is the default.
+        Assert.Equal(Dir & "\", gVSettings.GetImageFileInitDir())
+        gVSettings.WriteImageFileInitDir(Path.Combine(Dir, "imgs"))
+        gVSettings.WriteImageFileInitDir(Path.Combine(Dir, "last"))
+        Assert.Equal(Path.Combine(Dir, "last") & "\", gVSettings.GetImageFileInitDir())
+        Dim ini = File.ReadAllLines(Path.Combine(Dir, SettingsFile))
+        Assert.Equal({"[Video]", "ImageFileInitDir=" & Path.Combine(Dir, "last") & "\"}, ini)
+        ' Section and key names match in any case, and blanks around the value are dropped.
+        File.WriteAllText(Path.Combine(Dir, SettingsFile), "[VIDEO]" & vbCrLf & " imagefileinitdir = /srv/img/ " & vbCrLf)
+        Assert.Equal("/srv/img/", gVSettings.GetImageFileInitDir())
+    End Sub
 End Class

@@ -1,0 +1,110 @@
+Imports System.Data.OleDb
+Imports System.IO
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' The setup converter (ConvertMDSLib.clsHOption) as a HardwareConfiguration row: its menus open the
+''' batch converter, which converts the setups of a folder (backup to .mds_4, text fields rewritten,
+''' Quasi.Version raised, reopened and saved by the program) and restores them from the backups.
+''' </summary>
+<Collection("Quasi")>
+Public Class ConvertMDSLibTests
+    Private ReadOnly F As QuasiFixture
+
+    Public Sub New(ByVal fixture As QuasiFixture)
+        F = fixture
+    End Sub
+
+    ''' <summary>
+    ''' Runs an action that shows modal message boxes, answers each with the named button from inside
+    ''' the box's own message loop, and returns the boxes' texts.
+    ''' </summary>
+    Friend Shared Function Answering(ByVal button As String, ByVal action As Action) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim answer As New Timer With {.Interval = 100}
+        AddHandler answer.Tick, Sub()
+                                    For Each box In Application.OpenForms.Cast(Of Form).Where(Function(w) w.Visible AndAlso w.Modal).ToList
+                                        Dim b = box.Controls.OfType(Of Button).FirstOrDefault(Function(c) c.Text.Replace("&", "") = button)
+                                        If b Is Nothing Then Continue For
+                                        texts.Add(String.Join(" ", box.GetType.GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(box)))))
+                                        b.PerformClick()
+                                    Next
+                                End Sub
+        answer.Start()
+        Try
+            action()
+        Finally
+            answer.Dispose()
+        End Try
+        Return texts
+    End Function
+
+    Private Shared Function Query(ByVal file As String, ByVal sql As String, ParamArray values() As Object) As Object
+        Using c As New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & file)
+            c.Open()
+            Dim cmd As New OleDbCommand(sql, c)
+            For Each v In values
+                cmd.Parameters.AddWithValue("?", v)
+            Next
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub BatchConversionOfASetupAndItsUndo()
+        Dim opt = CType(F.Qst.HOptionManager.GetPointerByFunctionNET("ConvertMDS"), Quasi97.clsHardwareOption)
+        If opt Is Nothing Then
+            Assert.True(F.Qst.HOptionManager.AddModule("ConvertMDSLib.clsHOption", "", "ConvertMDS", ""))
+            opt = CType(F.Qst.HOptionManager.GetPointerByFunctionNET("ConvertMDS"), Quasi97.clsHardwareOption)
+        End If
+        Assert.Equal("ConvertMDSLib.clsHOption", opt.ClassName)
+
+        ' A setup of the old kind: units written with the micro sign and "(Ohms", version 5000.
+        F.SaveAndReopen()
+        Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "convmds-" & Guid.NewGuid.ToString("N"))).FullName
+        Dim stp = Path.Combine(dir, "old.mds")
+        File.Copy(F.SetupFile, stp)
+        Query(stp, "UPDATE [Quasi] SET [Version] = ?", 5000)
+        Query(stp, "CREATE TABLE [Units] ([ID] COUNTER, [Unit] TEXT(50), [Remark] MEMO)")
+        Query(stp, "INSERT INTO [Units] ([Unit], [Remark]) VALUES (?, ?)", "µV (Ohms)", "µV")
+
+        opt.ShowUserMenu()
+        Application.DoEvents()
+        Dim frm = Application.OpenForms.OfType(Of ConvertMDSLib.frmBatchConvert).Single(Function(w) w.Visible)
+        Try
+            frm.txtPath.Text = dir
+            frm.showFilesInPath()
+            Assert.Equal({"old"}, frm.lstSetups.Items.Cast(Of String).ToArray)
+
+            Answering("OK",
+                Sub()
+                    frm.cmdSTART.PerformClick()
+                    Dim until = Now.AddSeconds(60)
+                    Do While frm.cmdAbort.Enabled AndAlso Now < until
+                        Application.DoEvents()
+                        Threading.Thread.Sleep(20)
+                    Loop
+                End Sub)
+            Dim status = frm.lstStatus.Items.Cast(Of String).ToArray
+            Assert.Contains("Stage 1 Complete", status)
+            Assert.Contains("Stage 2 Complete", status)
+            Assert.Contains("Setup Saved", status)
+            ' Only text fields are rewritten; the version is raised; the backup keeps the old setup.
+            Assert.Equal("uV (Ohm)", Query(stp, "SELECT [Unit] FROM [Units]"))
+            Assert.Equal("µV", Query(stp, "SELECT [Remark] FROM [Units]"))
+            Assert.True(CLng(Query(stp, "SELECT [Version] FROM [Quasi]")) >= 6000)
+            Assert.Equal("µV (Ohms)", Query(stp & "_4", "SELECT [Unit] FROM [Units]"))
+            ' Converted setups leave the list.
+            Assert.Empty(frm.lstSetups.Items)
+
+            Answering("Yes", Sub() frm.cmdUndo.PerformClick())
+            Assert.False(File.Exists(stp & "_4"))
+            Assert.Equal("µV (Ohms)", Query(stp, "SELECT [Unit] FROM [Units]"))
+            Assert.Equal(5000L, CLng(Query(stp, "SELECT [Version] FROM [Quasi]")))
+        Finally
+            frm.Hide()
+            F.SaveAndReopen()
+        End Try
+    End Sub
+End Class
