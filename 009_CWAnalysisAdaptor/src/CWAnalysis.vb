@@ -41,9 +41,10 @@ Public Class CWAnalysis
         Power = 0
         Amplitude = 1
         Gain = 2
-        ' Names the spectrum tests use.
+        ' Names the spectrum tests use. Both pass an averaged auto power spectrum (Vrms^2 per bin;
+        ' they scale it by 1e6 for nV units and take RMS as the root of its sum), so both are Power.
         FREQUENCY_SPECTRUM = Power
-        AmplitudeSpectrum = Amplitude
+        AmplitudeSpectrum = Power
     End Enum
 
     Public Enum eScaleMode As Byte

@@ -106,7 +106,7 @@ Public Class Application
             QST.QuasiParameters.RegisterTestClassNET(clsNoiseStability.SharedTestID, ModuleID, "NoiseApp.clsNoiseStability", My.Resources.NoiseST, "NoiseApp.ucNoiseStability")
             QST.QuasiParameters.RegisterTestClassNET(clsSMANDig.SharedTestID, ModuleID, AssyName & ".clsSMANDig", My.Resources.smandig, AssyName & ".ucSMANDig")
             Dim TempNoiseSweep As New clsNoiseSweep
-            Dim Recs As List(Of Integer) = TempNoiseSweep.CheckRecords(QST.QuasiParameters.SetupTmpFileName)
+            Dim Recs As List(Of Short) = TempNoiseSweep.CheckRecords(QST.QuasiParameters.SetupTmpFileName)
             ' The legacy NoiseSweep class is registered and the conversion hooked only when the
             ' setup temp file still holds NoiseSweep records. Dispose does not unregister it
             ' because SubstituteNoiseSweep does.

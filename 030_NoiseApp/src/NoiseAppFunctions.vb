@@ -36,7 +36,7 @@ Module NoiseAppFunctions
     ''' Returns 1 on success and 0 on an exception. The loop repeats only when the STW path asks for
     ''' a retry.
     ''' </summary>
-    Public Function DoRunSMANTest(ByRef test As iPopTest, ByRef AvgAmp As Single, ByRef rms As Single, _
+    Public Function DoRunSMANTest(ByRef test As Object, ByRef AvgAmp As Single, ByRef rms As Single, _
                  ByRef max As Single, ByRef EnaInitThr As Boolean, ByRef Cycles As Integer _
                  , initthres As Single) As Single
         Dim useHDWStats As Boolean
@@ -100,7 +100,7 @@ Module NoiseAppFunctions
         End Try
         Return returnCode
     End Function
-    Public Function DoRunSMANTestSTW(ByRef test As iPopTest, ByRef AvgAmp As Single, ByRef rms As Single, _
+    Public Function DoRunSMANTestSTW(ByRef test As Object, ByRef AvgAmp As Single, ByRef rms As Single, _
                  ByRef max As Single, ByRef retryVar As Boolean, ByRef Cycles As Integer, ByVal cnt As Integer) As Single
 
 
@@ -125,7 +125,7 @@ Module NoiseAppFunctions
             ExactSize = 0
 
 
-            Popcrn.CaptureWaveformNewTSafe(xvals, yvals, Events, ExactSize, 3, test)
+            Popcrn.CaptureWaveformNew(xvals, yvals, Events, ExactSize, 3, test)
 
             yy = yy + 1
             cnt = Popcrn.GetPopcornCount
@@ -280,7 +280,7 @@ Module NoiseAppFunctions
     ''' 0.5. AvgAmp is the mean of these peaks and rms is the mean of the per-row RMS values. cnt is
     ''' ByVal, so the caller's count does not change.
     ''' </summary>
-    Public Function DoRunSMANTestHDW(ByRef test As iPopTest, ByRef AvgAmp As Single, ByRef rms As Single, _
+    Public Function DoRunSMANTestHDW(ByRef test As Object, ByRef AvgAmp As Single, ByRef rms As Single, _
                      ByRef max As Single, ByRef retryVar As Boolean, ByRef Cycles As Integer, ByVal cnt As Integer) As Single
         Dim timer As New CStopWatchMM
         Try

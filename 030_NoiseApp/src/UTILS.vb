@@ -27,7 +27,7 @@ Module UTILS
         Dim db As Boolean
         ' Messages are suppressed only when event logging is on, the user is an operator, and
         ' errors are not forced. In that case Ok is returned without showing anything.
-        If QSTEventLog Then db = QST.QuasiParameters.SecurityLevel = QuasiSecurityLevel.LOperator And Not gForceShowErrors
+        If QSTEventLog Then db = QST.QuasiParameters.SecurityLevel = SecLevel.LOperator And Not gForceShowErrors
         If Not db Then
             If Not QSTEventLog Then
                 ' The style argument is ignored here and only OK is offered. The cast relies on

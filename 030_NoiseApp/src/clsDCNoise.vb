@@ -107,7 +107,7 @@ Public Class clsDCNoise
 
             Dim DoBothChannels As Boolean
             DoBothChannels = QST.QuasiParameters.CaptureBothChannels And Not QST.Hardware.DualChanMode
-            If QST.SystemParameters.TesterConfig = QST2001Plus.ConfigType.Thin_Film Then DoBothChannels = False
+            If QST.SystemParameters.TesterConfig = CONFIGHSA Then DoBothChannels = False
 
             If QST.QSTHardware.DualChanMode = False Then
                 BaseAmp(0) = 0
@@ -116,10 +116,10 @@ Public Class clsDCNoise
             ' mxhead indexes the selected channel and mihead the other one. For any other channel
             ' value, both stay 0.
             Select Case QST.QSTHardware.MRChannel
-                Case QST2001Plus.ChannelDef.iChan1
+                Case MR1
                     mxhead = 0
                     mihead = 1
-                Case QST2001Plus.ChannelDef.iChan2
+                Case MR2
                     mxhead = 1
                     mihead = 0
             End Select
@@ -133,7 +133,7 @@ Public Class clsDCNoise
             Stress.RunStress(3)
             ' This waits for the preheat timer while still pumping UI messages.
             Do While QST.GetMainModNew.tmrPreHeatEnabled
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
             Loop
 
             ErrMsg = "Running " + TestIDandSetup
@@ -141,7 +141,7 @@ Public Class clsDCNoise
             QST.QstStatus.Progress = 0
 
             If Not QST.Hardware.DualChanMode Then
-                If QST.CurPreampParameters.CurrentSense = QST2001Plus.CurrentSenseMode.eHISweep Then
+                If QST.CurPreampParameters.CurrentSense = CurrentSenseMode.eHISweep Then
                     ' In eHISweep mode the bias reading is divided by a fresh resistance read;
                     ' otherwise it is used as read.
                     BiasCurrent(mxhead) = (QST.QSTHardware.GetBias(mxhead) / QST.QSTHardware.HReadRes(mxhead, 10, 0, 0, 0, 0, 0))
@@ -167,7 +167,7 @@ Public Class clsDCNoise
             QST.Hardware.MRChannel = savMRChannel
             ' Capture uses channel 2 unless the tester is Thin Film. The saved channel is restored
             ' right after the capture.
-            If QST.Hardware.TesterConfig <> QST2001Plus.ConfigType.Thin_Film Then QST.Hardware.MRChannel = 2
+            If QST.Hardware.TesterConfig <> CONFIGHSA Then QST.Hardware.MRChannel = 2
 
             If DisablePreField = False And Not QST.Hardware.DualChanMode Then
                 QST.Hardware.SetField(0, mvarField)

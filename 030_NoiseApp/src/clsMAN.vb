@@ -1,7 +1,6 @@
 Imports Quasi97
 Public Class clsMAN
     Inherits clsQSTTestNET
-    Implements Quasi97.iPopTest
     Private Dbptr As OleDb.OleDbConnection
     Public PreConditioning As New clsStress With {.ID = "PreConditioning"}
 
@@ -73,7 +72,7 @@ Public Class clsMAN
             End If
         End Set
     End Property
-    Public Property BiasOnDuringWrite() As Boolean Implements Quasi97.iPopTest.BiasOnDuringWrite
+    Public Property BiasOnDuringWrite() As Boolean
         Get
             Return mvarBiasOnDuringWrite
         End Get
@@ -87,7 +86,7 @@ Public Class clsMAN
             mvarBiasOnDuringWrite = Value
         End Set
     End Property
-    Public Property RateQualify As Boolean Implements iPopTest.RateQualify
+    Public Property RateQualify As Boolean
         Get
             Return False
         End Get
@@ -95,7 +94,7 @@ Public Class clsMAN
 
         End Set
     End Property
-    Public Property AmpQualify As Boolean Implements iPopTest.AmpQualify
+    Public Property AmpQualify As Boolean
         Get
             Return True
         End Get
@@ -103,17 +102,17 @@ Public Class clsMAN
 
         End Set
     End Property
-    Public ReadOnly Property ReadDurationMax As Single Implements iPopTest.ReadDurationMax
+    Public ReadOnly Property ReadDurationMax As Single
         Get
             Return 100000
         End Get
     End Property
-    Public ReadOnly Property DelayDurationMax As Single Implements iPopTest.DelayDurationMax
+    Public ReadOnly Property DelayDurationMax As Single
         Get
             Return 100000
         End Get
     End Property
-    Public Property ReadDuration As Single Implements Quasi97.iPopTest.ReadDuration
+    Public Property ReadDuration As Single
         Get
             Return mvarReadDuration
         End Get
@@ -123,7 +122,7 @@ Public Class clsMAN
             End If
         End Set
     End Property
-    Public Property DelayDuration As Single Implements Quasi97.iPopTest.DelayDuration
+    Public Property DelayDuration As Single
         Get
             Return mvarDelayDuration
         End Get
@@ -133,7 +132,7 @@ Public Class clsMAN
             End If
         End Set
     End Property
-    Public Property WriteDuration As Single Implements Quasi97.iPopTest.WriteDuration
+    Public Property WriteDuration As Single
         Get
             Return mvarWriteDuration
         End Get
@@ -143,7 +142,7 @@ Public Class clsMAN
             End If
         End Set
     End Property
-    Public Property Frequency As Single Implements Quasi97.iPopTest.Frequency
+    Public Property Frequency As Single
         Get
             Return mvarFrequency
         End Get
@@ -153,7 +152,7 @@ Public Class clsMAN
             End If
         End Set
     End Property
-    Public Property WriteCurrent As Single Implements Quasi97.iPopTest.WriteCurrent
+    Public Property WriteCurrent As Single
         Get
             Return mvarWriteCurrent
         End Get
@@ -164,7 +163,7 @@ Public Class clsMAN
         End Set
     End Property
 
-    Public Property Gain As Single Implements iPopTest.Gain
+    Public Property Gain As Single
         Set(value As Single)
 
         End Set
@@ -185,7 +184,7 @@ Public Class clsMAN
         End Set
     End Property
 
-    Public Property Threshold() As Single Implements iPopTest.Threshold
+    Public Property Threshold() As Single
         Get
             If Popcrn.PreampRdxRdyGain > 0 Then
                 ' Hardware threshold referred to input in uV, rounded to 0.1. Example:
@@ -878,7 +877,7 @@ Public Class clsMAN
             SetProperClampDelay(NoWrite)
             Popcrn.OperMode = 3
             ' The run sequence must exist before ReadPopcornCount runs it during the sweep.
-            QST.SynthBoardParameters.GenerateRunSeqNewTSafe(Me)
+            QST.SynthBoardParameters.GenerateRunSeqNew(Me)
             SetSweepValList()
 
             PreConditioning.RunStress(3)
@@ -907,7 +906,7 @@ Public Class clsMAN
             tst.AddInfo(Me, stpFirst.ElapsedMilliseconds / 1000.0!, QST.QuasiParameters.CurInfo)
 
             RaiseNewInfoAvailable()
-            RaiseNewResultsAvailable(0)
+            RaiseNewResultsAvailable({0})
 
             ' Results are logged only when the run was not aborted and not in production mode.
             If Not AbortTest AndAlso Not QST.QuasiParameters.ProductionMode Then
@@ -1028,7 +1027,7 @@ Public Class clsMAN
         Public MaxNoise As String = "Max Noise Amp (uV)"
     End Class
 
-    Public Property AcquireDuringDelay As Boolean Implements iPopTest.AcquireDuringDelay
+    Public Property AcquireDuringDelay As Boolean
         Get
             Return False
         End Get
@@ -1037,7 +1036,7 @@ Public Class clsMAN
         End Set
     End Property
 
-    Public Property AmpQualDelay As Single Implements iPopTest.AmpQualDelay
+    Public Property AmpQualDelay As Single
         Get
             Return 0
         End Get
@@ -1046,7 +1045,7 @@ Public Class clsMAN
         End Set
     End Property
 
-    Public Property CycleDelayDuration As Single Implements iPopTest.CycleDelayDuration
+    Public Property CycleDelayDuration As Single
         Get
             Return 0
         End Get
@@ -1055,5 +1054,5 @@ Public Class clsMAN
         End Set
     End Property
 
-    Public Property TotCurves As Integer Implements iPopTest.TotCurves
+    Public Property TotCurves As Integer
 End Class

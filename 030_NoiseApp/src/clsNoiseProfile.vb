@@ -2,11 +2,9 @@ Option Strict Off
 Option Explicit On
 Imports System.Data.OleDb
 Imports System.Threading
-Imports Quasi97.modMain
 Imports Quasi97
 Public Class clsNoiseProfile
     Inherits clsQSTTestNET
-    Implements iPopTest
 
 
     Private Const TableName As String = "NoiseProfile"
@@ -48,7 +46,7 @@ Public Class clsNoiseProfile
 
     Public Event LogDigitizerPlots(ByRef rslt As ResultNet)
 
-    Public Property BiasOnDuringWrite As Boolean Implements iPopTest.BiasOnDuringWrite
+    Public Property BiasOnDuringWrite As Boolean
         Get
             Return True
         End Get
@@ -100,7 +98,7 @@ Public Class clsNoiseProfile
         End Set
     End Property
 
-    Public Property RateQualify As Boolean Implements iPopTest.RateQualify
+    Public Property RateQualify As Boolean
         Get
             Return False
         End Get
@@ -109,7 +107,7 @@ Public Class clsNoiseProfile
         End Set
     End Property
 
-    Public Property AmpQualify As Boolean Implements iPopTest.AmpQualify
+    Public Property AmpQualify As Boolean
         Get
             Return True
         End Get
@@ -118,7 +116,7 @@ Public Class clsNoiseProfile
         End Set
     End Property
 
-    Public Property ReadDuration As Single Implements iPopTest.ReadDuration
+    Public Property ReadDuration As Single
         Get
             Return 1
         End Get
@@ -127,7 +125,7 @@ Public Class clsNoiseProfile
         End Set
     End Property
 
-    Public Property DelayDuration As Single Implements iPopTest.DelayDuration
+    Public Property DelayDuration As Single
         Get
             Return 0
         End Get
@@ -139,7 +137,7 @@ Public Class clsNoiseProfile
     ''' <summary>
     ''' Write and read both report 1, and these values set the per-event time step.
     ''' </summary>
-    Public Property WriteDuration As Single Implements iPopTest.WriteDuration
+    Public Property WriteDuration As Single
         Get
             Return ReadDuration
         End Get
@@ -148,7 +146,7 @@ Public Class clsNoiseProfile
         End Set
     End Property
 
-    Public Property Gain As Short Implements iPopTest.Gain
+    Public Property Gain As Short
         Get
             Return Popcrn.PreampRdxRdyGain
         End Get
@@ -158,7 +156,7 @@ Public Class clsNoiseProfile
 
     End Property
 
-    Public Property NoWrite As Boolean Implements iPopTest.NoWrite
+    Public Property NoWrite As Boolean
         Get
             Return True
         End Get
@@ -176,7 +174,7 @@ Public Class clsNoiseProfile
         End Set
     End Property
 
-    Public Property AmpQualDelay As Single = 0 Implements iPopTest.AmpQualDelay
+    Public Property AmpQualDelay As Single = 0
 
     Private Sub DoRunNoiseProfileTest(ByRef rslt As ResultNet, ByVal Field As Single, ByRef PopCnt As Integer)
         Dim Samples As List(Of Double) = New List(Of Double)
@@ -219,7 +217,7 @@ Public Class clsNoiseProfile
                 System.Threading.Thread.Sleep(CInt(QST.SynthBoardParameters.SequenceTime_uS * 50000 / 1000 + IOHoldOffTimeMS))
                 ' Cycles with no pops add nothing but sequences to the count.
                 If Popcrn.GetPopcornCount > 0 Then
-                    Popcrn.CaptureWaveformNewTSafe(dtaPop, dtaTime, NumEvents, SampPerPop, 3, Me)
+                    Popcrn.CaptureWaveformNew(dtaPop, dtaTime, NumEvents, SampPerPop, 3, Me)
 
                     ' A trailing entry with zero events is dropped, as long as it is not the only
                     ' one, so the event count matches the captured waveforms.
@@ -347,7 +345,7 @@ Public Class clsNoiseProfile
     ''' <summary>
     ''' Names not listed fall through and return True. Any exception makes the result False.
     ''' </summary>
-    Public Function ValidateTestParameter(ByVal paramname As String, ByRef thisParam As Object) As Boolean Implements iPopTest.ValidateTestParameter
+    Public Function ValidateTestParameter(ByVal paramname As String, ByRef thisParam As Object) As Boolean
         Try
             ValidateTestParameter = True
             Dim ReturnValue As Boolean
@@ -524,7 +522,7 @@ Public Class clsNoiseProfile
             End If
             SetProperClampDelay(True)
             Popcrn.OperMode = 3
-            QST.SynthBoardParameters.GenerateRunSeqNewTSafe(Me) 'generate wave's
+            QST.SynthBoardParameters.GenerateRunSeqNew(Me) 'generate wave's
 
             ' The step is already copied into FieldIncrement, so this changes only the stored
             ' parameter.
@@ -695,7 +693,7 @@ Public Class clsNoiseProfile
         End Select
 
     End Sub
-    Public Property CycleDelayDuration As Single = 0 Implements iPopTest.CycleDelayDuration
+    Public Property CycleDelayDuration As Single = 0
 
     Public Property TotCurves As Integer
 End Class

@@ -6,7 +6,6 @@ Imports Quasi97
 ''' </summary>
 Public Class clsNoiseStability
     Inherits clsQSTTestNET
-    Implements iPopTest
 
     ' The following is used primarily for external (VBA) automation.
     Public Shared SharedTestID As String = "Noise Stability Test"
@@ -37,13 +36,13 @@ Public Class clsNoiseStability
 
 #Region "Algorithm Parameters"
 
-    Property NoWrite As Boolean Implements iPopTest.NoWrite
+    Property NoWrite As Boolean
 
 #End Region
 
 #Region "Test Parameters"
     Public UnivFilter As Int16
-    Property AcquireDuringDelay As Boolean = False Implements iPopTest.AcquireDuringDelay
+    Property AcquireDuringDelay As Boolean = False
     Public EnableFixedField As Boolean
 
     Private mvarMyCycles As Int32
@@ -100,11 +99,11 @@ Public Class clsNoiseStability
 
 #End Region
 
-    Property CycleDelayDuration As Single = 0 Implements iPopTest.CycleDelayDuration
-    Property TotCurves As Int32 Implements iPopTest.TotCurves
+    Property CycleDelayDuration As Single = 0
+    Property TotCurves As Int32
 
 #Region "Properties"
-    Public Property AmpQualDelay As Single Implements iPopTest.AmpQualDelay
+    Public Property AmpQualDelay As Single
         Get
             ' Reports 1 while a clamp delay is set and 0 otherwise; assignments are ignored.
             If Popcrn.ClampDelay <> 0 Then Return 1 Else Return 0
@@ -166,7 +165,7 @@ Public Class clsNoiseStability
 
 #End Region
 
-    Public Property BiasOnDuringWrite() As Boolean Implements iPopTest.BiasOnDuringWrite
+    Public Property BiasOnDuringWrite() As Boolean
         Get
             Return QST.Hardware.BiasOnDuringWrite
         End Get
@@ -174,7 +173,7 @@ Public Class clsNoiseStability
         End Set
     End Property
 
-    Public Property RateQualify As Boolean Implements iPopTest.RateQualify
+    Public Property RateQualify As Boolean
         Get
             Return False
         End Get
@@ -182,7 +181,7 @@ Public Class clsNoiseStability
         End Set
     End Property
 
-    Public Property AmpQualify() As Boolean Implements iPopTest.AmpQualify
+    Public Property AmpQualify() As Boolean
         Get
             Return True
         End Get
@@ -202,7 +201,7 @@ Public Class clsNoiseStability
         End Get
     End Property
 
-    Public Property ReadDuration As Single Implements iPopTest.ReadDuration
+    Public Property ReadDuration As Single
         Get
             Return mvarReadDuration
         End Get
@@ -213,7 +212,7 @@ Public Class clsNoiseStability
         End Set
     End Property
 
-    Public Property DelayDuration As Single Implements iPopTest.DelayDuration
+    Public Property DelayDuration As Single
         Get
             Return 0
         End Get
@@ -225,7 +224,7 @@ Public Class clsNoiseStability
     ''' Always 1 us, and assignments are discarded. RunTest derives the read duration from this
     ''' value.
     ''' </summary>
-    Public Property WriteDuration As Single Implements iPopTest.WriteDuration
+    Public Property WriteDuration As Single
         Get
             Return 1
         End Get
@@ -253,7 +252,7 @@ Public Class clsNoiseStability
     End Property
 
     ' Added for compatibility with iPopTest
-    Public Overrides Property Cycles As Int32 Implements iPopTest.Cycles
+    Public Overrides Property Cycles As Int32
         Get
             Return 1
         End Get
@@ -345,7 +344,7 @@ Public Class clsNoiseStability
         End Try
     End Function
 
-    Public Sub SetSMANTestParams() Implements iPopTest.SetTestSpecificParameters
+    Public Sub SetSMANTestParams()
         ' this test is based on min, max, and # of qualified points
         QST.SynthBoardParameters.AmpQualify = True
         Popcrn.MultiEventsPerCycle = True
@@ -362,25 +361,25 @@ Public Class clsNoiseStability
         If QST.OptionsParameters.AutoClearResults Then colResults.Clear()
 
         With ResultsTemplate
-            .AddResult(myNV.nRMS, 0)
-            .AddResult(myNV.namp, 0)
-            .AddResult(myNV.nRMSmin, 0)
-            .AddResult(myNV.nRMSdelta, 0)
-            .AddResult(myNV.nRMSthr, 0)
-            .AddResult(myNV.nHighNSCount, 0)
-            .AddResult(myNV.nLTimeHighNS, 0)
-            .AddResult(myNV.nLTimeLowNS, 0)
-            .AddResult(myNV.nTimeHighNS, 0)
-            .AddResult(myNV.nTimeLowNS, 0)
-            .AddResult(myNV.nAvgRMSHNLong, 0)
-            .AddResult(myNV.nAvgRMSLNLong, 0)
-            .AddResult(myNV.nRMSratio, 0)
+            .AddResult(myNV.nRMS, 0, 1)
+            .AddResult(myNV.namp, 0, 1)
+            .AddResult(myNV.nRMSmin, 0, 1)
+            .AddResult(myNV.nRMSdelta, 0, 1)
+            .AddResult(myNV.nRMSthr, 0, 1)
+            .AddResult(myNV.nHighNSCount, 0, 1)
+            .AddResult(myNV.nLTimeHighNS, 0, 1)
+            .AddResult(myNV.nLTimeLowNS, 0, 1)
+            .AddResult(myNV.nTimeHighNS, 0, 1)
+            .AddResult(myNV.nTimeLowNS, 0, 1)
+            .AddResult(myNV.nAvgRMSHNLong, 0, 1)
+            .AddResult(myNV.nAvgRMSLNLong, 0, 1)
+            .AddResult(myNV.nRMSratio, 0, 1)
             colResults.Insert(0, ResultsTemplate)
             .AddInfo(Me, 0, QST.QuasiParameters.CurInfo)
         End With
 
         RaiseNewInfoAvailable()
-        RaiseNewResultsAvailable(0)
+        RaiseNewResultsAvailable({0})
     End Sub
 
     ' We assume here that we can allocate the resultDataArray with these values, else crash.
@@ -403,7 +402,7 @@ Public Class clsNoiseStability
             If QST.QuasiParameters.CurrentHead = -1 Then Exit Sub
 
             If Not (Popcrn.Popcorn2Present()) Then
-                QST.UserMsgBox("Noise Stability Test Not available for this hardware.", MsgBoxStyle.OkOnly, "NoiseApp")
+                QST.UserMsgBox("Noise Stability Test Not available for this hardware.", MsgBoxStyle.OkOnly, "NoiseApp", 0)
                 AddEmptyResults()
                 Exit Sub
             End If
@@ -416,7 +415,7 @@ Public Class clsNoiseStability
             QST.Normalization.InitTest(TestID)
 
 
-            QST.Normalization.GetAdaptParam(TestID, Setup)
+            QST.Normalization.GetAdaptParam(TestID, Setup, "", 0)
 
             mvarWriteDuration = WriteDuration
             ' WriteDuration always returns 1, so the read window is the time resolution minus 1
@@ -467,7 +466,7 @@ Public Class clsNoiseStability
             ' Wait for preheat to finish, else Popcrn.ClampDelay = 0 and 
             ' Popcrn.ResetPulsWidth = 0 => system hang!!
             While QST.GetMainModNew.tmrPreHeatEnabled
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
             End While
 
             '''''''''''''''''''''''''' Test Specific COde Comes here
@@ -537,7 +536,7 @@ Public Class clsNoiseStability
 
             Popcrn.OperMode = 3           ' Set PopCorn to MULTI PULSE MODE
 
-            QST.SynthBoardParameters.GenerateRunSeqNewTSafe(Me)
+            QST.SynthBoardParameters.GenerateRunSeqNew(Me)
 
             ' Data points per window, e.g. a 100 us resolution gives 35000/100 = 350 points and,
             ' with Duration 10, mvarSamples = 3500. With a resolution of at least 3 us the count
@@ -599,17 +598,17 @@ Public Class clsNoiseStability
 
             QST.Normalization.AddResultforRecordNET(TestID, Setup, String.Empty, ResultsTemplate)
 
-            QST.GradingParameters.GradeTestNet(Me)
+            QST.GradingParameters.GradeTestNet(Me, 0)
             ResultsTemplate.AddInfo(Me, MyWatch.ElapsedMilliseconds * 0.001F, QST.QuasiParameters.CurInfo)
 
             RaiseNewRsltAvailable(colResults.Count, jdx + 1, timeArray)
             RaiseNewInfoAvailable()
             RaiseNewDataAvailable(colResults.Count, 0, -1, 0)
-            RaiseNewResultsAvailable(0)
+            RaiseNewResultsAvailable({0})
 
             If Not AbortTest Then
                 If QST.QuasiParameters.ProductionMode = False Then _
-                    QST.QuasiParameters.LogResults(Me)
+                    QST.QuasiParameters.LogResults(Me, 1, 1, 1, True)
             End If
 
         Catch ex As Exception

@@ -192,7 +192,7 @@ Public Class clsNoiseSweep
                     ' Enable with DiscreteEnable gives Discrete, and Enable alone gives Linear.
                     ' With Enable off the sweep is Off, whatever the discrete flag says.
                     If rdr.Item("Sweep1Enable") And Not rdr.Item("Sweep1DiscreteEnable") Then
-                        .SweepArray(0).GenSweepOption = clsSweepTest.swArrayItem.SwOption.Linear
+                        .SweepArray(0).GenSweepOption = clsSweepTest.swArrayItem.SwOption.FixedStep
                     ElseIf rdr.Item("Sweep1Enable") Then
                         .SweepArray(0).GenSweepOption = clsSweepTest.swArrayItem.SwOption.Discrete
                     Else
@@ -212,7 +212,7 @@ Public Class clsNoiseSweep
                         .SweepArray(1).GenParameter = ""
                     End If
                     If rdr.Item("Sweep2Enable") And Not rdr.Item("Sweep2DiscreteEnable") Then
-                        .SweepArray(1).GenSweepOption = clsSweepTest.swArrayItem.SwOption.Linear
+                        .SweepArray(1).GenSweepOption = clsSweepTest.swArrayItem.SwOption.FixedStep
                     ElseIf rdr.Item("Sweep2Enable") Then
                         .SweepArray(1).GenSweepOption = clsSweepTest.swArrayItem.SwOption.Discrete
                     Else

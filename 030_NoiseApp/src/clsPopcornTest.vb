@@ -4,7 +4,6 @@ Imports Quasi97.Quasi
 Imports System.Data.OleDb
 Public Class clsPopcornTest
     Inherits clsQSTTestNET
-    Implements Quasi97.iPopTest
 
     Private Class PopSweep
         Public Const WRITECURRENT As String = "Write Current (mA)"
@@ -78,10 +77,10 @@ Public Class clsPopcornTest
 
     Public Property TestMode() As PopTestMode = PopTestMode.POPCORNSINGLE
 
-    Public Property AmpQualify() As Boolean = True Implements Quasi97.iPopTest.AmpQualify
-    Public Property RateQualify() As Boolean = False Implements Quasi97.iPopTest.RateQualify
+    Public Property AmpQualify() As Boolean = True
+    Public Property RateQualify() As Boolean = False
     Public Property DigitizePulse As Boolean = True
-    Public Property AcquireDuringDelay As Boolean = True Implements Quasi97.iPopTest.AcquireDuringDelay
+    Public Property AcquireDuringDelay As Boolean = True
     Public Property UnivFilter As Short = 1
     Public Property PlotOption() As Byte = 0 'what data to plot 
     Public Event NewRawDataAvailable(ByVal Events As Integer(,), ByVal Points As Integer, ByVal xdat() As Single, ByVal ydat() As Single, ByVal MaxX As Single, ByVal MaxY As Single)
@@ -398,7 +397,7 @@ Public Class clsPopcornTest
                         If FieldType = FIELDTYPEAC Then
                             GenerateACFieldSweep(Field)
                         End If
-                        QST.SynthBoardParameters.GenerateRunSeqNewTSafe(Me)
+                        QST.SynthBoardParameters.GenerateRunSeqNew(Me)
                         SweepValue = WriteDuration
                     Case PopSweep.DELAYDURATION
                         QST.Normalization.GetAdaptParam(TestID, Setup, "DelayDuration", SweepValue)
@@ -408,7 +407,7 @@ Public Class clsPopcornTest
                         If FieldType = FIELDTYPEAC Then
                             GenerateACFieldSweep(Field)
                         End If
-                        QST.SynthBoardParameters.GenerateRunSeqNewTSafe(Me)
+                        QST.SynthBoardParameters.GenerateRunSeqNew(Me)
                         SweepValue = DelayDuration
                     Case PopSweep.READDURATION
                         QST.Normalization.GetAdaptParam(TestID, Setup, "ReadDuration", SweepValue)
@@ -418,7 +417,7 @@ Public Class clsPopcornTest
                         If FieldType = FIELDTYPEAC Then
                             GenerateACFieldSweep(Field)
                         End If
-                        QST.SynthBoardParameters.GenerateRunSeqNewTSafe(Me)
+                        QST.SynthBoardParameters.GenerateRunSeqNew(Me)
                         SweepValue = ReadDuration
                     Case PopSweep.NOWRITE
                         ' Any nonzero value turns NoWrite on.
@@ -566,13 +565,13 @@ Public Class clsPopcornTest
                     If Not DigitizePulse Then
                         Exit Select
                     End If
-                    Popcrn.CaptureWaveformNewTSafe(xarray, yarray, Events, index, 3, Me)
+                    Popcrn.CaptureWaveformNew(xarray, yarray, Events, index, 3, Me)
                     RaiseEvent NewRawDataAvailable(Events, index, xarray, yarray, 0, MaxUV)
                 Case 4 '2X rawdata 
                     If Not DigitizePulse Then
                         Exit Select
                     End If
-                    Popcrn.CaptureWaveform2NewTSafe(xarray, yarray, Events, index, 3, Me)
+                    Popcrn.CaptureWaveform2New(xarray, yarray, Events, index, 3, Me)
                     RaiseEvent NewRawDataAvailable(Events, index, xarray, yarray, 0, MaxUV)
                 Case 2 'extremely raw 1x data 
                     If Not DigitizePulse Then
@@ -591,7 +590,7 @@ Public Class clsPopcornTest
                     If Not DigitizePulse Then
                         Exit Select
                     End If
-                    Popcrn.CaptureWaveformNewTSafe(xarray, yarray, Events, index, 3, Me)
+                    Popcrn.CaptureWaveformNew(xarray, yarray, Events, index, 3, Me)
 
                     ReDim newx(UBound(xarray) \ 2)
                     ReDim newy(UBound(yarray) \ 2)
@@ -605,7 +604,7 @@ Public Class clsPopcornTest
                     If Not DigitizePulse Then
                         Exit Select
                     End If
-                    Popcrn.CaptureWaveformNewTSafe(xarray, yarray, Events, index, 3, Me)
+                    Popcrn.CaptureWaveformNew(xarray, yarray, Events, index, 3, Me)
 
                     ReDim newx(UBound(xarray) \ 2)
                     ReDim newy(UBound(yarray) \ 2)
@@ -1669,7 +1668,7 @@ Public Class clsPopcornTest
                 ' mvarCycles.
                 TakeParameterSnapShot(rc)
 
-                QST.SynthBoardParameters.GenerateRunSeqNewTSafe(Me)
+                QST.SynthBoardParameters.GenerateRunSeqNew(Me)
                 RaiseEvent NewRawDataAvailable(Nothing, 0, Nothing, Nothing, 0, 0)
 
                 ' The newest result goes to index 0; the plot events and GetSeriesColor address
@@ -1755,7 +1754,7 @@ Public Class clsPopcornTest
 
                 QST.Normalization.AddResultforRecordNET(TestID, Setup, "", rc)
 
-                QST.GradingParameters.GradeTestNet(Me)
+                QST.GradingParameters.GradeTestNet(Me, 0)
 
 
                 rc.AddInfo(Me, SWatch.ElapsedMilliseconds * 0.001, QST.QuasiParameters.CurInfo)
@@ -2073,8 +2072,8 @@ Public Class clsPopcornTest
     End Function
 
 
-    Public Property AmpQualDelay As Single = 0 Implements Quasi97.iPopTest.AmpQualDelay
-    Public Property TotCurves As Integer Implements Quasi97.iPopTest.TotCurves
+    Public Property AmpQualDelay As Single = 0
+    Public Property TotCurves As Integer
 
     ''' <summary>
     ''' Returns the number of field cycles, at most 3. It passes back in popcycles the sequence

@@ -2,7 +2,6 @@ Imports Quasi97
 
 Public Class clsSMAN
     Inherits clsQSTTestNET
-    Implements iPopTest
 
     Private myUsrFun As New UsrFunc
     Public WithEvents ResDef As clsResultsDefinition
@@ -286,7 +285,7 @@ Public Class clsSMAN
         QST.SynthBoardParameters.RateQualify = False
     End Sub
 
-    Public Property Gain As Single Implements iPopTest.Gain
+    Public Property Gain As Single
         Get
             Return Popcrn.PreampRdxRdyGain
         End Get
@@ -374,7 +373,7 @@ Public Class clsSMAN
     ''' Unknown names and any exception return False, so a property setter that calls this silently
     ''' keeps its old value.
     ''' </summary>
-    Public Function ValidateTestParameter(ByVal paramname As String, ByRef thisParam As Object) As Boolean Implements iPopTest.ValidateTestParameter
+    Public Function ValidateTestParameter(ByVal paramname As String, ByRef thisParam As Object) As Boolean
         Try
             Dim MaxThr As Double
             Dim MaxReadThr As Double
@@ -624,7 +623,7 @@ Public Class clsSMAN
             SetSMANTestParams()
 
             ' Waits for the pre-heat timer while keeping the UI responsive.
-            While QST.GetMainModNew.tmrPreHeatEnabled : Application.DoEvents() : End While
+            While QST.GetMainModNew.tmrPreHeatEnabled : System.Windows.Forms.Application.DoEvents() : End While
 
             If QST.OptionsParameters.AutoClearResults Then
                 ClearResults()
@@ -674,7 +673,7 @@ Public Class clsSMAN
             SetProperClampDelay(NoWrite)
 
             Popcrn.OperMode = 3
-            QST.SynthBoardParameters.GenerateRunSeqNewTSafe(Me)
+            QST.SynthBoardParameters.GenerateRunSeqNew(Me)
 
             ' repVal was already taken from the earlier value, so this changes the property for
             ' later runs and for StoreParameters, not the step of this sweep.

@@ -3,7 +3,6 @@ Imports Quasi97
 Imports System.Math
 Public Class clsSMAN2
     Inherits clsQSTTestNET
-    Implements iPopTest
 
     Private Dbptr As OleDbConnection
     Private Const TableName = "SMAN2"
@@ -96,7 +95,7 @@ Public Class clsSMAN2
 
     End Sub
 
-    Public Function ValidateTestParameter(ByVal paramname As String, ByRef thisParam As Object) As Boolean Implements iPopTest.ValidateTestParameter
+    Public Function ValidateTestParameter(ByVal paramname As String, ByRef thisParam As Object) As Boolean
 
         Dim myValidate As Boolean
 
@@ -255,7 +254,7 @@ Public Class clsSMAN2
 
                     tmpMaxcoll = 0
                     If Not .Popcorn2Present Or Not QST.Popcorn2Parameters.HDWStatCalcPreference Then
-                        Popcrn.CaptureWaveformNewTSafe(AbsArr, tmpPopData, tmpColArr, tmpMaxcoll, 3, Me)
+                        Popcrn.CaptureWaveformNew(AbsArr, tmpPopData, tmpColArr, tmpMaxcoll, 3, Me)
                         Dim twas As Boolean = Popcrn.GetPopcornCount > 1
                         ' A trailing zero column is dropped only when at least one other column
                         ' remains.
@@ -439,7 +438,7 @@ Public Class clsSMAN2
 
 
 
-    Public Overloads Property Gain As Single Implements iPopTest.Gain
+    Public Overloads Property Gain As Single
         Get
             Gain = Popcrn.PreampRdxRdyGain
         End Get
@@ -528,7 +527,7 @@ Public Class clsSMAN2
 
             'don't run the SMAN during preheat!!
             While QST.GetMainModNew.tmrPreHeatEnabled
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
             End While
 
             'Clear out any old data
@@ -592,7 +591,7 @@ Public Class clsSMAN2
             End If
             SetProperClampDelay(NoWrite)
             Popcrn.OperMode = 3
-            QST.SynthBoardParameters.GenerateRunSeqNewTSafe(Me)
+            QST.SynthBoardParameters.GenerateRunSeqNew(Me)
             If IncField = 0 Then IncField = 1
 
             ' This is the index of the last step, so there are tmpCntr2 + 1 points. For example,
@@ -894,7 +893,7 @@ skipandexit:
             Return 100000.0
         End Get
     End Property
-    Public Property ReadDuration As Single Implements iPopTest.ReadDuration
+    Public Property ReadDuration As Single
         Get
             Return mvarReadDuration
         End Get
@@ -905,7 +904,7 @@ skipandexit:
             If mvarWriteDuration < mvarReadDuration Then mvarWriteDuration = mvarReadDuration
         End Set
     End Property
-    Public Property DelayDuration As Single Implements iPopTest.DelayDuration
+    Public Property DelayDuration As Single
         Get
             Return mvarDelayDuration
         End Get
@@ -913,7 +912,7 @@ skipandexit:
             If ValidateTestParameter("DelayDuration", Value) Then mvarDelayDuration = Value
         End Set
     End Property
-    Public Property WriteDuration As Single Implements iPopTest.WriteDuration
+    Public Property WriteDuration As Single
         Get
             Return mvarWriteDuration
         End Get
@@ -921,7 +920,7 @@ skipandexit:
             If ValidateTestParameter("WriteDuration", Value) Then mvarWriteDuration = Value
         End Set
     End Property
-    Public Property Frequency As Single Implements iPopTest.Frequency
+    Public Property Frequency As Single
         Get
             Return mvarFrequency
         End Get
@@ -930,7 +929,7 @@ skipandexit:
         End Set
     End Property
 
-    Public Overrides Property Cycles As Integer Implements iPopTest.Cycles, iQSTTest.Cycles
+    Public Overrides Property Cycles As Integer
         Get
             Return mvarCycles
         End Get
@@ -1140,7 +1139,7 @@ skipandexit:
         Dim tmpRes3(rslt.Data.Rows.Count - 1) As Double
 
         Try
-            For Each ur As UserResult In ResDef.UserResults
+            For Each ur As clsResultsDefinition.UserResult In ResDef.UserResults
                 If ur.rsEnable Then
                     Select Case ur.rsType
                         Case myUsrFun.ROI

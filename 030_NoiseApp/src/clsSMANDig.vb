@@ -255,7 +255,7 @@ Public Class clsSMANDig
 
                 'Create the Results Graph
                 res.CalcStats("Result", 1)
-                RaiseNewResultsAvailable(0)
+                RaiseNewResultsAvailable({0})
                 QST.Normalization.AddResultforRecordNET(TestID, Setup, "", res)
                 QST.GradingParameters.GradeTestNet(Me, 0)
                 res.AddInfo(Me, sw.ElapsedMilliseconds / 1000.0F, QST.QuasiParameters.CurInfo)

@@ -5,7 +5,6 @@ Imports NoiseApp.clsWRRecovery.WRRecoveryMethods
 
 Public Class clsWRRecovery
     Inherits clsQSTTestNET
-    Implements iPopTest
 
     Public Shared SharedTestID As String = "W-R Rec. Test"
 
@@ -18,7 +17,7 @@ Public Class clsWRRecovery
 
 #Region "Added Functionality Required by the TestCalc Module."
 
-    Public Property NoWrite As Boolean = False Implements iPopTest.NoWrite
+    Public Property NoWrite As Boolean = False
 
     Public Enum WRRecoveryMethods As Byte
         WRThreshold
@@ -85,11 +84,11 @@ Public Class clsWRRecovery
 
 #Region "Pop needed methods."
 
-    Public Property AcquireDuringDelay As Boolean = True Implements iPopTest.AcquireDuringDelay
+    Public Property AcquireDuringDelay As Boolean = True
 
-    Public Property AmpQualDelay As Single = 0 Implements iPopTest.AmpQualDelay
+    Public Property AmpQualDelay As Single = 0
 
-    Public Property AmpQualify As Boolean Implements iPopTest.AmpQualify
+    Public Property AmpQualify As Boolean
         Get
             'this test always requires amplitude qualification.
             Dim retval = True
@@ -102,9 +101,9 @@ Public Class clsWRRecovery
         End Set
     End Property
 
-    Public Property CycleDelayDuration As Single Implements iPopTest.CycleDelayDuration
+    Public Property CycleDelayDuration As Single
 
-    Public Property RateQualify As Boolean Implements iPopTest.RateQualify
+    Public Property RateQualify As Boolean
         Get
             ' Always False, and SetWRRecoveryParams passes it on unchanged.
             Dim retval = False
@@ -116,7 +115,7 @@ Public Class clsWRRecovery
     End Property
 #End Region
 
-    Public Property BiasOnDuringWrite As Boolean Implements iPopTest.BiasOnDuringWrite
+    Public Property BiasOnDuringWrite As Boolean
         Get
             Return mvarBiasOnDuringWrite
         End Get
@@ -157,7 +156,7 @@ Public Class clsWRRecovery
         End Set
     End Property
 
-    Public Property ReadDuration() As Single Implements iPopTest.ReadDuration
+    Public Property ReadDuration() As Single
         Get
             Dim readDuration_ = mvarReadDuration
             Return readDuration_
@@ -167,7 +166,7 @@ Public Class clsWRRecovery
         End Set
     End Property
 
-    Public Property DelayDuration() As Single Implements iPopTest.DelayDuration
+    Public Property DelayDuration() As Single
         Get
             ' Always 0, and the setter discards its value.
             Dim delayDuration_ As Single = 0
@@ -178,7 +177,7 @@ Public Class clsWRRecovery
         End Set
     End Property
 
-    Public Property WriteDuration() As Single Implements iPopTest.WriteDuration
+    Public Property WriteDuration() As Single
         Get
             Dim writeDuration_ = mvarWriteDuration
             Return writeDuration_
@@ -262,7 +261,7 @@ Public Class clsWRRecovery
                 'Establish the Pk value over 5 reads.
                 SampleSize = 5
                 ' The reference peak is read with NoWrite set and bias forced on. Both are changed
-                ' before GenerateRunSeqNewTSafe is given this object, and NoWrite also changes the
+                ' before GenerateRunSeqNew is given this object, and NoWrite also changes the
                 ' WriteDuration range in ValidateTestParameter.
                 NoWrite = True
 
@@ -271,13 +270,13 @@ Public Class clsWRRecovery
                 ' can appear here.
                 BiasOnDuringWrite = True
 
-                QST.SynthBoardParameters.GenerateRunSeqNewTSafe(Me)
+                QST.SynthBoardParameters.GenerateRunSeqNew(Me)
                 QST.SynthBoardParameters.RunSequence(SampleSize)
                 ' This waits for all SampleSize sequences to finish. SequenceTime_uS × SampleSize
                 ' / 1000 gives milliseconds, plus the I/O hold-off. Example: a 60 us sequence run
                 ' 5 times waits 0.3 ms plus IOHoldOffTimeMS.
                 NoiseAppFunctions.GTimer.WaitDoEvents(QST.SynthBoardParameters.SequenceTime_uS * SampleSize / 1000.0F + IOHoldOffTimeMS)
-                Popcrn.CaptureWaveformNewTSafe(Xcrn, Ycrn, indx, DatLen, 3, Me)
+                Popcrn.CaptureWaveformNew(Xcrn, Ycrn, indx, DatLen, 3, Me)
 
                 ' On tester configuration 3 the first 60 samples of every record are dropped. The
                 ' x values are cut the same way, so both arrays stay aligned.
@@ -327,7 +326,7 @@ Public Class clsWRRecovery
             NoWrite = False
             ' The write-enabled sequence is generated once here and reused by every cycle. A
             ' per-cycle change to it would need regenerating inside the loop.
-            QST.SynthBoardParameters.GenerateRunSeqNewTSafe(Me)
+            QST.SynthBoardParameters.GenerateRunSeqNew(Me)
 
             For iCycle = 0 To mvarCycles - 1
 
@@ -342,9 +341,9 @@ Public Class clsWRRecovery
                     ' mode ends the test with a message and no results for this or later cycles,
                     ' though Finally still restores the bias settings.
                     Case PopcornMode.Oscilloscope
-                        Popcrn.CaptureWaveformNewTSafe(Xcrn, Ycrn, indx, DatLen, 3, Me)
+                        Popcrn.CaptureWaveformNew(Xcrn, Ycrn, indx, DatLen, 3, Me)
                     Case PopcornMode.Histogram
-                        Popcrn.CaptureWaveform2NewTSafe(Xcrn, Ycrn, indx, DatLen, 3, Me)
+                        Popcrn.CaptureWaveform2New(Xcrn, Ycrn, indx, DatLen, 3, Me)
                     Case PopcornMode.RAW
                         Popcrn.CaptureWaveformRaw(Xcrn, Ycrn, indx, DatLen, 3)
                     Case PopcornMode.RAWFIFO
@@ -506,7 +505,7 @@ Public Class clsWRRecovery
     ''' Every calling setter keeps its previous value when this returns False, and an exception also
     ''' yields False.
     ''' </summary>
-    Public Function ValidateTestParameter(ByVal paramname As String, ByRef thisParam As Object) As Boolean Implements iPopTest.ValidateTestParameter
+    Public Function ValidateTestParameter(ByVal paramname As String, ByRef thisParam As Object) As Boolean
 
         Try
 
@@ -697,7 +696,7 @@ Public Class clsWRRecovery
             ' This blocks until the preheat timer is off, pumping messages so the UI keeps
             ' responding.
             Do While QST.GetMainModNew.tmrPreHeatEnabled
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
             Loop
 
             If QST.OptionsParameters.AutoClearResults Then _
@@ -861,5 +860,5 @@ Public Class clsWRRecovery
         LineType = 0
     End Sub
 
-    Public Property TotCurves As Integer Implements iPopTest.TotCurves
+    Public Property TotCurves As Integer
 End Class

@@ -27,7 +27,7 @@ Module modMain
     Public IOHoldOffTimeMS As Single
     Public ShowErrors As Boolean
     Public AppDataPath As String
-    Public Const Manufacturer As String = "Example Instruments Co"
+    Public Const Manufacturer As String = "Northwind Test Systems"
     Enum ValidateOptions As Byte
         enormal
         eQuiet
@@ -41,6 +41,24 @@ Module modMain
         strStoreParams = 1
         strrestoreparams = 2
         strRunStress = 3
+    End Enum
+    ' Values the tests compare against that Quasi97 keeps as plain numbers: the preamp's current
+    ' sense 1 (high, as the windowed DC noise tests it), the capture routine that the low nibble
+    ' of the popcorn board's mode field selects (as clsPopcornTest's cases use it), and the stress
+    ' phases store 1, run 3, restore 2.
+    Public Enum CurrentSenseMode As Short
+        eHISweep = 1
+    End Enum
+    Public Enum PopcornMode As Short
+        Oscilloscope = 1
+        RAW = 2
+        RAWFIFO = 3
+        Histogram = 4
+    End Enum
+    Public Enum eTestPhase As Short
+        tpPreTest = 1
+        tpPostRun = 2
+        tpPreRun = 3
     End Enum
     Public Enum TestFeatures As UInteger
         SweepEnab = 1
@@ -283,12 +301,12 @@ Module modMain
     End Sub
 
     ''' <summary>
-    ''' ClampDelay is 3 only when writing is enabled, the tester is not RAPID, and either there is
+    ''' ClampDelay is 3 only when writing is enabled, the tester is not config 1 (HSA), and either there is
     ''' no Popcorn2 or Popcorn2 samples at 160. In every other case it is 0. A nonzero value makes
     ''' DoRunSMANTestSTW skip the first 159 points of each cycle.
     ''' </summary>
     Public Sub SetProperClampDelay(ByVal NoWrite As Boolean)
-        If Not NoWrite And (QST.SystemParameters.TesterConfig <> T_TesterConfig.RAPID) And (Not Popcrn.Popcorn2Present Or QST.Popcorn2Parameters.SamplingRate = 160) Then
+        If Not NoWrite And (QST.SystemParameters.TesterConfig <> CONFIGHSA) And (Not Popcrn.Popcorn2Present Or QST.Popcorn2Parameters.SamplingRate = 160) Then
             Popcrn.ClampDelay = 3
             Exit Sub
         End If

@@ -239,7 +239,7 @@ Friend Partial Class ucNoiseProfile
 
     End Sub
 #Region "Standard Functions"
-    Public Sub RunTimeInit(ByRef OwnerTestptr As clsQSTTestNET)
+    Public Sub RunTimeInit(ByRef OwnerTestptr As clsQSTTestNET) Implements iQSTUserControl.RunTimeInit
         Try
             OwnerTestKey = OwnerTestptr.Key
             ' The test must be a clsNoiseProfile. Any other type throws, and the handler reports
@@ -258,8 +258,8 @@ Friend Partial Class ucNoiseProfile
                 .PePlot.PointSize = PointSize.Micro
                 .PeGrid.Configure.ManualScaleControlX = ManualScaleControl.None
                 .PeGrid.Configure.ManualScaleControlY = ManualScaleControl.None
-                .PeGrid.Configure.XAxisScaleControl = ScaleControl.Normal
-                .PeGrid.Configure.YAxisScaleControl = ScaleControl.Normal
+                .PeGrid.Configure.XAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
+                .PeGrid.Configure.YAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
                 .PeUserInterface.Allow.Zooming = AllowZooming.HorzAndVert
                 .PeGrid.Configure.AutoMinMaxPadding = 5
                 .PeConfigure.PrepareImages = True
@@ -336,8 +336,8 @@ Friend Partial Class ucNoiseProfile
 
                 .PeGrid.Configure.ManualScaleControlX = ManualScaleControl.None
                 .PeGrid.Configure.ManualScaleControlY = ManualScaleControl.None
-                .PeGrid.Configure.XAxisScaleControl = ScaleControl.Normal
-                .PeGrid.Configure.YAxisScaleControl = ScaleControl.Normal
+                .PeGrid.Configure.XAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
+                .PeGrid.Configure.YAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
 
                 ' Allow zooming on the plot
                 .PeUserInterface.Allow.Zooming = AllowZooming.HorzAndVert
@@ -376,7 +376,7 @@ Friend Partial Class ucNoiseProfile
             Return DirectCast(Me.Invoke(ptrGetChart, New Object() {SizeXmm, SizeYmm}), Image)
         Else
             ' Lets pending window messages, including repaints, run before the plot is exported.
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             Dim strmimg As System.IO.MemoryStream
             If loggingDigitizer Then
                 ' The size passed is 100 times the millimetre size given.

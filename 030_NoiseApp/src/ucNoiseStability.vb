@@ -194,7 +194,7 @@ Public Class ucNoiseStability
         If OwnerTest IsNot Nothing Then
             Try
                 Text = OwnerTest.TestID & "." & OwnerTest.UserName
-                btnPreConditioning.Image = IIf(OwnerTest.PreConditioning().HasEnabledStressItems(), My.Resources.checked, My.Resources.unchecked)
+                btnPreConditioning.Image = IIf(OwnerTest.PreConditioning.HasEnabledStressItems(), My.Resources.checked, My.Resources.unchecked)
                 lblPreampGainVal.Text = Popcrn.PreampRdxRdyGain
                 With grfdata2D.PeString
                     .SubTitle = "SWEEP"
@@ -213,12 +213,12 @@ Public Class ucNoiseStability
         End If
     End Sub
 
-    Public Function GetChart(ByVal SizeXmm As Integer, ByVal SizeYmm As Integer) As Image
+    Public Function GetChart(ByVal SizeXmm As Integer, ByVal SizeYmm As Integer) As Image Implements Quasi97.iQSTUserControl.GetChart
         ' Chart export can be requested from another thread, so it is marshalled to the UI thread.
         If Me.InvokeRequired Then
             Return Me.Invoke(ptrGetChart, SizeXmm, SizeYmm)
         Else
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             ' Sizes are passed as 100 times the millimetre arguments. For example, 50 mm becomes
             ' 5000.
             Dim lms As IO.MemoryStream = grfDigitizer.PeFunction.Image.EmfToStream(100 * SizeXmm, 100 * SizeYmm, 0, 1, True)
@@ -479,7 +479,7 @@ Public Class ucNoiseStability
     ''' <remarks>init values and parameters set up
     ''' add refer Stability Easy noise datasheet
     ''' </remarks>
-    Public Sub RunTimeInit(ByRef lOwnerTest As Quasi97.clsQSTTestNET)
+    Public Sub RunTimeInit(ByRef lOwnerTest As Quasi97.clsQSTTestNET) Implements Quasi97.iQSTUserControl.RunTimeInit
         Try
             '==============================
             '   Setup and Affiliate test

@@ -8,9 +8,9 @@ Partial Friend Class ucPopcorn
 
     Public WithEvents OwnerTest As clsPopcornTest
 
-    Public Property OwnerTestKey As String
+    Public Property OwnerTestKey As String Implements iQSTUserControl.OwnerTestKey
 
-    Public Property Activate As System.Windows.Forms.MethodInvoker
+    Public Property Activate As System.Windows.Forms.MethodInvoker Implements iQSTUserControl.Activate
 
     Private Sub btnPreConditioning_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnPreConditioning.Click
         OwnerTest.PreConditioning.ShowForm()
@@ -94,7 +94,7 @@ Partial Friend Class ucPopcorn
     End Sub
 
 
-    Public Sub myActivate() Implements iQSTUserControl.MyActivate
+    Public Sub myActivate()
         ' Activation before a test is attached does nothing.
         If OwnerTest Is Nothing Then Exit Sub
         Try

@@ -172,6 +172,7 @@ Partial Friend Class ucPopcorn
             ' into the handler and OwnerTest stays Nothing while OwnerTestKey is already set.
             OwnerTestKey = OwnerTestptr.Key
             OwnerTest = CType(OwnerTestptr, clsPopcornTest)
+            Activate = New System.Windows.Forms.MethodInvoker(AddressOf myActivate)
             OwnerTestptr.StatsToHide = QST.OptionsParameters.ExportStatsFromOptions
 
             'show popcorn instead of value in row labels (2D plot)
@@ -328,7 +329,7 @@ Partial Friend Class ucPopcorn
             Return CType(Me.Invoke(ptrGetChart, SizeXmm, SizeYmm), Image)
         Else
             ' Pending window messages are processed before the chart is rendered to the stream.
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             'need to call the pe for the active tab
             Dim mstream As System.IO.MemoryStream
 
@@ -372,7 +373,7 @@ Partial Friend Class ucPopcorn
         DisplayResults(New Int32() {rsidx})
     End Sub
 
-    Sub DisplayResults(Optional ByVal rsList() As Integer = Nothing) Implements iQSTUserControl.DisplayResults
+    Sub DisplayResults(Optional ByVal rsList() As Integer = Nothing)
         ' With no list, a one-element array holding 0 is used, so the first result is shown.
         If rsList Is Nothing Then ReDim rsList(0)
         Dim rsidx As Integer = rsList(0)
@@ -424,7 +425,7 @@ Partial Friend Class ucPopcorn
 
     End Sub
 
-    Public Sub DisplayInfo() Implements iQSTUserControl.DisplayInfo
+    Public Sub DisplayInfo()
         ClsTestResultBindingSource.DataSource = OwnerTest.colResults
         ClsTestResultBindingSource.ResetBindings(False)
 
@@ -437,7 +438,7 @@ Partial Friend Class ucPopcorn
         End If
     End Sub
 
-    Public Sub ClearResults(Optional ByVal DoRefreshMenu As Boolean = False) Implements iQSTUserControl.ClearResults
+    Public Sub ClearResults(Optional ByVal DoRefreshMenu As Boolean = False)
         'Clear fundamental variable
         FirstSubsetIDX.Clear()
         ' The list is left holding one 0 entry, never empty, after a clear.

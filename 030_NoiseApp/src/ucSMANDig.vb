@@ -74,8 +74,8 @@ Public Class ucSMANDig
             .PePlot.PointSize = PointSize.Medium
             .PeGrid.Configure.ManualScaleControlX = ManualScaleControl.MinMax
             .PeGrid.Configure.ManualScaleControlY = ManualScaleControl.MinMax
-            .PeGrid.Configure.XAxisScaleControl = ScaleControl.Automatic
-            .PeGrid.Configure.YAxisScaleControl = ScaleControl.Automatic
+            .PeGrid.Configure.XAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Automatic
+            .PeGrid.Configure.YAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Automatic
             .PeUserInterface.Allow.Zooming = AllowZooming.HorzAndVert 'Allow user to zoom graph
             .PeGrid.Configure.AutoMinMaxPadding = 5 'Leave 5% Space around max and in data
             .PeConfigure.PrepareImages = True
@@ -98,7 +98,7 @@ Public Class ucSMANDig
 
         End With
 
-        RefreshStatColumns(grdStats, OwnerTest.StatsToHide)
+        clsQSTTestNET.RefreshStatColumns(grdStats, OwnerTest.StatsToHide)
     End Sub
 
 #End Region

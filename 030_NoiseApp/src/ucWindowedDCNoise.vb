@@ -111,8 +111,8 @@ Friend Class ucWindowedDCNoise
             .PePlot.MethodII = Gigasoft.ProEssentials.Enums.SGraphPlottingMethodII.None
             .PeGrid.Configure.ManualScaleControlX = ManualScaleControl.None
             .PeGrid.Configure.ManualScaleControlY = ManualScaleControl.None
-            .PeGrid.Configure.XAxisScaleControl = ScaleControl.Log
-            .PeGrid.Configure.YAxisScaleControl = ScaleControl.Log
+            .PeGrid.Configure.XAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Log
+            .PeGrid.Configure.YAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Log
             .PeUserInterface.Allow.Zooming = AllowZooming.HorzAndVert
 
             .PeGrid.Configure.AutoMinMaxPadding = 1

@@ -58,6 +58,8 @@ Public Class Application : Implements IDisposable
             UnivInterf = qst.UniversalBoardParameters
             Popcrn = qst.PopBoardParameters
             Synth = qst.SynthBoardParameters
+            ' The filter labels the AC test's Filter parameter shows, also when it runs before its screen opens.
+            InitFilterCMB(Nothing)
 
             ' Type and panel names are built from AssyName, e.g. "SpectrumApp.clsACSpectrum", so
             ' AssyName must match the namespace these classes live in.

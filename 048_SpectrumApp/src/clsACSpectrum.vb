@@ -1,10 +1,8 @@
-Imports Quasi97.ModMain
 Imports Quasi97.modHardware
 Imports CWAnalysisAdaptor.CWAnalysis
 Imports System.Runtime.InteropServices
 Public Class clsACSpectrum
     Inherits clsQSTTestNET
-    Implements iPopTest
 
     Private Const ErrModId As String = "clsACSpectrum: "
     Private Dbptr As OleDb.OleDbConnection

@@ -300,7 +300,7 @@ Public Class clsDCSpectrum
 
             ' Don't run pre test if system needs to preheat
             While qst.GetMainModNew.tmrPreHeatEnabled
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
             End While
 
             SetStatusMessage("Running " & TestID)
@@ -476,7 +476,7 @@ Public Class clsDCSpectrum
 
             myResult.AddInfo(Me, swTest.ElapsedMilliseconds / 1000.0!, qst.QuasiParameters.CurInfo)
 
-            RaiseNewResultsAvailable(0)
+            RaiseNewResultsAvailable({0})
             RaiseNewInfoAvailable()
 
             ' Results are logged only when the test was not aborted and production mode is off.

@@ -47,6 +47,15 @@ Module modMain
 #End Region
 
 
+    ''' <summary>
+    ''' The stress phases clsACSpectrum names: the preconditioning run just before the measurement
+    ''' (where clsDCSpectrum runs it with strRunStress) and the restore after it.
+    ''' </summary>
+    Public Enum enStressSequence As Short
+        AfterTest = StressMode.strRunStress
+        AfterNTests = StressMode.strReStoreParams
+    End Enum
+
 #Region "Define test features"
     ''' <summary>
     ''' These are bit flags meant to be combined with Or.
@@ -223,7 +232,7 @@ Module modMain
             grdFilt.Clear()
             For k = 0 To 3
                 If UnivInterf.FilterPresent(k) Then
-                    grdFilt.Add("F" & k & ": " & UnivInterf.GetFilterRange(k) & " - " & UnivInterf.GetFilterRange(k, 1) & " MHz")
+                    grdFilt.Add("F" & k & ": " & UnivInterf.GetFilterRange(k, 0) & " - " & UnivInterf.GetFilterRange(k, 1) & " MHz")
                 Else
                     grdFilt.Add("F" & k & ": " & "N/A" & " - " & "N/A" & " MHz")
                 End If

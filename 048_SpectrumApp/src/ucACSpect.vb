@@ -155,8 +155,8 @@ Partial Public Class ucACSpect
             .PePlot.PointSize = PointSize.Micro
             .PeGrid.Configure.ManualScaleControlX = ManualScaleControl.None
             .PeGrid.Configure.ManualScaleControlY = ManualScaleControl.None
-            .PeGrid.Configure.XAxisScaleControl = ScaleControl.Normal
-            .PeGrid.Configure.YAxisScaleControl = ScaleControl.Normal
+            .PeGrid.Configure.XAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
+            .PeGrid.Configure.YAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
             .PeUserInterface.Allow.Zooming = AllowZooming.HorzAndVert
             .PeGrid.Configure.AutoMinMaxPadding = 5
             .PeConfigure.PrepareImages = True
