@@ -621,6 +621,8 @@ Imports Quasi97.regress
 			Dim mTable As System.Data.DataTable = New DataTable()
 
 			mTableAdapter.Fill(mTable)
+			Dim mBuilder As New OleDbCommandBuilder(mTableAdapter)
+			If mTable.Rows.Count = 0 Then mTable.Rows.Add(mTable.NewRow())
 			If mTable.Rows.Count > 0 Then
 				If (CalBiasRes.Count - 1) > 2 Then
 					prf = "Ext"

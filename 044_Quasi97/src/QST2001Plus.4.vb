@@ -268,7 +268,7 @@ Partial Public Class QST2001Plus
         Dim MagRes As Single, magresSet As Single
         Dim RetBool, RetError As Boolean
         Dim RetString As String = ""
-        magresSet = CDbl(MainBrd.MainEE.EEGetReadField(7))
+        magresSet = Val(MainBrd.MainEE.EEGetReadField(7))
         ' Skipped when the module is absent, when EE field 7 holds no reference resistance, or
         ' when feature bit 128 is set.
         If Not (Not Present Or magresSet = 0 Or CheckFeatureBit(128)) Then

@@ -132,7 +132,7 @@ Partial Public Class ucSweepTest
 
     Private Sub grdSelResults_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdSelResults.CurrentCellChanged
         ' The row index is narrowed to Short, so a row past 32767 would overflow.
-        If grdSelResults.CurrentCell IsNot Nothing Then lOwnerTest.ResultToGraph = CType(grdSelResults.CurrentCell.RowIndex, Short)
+        If grdSelResults.CurrentCell IsNot Nothing AndAlso lOwnerTest IsNot Nothing Then lOwnerTest.ResultToGraph = CType(grdSelResults.CurrentCell.RowIndex, Short)
     End Sub
 
     Private Sub grdSelResults_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles grdSelResults.DataError

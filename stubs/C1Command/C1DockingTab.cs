@@ -60,7 +60,15 @@ namespace C1.Win.C1Command
         public new C1DockingTabPage SelectedTab
         {
             get { return base.SelectedTab as C1DockingTabPage; }
-            set { base.SelectedTab = value; }
+            set
+            {
+                // Mono keeps SelectedIndex when a page is inserted before the selected one, so the index names
+                // the new (hidden) page while the old one stays shown; .NET keeps the shown page selected.
+                if (value != null && base.SelectedTab == value && !value.Visible)
+                    foreach (TabPage p in TabPages)
+                        if (p.Visible) { base.SelectedTab = p; break; }
+                base.SelectedTab = value;
+            }
         }
 
         public void BeginInit() { }

@@ -17,7 +17,7 @@ Public Class QuasiStarterTests
     Public Sub NewSetup_SavedAndReopened_KeepsItsContents()
         F.Qst.SystemParameters.LotID = "kept"
         F.Qst.OptionsParameters.PartIDAllCaps = True
-        Dim st = CType(F.AddTest(Quasi97.StaticTests.sharedtestid), Quasi97.clsQSTTestNET)
+        Dim st = F.AddTest(Quasi97.StaticTests.sharedtestid)
         st.StoreParameters()
         F.SaveAndReopen()
         Assert.NotNull(F.Qst.QuasiParameters.Test(st.TestID, st.Setup))

@@ -32,7 +32,8 @@ CREATE TABLE [SysVolatile] ([ID] COUNTER, [Setup] LONG DEFAULT 0, [OppositeChann
   [ReadBias] SINGLE DEFAULT 0.1, [ReadBiasCh2] SINGLE DEFAULT 0.1, [Field] SINGLE DEFAULT 0, [ResGain] LONG DEFAULT 0,
   [AmpGain] LONG DEFAULT 0, [WriteCurrent] SINGLE DEFAULT 25, [BiasOnInWriteMode] YESNO DEFAULT No);
 CREATE TABLE [Timing] ([ID] COUNTER, [DefaultTiming] YESNO DEFAULT No, [BEwithWriteON] LONG DEFAULT 0, [BEwithWriteOff] LONG DEFAULT 0);
-CREATE TABLE [Calibration] ([ID] COUNTER, [Temperature] SINGLE DEFAULT 0, [VCRes] SINGLE DEFAULT 0);
+CREATE TABLE [Calibration] ([ID] COUNTER, [Temperature] SINGLE DEFAULT 0, [VCRes] SINGLE DEFAULT 0,
+  [IntRes0] SINGLE DEFAULT 0, [IntRes1] SINGLE DEFAULT 0, [AuxRes0] SINGLE DEFAULT 0, [AuxRes1] SINGLE DEFAULT 0);
 CREATE TABLE [TestChannels] ([ID] COUNTER, [ChannelName] TEXT(255), [Enable] YESNO DEFAULT Yes, [SortOrder] LONG DEFAULT 0,
   [ChannelBase] TEXT(255), [ChannelConfiguration] MEMO);
 

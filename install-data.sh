@@ -1,0 +1,13 @@
+#!/bin/sh
+# Installs what the program reads outside out/ (on Windows its installer did this): into the machine-wide
+# data folder every database template built into out/ and beside the preamp drivers in Preamps.NET
+# (quasi2k.mda, SetupDefs2k.mda, the modules' X.mda, ...) and the report schemas (Reporting/*.xsd), the xml
+# settings files only where missing (settings the program writes back are kept); and the preamp driver
+# folders Preamps and Preamps.NET beside out/.
+set -e
+cd "$(dirname "$0")/out"
+DEST="/usr/share/Northwind Test Systems/Quasi97"
+mkdir -p "$DEST/Reporting" ../Preamps ../Preamps.NET
+for f in *.mda *.mdb *.accdb ../Preamps.NET/*.mda; do if [ -e "$f" ]; then cp "$f" "$DEST/"; fi; done
+cp Reporting/*.xsd "$DEST/Reporting/"
+for f in quasi.xml ISIopts.xml UserOpts.xml; do if [ ! -e "$DEST/$f" ]; then cp "$f" "$DEST/"; fi; done
