@@ -1,0 +1,136 @@
+Imports System.Data.OleDb
+Imports System.IO
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' Grading and logging of a test's results as the program does them after a run: grades restored
+''' from the setup, the first passing grade given to the result, an alternative grade set chosen in
+''' its place, and the results written to the log file opened under File.
+''' </summary>
+<Collection("Quasi")>
+Public Class Quasi97GradingLoggingTests
+    Private ReadOnly F As QuasiFixture
+
+    Public Sub New(ByVal fixture As QuasiFixture)
+        F = fixture
+        Quasi97TestsTests.ShowScreens(F)
+    End Sub
+
+    ''' <summary>A System_Set test whose Read Bias CH0 result is 50, selected as the current test.</summary>
+    Private Function SystemSet() As Quasi97.clsAlterSystem
+        Dim t = CType(F.AddTest("System_Set"), Quasi97.clsAlterSystem)
+        t.DefaultReadBiasCh1 = 50
+        t.StoreParameters()
+        F.Qst.GetMainModNew.CurTestNet = t
+        Return t
+    End Function
+
+    ''' <summary>
+    ''' Two grades on Transverse's Bias Current (0 with no tester) as frmGrading stores them in the
+    ''' setup: "Good" fails below 1, "Fair" fails above 1; the result passes Fair.
+    ''' </summary>
+    <Fact>
+    Public Sub Grades_FirstPassingGradeAndAlternativeSet()
+        Dim t = CType(F.AddTest("Transverse"), Quasi97.TransferFunctionTest)
+        t.SweepFrom = -10
+        t.SweepTo = 10
+        F.Qst.GetMainModNew.CurTestNet = t
+        Using c As New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & F.Qst.QuasiParameters.SetupTmpFileName)
+            c.Open()
+            For Each g In {({"Good", "1", "1"}), ({"Fair", "2", "2"})}
+                Using cmd As New OleDbCommand("INSERT INTO Grades (Test,TestSetup,Result,Stat,Oper,Val,Enable,GradeID,GradeNum,GradeEnable,GradeColor,Heads,SortIndex) VALUES (?,?,?,?,?,?,?,?,?,?,?,?,?)", c)
+                    For Each v In New Object() {t.TestID, CInt(t.Setup), "Bias Current (mA)", "Avg.", CInt(g(2)), "1", True, g(0), CInt(g(1)), True, 2, "", 0}
+                        cmd.Parameters.AddWithValue("@p", v)
+                    Next
+                    cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+        Dim grading = F.Qst.GradingParameters
+        grading.RestoreParameters()
+        Assert.Equal({"Good", "Fair"}, Enumerable.Range(0, grading.GradeNames.Upperbound(1) + 1).Select(Function(i) CStr(grading.GradeNames(i, 0))))
+        F.Qst.OptionsParameters.Grading = True
+        Try
+            Quasi97.TestShell.RunTestNET(t)
+            Quasi97TestsTests.AssertNoErrors(F)
+            Assert.Equal("Passed Fair", t.colResults(0).Grade)
+
+            ' An alternative set starts as a copy of the current one; in it Good fails only below -1.
+            Assert.True(grading.AddSet("Alt"))
+            grading.RestoreSets()
+            Assert.Equal({"_Primary", "Alt"}, grading.GradeSets.Cast(Of String))
+            Using c As New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & F.Qst.QuasiParameters.SetupTmpFileName)
+                c.Open()
+                Using cmd As New OleDbCommand("UPDATE AltGradeItems SET Val=? WHERE Oper=?", c)
+                    cmd.Parameters.AddWithValue("@Val", "-1")
+                    cmd.Parameters.AddWithValue("@Oper", 1)
+                    Assert.Equal(1, cmd.ExecuteNonQuery())
+                End Using
+            End Using
+            grading.CurGradeSet = "Alt"
+            Quasi97.TestShell.RunTestNET(t)
+            Assert.Equal("Passed Good", t.colResults(0).Grade)
+
+            grading.CurGradeSet = "_Primary"
+            grading.RemoveSet("Alt")
+            Quasi97.TestShell.RunTestNET(t)
+            Assert.Equal("Passed Fair", t.colResults(0).Grade)
+        Finally
+            F.Qst.OptionsParameters.Grading = False
+        End Try
+    End Sub
+
+    ''' <summary>A comma-separated log opened as File > Open Log does takes the test's run.</summary>
+    <Fact>
+    Public Sub LogFile_TakesTheRun()
+        Dim t = SystemSet()
+        Dim name = Path.Combine(Path.GetTempPath(), "qlog-" & Guid.NewGuid.ToString("N"))
+        Dim opt = F.Qst.OptionsParameters
+        Dim saved = (opt.LogFileType, opt.LogFileExtension, opt.LogStatistics)
+        opt.LogFileType = Quasi97.LogTypes.LVF     ' comma separated text
+        opt.LogFileExtension = "csv"
+        opt.LogStatistics = True
+        Try
+            Assert.Equal(name, F.Qst.QuasiParameters.OpenLogFile(name))
+            Quasi97.TestShell.RunTestNET(t)
+            Quasi97TestsTests.AssertNoErrors(F)
+        Finally
+            F.Qst.QuasiParameters.CloseLogFile()
+            opt.LogFileType = saved.Item1
+            opt.LogFileExtension = saved.Item2
+            opt.LogStatistics = saved.Item3
+        End Try
+        ' One file per part ID and test: name.PartID.Test.csv
+        Dim logged = Directory.GetFiles(Path.GetDirectoryName(name), Path.GetFileName(name) & ".*.csv").Single
+        Dim text = File.ReadAllText(logged)
+        File.Delete(logged)
+        ' The system block, then the test's line with the run's data reference.
+        Assert.StartsWith(",Part ID,", text)
+        Assert.Contains("," & t.TestID & "." & t.UserName & ",", text)
+        Assert.Contains("," & t.colResults(0).DataReference & ",", text)
+    End Sub
+
+    ''' <summary>
+    ''' The results, grading and logging screens open from the Tools menu (and the error window)
+    ''' as the program opens them, on a setup with a test, without an error.
+    ''' </summary>
+    <Theory>
+    <InlineData("frmGrading")>
+    <InlineData("frmNormalization")>
+    <InlineData("frmAdaptiveParams")>
+    <InlineData("frmCustomStress")>
+    <InlineData("frmHeadSelect")>
+    <InlineData("frmDataLog")>
+    <InlineData("frmTestSpecificLog")>
+    <InlineData("frmPrint")>
+    <InlineData("frmErrors")>
+    Public Sub Screens_Open(ByVal name As String)
+        F.AddTest("Transverse")
+        F.Qst.ShowSpecialForm(name)
+        Dim frm = CType(F.Qst.SpecialForm(name), Form)
+        Application.DoEvents()
+        Quasi97TestsTests.AssertNoErrors(F)
+        If name <> "frmErrors" Then frm.Close()
+    End Sub
+End Class

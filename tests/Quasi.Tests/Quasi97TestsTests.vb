@@ -1,0 +1,230 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' Quasi97's own test types as the program registers them when a setup opens: each is added to the
+''' setup by its test ID, its parameters stored and restored, and run with no tester the way the
+''' program runs it, through its test shell (data reference, grading and logging as in the program),
+''' and its screen opens. Errors the code reports go to the error window and fail the test.
+''' </summary>
+<Collection("Quasi")>
+Public Class Quasi97TestsTests
+    Private ReadOnly F As QuasiFixture
+
+    Public Sub New(ByVal fixture As QuasiFixture)
+        F = fixture
+        ShowScreens(F)
+    End Sub
+
+    ''' <summary>
+    ''' The main window, which 045 hands the program as RootForm; it adopts each test screen the
+    ''' program opens (and those it opened before, such as the operator's production screen), so
+    ''' the screens take their tests' events. The error window's list is emptied.
+    ''' </summary>
+    Friend Shared Sub ShowScreens(ByVal F As QuasiFixture)
+        If F.Qst.GetMainModNew.RootForm Is Nothing Then
+            Dim main As New Form
+            main.Handle.ToString()
+            F.Qst.GetMainModNew.RootForm = main
+            AddHandler F.Qst.GetMainModNew.evSetParent, Sub(ByRef ui As Object) CType(ui, Control).Handle.ToString()
+        End If
+        For Each ui In F.Qst.QuasiParameters.TestControls.Values
+            CType(ui, Control).Handle.ToString()
+        Next
+        Errors(F).Nodes.Clear()
+    End Sub
+
+    ''' <summary>The error window's list, where the code's messages and caught exceptions go.</summary>
+    Private Shared Function Errors(ByVal F As QuasiFixture) As TreeView
+        Return CType(CType(F.Qst.SpecialForm("FRMERRORS"), Form).Controls.Find("tvErrors", True)(0), TreeView)
+    End Function
+
+    Friend Shared Sub AssertNoErrors(ByVal F As QuasiFixture)
+        Dim msgs = Errors(F).Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).Select(Function(n) CStr(n.Tag)).ToList
+        Assert.True(msgs.Count = 0, String.Join(vbLf, msgs))
+    End Sub
+
+    Private Sub AssertNoErrors()
+        AssertNoErrors(F)
+    End Sub
+
+    ''' <summary>Runs the test as the operator's Start does, through its test shell.</summary>
+    Private Sub Run(ByVal t As Quasi97.clsQSTTestNET)
+        Quasi97.TestShell.RunTestNET(t)
+        AssertNoErrors()
+    End Sub
+
+    Private Function Shell(ByVal TestID As String) As Quasi97.TestShell
+        Return F.Qst.QuasiParameters.TestListLegacy.Values.Cast(Of Quasi97.TestShell).First(Function(s) s.TestID = TestID)
+    End Function
+
+    Private Function Screen(ByVal t As Quasi97.clsQSTTestNET, Optional ByVal ctrlID As String = "") As String
+        Dim ui = F.Qst.GetMainModNew.OpenTestUI(t, ctrlID)
+        AssertNoErrors()
+        Return ui.GetType.FullName
+    End Function
+
+    Private Shared Function Row(ByVal r As Quasi97.ResultNet, ByVal name As String) As DataRow
+        Return r.Results.Rows.Cast(Of DataRow).Single(Function(x) CStr(x(0)).StartsWith(name))
+    End Function
+
+    <Fact>
+    Public Sub Transverse_StoresRestoresAndRuns()
+        Dim t = CType(F.AddTest("Transverse"), Quasi97.TransferFunctionTest)
+        t.SweepFrom = -100
+        t.SweepTo = 100
+        t.Cycles = 2
+        t.StoreParameters()
+
+        Dim back = F.Reload(t)
+        Assert.Equal(-100.0!, back.SweepFrom)
+        Assert.Equal(100.0!, back.SweepTo)
+        Assert.Equal(2, back.Cycles)
+
+        Run(t)
+        ' One row per field step from -100 to 100, a forward and a reverse column per cycle.
+        Dim r = t.colResults.Single
+        Assert.Equal(CInt((t.SweepTo - t.SweepFrom) / t.SweepInc) + 1, r.Data.Rows.Count)
+        Assert.Equal("Quasi97.ucTransverse", Screen(t))
+    End Sub
+
+    <Fact>
+    Public Sub QuasiStatic_StoresRestoresAndRuns()
+        Dim t = CType(F.AddTest("Quasi-Static Tests"), Quasi97.QuasiStaticTests)
+        t.TestSequence(0).Field = 120
+        t.TestSequence(0).Iterations = 3
+        t.StoreParameters()
+
+        Dim back = F.Reload(t)
+        Assert.Equal(120.0!, back.TestSequence(0).Field)
+        Assert.Equal(3S, back.TestSequence(0).Iterations)
+
+        Run(t)
+        ' The first test's amplitude results are named by its field.
+        Assert.Contains(t.colResults.Single.Results.Rows.Cast(Of DataRow), Function(x) CStr(x(0)).StartsWith("Test 1 Pk-Pk Amp (uV) 120"))
+        Assert.Equal("Quasi97.ucQuasiStatic", Screen(t))
+    End Sub
+
+    ''' <summary>
+    ''' The built-in static tests (Write Fault, Writer Res) come with the 12x HGA tester
+    ''' configuration, chosen in Tester > System; the configuration is put back afterwards (remote
+    ''' mode enables the 2xBar add-in it offers without asking).
+    ''' </summary>
+    <Fact>
+    Public Sub StaticTests_WriteFaultAndWriterRes_StoreRestoreAndRun()
+        Dim heads = F.Qst.SystemParameters.NumberOfHeads
+        F.Qst.SystemParameters.TesterConfigExt = 9
+        Errors(F).Nodes.Clear()    ' its preamp chip has no row in preamps2k: a notice only
+        Try
+            Dim t = CType(F.AddTest("Static Tests"), Quasi97.StaticTests)
+            For Each r As DataRow In t.Tests.Rows
+                r(1) = {"Write Fault", "Writer Res"}.Contains(CStr(r(0)))
+            Next
+            t.Cycles = 2
+            t.StoreParameters()
+
+            Dim back = F.Reload(t)
+            Assert.Equal(2, back.Cycles)
+            Assert.Equal({"Write Fault", "Writer Res"}, back.Tests.Rows.Cast(Of DataRow).Where(Function(r) CBool(r(1))).Select(Function(r) CStr(r(0))))
+
+            Run(t)
+            Dim res = t.colResults(0)
+            ' Two cycles of each; with no write head the fault reads OK.
+            Assert.Equal("OK", Row(res, "Write Fault")("C2"))
+            Assert.Equal("10", Row(res, "WR Current (mA)")("C1"))
+            Assert.Equal("Quasi97.ucStaticTests", Screen(t))
+        Finally
+            F.Qst.RemoteMode = 1
+            F.Qst.SystemParameters.TesterConfigExt = 8
+            F.Qst.RemoteMode = 0
+            F.Qst.SystemParameters.NumberOfHeads = heads
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SystemSet_StoresRestoresAndRuns()
+        Dim t = CType(F.AddTest("System_Set"), Quasi97.clsAlterSystem)
+        t.DefaultReadBiasCh1 = 50
+        t.StoreParameters()
+
+        Dim back = F.Reload(t)
+        Assert.Equal(50.0!, back.DefaultReadBiasCh1)
+
+        Run(t)
+        Assert.Equal(50.0, CDbl(Row(t.colResults.Single, "Read Bias CH0")(1)))
+        Assert.Equal("Quasi97.ucSystemSet", Screen(t))
+    End Sub
+
+    <Fact>
+    Public Sub SystemReset_Runs()
+        Dim sh = Shell("System_Reset")
+        sh.RunTest()
+        AssertNoErrors()
+        Assert.Single(CType(sh.TestPtr, Quasi97.clsQSTTestNET).colResults)
+    End Sub
+
+    ''' <summary>A sweep of Transverse's Sweep To from 100 to 200 by 50, reading its first result.</summary>
+    <Fact>
+    Public Sub SweepTest_StoresRestoresAndRuns()
+        Dim tr = F.AddTest("Transverse")
+        Dim t = CType(F.AddTest("Sweep Test"), Quasi97.clsSweepTest)
+        t.Test = tr.Key
+        With t.SweepArray(0)
+            .GenParameter = "Sweep To"
+            .GenSweepOption = Quasi97.clsSweepTest.swArrayItem.SwOption.FixedStep
+            .GenFrom = 100
+            .GenTo = 200
+            .GenInc = 50
+        End With
+        t.ResultsArray.Add(New Quasi97.clsSweepTest.ResArrayItem With {.ResName = tr.colResultNames(0).ResultID, .Enable = True})
+        t.StoreParameters()
+
+        Dim back = F.Reload(t)
+        Assert.Equal(tr.Key, back.Test)
+        Assert.Equal("Sweep To", back.SweepArray(0).GenParameter)
+        Assert.Equal(50.0!, back.SweepArray(0).GenInc)
+        Assert.Single(back.ResultsArray)
+
+        Run(t)
+        Assert.Equal({"100", "150", "200"}, t.colResults.Single.Data.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Sweep To"))))
+        ' The swept parameter is put back.
+        Assert.Equal(CType(tr, Quasi97.TransferFunctionTest).SweepTo, CType(F.Reload(tr), Quasi97.TransferFunctionTest).SweepTo)
+        Assert.Equal("Quasi97.ucSweepTest", Screen(t))
+    End Sub
+
+    ''' <summary>
+    ''' The production sequence of two tests, stored and restored, run as the operator's Start runs
+    ''' it (RunAllTestsOnDevice on each head): the first head's result holds both tests' results.
+    ''' </summary>
+    <Fact>
+    Public Sub Production_StoresRestoresAndRunsItsSequence()
+        Dim tr = F.AddTest("Transverse")
+        Dim qs = F.AddTest("Quasi-Static Tests")
+        Dim seq = CType(Shell("Production").TestPtr, Quasi97.clsTestSeqNET)
+        seq.TestSequence.Clear()
+        seq.TestSequence.Add(New Quasi97.clsTestSeqNET.TestSeqItem With {.TestKey = tr.Key, .Enable = True})
+        seq.TestSequence.Add(New Quasi97.clsTestSeqNET.TestSeqItem With {.TestKey = qs.Key, .Enable = True})
+        seq.StoreParameters()
+
+        ' Only the program's one sequencer restores itself from the setup.
+        seq.TestSequence.Clear()
+        seq.RestoreParameters()
+        Assert.Equal({tr.Key, qs.Key}, seq.TestSequence.Select(Function(i) i.TestKey))
+
+        F.Qst.GetMainModNew.CurTestNet = seq
+        Run(seq)
+        Dim head = seq.colResults.First
+        Assert.Contains(head.Results.Rows.Cast(Of DataRow), Function(r) CStr(r(0)).EndsWith("- Transverse"))
+        Assert.Contains(head.Results.Rows.Cast(Of DataRow), Function(r) CStr(r(0)).EndsWith("- Quasi-Static Tests"))
+        Assert.Equal("Quasi97.ucProductionSetup", Screen(seq))
+        Assert.Equal("Quasi97.ucProductionRun", Screen(seq, "Production+Operator"))
+    End Sub
+
+    <Fact>
+    Public Sub ProductionMonitor_Runs()
+        Dim sh = Shell("Production Display")
+        sh.RunTest()
+        AssertNoErrors()
+        Assert.Single(CType(sh.TestPtr, Quasi97.clsProdMonTest).colResults)
+    End Sub
+End Class
