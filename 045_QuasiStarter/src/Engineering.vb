@@ -204,11 +204,40 @@ Public Class Engineering
         SyncStart(QSTEvents.Start)
     End Sub
 
+    ''' <summary>Set once START has run the selected test; cleared when the button goes back to START.</summary>
+    Private RanForStart As Boolean
+
+    ''' <summary>
+    ''' START in this view runs the selected test once, through its test shell, as the operator form's
+    ''' StartTest does.
+    ''' </summary>
+    Private Sub gMain_evNotifyTimerTerminate() Handles gMain.evNotifyTimerTerminate
+        If Not Me.Visible OrElse QSTEvents Is Nothing OrElse RanForStart OrElse Not QSTEvents.Start OrElse QSTEvents.ResetAutoRunTest Then Exit Sub
+        RanForStart = True
+        Try
+            QSTEvents.AbortTest = False
+            gMain.IntheRunTest = True
+            If TypeOf gMain.CurTestNet Is clsQSTTestNET Then
+                TestShell.RunTestNET(gMain.CurTestNet)
+            Else
+                For Each tls As TestShell In QSTEvents.TestListLegacy.Values
+                    If gMain.CurTestNet Is tls.TestPtr Then tls.RunTest() : Exit For
+                Next
+            End If
+        Catch ex As Exception
+            ExceptionHandler("StartTest", ex, ErrModID)
+        Finally
+            gMain.IntheRunTest = False
+        End Try
+        If qst.QSTHardware.CheckFeatureBit(&H10) Then QSTEvents.Start = False
+    End Sub
+
     Private Sub btnAbort_Click(sender As Object, e As EventArgs) Handles btnAbort.Click
         If QSTEvents IsNot Nothing Then QSTEvents.AbortTest = True
     End Sub
 
     Private Sub SyncStart(ByVal state As Boolean)
+        If Not state Then RanForStart = False
         BlockStart = True
         btnStart.Checked = state
         btnStart.Text = If(state, "STARTED", "START")

@@ -17,7 +17,8 @@ Imports Xunit
 ''' - The new setup is made as Select Test Setup's Create New makes it: a copy of quasi2k.mda.
 ''' - Some prompts are modal boxes that no switch of the code skips (activating a hardware option whose
 '''   device is absent, in Tester > Hardware Configuration; plug-ins' own notices): message boxes and the
-'''   plug-ins' modal forms are answered Ignore or OK, as a user goes on. Quasi97's own dialogs (login,
+'''   plug-ins' modal forms are answered Ignore or OK, as a user goes on, and a yes/no question (e.g. the
+'''   2xBar G3 add-in offer when a test changes the tester configuration) No. Quasi97's own dialogs (login,
 '''   setup selection) are left to the test.
 ''' </summary>
 Public Class QuasiFixture
@@ -55,7 +56,7 @@ Public Class QuasiFixture
     Private Shared Sub AnswerOK(ByVal state As Object)
         For Each f In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList
             If Not f.Modal OrElse Not f.IsHandleCreated OrElse f.GetType.Assembly Is GetType(Quasi97.Application).Assembly Then Continue For
-            For Each answer In {"Ignore", "OK"}
+            For Each answer In {"Ignore", "OK", "No"}
                 Dim b = f.Controls.OfType(Of Windows.Forms.Button).FirstOrDefault(Function(x) x.Text = answer)
                 If b IsNot Nothing Then f.BeginInvoke(New Action(AddressOf b.PerformClick)) : Exit For
             Next
