@@ -10,4 +10,5 @@ DEST="/usr/share/Northwind Test Systems/Quasi97"
 mkdir -p "$DEST/Reporting" ../Preamps ../Preamps.NET
 for f in *.mda *.mdb *.accdb ../Preamps.NET/*.mda; do if [ -e "$f" ]; then cp "$f" "$DEST/"; fi; done
 cp Reporting/*.xsd "$DEST/Reporting/"
-for f in quasi.xml ISIopts.xml UserOpts.xml; do if [ ! -e "$DEST/$f" ]; then cp "$f" "$DEST/"; fi; done
+cp ISIopts.xml "$DEST/"   # the add-in catalogue: read only by the program
+for f in quasi.xml UserOpts.xml; do if [ ! -e "$DEST/$f" ]; then cp "$f" "$DEST/"; fi; done
