@@ -414,7 +414,7 @@ Public Class clsHardware
         End If
     End Function
 
-    Public Function GetCapacitance(ByVal ch As Short, ByRef skipCRef As Boolean) As Single
+    Public Function GetCapacitance(ByVal ch As Short, Optional ByRef skipCRef As Boolean = False) As Single
         If MeasState <> MeasStates.ResultLoaded Then Return -2
         If ch < 0 Or ch > 4 Then Return 0
         If Single.IsNaN(LastRawCapValues(ch)) Then Return Single.NaN
@@ -496,7 +496,7 @@ Public Class clsHardware
             EEMain.EEReceive()
             ' The board counts as present only when the ID string matches and the EEPROM read
             ' initialised.
-            If EEMain.EEGetReadField(eeFields.BRDID) = "CMeterBD" And EEMain.Initialized = EEPROM.EEPROMINIT.True Then
+            If EEMain.EEGetReadField(eeFields.BRDID) = "CMeterBD" And EEMain.Initialized = EEPROM.EEPROMINIT.SUCCESS Then
                 RaiseEvent UpdateUserFeedback("CMeterBd was detected", 0)
                 ' Copying the read image to the write image makes later field edits start from the
                 ' board's contents.

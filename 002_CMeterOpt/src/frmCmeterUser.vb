@@ -283,6 +283,72 @@ Public Class frmCmeterUser
 
     End Sub
     '------------------------------------------------------------------------------------------
+    ''' <summary>
+    ''' Measures the open tooling's cable offsets (relays switched to the QST meanwhile) and shows
+    ''' them under New; they are stored by Apply and Save.
+    ''' </summary>
+    Private Sub cmdZeroOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+        Dim lastSetting As Boolean
+
+        If DeviceObj Is Nothing Then Exit Sub
+
+        lastSetting = QST.QSTHardware.RelaysSwitch
+
+        Try
+            QST.QSTHardware.RelaysSwitch = True
+            DeviceObj.ZeroOutCablingNoSave()
+
+            For count As Short = 0 To 3
+                txtNewCableOffs(count).Text = DeviceObj(count)
+            Next count
+
+        Catch ex As Exception
+            ExceptionHandler("cmdZeroOut", ex, ErrModID)
+        Finally
+            QST.QSTHardware.RelaysSwitch = lastSetting
+        End Try
+
+    End Sub
+    '------------------------------------------------------------------------------------------
+    ''' <summary>
+    ''' Applies the New offsets (a box left at "-" keeps its channel's offset) and stores them in
+    ''' the cal file for the current tester config and tooling serial number.
+    ''' </summary>
+    Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+        If DeviceObj Is Nothing Then Exit Sub
+
+        Try
+            For count As Short = 0 To 3
+                If IsNumeric(txtNewCableOffs(count).Text) Then DeviceObj(count) = CSng(txtNewCableOffs(count).Text)
+            Next count
+
+            DeviceObj.StoreParameters()
+
+            RefreshCurCableOffsets()
+
+        Catch ex As Exception
+            ExceptionHandler("cmdSave", ex, ErrModID)
+
+        End Try
+
+    End Sub
+    '------------------------------------------------------------------------------------------
+    ''' <summary>
+    ''' An offset typed under Current applies to its channel (the box's Tag) at once.
+    ''' </summary>
+    Private Sub txtCurCableOffs_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+        If DeviceObj Is Nothing Then Exit Sub
+
+        Dim idx As Short = sender.Tag
+
+        If IsNumeric(txtcurCableOffs(idx).Text) Then DeviceObj(idx) = CSng(txtcurCableOffs(idx).Text)
+        txtcurCableOffs(idx).Text = DeviceObj(idx)
+
+    End Sub
+    '------------------------------------------------------------------------------------------
     Private Sub cmdRestore_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRestore.Click
 
         Try

@@ -115,7 +115,7 @@ Friend Class frmDiagnostics
                     ' Only channels 0..3 have per-channel offsets; channel 4 (CH 5) gets the
                     ' common offset alone.
                     If i < 4 Then   ' Must use CapOffset(i) since IndividualCapOffs are reset when PHAT is first tested
-                        Cap = Cap - DeviceObj.CapOffset(i) - DeviceObj.IndividualCapOffs(i)
+                        Cap = Cap - DeviceObj.CapOffset(i) - DeviceObj.CableOffset(i)
                     End If
                     txtCapDec(i).Text = Math.Round(Cap, 1)
                 Else
@@ -175,7 +175,7 @@ Friend Class frmDiagnostics
         Dim idx As Short
         For idx = 0 To 3
             txtCapOffset(idx).Text = DeviceObj.CapOffset(idx)
-            txtCableOffs(idx).Text = DeviceObj.IndividualCapOffs(idx)
+            txtCableOffs(idx).Text = DeviceObj.CableOffset(idx)
         Next idx
     End Sub
 
@@ -298,6 +298,12 @@ Friend Class frmDiagnostics
         idx = eventSender.tag
         ' Single.Parse throws on empty or non-numeric text, and nothing here catches it.
         DeviceObj.CapOffset(idx) = Single.Parse(txtCapOffset(idx).Text)
+    End Sub
+
+    Private Sub txtCableOffs_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        Dim idx As Short
+        idx = eventSender.tag
+        DeviceObj.CableOffset(idx) = Single.Parse(txtCableOffs(idx).Text)
     End Sub
 
     Private Sub txtCCoef_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCCoef.Leave

@@ -6,6 +6,14 @@ Module modMain
     Public Const CONFIGHSA As Short = 1
     Public Const CONFIG2XBARG3 As Short = 8
 
+    ''' <summary>
+    ''' Channel masks for clsHardware.StartMeasure: Capacitance measures channels 0..3 and the
+    ''' reference (channel 4).
+    ''' </summary>
+    Public Enum DvcMode As Short
+        Capacitance = &H1F
+    End Enum
+
     '************************************************************************************************
     '*  Descr  : General Error Handler.  Centralizes Handling for all sub modules
     '*           
@@ -47,7 +55,7 @@ Module modMain
         LastLocn = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\"
         ' AppDataPath and AppDataUserPath stay empty until this routine runs. The shared path
         ' comes from machine-wide data and the user path from roaming per-user data.
-        AppDataPath = LastLocn & "Integral Solutions Int'l\Quasi97"
+        AppDataPath = LastLocn & "Northwind Test Systems\Quasi97"
         LastLocn = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\"
         AppDataUserPath = LastLocn & "Integral Solutions Int'l\Quasi97"
     End Sub

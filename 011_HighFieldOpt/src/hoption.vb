@@ -30,7 +30,7 @@ Public Class clsHOption
 		AppBusy = 16
 	End Enum
 
-	Public WriteOnly Property NetHostCallBack
+	Public WriteOnly Property NetHostCallBack Implements Quasi97.iHOption.NetHostCallBack
 		Set(ByVal Value)
 
 		End Set
@@ -42,22 +42,22 @@ Public Class clsHOption
 		End Get
 	End Property
 
-	Public ReadOnly Property EventInterests() As Integer Implements Quasi97.imdevice.EventInterests
+	Public ReadOnly Property EventInterests() As Integer Implements Quasi97.iHOption.EventInterests
 		Get
 			' The flags add up to 1 + 2 + 16 = 19. StartStop and ConnectHead are not requested.
 			EventInterests = eEventInt.eCheckHealth Or eEventInt.eRecover Or eEventInt.eSetupOpenClose
 		End Get
 	End Property
 
-	Public Sub AddNotifier(ByRef notobj As Object) Implements Quasi97.imdevice.AddNotifier
+	Public Sub AddNotifier(ByRef notobj As Object) Implements Quasi97.iHOption.AddNotifier
 		If Not Notifier.Contains(notobj) Then Notifier.Add(notobj)
 	End Sub
 
-	Public Sub RemoveNotifier(ByRef notobj As Object) Implements Quasi97.imdevice.RemoveNotifier
+	Public Sub RemoveNotifier(ByRef notobj As Object) Implements Quasi97.iHOption.RemoveNotifier
 		If Notifier.Contains(notobj) Then Notifier.Remove(notobj)
 	End Sub
 
-	Public Sub DetectAllNew(ByRef DevAr() As String) Implements Quasi97.imdevice.DetectAllNew
+	Public Sub DetectAllNew(ByRef DevAr() As String) Implements Quasi97.iHOption.DetectAllNew
 		Try
 			ReDim DevAr(1)
 			DevAr(0) = ""
@@ -66,7 +66,7 @@ Public Class clsHOption
 		End Try
 	End Sub
 
-	Public Function GetNewProperties2(ByRef propDetails As String(,)) As Object Implements Quasi97.imdevice.GetNewProperties2
+	Public Function GetNewProperties2(ByRef propDetails As String(,)) As Object Implements Quasi97.iHOption.GetNewProperties2
 		Dim colobjects As New ArrayList
 		Dim UsrName As String = "Magnet Position"
 		Dim PropName As String = "MagnetPosition"
@@ -92,7 +92,7 @@ Public Class clsHOption
 		propDetails(3, j) = availlist
 		propDetails(4, j) = CStr(seqstress)
 	End Sub
-	Public Function Hardware() As clsHighFieldParameters Implements Quasi97.iHOption.Hardware
+	Public Function Hardware() As clsHighFieldParameters
 		Hardware = curHDW
 	End Function
 	Public ReadOnly Property UserControl() As String Implements Quasi97.iHOption.UserControl
@@ -114,7 +114,7 @@ Public Class clsHOption
 		objfrmUser.Show()
 	End Sub
 
-	Public Sub UpdateUserFeedback(ByRef lastUserFeeback As String, ByRef prg As Single) Implements Quasi97.iHOption.UpdateUserFeedback
+	Public Sub UpdateUserFeedback(ByRef lastUserFeeback As String, ByRef prg As Single)
 		Dim iNotif As Object
 		Try
 			' Notifiers are late-bound and must expose Message and Progress. The first one that
@@ -135,7 +135,7 @@ Public Class clsHOption
 			qst = q
 
 			MSGTransf = New clsMessageTransf
-			QSOption = qst.HOptionManager.GetPointerByFunction("QST")
+			QSOption = qst.HOptionManager.GetPointerByFunctionNET("QST")
 			' The QST link is optional. Failures from GetHandle or AddNotifier are ignored, which
 			' leaves QSHardware possibly Nothing.
 			If Not QSOption Is Nothing Then
@@ -158,13 +158,15 @@ Public Class clsHOption
 		End Try
 	End Sub
 
-	Public Function ID() As String Implements Quasi97.imdevice.ID
-		Dim ret As String = "HighFieldOpt.clsHOption"
-		ID = ret
-	End Function
+	Public ReadOnly Property ID() As String Implements Quasi97.iHOption.iD
+		Get
+			Dim ret As String = "HighFieldOpt.clsHOption"
+			ID = ret
+		End Get
+	End Property
 
 
-	Public Function CheckHealth(ByRef usrDescr As String, ByVal PartLoadedState As Byte) As Short Implements Quasi97.imdevice.CheckHealth
+	Public Function CheckHealth(ByRef usrDescr As String, ByVal PartLoadedState As Byte) As Short Implements Quasi97.iHOption.CheckHealth
 		Dim iNotif As Object
 
 		If Not curHDW.Present Then
@@ -197,7 +199,7 @@ Public Class clsHOption
 	''' <summary>
 	''' Recover from previous suspension of operations
 	''' </summary>
-	Public Function Recover(ByRef usrDescr As String) As Short Implements Quasi97.imdevice.Recover
+	Public Function Recover(ByRef usrDescr As String) As Short Implements Quasi97.iHOption.Recover
 
 		' SuspendOperation 1 comes from CheckHealth and 2 from the SuspendFlag handler. Any other
 		' value is left as it is, and Recover always returns 0.
@@ -210,7 +212,7 @@ Public Class clsHOption
 		Recover = 0
 	End Function
 
-	Public Sub ShowPeripheral(ByRef arg As String) Implements Quasi97.iHOption.ShowPeripheral
+	Public Sub ShowPeripheral(ByRef arg As String)
 		If arg = "1" Then
 			ShowUserMenu()
 		ElseIf arg = "2" Then
@@ -242,7 +244,7 @@ Public Class clsHOption
 		End If
 	End Sub
 
-	Public ReadOnly Property Status() As Short Implements Quasi97.imdevice.Status
+	Public ReadOnly Property Status() As Short Implements Quasi97.iHOption.Status
 		Get
 			Status = 0
 			If Not Present Then Status = Status Or HDWOptStat.Missing
@@ -254,23 +256,23 @@ Public Class clsHOption
 	''' Notifies the changed EEPROM Parameters
 	''' </summary>
 	''' <remarks>Not Used currently</remarks>
-	Public Sub NotifyOptionsUpdated() Implements Quasi97.imdevice.NotifyOptionsUpdated
+	Public Sub NotifyOptionsUpdated() Implements Quasi97.iHOption.NotifyOptionsUpdated
 
 	End Sub
 	''' <summary>
 	''' Updates the current state, active or inactive
 	''' </summary>
-	Public Sub StartStop(ByRef doStart As Boolean) Implements Quasi97.imdevice.StartStop
+	Public Sub StartStop(ByRef doStart As Boolean) Implements Quasi97.iHOption.StartStop
 		curHDW.SetFieldClosedLoop = doStart
 	End Sub
 	''' <summary>
 	''' Hardware specific operations at the connect/disconnect from head selection
 	''' </summary>
 	''' <remarks>Applicable in instances where there are multiple heads on a single quasi design</remarks>
-	Public Sub ConnectHead(ByRef doconnect As Byte) Implements Quasi97.imdevice.ConnectHead
+	Public Sub ConnectHead(ByRef doconnect As Byte) Implements Quasi97.iHOption.ConnectHead
 
 	End Sub
-	Public Sub SetupOpenClose(ByVal DoOpen As Boolean) Implements Quasi97.imdevice.SetupOpenClose
+	Public Sub SetupOpenClose(ByVal DoOpen As Boolean) Implements Quasi97.iHOption.SetupOpenClose
 		' The setup database must be synchronized before SetDBase and RestoreParameters read it.
 		' On close, parameters are stored while the database is still set, and only then is it
 		' cleared.
@@ -287,7 +289,7 @@ Public Class clsHOption
 		End If
 	End Sub
 
-	Public Sub Terminate() Implements Quasi97.imdevice.Terminate
+	Public Sub Terminate() Implements Quasi97.iHOption.Terminate
 		Dim ulReg As Integer
 		Dim div As Integer = 0
 		Dim divby As Integer = 1
@@ -342,10 +344,10 @@ Public Class clsHOption
 		' 100 to 500 passes 400, and going from 500 to 100 passes -400.
 		delayuS = curHDW.CalculateMagnetDelay_uS(toField - Fromfield, QSHardware.MagnetResponseTime)
 	End Sub
-	Public Sub CurrentHeadInitiate(ByRef hdnum As Short) Implements Quasi97.imdevice.CurrentHeadInitiate
+	Public Sub CurrentHeadInitiate(ByRef hdnum As Short) Implements Quasi97.iHOption.CurrentHeadInitiate
 	End Sub
 
-	Public Sub CurrentHeadTerminate(hdNum As Short) Implements Quasi97.imdevice.CurrentHeadTerminate
+	Public Sub CurrentHeadTerminate(hdNum As Short) Implements Quasi97.iHOption.CurrentHeadTerminate
 	End Sub
 
 	Public Sub GetChannels(ByRef Channels() As Short) Implements Quasi97.iHOption.GetChannels

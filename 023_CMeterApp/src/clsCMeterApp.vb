@@ -118,7 +118,7 @@ Public Class Application
     End Sub
 
     ' This code added by Visual Basic to correctly implement the disposable pattern.
-    Public Sub Dispose()
+    Public Sub Dispose() Implements IDisposable.Dispose
         Dispose(True)
         GC.SuppressFinalize(Me)
     End Sub
@@ -396,8 +396,8 @@ Public Class clsCTest
                 If PreConditioning.HasEnabledStressItems Then
                     .AddStressParameters(PreConditioning, PreConditioning.ID)
 
-                    PreConditioning.RunStress2(clsStress.StressMode.RamUp)
-                    PreConditioning.RunStress2(clsStress.StressMode.RamDown)
+                    PreConditioning.RunStress2(clsStress.StressMode.strStoreParams)
+                    PreConditioning.RunStress2(clsStress.StressMode.strRunStress)
 
                     UsePreStress = True
                 End If
@@ -549,7 +549,7 @@ Public Class clsCTest
 
             ' The ramp-down runs only if preconditioning ramped up earlier in this run.
             If UsePreStress Then
-                PreConditioning.RunStress2(clsStress.StressMode.DC150VRampDown)
+                PreConditioning.RunStress2(clsStress.StressMode.strrestoreparams)
                 UsePreStress = False
             End If
 
@@ -560,7 +560,7 @@ Public Class clsCTest
 
             MyRes.AddInfo2(Me, stp.ElapsedTimems / 1000, qst.QuasiParameters.CurInfo)
 
-            RaiseNewResultsAvailable(0)
+            RaiseNewResultsAvailable(New Integer() {0})
             RaiseNewInfoAvailable()
 
             ' Results are logged only for a completed run outside production mode.

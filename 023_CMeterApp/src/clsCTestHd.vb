@@ -191,8 +191,8 @@ Public Class clsCTestHd
 
                 If PreConditioning.HasEnabledStressItems Then  ''not null add Stress Parameters
                     .AddStressParameters(PreConditioning, PreConditioning.ID)
-                    PreConditioning.RunStress2(clsStress.StressMode.smRunPreputGauge)
-                    PreConditioning.RunStress2(clsStress.StressMode.smRunRemovePreputGauge)
+                    PreConditioning.RunStress2(clsStress.StressMode.strStoreParams)
+                    PreConditioning.RunStress2(clsStress.StressMode.strRunStress)
                     EnabledStressPresents = True
                 End If
 
@@ -300,7 +300,7 @@ Public Class clsCTestHd
                 RaiseNewDataAvailable(colResults.Count, 1 + PlotMode, -1, 0)
             Next iSample
             If EnabledStressPresents Then
-                PreConditioning.RunStress2(clsStress.StressMode.smRunRemovePreputStress)
+                PreConditioning.RunStress2(clsStress.StressMode.strrestoreparams)
                 EnabledStressPresents = False
             End If
 
@@ -310,7 +310,7 @@ Public Class clsCTestHd
             qst.GradingParameters.GradeTestNet2(Me, 0)
 
             RTmeasure.AddInfo2(Me, sw.ElapsedTimems() / 1000.0F, qst.QuasiParameters.CurInfo)
-            RaiseNewResultsAvailable(0)
+            RaiseNewResultsAvailable(New Integer() {0})
             RaiseNewInfoAvailable()
 
             If Not qst.QuasiParameters.AbortTest Then

@@ -5,8 +5,8 @@ Public Class Application
     Implements Quasi97.iAddin
 
     'Auto Implemented Properties
-    Public Property ModuleDescr As String
-    Public Property ModuleID As String
+    Public Property ModuleDescr As String Implements Quasi97.iAddin.ModuleDescr
+    Public Property ModuleID As String Implements Quasi97.iAddin.ModuleID
 
     'Constructor
     Public Sub New()

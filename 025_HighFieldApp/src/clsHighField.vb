@@ -781,7 +781,7 @@ Public Class clsHighField
 
                         qst.QstStatus.Progress = CSng(listIdx / UBound(FieldArr) * 100)
 
-                        Application.DoEvents()
+                        System.Windows.Forms.Application.DoEvents()
 
                         If AbortTest Then Exit While
 
@@ -846,7 +846,7 @@ Public Class clsHighField
 
             newResult.AddInfo(Me, w.ElapsedTime / 1000, qst.QuasiParameters.CurInfo)
 
-            MyBase.RaiseNewResultsAvailable(0)
+            MyBase.RaiseNewResultsAvailable(New Integer() {0})
 
             MyBase.RaiseNewInfoAvailable()
 
@@ -1106,7 +1106,7 @@ Public Class clsHighField
                 ' set, Bias / RES replaces Bias. A zero RES or Bias gives 0.
                 drr = dr / 1000
                 If (RES <> 0 And Bias <> 0) Then
-                    If (CType(qst.CurPreampParameters.FeatureVector, Long) And 1) > 0 Then
+                    If (CType(qst.CurPreampParameters.FeatureVectorL, Long) And 1) > 0 Then
                         drr = 100 * (drr / (Bias / RES)) / RES
                     Else
                         drr = 100 * (drr / Bias) / RES

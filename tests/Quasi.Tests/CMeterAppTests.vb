@@ -30,15 +30,25 @@ Public Class CMeterAppTests
         Assert.Equal(300.0!, back.MaxResistance)
         Assert.Equal({False, True}, back.MeasMask.Select(Function(m) m.Enable).ToArray)
 
-        ' The static test runs on the HSA tester config only.
+        ' The static test runs on the HSA tester config only. (The preamp driver's select event may
+        ' throw once the config is taken: not this module's.)
         Dim cfg = F.Qst.QSTHardware.TesterConfig
-        F.Qst.QSTHardware.TesterConfig = 1
-        Try
-            F.Qst.QuasiParameters.AbortTest = False
-            t.RunTest()
-        Finally
-            F.Qst.QSTHardware.TesterConfig = cfg
-        End Try
+        CMeterOptTests.Answering(Sub()
+                                     Try
+                                         F.Qst.QSTHardware.TesterConfig = 1
+                                     Catch ex As MissingMemberException
+                                     End Try
+                                     Assert.Equal(1S, F.Qst.QSTHardware.TesterConfig)
+                                     Try
+                                         F.Qst.QuasiParameters.AbortTest = False
+                                         t.RunTest()
+                                     Finally
+                                         Try
+                                             F.Qst.QSTHardware.TesterConfig = cfg
+                                         Catch ex As MissingMemberException
+                                         End Try
+                                     End Try
+                                 End Sub)
         Dim data = t.colResults(0).Data
         Assert.Equal(3, data.Rows.Count)
         Assert.Equal({"Sample #", "C1 (nF)", "R1 (MOhm)", "C2 (nF)", "R2 (MOhm)"}, data.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).ToArray)
@@ -58,9 +68,11 @@ Public Class CMeterAppTests
         Assert.Equal(7S, back.DelayBetweenCycles)
         Assert.Equal(250.0!, back.MaxResistance)
 
-        F.Qst.QuasiParameters.CurrentHead = 0
-        F.Qst.QuasiParameters.AbortTest = False
-        t.RunTest()
+        CMeterOptTests.Answering(Sub()
+                                     F.Qst.QuasiParameters.CurrentHead = 0
+                                     F.Qst.QuasiParameters.AbortTest = False
+                                     t.RunTest()
+                                 End Sub)
         Dim data = t.colResults(0).Data
         Assert.Equal(2, data.Rows.Count)
         ' No board answers: the resistance reading (-2) is clamped to 0.

@@ -18,18 +18,21 @@ Public Class CMeterOptTests
 
     ''' <summary>
     ''' Runs an action, answering its modal message boxes as a user with no tester does: Ignore,
-    ''' else OK.
+    ''' else OK, else No (to offers of other add-ins).
     ''' </summary>
     Friend Shared Sub Answering(ByVal action As Action)
-        Dim answer As New Windows.Forms.Timer With {.Interval = 100}
-        AddHandler answer.Tick, Sub()
-                                    For Each box In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(w) w.Visible AndAlso w.Modal).ToList
-                                        Dim b = box.Controls.OfType(Of Windows.Forms.Button).FirstOrDefault(Function(c) c.Text.Replace("&", "") = "Ignore")
-                                        If b Is Nothing Then b = box.Controls.OfType(Of Windows.Forms.Button).FirstOrDefault(Function(c) c.Text.Replace("&", "") = "OK")
-                                        If b IsNot Nothing Then b.PerformClick()
-                                    Next
-                                End Sub
-        answer.Start()
+        ' The boxes may be shown on the program's own thread, so each click is posted to its box.
+        Dim answer As New Threading.Timer(Sub()
+                                              For Each box In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(w) w.Modal AndAlso w.IsHandleCreated).ToList
+                                                  For Each want In {"Ignore", "OK", "No"}
+                                                      Dim b = box.Controls.OfType(Of Windows.Forms.Button).FirstOrDefault(Function(c) c.Text.Replace("&", "") = want)
+                                                      If b IsNot Nothing Then
+                                                          box.BeginInvoke(New Action(AddressOf b.PerformClick))
+                                                          Exit For
+                                                      End If
+                                                  Next
+                                              Next
+                                          End Sub, Nothing, 200, 200)
         Try
             action()
         Finally

@@ -31,8 +31,10 @@ Public Class HighFieldAppTests
         Assert.Equal({5.0!, 40.0!}, back.FieldSweepArr.Select(Function(r) r.swInc).ToArray)
         Assert.Equal({3S, 1S}, back.FieldSweepArr.Select(Function(r) r.swdir).ToArray)
 
-        F.Qst.QuasiParameters.AbortTest = False
-        t.RunTest()
+        CMeterOptTests.Answering(Sub()
+                                     F.Qst.QuasiParameters.AbortTest = False
+                                     t.RunTest()
+                                 End Sub)
         Dim data = t.colResults(0).Data
         Assert.Equal({"Field (Oe)", "Forw (uV)", "Rev (uV)", "Forw2 (uV)", "Rev2 (uV)"}, data.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).ToArray)
         Assert.IsType(Of HighFieldApp.ucHighField)(F.Qst.GetMainModNew.OpenTestUI(t))

@@ -46,16 +46,18 @@ Public Class HighFieldOptTests
     Public Sub SettingsAreKeptInTheSetup()
         Dim opt = AddOption(F)
         Dim hdw = CType(opt.GetHandle().Hardware, HighFieldOpt.clsHighFieldParameters)
+        ' As the option manager tells it a setup opens: its table is synchronized into the setup.
+        Dim h = opt.GetHandle()
+        h.SetupOpenClose(True)
         hdw.DegaussPeakField = 40
         hdw.MagnetAngleAsLotID = True
         hdw.ShowMagnetAngle = True
-        ' Closing the setup stores them in it (the option's table synchronized into it when the
-        ' setup opened); opening it restores them.
-        F.SaveAndReopen()
+        ' Closing the setup stores them in it; opening it restores them.
+        h.SetupOpenClose(False)
         hdw.DegaussPeakField = 0
         hdw.MagnetAngleAsLotID = False
         hdw.ShowMagnetAngle = False
-        F.SaveAndReopen()
+        h.SetupOpenClose(True)
         Assert.Equal(40.0!, hdw.DegaussPeakField)
         Assert.True(hdw.MagnetAngleAsLotID)
         Assert.True(hdw.ShowMagnetAngle)
