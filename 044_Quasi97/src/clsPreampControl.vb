@@ -203,7 +203,7 @@ Public MustInherit Class clsPreampControl
             ' than PreampCtrlArray.
             Dim TempArray = GStrFunc.NewXarrayDB()
             PreampCtrlArray.GetXar(TempArray)
-            PreampDll.PreampControlEvent(EventStr, TempArray)
+            PreampDll.PreampControlEvent(EventStr, TempArray, Nothing)
             If EventStr = ABHVOffsetStr Or EventStr = DEFAULTABHVOFFSETSTR Then
                 HSAUtils.ABHVOffset = TempArray.Value(0, 0)
             End If

@@ -454,7 +454,7 @@ Partial Public Class clsPreampHSA
         Else
             Dim xarr As Object = GStrFunc.NewXarrayDB
             localXarray.GetXar(xarr)
-            PreampDll.PreampControlEvent(eventName, xarr)
+            PreampDll.PreampControlEvent(eventName, xarr, Nothing)
             xarr = Nothing
 
         End If
