@@ -12,3 +12,9 @@ for f in *.mda *.mdb *.accdb ../Preamps.NET/*.mda; do if [ -e "$f" ]; then cp "$
 cp Reporting/*.xsd "$DEST/Reporting/"
 cp ISIopts.xml "$DEST/"   # the add-in catalogue: read only by the program
 for f in quasi.xml UserOpts.xml; do if [ ! -e "$DEST/$f" ]; then cp "$f" "$DEST/"; fi; done
+# Parts that read their own template from their own data folder (under Mono CommonApplicationData is /usr/share).
+own() { mkdir -p "/usr/share/$2"; if [ -e "$1" ]; then cp "$1" "/usr/share/$2/"; fi; }
+own Watlow.mda "Northwind Test Systems/Watlow96Lib"
+own velvovo2010.mda "Example Instruments Co/OBSARIA"
+own TELWafer/WFSetups.mdt "Northwind Metrology/TELWafer"
+own EGWaferNET/WFSetups.mdt "Fabrikam Devices/EGWafer"
