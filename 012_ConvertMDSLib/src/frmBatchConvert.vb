@@ -85,7 +85,12 @@ Public Class frmBatchConvert
 
         sender.enabled = False
         Try
-            ' Only names currently in lstSetups are restored.
+            ' The list shows only setups without a backup, so it is refilled with the setups that have
+            ' one, and those are restored.
+            lstSetups.Items.Clear()
+            For Each bk As String In System.IO.Directory.EnumerateFiles(txtPath.Text, "*.mds_4")
+                lstSetups.Items.Add(System.IO.Path.GetFileNameWithoutExtension(bk))
+            Next
             For i = 0 To lstSetups.Items.Count - 1
                 stp = txtPath.Text & "\" & lstSetups.Items(i).ToString
                 If System.IO.File.Exists(stp & ".mds_4") Then

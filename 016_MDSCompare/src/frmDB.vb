@@ -179,10 +179,11 @@ Friend Class frmDB
         Try
             Dim query As String = ""
             grdMain.Columns.Clear()
+            ' No table selected (Mono raises SelectedIndexChanged when the list is cleared): nothing to show.
+            If cmbTable1.Text = "" Then Exit Sub
             ' In single-file mode the grid shows the table ordered by its primary keys. dEdit is
             ' filled without ordering.
             If modeSingle() Then
-                If cmbTable1.Text = "" Then Exit Sub
                 db(0).Open()
                 Dim select1 As OleDbCommand = New OleDbCommand("SELECT * FROM [" & cmbTable1.Text & "]", db(0))
                 Dim da As OleDbDataAdapter = New OleDbDataAdapter(select1)

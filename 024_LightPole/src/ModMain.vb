@@ -36,7 +36,7 @@ Module ModMain
     Public Sub GetAppDataPath()
         Dim foundPath As String
         foundPath = System.Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\"
-        appDataPath = foundPath & "Contoso Instruments Ltd" & "\Quasi97"
+        appDataPath = foundPath & "Northwind Test Systems" & "\Quasi97"
     End Sub
 
     Public Sub Main()

@@ -131,7 +131,7 @@ Public Class frm6xMux
 
     Private Sub cmdDetect6xMux_Click(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles cmdDetect6xMux.Click
         ofrmDiag.Close()
-        oFrm2xBarCalibration.Close()
+        oFrm2xBarCalibration?.Close()
         GMux6x.Initialize()
         For i As Short = 0 To 5
             ' Each board is selected before its presence is read, so board 5 stays selected
@@ -178,7 +178,7 @@ Public Class frm6xMux
         If eventSender.Checked Then
             ' Position in this array is the board index; 6 is MUX.
             Dim Index As Short = CShort(Array.IndexOf(New System.Windows.Forms.RadioButton() {Me.optInterface_0, Me.optInterface_1, Me.optInterface_2, Me.optInterface_3, Me.optInterface_4, Me.optInterface_5, Me.optInterface_6}, eventSender))
-            oFrm2xBarCalibration.Close()
+            oFrm2xBarCalibration?.Close()
             GMux6x.SelectBoard = Index
         End If
     End Sub

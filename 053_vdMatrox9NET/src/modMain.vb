@@ -157,7 +157,7 @@ Friend Module modMain
         "WritePrivateProfileStringA" (ByVal lpApplicationName As String, _
         ByVal lpKeyName As String, ByVal lpString As String, _
         ByVal lpFileName As String) As Int32
-    Private Declare Function GetPrivateProfileString Lib "Kernel32" Alias _
+    Private Declare Function GetPrivateProfileString Lib "kernel32" Alias _
     "GetPrivateProfileStringA" (ByVal lpAppName As String, _
     ByVal lpKeyName As String, ByVal lpDefault As String, _
     ByVal lpReturnedString As System.Text.StringBuilder, _

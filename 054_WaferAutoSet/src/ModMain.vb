@@ -14,7 +14,7 @@ Module ModMain
                                 "WritePrivateProfileStringA" (ByVal lpApplicationName As String, _
                                             ByVal lpKeyName As String, ByVal lpString As String, _
                                             ByVal lpFileName As String) As Integer
-    Declare Function GetPrivateProfileString Lib "Kernel32" _
+    Declare Function GetPrivateProfileString Lib "kernel32" _
                             Alias "GetPrivateProfileStringA" _
                             (ByVal lpAppName As String, ByVal lpKeyName As String, _
                              ByVal lpDefault As String, _

@@ -17,24 +17,28 @@ Public Class ConvertMDSLibTests
     End Sub
 
     ''' <summary>
-    ''' Runs an action that shows modal message boxes, answers each with the named button from inside
-    ''' the box's own message loop, and returns the boxes' texts.
+    ''' Runs an action that shows modal message boxes, answers each with the first of the named buttons it
+    ''' has, from inside the box's own message loop, and returns the boxes' texts.
     ''' </summary>
-    Friend Shared Function Answering(ByVal button As String, ByVal action As Action) As List(Of String)
+    Friend Shared Function Answering(ByVal action As Action, ParamArray buttons() As String) As List(Of String)
         Dim texts As New List(Of String)
-        Dim answer As New Timer With {.Interval = 100}
-        AddHandler answer.Tick, Sub()
-                                    For Each box In Application.OpenForms.Cast(Of Form).Where(Function(w) w.Visible AndAlso w.Modal).ToList
-                                        Dim b = box.Controls.OfType(Of Button).FirstOrDefault(Function(c) c.Text.Replace("&", "") = button)
-                                        If b Is Nothing Then Continue For
-                                        texts.Add(String.Join(" ", box.GetType.GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(box)))))
-                                        b.PerformClick()
-                                    Next
-                                End Sub
+        ' Polled on every idle pass and tick of the box's loop, ahead of the fixture's answerer.
+        Dim answer As New Timer With {.Interval = 20}
+        Dim look As EventHandler = Sub()
+                                       For Each box In Application.OpenForms.Cast(Of Form).Where(Function(w) w.Visible AndAlso w.Modal).ToList
+                                           Dim b = box.Controls.OfType(Of Button).Where(Function(c) buttons.Contains(c.Text.Replace("&", ""))).OrderBy(Function(c) Array.IndexOf(buttons, c.Text.Replace("&", ""))).FirstOrDefault
+                                           If b Is Nothing Then Continue For
+                                           texts.Add(String.Join(" ", box.GetType.GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(box)))))
+                                           b.PerformClick()
+                                       Next
+                                   End Sub
+        AddHandler answer.Tick, look
+        AddHandler Application.Idle, look
         answer.Start()
         Try
             action()
         Finally
+            RemoveHandler Application.Idle, look
             answer.Dispose()
         End Try
         Return texts
@@ -55,17 +59,20 @@ Public Class ConvertMDSLibTests
     Public Sub BatchConversionOfASetupAndItsUndo()
         Dim opt = CType(F.Qst.HOptionManager.GetPointerByFunctionNET("ConvertMDS"), Quasi97.clsHardwareOption)
         If opt Is Nothing Then
-            Assert.True(F.Qst.HOptionManager.AddModule("ConvertMDSLib.clsHOption", "", "ConvertMDS", ""))
+            Answering(Sub() Assert.True(F.Qst.HOptionManager.AddModule("ConvertMDSLib.clsHOption", "", "ConvertMDS", "")), "Yes")
             opt = CType(F.Qst.HOptionManager.GetPointerByFunctionNET("ConvertMDS"), Quasi97.clsHardwareOption)
         End If
         Assert.Equal("ConvertMDSLib.clsHOption", opt.ClassName)
 
-        ' A setup of the old kind: units written with the micro sign and "(Ohms", version 5000.
-        F.SaveAndReopen()
+        ' A setup of the old kind: units written with the micro sign and "(Ohms", version 5000. Reopening a
+        ' setup may offer an add-in for the tester's hardware: Yes.
+        Answering(AddressOf F.SaveAndReopen, "Yes")
         Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "convmds-" & Guid.NewGuid.ToString("N"))).FullName
         Dim stp = Path.Combine(dir, "old.mds")
         File.Copy(F.SetupFile, stp)
         Query(stp, "UPDATE [Quasi] SET [Version] = ?", 5000)
+        ' No operator login when the converter reopens it.
+        Query(stp, "UPDATE [Options] SET [PromptLogin] = ?", False)
         Query(stp, "CREATE TABLE [Units] ([ID] COUNTER, [Unit] TEXT(50), [Remark] MEMO)")
         Query(stp, "INSERT INTO [Units] ([Unit], [Remark]) VALUES (?, ?)", "µV (Ohms)", "µV")
 
@@ -77,15 +84,14 @@ Public Class ConvertMDSLibTests
             frm.showFilesInPath()
             Assert.Equal({"old"}, frm.lstSetups.Items.Cast(Of String).ToArray)
 
-            Answering("OK",
-                Sub()
+            Answering(Sub()
                     frm.cmdSTART.PerformClick()
                     Dim until = Now.AddSeconds(60)
                     Do While frm.cmdAbort.Enabled AndAlso Now < until
                         Application.DoEvents()
                         Threading.Thread.Sleep(20)
                     Loop
-                End Sub)
+                End Sub, "OK", "Yes")
             Dim status = frm.lstStatus.Items.Cast(Of String).ToArray
             Assert.Contains("Stage 1 Complete", status)
             Assert.Contains("Stage 2 Complete", status)
@@ -98,13 +104,13 @@ Public Class ConvertMDSLibTests
             ' Converted setups leave the list.
             Assert.Empty(frm.lstSetups.Items)
 
-            Answering("Yes", Sub() frm.cmdUndo.PerformClick())
+            Assert.Single(Answering(Sub() frm.cmdUndo.PerformClick(), "Yes"))
             Assert.False(File.Exists(stp & "_4"))
             Assert.Equal("µV (Ohms)", Query(stp, "SELECT [Unit] FROM [Units]"))
             Assert.Equal(5000L, CLng(Query(stp, "SELECT [Version] FROM [Quasi]")))
         Finally
             frm.Hide()
-            F.SaveAndReopen()
+            Answering(AddressOf F.SaveAndReopen, "Yes")
         End Try
     End Sub
 End Class

@@ -17,7 +17,7 @@ Public Class LightPoleTests
     Private Function AddOption() As Quasi97.clsHardwareOption
         Dim opt = CType(F.Qst.HOptionManager.GetPointerByFunctionNET("LightPole"), Quasi97.clsHardwareOption)
         If opt IsNot Nothing Then Return opt
-        Assert.True(F.Qst.HOptionManager.AddModule("LightPole.clsHOption", "", "LightPole", ""))
+        ConvertMDSLibTests.Answering(Sub() Assert.True(F.Qst.HOptionManager.AddModule("LightPole.clsHOption", "", "LightPole", "")), "Yes")
         Return CType(F.Qst.HOptionManager.GetPointerByFunctionNET("LightPole"), Quasi97.clsHardwareOption)
     End Function
 

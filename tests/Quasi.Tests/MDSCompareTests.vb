@@ -30,7 +30,8 @@ Public Class MDSCompareTests
     ''' Quasi.Version and an extra table), compares them with the given ignore list and returns the report.
     ''' </summary>
     Private Function Compare(ByVal ignore As String) As String()
-        F.SaveAndReopen()
+        ' Reopening a setup may offer an add-in for the tester's hardware: Yes.
+        ConvertMDSLibTests.Answering(AddressOf F.SaveAndReopen, "Yes")
         Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "mdscmp-" & Guid.NewGuid.ToString("N"))).FullName
         Dim ref = Path.Combine(dir, "ref.mds"), edit = Path.Combine(dir, "edit.mds")
         File.Copy(F.SetupFile, ref)
@@ -42,7 +43,7 @@ Public Class MDSCompareTests
         MDSCompare.My.Settings.FilterFile = Path.Combine(dir, "ignore.csv")
 
         Dim frm As New MDSCompare.frmDB
-        Dim boxes = ConvertMDSLibTests.Answering("OK",
+        Dim boxes = ConvertMDSLibTests.Answering(
             Sub()
                 frm.Show()
                 frm.OpenDB(0, edit)
@@ -51,7 +52,7 @@ Public Class MDSCompareTests
                 frm.cmdCompare.Enabled = True
                 frm.cmdCompare.PerformClick()
                 Windows.Forms.Application.DoEvents()
-            End Sub)
+            End Sub, "OK")
         Try
             Assert.Empty(boxes)
             Assert.Equal(edit, frm.DBName(0))

@@ -35,6 +35,13 @@ Public Class QuasiFixture
         Assert.Equal(0, install.ExitCode)
 
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US", False)
+        ' As 045's Sub Main: an exception on the window thread (e.g. Mono's GDI+ painting a grid) goes to a
+        ' handler instead of ending the process.
+        Try
+            Windows.Forms.Application.SetUnhandledExceptionMode(Windows.Forms.UnhandledExceptionMode.CatchException)
+        Catch ex As InvalidOperationException
+        End Try
+        AddHandler Windows.Forms.Application.ThreadException, Sub(sender, e) Console.Error.WriteLine("Window thread: " & e.Exception.Message)
         ' 045 runs in its own folder, where the modules' X.dll are found.
         Directory.SetCurrentDirectory(here)
         SetupFile = Path.Combine(Path.GetTempPath(), "quasi-" & Guid.NewGuid.ToString("N") & ".mds")

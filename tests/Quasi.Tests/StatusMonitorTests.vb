@@ -17,7 +17,7 @@ Public Class StatusMonitorTests
     Private Function AddOption() As Quasi97.clsHardwareOption
         Dim opt = CType(F.Qst.HOptionManager.GetPointerByFunctionNET("Interlock"), Quasi97.clsHardwareOption)
         If opt IsNot Nothing Then Return opt
-        Assert.True(F.Qst.HOptionManager.AddModule("StatusMonitor.clsHOption", "", "Interlock", ""))
+        ConvertMDSLibTests.Answering(Sub() Assert.True(F.Qst.HOptionManager.AddModule("StatusMonitor.clsHOption", "", "Interlock", "")), "Yes")
         Return CType(F.Qst.HOptionManager.GetPointerByFunctionNET("Interlock"), Quasi97.clsHardwareOption)
     End Function
 

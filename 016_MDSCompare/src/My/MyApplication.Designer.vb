@@ -5,6 +5,9 @@ Option Explicit On
 Namespace My
     
     Partial Friend Class MyApplication
-        
+
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = Global.MDSCompare.frmDB
+        End Sub
     End Class
 End Namespace

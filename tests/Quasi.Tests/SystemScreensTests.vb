@@ -1,0 +1,172 @@
+Imports Xunit
+
+''' <summary>
+''' The jobs behind Quasi97's system, calibration and diagnostics screens, through the objects the
+''' program joins them to: channels found by their UserAPI members, calibration, the system settings
+''' and preamp chip, timing, bar-code rules, login fields and the random test results mode.
+''' </summary>
+<Collection("Quasi")>
+Public Class SystemScreensTests
+    Private ReadOnly F As QuasiFixture
+
+    Public Sub New(ByVal fixture As QuasiFixture)
+        F = fixture
+    End Sub
+
+    ''' <summary>A channel with two user settings, one shown by name (Low/High for 0/1).</summary>
+    Public Class ProbeChannel
+        Inherits Q97Shared.MeasChannel
+        <Q97Shared.UserAPI> Public Property Gain As Double = 2.5
+        <Q97Shared.UserAPI(LimitsDisp:={"Low", "High"}, LimitsVals:={0, 1})> Public Property Range As Integer
+    End Class
+
+    <Fact>
+    Public Sub Channels_DiscoveredStoredRestoredAndApplied()
+        Dim cm = F.Qst.ChannelManager
+        Dim ch As New ProbeChannel With {.ChannelTag = "Probe"}
+        cm.RegisterBaseChannel(ch)
+        Try
+            Dim bch = cm.BaseChannels.Find(Function(b) b.CHName = "Probe")
+            Assert.Equal({"Gain", "Range"}, bch.chanProps.Select(Function(a) a.UserFriendlyName).OrderBy(Function(s) s).ToArray)
+            Assert.Equal("2.500", bch.chanProps.Find(Function(a) a.UserFriendlyName = "Gain").DefaultValue)
+            Assert.Equal("Low", bch.chanProps.Find(Function(a) a.UserFriendlyName = "Range").DefaultValue)
+
+            cm.CreateDefaultChannelList()
+            Dim cc = cm.CustomChannels.Find(Function(c) c.BaseChanStr = "Probe")
+            cc.UserName = "My probe"
+            cc.chanProps.Find(Function(a) a.UserFriendlyName = "Gain").PropValue = "4"
+            cc.chanProps.Find(Function(a) a.UserFriendlyName = "Range").PropValue = "High"
+            cm.StoreParameters()
+            F.SaveAndReopen()
+
+            cc = cm.CustomChannels.Find(Function(c) c.BaseChanStr = "Probe")
+            Assert.Equal("My probe", cc.UserName)
+            Assert.Equal("4", cc.chanProps.Find(Function(a) a.UserFriendlyName = "Gain").PropValue)
+            cm.CurrentCustomChannel = "My probe"
+            Assert.Equal(4.0, ch.Gain)
+            Assert.Equal(1, ch.Range)
+        Finally
+            cm.CurrentCustomChannel = cm.CustomChannels(0).UserName
+            cm.UnregisterBaseChannel(ch)
+            cm.CustomChannels.RemoveAll(Function(c) c.BaseChanStr = "Probe")
+            cm.StoreParameters()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Calibration_StoredAndReadBack()
+        Dim cal = F.Qst.CalibrationParams
+        cal.AmbientTemp = 23.5
+        cal.VCRes = 12.25
+        cal.StoreParameters()
+        cal.AmbientTemp = 0
+        cal.RestoreParameters()
+        Assert.Equal(23.5F, cal.AmbientTemp)
+        Assert.Equal(12.25F, cal.VCRes)
+    End Sub
+
+    <Fact>
+    Public Sub SystemSettingsAndPreampChip_StoredAndRestored()
+        ' The HSA configuration is chosen as the System screen chooses it; there the preamp chip is
+        ' chosen (on the bar ones the board names it);
+        ' remote mode answers the add-in prompts of the configurations' boards.
+        Dim sys = F.Qst.SystemParameters
+        Dim cfg = sys.TesterConfigExt
+        F.Qst.RemoteMode = 1
+        Try
+            sys.TesterConfigExt = 1
+            sys.PreampChip = "PRPA5171"
+            sys.PartID = "P-17"
+            sys.Comments = "system screen"
+            sys.StoreParameters()
+            sys.PartID = ""
+            sys.RestoreParameters()
+            Assert.Equal(1S, sys.TesterConfig)
+            Assert.Equal("PRPA5171", sys.PreampChip)
+            Assert.Equal("P-17", sys.PartID)
+            Assert.Equal("system screen", sys.Comments)
+        Finally
+            sys.TesterConfigExt = cfg
+            sys.StoreParameters()
+            F.Qst.RemoteMode = 0
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Timing_StoredAndRestored()
+        Dim t = F.Qst.TimingParameters
+        t.DefaultTiming = False
+        t.BEWithWriteOn = 15
+        t.BEwithWriteOff = -35
+        t.StoreParameters()
+        t.BEWithWriteOn = 0
+        t.RestoreParameters()
+        Assert.False(t.DefaultTiming)
+        Assert.Equal(15, t.BEWithWriteOn)
+        Assert.Equal(-35, t.BEwithWriteOff)
+        Assert.Equal(50.0F, t.MinimumWriteTime)
+    End Sub
+
+    <Fact>
+    Public Sub BarCodeDefinitions_StoredAndRestored()
+        Dim bc = F.Qst.BarCodeParams
+        Dim keep = bc.BarCodeGrid.ToList
+        bc.BarCodeGrid.Add(New Quasi97.BarCodeItem With {.SetupName = "bars.mds", .VerificationString = "AB??", .SelectHeads = True, .Heads = "101"})
+        bc.StoreParameters()
+        Try
+            bc.BarCodeGrid.Clear()
+            bc.RestoreParameters()
+            Dim item = bc.BarCodeGrid.Single(Function(b) b.VerificationString = "AB??")
+            Assert.Equal("bars.mds", item.SetupName)
+            Assert.True(item.SelectHeads)
+            Assert.False(item.SelectSetup)
+            Assert.Equal("101", item.Heads)
+        Finally
+            bc.BarCodeGrid.Clear()
+            keep.ForEach(AddressOf bc.BarCodeGrid.Add)
+            bc.StoreParameters()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LoginParameters_StoredAndRestored()
+        Dim opt = F.Qst.OptionsParameters
+        opt.LoginFieldNames(1).LogInField = "Shift"
+        opt.LoginFieldNames(1).Required = True
+        opt.AutoLogFileName(2) = 3
+        opt.StoreParameters()
+        opt.LoginFieldNames(1).LogInField = ""
+        opt.RestoreParameters()
+        Assert.Equal("Shift", opt.LoginFieldNames(1).LogInField)
+        Assert.True(opt.LoginFieldNames(1).Required)
+        Assert.Equal(CByte(3), opt.AutoLogFileName(2))
+    End Sub
+
+    <Fact>
+    Public Sub Features_RandomTestResultsModeReadsRandomSMANFileIntoBlockReads()
+        ' frmFeatures and modMain are Friend: reached as frmDiag reaches them.
+        Dim asm = GetType(Quasi97.Application).Assembly
+        Dim m = asm.GetType("Quasi97.modMain")
+        Dim userPath = CStr(m.GetField("AppDataUserPath").GetValue(Nothing))
+        IO.File.WriteAllLines(IO.Path.Combine(userPath, "randomsman.csv"), {"7", "-3", "12"})
+        ' frmFeatures is opened from Diagnostics, which is open meanwhile.
+        Dim diag = CType(F.Qst.SpecialForm("FRMDIAG"), Windows.Forms.Form)
+        Dim frm = CType(Activator.CreateInstance(asm.GetType("Quasi97.frmFeatures"), True), Windows.Forms.Form)
+        Dim chk = CType(CallByName(frm, "chkRandomTestResults", CallType.Get), Windows.Forms.CheckBox)
+        Dim buf(0) As Short
+        frm.Show()
+        Try
+            chk.Checked = True
+            Assert.True(CBool(m.GetField("gRandomTestResultsMode").GetValue(Nothing)))
+            m.GetField("gRunTestInProgress").SetValue(Nothing, True)
+            F.Qst.QSTHardware.GetRegBlockSpecial(0, buf, 3, 1, False)
+            Assert.Equal(New Short() {7, -3, 12}, buf)
+        Finally
+            m.GetField("gRunTestInProgress").SetValue(Nothing, False)
+            chk.Checked = False
+            frm.Close()
+            diag.Close()
+        End Try
+        Assert.False(CBool(m.GetField("gRandomTestResultsMode").GetValue(Nothing)))
+    End Sub
+End Class
