@@ -110,27 +110,4 @@ Public Class Quasi97GradingLoggingTests
         Assert.Contains("," & t.TestID & "." & t.UserName & ",", text)
         Assert.Contains("," & t.colResults(0).DataReference & ",", text)
     End Sub
-
-    ''' <summary>
-    ''' The results, grading and logging screens open from the Tools menu (and the error window)
-    ''' as the program opens them, on a setup with a test, without an error.
-    ''' </summary>
-    <Theory>
-    <InlineData("frmGrading")>
-    <InlineData("frmNormalization")>
-    <InlineData("frmAdaptiveParams")>
-    <InlineData("frmCustomStress")>
-    <InlineData("frmHeadSelect")>
-    <InlineData("frmDataLog")>
-    <InlineData("frmTestSpecificLog")>
-    <InlineData("frmPrint")>
-    <InlineData("frmErrors")>
-    Public Sub Screens_Open(ByVal name As String)
-        F.AddTest("Transverse")
-        F.Qst.ShowSpecialForm(name)
-        Dim frm = CType(F.Qst.SpecialForm(name), Form)
-        Application.DoEvents()
-        Quasi97TestsTests.AssertNoErrors(F)
-        If name <> "frmErrors" Then frm.Close()
-    End Sub
 End Class

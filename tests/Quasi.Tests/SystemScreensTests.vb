@@ -140,6 +140,10 @@ Public Class SystemScreensTests
         Assert.Equal("Shift", opt.LoginFieldNames(1).LogInField)
         Assert.True(opt.LoginFieldNames(1).Required)
         Assert.Equal(CByte(3), opt.AutoLogFileName(2))
+        ' The shared setup goes back to no login fields, so a later login asks for the password alone.
+        opt.LoginFieldNames(1).LogInField = ""
+        opt.LoginFieldNames(1).Required = False
+        opt.StoreParameters()
     End Sub
 
     <Fact>
