@@ -33,6 +33,12 @@ Public Class QuasiFixture
         Dim install = Process.Start(New ProcessStartInfo("sh", """" & Path.GetFullPath(Path.Combine(here, "..", "..", "install-data.sh")) & """") With {.UseShellExecute = False})
         install.WaitForExit()
         Assert.Equal(0, install.ExitCode)
+        ' The preamp drivers the build puts in Preamps.NET beside out/ go beside this program's folder too.
+        Dim drivers = Path.Combine(here, "..", "Preamps.NET")
+        Directory.CreateDirectory(drivers)
+        For Each f In Directory.GetFiles(Path.Combine(here, "..", "..", "Preamps.NET"))
+            File.Copy(f, Path.Combine(drivers, Path.GetFileName(f)), True)
+        Next
 
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US", False)
         ' As 045's Sub Main: an exception on the window thread (e.g. Mono's GDI+ painting a grid) goes to a
