@@ -259,6 +259,7 @@ namespace Brabeto.SECS
 			UserCount++;
 			// Only the first user launches the server; later callers only raise the count.
 			if (TclServer == null)
+			try
 			{
                 string tclexe;
                 string ud;
@@ -371,6 +372,20 @@ namespace Brabeto.SECS
 				MB_ServerSQL = "SERVER_SQL";
 				MB_ServerError = "TCL_ERROR"; // crash or lost-connection catching
 				DmhConnect();
+			}
+			catch
+			{
+				// A failed start is taken back as the last ServerStop would, so that no group,
+				// user count or server is left behind for the next ServerStart.
+				if (dmh != null)
+					ServerStop();
+				else
+				{
+					UserCount--;
+					DmhGroupName = null;
+					TclServer = null;
+				}
+				throw;
 			}
 		}
 
@@ -1849,7 +1864,7 @@ namespace Brabeto.SECS
         [Description("returns a list of int [2] arrays for the current CEID, RPTID association links")]
         public ArrayList EventReportLinks()
         {
-            string tcl = "telect CEID,RPTID from ei_event_report where spname='"
+            string tcl = "select CEID,RPTID from ei_event_report where spname='"
                        + spname + "'";
             string rc = ServerSQLReply(tcl);
             string[] rcx = this.ListSplit(rc);
@@ -2977,7 +2992,7 @@ namespace Brabeto.SECS
         [Description("Returns the Variable IDs in an event report definition")]
         public int[] ReportGetDef(int rptID)
         {
-            string icmd = "telect VIDs from ei_report where spname='"
+            string icmd = "select VIDs from ei_report where spname='"
                         + spname + "' and RPTID='" + rptID.ToString() + "'";
             string rc = ServerSQLReply(icmd);
             string[] rcx = ListSplit(rc);
@@ -3057,7 +3072,7 @@ namespace Brabeto.SECS
         [Description("returns an array of rptIDs for current report definitions")]
         public int[] ReportsList()
         {
-            string tcl = "telect RPTID from ei_report where spname='" + spname + "'";
+            string tcl = "select RPTID from ei_report where spname='" + spname + "'";
             string rc = ServerSQLReply(tcl);
             string[] rcx = ListSplit(rc);
             if (rcx.Length == 7)

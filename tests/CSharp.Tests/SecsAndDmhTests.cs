@@ -21,6 +21,9 @@ namespace CSharp.Tests
             // Constructing a port starts the shared SECS server first; with none installed it stops there.
             var x = Assert.ThrowsAny<Exception>(() => new Brabeto.SECS.SecsPort("h29port", "GEM"));
             Assert.StartsWith("Cannot find .NET SecsServer.tcl or .exe file", x.Message);
+            // The failed start keeps no group: a port of another group is tried as the first.
+            x = Assert.ThrowsAny<Exception>(() => new Brabeto.SECS.SecsPort("h65port", "H65GROUP"));
+            Assert.StartsWith("Cannot find .NET SecsServer.tcl or .exe file", x.Message);
         }
     
         /// <summary>
@@ -32,7 +35,6 @@ namespace CSharp.Tests
         {
             string here = Path.GetDirectoryName(new Uri(typeof(SecsAndDmhTests).Assembly.CodeBase).LocalPath);
             Environment.SetEnvironmentVariable("DMH_DOTNET_TCLDIR", Path.Combine(here, "SecsServer"));
-            FailedStart.Forget();
             var sp = new Brabeto.SECS.SecsPort("h31alarms", "H31GROUP");
             try
             {
@@ -49,20 +51,31 @@ namespace CSharp.Tests
                 Environment.SetEnvironmentVariable("DMH_DOTNET_TCLDIR", null);
             }
         }
-    }
 
-    /// <summary>
-    /// A ServerStart that found no server keeps its group name and user count (and ServerStop cannot
-    /// undo them, having no connection), so a later port of another group is refused; this forgets them.
-    /// </summary>
-    class FailedStart : Brabeto.SECS.SecsPort
-    {
-        internal static void Forget()
+        /// <summary>
+        /// Event report definitions and their event links as the port reads them from the server's
+        /// tables (made here: the server stand-in keeps none of its own).
+        /// </summary>
+        [Fact]
+        public void ReportsAreReadFromTheServersTables()
         {
-            if (TclServer == null)
+            string here = Path.GetDirectoryName(new Uri(typeof(SecsAndDmhTests).Assembly.CodeBase).LocalPath);
+            Environment.SetEnvironmentVariable("DMH_DOTNET_TCLDIR", Path.Combine(here, "SecsServer"));
+            var sp = new Brabeto.SECS.SecsPort("h65reports", "H65GROUP");
+            try
             {
-                UserCount = 0;
-                DmhGroupName = null;
+                Brabeto.SECS.SecsPort.ServerSQLReply("create table ei_report (spname TEXT, RPTID INTEGER, VIDs TEXT)");
+                Brabeto.SECS.SecsPort.ServerSQLReply("create table ei_event_report (spname TEXT, CEID INTEGER, RPTID INTEGER)");
+                Brabeto.SECS.SecsPort.ServerSQLReply("insert into ei_report values ('h65reports', 7, '1 2')");
+                Brabeto.SECS.SecsPort.ServerSQLReply("insert into ei_event_report values ('h65reports', 3000, 7)");
+                Assert.Equal(new[] { 7 }, sp.ReportsList());
+                Assert.Equal(new[] { 1, 2 }, sp.ReportGetDef(7));
+                Assert.Equal(new[] { 3000, 7 }, (int[])Assert.Single(sp.EventReportLinks()));
+            }
+            finally
+            {
+                sp.Delete();
+                Environment.SetEnvironmentVariable("DMH_DOTNET_TCLDIR", null);
             }
         }
     }

@@ -114,7 +114,6 @@ Public Class Quasi97TestsTests
     Public Sub StaticTests_WriteFaultAndWriterRes_StoreRestoreAndRun()
         Dim heads = F.Qst.SystemParameters.NumberOfHeads
         F.Qst.SystemParameters.TesterConfigExt = 9
-        Errors(F).Nodes.Clear()    ' its preamp chip has no row in preamps2k: a notice only
         Try
             Dim t = CType(F.AddTest("Static Tests"), Quasi97.StaticTests)
             For Each r As DataRow In t.Tests.Rows
@@ -153,6 +152,22 @@ Public Class Quasi97TestsTests
         Run(t)
         Assert.Equal(50.0, CDbl(Row(t.colResults.Single, "Read Bias CH0")(1)))
         Assert.Equal("Quasi97.ucSystemSet", Screen(t))
+    End Sub
+
+    ''' <summary>
+    ''' The operator's Start on a new setup's tester configuration (2xBar G3) powers its board with the
+    ''' setup's default clamp voltage, within the board's range; Stop powers it off again.
+    ''' </summary>
+    <Fact>
+    Public Sub Start_PowersTheNewSetupsTesterWithItsDefaults()
+        Assert.Equal(8S, F.Qst.SystemParameters.TesterConfig)
+        Try
+            F.Qst.QuasiParameters.Start = True
+            Assert.True(F.Qst.QuasiParameters.Start)
+        Finally
+            F.Qst.QuasiParameters.Start = False
+        End Try
+        AssertNoErrors()
     End Sub
 
     <Fact>

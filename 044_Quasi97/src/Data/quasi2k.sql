@@ -14,7 +14,7 @@ CREATE TABLE [System] ([ID] COUNTER, [MRChan] LONG NOT NULL DEFAULT 0, [FieldCha
   [SpecID] TEXT(255) DEFAULT '', [LotID] TEXT(255) DEFAULT '', [Comments] MEMO DEFAULT '',
   [MaxField] SINGLE DEFAULT 700, [PreHeatTime] SINGLE DEFAULT 0, [HdType] LONG DEFAULT 0, [KBeta] SINGLE DEFAULT 0,
   [NumberOfHeads] LONG DEFAULT 1, [HGAPreampGainFormula] TEXT(255) DEFAULT '', [WriteFrequency] SINGLE DEFAULT 100,
-  [WriteStop] LONG DEFAULT 0, [ClampVoltage] SINGLE DEFAULT 0, [StartupPreheatTime] SINGLE DEFAULT 0,
+  [WriteStop] LONG DEFAULT 0, [ClampVoltage] SINGLE DEFAULT 1, [StartupPreheatTime] SINGLE DEFAULT 0,
   [ABHVOffsetRes1] SINGLE DEFAULT 0, [ABHVOffsetRes2] SINGLE DEFAULT 0, [EnabCalcABHVOffset] YESNO DEFAULT No,
   [ABHVOffsetMaxResChange] SINGLE DEFAULT 0, [ABHVOffsetMinBias] SINGLE DEFAULT 0, [ABHVOffsetCalcMode] TEXT(50) DEFAULT '',
   [BEControl] LONG DEFAULT 0, [ACTestBias] DOUBLE DEFAULT 0, [EnabPreampAutoDetect] YESNO DEFAULT No,
