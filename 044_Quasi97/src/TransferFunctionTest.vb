@@ -2372,7 +2372,7 @@ Public Class TransferFunctionTest
                                                UseDefaultMaxSlopeStep.GetType(), False, False, Nothing, Nothing))
             colParameters.Add(New clsTestParam("Max Slope Enable", "MaxSlopeEnable", Me, MaxSlopeEnable.GetType(), False, False, Nothing, Nothing))
             colParameters.Add(New clsTestParam("Max Slope Step (Oe)", "MaxSlopeStep", Me, MaxSlopeStep.GetType(), False, False, Nothing, Nothing))
-            colParameters.Add(New clsTestParam("Max Slope Variation Field Range (Oe)", "MaxSlopeFieldRange", Me,
+            colParameters.Add(New clsTestParam("Max Slope Variation Field Range (Oe)", "MaxSlopeVariationFieldRange", Me,
                                                MaxSlopeFieldRange.GetType(), False, False, Nothing, Nothing))
             UpdateResultUnits(NR)
             ResDef = New clsResultsDefinition

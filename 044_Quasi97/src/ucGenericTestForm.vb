@@ -91,12 +91,13 @@ Public Class ucGenericTestForm
         clsQSTTestNET.RefreshStatColumns(grdStats, lOwnerTest.StatsToHide)
 
         Try
-            NumberOfPointsChanged = True
             If lOwnerTest.colResults.Count > 0 Then
                 For rsidx As Integer = 0 To lOwnerTest.colResults.Count - 1
-                    ' Column 0 of the data holds X; every other column is one subset.
+                    ' Column 0 of the data holds X; every other column is one subset. Plotted by this
+                    ' class's AddSubset: a screen's override plots single points of its own test, which
+                    ' the screen links only after this base RunTimeInit returns.
                     For subs As Integer = 1 To lOwnerTest.colResults(rsidx).Data.Columns.Count - 1
-                        AddSubset(lOwnerTest.colResults.Count - rsidx, subs, -1, -1)
+                        MyClass.AddSubset(lOwnerTest.colResults.Count - rsidx, subs, -1, -1)
                     Next
                 Next
                 DisplayInfo()

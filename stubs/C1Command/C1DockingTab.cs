@@ -74,6 +74,13 @@ namespace C1.Win.C1Command
         public void BeginInit() { }
         public void EndInit() { }
 
+        // Mono's TabPages.Remove moves focus off a closing page that holds it before it moves SelectedIndex
+        // off that page, so Enter can come while SelectedIndex still names the removed (last) page.
+        protected override void OnEnter(EventArgs e)
+        {
+            if (SelectedIndex < TabCount) base.OnEnter(e);
+        }
+
         protected override void OnSelecting(TabControlCancelEventArgs e)
         {
             var args = new SelectedIndexChangingEventArgs(e.TabPageIndex);

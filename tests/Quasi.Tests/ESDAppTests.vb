@@ -44,7 +44,10 @@ Public Class ESDAppTests
         Dim r = ran.colResults(0)
         Assert.Equal({0.0, 1.0, 2.0, 3.0}, r.Data.Rows.Cast(Of DataRow).Select(Function(x) CDbl(x(0))).ToArray)
         Assert.Equal("Completed", CStr(r.GetResult("Result")))
-        ' Its screen, opened as the program opens a test's menu.
+        ' Its screen, opened as the program opens a test's menu, shows the results the test holds
+        ' without an error.
+        Quasi97TestsTests.Errors(F).Nodes.Clear()
         Assert.Equal("ucESD", F.Qst.GetMainModNew.OpenTestUI(ran).GetType.Name)
+        Quasi97TestsTests.AssertNoErrors(F)
     End Sub
 End Class

@@ -35,7 +35,7 @@ Public Class Quasi97TestsTests
     End Sub
 
     ''' <summary>The error window's list, where the code's messages and caught exceptions go.</summary>
-    Private Shared Function Errors(ByVal F As QuasiFixture) As TreeView
+    Friend Shared Function Errors(ByVal F As QuasiFixture) As TreeView
         Return CType(CType(F.Qst.SpecialForm("FRMERRORS"), Form).Controls.Find("tvErrors", True)(0), TreeView)
     End Function
 
@@ -74,6 +74,8 @@ Public Class Quasi97TestsTests
         t.SweepFrom = -100
         t.SweepTo = 100
         t.Cycles = 2
+        t.MaxSlopeFieldRange = 20
+        t.MaxSlopeVariationFieldRange = 50
         t.StoreParameters()
 
         Dim back = F.Reload(t)
@@ -85,6 +87,8 @@ Public Class Quasi97TestsTests
         ' One row per field step from -100 to 100, a forward and a reverse column per cycle.
         Dim r = t.colResults.Single
         Assert.Equal(CInt((t.SweepTo - t.SweepFrom) / t.SweepInc) + 1, r.Data.Rows.Count)
+        ' The run's parameters list each range under its own name.
+        Assert.Equal("50", r.GetParameter("Max Slope Variation Field Range (Oe)"))
         Assert.Equal("Quasi97.ucTransverse", Screen(t))
     End Sub
 
