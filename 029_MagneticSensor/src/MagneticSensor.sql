@@ -4,13 +4,13 @@
 -- column defaults, which are the test's own initial values.
 
 CREATE TABLE [DCNoiseIBias_MagSNSR] ([ID] COUNTER, [Setup] LONG DEFAULT 0, [Field] TEXT(255) DEFAULT '100',
-  [Samples] LONG DEFAULT 1000, [XAxis] LONG DEFAULT 0, [YAxis] LONG DEFAULT 0, [DiscardSamples] LONG DEFAULT 0,
+  [Samples] LONG DEFAULT 1024, [XAxis] LONG DEFAULT 0, [YAxis] LONG DEFAULT 0, [DiscardSamples] LONG DEFAULT 0,
   [SampleTime] SINGLE DEFAULT 0, [DeviceType] LONG DEFAULT 0, [DeviceName] TEXT(255) DEFAULT '', [iBias] SINGLE DEFAULT 0,
   [MeasRange] SINGLE DEFAULT 1000, [FirstPtDelay] SINGLE DEFAULT 0, [StressAfterDeviceSelect] YESNO DEFAULT No,
   [BridgeCircuit] YESNO DEFAULT No, [VBias] SINGLE DEFAULT 0, [MRChan] LONG DEFAULT 0);
 
 CREATE TABLE [DCNoiseVBias_MagSNSR] ([ID] COUNTER, [Setup] LONG DEFAULT 0, [Field] TEXT(255) DEFAULT '100',
-  [Samples] LONG DEFAULT 1000, [XAxis] LONG DEFAULT 0, [YAxis] LONG DEFAULT 0, [DiscardSamples] LONG DEFAULT 0,
+  [Samples] LONG DEFAULT 1024, [XAxis] LONG DEFAULT 0, [YAxis] LONG DEFAULT 0, [DiscardSamples] LONG DEFAULT 0,
   [SampleTime] SINGLE DEFAULT 0, [DeviceType] LONG DEFAULT 0, [DeviceName] TEXT(255) DEFAULT '', [VBias] SINGLE DEFAULT 0,
   [MeasRange] SINGLE DEFAULT 0, [MRChan] LONG DEFAULT 0);
 

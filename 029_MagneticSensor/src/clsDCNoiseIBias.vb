@@ -56,7 +56,7 @@ Public Class clsDCNoiseIBias
     Private fPtDelay As New CStopWatchMM
     Private Const LowRangeThreshold As Single = 100 'mV
 
-    Private _Samples As Integer = 1000
+    Private _Samples As Integer = 1024
     Private _Field As String = "100"
     Private _Device As Application.eDevices
     Private _DevicelName As String = ""

@@ -77,7 +77,7 @@ Public Class clsDCNoiseVBias
 
     Dim myNV As New NV
 
-    Dim _Samples As Integer = 1000
+    Dim _Samples As Integer = 1024
     Dim _Field As String = "100"
 
     Public Property MeasureRange As Single = 1000

@@ -6,8 +6,8 @@ Imports MagneticSensor
 ''' The magnetic sensor module as the program joins it: the "QPS Splitter" option on the hardware
 ''' list (its device absent), MagneticSensor.Application enabled under Selected Modules and loaded
 ''' by clsModules, each of its test types added to a new setup, its parameters stored and restored,
-''' run with no tester attached and shown on its screen; then the transverse calculations on a
-''' curve over the field pattern the transverse tests make.
+''' run as the Run button runs it with no tester attached and shown on its screen; then the
+''' transverse calculations on a curve over the field pattern the transverse tests make.
 ''' </summary>
 <Collection("Quasi")>
 Public Class MagneticSensorTests
@@ -43,25 +43,34 @@ Public Class MagneticSensorTests
     End Sub
 
     ''' <summary>
-    ''' Opens the test's screen as the main window does, runs the test with no tester attached, lets
-    ''' the screen take the test's events and returns the number of results it shows.
+    ''' Opens the test's screen as the main window does (it shows the stored parameters), runs the
+    ''' test as the Run button does, through the program's test shell, with no tester attached, lets
+    ''' the screen take the test's events and returns the results it shows (Nothing: none).
     ''' </summary>
-    Private Function RunOnScreen(ByVal t As Quasi97.clsQSTTestNET) As Integer
+    Private Function RunOnScreen(ByVal t As Quasi97.clsQSTTestNET) As DataView
         Using ui = CType(CType(F.Qst.GetMainMod(), Quasi97.clsSubModMain).OpenTestUI(t), Quasi97.ucGenericTestForm)
             ui.CreateControl()
             F.Qst.QuasiParameters.AbortTest = False
-            t.RunTest()
+            F.Qst.QuasiParameters.TestListLegacy(t.Key).RunTest()
             ' The screen takes the test's events through BeginInvoke.
             For i = 1 To 50
                 System.Windows.Forms.Application.DoEvents()
                 If ui.grdStats.DataSource IsNot Nothing Then Exit For
                 Threading.Thread.Sleep(20)
             Next
-            Assert.NotEmpty(t.colResults)
-            Dim shown = TryCast(ui.grdStats.DataSource, DataView)
-            Assert.NotNull(shown)
-            Return shown.Count
+            Return TryCast(ui.grdStats.DataSource, DataView)
         End Using
+    End Function
+
+    ''' <summary>
+    ''' The messages the program's message pane (frmErrors, Friend in Quasi97) shows under a source.
+    ''' </summary>
+    Private Shared Function Pane(ByVal source As String) As String()
+        Dim m = GetType(Quasi97.Application).Assembly.GetType("Quasi97.modMain")
+        Dim frm = CType(m.GetField("oFrmErrors").GetValue(Nothing), System.Windows.Forms.Form)
+        Dim node = CType(frm.Controls.Find("tvErrors", True).Single, System.Windows.Forms.TreeView).Nodes(source)
+        If node Is Nothing Then Return {}
+        Return node.Nodes.Cast(Of System.Windows.Forms.TreeNode).Select(Function(n) CStr(n.Tag)).ToArray
     End Function
 
     <Fact>
@@ -77,7 +86,7 @@ Public Class MagneticSensorTests
 
         Dim shown = RunOnScreen(t)
         Assert.Equal(512, t.colResults(0).Data.Rows.Count)
-        Assert.True(shown > 0)
+        Assert.True(shown.Count > 0)
     End Sub
 
     <Fact>
@@ -92,15 +101,14 @@ Public Class MagneticSensorTests
 
         Dim shown = RunOnScreen(t)
         Assert.Equal(100, t.colResults(0).Data.Rows.Count)
-        Assert.True(shown > 0)
+        Assert.True(shown.Count > 0)
     End Sub
 
-    Private Const SplitterSweep As String = "Waits for the field splitter's sweep with no splitter attached: QPSSplitLib's device-absent path gives no field look-up table (ApproximateFromLUT), so the sweep captures no field buffer and endofcycle finds none"
-
     ''' <summary>
-    ''' The sweep tests share Average and Cycles; each is stored, read back and run.
+    ''' The sweep tests share Average and Cycles: a new test of the type with both set, stored and
+    ''' read back.
     ''' </summary>
-    Private Sub SweepTestStoresRestoresAndRuns(ByVal id As String)
+    Private Function AddStored(ByVal id As String) As Quasi97.clsQSTTestNET
         Dim t = F.AddTest(id)
         Dim o As Object = t
         o.Average = CShort(3)
@@ -109,41 +117,71 @@ Public Class MagneticSensorTests
         Dim back As Object = F.Reload(t)
         Assert.Equal(CShort(3), CShort(back.Average))
         Assert.Equal(2, CInt(back.Cycles))
+        Return t
+    End Function
 
-        t.Cycles = 1
-        Dim shown = RunOnScreen(t)
-        Assert.True(t.colResults(0).Results.Rows.Count > 0, id)
-        Assert.True(shown > 0, id)
+    ''' <summary>
+    ''' A sweep test stored and read back, then run. The sweep is captured only when the tester is
+    ''' present (RunTest calls DoRunTransfer under ".Present OrElse dbgAlwaysRun"), so with none the
+    ''' run captures no curve: the result gets its table (the field or angle column, then For and Rev
+    ''' per cycle) and no points, the first end of cycle finds no captured buffer, RunTest's Catch
+    ''' posts that error to the message pane under the test's source and its Finally puts the tester
+    ''' back; the run ends and the screen shows no result.
+    ''' </summary>
+    Private Sub SweepTestStoresRestoresAndRuns(ByVal id As String, ByVal source As String, ByVal xColumn As String)
+        Dim t = AddStored(id)
+        Dim channel = F.Qst.QSTHardware.MRChannel
+        Assert.Null(RunOnScreen(t))
+        Dim r = Assert.Single(t.colResults)
+        Assert.Equal({xColumn, "For 1", "Rev 1", "For 2", "Rev 2"}, r.Data.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName.Split("("c)(0)).ToArray)
+        Assert.Equal(0, r.Data.Rows.Count)
+        Assert.Equal(0, r.Results.Rows.Count)
+        Assert.Contains(Pane(source), Function(m) m.StartsWith("[RunTest] "))
+        Assert.Equal(channel, F.Qst.QSTHardware.MRChannel)
     End Sub
 
-    <Fact(Skip:=SplitterSweep)>
+    <Fact>
     Public Sub TransverseVBiasStoresRestoresAndRuns()
-        SweepTestStoresRestoresAndRuns("Transverse VBias")
+        SweepTestStoresRestoresAndRuns("Transverse VBias", "clsTransverseVBias: ", "Field ")
     End Sub
 
-    <Fact(Skip:=SplitterSweep)>
+    <Fact>
     Public Sub TransverseIBiasStoresRestoresAndRuns()
-        SweepTestStoresRestoresAndRuns("Transverse IBias")
+        SweepTestStoresRestoresAndRuns("Transverse IBias", "clsTransverseIBias: ", "Field ")
     End Sub
 
-    <Fact(Skip:=SplitterSweep)>
+    <Fact>
     Public Sub AngleTransferVBiasStoresRestoresAndRuns()
-        SweepTestStoresRestoresAndRuns("Angle Transfer VBias")
+        SweepTestStoresRestoresAndRuns("Angle Transfer VBias", "clsAngleTransfer: ", "Angle ")
     End Sub
 
-    <Fact(Skip:=SplitterSweep)>
+    <Fact>
     Public Sub AngleTransferIBiasStoresRestoresAndRuns()
-        SweepTestStoresRestoresAndRuns("Angle Transfer IBias")
+        SweepTestStoresRestoresAndRuns("Angle Transfer IBias", "clsAngleIBias: ", "Angle ")
     End Sub
 
-    <Fact(Skip:=SplitterSweep)>
+    ''' <summary>
+    ''' The perpendicular tests sweep the Z axis: the splitter is asked for it (GetCustom
+    ''' "ZAvailable"), and QPSSplitLib's board answers none. Their screen and their run say so in the
+    ''' message pane, and the run ends before it makes a result.
+    ''' </summary>
+    Private Sub PerpTestStoresRestoresAndRuns(ByVal id As String, ByVal screen As String)
+        Dim t = AddStored(id)
+        Assert.Null(RunOnScreen(t))
+        Assert.Empty(t.colResults)
+        Const NoZ As String = "The current magnet hardware/configuration does not support the test."
+        Assert.Contains(NoZ, Pane(screen))
+        Assert.Contains(NoZ, Pane("Magnetic Sensor: " & id))
+    End Sub
+
+    <Fact>
     Public Sub PerpendicularVBiasStoresRestoresAndRuns()
-        SweepTestStoresRestoresAndRuns("Perpendicular VBias")
+        PerpTestStoresRestoresAndRuns("Perpendicular VBias", "frmPerpTransvVBias: ")
     End Sub
 
-    <Fact(Skip:=SplitterSweep)>
+    <Fact>
     Public Sub PerpendicularIBiasStoresRestoresAndRuns()
-        SweepTestStoresRestoresAndRuns("Perpendicular IBias")
+        PerpTestStoresRestoresAndRuns("Perpendicular IBias", "frmPerpTransvIBias: ")
     End Sub
 
     ''' <summary>
@@ -199,7 +237,7 @@ Public Class MagneticSensorTests
         Dim shown = RunOnScreen(t)
         Assert.Single(t.colResults)
         Assert.Same(src.colResults(1), t.colResults(0))
-        Assert.Equal(1, shown)
+        Assert.Equal(1, shown.Count)
     End Sub
 
     ''' <summary>
