@@ -492,7 +492,7 @@ Partial Friend Class frmSelectSetup
                     ' The label is "..." plus the last 20 characters of the path. For example,
                     ' "D:\QuasiSetups\Line4\HeadTest.mds" gives "...s\Line4\HeadTest.mds". A path
                     ' of 20 characters or fewer is used whole.
-                    dataTable.Rows(0).Item("Description") = "..." & IIf(Len(sfile) > 20, sfile.Substring(Len(sfile) - 20), sfile)
+                    dataTable.Rows(0).Item("Description") = "..." & If(Len(sfile) > 20, sfile.Substring(Len(sfile) - 20), sfile)
                 End If
                 msg = dataTable.Rows(0).Item("Description")
 

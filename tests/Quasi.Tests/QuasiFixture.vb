@@ -33,9 +33,11 @@ Public Class QuasiFixture
         Dim install = Process.Start(New ProcessStartInfo("sh", """" & Path.GetFullPath(Path.Combine(here, "..", "..", "install-data.sh")) & """") With {.UseShellExecute = False})
         install.WaitForExit()
         Assert.Equal(0, install.ExitCode)
-        ' The preamp drivers the build puts in Preamps.NET beside out/ go beside this program's folder too.
+        ' The preamp drivers the build puts in Preamps.NET beside out/ go beside this program's folder too,
+        ' and the legacy drivers' folder Preamps is made there as the install makes it.
         Dim drivers = Path.Combine(here, "..", "Preamps.NET")
         Directory.CreateDirectory(drivers)
+        Directory.CreateDirectory(Path.Combine(here, "..", "Preamps"))
         For Each f In Directory.GetFiles(Path.Combine(here, "..", "..", "Preamps.NET"))
             File.Copy(f, Path.Combine(drivers, Path.GetFileName(f)), True)
         Next
