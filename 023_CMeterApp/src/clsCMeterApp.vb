@@ -444,8 +444,9 @@ Public Class clsCTest
 
             ' Sets how many capacitance readings are averaged per cycle from the time the probe
             ' measurement took. For example, with 2 channels and a 150 ms probe, 3 * 250 / 150
-            ' gives 5 readings. Slower hardware gives fewer readings, never less than 1.
-            cycT = (NEch + 1) * 250.0F / CapSW.ElapsedTimems
+            ' gives 5 readings. Slower hardware gives fewer readings, never less than 1. A probe
+            ' under 1 ms (no board answers) counts as 1 ms, so the count fits its Short.
+            cycT = (NEch + 1) * 250.0F / Math.Max(CapSW.ElapsedTimems, 1)
             If cycT < 1 Then cycT = 1
 
             Dim ovLMask As Short = 0

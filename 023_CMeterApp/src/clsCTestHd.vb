@@ -223,8 +223,9 @@ Public Class clsCTestHd
 
             ' Chunks per sample come from timing one measurement against a 500 ms window; if one
             ' measurement takes 125 ms, 500 / 125 gives 4 readings averaged per cycle, and
-            ' anything over 1000 ms rounds to 0 and is raised to 1.
-            nSAmplesusedForGettingCapacitance = CShort(500.0F / CapSW.ElapsedTimems())
+            ' anything over 1000 ms rounds to 0 and is raised to 1. A probe under 1 ms (no board
+            ' answers) counts as 1 ms, so the count fits its Short.
+            nSAmplesusedForGettingCapacitance = CShort(500.0F / Math.Max(CapSW.ElapsedTimems(), 1))
             If nSAmplesusedForGettingCapacitance < 1 Then nSAmplesusedForGettingCapacitance = 1
 
             ' Only heads flagged here are passed as the third mask to the per-cycle measurements.

@@ -15,7 +15,7 @@ Public Class CMeterAppTests
         F.LoadModule("CMeterApp.Application")
     End Sub
 
-    <Fact(Skip:="The run gives no rows in the shared test program: the CMeter option's meter path is not reached after the HSA switch; open in issue 10")>
+    <Fact>
     Public Sub CMeter_StoresRestoresAndRuns()
         Dim t = CType(F.AddTest("CMeter"), CMeterApp.clsCTest)
         t.Cycles = 3
@@ -55,7 +55,7 @@ Public Class CMeterAppTests
         Assert.Equal("ucStatic", F.Qst.GetMainModNew.OpenTestUI(t).GetType.Name)
     End Sub
 
-    <Fact(Skip:="Passes alone; gives no rows after the other modules' tests in the shared test program; open in issue 10")>
+    <Fact>
     Public Sub CMeterHd_StoresRestoresAndRuns()
         Dim t = CType(F.AddTest("CMeter Hd"), CMeterApp.clsCTestHd)
         t.Cycles = 2
