@@ -27,7 +27,9 @@ Public Class clsDGVSuggestColumn : Inherits DataGridViewColumn
             ' The flag stops dgvEditControl from committing on SelectedIndexChanged raised by
             ' setting Text. Finally clears it even if setting Text throws.
             StartingEditControl = True
-            MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+            ' Mono's text box cell puts a text box of its own in place of this cell's editing control
+            ' (its cell base only checks that there is one), so under Mono the base is left out.
+            If Type.GetType("Mono.Runtime") Is Nothing Then MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
             Try
                 ' TryCast yields Nothing for any other editing control, and the text is then left
                 ' as the base set it.

@@ -139,7 +139,10 @@ Public Class frmChannels
 
 
     Private Sub grdChannels_UserAddedRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles grdChannels.UserAddedRow
-        Dim c As clsChannelManager.CustomChannel = e.Row.DataBoundItem
+        ' The added channel is that of the current row: Mono passes the next new row here, and raises
+        ' this also when the grid is made, with no channel behind the row.
+        Dim c As clsChannelManager.CustomChannel = grdChannels.CurrentRow.DataBoundItem
+        If c Is Nothing Then Exit Sub
         c.InitFromBase(ChanMan.BaseChannels.Find(Function(o) o.CHName = c.BaseChanStr))
         grdChannels_CurrentCellChanged(grdChannels, New System.EventArgs)
     End Sub
@@ -188,12 +191,13 @@ Public Class frmChannels
             e.CellStyle.ForeColor = SystemColors.ControlText
         End If
 
-        ' A popup-style reset button marks rows where a reset would be ignored.
+        ' A flat reset button marks rows where a reset would be ignored (Mono's button cells refuse
+        ' the popup style).
         If grdProps.Columns(e.ColumnIndex) Is colReset Then
             If I.uAPI Is Nothing Then
-                CType(grdProps.Rows(e.RowIndex).Cells(e.ColumnIndex), DataGridViewButtonCell).FlatStyle = FlatStyle.Popup
+                CType(grdProps.Rows(e.RowIndex).Cells(e.ColumnIndex), DataGridViewButtonCell).FlatStyle = FlatStyle.Flat
             ElseIf (Not chkExpert.Checked And I.uAPI.Expert) Then
-                CType(grdProps.Rows(e.RowIndex).Cells(e.ColumnIndex), DataGridViewButtonCell).FlatStyle = FlatStyle.Popup
+                CType(grdProps.Rows(e.RowIndex).Cells(e.ColumnIndex), DataGridViewButtonCell).FlatStyle = FlatStyle.Flat
             Else
                 CType(grdProps.Rows(e.RowIndex).Cells(e.ColumnIndex), DataGridViewButtonCell).FlatStyle = FlatStyle.Standard
             End If

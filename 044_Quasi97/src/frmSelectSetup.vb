@@ -758,6 +758,9 @@ Partial Friend Class frmSelectSetup
             If node Is Nothing Then Exit Sub
             ' The root label can never be edited.
             If node.Name = "~0" Then eventArgs.CancelEdit = True : Exit Sub
+            ' Mono's tree begins the edit at the press on the selected node, where Windows waits out
+            ' a double-click: a press does not rename (the menu's Rename does), so a double-click selects.
+            If Control.MouseButtons <> MouseButtons.None Then eventArgs.CancelEdit = True : Exit Sub
 
             ' chkReadOnly reflects the last selected node. AfterSelect clears it for groups.
             eventArgs.CancelEdit = chkReadOnly.CheckState <> System.Windows.Forms.CheckState.Unchecked Or Not EditUnlocked
