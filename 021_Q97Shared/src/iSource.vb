@@ -1,12 +1,13 @@
 ''' <summary>
 ''' Linear calibration of a source, per channel (head): the gain and offset getters and setters are
-''' delegates that each source points at its own calibration store.
+''' delegates that each source points at its own calibration store. A source with no store (the
+''' preamp's read bias with no preamp board) reads offset 0.
 ''' </summary>
 Public Class LinCal
     Public Delegate Function ByChanGet(ByVal ch As Short) As Double
     Public Delegate Sub ByChanSet(ByVal ch As Short, ByVal value As Double)
 
-    Public Offset As ByChanGet
+    Public Offset As ByChanGet = Function(ch) 0
     Public Gain As ByChanGet
     Public setOffset As ByChanSet
     Public setGain As ByChanSet

@@ -174,6 +174,27 @@ Public Class Quasi97TestsTests
         AssertNoErrors()
     End Sub
 
+    ''' <summary>
+    ''' Start on the HSA/HDA tester configuration sets the reader's bias through the preamp; with no
+    ''' preamp board its bias reads back in A with no offset.
+    ''' </summary>
+    <Fact>
+    Public Sub Start_OnHSASetsAndReadsThePreampBias()
+        Dim heads = F.Qst.SystemParameters.NumberOfHeads
+        F.Qst.SystemParameters.TesterConfigExt = 1
+        Try
+            F.Qst.QuasiParameters.Start = True
+            AssertNoErrors()
+            Assert.Equal(0.001 * F.Qst.QSTHardware.GetBias(0), F.Qst.QSTHardware.HReadBias(0, 1), 6)
+        Finally
+            F.Qst.QuasiParameters.Start = False
+            F.Qst.RemoteMode = 1
+            F.Qst.SystemParameters.TesterConfigExt = 8
+            F.Qst.RemoteMode = 0
+            F.Qst.SystemParameters.NumberOfHeads = heads
+        End Try
+    End Sub
+
     <Fact>
     Public Sub SystemReset_Runs()
         Dim sh = Shell("System_Reset")
