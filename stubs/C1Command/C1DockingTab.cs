@@ -7,8 +7,8 @@ using System.Windows.Forms;
 
 namespace C1.Win.C1Command
 {
-    public enum VisualStyle { Custom = 0, System = 1, Classic = 2, Office2007Blue = 3 }
-    public enum ButtonLookFlags { Text = 1, Image = 2, TextAndImage = 3 }
+    public enum VisualStyle { Custom = 0, System = 1, Classic = 2 }
+    public enum ButtonLookFlags { Text = 1, Image = 2 }
     public enum TabStyleEnum { Default = 0, Rounded = 1 }
     public enum TabSizeModeEnum { Normal = 0, Fit = 1 }
 

@@ -8,8 +8,7 @@ namespace FTD2XX_NET
         public enum FT_STATUS
         {
             FT_OK = 0,
-            FT_INVALID_HANDLE,
-            FT_DEVICE_NOT_FOUND,
+            FT_DEVICE_NOT_FOUND = 2,
             FT_DEVICE_NOT_OPENED,
         }
 
@@ -17,7 +16,6 @@ namespace FTD2XX_NET
         {
             public uint Flags;
             public uint ID;
-            public uint LocId;
             public string SerialNumber = "";
             public string Description = "";
         }

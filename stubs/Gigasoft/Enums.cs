@@ -6,7 +6,7 @@ namespace Gigasoft.ProEssentials.Enums
     public enum ScaleControl { Normal = 0, Log = 1, AlwaysAutoScale = 2, Automatic = 3 }
     public enum AllowZooming { None = 0, Horizontal = 1, Vertical = 2, HorzAndVert = 3 }
     public enum ZoomStyle { FramedRect = 0, FilledRect = 1 }
-    public enum DataShadows { None = 0, No = 0, Shadows = 1, ThreeDimensional = 2 }
+    public enum DataShadows { None = 0, No = 0, Shadows = 1 }
     public enum SGraphPlottingMethod
     {
         Line = 0, Bar = 1, PointsPlusBestFitLine = 2, Points = 3, PointsOnly = 3, PointsPlusLine = 4, Area = 5,
@@ -17,16 +17,16 @@ namespace Gigasoft.ProEssentials.Enums
     public enum PSGraphPlottingMethod { Line = 0, Point = 1 }
     public enum GraphPlottingMethod { Line = 0 }
     public enum ThreeDGraphPlottingMethod { Zero = 0, One = 1, Two = 2 }
-    public enum CursorPromptStyle { None = 0, XValue = 1, YValue = 2, XYValues = 3 }
+    public enum CursorPromptStyle { None = 0, YValue = 2, XYValues = 3 }
     public enum PointSize { Medium = 0, Large = 1, Small = 2, Micro = 3 }
     public enum CurveGranularity { Low = 0, Medium = 1, High = 2, VeryHigh = 3, Every2nd = 4, Pixel2 = 5 }
     public enum LineType { ThinSolid = 0, Dash = 1 }
     public enum EmfType { EmfOnly = 0, EmfPlusOnly = 1, EmfPlusDual = 2, Metafileplus = 2, Disk = 3 }
     public enum EmfDC { Create = 0, Display = 1, AutoInches = 2, SameAsGraph = 3, HIENGLISH = 4 }
     public enum MultiAxesSeparators { Thin = 0, Thick = 1, ThinPlusGridLine = 2, None = 3 }
-    public enum MultiAxisStyle { SeparateAxes = 0, GroupAllAxes = 1 }
+    public enum MultiAxisStyle { GroupAllAxes = 1 }
     public enum LegendLocation { Top = 0, Bottom = 1, Left = 2, Right = 3, None = 4, InsideLeftTop = 5 }
-    public enum LegendStyle { TwoLine = 0, OneLine = 1, OneLineInsideAxis = 2 }
+    public enum LegendStyle { OneLineInsideAxis = 2 }
     public enum LegendAnnotationType { LineAndText = 0 }
     public enum AnnotationType { None = 0, TextColor = 1 }
     public enum ShowAxis { All = 0 }
@@ -46,7 +46,7 @@ namespace Gigasoft.ProEssentials.Structs
     public struct Point { public int X; public int Y; }
 
     /// <summary>What GetHotSpotData reports about the last hot spot hit.</summary>
-    public struct HotSpotData { public Enums.HotSpotType Type; public int Data1; public int Data2; }
+    public struct HotSpotData { public Enums.HotSpotType Type; public int Data2; }
 }
 
 namespace Gigasoft.ProEssentials.EventArg

@@ -384,10 +384,6 @@ namespace Gigasoft.ProEssentials
             }
         }
 
-        protected virtual void OnPeZoomIn(EventArgs e) { PeZoomIn?.Invoke(this, e); }
-        protected virtual void OnPeZoomOut(EventArgs e) { PeZoomOut?.Invoke(this, e); }
-        protected virtual void OnPeDataHotSpot(EventArg.DataHotSpotEventArgs e) { PeDataHotSpot?.Invoke(this, e); }
-
         protected override void Dispose(bool disposing)
         {
             lock (Objects) Objects.Remove(PeSpecial.HObject);

@@ -80,8 +80,7 @@ namespace Matrox.MatroxImagingLibrary
         // application, system, display, graphics
         public static void MappAlloc(long flag, ref MIL_ID app) { New(new object(), ref app); }
         public static void MappFree(MIL_ID id) { Free(id); }
-        // The modules this stand-in computes: image analysis, OCR and model finder.
-        public const long M_LICENSE_MODULES = 0x2B, M_LICENSE_IM = 1, M_LICENSE_OCR = 4, M_LICENSE_MOD = 16;
+        public const long M_LICENSE_MODULES = 0x2B;
         public static void MappInquire(long app, long type, ref int val)
         {
             if (type != M_LICENSE_MODULES) throw new MILException("Unknown inquiry " + type);

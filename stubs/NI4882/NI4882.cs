@@ -11,14 +11,14 @@ namespace NationalInstruments.NI4882
     [Flags]
     public enum GpibStatusFlags
     {
-        DeviceClear = 0x1, DeviceTrigger = 0x2, Listener = 0x4, Talker = 0x8, Attention = 0x10, ControllerInCharge = 0x20,
-        Remote = 0x40, Lockout = 0x80, IOComplete = 0x100, Event = 0x200, SerialPoll = 0x400, DeviceServiceRequest = 0x800,
+        Listener = 0x4, Attention = 0x10,
+        Remote = 0x40, Lockout = 0x80, Event = 0x200, SerialPoll = 0x400, DeviceServiceRequest = 0x800,
         SrqInterrupt = 0x1000, End = 0x2000, Timeout = 0x4000, Error = 0x8000
     }
 
     public enum GpibError { EDVR = 0, ECIC = 1, ENOL = 2, EADR = 3, EARG = 4, ESAC = 5, EABO = 6, ENEB = 7, EDMA = 8, EOIP = 10, ECAP = 11, EFSO = 12, EBUS = 14, ESTB = 15, ESRQ = 16, ETAB = 20 }
 
-    public enum EndOfStringComparison { Compare7Bit, Compare8Bit }
+    public enum EndOfStringComparison { Compare8Bit = 1 }
 
     public class GpibException : Exception
     {
