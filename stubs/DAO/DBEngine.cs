@@ -184,7 +184,7 @@ namespace DAO
         public void Edit() => edits.Clear();
 
         /// <summary>Writes the fields set since Edit to the current row (type 1 = dbUpdateRegular).</summary>
-        public void Update(int type = 1, bool force = false)
+        public void Update(int type = 1)
         {
             if (edits.Count == 0) return;
             using (var cmd = new SqliteCommand(conn))

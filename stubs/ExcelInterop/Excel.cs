@@ -14,12 +14,12 @@ using System.Xml;
 
 namespace Microsoft.Office.Core
 {
-    public enum MsoTriState { msoFalse = 0, msoTrue = -1 }
+    public enum MsoTriState { msoTrue = -1 }
 }
 
 namespace Microsoft.Office.Interop.Excel
 {
-    public enum XlFileFormat { xlWorkbookNormal = -4143, xlExcel9795 = 43, xlOpenXMLWorkbook = 51, xlCSV = 6 }
+    public enum XlFileFormat { xlWorkbookNormal = -4143, xlExcel9795 = 43, xlOpenXMLWorkbook = 51 }
 
     public class Application
     {

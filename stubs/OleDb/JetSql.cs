@@ -70,7 +70,6 @@ namespace System.Data.OleDb
                 literals[n] = literals[n].Replace('*', '%').Replace('?', '_');
             }
             s = Regex.Replace(s, @"^\s*DELETE\s+\*\s+FROM\b", "DELETE FROM", I);
-            s = Regex.Replace(s, @"^\s*SELECT\s+(.+?)\s+INTO\s+(\S+)\s+FROM\b", "CREATE TABLE $2 AS SELECT $1 FROM", I);
             s = Regex.Replace(s, @"\bNow\s*\(\s*\)", "datetime('now','localtime')", I);
             // Access stores Yes as -1: True / Yes in a statement is -1, False / No is 0.
             s = Regex.Replace(s, @"(?<![\w.\u0001])(True|Yes)(?![\w.\u0001])", "-1", I);
@@ -83,17 +82,13 @@ namespace System.Data.OleDb
             }
             if (Regex.IsMatch(s, @"^\s*(CREATE|ALTER)\s+TABLE\b", I))
             {
-                s = Regex.Replace(s, @"\bDEFAULT\s+(On)\b", "DEFAULT -1", I);
-                s = Regex.Replace(s, @"\bDEFAULT\s+(Off)\b", "DEFAULT 0", I);
-                s = Regex.Replace(s, @"\bDEFAULT\s+(\w+\s*\([^()]*\))", "DEFAULT ($1)", I);
                 // An AutoNumber column becomes SQLite's auto-numbered rowid column.
                 bool ownKey = Regex.IsMatch(s, @"^\s*CREATE\b", I) && !Regex.IsMatch(s, @"PRIMARY\s+KEY", I);
-                s = Regex.Replace(s, @"(?<!KEY\s+)\b(COUNTER|AUTOINCREMENT)\b(\s*\(\s*\d+\s*,\s*\d+\s*\))?",
+                s = Regex.Replace(s, @"(?<!KEY\s+)\bCOUNTER\b",
                     m => ownKey ? "INTEGER PRIMARY KEY AUTOINCREMENT" : "INTEGER", I);
-                // Memo / Note / String have no text affinity in SQLite (digit strings would turn into numbers):
-                // they are declared LONGTEXT / TEXT, which SQLite stores as text and the schema lists as Access's types.
-                s = Regex.Replace(s, @"((\(|,|\bADD\s+(COLUMN\s+)?)\s*(\u0001\d+\u0001|\w+)\s+)(MEMO|NOTE)\b", "$1LONGTEXT", I);
-                s = Regex.Replace(s, @"((\(|,|\bADD\s+(COLUMN\s+)?)\s*(\u0001\d+\u0001|\w+)\s+)STRING\b", "$1TEXT", I);
+                // Memo has no text affinity in SQLite (digit strings would turn into numbers):
+                // it is declared LONGTEXT, which SQLite stores as text and the schema lists as Access's type.
+                s = Regex.Replace(s, @"((\(|,|\bADD\s+(COLUMN\s+)?)\s*(\u0001\d+\u0001|\w+)\s+)MEMO\b", "$1LONGTEXT", I);
                 // Access compares and sorts text without regard to case.
                 s = Regex.Replace(s, @"((\(|,|\bADD\s+(COLUMN\s+)?)\s*(\u0001\d+\u0001|\w+)\s+(" + TextTypes + @")\b(\s*\(\s*\d+\s*\))?)(?!\s*(\(|COLLATE))",
                     "$1 COLLATE NOCASE", I);
@@ -208,7 +203,6 @@ namespace System.Data.OleDb
         internal static string AccessDefault(string value, OleDbType type)
         {
             if (value == null) return null;
-            if (value == "datetime('now','localtime')") return "Now()";
             if (type == OleDbType.Boolean) return value == "0" || value.Equals("FALSE", StringComparison.OrdinalIgnoreCase) ? "No" : "Yes";
             if (value.Length > 1 && value[0] == '\'' && value[value.Length - 1] == '\'')
                 return "\"" + value.Substring(1, value.Length - 2).Replace("''", "'") + "\"";
@@ -234,7 +228,7 @@ namespace System.Data.OleDb
             ["IMAGE"] = OleDbType.Binary, ["GENERAL"] = OleDbType.Binary, ["BLOB"] = OleDbType.Binary,
         };
 
-        const string TextTypes = "TEXT|MEMO|CHAR|VARCHAR|NVARCHAR|NCHAR|LONGTEXT|LONGCHAR|NOTE|STRING|NTEXT|CLOB";
+        const string TextTypes = "TEXT|LONGTEXT";
 
         static string BaseName(string declared) => declared.Split('(')[0].Trim();
 

@@ -17,11 +17,6 @@ namespace System.Data.OleDb
         public string Provider { get => Get("Provider"); set => this["Provider"] = value; }
         public string DataSource { get => Get("Data Source"); set => this["Data Source"] = value; }
         public string FileName { get => Get("File Name"); set => this["File Name"] = value; }
-        public bool PersistSecurityInfo
-        {
-            get => Get("Persist Security Info").Equals("true", StringComparison.OrdinalIgnoreCase);
-            set => this["Persist Security Info"] = value;
-        }
 
         string Get(string key) => TryGetValue(key, out var v) ? Convert.ToString(v) : "";
     }
@@ -82,8 +77,6 @@ namespace System.Data.OleDb
             base.Dispose(disposing);
         }
 
-        public new OleDbTransaction BeginTransaction() => BeginTransaction(IsolationLevel.Unspecified);
-        public new OleDbTransaction BeginTransaction(IsolationLevel isolationLevel) => (OleDbTransaction)BeginDbTransaction(isolationLevel);
         protected override DbTransaction BeginDbTransaction(IsolationLevel isolationLevel)
         {
             CheckOpen();

@@ -8,7 +8,6 @@ namespace System.Data.OleDb
     {
         internal event Action<RowUpdatingEventArgs> Updating;
 
-        public OleDbDataAdapter() { }
         public OleDbDataAdapter(OleDbCommand selectCommand) { SelectCommand = selectCommand; }
         public OleDbDataAdapter(string selectCommandText, OleDbConnection selectConnection) { SelectCommand = new OleDbCommand(selectCommandText, selectConnection); }
         public OleDbDataAdapter(string selectCommandText, string selectConnectionString) : this(selectCommandText, new OleDbConnection(selectConnectionString)) { }
@@ -16,7 +15,6 @@ namespace System.Data.OleDb
         public new OleDbCommand SelectCommand { get => (OleDbCommand)base.SelectCommand; set => base.SelectCommand = value; }
         public new OleDbCommand InsertCommand { get => (OleDbCommand)base.InsertCommand; set => base.InsertCommand = value; }
         public new OleDbCommand UpdateCommand { get => (OleDbCommand)base.UpdateCommand; set => base.UpdateCommand = value; }
-        public new OleDbCommand DeleteCommand { get => (OleDbCommand)base.DeleteCommand; set => base.DeleteCommand = value; }
 
         protected override RowUpdatingEventArgs CreateRowUpdatingEvent(DataRow dataRow, IDbCommand command, StatementType statementType, DataTableMapping tableMapping)
             => new RowUpdatingEventArgs(dataRow, command, statementType, tableMapping);
@@ -32,11 +30,7 @@ namespace System.Data.OleDb
 
         public new OleDbDataAdapter DataAdapter { get => (OleDbDataAdapter)base.DataAdapter; set => base.DataAdapter = value; }
         public new OleDbCommand GetInsertCommand() => (OleDbCommand)base.GetInsertCommand();
-        public new OleDbCommand GetInsertCommand(bool useColumnsForParameterNames) => (OleDbCommand)base.GetInsertCommand(useColumnsForParameterNames);
         public new OleDbCommand GetUpdateCommand() => (OleDbCommand)base.GetUpdateCommand();
-        public new OleDbCommand GetUpdateCommand(bool useColumnsForParameterNames) => (OleDbCommand)base.GetUpdateCommand(useColumnsForParameterNames);
-        public new OleDbCommand GetDeleteCommand() => (OleDbCommand)base.GetDeleteCommand();
-        public new OleDbCommand GetDeleteCommand(bool useColumnsForParameterNames) => (OleDbCommand)base.GetDeleteCommand(useColumnsForParameterNames);
 
         protected override void ApplyParameterInfo(DbParameter parameter, DataRow row, StatementType statementType, bool whereClause)
             => ((OleDbParameter)parameter).OleDbType = (OleDbType)Convert.ToInt32(row[SchemaTableColumn.ProviderType]);

@@ -52,7 +52,6 @@ namespace SecsServerStandIn {
 		static Dictionary<string, Port> ports = new Dictionary<string, Port>();
 		static Dictionary<string, string> vars = new Dictionary<string, string>();
 		static Dictionary<int, Msg> hostWaits = new Dictionary<int, Msg>();
-		static string errorMailbox;
 		static int xacts, tids, clients;
 		static Timer exit;
 		static TcpListener listener;
@@ -438,8 +437,6 @@ namespace SecsServerStandIn {
 					return Ok(tcl.ListJoin(new string[] {"-1", "the number of day files must be at least 1"}));
 				return Ok(tcl.ListJoin(new string[] {"0", "ok"}));
 			case "eq_server_slaveexit":
-				errorMailbox = w[1];
-				return Ok("");
 			case "eq_startup_restore":
 			case "eq_spool_purge":
 			case "::dmh::tracelog_close":
