@@ -16,16 +16,10 @@ Public MustInherit Class WaferProberTestsBase
         Driver = DriverName
     End Sub
 
-    ''' <summary>The driver's built template Driver/WFSetups.mdt (the newest in out/ or obj/out-*).</summary>
+    ''' <summary>The driver's built template Driver/WFSetups.mdt (the newest beside the tests or in out/).</summary>
     Protected Function Template() As String
         Dim dir = Path.GetDirectoryName(New Uri(GetType(WaferProberTestsBase).Assembly.CodeBase).LocalPath)
-        Dim root = dir
-        Do While root IsNot Nothing AndAlso Not File.Exists(Path.Combine(root, "Quasi.sln"))
-            root = Path.GetDirectoryName(root)
-        Loop
-        Dim dirs As New List(Of String) From {dir, Path.Combine(root, "out")}
-        dirs.AddRange(Directory.GetDirectories(Path.Combine(root, "obj"), "out-*"))
-        Return dirs.Select(Function(d) Path.Combine(d, Driver, "WFSetups.mdt")).Where(AddressOf File.Exists).
+        Return {dir, Path.Combine(dir, "..", "..", "out")}.Select(Function(d) Path.Combine(d, Driver, "WFSetups.mdt")).Where(AddressOf File.Exists).
             OrderByDescending(Function(f) File.GetLastWriteTimeUtc(f)).First
     End Function
 
