@@ -1,4 +1,3 @@
-Imports System.IO
 Imports Xunit
 
 ''' <summary>
@@ -17,38 +16,12 @@ Public Class PreampDriversIITests
         Qst = Fixture.Qst
     End Sub
 
-    Private Shared ReadOnly Property PreampsFolder As String
-        Get
-            Return Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(Quasi97.Application).Assembly.Location), "..", "Preamps.NET"))
-        End Get
-    End Property
-
-    ''' <summary>
-    ''' Installs the driver beside the program as its setup does, chooses the tester configuration
-    ''' and the chip, and returns the tests Static Tests lists for it in a new setup.
-    ''' </summary>
     Private Function Choose(ByVal Chip As String, ByVal Dll As String, Optional ByVal TConfig As Short = 1) As List(Of String)
-        Dim built = Path.Combine(Path.GetDirectoryName(New Uri(GetType(PreampDriversIITests).Assembly.CodeBase).LocalPath), Dll & ".dll")
-        Directory.CreateDirectory(PreampsFolder)
-        File.Copy(built, Path.Combine(PreampsFolder, Dll & ".dll"), True)
-        Qst.QSTHardware.TesterConfigExt = TConfig
-        Qst.SystemParameters.PreampChip = Chip
-        Assert.True(Qst.CurPreampParameters.NETPreamp)
-        Return CType(Q.AddTest(Quasi97.StaticTests.sharedtestid), Quasi97.StaticTests).Tests.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToList
+        Return PreampDriversTests.Choose(Q, Chip, Dll, TConfig)
     End Function
 
-    ''' <summary>
-    ''' Runs Static Tests of a new setup with only TestName enabled on head 0 and returns the names of
-    ''' the results it produced.
-    ''' </summary>
     Private Function RunStatic(ByVal TestName As String) As List(Of String)
-        Dim st = CType(Q.AddTest(Quasi97.StaticTests.sharedtestid), Quasi97.StaticTests)
-        Qst.SystemParameters.DefaultWriteFrequency = 12.5
-        Qst.QuasiParameters.CurrentHead = 0
-        st.Tests.Rows.Clear()
-        st.Tests.Rows.Add(TestName, True)
-        st.RunTest()
-        Return st.colResults(0).Results.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToList
+        Return PreampDriversTests.RunStatic(Q, TestName)
     End Function
 
     <Fact>
@@ -88,8 +61,6 @@ Public Class PreampDriversIITests
     ''' </summary>
     <Fact>
     Public Sub RENBETO_G3ExtraModuleStoresWriteProfile()
-        Dim data = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Northwind Test Systems", "Quasi97")
-        File.Copy(Path.Combine(PreampsFolder, "RENBETO.mda"), Path.Combine(data, "RENBETO.mda"), True)
         Dim saved = Qst.QSTHardware.TesterConfigExt
         Choose("TISR1984", "RENBETO", 8)
         Try

@@ -9,44 +9,51 @@ Imports Xunit
 ''' </summary>
 <Collection("Quasi")>
 Public Class PreampDriversTests
-    Private ReadOnly Qst As Quasi97.Application
     Private ReadOnly Q As QuasiFixture
 
     Public Sub New(ByVal Fixture As QuasiFixture)
         Q = Fixture
-        Qst = Fixture.Qst
     End Sub
 
     ''' <summary>
     ''' Installs the driver beside the program as its setup does (the copy built for this test
-    ''' project goes to the Preamps.NET folder next to Quasi97's folder), then chooses the chip.
+    ''' project goes to the Preamps.NET folder next to Quasi97's folder), chooses the tester
+    ''' configuration (1 is the HSA one, eTConfig.CONFIGHSA, which owns the preamp chip) and the chip.
     ''' </summary>
-    Private Function Choose(ByVal Chip As String, ByVal Dll As String) As List(Of String)
+    Friend Shared Function Choose(ByVal Q As QuasiFixture, ByVal Chip As String, ByVal Dll As String, Optional ByVal TConfig As Short = 1) As List(Of String)
         Dim built = Path.Combine(Path.GetDirectoryName(New Uri(GetType(PreampDriversTests).Assembly.CodeBase).LocalPath), Dll & ".dll")
         Dim folder = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(Quasi97.Application).Assembly.Location), "..", "Preamps.NET"))
         Directory.CreateDirectory(folder)
         File.Copy(built, Path.Combine(folder, Dll & ".dll"), True)
-        Qst.QSTHardware.TesterConfigExt = 1 ' the HSA tester configuration (eTConfig.CONFIGHSA), which owns the preamp chip
-        Qst.SystemParameters.PreampChip = Chip
-        Assert.True(Qst.CurPreampParameters.NETPreamp)
+        Q.Qst.QSTHardware.TesterConfigExt = TConfig
+        Q.Qst.SystemParameters.PreampChip = Chip
+        Assert.True(Q.Qst.CurPreampParameters.NETPreamp)
         ' The tests the chip offers, as Static Tests lists them in a new setup.
         Return CType(Q.AddTest(Quasi97.StaticTests.sharedtestid), Quasi97.StaticTests).Tests.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToList
     End Function
 
+    Private Function Choose(ByVal Chip As String, ByVal Dll As String) As List(Of String)
+        Return Choose(Q, Chip, Dll)
+    End Function
+
     ''' <summary>
-    ''' Adds Static Tests to a new setup with only TestName enabled, runs it, and returns the names of
-    ''' the results it produced.
+    ''' Adds Static Tests to a new setup with only TestName enabled, runs it on head 0, and returns
+    ''' the names of the results it produced.
     ''' </summary>
-    Private Function RunStatic(ByVal TestName As String) As List(Of String)
+    Friend Shared Function RunStatic(ByVal Q As QuasiFixture, ByVal TestName As String) As List(Of String)
         Dim st = CType(Q.AddTest(Quasi97.StaticTests.sharedtestid), Quasi97.StaticTests)
         ' A new setup's system write frequency is 0, which Static Tests cannot restore after its run.
-        Qst.SystemParameters.DefaultWriteFrequency = 12.5
+        Q.Qst.SystemParameters.DefaultWriteFrequency = 12.5
         ' Head tests run on the selected head; system tests take the headless pass themselves.
-        Qst.QuasiParameters.CurrentHead = 0
+        Q.Qst.QuasiParameters.CurrentHead = 0
         st.Tests.Rows.Clear()
         st.Tests.Rows.Add(TestName, True)
         st.RunTest()
         Return st.colResults(0).Results.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToList
+    End Function
+
+    Private Function RunStatic(ByVal TestName As String) As List(Of String)
+        Return RunStatic(Q, TestName)
     End Function
 
     <Fact>
