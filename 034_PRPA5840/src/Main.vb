@@ -10,6 +10,7 @@ Module Main
     Public gTimer As New clsStopWatch
     Public qst As Object
     Public Hdw As Object
+    Public PRExt As New clsPrTemplate
 
     Public Sub ExceptionHandler(ByVal FuncName As String, ByVal ex As Exception, ByVal ErrSource As String)
         MsgBox("[" & FuncName & "] " & ex.Message & vbCr & ex.StackTrace & vbCr, MsgBoxStyle.OkOnly, ex.Source)

@@ -45,6 +45,7 @@ Public Class Preamp
             clsPrTemplate.AddTest(colHdTestsNET, StaticTests, New WFHATest)
             clsPrTemplate.AddTest(colHdTestsNET, StaticTests, New RFHDTest)
             clsPrTemplate.AddTest(colHdTestsNET, StaticTests, New RFHATest)
+            PRExt.Initialize3(qst, New List(Of PinArrayItem), New List(Of PinArrayExceptItem), ColSystemTestsNET, colHdTestsNET)
             Hdw.SetVoltReg(1, 5)
             Hdw.SetVoltReg(2, 5)
             Hdw.SetVoltReg(4, -3)

@@ -42,10 +42,14 @@ Public Class PreampDriversIITests
         Assert.Contains("Icc Write DFH (mA)", RunStatic("VCC Tests"))
     End Sub
 
+    ''' <summary>PA5840 on its own: no driver chosen before it has filled PreampBaseNET's host fields.</summary>
     <Fact>
     Public Sub PRPA5840_ChosenRunsWFHDTest()
+        Reflection.Assembly.Load("PreampBaseNET").GetType("PreampBaseNET.Main", True).GetMethod("DisposeQST").Invoke(Nothing, Nothing)
+        Dim boxes = QuasiFixture.Answered.Count
         Assert.Contains("RFHA Test", Choose("PA5840", "PRPA5840"))
         Assert.Contains("WFHD Resistance (Ohm)", RunStatic("WFHD Test"))
+        Assert.Equal(boxes, QuasiFixture.Answered.Count)
     End Sub
 
     <Fact>

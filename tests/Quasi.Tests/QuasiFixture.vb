@@ -68,12 +68,15 @@ Public Class QuasiFixture
         Open()
     End Sub
 
+    ''' <summary>The titles of the boxes answered, in order.</summary>
+    Public Shared ReadOnly Answered As New Concurrent.ConcurrentQueue(Of String)
+
     Private Shared Sub AnswerOK(ByVal state As Object)
         For Each f In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList
             If Not f.Modal OrElse Not f.IsHandleCreated OrElse f.GetType.Assembly Is GetType(Quasi97.Application).Assembly Then Continue For
             For Each answer In {"Ignore", "OK", "No"}
                 Dim b = f.Controls.OfType(Of Windows.Forms.Button).FirstOrDefault(Function(x) x.Text = answer)
-                If b IsNot Nothing Then f.BeginInvoke(New Action(AddressOf b.PerformClick)) : Exit For
+                If b IsNot Nothing Then Answered.Enqueue(f.Text) : f.BeginInvoke(New Action(AddressOf b.PerformClick)) : Exit For
             Next
         Next
     End Sub
