@@ -206,6 +206,7 @@ namespace Microsoft.Office.Interop.Excel
 
         public void Move(object Before = null, object After = null)
         {
+            if (Before == this || After == this) return;   // moved beside itself: the order stays
             owner.Items.Remove(this);
             int at = After is Worksheet ? owner.Items.IndexOf((Worksheet)After) + 1 : Before is Worksheet ? owner.Items.IndexOf((Worksheet)Before) : owner.Items.Count;
             owner.Items.Insert(at, this);

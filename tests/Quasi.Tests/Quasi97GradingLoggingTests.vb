@@ -110,4 +110,30 @@ Public Class Quasi97GradingLoggingTests
         Assert.Contains("," & t.TestID & "." & t.UserName & ",", text)
         Assert.Contains("," & t.colResults(0).DataReference & ",", text)
     End Sub
+
+    ''' <summary>A workbook log (type XLSX) takes every run: two runs, two records of the test.</summary>
+    <Fact>
+    Public Sub WorkbookLog_TakesEveryRun()
+        Dim t = SystemSet()
+        Dim name = Path.Combine(Path.GetTempPath(), "qlog-" & Guid.NewGuid.ToString("N"))
+        Dim opt = F.Qst.OptionsParameters
+        Dim saved = (opt.LogFileType, opt.LogFileExtension, opt.LogStatistics)
+        opt.LogFileType = Quasi97.LogTypes.XLSX
+        opt.LogFileExtension = "xlsx"
+        opt.LogStatistics = True
+        Try
+            F.Qst.QuasiParameters.OpenLogFile(name)
+            Quasi97.TestShell.RunTestNET(t)
+            Quasi97.TestShell.RunTestNET(t)
+            Quasi97TestsTests.AssertNoErrors(F)
+        Finally
+            F.Qst.QuasiParameters.CloseLogFile()
+            opt.LogFileType = saved.Item1
+            opt.LogFileExtension = saved.Item2
+            opt.LogStatistics = saved.Item3
+        End Try
+        Dim text = File.ReadAllText(name & ".xlsx")
+        File.Delete(name & ".xlsx")
+        Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(text, ">" & t.TestID & "\." & t.UserName & "<").Count)
+    End Sub
 End Class
