@@ -652,9 +652,9 @@ Public Class clsCustomStress
                 ' An external item is never saved as enabled.
                 Cmd.Parameters.AddWithValue("@Enabled", CustStressItems(StressIdx).enabled And Not (CustStressItems(StressIdx).External))
                 Cmd.ExecuteNonQuery()
-                ' Each built-in clsStress stores its own parameters keyed by the item name, so its
-                ' clsStress must exist (SetDBase).
-                CustStressItems(StressIdx).Stress.StoreParametersNew(CustStressItems(StressIdx).name, 0)
+                ' Each built-in clsStress stores its own parameters keyed by the item name and its
+                ' owner setup, which RestoreParametersSub reads back, so its clsStress must exist (SetDBase).
+                CustStressItems(StressIdx).Stress.StoreParametersNew(CustStressItems(StressIdx).name, CustStressItems(StressIdx).Stress.OwnerSetupNumber)
 
             Next StressIdx
 

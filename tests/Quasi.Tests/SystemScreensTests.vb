@@ -108,6 +108,33 @@ Public Class SystemScreensTests
     End Sub
 
     <Fact>
+    Public Sub CustomStress_RowSurvivesSaveSetupAndReopen()
+        ' As System! > Stress: tick Stress 01, add a row in its grid (encoded into its stress list),
+        ' store on closing; then File > Save Setup and open the setup again.
+        Dim cs = F.Qst.CustomStressParameters
+        Dim grid As New DataTable
+        grid.Columns.Add("Stress", GetType(Short))
+        grid.Columns.Add("Value", GetType(String))
+        grid.Columns.Add("Enable", GetType(Boolean))
+        grid.Rows.Add(CShort(2), "30", True)
+        Try
+            cs.Item(0) = True
+            cs.EncodeStress(grid, cs.GetStress(0).StressList.Table)
+            cs.StoreParameters()
+            F.SaveAndReopen()
+
+            Assert.True(cs.Item(0))
+            Dim rows = cs.GetStress(0).StressList.Table.Rows
+            Assert.Equal(1, rows.Count)
+            Assert.Equal({CObj(CShort(2)), "30", True}, rows(0).ItemArray)
+        Finally
+            cs.Item(0) = False
+            cs.GetStress(0).StressList.Table.Rows.Clear()
+            cs.StoreParameters()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub BarCodeDefinitions_StoredAndRestored()
         Dim bc = F.Qst.BarCodeParams
         Dim keep = bc.BarCodeGrid.ToList

@@ -55,10 +55,10 @@ CREATE TABLE [Options] ([ID] COUNTER, [PromptPartID] YESNO DEFAULT No, [LogStati
   [NormalizeByTesterSN] YESNO DEFAULT No, [AdaptiveParameters] YESNO DEFAULT No, [AdaptiveEngReuseExisting] YESNO DEFAULT No,
   [MiscOptions] LONG DEFAULT 0, [AlternativeTestSite] YESNO DEFAULT No, [OperatorPassword] TEXT(255) DEFAULT '',
   [LogFileNameItem1] BYTE DEFAULT 0, [LogFileNameItem2] BYTE DEFAULT 0, [LogFileNameItem3] BYTE DEFAULT 0, [LogFileNameItem4] BYTE DEFAULT 0,
-  [LoginFieldName1] TEXT(255) DEFAULT 'SpecID', [LoginFieldRequired1] YESNO DEFAULT No, [LoginFieldEnabled1] YESNO DEFAULT Yes,
-  [LoginFieldName2] TEXT(255) DEFAULT 'SpecID', [LoginFieldRequired2] YESNO DEFAULT No, [LoginFieldEnabled2] YESNO DEFAULT Yes,
-  [LoginFieldName3] TEXT(255) DEFAULT 'SpecID', [LoginFieldRequired3] YESNO DEFAULT No, [LoginFieldEnabled3] YESNO DEFAULT Yes,
-  [LoginFieldName4] TEXT(255) DEFAULT 'SpecID', [LoginFieldRequired4] YESNO DEFAULT No, [LoginFieldEnabled4] YESNO DEFAULT Yes);
+  [LoginFieldName1] TEXT(255) DEFAULT 'Operator ID', [LoginFieldRequired1] YESNO DEFAULT No, [LoginFieldEnabled1] YESNO DEFAULT Yes,
+  [LoginFieldName2] TEXT(255) DEFAULT 'Tester ID', [LoginFieldRequired2] YESNO DEFAULT No, [LoginFieldEnabled2] YESNO DEFAULT Yes,
+  [LoginFieldName3] TEXT(255) DEFAULT 'Spec ID', [LoginFieldRequired3] YESNO DEFAULT No, [LoginFieldEnabled3] YESNO DEFAULT Yes,
+  [LoginFieldName4] TEXT(255) DEFAULT 'Lot ID', [LoginFieldRequired4] YESNO DEFAULT No, [LoginFieldEnabled4] YESNO DEFAULT Yes);
 CREATE TABLE [Heads] ([ID] COUNTER, [Ch] LONG, [Enable] YESNO DEFAULT Yes, [Name] TEXT(255), [DisplayOrder] LONG);
 -- One row per head of the default head count (System.NumberOfHeads), as Options.RestoreParameters reads them.
 INSERT INTO [Heads] ([Ch], [Enable], [Name], [DisplayOrder]) VALUES (0, True, 'Hd 0', 0);
