@@ -203,7 +203,6 @@ namespace x12console
             {
                 Console.WriteLine("File {0} does not exist", cmdParams[2]);
             }
-            dev.SetB(int.Parse(cmdParams[1], System.Globalization.NumberStyles.HexNumber), int.Parse(cmdParams[2], System.Globalization.NumberStyles.HexNumber), int.Parse(cmdParams[3], System.Globalization.NumberStyles.HexNumber));
             return;
         
         }

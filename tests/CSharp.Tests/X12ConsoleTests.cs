@@ -58,16 +58,44 @@ namespace CSharp.Tests
             Assert.Equal(new[] { "0", "0", "0" }, File.ReadAllLines(f));
         }
 
+        /// <summary>One x12console session through its Main, typed lines in, printed lines out.</summary>
+        private static string Main(string input)
+        {
+            // Main fills its static command table, which a process fills once.
+            ((System.Collections.IDictionary)Program.GetField("functionDict", BindingFlags.NonPublic | BindingFlags.Static).GetValue(null)).Clear();
+            var sw = new StringWriter();
+            var old = Console.Out;
+            var oldIn = Console.In;
+            Console.SetOut(sw);
+            Console.SetIn(new StringReader(input));
+            try { Program.GetMethod("Main", BindingFlags.NonPublic | BindingFlags.Static).Invoke(null, new object[] { new string[0] }); }
+            finally { Console.SetOut(old); Console.SetIn(oldIn); }
+            return sw.ToString().Replace("\r", "");
+        }
+
+        [Fact]
+        public void SessionOnTheStandInBoardSetsAndGetsWordsAndSavesAndRestoresTheMap()
+        {
+            // The USB stand-in attaches a board under the name and ids that clsEZUSB.DetectAll matches.
+            Environment.SetEnvironmentVariable("ISIUCOM_BOARD", "Ezusb-0,0547,1013");
+            try
+            {
+                Assert.Equal("Started...\nABCD\nABCD\nprogram is finished\n",
+                    Main("SETW 10 ABCD\nGETW 10\nSAVEMAP X12MAP.TXT 0 20\nSETW 10 0\nRESTOREMAP X12MAP.TXT\nGETW 10\nQUIT\nGETW 10\n"));
+                Assert.Equal(new[] { "10,ABCD" }, File.ReadAllLines("X12MAP.TXT"));
+            }
+            finally
+            {
+                Environment.SetEnvironmentVariable("ISIUCOM_BOARD", null);
+                File.Delete("X12MAP.TXT");
+            }
+        }
+
         [Fact]
         public void StartWithNoBoardReportsItAndHelpListsTheCommands()
         {
             // Main fills the command table, then finds no board and ends.
-            var sw = new StringWriter();
-            var old = Console.Out;
-            Console.SetOut(sw);
-            try { Program.GetMethod("Main", BindingFlags.NonPublic | BindingFlags.Static).Invoke(null, new object[] { new string[0] }); }
-            finally { Console.SetOut(old); }
-            Assert.Equal("Failed to find/initialize ISI2010\nprogram is finished\n", sw.ToString().Replace("\r", ""));
+            Assert.Equal("Failed to find/initialize ISI2010\nprogram is finished\n", Main("HELP\n"));
 
             string o = Run("HELP", null, "HELP").Replace("\r", "");
             Assert.StartsWith("---\nList of Available Commands", o);

@@ -1,3 +1,4 @@
+using System;
 using System.IO;
 using Xunit;
 using x12core;
@@ -30,6 +31,29 @@ namespace CSharp.Tests
             var other = new x12BiasSource(0x100, 0, 0, 0).EE;
             Assert.True(other.FileRestore(file));
             Assert.Equal("SN0042", other.EEGetField(2));
+        }
+
+        [Fact]
+        public void MainBoardBusCheckPassesOnTheStandInBoardOnly()
+        {
+            var board = new x12main();
+            board.AttachIOPort(new clsRootCOM());
+            string name = "Ezusb-0";
+            board.IO.Initialize(ref name);
+            board.Connect();
+            Assert.False(board.Present);
+
+            Environment.SetEnvironmentVariable("ISIUCOM_BOARD", "Ezusb-0,0547,1013");
+            try
+            {
+                string[] names;
+                board.IO.DetectAllBoards(out names);
+                Assert.Equal(new[] { null, "Ezusb-0" }, names);
+                board.IO.Initialize(ref names[1]);
+                board.Connect();
+                Assert.True(board.Present);
+            }
+            finally { Environment.SetEnvironmentVariable("ISIUCOM_BOARD", null); }
         }
 
         [Fact]
