@@ -9,7 +9,8 @@
 // as "set event {CEID sent}", and a host message is sent into a port by a second client:
 //     mono SecsServer.exe -host <group> <port> <stream> <function> <TSN data>
 // which prints the equipment's reply (forwarded only for the SxFy the port's online procedure
-// forwards, and only while ON-LINE).
+// forwards, and only while ON-LINE). While the port's TRACE has the SECS-II messages bit, each
+// message exchanged with the host is traced to the port as "set rtrace|strace <message>".
 using System;
 using System.Collections.Concurrent;
 using System.Collections.Generic;
@@ -451,9 +452,11 @@ namespace SecsServerStandIn {
 			case "eq_host_send":
 				return HostSend(m, w);
 			case "DMH_reply":
+				Trace(w[1], "strace", "S" + w[2] + "F" + w[3], false, w.Length > 5 ? w[5] : "");
 				return HostReply(int.Parse(w[4]), "0", "S" + w[2] + "F" + w[3], w.Length > 5 ? w[5] : "");
 			case "eq_send":
 				Console.WriteLine("to host: S" + w[2] + "F" + w[3] + " " + w[5]);
+				Trace(w[1], "strace", "S" + w[2] + "F" + w[3], w[4] == "1", w[5]);
 				if (w[2] == "9") {
 					string[] h = tcl.ListSplit(w[5]);
 					int tid = 0;
@@ -468,8 +471,10 @@ namespace SecsServerStandIn {
 						p.forwards.Add(w[2]);
 					else if (w[1] == "whenever")
 						p.forwards.Remove(w[2]);
-					else if (w[1] == "abort")
+					else if (w[1] == "abort") {
 						Console.WriteLine("to host: " + w[2].Replace("F", " abort F"));
+						Trace(w[0], "strace", Regex.Replace(w[2], @"F\d+$", "F0"), false, "");
+					}
 					return Ok("");
 				}
 				break;
@@ -500,6 +505,19 @@ namespace SecsServerStandIn {
 		static void Tell(Port p, string name, string value)
 		{
 			Send(p.name + "_STATE", "", tcl.ListJoin(new string[] {"set", name, value}));
+		}
+
+		/// <summary>
+		/// A message received from (rtrace) or sent to (strace) the host, told to the communicating
+		/// port as "SxFy[ W] data" while its TRACE has the SECS-II messages bit: 0x4 received, 0x8 sent.
+		/// </summary>
+		static void Trace(string port, string type, string sf, bool wbit, string data)
+		{
+			Port p;
+			int bits;
+			if (ports.TryGetValue(port, out p) && p.commEnabled && int.TryParse(Var(p, "TRACE"), out bits)
+			    && (bits & (type == "rtrace" ? 0x4 : 0x8)) != 0)
+				Tell(p, type, (sf + (wbit ? " W " : " ") + data).TrimEnd());
 		}
 
 		/// <summary>
@@ -576,6 +594,7 @@ namespace SecsServerStandIn {
 			if (w[4] == "1")
 				lock (hostWaits)
 					hostWaits[tid] = m;
+			Trace(p.name, "rtrace", sf, w[4] == "1", w[5]);
 			Send(p.name + "_SECS_RECV", "", tcl.ListJoin(new string[] {w[2], w[3], w[4], tid.ToString(), w[5], header.ToString()}));
 			return w[4] == "1" ? null : Ok("");
 		}

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
 using Xunit;
 
@@ -77,6 +78,51 @@ namespace CSharp.Tests
                 sp.Delete();
                 Environment.SetEnvironmentVariable("DMH_DOTNET_TCLDIR", null);
             }
+        }
+
+        /// <summary>
+        /// A host S2F41 routed by the server stand-in into an ON-LINE REMOTE port with tracing on (the
+        /// trace window's default bits): the message and the equipment's reply each come as a SecsTrace line.
+        /// </summary>
+        [Fact]
+        public void HostMessageAndReplyAreTraced()
+        {
+            string here = Path.GetDirectoryName(new Uri(typeof(SecsAndDmhTests).Assembly.CodeBase).LocalPath);
+            Environment.SetEnvironmentVariable("DMH_DOTNET_TCLDIR", Path.Combine(here, "SecsServer"));
+            var sp = new Brabeto.SECS.SecsPort("h33trace", "H33GROUP");
+            var host = new BralaNex.DmhClient { RemoteGroup = "H33GROUP" };
+            try
+            {
+                var lines = new List<string>();
+                sp.SecsTrace += (s, e) => lines.Add(e.traceType + " " + e.text);
+                sp.RemoteCommand += (s, e) => sp.SendReply(2, e.replyFunction, e.transactionID, "L:2 {B 0} L:0");
+                sp.TRACE = 0x440E;
+                sp.ControlIntentOnline = true;
+                sp.ControlModeRemote = true;
+                sp.CommEnable();
+                Pump(() => sp.ControlState == "ON-LINE REMOTE");
+                Assert.Null(host.Init());
+                host.Send("SERVER_RPC", "eq_host_send h33trace 2 41 1 {L:2 {A PP-SELECT} L:0}");
+                Pump(() => lines.Count == 2);
+                Assert.Equal(new[] { "rtrace S2F41 W L:2 {A PP-SELECT} L:0", "strace S2F42 L:2 {B 0} L:0" }, lines);
+            }
+            finally
+            {
+                host.Dispose();
+                sp.Delete();
+                Environment.SetEnvironmentVariable("DMH_DOTNET_TCLDIR", null);
+            }
+        }
+
+        /// <summary>Runs the port's events (posted to this thread) until the condition holds, at most 10 s.</summary>
+        static void Pump(Func<bool> done)
+        {
+            for (int i = 0; i < 1000 && !done(); i++)
+            {
+                System.Windows.Forms.Application.DoEvents();
+                System.Threading.Thread.Sleep(10);
+            }
+            Assert.True(done());
         }
     }
 }
