@@ -47,9 +47,9 @@ Public Class clsG3IO
                 PreampFault = 0
             Else
                 If Pr.HeadSelect = 0 Then
-                    PreampFault = Math.Abs(qst.Barx2G3Parameters.GetRegBits(REGS.STATUSREG, &H2000) = &H2000)
+                    PreampFault = Math.Abs(CShort(qst.Barx2G3Parameters.GetRegBits(REGS.STATUSREG, &H2000) = &H2000))
                 Else
-                    PreampFault = Math.Abs(qst.Barx2G3Parameters.GetRegBits(REGS.STATUSREG, &H4000) = &H4000)
+                    PreampFault = Math.Abs(CShort(qst.Barx2G3Parameters.GetRegBits(REGS.STATUSREG, &H4000) = &H4000))
                 End If
             End If
         End Get

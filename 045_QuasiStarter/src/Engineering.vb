@@ -209,7 +209,7 @@ Public Class Engineering
 
     ''' <summary>
     ''' START in this view runs the selected test once, through its test shell, as the operator form's
-    ''' StartTest does.
+    ''' StartTest does; with no test open it says so, as the operator form's PreRunTest does.
     ''' </summary>
     Private Sub gMain_evNotifyTimerTerminate() Handles gMain.evNotifyTimerTerminate
         If Not Me.Visible OrElse QSTEvents Is Nothing OrElse RanForStart OrElse Not QSTEvents.Start OrElse QSTEvents.ResetAutoRunTest Then Exit Sub
@@ -217,7 +217,9 @@ Public Class Engineering
         Try
             QSTEvents.AbortTest = False
             gMain.IntheRunTest = True
-            If TypeOf gMain.CurTestNet Is clsQSTTestNET Then
+            If gMain.CurTestNet Is Nothing Then
+                qst.UserMsgBox("No Test selected", MsgBoxStyle.OkOnly, My.Application.Info.Title, 0)
+            ElseIf TypeOf gMain.CurTestNet Is clsQSTTestNET Then
                 TestShell.RunTestNET(gMain.CurTestNet)
             Else
                 For Each tls As TestShell In QSTEvents.TestListLegacy.Values

@@ -30,6 +30,22 @@ Public Class PreampDriversIITests
         Assert.Contains("Write Resistance (Ohm)", RunStatic("Write Resistance Test"))
     End Sub
 
+    ''' <summary>
+    ''' A new setup's own preamp and tester (TISR1984 on the 2xBar G3, configuration 8): Fault Tests
+    ''' read the preamp's fault bit through RENBETO's G3 interface and give their result rows.
+    ''' </summary>
+    <Fact>
+    Public Sub RENBETO_DefaultPreampRunsFaultTests()
+        Dim saved = Qst.QSTHardware.TesterConfigExt
+        Try
+            Assert.Contains("Fault Tests", Choose("TISR1984", "RENBETO", 8))
+            Assert.Equal({"Read Fault", "Read Fault Reg", "Write Fault", "Write Fault Reg", "Fault Register"}, RunStatic("Fault Tests"))
+        Finally
+            Qst.CurPreampParameters.InitExtraModules(False)
+            Qst.QSTHardware.TesterConfigExt = saved
+        End Try
+    End Sub
+
     <Fact>
     Public Sub PRPA5872_ChosenRunsFaultTests()
         Assert.Contains("DBHV RB Test", Choose("PA5872", "PRPA5872"))

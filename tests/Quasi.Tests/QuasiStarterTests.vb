@@ -77,4 +77,28 @@ Public Class QuasiStarterTests
         F.Qst.OptionsParameters.LoginPassword = ""
         F.SaveAndReopen()
     End Sub
+
+    ''' <summary>
+    ''' START in the engineering view with no test open: the view says so and runs no test shell (a
+    ''' registered test without setups has no test either).
+    ''' </summary>
+    <Fact>
+    Public Sub EngineeringStart_NoTestOpen_SaysSo()
+        GetType(QuasiStarter.ucGem).Assembly.GetType("QuasiStarter.modMain").GetField("qst").SetValue(Nothing, F.Qst)
+        Dim gMain = CType(F.Qst.GetMainMod, Quasi97.clsSubModMain)
+        Dim view As New QuasiStarter.Engineering With {.gMain = gMain, .QSTEvents = F.Qst.QuasiParameters}
+        Using host As New Form
+            host.Controls.Add(view)
+            host.Show()
+            gMain.CurTestNet = Nothing
+            F.Qst.QuasiParameters.Start = True
+            Quasi97TestsTests.Errors(F).Nodes.Clear()
+            gMain.NotifyTimerTerminate()
+            F.Qst.QuasiParameters.Start = False
+            view.gMain = Nothing
+            view.QSTEvents = Nothing
+        End Using
+        Dim msgs = Quasi97TestsTests.Errors(F).Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).Select(Function(n) CStr(n.Tag))
+        Assert.Equal({"No Test selected"}, msgs)
+    End Sub
 End Class
