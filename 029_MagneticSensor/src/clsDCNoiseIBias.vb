@@ -480,7 +480,7 @@ Public Class clsDCNoiseIBias
                 ' Above 256, each point spans several 256-sample blocks, and integer division by
                 ' the blocks per point drops the trailing restore entry. Example: 512 samples and
                 ' 7 entries give 7 \ 2 = 3 points of 512 - DiscardSamples values each.
-                TotalBufferSize = (lfieldBuf.GetUpperBound(0) + 1) \ sSampsinBuff * (Samples - iDiscardSamp)
+                TotalBufferSize = ((lfieldBuf.GetUpperBound(0) + 1) \ sSampsinBuff) * (Samples - iDiscardSamp)
                 ' From here on, sSampsinBuff counts samples per point rather than blocks.
                 sSampsinBuff *= 256
             End If

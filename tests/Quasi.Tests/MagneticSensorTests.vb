@@ -105,6 +105,22 @@ Public Class MagneticSensorTests
     End Sub
 
     ''' <summary>
+    ''' Above 256 samples a field point is captured as whole 256-sample blocks: 512 samples less the 12
+    ''' discarded keep 500 points of the one field point.
+    ''' </summary>
+    <Fact>
+    Public Sub DCNoiseIBiasKeepsEachPointsSamplesAbove256()
+        Dim t = CType(F.AddTest("DC Noise IBias"), clsDCNoiseIBias)
+        t.Samples = 512
+        t.DiscardSamples = 12
+        t.StoreParameters()
+
+        Dim shown = RunOnScreen(t)
+        Assert.Equal(500, t.colResults(0).Data.Rows.Count)
+        Assert.True(shown.Count > 0)
+    End Sub
+
+    ''' <summary>
     ''' The sweep tests share Average and Cycles: a new test of the type with both set, stored and
     ''' read back.
     ''' </summary>
