@@ -18,3 +18,5 @@ own Watlow.mda "Northwind Test Systems/Watlow96Lib"
 own velvovo2010.mda "Example Instruments Co/OBSARIA"
 own TELWafer/WFSetups.mdt "Northwind Metrology/TELWafer"
 own EGWaferNET/WFSetups.mdt "Fabrikam Devices/EGWafer"
+# WaferAutoSet's settings, which its user menu writes back: only where missing.
+if [ ! -e "/usr/share/Fabrikam Devices/EGWafer/WaferAutoSet.ini" ]; then own WaferAutoSet.ini "Fabrikam Devices/EGWafer"; fi

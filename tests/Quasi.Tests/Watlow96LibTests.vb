@@ -16,17 +16,17 @@ Public Class Watlow96LibTests
     End Sub
 
     ''' <summary>
-    ''' Adds and activates the option as Tester > Hardware Configuration does (once), with the
-    ''' option's template installed in its data folder as its setup does.
+    ''' The option's data folder as it is in the running program: named by My.Application.Info.CompanyName,
+    ''' which is the entry assembly's, 045 QuasiStarter's (here the test runner has none and Watlow96Lib's own
+    ''' stands in). install-data.sh puts the option's template there.
     ''' </summary>
+    Private Shared ReadOnly AppPath As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData),
+        New Microsoft.VisualBasic.ApplicationServices.AssemblyInfo(GetType(QuasiStarter.frmMDI).Assembly).CompanyName, "Watlow96Lib")
+
+    ''' <summary>Adds and activates the option as Tester > Hardware Configuration does (once).</summary>
     Friend Shared Function AddOption(ByVal F As QuasiFixture) As Quasi97.clsHardwareOption
         Dim opt = CType(F.Qst.HOptionManager.GetPointerByFunctionNET("TempController"), Quasi97.clsHardwareOption)
         If opt IsNot Nothing Then Return opt
-        Dim company = FileVersionInfo.GetVersionInfo(GetType(Watlow96Lib.clsWatlow).Assembly.Location).CompanyName
-        Dim appPath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), company, "Watlow96Lib")
-        Directory.CreateDirectory(appPath)
-        Dim quasiData = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Northwind Test Systems", "Quasi97")
-        File.Copy(Path.Combine(quasiData, "Watlow.mda"), Path.Combine(appPath, "Watlow.mda"), True)
         ' With no controller on COM1 the program reports the failed initialization; the operator's OK is
         ' given here.
         Dim ok As New Windows.Forms.Timer With {.Interval = 200}
@@ -56,6 +56,9 @@ Public Class Watlow96LibTests
         Dim open = Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList
         Dim ui = open.Single(Function(w) w.GetType.Name = "frmMainUI")
         Assert.Equal("Watlow96Lib QHC-000", ui.Text)
+        ' The menu opened its setup database, made from the installed template in the program's folder.
+        Assert.True(File.Exists(Path.Combine(AppPath, "Watlow.mds")))
+        Assert.Contains("Default", CType(ui.Controls.Find("cmbTemplates", True)(0), Windows.Forms.ComboBox).Items.Cast(Of Object).Select(Function(x) CStr(x)))
         Assert.Contains(open, Function(w) w.GetType.Name = "frmDiagnostics")
         For Each w In open.Where(Function(x) x.GetType.Name = "frmMainUI" Or x.GetType.Name = "frmDiagnostics")
             w.Hide()
