@@ -490,6 +490,16 @@ Partial Public Class ucProductionSetup
     End Sub
     Private Sub grdTests_LostFocus(sender As Object, e As EventArgs) Handles grdTests.LostFocus
     End Sub
+    ' Mono's combo cell keeps the chosen test's shown name (TestLUT's TestID) and shows its value as it
+    ' is: the test's key is put in place of the name when the edit ends, and the name is shown for it.
+    Private Sub grdTests_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles grdTests.CellEndEdit
+        Dim r = TestLUT.Rows.Cast(Of DataRow).FirstOrDefault(Function(x) e.ColumnIndex = ColTests.Index AndAlso x("TestID").Equals(grdTests(e.ColumnIndex, e.RowIndex).Value))
+        If r IsNot Nothing Then grdTests(e.ColumnIndex, e.RowIndex).Value = r("TestKey")
+    End Sub
+    Private Sub grdTests_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles grdTests.CellFormatting
+        Dim r = TestLUT.Rows.Cast(Of DataRow).FirstOrDefault(Function(x) e.ColumnIndex = ColTests.Index AndAlso x("TestKey").Equals(e.Value))
+        If r IsNot Nothing AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then e.Value = r("TestID")
+    End Sub
     Private Sub lOwnerTest_StartingNextTest(Seq As Short, TestNum As Short) Handles lOwnerTest.StartingNextTest
         'updates the green marker on the side of the table indicating which test is being executed
         Try

@@ -106,8 +106,12 @@ Partial Public Class frmMDI
     End Sub
     Private Sub EnsureGUIVisible()
         If gMain IsNot Nothing Then
-            SetForegroundWindow(Me.Handle.ToInt32())
-            BringWindowToTop(Me.Handle.ToInt32())
+            Try
+                SetForegroundWindow(Me.Handle.ToInt32())
+                BringWindowToTop(Me.Handle.ToInt32())
+            Catch ex As TypeLoadException ' no user32 here (Mono): WinForms brings the window forward
+                Me.Activate()
+            End Try
         End If
     End Sub
 

@@ -77,4 +77,52 @@ Public Class QuasiStarterTests
         F.Qst.OptionsParameters.LoginPassword = ""
         F.SaveAndReopen()
     End Sub
+
+    ''' <summary>
+    ''' Production's START with the main window joined as Sub Main joins it (its gMain) and
+    ''' ForceQuasiIntoFocus on: two built-in tests are picked in the sequence's grid from the Test
+    ''' cell's list, and the run, which brings the main window forward each cycle, gives both tests'
+    ''' result rows.
+    ''' </summary>
+    <Fact>
+    Public Sub Production_PickedSequenceRunsWithTheMainWindowForward()
+        Quasi97TestsTests.ShowScreens(F)
+        Dim shell = Function(id As String) F.Qst.QuasiParameters.TestListLegacy.Values.First(Function(s) s.TestID = id).TestPtr
+        Dim rs = CType(shell("System_Reset"), Quasi97.clsQSTTestNET), qs = F.AddTest("Quasi-Static Tests")
+        Dim seq = CType(shell("Production"), Quasi97.clsTestSeqNET)
+        ' Two rows as a user makes them; the grid reads them again once its screen has loaded (as the
+        ' screen's Test Sequence button does), and each row's test is picked from the Test cell's list.
+        seq.TestSequence.Clear()
+        seq.TestSequence.AddRange({New Quasi97.clsTestSeqNET.TestSeqItem With {.Enable = True}, New Quasi97.clsTestSeqNET.TestSeqItem With {.Enable = True}})
+        seq.StoreParameters()
+        Dim host As New Form, ui = F.Qst.GetMainModNew.OpenTestUI(seq)
+        ui.Parent = host
+        host.Show()
+        Dim grid = CType(ui.Controls.Find("grdTests", True)(0), DataGridView)
+        CType(grid.DataSource, BindingSource).ResetBindings(False)
+        For r = 0 To 1
+            grid.CurrentCell = grid(0, r)
+            grid.BeginEdit(True)
+            CType(grid.EditingControl, ComboBox).SelectedValue = {rs, qs}(r).Key
+            grid.EndEdit()
+        Next
+        Assert.Equal({rs.Key, qs.Key}, seq.TestSequence.Select(Function(i) i.TestKey))
+
+        ' The main window takes gMain's events as its ConnectToQuasi joins them.
+        Dim mdi As New QuasiStarter.frmMDI
+        mdi.Handle.ToString()
+        mdi.gMain = CType(F.Qst.GetMainMod, Quasi97.clsSubModMain)
+        GetType(Quasi97.Application).Assembly.GetType("Quasi97.modMain").GetField("ForceQuasiIntoFocus").SetValue(Nothing, True)
+        F.Qst.GetMainModNew.CurTestNet = seq
+        Quasi97TestsTests.ShowScreens(F) ' and the error list starts empty
+        Quasi97.TestShell.RunTestNET(seq)
+        mdi.gMain = Nothing
+        mdi.Dispose()
+        ui.Parent = Nothing ' the screen stays open, as in its tab
+        host.Dispose()
+        Quasi97TestsTests.AssertNoErrors(F)
+        Dim rows = seq.colResults.First.Results.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)))
+        Assert.Contains(rows, Function(r) r.EndsWith("- System_Reset"))
+        Assert.Contains(rows, Function(r) r.EndsWith("- Quasi-Static Tests"))
+    End Sub
 End Class
