@@ -246,7 +246,7 @@ Partial Public Class QuasiCls
             strOrigFileName = Dlg.FileName ' Get file name and path
 
             'Strip file extension to get starting point for test sequence
-            intFrom = InStrRev(strOrigFileName, "\")
+            intFrom = Math.Max(InStrRev(strOrigFileName, "\"), InStrRev(strOrigFileName, "/"))
             strTmp = Mid(Dlg.FileName, intFrom + 1, Len(Dlg.FileName) - intFrom)
             LogFileName = Mid(Dlg.FileName, 1, intFrom) & ParseNext(strTmp, ".")
             WriteLogFileInitDir(IO.Path.GetDirectoryName(LogFileName))

@@ -502,8 +502,8 @@ Imports Quasi97.Quasi97Shared
     Public Sub UpdateFrmCaption()
 
         'First construct the Formcaption
-        Dim csuf As String = DBSetupName
-        Dim clog As String = OptParams.LogFileName
+        Dim csuf As String = Strings.Replace(DBSetupName, "/", "\")
+        Dim clog As String = Strings.Replace(OptParams.LogFileName, "/", "\")
         Dim ss As String = "\"
         UTILS.ParseLast(csuf, ss)
         ' Reset to a backslash so the second parse uses the same separator as the first.

@@ -113,9 +113,9 @@ Partial Friend Class frmSelectSetup
                     ' AddFiletoArray also selects the new node.
                     AddFiletoArray(newSetupFileName, True)
 
-                    ' This keeps the text after the last backslash, so "C:\Setups\a.mds" becomes
+                    ' This keeps the text after the last backslash or slash, so "C:\Setups\a.mds" becomes
                     ' "a.mds".
-                    Dim fields = newSetupFileName.Split("\"c)
+                    Dim fields = newSetupFileName.Split("\"c, "/"c)
                     newSetupFileName = fields(UBound(fields))
                     With tv.SelectedNode()
                         ChangeSetupDescription(.Name, newSetupFileName)
@@ -408,7 +408,7 @@ Partial Friend Class frmSelectSetup
                     ' Name.
                     If SetupListParams.SetupsCollection.Item(x).UniqueKey = tv.SelectedNode.FirstNode.Name Then
                         SetupListParams.SetupsCollection.Remove(CStr(x))
-                        tv.Nodes.RemoveAt(tv.SelectedNode.FirstNode.Index)
+                        tv.SelectedNode.FirstNode.Remove()
                         Exit Do
                     End If
                     x = CShort(x + 1)
@@ -420,7 +420,7 @@ Partial Friend Class frmSelectSetup
             Do While x <= SetupCnt
                 If SetupListParams.SetupsCollection.Item(x).UniqueKey = tv.SelectedNode.Name Then
                     SetupListParams.SetupsCollection.Remove(CStr(x))
-                    tv.Nodes.Remove(tv.SelectedNode)
+                    tv.SelectedNode.Remove()
                     Exit Do
                 End If
                 x = CShort(x + 1)

@@ -3,7 +3,8 @@ Imports Xunit
 
 ''' <summary>
 ''' The start and the main window's setup jobs, through the classes as 045_QuasiStarter joins them:
-''' a new setup saved and reopened, the Selected Modules list, and the login level.
+''' a new setup saved and reopened, the Selected Modules list, the login level, Select Test Setup's list
+''' and File > Open Log. Under Mono the file dialogs give "/" paths.
 ''' </summary>
 <Collection("Quasi")>
 Public Class QuasiStarterTests
@@ -76,5 +77,73 @@ Public Class QuasiStarterTests
         ' Back to the user level the fixture's setup opens at.
         F.Qst.OptionsParameters.LoginPassword = ""
         F.SaveAndReopen()
+    End Sub
+
+    ''' <summary>
+    ''' Runs an action that shows a save dialog and answers it with a file, from inside the dialog's own
+    ''' message loop.
+    ''' </summary>
+    Private Shared Sub Saving(ByVal file As String, ByVal action As Action)
+        Dim answer As New Timer With {.Interval = 100}
+        AddHandler answer.Tick, Sub()
+                                    Dim dlg = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(w) w.Visible AndAlso w.GetType.Name = "DialogForm")
+                                    If dlg Is Nothing Then Return
+                                    answer.Stop()
+                                    dlg.Controls.OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso Not c.Text.Contains("(*.")).Text = file
+                                    dlg.Controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
+                                End Sub
+        answer.Start()
+        Try
+            action()
+        Finally
+            answer.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Select Test Setup: Create New lists a new setup, and Delete Setup (its question answered OK by the
+    ''' fixture) deletes the file and takes the setup's node out of the tree.
+    ''' </summary>
+    <Fact>
+    Public Sub SelectSetup_DeleteSetupTakesTheFileAndItsNode()
+        Dim frm = CType(F.Qst.SpecialForm("frmSelectSetup"), Form)
+        frm.Show()
+        Dim tv = CType(frm.Controls.Find("tv", True)(0), TreeView)
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "qsetup-" & Guid.NewGuid.ToString("N") & ".mds")
+        Saving(file, AddressOf CType(frm.Controls.Find("cmdCreateNew", True)(0), Button).PerformClick)
+        Dim node = tv.SelectedNode
+        Assert.NotNull(node.Parent)
+        ' Raised as a press raises it: Mono's PerformClick passes over a button that its window does not
+        ' show again until the dialog's closing has been handled.
+        GetType(Button).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.Controls.Find("cmdDelete", True)(0), {EventArgs.Empty})
+        Dim left = tv.Nodes.Find(node.Name, True)
+        frm.Close()
+        Assert.False(IO.File.Exists(file))
+        Assert.Empty(left)
+    End Sub
+
+    ''' <summary>
+    ''' File > Open Log with the CSV type: the log is named by the chosen path less its extension, in a
+    ''' folder whose name holds a "." as ~/.config does, and opened there with the type's extension.
+    ''' </summary>
+    <Fact>
+    Public Sub OpenLog_NamesTheLogByTheChosenPath()
+        Dim opt = F.Qst.OptionsParameters
+        Dim saved = (opt.LogFileType, opt.LogFileExtension, opt.LogFileName)
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "qlog." & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        opt.LogFileType = Quasi97.LogTypes.CSV
+        opt.LogFileExtension = "csv"
+        Try
+            Saving(dir & "/log1", AddressOf F.Qst.QuasiParameters.CreateLogFile)
+            Assert.Equal(dir & "/log1", opt.LogFileName)
+            Assert.True(IO.File.Exists(dir & "/log1.csv"))
+        Finally
+            F.Qst.QuasiParameters.CloseLogFile()
+            opt.LogFileType = saved.Item1
+            opt.LogFileExtension = saved.Item2
+            opt.LogFileName = saved.Item3
+            IO.Directory.Delete(dir, True)
+        End Try
     End Sub
 End Class
