@@ -1,7 +1,8 @@
 // Stand-in for the Excel interop assembly (Microsoft.Office.Interop.Excel) that the workbook logging drives:
 // Application, Workbooks, Workbook, Sheets, Worksheet, Range, Shapes, Shape and XlFileFormat, keeping the cells
 // in memory. SaveAs/Save write the workbook for real: a .csv name gets the first sheet as CSV, any other name
-// every sheet as an XML Spreadsheet 2003 document (which Excel opens); Open reads both back.
+// every sheet as an XML Spreadsheet 2003 document (which Excel opens); Open reads both back. Made visible, it shows
+// each open workbook's sheets as text in a plain window.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -25,7 +26,9 @@ namespace Microsoft.Office.Interop.Excel
     {
         public Application() { Workbooks = new Workbooks(); }
         public bool DisplayAlerts { get; set; } = true;
-        public bool Visible { get; set; }
+        private bool visible;
+        /// <summary>Made visible, shows each open workbook in a plain read-only window (Excel's own is not rebuilt).</summary>
+        public bool Visible { get { return visible; } set { visible = value; if (value) foreach (var wb in Workbooks.Items) wb.Show(); } }
         public Workbooks Workbooks { get; private set; }
         public void Quit() { Workbooks.Items.Clear(); }
     }
@@ -90,6 +93,14 @@ namespace Microsoft.Office.Interop.Excel
         }
 
         public void Close() { owner.Items.Remove(this); }
+
+        internal void Show()
+        {
+            var form = new Form { Text = FullName ?? Name, Width = 800, Height = 500 };
+            form.Controls.Add(new TextBox { Multiline = true, ReadOnly = true, WordWrap = false, ScrollBars = ScrollBars.Both, Dock = DockStyle.Fill,
+                Text = string.Join("\r\n", Worksheets.Items.Select(sheet => "[" + sheet.Name + "]\r\n" + sheet.ToCsv())) });
+            form.Show();
+        }
 
         private void WriteXml()
         {

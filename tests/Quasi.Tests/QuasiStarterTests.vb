@@ -3,8 +3,9 @@ Imports Xunit
 
 ''' <summary>
 ''' The start and the main window's setup jobs, through the classes as 045_QuasiStarter joins them:
-''' a new setup saved and reopened, the Selected Modules list, the login level, Select Test Setup's list
-''' and File > Open Log. Under Mono the file dialogs give "/" paths.
+''' a new setup saved and reopened, the Selected Modules list, the login level, START with no test and a
+''' production sequence, Select Test Setup's list and File > Open Log. Under Mono the
+''' file dialogs give "/" paths.
 ''' </summary>
 <Collection("Quasi")>
 Public Class QuasiStarterTests
