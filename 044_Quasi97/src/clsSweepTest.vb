@@ -692,8 +692,8 @@ Partial Public Class clsSweepTest
     Public Overrides Sub QuasiTestsUpdated(ByRef TestUniqueKey As String, ByRef Substitute As String)
         Try
             'This procedure is also called from main menu. In this case, the test info is stored using the unique key. In all other cases, mvarTestID and mvarTestSetup are updated.
-            If mvarSweepTestID = "" Then Exit Sub
-
+            ' A sweep with no test yet (a new setup) matches the empty key NotifyTestUpdate passes
+            ' and takes the first sweep enabled test below.
             Dim testix As Short
 
             ' Resolves the current key from the stored test ID and setup, since the key passed

@@ -128,9 +128,10 @@ Public Class Engineering
         If e.Node.Tag IsNot Nothing Then OpenTest(CStr(e.Node.Tag))
     End Sub
 
-    Private Sub tvTests_NodeMouseClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles tvTests.NodeMouseClick
-        ' A right click selects the node first, so the context menu acts on the node under the mouse.
-        If e.Button = MouseButtons.Right Then tvTests.SelectedNode = e.Node
+    Private Sub tvTests_MouseDown(sender As Object, e As MouseEventArgs) Handles tvTests.MouseDown
+        ' A right press selects the node first, so the context menu acts on the node under the mouse
+        ' (Mono opens the menu before it raises NodeMouseClick).
+        If e.Button = MouseButtons.Right Then tvTests.SelectedNode = tvTests.GetNodeAt(e.Location)
     End Sub
 
     Private Sub cxTests_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles cxTests.Opening
@@ -139,6 +140,11 @@ Public Class Engineering
         If e.Cancel Then Exit Sub
         mnuTestRename.Enabled = nd.Tag IsNot Nothing
         mnuTestRemove.Enabled = nd.Tag IsNot Nothing
+        ' A test registered as one object (RegisterTest: System_Reset, Production, ...) is not
+        ' MultiSetup; its ClassID is its upper-cased test ID, which names no class for a new setup.
+        Dim tid As String = If(nd.Parent, nd).Text
+        Dim ts As TestShell = QSTEvents.TestObj(tid, -1)
+        mnuTestAdd.Enabled = ts IsNot Nothing AndAlso ts.MultiSetup
     End Sub
 
     ''' <summary>

@@ -203,12 +203,19 @@ Public Class Quasi97TestsTests
         Assert.Single(CType(sh.TestPtr, Quasi97.clsQSTTestNET).colResults)
     End Sub
 
-    ''' <summary>A sweep of Transverse's Sweep To from 100 to 200 by 50, reading its first result.</summary>
+    ''' <summary>
+    ''' A sweep of Transverse's Sweep To from 100 to 200 by 50, reading its first result. The new Sweep
+    ''' Test's screen opens with no error (its sweep items are those of a test it holds), and Transverse
+    ''' is chosen in the screen's test list as the user chooses it.
+    ''' </summary>
     <Fact>
     Public Sub SweepTest_StoresRestoresAndRuns()
         Dim tr = F.AddTest("Transverse")
         Dim t = CType(F.AddTest("Sweep Test"), Quasi97.clsSweepTest)
-        t.Test = tr.Key
+        Dim ui = CType(F.Qst.GetMainModNew.OpenTestUI(t), Quasi97.ucSweepTest)
+        AssertNoErrors()
+        ui.cmbTest.SelectedItem = ui.cmbTest.Items.Cast(Of KeyValuePair(Of String, String)).Single(Function(i) i.Key = tr.Key)
+        Assert.Equal(tr.Key, t.Test)
         With t.SweepArray(0)
             .GenParameter = "Sweep To"
             .GenSweepOption = Quasi97.clsSweepTest.swArrayItem.SwOption.FixedStep
@@ -230,6 +237,22 @@ Public Class Quasi97TestsTests
         ' The swept parameter is put back.
         Assert.Equal(CType(tr, Quasi97.TransferFunctionTest).SweepTo, CType(F.Reload(tr), Quasi97.TransferFunctionTest).SweepTo)
         Assert.Equal("Quasi97.ucSweepTest", Screen(t))
+    End Sub
+
+    ''' <summary>
+    ''' A new Sweep Test takes the setup's first sweep-enabled test when the program tells its tests of
+    ''' the new setup, so File > Save Setup (close and reopen) keeps it, still on that test.
+    ''' </summary>
+    <Fact>
+    Public Sub SweepTest_NewSetupSurvivesSaveSetup()
+        F.AddTest("Transverse")
+        Dim t = CType(F.AddTest("Sweep Test"), Quasi97.clsSweepTest)
+        Dim first = F.Qst.QuasiParameters.TestListLegacy.Values.Cast(Of Quasi97.TestShell).First(Function(s) s.TestPtr IsNot Nothing AndAlso (s.FeatureVector And 1) <> 0)
+        Assert.Equal(first.Key, t.Test)
+        F.SaveAndReopen()
+        Dim back = CType(F.Qst.QuasiParameters.Test("Sweep Test", t.Setup), Quasi97.clsSweepTest)
+        Assert.NotNull(back)
+        Assert.Equal(F.Qst.QuasiParameters.TestObj(first.TestID, first.Setup).Key, back.Test)
     End Sub
 
     ''' <summary>

@@ -41,6 +41,25 @@ Public Class QuasiStarterTests
     End Sub
 
     ''' <summary>
+    ''' The engineering view's test tree menu, opened on a test's node, offers Add Setup for a test
+    ''' registered by its class (Transverse) and not for one registered as its one object (System_Reset).
+    ''' </summary>
+    <Fact>
+    Public Sub TestTreeMenu_OffersAddSetupOnlyForMultiSetupTests()
+        Dim eng As New QuasiStarter.Engineering With {.QSTEvents = F.Qst.QuasiParameters}
+        eng.ShowTestTree(True, 0)
+        Dim member = Function(name As String) GetType(QuasiStarter.Engineering).GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(eng)
+        Dim tree = CType(member("tvTests"), TreeView)
+        For Each id In {"Transverse", "System_Reset"}
+            tree.SelectedNode = tree.Nodes(id)
+            GetType(QuasiStarter.Engineering).GetMethod("cxTests_Opening", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(eng, {member("cxTests"), New System.ComponentModel.CancelEventArgs})
+            Assert.Equal(id = "Transverse", CType(member("mnuTestAdd"), ToolStripMenuItem).Enabled)
+        Next
+        eng.QSTEvents = Nothing
+        eng.Dispose()
+    End Sub
+
+    ''' <summary>
     ''' File > Operator Login: the engineer password gives engineer level, and the main window is told
     ''' to show the engineering view and its main menu.
     ''' </summary>
