@@ -81,19 +81,22 @@ Public Class Quasi97GradingLoggingTests
         End Try
     End Sub
 
-    ''' <summary>A comma-separated log opened as File > Open Log does takes the test's run.</summary>
-    <Fact>
-    Public Sub LogFile_TakesTheRun()
-        Dim t = SystemSet()
+    ''' <summary>
+    ''' Opens a log of the type and extension as File > Open Log does, runs the test Runs times and closes
+    ''' the log; returns the log's name.
+    ''' </summary>
+    Private Function LogRuns(ByVal t As Quasi97.clsQSTTestNET, ByVal type As Quasi97.LogTypes, ByVal extension As String, ByVal Runs As Integer) As String
         Dim name = Path.Combine(Path.GetTempPath(), "qlog-" & Guid.NewGuid.ToString("N"))
         Dim opt = F.Qst.OptionsParameters
         Dim saved = (opt.LogFileType, opt.LogFileExtension, opt.LogStatistics)
-        opt.LogFileType = Quasi97.LogTypes.LVF     ' comma separated text
-        opt.LogFileExtension = "csv"
+        opt.LogFileType = type
+        opt.LogFileExtension = extension
         opt.LogStatistics = True
         Try
             Assert.Equal(name, F.Qst.QuasiParameters.OpenLogFile(name))
-            Quasi97.TestShell.RunTestNET(t)
+            For i = 1 To Runs
+                Quasi97.TestShell.RunTestNET(t)
+            Next
             Quasi97TestsTests.AssertNoErrors(F)
         Finally
             F.Qst.QuasiParameters.CloseLogFile()
@@ -101,6 +104,14 @@ Public Class Quasi97GradingLoggingTests
             opt.LogFileExtension = saved.Item2
             opt.LogStatistics = saved.Item3
         End Try
+        Return name
+    End Function
+
+    ''' <summary>A comma-separated log opened as File > Open Log does takes the test's run.</summary>
+    <Fact>
+    Public Sub LogFile_TakesTheRun()
+        Dim t = SystemSet()
+        Dim name = LogRuns(t, Quasi97.LogTypes.LVF, "csv", 1)     ' comma separated text
         ' One file per part ID and test: name.PartID.Test.csv
         Dim logged = Directory.GetFiles(Path.GetDirectoryName(name), Path.GetFileName(name) & ".*.csv").Single
         Dim text = File.ReadAllText(logged)
@@ -115,23 +126,7 @@ Public Class Quasi97GradingLoggingTests
     <Fact>
     Public Sub WorkbookLog_TakesEveryRun()
         Dim t = SystemSet()
-        Dim name = Path.Combine(Path.GetTempPath(), "qlog-" & Guid.NewGuid.ToString("N"))
-        Dim opt = F.Qst.OptionsParameters
-        Dim saved = (opt.LogFileType, opt.LogFileExtension, opt.LogStatistics)
-        opt.LogFileType = Quasi97.LogTypes.XLSX
-        opt.LogFileExtension = "xlsx"
-        opt.LogStatistics = True
-        Try
-            F.Qst.QuasiParameters.OpenLogFile(name)
-            Quasi97.TestShell.RunTestNET(t)
-            Quasi97.TestShell.RunTestNET(t)
-            Quasi97TestsTests.AssertNoErrors(F)
-        Finally
-            F.Qst.QuasiParameters.CloseLogFile()
-            opt.LogFileType = saved.Item1
-            opt.LogFileExtension = saved.Item2
-            opt.LogStatistics = saved.Item3
-        End Try
+        Dim name = LogRuns(t, Quasi97.LogTypes.XLSX, "xlsx", 2)
         Dim text = File.ReadAllText(name & ".xlsx")
         File.Delete(name & ".xlsx")
         Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(text, ">" & t.TestID & "\." & t.UserName & "<").Count)
