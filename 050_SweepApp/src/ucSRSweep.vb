@@ -336,6 +336,23 @@ Friend Class ucSRSweep
     grdResultSelect.EndEdit()
   End Sub
 
+  ' Mono's combo cell keeps the chosen test's shown name and shows its value as it is: the test's key
+  ' is put in place of the name when the edit ends, and the name is shown for it.
+  Private Sub tdbTests_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles tdbTests.CellEndEdit
+    Dim r = CType(ColTest.DataSource, DataTable)?.Rows.Cast(Of DataRow).FirstOrDefault(Function(x) e.ColumnIndex = ColTest.Index AndAlso x("Value").Equals(tdbTests(e.ColumnIndex, e.RowIndex).Value))
+    If r IsNot Nothing Then tdbTests(e.ColumnIndex, e.RowIndex).Value = r("Key")
+  End Sub
+  Private Sub tdbTests_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles tdbTests.CellFormatting
+    Dim r = CType(ColTest.DataSource, DataTable)?.Rows.Cast(Of DataRow).FirstOrDefault(Function(x) e.ColumnIndex = ColTest.Index AndAlso x("Key").Equals(e.Value))
+    If r IsNot Nothing AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then e.Value = r("Value")
+  End Sub
+  ' Mono's grid adds an item each time its current cell enters the new row and keeps it when the cell
+  ' leaves (Windows cancels it): items naming no test are dropped when the focus leaves the grid.
+  Private Sub tdbTests_Leave(sender As Object, e As EventArgs) Handles tdbTests.Leave
+    tdbTests.CurrentCell = Nothing
+    If OwnerTest.TestOrder.RemoveAll(Function(i) i.TestKey = "" AndAlso i.TestID = "") > 0 Then TestItemBindingSource.ResetBindings(False)
+  End Sub
+
   Public Sub tdbtests_CurrentCellDirtyStateChanged(sender As Object, e As EventArgs) Handles tdbTests.CurrentCellDirtyStateChanged
   End Sub
 

@@ -1,3 +1,4 @@
+Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
@@ -164,6 +165,48 @@ Public Class SweepAppTests
         ' The listed test ran once per sweep point (2, 3, 4).
         Assert.Equal(3, t.colResults(0).Data.Rows.Count)
         Assert.Equal("SweepApp.ucSRSweep", Screen(t))
+    End Sub
+
+    ''' <summary>
+    ''' SR Sweep's test order filled in its screen's grid as a user fills it under Mono: a click on the new
+    ''' row makes a row (the grid adds an item each time its cell passes the new row), the test is picked
+    ''' in the Test cell's list (the cell keeps the shown name), a prefix typed, and the focus leaves the
+    ''' grid. The order holds the picked test's key alone, and the run gives a Data row a point.
+    ''' </summary>
+    <Fact>
+    Public Sub SRSweep_TestPickedInItsGridRunsAtEachPoint()
+        Dim stab = F.AddTest("Stability")
+        Dim t = CType(F.AddTest("SR Sweep"), SweepApp.clsSRSweep)
+        Dim host As New Form, ui = F.Qst.GetMainModNew.OpenTestUI(t)
+        ui.Parent = host
+        host.Show()
+        Dim grid = CType(ui.Controls.Find("tdbTests", True)(0), DataGridView)
+        grid.CurrentCell = grid(0, grid.NewRowIndex) ' the click on the new row
+        grid.CurrentCell = grid(0, 0)
+        grid.BeginEdit(True)
+        CType(grid.EditingControl, ComboBox).SelectedValue = stab.Key
+        grid.EndEdit()
+        grid(2, 0).Value = "S_"
+        grid.CurrentCell = grid(0, grid.NewRowIndex) ' a cell of the new row clicked last
+        grid.Focus()
+        ui.Controls.Find("txtTo", True)(0).Focus()
+        Assert.Equal({stab.Key}, t.TestOrder.Select(Function(i) i.TestKey))
+
+        ' Results of the picked test, chosen in the results grid, the sweep's points, and Register Results.
+        t.TestOrder(0).TestResults.First(Function(r) r.RsltName = "Pk-Pk Amp (uV)").AvgEn = True
+        t.TestOrder(0).TestResults.First(Function(r) r.RsltName = "Res (Ohm)").MAxEn = True
+        t.SweepFrom = 2
+        t.SweepTo = 4
+        t.SweepInc = 1
+        CType(ui.Controls.Find("cmdRegisterResults", True)(0), Button).PerformClick()
+        Quasi97TestsTests.ShowScreens(F) ' and the error list starts empty
+        Run(t)
+        ui.Parent = Nothing ' the screen stays open, as in its tab
+        host.Dispose()
+        Quasi97TestsTests.AssertNoErrors(F)
+        Dim data = t.colResults.Single.Data
+        Assert.Equal({"Bias", "S_Pk-Pk Amp (uV) (AVG)", "S_Res (Ohm) (MAX)"}, data.Columns.Cast(Of System.Data.DataColumn).Select(Function(c) c.ColumnName))
+        Assert.Equal({"2", "3", "4"}, data.Rows.Cast(Of System.Data.DataRow).Select(Function(r) CStr(r(0))))
     End Sub
 
     <Fact>
