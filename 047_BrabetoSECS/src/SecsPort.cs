@@ -3147,7 +3147,9 @@ namespace Brabeto.SECS
                 SendS9(5, header); // invalid function
                 return;
             }
-            OnRemoteCommand(function, rcmd, dataid, objspec, cmdArgs, send_reply, transactionID, header);
+            string reply = OnRemoteCommand(function, rcmd, dataid, objspec, cmdArgs, send_reply, transactionID, header);
+            if (reply != null && send_reply)
+                SendReply(2, function + 1, transactionID, reply);
         }
 
         // dispatches received SECS messages to the callbacks set with MessageTypeAdd
