@@ -94,10 +94,11 @@ namespace x12core.EEs
       catch (Exception ex)
       {
         Utils.ExceptionHandler(ex);
+        return 0;
       }
 
-      // Returns 1 even when an exception was handled above; only a missing device or a missing
-      // acknowledge returns 0.
+      // Returns 1 only when every block was sent; a missing device, a missing acknowledge or an
+      // exception returns 0.
       return 1;
     }
 
