@@ -604,10 +604,9 @@ namespace x12core
                         if (drowH[i]["Name"].ToString().ToUpper() == Row.ToUpper())
                         {
                             pm = 0;
-                            // The direct cast only works when T matches the stored column type,
-                            // which is typically string; otherwise the exception is swallowed and
-                            // the search continues.
-                            return (T) drowH[i]["Value"];
+                            // The stored value is converted to T; if the conversion fails the
+                            // exception is swallowed and the search continues.
+                            return (T) Convert.ChangeType(drowH[i]["Value"], typeof(T));
                         }
                     }
                     catch (Exception)
