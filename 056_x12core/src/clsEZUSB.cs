@@ -425,6 +425,8 @@ namespace x12core
                 else
                 {
                     CloseUSBHandle(hDriver);
+                    hDriver = INVALID_HANDLE;
+                    Present = false;
                 }
             }
             catch (Exception e)
@@ -637,13 +639,19 @@ namespace x12core
                     // gives "1.234s".
                     string ms = (sw.ElapsedTimems() / 1000.0).ToString("F3") + "s";
 
-                    // Abort or done is decided by the token alone, so a task that throws without a
-                    // cancel request is reported as done.
+                    // Abort is decided by the token; a task that throws without a cancel request is
+                    // reported as an error and its exception is passed on to the returned task.
                     if (CTS.Token.IsCancellationRequested)
                     {
                         // The result and elapsed time are appended to the task description set at
                         // start.
                         Status += " [abort] " + ms;
+                    }
+                    else if (cp.IsFaulted)
+                    {
+                        logger.Error(cp.Exception, "StartLongTask {0}", taskdescr);
+                        Status += " [error] " + ms;
+                        cp.GetAwaiter().GetResult();
                     }
                     else
                     {
