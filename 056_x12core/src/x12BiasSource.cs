@@ -819,7 +819,7 @@ namespace x12core
 					resolution = resolution >> 1;
 				}
                 
-                double slope, x1,x2,Y1,Y2,intercept;
+                double slope, x1,x2,Y1,Y2,intercept,fitStat = 0;
                 //check for error in measurements
                 if (double.IsInfinity(MeasuredCurrent_at_lower) || double.IsInfinity(MeasuredCurrent_at_upper))
                 {
@@ -838,7 +838,7 @@ namespace x12core
                     slope=0; x1= MeasuredCurrent_at_upper; x2= MeasuredCurrent_at_lower;
                     Y1=DACinttoV(upper); Y2 = DACinttoV(lower);
                     intercept=0;
-                    Utils.RegressionLin(new double[2] { x1, x2 }, new double[2] { Y1, Y2 }, 1, ref intercept, ref slope, ref InitLev);
+                    Utils.RegressionLin(new double[2] { x1, x2 }, new double[2] { Y1, Y2 }, 1, ref intercept, ref slope, ref fitStat);
                     // The regression intercept is the DAC voltage at zero current. The inverted
                     // mapping writes -(level*gain + offset), so an offset of -intercept puts the
                     // DAC there at level 0.
