@@ -376,6 +376,7 @@ namespace x12DiagLib.WPF
 
         private void ResetBinding_Click(object sender, RoutedEventArgs e)
         {
+            if (tbMain.SelectedContent == null) return;
             var v = (FrameworkElement)((Frame)tbMain.SelectedContent).Content;
             var dc = v.DataContext;
             v.DataContext = null; v.DataContext = dc;  // reset the binding
