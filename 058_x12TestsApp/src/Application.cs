@@ -180,6 +180,7 @@ namespace x12TestsApp
                          modMain.qst.QuasiParameters.UnregisterTestClass2(cls12xConstant.SharedTestID);
                          modMain.qst.QuasiParameters.UnregisterTestClass2(cls12xPulsed.SharedTestID);
                          modMain.qst.QuasiParameters.UnregisterTestClass2(clsTemperature.SharedTestID);
+                         modMain.qst.QuasiParameters.UnregisterTestClass2(clsRSamplingTest.SharedTestID);
 
                         modMain.ExTemperature = null;
                     }
