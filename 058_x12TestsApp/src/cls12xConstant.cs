@@ -67,6 +67,11 @@ namespace x12TestsApp
 		private float _biasELGD = 1f;
 		private float _biasWR = 40f;
 		private int LastReadjustStressHd = -1;
+		// Saved by the start of a stress for its finish, which may come in a later call. The
+		// watch is null when no started stress waits for its finish.
+		private CStopWatchMM _stressWatch;
+		private float[] _stressStartTimes = new float[6];
+		private float _stressPeriod;
 
 
 		public x12BiasSource.ERange biasRangeRA { get; set; }
@@ -318,8 +323,7 @@ namespace x12TestsApp
 					{
 						if (modMain.ValidateItem(
 							ref value, "RB Bias",
-							System.Convert.ToSingle(modMain.qst.x12HGA.RB_CH.Src.Min),
-							System.Convert.ToSingle(modMain.qst.x12HGA.RB_CH.Src.Max)))
+							minrange, maxrange))
 						{
 							_biasRB = value;
 						}
@@ -371,8 +375,7 @@ namespace x12TestsApp
 					{
 						if (modMain.ValidateItem(
 							ref value, "RC Bias",
-							System.Convert.ToSingle(modMain.qst.x12HGA.RC_CH.Src.Min),
-							System.Convert.ToSingle(modMain.qst.x12HGA.RC_CH.Src.Max)))
+							minrange, maxrange))
 						{
 							_biasRC = value;
 						}
@@ -662,9 +665,9 @@ namespace x12TestsApp
 
 			int i;
 
-			CStopWatchMM lWatch = new CStopWatchMM();
+			CStopWatchMM lWatch = (DoPartial < 0 && _stressWatch != null) ? _stressWatch : new CStopWatchMM();
 			float Period = 0;
-			float[] Time = new float[6];
+			float[] Time = (DoPartial < 0 && _stressWatch != null) ? _stressStartTimes : new float[6];
 
 			float time3 = 0;
 			bool[] EnHead = new bool[2];
@@ -707,6 +710,9 @@ namespace x12TestsApp
 					AbortTest = false;
 					Period = System.Convert.ToSingle(
 						modMain.qst.SynthBoardParameters.Frequency);
+					_stressPeriod = Period;
+					_stressWatch = lWatch;
+					_stressStartTimes = Time;
 					modMain.qst.QSTHardware.BiasOnDuringWrite = true;
 					if (WriteFrequency != 0)
 					{
@@ -1492,9 +1498,11 @@ namespace x12TestsApp
 						// to stop lower resistance heads
 						while (lWatch.ElapsedTimems() - Time[hdindex / 2] < w
 							&& !AbortTest
+							&& modMain.qst.QuasiParameters.AbortTest == false
 							&& DoPartial == 0)
 						{
 							qt = lWatch.ElapsedTimems();
+							System.Windows.Forms.Application.DoEvents();
 						}
 
 						qt = lWatch.ElapsedTimems() - Time[hdindex / 2];
@@ -1534,13 +1542,14 @@ namespace x12TestsApp
 					}
 				}
 
-				if (DoPartial == 0)
+				if (DoPartial <= 0 && _stressWatch != null)
 				{
 					// The synthesizer frequency saved at the start is restored, and
 					// bias-during-write goes back to the system setting.
-					modMain.qst.SynthBoardParameters.Frequency = Period;
+					modMain.qst.SynthBoardParameters.Frequency = _stressPeriod;
 					modMain.qst.QSTHardware.BiasOnDuringWrite =
 						modMain.qst.SystemParameters.BiasOnInWriteMode;
+					_stressWatch = null;
 				}
 
 				if ((DoPartial <= 0))
@@ -1580,6 +1589,7 @@ namespace x12TestsApp
 			catch (Exception ex)
 			{
 				modMain.ExceptionHandler(nameof(RunStress), ex, ErrModID);
+				ShutdownStress();
 				return 0;
 			}
 			finally
@@ -1604,6 +1614,29 @@ namespace x12TestsApp
 			}
 
 			return functionReturnValue;
+		}
+
+		// Used by RunStress
+		private void ShutdownStress()
+		{
+			try
+			{
+				modMain.qst.QSTHardware.OscSwitch = false;
+				if (mvarMagneticField != 0)
+				{
+					modMain.qst.QSTHardware.SetField(
+						modMain.qst.QSTHardware.FieldChannel, 0);
+				}
+				for (int hdindex = 0; hdindex < 12; hdindex += 2)
+				{
+					modMain.qst.x12HGA.AssignHeadPairToChannels(hdindex);
+					EnableBias(false);
+				}
+			}
+			catch (Exception ex)
+			{
+				modMain.ExceptionHandler(nameof(ShutdownStress), ex, ErrModID);
+			}
 		}
 
 		// Used by RunStress
@@ -2996,7 +3029,7 @@ namespace x12TestsApp
 			if (stressRB)
 			{
 				modMain.qst.x12HGA.RB_CH.Src.set_Level(ch, 0);
-				modMain.qst.x12HGA.RB_CH.BiasRange = sysGhost.ReadBiasMode;
+				modMain.qst.x12HGA.RB_CH.BiasRange = sysGhost.ReadBiasModeRB;
 				modMain.qst.x12HGA.RB_CH.RWMode = LegacytoRWMode(
 					Convert.ToInt32(stressRB),
 					sysGhost.BiasOnInWriteMode);
@@ -3015,7 +3048,7 @@ namespace x12TestsApp
 			if (stressRC)
 			{
 				modMain.qst.x12HGA.RC_CH.Src.set_Level(ch, 0);
-				modMain.qst.x12HGA.RC_CH.BiasRange = sysGhost.ReadBiasMode;
+				modMain.qst.x12HGA.RC_CH.BiasRange = sysGhost.ReadBiasModeRC;
 				modMain.qst.x12HGA.RC_CH.RWMode = LegacytoRWMode(
 					Convert.ToInt32(stressRC),
 					sysGhost.BiasOnInWriteMode);
