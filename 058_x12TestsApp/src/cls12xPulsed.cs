@@ -86,6 +86,11 @@ namespace x12TestsApp
         private float[] _stressBiasRB = new float[12];
         private float[] _stressBiasRC = new float[12];
 
+        /// <summary>
+        /// Read modes saved by the start phase of RunStress and written back by its finish phase.
+        /// </summary>
+        private int[,] RWmodeReset = new int[6,3];
+
         // These are internal alias variables that will be accessed directly only by their respective properties
         private float mvarClampingV;
         private float mvarReadBiasMin, mvarReadBiasMax;
@@ -611,7 +616,6 @@ namespace x12TestsApp
             bool[] active = new bool[2];
             bool newStart = false;
             float curField = 0;
-            int[,] RWmodeReset = new int[6,3];
 
             if (modMain.qst.QuasiParameters.Start == false)
             {
@@ -785,18 +789,18 @@ namespace x12TestsApp
 
                         if (stressRA)
                         {
-                            AllResults[i].AddResult2(mynV.RABias, objSystemGhost[i + 1].DefaultReadBiasCh1.ToString("F4"), 1, false);
-                            AllResults[i + 1].AddResult2(mynV.RABias, objSystemGhost[i].DefaultReadBiasCh1.ToString("F4"), 1, false);
+                            AllResults[i].AddResult2(mynV.RABias, objSystemGhost[i].DefaultReadBiasCh1.ToString("F4"), 1, false);
+                            AllResults[i + 1].AddResult2(mynV.RABias, objSystemGhost[i + 1].DefaultReadBiasCh1.ToString("F4"), 1, false);
                         }
                         if (stressRB)
                         {
-                            AllResults[i].AddResult2(mynV.RBBias, objSystemGhost[i + 1].DefaultReadBiasRB.ToString("F4"), 1, false);
-                            AllResults[i + 1].AddResult2(mynV.RBBias, objSystemGhost[i].DefaultReadBiasRB.ToString("F4"), 1, false);
+                            AllResults[i].AddResult2(mynV.RBBias, objSystemGhost[i].DefaultReadBiasRB.ToString("F4"), 1, false);
+                            AllResults[i + 1].AddResult2(mynV.RBBias, objSystemGhost[i + 1].DefaultReadBiasRB.ToString("F4"), 1, false);
                         }
                         if (stressRC)
                         {
-                            AllResults[i].AddResult2(mynV.RCBias, objSystemGhost[i + 1].DefaultReadBiasRC.ToString("F4"), 1, false);
-                            AllResults[i + 1].AddResult2(mynV.RCBias, objSystemGhost[i].DefaultReadBiasRC.ToString("F4"), 1, false);
+                            AllResults[i].AddResult2(mynV.RCBias, objSystemGhost[i].DefaultReadBiasRC.ToString("F4"), 1, false);
+                            AllResults[i + 1].AddResult2(mynV.RCBias, objSystemGhost[i + 1].DefaultReadBiasRC.ToString("F4"), 1, false);
                         }
                         if (stressAux)
                         {
@@ -819,8 +823,6 @@ namespace x12TestsApp
                         AllResults[i + 1].AddResult2(mynV.OffTime, OffTime.ToString("F4"), 1, false);
                         AllResults[i].AddResult2(mynV.Cycles, Cycles.ToString("F4"), 1, false);
                         AllResults[i + 1].AddResult2(mynV.Cycles, Cycles.ToString("F4"), 1, false);
-                        AllResults[i].AddResult2(mynV.MagField, curField.ToString("F4"), 1, false);
-                        AllResults[i + 1].AddResult2(mynV.MagField, curField.ToString("F4"), 1, false);
 
                         // Turns on the Aux, ELG and ELGD outputs of stressed elements on both
                         // channels of the current pair. The RA outputs switched off above are not
@@ -833,6 +835,11 @@ namespace x12TestsApp
                         modMain.qst.QSTHardware.SetField(modMain.qst.QSTHardware.FieldChannel, MagneticField);
                     }
                     curField = Convert.ToSingle(modMain.qst.QSTHardware.GetField(modMain.qst.QSTHardware.FieldChannel));
+                    for (i = 0; i <= 11; i += 2)
+                    {
+                        AllResults[i].AddResult2(mynV.MagField, curField.ToString("F4"), 1, false);
+                        AllResults[i + 1].AddResult2(mynV.MagField, curField.ToString("F4"), 1, false);
+                    }
 
                     //At this point all of the channels should be ready to go
                     //now configure clocks:
@@ -879,18 +886,18 @@ namespace x12TestsApp
                         // level goes to its own channel.
                         curhead = new clsx12HGA.clsHeadCtrlIDX(); curhead.Head = i;
                         if (stressRA)
-                        { modMain.qst.x12HGA.RA_CH.Src.set_Level((short)curhead.ch, _stressBiasRA[i]); }
+                        { modMain.qst.x12HGA.RA_CH.Src.set_Level((short)curhead.ch, (BiasPercent / 100) * _stressBiasRA[i]); }
                         if (stressRB)
-                        { modMain.qst.x12HGA.RB_CH.Src.set_Level((short)curhead.ch, _stressBiasRB[i]); }
+                        { modMain.qst.x12HGA.RB_CH.Src.set_Level((short)curhead.ch, (BiasPercent / 100) * _stressBiasRB[i]); }
                         if (stressRC)
-                        { modMain.qst.x12HGA.RC_CH.Src.set_Level((short)curhead.ch, _stressBiasRC[i]); }
+                        { modMain.qst.x12HGA.RC_CH.Src.set_Level((short)curhead.ch, (BiasPercent / 100) * _stressBiasRC[i]); }
                         curhead = new clsx12HGA.clsHeadCtrlIDX(); curhead.Head = i + 1;
                         if (stressRA)
-                        { modMain.qst.x12HGA.RA_CH.Src.set_Level((short)curhead.ch, _stressBiasRA[i + 1]); }
+                        { modMain.qst.x12HGA.RA_CH.Src.set_Level((short)curhead.ch, (BiasPercent / 100) * _stressBiasRA[i + 1]); }
                         if (stressRB)
-                        { modMain.qst.x12HGA.RB_CH.Src.set_Level((short)curhead.ch, _stressBiasRB[i + 1]); }
+                        { modMain.qst.x12HGA.RB_CH.Src.set_Level((short)curhead.ch, (BiasPercent / 100) * _stressBiasRB[i + 1]); }
                         if (stressRC)
-                        { modMain.qst.x12HGA.RC_CH.Src.set_Level((short)curhead.ch, _stressBiasRC[i + 1]); }
+                        { modMain.qst.x12HGA.RC_CH.Src.set_Level((short)curhead.ch, (BiasPercent / 100) * _stressBiasRC[i + 1]); }
                     }
 
                     // Pulsing starts on both front ends, and the stopwatch is reset just
@@ -950,8 +957,8 @@ namespace x12TestsApp
                         modMain.qst.x12HGA.RA_CH.RWMode = RWmodeReset[i%2,0];
                         modMain.qst.x12HGA.RB_CH.RWMode = RWmodeReset[i%2,1];
                         modMain.qst.x12HGA.RC_CH.RWMode = RWmodeReset[i%2,2];
-                        AllResults[i].AddResult2(mynV.Dur, Cycles * (OnTime + OffTime), 1, false);
-                        AllResults[i + 1].AddResult2(mynV.Dur, Cycles * (OnTime + OffTime), 1, false);
+                        AllResults[i].AddResult2(mynV.Dur, Convert.ToSingle(Cycles * (OnTime + OffTime) / Math.Pow(10, 6)), 1, false);
+                        AllResults[i + 1].AddResult2(mynV.Dur, Convert.ToSingle(Cycles * (OnTime + OffTime) / Math.Pow(10, 6)), 1, false);
                     }
                     #endregion
 
@@ -1511,6 +1518,7 @@ namespace x12TestsApp
                     mvarReadBiasMin = Convert.ToSingle(dr["ReadBiasMin"]);
                     mvarReadBiasMax = Convert.ToSingle(dr["ReadBiasMax"]);
                     mvarMagneticField = Convert.ToSingle(dr["MagField"]);
+                    BiasPercent = Convert.ToSingle(dr["BiasPercent"]);
 
                     ElgDevice = (ELGpins)Convert.ToInt32(dr["OutELG"]);
 
@@ -1791,13 +1799,13 @@ namespace x12TestsApp
             if (stressRB)
             {
                 modMain.qst.x12HGA.RB_CH.Src.set_Level(ch, 0);
-                modMain.qst.x12HGA.RB_CH.BiasRange = sysGhost.ReadBiasMode;
+                modMain.qst.x12HGA.RB_CH.BiasRange = sysGhost.ReadBiasModeRB;
                 modMain.qst.x12HGA.RB_CH.RWMode = LegacytoRWMode(Convert.ToInt32(stressRB), sysGhost.BiasOnInWriteMode);
             }
             if (stressRC)
             {
                 modMain.qst.x12HGA.RC_CH.Src.set_Level(ch, 0);
-                modMain.qst.x12HGA.RC_CH.BiasRange = sysGhost.ReadBiasMode;
+                modMain.qst.x12HGA.RC_CH.BiasRange = sysGhost.ReadBiasModeRC;
                 modMain.qst.x12HGA.RC_CH.RWMode = LegacytoRWMode(Convert.ToInt32(stressRC), sysGhost.BiasOnInWriteMode);
             }
         }
