@@ -291,16 +291,16 @@ namespace x12TestsApp
                     // Raw fields bypass the property checks, so stored values outside the allowed
                     // ranges are loaded as they are; Averages alone goes through its setter.
                     _MaxMeasV = Convert.ToDouble(dbReader["MaxMeasV"]);
-                    // Bias, StepDelay and SoakTime parse with the invariant culture, while
-                    // SeedBias uses the current culture.
-                    _Bias = double.Parse(dbReader["Bias"].ToString(), CultureInfo.InvariantCulture);
+                    // Bias, StepDelay, SoakTime and SeedBias parse the stored value's text with the
+                    // current culture, in which ToString formats it.
+                    _Bias = double.Parse(dbReader["Bias"].ToString());
                     Averages = Convert.ToInt16(dbReader["Averages"]);
                     BiasUnits = dbReader["BiasUnit"].ToString();
                     _SeedBias = double.Parse(dbReader["SeedBias"].ToString());
                     _biasSteps = Convert.ToString(dbReader["BiasSteps"]);
                     KeepBiasAfterTest = Convert.ToBoolean(dbReader["KeepBiasAfterTest"]);
-                    _stepDelayms = float.Parse(dbReader["StepDelay"].ToString(), CultureInfo.InvariantCulture);
-                    _soakTime = float.Parse(dbReader["SoakTime"].ToString(), CultureInfo.InvariantCulture);
+                    _stepDelayms = float.Parse(dbReader["StepDelay"].ToString());
+                    _soakTime = float.Parse(dbReader["SoakTime"].ToString());
                 }
             }
             catch (Exception e)
@@ -443,8 +443,9 @@ namespace x12TestsApp
             finally
             {
                 // Restores the gain that DoRunTestChannel changed; if the setup threw before x12
-                // was assigned, x12 is null here.
-                x12.ResistanceGainSelect = myOrigGain;
+                // was assigned, x12 is null here and the gain was not changed.
+                if (x12 != null)
+                    x12.ResistanceGainSelect = myOrigGain;
                 HDWPTR = null;
                 x12 = null;
             }
@@ -671,8 +672,8 @@ namespace x12TestsApp
         {
             List<float> steps = new List<float>();
             // Splits the stored ";"-separated list of step percentages; an empty or null string
-            // makes this throw before any step is built, so callers get no step array.
-            string[] x = _biasSteps.Split(Convert.ToChar(";"));
+            // gives no steps, so only the final 100% pass is made.
+            string[] x = (_biasSteps ?? "").Split(new char[] { Convert.ToChar(";") }, StringSplitOptions.RemoveEmptyEntries);
             for (int i = 0; i < x.Length; i++)
             {
                 // Each entry is a percentage of the target, so "25;50;75" becomes 0.25, 0.5, 0.75,
