@@ -146,7 +146,10 @@ namespace x12TestsApp
             {
                 string Parentkey = "";
                 Parentkey = Convert.ToString((nodeAr[ofidx].UniqueID));
-                return Convert.ToInt16((nodeAr.FindIndex((NodeArE a) => a.ParentUID == Parentkey)));
+                int first = nodeAr.FindIndex((NodeArE a) => a.ParentUID == Parentkey);
+                if (first >= 0 && !nodeAr[first].Enabled)
+                    first = xdbNext(nodeAr, ref first);
+                return Convert.ToInt16(first);
             }
 
             /// <summary>
@@ -429,9 +432,15 @@ namespace x12TestsApp
                     }
                 }
 
-                // go back to the loop nodes and eliminate, substitute or do nothing
+                // go back to the loop nodes and eliminate, substitute or do nothing; the empty key
+                // that NotifyTestUpdate passes names no test, so it leaves the nodes as they are
+                if (TestUniqueKey != "")
+                {
+                    tmp = Convert.ToString(modMain.qst.QuasiParameters.TestListLegacy[TestUniqueKey].TestID);
+                    tmp1 = Convert.ToInt16((modMain.qst.QuasiParameters.TestListLegacy[TestUniqueKey].Setup));
+                }
                 i = 0;
-                while (i <= (NodeAr.Count - 1))
+                while ((TestUniqueKey != "") && (i <= (NodeAr.Count - 1)))
                 {
                     if ((NodeAr[i].lTestID == tmp) & (NodeAr[i].TestSetup == tmp1))
                     {
@@ -714,10 +723,10 @@ namespace x12TestsApp
                     else if (NodeAr[IDX].LoopOption == LoopOptions.lSweep)
                     {
                         // The sweep expects "min;max;step". Values are generated from min while
-                        // they do not exceed max; the fixed array holds up to 1001 of them.
+                        // they do not exceed max; the fixed array holds up to 10001 of them.
                         // Example: "0;1;0.25" gives 0, 0.25, 0.5, 0.75, 1. A step of 0 or below
                         // never ends the loop.
-                        discretevalues = new float[1001];
+                        discretevalues = new float[10001];
                         string[] teststr = Convert.ToString(NodeAr[IDX].LoopValue).Split(new char[] { Convert.ToChar(";") });
                         dMin = float.Parse(teststr[0]);
                         dMax = float.Parse(teststr[1]);
@@ -1090,7 +1099,7 @@ namespace x12TestsApp
                     }
                     else if (NodeAr[idx].LoopOption == LoopOptions.lSweep)
                     {
-                        // Sized for up to 10001 values, while RunLifeStressProc allows only 1001.
+                        // Sized for up to 10001 values, as in RunLifeStressProc.
                         discretevalues = new float[10001];
                         string[] teststr = Convert.ToString(NodeAr[idx].LoopValue).Split(new char[] { Convert.ToChar(";") });
                         dMin = float.Parse(teststr[0]);
@@ -1341,7 +1350,7 @@ namespace x12TestsApp
                                 }
                             }
                         }
-                        if ((VirtualCycle >= 1) && double.TryParse(MeasVals.Rows[chParameters][chInfo + 1].ToString(), out tDouble))
+                        if ((VirtualCycle >= 1) && double.TryParse(MeasVals.Rows[0][chInfo + 1].ToString(), out tDouble))
                         {
                             if (modMain.TestFail(RulesAr[chInfo].Min, Convert.ToDouble(MeasVals.Rows[0][chInfo + 1])))
                             {
