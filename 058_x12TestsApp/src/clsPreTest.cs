@@ -401,7 +401,7 @@ public class clsPreTest : clsQSTTestNET, iStressModule
                         }
                         else
                         {
-                            tstName = RulesAr[i].pResult + " - " + tstName;
+                            tstName = "." + RulesAr[i].pResult + " - " + tuName;
                         }
 
                         // Rows.Find needs a primary key on the results table. It is expected to be
@@ -414,11 +414,11 @@ public class clsPreTest : clsQSTTestNET, iStressModule
                             // maximum is checked.
                             if (modMain.TestFail(RulesAr[i].pMin, Convert.ToDouble(row[(int)RulesAr[i].pStat])))
                             {
-                                temp.Add(new TestGradeType($"{tptr.TestID}.{tptr.UserName}", row[(int)RulesAr[i].pStat].ToString(), ResultNet.GetStatColumnNameByIDX[(int)RulesAr[i].pStat], "<", RulesAr[i].pmax.ToString(), TestID + "." + UserName));
+                                temp.Add(new TestGradeType($"{tptr.TestID}.{tptr.UserName}", row[(int)RulesAr[i].pStat].ToString(), ResultNet.GetStatColumnNameByIDX[(int)RulesAr[i].pStat], "<", RulesAr[i].pMin.ToString(), TestID + "." + UserName));
                             }
                             else if (modMain.TestFail(Convert.ToDouble(row[(int)RulesAr[i].pStat]), RulesAr[i].pmax))
                             {
-                                temp.Add(new TestGradeType($"{tptr.TestID}.{tptr.UserName}", row[(int)RulesAr[i].pStat].ToString(), ResultNet.GetStatColumnNameByIDX[(int)RulesAr[i].pStat], ">", RulesAr[i].pMin.ToString(), TestID + "." + UserName));
+                                temp.Add(new TestGradeType($"{tptr.TestID}.{tptr.UserName}", row[(int)RulesAr[i].pStat].ToString(), ResultNet.GetStatColumnNameByIDX[(int)RulesAr[i].pStat], ">", RulesAr[i].pmax.ToString(), TestID + "." + UserName));
                             }
                         }
                     }
