@@ -308,11 +308,22 @@ namespace x12TestsApp
 					ch2Result = null;
 				}
 
-				rslt.Data.Columns.Clear();
-				rslt.Data.Columns.Add("Sample #", typeof(short));
-				rslt.Data.Columns.Add(nvResObj.Res, typeof(float));
-				rslt.Data.Columns.Add(nvResObj.Volt, typeof(float));
-                rslt.Data.Columns.Add(nvResObj.Curr, typeof(float));
+				// The second result taken over in dual-channel mode keeps the columns and samples
+				// of the pass before; only a result with no samples gets its columns here.
+				if (rslt.Data.Rows.Count == 0) {
+					rslt.Data.Columns.Clear();
+					rslt.Data.Columns.Add("Sample #", typeof(short));
+					rslt.Data.Columns.Add(nvResObj.Res, typeof(float));
+					rslt.Data.Columns.Add(nvResObj.Volt, typeof(float));
+					rslt.Data.Columns.Add(nvResObj.Curr, typeof(float));
+				}
+				if (ch2Result != null) {
+					ch2Result.Data.Columns.Clear();
+					ch2Result.Data.Columns.Add("Sample #", typeof(short));
+					ch2Result.Data.Columns.Add(nvResObj.Res, typeof(float));
+					ch2Result.Data.Columns.Add(nvResObj.Volt, typeof(float));
+					ch2Result.Data.Columns.Add(nvResObj.Curr, typeof(float));
+				}
 
 				//Create the stress if required
 				performStress = Stress.HasEnabledStressItems();
@@ -346,10 +357,10 @@ namespace x12TestsApp
 						Stress.RunStress2(clsStress.StressMode.strRunStress);
 					}
 
-					DoRunTestChannel(ref rslt, ref CurChan);
-
 					if (! DontChangeField)
 						modMain.qst.QSTHardware.SetField(0, Field); 
+
+					DoRunTestChannel(ref rslt, ref CurChan);
 				}
 
 				//Force thread to allow UI to refresh
