@@ -72,6 +72,7 @@ namespace x12TestsApp
 			// Сopy constructor
 			ShieldVoltEnable = otherSysGhost.ShieldVoltEnable;
 			ShieldVolt[0] = otherSysGhost.ShieldVolt[0];
+			ShieldVolt[1] = otherSysGhost.ShieldVolt[1];
 			ShieldDefault = otherSysGhost.ShieldDefault;
 			ShieldBiasOnInReadMode = otherSysGhost.ShieldBiasOnInReadMode;
 			ShieldBiasMode = otherSysGhost.ShieldBiasMode;
@@ -80,6 +81,7 @@ namespace x12TestsApp
 			ELGDBias = otherSysGhost.ELGDBias;
 			ELGDBiasMode = otherSysGhost.ELGDBiasMode;
 			ELGDRWMode = otherSysGhost.ELGDRWMode;
+			ELGDVoltEnable = otherSysGhost.ELGDVoltEnable;
 
 			ReadBiasMode = otherSysGhost.ReadBiasMode;
 			DefaultReadBiasCh1 = otherSysGhost.DefaultReadBiasCh1;
@@ -91,11 +93,14 @@ namespace x12TestsApp
 			ReadBiasModeRC = otherSysGhost.ReadBiasModeRC;
 			DefaultReadBiasRC = otherSysGhost.DefaultReadBiasRC;
 			DefaultWriteCurrent = otherSysGhost.DefaultWriteCurrent;
+			RDBBiasOnInWriteMode = otherSysGhost.RDBBiasOnInWriteMode;
+			RDCBiasOnInWriteMode = otherSysGhost.RDCBiasOnInWriteMode;
 
 			AuxBiasOnInReadMode = otherSysGhost.AuxBiasOnInReadMode;
 			AuxBiasMode = otherSysGhost.AuxBiasMode;
 			AuxBiasEnable = otherSysGhost.AuxBiasEnable;
 			AuxBiasCurrent[0] = otherSysGhost.AuxBiasCurrent[0];
+			AuxBiasCurrent[1] = otherSysGhost.AuxBiasCurrent[1];
 		}
 	}
 
