@@ -157,6 +157,7 @@ namespace x12TestsApp
 					if (modMain.ExTemperature.GetTemperature() > modMain.ExTemperature.MinimumTemperature)
 					{
 						float newtemp = modMain.ExTemperature.MinimumTemperature;
+						TemperatureSettled = false;
 						modMain.ExTemperature.SetTemperature(ref newtemp);
 					}
 					else
