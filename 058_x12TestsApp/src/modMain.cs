@@ -197,10 +197,10 @@ namespace x12TestsApp
             {
                 sreturn = sLine.Substring(0, i - 1);
                 // Copies the text after the first delimiter; the length is sLine.Length - (i - 1)
-                // - sDelim.Length, so "ab, cd" with ", " leaves "cd". An empty sDelim still
-                // searches on a space, but the space is not skipped, so "ab cd" returns "ab" and
-                // leaves " cd".
-                sTemp = sLine.Substring(sLine.Length - (1 + sLine.Length - (i + sDelim.Length)), 1 + sLine.Length - (i + sDelim.Length));
+                // - sSearch.Length, so "ab, cd" with ", " leaves "cd". An empty sDelim
+                // searches on a space and skips it, so "ab cd" returns "ab" and
+                // leaves "cd".
+                sTemp = sLine.Substring(sLine.Length - (1 + sLine.Length - (i + sSearch.Length)), 1 + sLine.Length - (i + sSearch.Length));
             }
             else
             {
