@@ -491,6 +491,8 @@ public MethodInvoker Activate
 
 		private void OwnerTest_UpdateElapsedTime(object sender, string p1)
 		{
+			if(this.InvokeRequired)
+			{	this.Invoke(new Action<object, string>(OwnerTest_UpdateElapsedTime), sender, p1); return;}
 			lblElapsedTime.Text = p1;
 		}
 			
