@@ -118,9 +118,8 @@ namespace x12TestsApp
 		private void txtBias_Leave(System.Object sender, System.EventArgs e)
 		{
 			try {
-				// Bias is parsed with the invariant culture, so "0.5" is read the same on any
-				// locale, unlike the other fields.
-				OwnerTest.Bias = double.Parse(txtBias.Text, System.Globalization.CultureInfo.InvariantCulture);
+				// Bias is parsed with the current culture, matching how it is displayed.
+				OwnerTest.Bias = double.Parse(txtBias.Text, System.Globalization.CultureInfo.CurrentCulture);
 				txtBias.Text = OwnerTest.Bias.ToString();
 			} catch (Exception exc) {
 				modMain.ExceptionHandler("txtBias", exc, ErRModID);
@@ -141,7 +140,7 @@ namespace x12TestsApp
 
 		private void txtAvg_Leave(System.Object sender, System.EventArgs e)
 		{
-			OwnerTest.Averages = Int16.Parse(txtAvg.Text);
+			if (Int16.TryParse(txtAvg.Text, out Int16 avgTemp)) OwnerTest.Averages = avgTemp;
 			txtAvg.Text = OwnerTest.Averages.ToString();
 		}
 
@@ -156,7 +155,7 @@ namespace x12TestsApp
 
 		private void txtSeedBias_Leave(System.Object sender, System.EventArgs e)
 		{
-			OwnerTest.SeedBias = Double.Parse(txtSeedBias.Text);
+			if (Double.TryParse(txtSeedBias.Text, out double seedTemp)) OwnerTest.SeedBias = seedTemp;
 			txtSeedBias.Text = OwnerTest.SeedBias.ToString();
 		}
 
@@ -168,7 +167,8 @@ namespace x12TestsApp
 
 		private void txtStepDelay_Validating(System.Object sender, System.ComponentModel.CancelEventArgs e)
 		{
-			OwnerTest.StepDelay = float.Parse(txtStepDelay.Text);
+			if (float.TryParse(txtStepDelay.Text, out float delayTemp)) OwnerTest.StepDelay = delayTemp;
+			else e.Cancel = true;
 		}
 
 		private void txtStepDelay_Validated(System.Object sender, System.EventArgs e)
@@ -178,7 +178,8 @@ namespace x12TestsApp
 
 		private void txtSoakTime_Validating(System.Object sender, System.ComponentModel.CancelEventArgs e)
 		{
-			OwnerTest.SoakTime = float.Parse(txtSoakTime.Text);
+			if (float.TryParse(txtSoakTime.Text, out float soakTemp)) OwnerTest.SoakTime = soakTemp;
+			else e.Cancel = true;
 		}
 
 		private void txtSoakTime_Validated(System.Object sender, System.EventArgs e)
@@ -190,7 +191,7 @@ namespace x12TestsApp
 		{
 			double MgTemp = 0;
 			// A failed parse leaves MgTemp at 0, and that 0 is stored as the range.
-			double.TryParse(cmbMeasureGain.SelectedItem.ToString(), out MgTemp);
+			double.TryParse(cmbMeasureGain.Text, out MgTemp);
 			OwnerTest.MaxMeasVolt = MgTemp;
 			CheckBias();
 		}
