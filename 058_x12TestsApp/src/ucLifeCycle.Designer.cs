@@ -563,7 +563,7 @@ namespace x12TestsApp
                                 }
 
                                 System.Windows.Forms.TreeNode TNNextPtr = modMain.Lookup(tv, lpNextKey);
-                                var lpkey = tn.Insert(modMain.Lookup(tv, TNptr.Name).Index - 1, "_" + lpNextKey, TNNextPtr.Text, TNNextPtr.ImageIndex, TNNextPtr.SelectedImageIndex);
+                                var lpkey = tn.Insert(modMain.Lookup(tv, TNptr.Name).Index, "_" + lpNextKey, TNNextPtr.Text, TNNextPtr.ImageIndex, TNNextPtr.SelectedImageIndex);
                                 lpkey.ForeColor = modMain.Lookup(tv, lpNextKey).ForeColor;
                                 System.Windows.Forms.TreeView argtvC = tv;
                                 CopyAllChildNodes(ref argtvC, lpNextKey, "_" + lpNextKey);
@@ -878,7 +878,9 @@ namespace x12TestsApp
 
 		private void txtStartingTime_Leave(System.Object eventSender, System.EventArgs eventArgs)
 		{
-			OwnerTest.StartingTime = float.Parse(Convert.ToString(txtStartingTime.Text));
+			float startVal;
+			if (float.TryParse(Convert.ToString(txtStartingTime.Text), out startVal))
+				OwnerTest.StartingTime = startVal;
 			txtStartingTime.Text = OwnerTest.StartingTime.ToString();
 		}
 
