@@ -98,9 +98,9 @@ namespace x12TestsApp
                 MemoryStream mem =
                     grfdata.PeFunction.Image.EmfToStream(
                        100 * SizeXmm, 100 * SizeYmm, EmfType.EmfPlusOnly, EmfDC.SameAsGraph, true);
-                // The image is built from the stream and the stream is closed right after. Later
-                // use of the returned image may depend on that stream.
-                Image retVal = Image.FromStream(mem);
+                // The image is built from a copy of the stream, so closing the original stream
+                // right after does not affect later use of the returned image.
+                Image retVal = Image.FromStream(new MemoryStream(mem.ToArray()));
                 mem.Close();
                 return retVal;
             }
@@ -135,11 +135,11 @@ namespace x12TestsApp
         private void DoneWithForm()
         {
             if (IsDisposed) return;
-            // Disposal is marshalled to the UI thread. The Invoke path calls Dispose directly, so
-            // it skips the restore above.
+            // Disposal is marshalled to the UI thread. The Invoke path re-enters this method, so
+            // the restore below still runs.
             if (InvokeRequired)
             {
-                Invoke(new MethodInvoker(Dispose));
+                Invoke(new MethodInvoker(DoneWithForm));
                 return;
             }
             // Before disposing, the current test parameters are restored to the test that was
