@@ -147,22 +147,28 @@ namespace x12TestsApp
 
         private void txtSoakTime_Leave(System.Object eventSender, System.EventArgs eventArgs)
         {
-            // Empty or non-numeric text throws here. Writing the stored value back shows the box
-            // in its parsed form, e.g. "30.0" becomes "30".
-            this.OwnerTest.SoakTime = System.Convert.ToSingle(this.txtSoakTime.Text);
+            // Empty or non-numeric text is ignored and the stored value is kept. Writing the stored
+            // value back shows the box in its parsed form, e.g. "30.0" becomes "30".
+            float soakTime;
+            if (float.TryParse(this.txtSoakTime.Text, out soakTime))
+                this.OwnerTest.SoakTime = soakTime;
             this.txtSoakTime.Text = OwnerTest.SoakTime.ToString();
         }
 
         private void txtTemperature_Leave(System.Object eventSender, System.EventArgs eventArgs)
         {
-            OwnerTest.Temperature = float.Parse(System.Convert.ToString(this.txtTemperature.Text));
+            float temperature;
+            if (float.TryParse(System.Convert.ToString(this.txtTemperature.Text), out temperature))
+                OwnerTest.Temperature = temperature;
             txtTemperature.Text = OwnerTest.Temperature.ToString();
         }
 
         private void txtTimeout_Leave(System.Object eventSender, System.EventArgs eventArgs)
         {
-            // Timeout must be a whole number. Text like "3600.5" throws.
-            OwnerTest.Timeout = int.Parse(System.Convert.ToString(txtTimeout.Text));
+            // Timeout must be a whole number. Text like "3600.5" is ignored and the stored value is kept.
+            int timeout;
+            if (int.TryParse(System.Convert.ToString(txtTimeout.Text), out timeout))
+                OwnerTest.Timeout = timeout;
             txtTimeout.Text = OwnerTest.Timeout.ToString();
         }
         #endregion
