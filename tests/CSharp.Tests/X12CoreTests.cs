@@ -6,7 +6,7 @@ using x12core.EEs;
 
 namespace CSharp.Tests
 {
-    /// <summary>x12core's own jobs with no board: the EEPROM image CRC and backup file, bias-source range codes.</summary>
+    /// <summary>x12core's own jobs with no board: the EEPROM image CRC and backup file, a failing long task, bias-source range codes.</summary>
     public class X12CoreTests
     {
         [Fact]
@@ -54,6 +54,17 @@ namespace CSharp.Tests
                 Assert.True(board.Present);
             }
             finally { Environment.SetEnvironmentVariable("ISIUCOM_BOARD", null); }
+        }
+
+        [Fact]
+        public void LongTaskThatThrowsEndsFaultedAndReportsTheError()
+        {
+            var io = new clsRootCOM();
+            var t = io.StartLongTask(() => { throw new InvalidOperationException("no acknowledge"); }, "writing eeprom");
+            var x = Assert.Throws<AggregateException>(() => t.Wait());
+            Assert.IsType<InvalidOperationException>(x.InnerException);
+            Assert.StartsWith("writing eeprom [error] ", io.Status);
+            Assert.False(io.HDWBusy);
         }
 
         [Fact]
