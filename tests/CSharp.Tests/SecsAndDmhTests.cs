@@ -114,6 +114,36 @@ namespace CSharp.Tests
             }
         }
 
+        /// <summary>
+        /// A host S2F41 into an ON-LINE REMOTE port that has no RemoteCommand listener: the port's
+        /// default reply reaches the host.
+        /// </summary>
+        [Fact]
+        public void RemoteCommandWithNoListenerGetsTheDefaultReply()
+        {
+            string here = Path.GetDirectoryName(new Uri(typeof(SecsAndDmhTests).Assembly.CodeBase).LocalPath);
+            Environment.SetEnvironmentVariable("DMH_DOTNET_TCLDIR", Path.Combine(here, "SecsServer"));
+            var sp = new Brabeto.SECS.SecsPort("h34rcmd", "H34GROUP");
+            var host = new BralaNex.DmhClient { RemoteGroup = "H34GROUP" };
+            try
+            {
+                sp.ControlIntentOnline = true;
+                sp.ControlModeRemote = true;
+                sp.CommEnable();
+                Pump(() => sp.ControlState == "ON-LINE REMOTE");
+                Assert.Null(host.Init());
+                var reply = System.Threading.Tasks.Task.Run(() => host.DoXact("SERVER_RPC", "eq_host_send h34rcmd 2 41 1 {L:2 {A PP-SELECT} L:0}", 5));
+                Pump(() => reply.IsCompleted);
+                Assert.Equal("0 {S2F42 {L:2 {U1 1} L:0}}", reply.Result);
+            }
+            finally
+            {
+                host.Dispose();
+                sp.Delete();
+                Environment.SetEnvironmentVariable("DMH_DOTNET_TCLDIR", null);
+            }
+        }
+
         /// <summary>Runs the port's events (posted to this thread) until the condition holds, at most 10 s.</summary>
         static void Pump(Func<bool> done)
         {
