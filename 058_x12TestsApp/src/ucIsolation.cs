@@ -496,7 +496,9 @@ namespace x12TestsApp
             System.Windows.Forms.Application.DoEvents();
             // The EMF size is in hundredths of a millimetre: 50 mm becomes 5000.
             var ImageStream = grfData.PeFunction.Image.EmfToStream(100 * SizeXmm, 100 * SizeYmm, (EmfType)0, (EmfDC)1, true);
-            Image img = Image.FromStream(ImageStream);
+            // The image is built from a copy of the stream, so closing the original stream
+            // right after does not affect later use of the returned image.
+            Image img = Image.FromStream(new System.IO.MemoryStream(ImageStream.ToArray()));
             ImageStream.Close();
             return img;
         }

@@ -1718,7 +1718,7 @@ namespace x12TestsApp
                 System.Windows.Forms.Application.DoEvents();
 
                 var m = grfdata.PeFunction.Image.EmfToStream(100 * SizeXmm, 100 * SizeYmm, Gigasoft.ProEssentials.Enums.EmfType.Disk, Gigasoft.ProEssentials.Enums.EmfDC.Create, true);
-                var mm = System.Drawing.Image.FromStream(m);
+                var mm = System.Drawing.Image.FromStream(new System.IO.MemoryStream(m.ToArray()));
                 m.Close();
                 return mm;
             }
