@@ -571,22 +571,21 @@ namespace x12TestsApp
 
         private void txtCycles_Leave(object sender, EventArgs e)
         {
-            // int.Parse throws FormatException on non-numeric text. Writing back shows the value
-            // the test actually holds.
-            OwnerTest.Cycles = int.Parse(txtCycles.Text);
+            // Non-numeric text is ignored. Writing back shows the value the test actually holds.
+            if (int.TryParse(txtCycles.Text, out int cycles)) OwnerTest.Cycles = cycles;
             txtCycles.Text = OwnerTest.Cycles.ToString();
         }
 
         private void txtAvg_Leave(object sender, EventArgs e)
         {
-            // Averages is a short, so values outside -32768..32767 throw OverflowException.
-            OwnerTest.Averages = short.Parse(txtAvg.Text);
+            // Averages is a short, so values outside -32768..32767 are ignored too.
+            if (short.TryParse(txtAvg.Text, out short avg)) OwnerTest.Averages = avg;
             txtAvg.Text = OwnerTest.Averages.ToString();
         }
 
         private void txtTrimRes_Leave(object sender, EventArgs e)
         {
-            OwnerTest.TrimResistance = float.Parse(txtTrimRes.Text);
+            if (float.TryParse(txtTrimRes.Text, out float trimRes)) OwnerTest.TrimResistance = trimRes;
             txtTrimRes.Text = OwnerTest.TrimResistance.ToString();
         }
     }

@@ -32,10 +32,9 @@ namespace x12TestsApp
 
 		private void txtMaxBias_Leave(object sender, System.EventArgs e)
 		{
-		    // float.Parse throws on empty or non-numeric text, and none of these Leave handlers
-		    // catches that. Each writes the stored value back, so the box shows what the setter
-		    // kept.
-		    OwnerTest.MaxBias = float.Parse(this.txtMaxBias.Text);
+		    // Empty or non-numeric text is ignored in these Leave handlers. Each writes the stored
+		    // value back, so the box shows what the setter kept.
+		    if (float.TryParse(this.txtMaxBias.Text, out float maxBias)) OwnerTest.MaxBias = maxBias;
 		    this.txtMaxBias.Text = Convert.ToString(OwnerTest.MaxBias.ToString("0.###"));
 		}
 
@@ -167,29 +166,29 @@ namespace x12TestsApp
 
 		void txtAvg_Leave(System.Object eventSender, System.EventArgs eventArgs)
 		{
-			OwnerTest.Averages = short.Parse(this.txtAvg.Text);
+			if (short.TryParse(this.txtAvg.Text, out short avg)) OwnerTest.Averages = avg;
 			txtAvg.Text = Convert.ToString(OwnerTest.Averages);
 		}
 		void txtBias_Leave(System.Object eventSender, System.EventArgs eventArgs)
 		{
-			OwnerTest.Bias = float.Parse(this.txtBias.Text);
+			if (float.TryParse(this.txtBias.Text, out float bias)) OwnerTest.Bias = bias;
 			txtBias.Text = Convert.ToString(OwnerTest.Bias.ToString("0.###"));
 
 		}	
 		void txtCycleDelay_Leave(System.Object eventSender, System.EventArgs eventArgs)
 		{
-			OwnerTest.CycleDelay = float.Parse(this.txtCycleDelay.Text);
+			if (float.TryParse(this.txtCycleDelay.Text, out float cycleDelay)) OwnerTest.CycleDelay = cycleDelay;
 			txtCycleDelay.Text = Convert.ToString(OwnerTest.CycleDelay);
 
 		}
 		void txtCycles_Leave(System.Object eventSender, System.EventArgs eventArgs)
 		{
-			OwnerTest.Cycles = int.Parse(this.txtCycles.Text);
+			if (int.TryParse(this.txtCycles.Text, out int cycles)) OwnerTest.Cycles = cycles;
 			txtCycles.Text = Convert.ToString(OwnerTest.Cycles);
 		}
 		void txtField_Leave(System.Object eventSender, System.EventArgs eventArgs)
 		{
-			OwnerTest.Field = float.Parse(this.txtField.Text);
+			if (float.TryParse(this.txtField.Text, out float field)) OwnerTest.Field = field;
 			txtField.Text = Convert.ToString(OwnerTest.Field);
 		}
 		#endregion
@@ -293,7 +292,7 @@ namespace x12TestsApp
 
 		private void txtSeedBias_Leave(object sender, EventArgs e)
 		{
-		    OwnerTest.SeedBias = double.Parse(this.txtSeedBias.Text);
+		    if (double.TryParse(this.txtSeedBias.Text, out double seedBias)) OwnerTest.SeedBias = seedBias;
 		    this.txtSeedBias.Text = (OwnerTest.SeedBias.ToString("0.###"));
         }
 	}
