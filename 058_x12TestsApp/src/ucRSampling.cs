@@ -57,9 +57,9 @@ namespace x12TestsApp
 		{
 			double vrange = 0;
 
-			// If the selected text does not parse as a number, vrange stays 0 and that is what is
-			// stored. SelectedItem is null when nothing is selected, which throws here.
-			double.TryParse(this.cmbMeasureGain.SelectedItem.ToString(), out vrange);
+			// If the box's text does not parse as a number, vrange stays 0 and that is what is
+			// stored.
+			double.TryParse(this.cmbMeasureGain.Text, out vrange);
 			
 			OwnerTest.MaxMeasVolt = vrange;
 
