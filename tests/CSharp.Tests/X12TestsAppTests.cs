@@ -78,10 +78,68 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void PreTestGradeNamesTheLimitCrossed()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var iso = F.AddTest(clsIsolation.SharedTestID);
+            var pre = (clsPreTest)F.AddTest(clsPreTest.SharedTestID);
+            // The row as the pre-test copies it from the isolation test's results: "UserName.Result - TestID".
+            var measured = new Quasi97.ResultNet().Results;
+            measured.Rows.Add(iso.UserName + ".R - " + iso.TestID, "5");
+            var rules = new System.Collections.Generic.List<clsPreTest.PreTestFE>
+                { new clsPreTest.PreTestFE { pEnable = true, pTestkey = iso.Key, pResult = "R", pMin = 10, pmax = 20 } };
+            var below = pre.TestOneResult(measured, rules).Single();
+            Assert.Equal("<", below.Oper);
+            Assert.Equal("10", below.Value);
+            measured.Rows[0][1] = "25";
+            var above = pre.TestOneResult(measured, rules).Single();
+            Assert.Equal(">", above.Oper);
+            Assert.Equal("20", above.Value);
+        }
+
+        [Fact]
         public void RSampling() { AddStoreRun<clsRSamplingTest>(clsRSamplingTest.SharedTestID, t => { }, b => { }, typeof(ucRSampling)); }
 
         [Fact]
-        public void Temperature() { AddStoreRun<clsTemperature>(clsTemperature.SharedTestID, t => { }, b => { }, typeof(ucTemperature)); }
+        public void RSamplingOnBothChannels()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var t = (clsRSamplingTest)F.AddTest(clsRSamplingTest.SharedTestID);
+            t.Cycles = 3;
+            var shell = F.Qst.QuasiParameters.TestListLegacy[t.Key];
+            F.Qst.QuasiParameters.AbortTest = false;
+            try
+            {
+                // The first head of a pair samples both channels, as the sequence runs it ...
+                F.Qst.QuasiParameters.CaptureBothChannels = true;
+                shell.RunTest();
+                Assert.Equal(3, t.colResults[0].Data.Rows.Count);
+                // ... and the second head, run in dual-channel mode, takes over the second channel's samples.
+                F.Qst.QuasiParameters.CaptureBothChannels = false;
+                F.Qst.QSTHardware.DualChanMode = true;
+                shell.RunTest();
+                Assert.Equal(3, t.colResults[0].Data.Rows.Count);
+                Assert.NotEqual(DBNull.Value, t.colResults[0].Data.Rows[2][1]);
+            }
+            finally
+            {
+                F.Qst.QSTHardware.DualChanMode = false;
+                F.Qst.QuasiParameters.CaptureBothChannels = false;
+            }
+        }
+
+        [Fact]
+        public void Temperature()
+        {
+            var back = AddStoreRun<clsTemperature>(clsTemperature.SharedTestID, t => t.Temperature = 40, b => Assert.Equal(40f, b.Temperature), typeof(ucTemperature));
+            // Leaving the temperature box empty keeps the stored value and shows it again.
+            var screen = (ucTemperature)F.Qst.QuasiParameters.TestControls[back.Key];
+            screen.txtTemperature.Text = "";
+            typeof(System.Windows.Forms.Control).GetMethod("OnLeave", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+                .Invoke(screen.txtTemperature, new object[] { EventArgs.Empty });
+            Assert.Equal(40f, screen.OwnerTest.Temperature);
+            Assert.Equal("40", screen.txtTemperature.Text);
+        }
 
         [Fact]
         public void Sim12xRunsAsAStressStep()
