@@ -68,6 +68,38 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void LifeCycleKeepsOtherNodesWhenTestsChange()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var iso = F.AddTest(clsIsolation.SharedTestID);
+            var lc = (clsLifeCycle)F.AddTest(clsLifeCycle.SharedTestID);
+            lc.NodeAr.Add(new clsLifeCycle.NodeArE { UniqueID = "~1", LoopOption = clsLifeCycle.LoopOptions.lRun, TestSetup = 1 });
+            lc.NodeAr.Add(new clsLifeCycle.NodeArE { UniqueID = "~2", LoopOption = clsLifeCycle.LoopOptions.lRun, lTestID = iso.TestID, TestSetup = iso.Setup });
+            bool told = false;
+            lc.TestsUpdated += (s, e) => told = true;
+            // Adding a test tells every test, with an empty key.
+            F.AddTest(clsIsolation.SharedTestID);
+            Assert.True(told);
+            Assert.Equal(2, lc.NodeAr.Count);
+            // Removing a test: the program tells each test that uses it while it is still listed.
+            string key = iso.Key, none = "";
+            lc.QuasiTestsUpdated(ref key, ref none);
+            Assert.Equal("~1", lc.NodeAr.Single().UniqueID);
+        }
+
+        [Fact]
+        public void LifeCycleLoopStartsAtItsFirstEnabledChild()
+        {
+            var nodes = new System.Collections.Generic.List<clsLifeCycle.NodeArE>
+            {
+                new clsLifeCycle.NodeArE { UniqueID = "~1", LoopOption = clsLifeCycle.LoopOptions.lRepeat, LoopValue = "2" },
+                new clsLifeCycle.NodeArE { UniqueID = "~2", ParentUID = "~1", Enabled = false },
+                new clsLifeCycle.NodeArE { UniqueID = "~3", ParentUID = "~1" },
+            };
+            Assert.Equal(2, clsLifeCycle.NodeArE.xdbFirstChild(nodes, 0));
+        }
+
+        [Fact]
         public void PreTest()
         {
             F.LoadModule("x12TestsApp.Application");
