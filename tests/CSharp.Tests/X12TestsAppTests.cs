@@ -52,6 +52,22 @@ namespace CSharp.Tests
         public void AtBias() { AddStoreRun<clsAtBias>(clsAtBias.SharedTestID, t => { }, b => { }, typeof(ucAtBias)); }
 
         [Fact]
+        public void AtBiasRestoresItsBiasOnACommaLocale()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var t = (clsAtBias)F.AddTest(clsAtBias.SharedTestID);
+            var culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+            System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
+            try
+            {
+                t.Bias = 0.5;
+                t.StoreParameters();
+                Assert.Equal(0.5, ((clsAtBias)F.Reload(t)).Bias);
+            }
+            finally { System.Threading.Thread.CurrentThread.CurrentCulture = culture; }
+        }
+
+        [Fact]
         public void Isolation() { AddStoreRun<clsIsolation>(clsIsolation.SharedTestID, t => { }, b => { }, typeof(ucIsolation)); }
 
         [Fact]
