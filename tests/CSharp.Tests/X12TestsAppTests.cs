@@ -45,6 +45,45 @@ namespace CSharp.Tests
         [Fact]
         public void Constant12x() { AddStoreRun<cls12xConstant>(cls12xConstant.SharedTestID, t => t.StressTime = 7, b => Assert.Equal(7f, b.StressTime), typeof(uc12xConstant)); }
 
+        /// <summary>
+        /// Stress ON and, a while later, Stress OFF on the constant stress screen: the stress drives the chosen ELG pin, its
+        /// duration counts from Stress ON, and Stress OFF puts the synthesizer back from the stress's write frequency.
+        /// </summary>
+        [Fact]
+        public void Constant12xStressOnThenOff()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var t = (cls12xConstant)F.AddTest(cls12xConstant.SharedTestID);
+            float frequency = F.Qst.SynthBoardParameters.Frequency;
+            t.WriteFrequency = frequency + 50;
+            t.stressELG = true;
+            t.StartDate = DateTime.Now;
+            // The stress runs on the twelve heads of the 12x HGA tester configuration (9); remote mode answers the
+            // configurations' add-in prompts.
+            short config = F.Qst.SystemParameters.TesterConfig;
+            F.Qst.RemoteMode = 1;
+            F.Qst.SystemParameters.TesterConfig = 9;
+            F.Qst.RemoteMode = 0;
+            F.Qst.QuasiParameters.Start = true;
+            try
+            {
+                t.RunStress(1);
+                Assert.True(F.Qst.x12HGA.EA_ch.Src.get_Output(0));
+                System.Threading.Thread.Sleep(400);
+                t.RunStress(-1);
+            }
+            finally
+            {
+                F.Qst.QuasiParameters.Start = false;
+                F.Qst.RemoteMode = 1;
+                F.Qst.SystemParameters.TesterConfig = config;
+                F.Qst.RemoteMode = 0;
+            }
+            Assert.Equal(frequency, F.Qst.SynthBoardParameters.Frequency);
+            t.RunTest();
+            Assert.InRange(Convert.ToSingle(t.colResults[0].Results.Rows.Cast<System.Data.DataRow>().Single(r => (string)r[0] == "Duration (s)")[1]), 0.4f, 10f);
+        }
+
         [Fact]
         public void Pulsed12x() { AddStoreRun<cls12xPulsed>(cls12xPulsed.SharedTestID, t => t.OnTime = 50, b => Assert.Equal(50f, b.OnTime), typeof(ucPulsedBias)); }
 
