@@ -46,8 +46,39 @@ namespace CSharp.Tests
         public void Constant12x() { AddStoreRun<cls12xConstant>(cls12xConstant.SharedTestID, t => t.StressTime = 7, b => Assert.Equal(7f, b.StressTime), typeof(uc12xConstant)); }
 
         /// <summary>
-        /// Stress ON and, a while later, Stress OFF on the constant stress screen: the stress drives the chosen ELG pin, its
-        /// duration counts from Stress ON, and Stress OFF puts the synthesizer back from the stress's write frequency.
+        /// Runs stress calls with START pressed on the 12x HGA tester configuration (9), whose twelve heads the stresses
+        /// drive; remote mode answers the configurations' add-in prompts.
+        /// </summary>
+        private void OnStarted12xHGA(Action run)
+        {
+            short config = F.Qst.SystemParameters.TesterConfig;
+            F.Qst.RemoteMode = 1;
+            F.Qst.SystemParameters.TesterConfig = 9;
+            F.Qst.RemoteMode = 0;
+            F.Qst.QuasiParameters.Start = true;
+            try
+            {
+                run();
+            }
+            finally
+            {
+                F.Qst.QuasiParameters.Start = false;
+                F.Qst.RemoteMode = 1;
+                F.Qst.SystemParameters.TesterConfig = config;
+                F.Qst.RemoteMode = 0;
+            }
+        }
+
+        private static float Result(Quasi97.clsQSTTestNET t, string name)
+        {
+            t.RunTest();
+            return Convert.ToSingle(t.colResults[0].Results.Rows.Cast<System.Data.DataRow>().Single(r => (string)r[0] == name)[1]);
+        }
+
+        /// <summary>
+        /// Stress ON and, a while later, Stress OFF on the constant stress screen: the stress drives the chosen ELG pin and
+        /// read B in its own range, its duration counts from Stress ON, and Stress OFF puts the synthesizer back from the
+        /// stress's write frequency.
         /// </summary>
         [Fact]
         public void Constant12xStressOnThenOff()
@@ -57,35 +88,64 @@ namespace CSharp.Tests
             float frequency = F.Qst.SynthBoardParameters.Frequency;
             t.WriteFrequency = frequency + 50;
             t.stressELG = true;
+            t.biasRangeRA = x12core.x12BiasSource.ERange.idx20mA;
+            t.biasRangeRB = x12core.x12BiasSource.ERange.idx2mA;
+            t.stressRB = true;
             t.StartDate = DateTime.Now;
-            // The stress runs on the twelve heads of the 12x HGA tester configuration (9); remote mode answers the
-            // configurations' add-in prompts.
-            short config = F.Qst.SystemParameters.TesterConfig;
-            F.Qst.RemoteMode = 1;
-            F.Qst.SystemParameters.TesterConfig = 9;
-            F.Qst.RemoteMode = 0;
-            F.Qst.QuasiParameters.Start = true;
-            try
+            OnStarted12xHGA(() =>
             {
                 t.RunStress(1);
                 Assert.True(F.Qst.x12HGA.EA_ch.Src.get_Output(0));
+                Assert.Equal((short)x12core.x12BiasSource.ERange.idx2mA, F.Qst.x12HGA.RB_CH.BiasRange);
                 System.Threading.Thread.Sleep(400);
                 t.RunStress(-1);
-            }
-            finally
-            {
-                F.Qst.QuasiParameters.Start = false;
-                F.Qst.RemoteMode = 1;
-                F.Qst.SystemParameters.TesterConfig = config;
-                F.Qst.RemoteMode = 0;
-            }
+            });
             Assert.Equal(frequency, F.Qst.SynthBoardParameters.Frequency);
-            t.RunTest();
-            Assert.InRange(Convert.ToSingle(t.colResults[0].Results.Rows.Cast<System.Data.DataRow>().Single(r => (string)r[0] == "Duration (s)")[1]), 0.4f, 10f);
+            Assert.InRange(Result(t, "Duration (s)"), 0.4f, 10f);
+        }
+
+        /// <summary>
+        /// Stress ON and Stress OFF on the pulsed stress screen: the read sources take the bias percentage and each read
+        /// channel's own range, Stress OFF puts back the read mode found at Stress ON, and the duration is in seconds.
+        /// </summary>
+        [Fact]
+        public void Pulsed12xStressOnThenOff()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var t = (cls12xPulsed)F.AddTest(cls12xPulsed.SharedTestID);
+            t.OnTime = 100;
+            t.OffTime = 100;
+            t.Cycles = 1000;
+            t.BiasPercent = 50;
+            t.biasRangeRA = x12core.x12BiasSource.ERange.idx20mA;
+            t.biasRangeRB = x12core.x12BiasSource.ERange.idx2mA;
+            t.stressRA = true;
+            t.stressRB = true;
+            t.BiasRA = 1;
+            t.StartDate = DateTime.Now;
+            var hga = F.Qst.x12HGA;
+            OnStarted12xHGA(() =>
+            {
+                // Heads 2 and 3: Stress OFF leaves the current head's pair to the system settings.
+                hga.AssignHeadPairToChannels(2);
+                int mode = hga.RA_CH.RWMode;
+                t.RunStress(1);
+                Assert.Equal(0.5, hga.RA_CH.Src.get_Level(0), 3);
+                Assert.Equal((short)x12core.x12BiasSource.ERange.idx2mA, hga.RB_CH.BiasRange);
+                t.RunStress(-1);
+                hga.AssignHeadPairToChannels(2);
+                Assert.Equal(mode, hga.RA_CH.RWMode);
+                hga.ResetCurrentPair();
+            });
+            Assert.Equal(0.2f, Result(t, "Duration (s)"), 3);
         }
 
         [Fact]
-        public void Pulsed12x() { AddStoreRun<cls12xPulsed>(cls12xPulsed.SharedTestID, t => t.OnTime = 50, b => Assert.Equal(50f, b.OnTime), typeof(ucPulsedBias)); }
+        public void Pulsed12x()
+        {
+            AddStoreRun<cls12xPulsed>(cls12xPulsed.SharedTestID, t => { t.OnTime = 50; t.BiasPercent = 80; },
+                b => { Assert.Equal(50f, b.OnTime); Assert.Equal(80f, b.BiasPercent); }, typeof(ucPulsedBias));
+        }
 
         [Fact]
         public void AtBias() { AddStoreRun<clsAtBias>(clsAtBias.SharedTestID, t => { }, b => { }, typeof(ucAtBias)); }
