@@ -972,6 +972,7 @@ namespace x12TestsApp
                     {
                         modMain.qst.QSTHardware.SetField(modMain.qst.QSTHardware.FieldChannel, 0);
                     }
+                    modMain.qst.QSTHardware.BiasOnDuringWrite = modMain.qst.SystemParameters.BiasOnInWriteMode;
                 }
                 if (doPartial <= 0)
                 {
@@ -991,6 +992,10 @@ namespace x12TestsApp
             {
                 modMain.ExceptionHandler("RunStress", ex, ErrModID);
                 timetotal = 0;
+                // A start or run that fails is finished as Stress OFF finishes it, so no source,
+                // pulsing or field is left on.
+                if (doPartial >= 0)
+                    RunStress(-1);
             }
 
             return timetotal;
