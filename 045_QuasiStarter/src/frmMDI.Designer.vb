@@ -90,7 +90,7 @@ Partial Class frmMDI
 		Dim LotID As System.Windows.Forms.ToolStripStatusLabel
 		Dim DataLogging As System.Windows.Forms.ToolStripStatusLabel
 		Dim ProductionCycle As System.Windows.Forms.ToolStripStatusLabel
-		Dim asdf As System.Windows.Forms.ToolStripSeparator
+		Dim mnuAddInsBar As System.Windows.Forms.ToolStripSeparator
 		Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmMDI))
 		Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
 		Me.MainMenu1 = New System.Windows.Forms.MenuStrip()
@@ -178,7 +178,7 @@ Partial Class frmMDI
 		LotID = New System.Windows.Forms.ToolStripStatusLabel()
 		DataLogging = New System.Windows.Forms.ToolStripStatusLabel()
 		ProductionCycle = New System.Windows.Forms.ToolStripStatusLabel()
-		asdf = New System.Windows.Forms.ToolStripSeparator()
+		mnuAddInsBar = New System.Windows.Forms.ToolStripSeparator()
 		Me.MainMenu1.SuspendLayout()
 		Me.stsBar.SuspendLayout()
 		Me.tblStatus.SuspendLayout()
@@ -300,10 +300,10 @@ Partial Class frmMDI
 		ProductionCycle.Name = "ProductionCycle"
 		ProductionCycle.Size = New System.Drawing.Size(50, 20)
 		'
-		'asdf
+		'mnuAddInsBar
 		'
-		asdf.Name = "asdf"
-		asdf.Size = New System.Drawing.Size(164, 6)
+		mnuAddInsBar.Name = "mnuAddInsBar"
+		mnuAddInsBar.Size = New System.Drawing.Size(164, 6)
 		'
 		'MainMenu1
 		'
@@ -699,7 +699,7 @@ Partial Class frmMDI
 		'
 		'mnuAddIns
 		'
-		Me.mnuAddIns.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuModules, asdf, Me.mnuPeripheral0})
+		Me.mnuAddIns.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuModules, mnuAddInsBar, Me.mnuPeripheral0})
 		Me.mnuAddIns.MergeAction = System.Windows.Forms.MergeAction.Remove
 		Me.mnuAddIns.Name = "mnuAddIns"
 		Me.mnuAddIns.Size = New System.Drawing.Size(61, 20)
