@@ -102,8 +102,7 @@ Public Class clsHOption
     End Function
 
     Public Function GetUserControlClass() As String
-        Dim myRes As String = ""
-        Return myRes
+        Return ""
     End Function
     Public Sub ShowDiagnostics()
         ' A form closed by the user is disposed and cannot be shown again, so a new one is made.

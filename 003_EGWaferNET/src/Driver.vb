@@ -212,8 +212,7 @@ Public Class Driver
     ''' </summary>
     Public Function CheckHealth(ByRef usrdescr As String, ByVal PartLoadedState As Byte) As Short
 
-        Dim stat As Short = 0
-        Return stat
+        Return 0
 
     End Function
 

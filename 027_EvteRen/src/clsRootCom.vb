@@ -46,8 +46,7 @@ Public Class clsRootCOM
     End Sub
     Public ReadOnly Property Present() As Boolean
         Get
-            Dim bp As Boolean = USB.Present
-            Return bp
+            Return USB.Present
         End Get
     End Property
 

@@ -27,15 +27,13 @@
     ''' </summary>
     Public Overrides ReadOnly Property FABNum() As String
         Get
-            Dim num As String = ""
-            Return num
+            Return ""
         End Get
     End Property
 
     Public Overrides ReadOnly Property FABRev() As String
         Get
-            Dim num As String = ""
-            Return num
+            Return ""
         End Get
     End Property
 

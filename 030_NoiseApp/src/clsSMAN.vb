@@ -146,8 +146,7 @@ Public Class clsSMAN
     Public Property RateQualify As Boolean
 
         Get
-            Dim rtn As Boolean = False
-            Return rtn
+            Return False
         End Get
         Set(ByVal value As Boolean)
 
@@ -160,8 +159,7 @@ Public Class clsSMAN
     ''' </summary>
     Public Property AmpQualify As Boolean
         Get
-            Dim rtn As Boolean = True
-            Return rtn
+            Return True
         End Get
         Set(ByVal value As Boolean)
 

@@ -106,8 +106,7 @@ Public Class clsWRRecovery
     Public Property RateQualify As Boolean
         Get
             ' Always False, and SetWRRecoveryParams passes it on unchanged.
-            Dim retval = False
-            Return retval
+            Return False
         End Get
         Set(value As Boolean)
             'do nothing since it is not settable.
@@ -148,8 +147,7 @@ Public Class clsWRRecovery
 
     Public Overrides Property Cycles() As Integer
         Get
-            Dim cycles_ = mvarCycles
-            Return cycles_
+            Return mvarCycles
         End Get
         Set(ByVal Value As Integer)
             If ValidateTestParameter("Cycles", Value) Then mvarCycles = Value
@@ -158,8 +156,7 @@ Public Class clsWRRecovery
 
     Public Property ReadDuration() As Single
         Get
-            Dim readDuration_ = mvarReadDuration
-            Return readDuration_
+            Return mvarReadDuration
         End Get
         Set(ByVal Value As Single)
             If ValidateTestParameter("ReadDuration", Value) Then mvarReadDuration = Value
@@ -169,8 +166,7 @@ Public Class clsWRRecovery
     Public Property DelayDuration() As Single
         Get
             ' Always 0, and the setter discards its value.
-            Dim delayDuration_ As Single = 0
-            Return delayDuration_
+            Return 0
         End Get
         Set(value As Single)
             'nothing to do here since setting to delays as that for this test has no delay times associated with it.
@@ -179,8 +175,7 @@ Public Class clsWRRecovery
 
     Public Property WriteDuration() As Single
         Get
-            Dim writeDuration_ = mvarWriteDuration
-            Return writeDuration_
+            Return mvarWriteDuration
         End Get
         Set(ByVal Value As Single)
             If ValidateTestParameter("WriteDuration", Value) Then mvarWriteDuration = Value
@@ -189,8 +184,7 @@ Public Class clsWRRecovery
 
     Public Property Frequency() As Single
         Get
-            Dim frequency_ = mvarFrequency
-            Return frequency_
+            Return mvarFrequency
         End Get
         Set(ByVal Value As Single)
             If ValidateTestParameter("Frequency", Value) Then mvarFrequency = Value
@@ -199,8 +193,7 @@ Public Class clsWRRecovery
 
     Public Property WriteCurrent() As Single
         Get
-            Dim writeCurrent_ = mvarWriteCurrent
-            Return writeCurrent_
+            Return mvarWriteCurrent
         End Get
         Set(ByVal Value As Single)
             If ValidateTestParameter("WriteCurrent", Value) Then mvarWriteCurrent = Value
@@ -209,8 +202,7 @@ Public Class clsWRRecovery
 
     Public Property RecoveryPercent As Single
         Get
-            Dim recoveryPercent_ = mvarRecoveryPercent
-            Return recoveryPercent_
+            Return mvarRecoveryPercent
         End Get
         Set(ByVal Value As Single)
             If ValidateTestParameter("RecoveryPercent", Value) Then mvarRecoveryPercent = Value
@@ -219,8 +211,7 @@ Public Class clsWRRecovery
 
     Public Property RecoveryThreshold As Single
         Get
-            Dim recoveryThreshold_ = mvarRecoveryThreshold
-            Return recoveryThreshold_
+            Return mvarRecoveryThreshold
         End Get
         Set(ByVal Value As Single)
             If ValidateTestParameter("RecoveryThreshold", Value) Then mvarRecoveryThreshold = Value

@@ -169,18 +169,15 @@ Imports Microsoft.Win32
 
     End Sub
     Public Function ID() As String
-        Dim returnValue As String = "PreampDateLib.clsFileDate"
-        Return returnValue
+        Return "PreampDateLib.clsFileDate"
     End Function
     Public Function CheckHealth(ByRef usrDescr As String, ByRef PartLoadedState As Byte) As Short
 
-        Dim returnValue As Short = 0
-        Return returnValue
+        Return 0
     End Function
     Public Function Recover(ByRef usrDescr As String) As Short
 
-        Dim returnValue As Short = 0
-        Return returnValue
+        Return 0
     End Function
     Public Function Status() As Short
         Dim returnValue As Short = 0

@@ -40,8 +40,7 @@ Public Class clsRootCOM
 	End Sub
 	Public ReadOnly Property Present() As Boolean Implements iSerialCom.Present
 		Get
-			Dim x = USB.Present
-			Return x
+			Return USB.Present
 		End Get
 	End Property
 

@@ -593,8 +593,7 @@ Partial Public Class QST2001Plus
         Return validated
     End Function
     <Obsolete("use read innersensor")> Public Function ReadStatus() As Short Implements iQST2001Plus.ReadStatus
-        Dim ret As Short = -1
-        Return ret
+        Return -1
 
     End Function
     Public Function ReadInnerSensor() As Boolean Implements iQST2001Plus.ReadInnerSensor

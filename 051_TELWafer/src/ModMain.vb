@@ -551,8 +551,7 @@ Module ModMain
     End Sub
 
     Public Function ProberFind(ByVal addr As NationalInstruments.NI4882.Address) As Int64
-        Dim Device As Int64 = 0
-        Return Device
+        Return 0
     End Function
 
     'Global/Module level functions.
