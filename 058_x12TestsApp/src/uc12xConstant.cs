@@ -372,65 +372,65 @@ public uc12xConstant()
         /// <summary>
         /// Each Leave handler parses the text with the current culture, stores it, then writes the
         /// stored value back so the box shows the normalized number; "0.30" comes back as "0.3".
-        /// Empty or non-numeric text makes float.Parse throw, and nothing here catches it.
+        /// Empty or non-numeric text keeps the stored value.
         /// </summary>
         private void txtAuxBiasMax_Leave(System.Object eventSender, System.EventArgs eventArgs)
 		{
-			OwnerTest.AuxBiasMax = float.Parse(Convert.ToString(txtAuxBiasMax.Text));
+			if (float.TryParse(txtAuxBiasMax.Text, out float value)) OwnerTest.AuxBiasMax = value;
 			txtAuxBiasMax.Text = OwnerTest.AuxBiasMax.ToString();
 		}
 
 		private void txtAuxBiasMin_Leave(System.Object eventSender, System.EventArgs eventArgs)
 		{
-			OwnerTest.AuxBiasMin = float.Parse(Convert.ToString(txtAuxBiasMin.Text));
+			if (float.TryParse(txtAuxBiasMin.Text, out float value)) OwnerTest.AuxBiasMin = value;
 			txtAuxBiasMin.Text = OwnerTest.AuxBiasMin.ToString();
 		}
 
 		private void txtClampingVoltage_Leave(System.Object eventSender, System.EventArgs eventArgs)
 		{
-			OwnerTest.ClampingV = float.Parse(Convert.ToString(txtClampingVoltage.Text));
+			if (float.TryParse(txtClampingVoltage.Text, out float value)) OwnerTest.ClampingV = value;
 			txtClampingVoltage.Text = OwnerTest.ClampingV.ToString();
 		}
 
 		private void txtField_Leave(System.Object eventSender, System.EventArgs eventArgs)
 		{
-			OwnerTest.MagneticField = float.Parse(Convert.ToString(txtField.Text));
+			if (float.TryParse(txtField.Text, out float value)) OwnerTest.MagneticField = value;
 			txtField.Text = OwnerTest.MagneticField.ToString();
 		}
 
 		private void txtInterval_Leave(System.Object eventSender, System.EventArgs eventArgs)
 		{
-			OwnerTest.StressTime = float.Parse(Convert.ToString(txtInterval.Text));
+			if (float.TryParse(txtInterval.Text, out float value)) OwnerTest.StressTime = value;
 			txtInterval.Text = OwnerTest.StressTime.ToString();
 		}
 
 		private void txtReadBiasMax_Leave(System.Object eventSender, System.EventArgs eventArgs)
 		{
-			OwnerTest.ReadBiasMax = float.Parse(Convert.ToString(txtReadBiasMax.Text));
+			if (float.TryParse(txtReadBiasMax.Text, out float value)) OwnerTest.ReadBiasMax = value;
 			txtReadBiasMax.Text = OwnerTest.ReadBiasMax.ToString();
 		}
 
 		private void txtReadBiasMin_Leave(System.Object eventSender, System.EventArgs eventArgs)
 		{
-			OwnerTest.ReadBiasMin = float.Parse(Convert.ToString(txtReadBiasMin.Text));
+			if (float.TryParse(txtReadBiasMin.Text, out float value)) OwnerTest.ReadBiasMin = value;
 			txtReadBiasMin.Text = OwnerTest.ReadBiasMin.ToString();
 		}
 
 		private void txtReadBiasPercent_Leave(System.Object eventSender, System.EventArgs eventArgs)
 		{
-			OwnerTest.BiasPercent = float.Parse(Convert.ToString(txtReadBiasPercent.Text));
+			if (float.TryParse(txtReadBiasPercent.Text, out float value)) OwnerTest.BiasPercent = value;
 			txtReadBiasPercent.Text = OwnerTest.BiasPercent.ToString();
 		}
 
 		private void txtWriteCurrent_Leave(System.Object eventSender, System.EventArgs eventArgs)
 		{
-			OwnerTest.WriteCurrent = float.Parse(Convert.ToString(txtWriteCurrent.Text));
+			if (float.TryParse(txtWriteCurrent.Text, out float value)) OwnerTest.WriteCurrent = value;
 			txtWriteCurrent.Text = OwnerTest.WriteCurrent.ToString();
 		}
 
 		private void txtWriteFreq_Leave(System.Object eventSender, System.EventArgs eventArgs)
 		{
-			OwnerTest.WriteFrequency = float.Parse(Convert.ToString(txtWriteFreq.Text));
+			if (float.TryParse(txtWriteFreq.Text, out float value)) OwnerTest.WriteFrequency = value;
 			txtWriteFreq.Text = OwnerTest.WriteFrequency.ToString();
 		}
 
@@ -777,7 +777,7 @@ public MethodInvoker Activate
         /// When readers are synced, the RA text, already normalized above, is copied to RB and RC.
         /// </summary>
         private void txtBiasRA_Leave(System.Object sender, System.EventArgs e)
-		{ OwnerTest.BiasRA = float.Parse(Convert.ToString(txtBiasRA.Text));
+		{ if (float.TryParse(txtBiasRA.Text, out float value)) OwnerTest.BiasRA = value;
 			txtBiasRA.Text = OwnerTest.BiasRA.ToString();
 			 if (chkSyncReaders.Checked) 
                                { 
@@ -787,22 +787,22 @@ public MethodInvoker Activate
 			txtBiasRC.Text = OwnerTest.BiasRC.ToString();}
      }
         private void txtBiasRB_Leave(System.Object sender, System.EventArgs e)
-		{OwnerTest.BiasRB = float.Parse(Convert.ToString(txtBiasRB.Text));
+		{if (float.TryParse(txtBiasRB.Text, out float value)) OwnerTest.BiasRB = value;
 			txtBiasRB.Text = OwnerTest.BiasRB.ToString(); }
         private void txtBiasRC_Leave(System.Object sender, System.EventArgs e)
-		{OwnerTest.BiasRC = float.Parse(Convert.ToString(txtBiasRC.Text));
+		{if (float.TryParse(txtBiasRC.Text, out float value)) OwnerTest.BiasRC = value;
 			txtBiasRC.Text = OwnerTest.BiasRC.ToString();}
         private void txtBiasAux_Leave(System.Object sender, System.EventArgs e)
-		{OwnerTest.BiasAux = float.Parse(Convert.ToString(txtBiasAux.Text));
+		{if (float.TryParse(txtBiasAux.Text, out float value)) OwnerTest.BiasAux = value;
 			txtBiasAux.Text = OwnerTest.BiasAux.ToString();}
         private void txtBiasELG_Leave(System.Object sender, System.EventArgs e)
-		{OwnerTest.BiasELG = float.Parse(Convert.ToString(txtBiasELG.Text));
+		{if (float.TryParse(txtBiasELG.Text, out float value)) OwnerTest.BiasELG = value;
 			txtBiasELG.Text = OwnerTest.BiasELG.ToString();}
         private void txtBiasELGD_Leave(System.Object sender, System.EventArgs e)
-		{OwnerTest.BiasELGD  = float.Parse(Convert.ToString(txtBiasELGD.Text));
+		{if (float.TryParse(txtBiasELGD.Text, out float value)) OwnerTest.BiasELGD = value;
 			txtBiasELGD.Text = OwnerTest.BiasELGD.ToString();}
 		private void txtBiasWR_Leave(System.Object sender, System.EventArgs e)
-		{OwnerTest.BiasWR = float.Parse(Convert.ToString(txtBiasWR.Text));
+		{if (float.TryParse(txtBiasWR.Text, out float value)) OwnerTest.BiasWR = value;
 		txtBiasWR.Text = OwnerTest.BiasWR.ToString();}
 
 		private void CmbBxGain_SelectedIndexChanged(System.Object sender, System.EventArgs e)
