@@ -674,7 +674,7 @@ namespace x12TestsApp
 
 			float w;
 			float FinalTime = 0;
-			float qrrrr;
+			float measuredField;
 
 			bool NewStart;
 			float qq, qt;
@@ -1299,17 +1299,17 @@ namespace x12TestsApp
 
 					// The field is read back after setting, so the reported value is what was
 					// measured, not what was requested.
-					qrrrr = System.Convert.ToSingle(
+					measuredField = System.Convert.ToSingle(
 						modMain.qst.QSTHardware.GetField(modMain.qst.QSTHardware.FieldChannel));
 
 					for (int hdindex = 0; hdindex <= 11; hdindex += 2)
 					{
 						AllResults[hdindex].AddResult2(
 							myNV.MagField,
-							qrrrr.ToString("F4"));
+							measuredField.ToString("F4"));
 						AllResults[hdindex + 1].AddResult2(
 							myNV.MagField,
-							qrrrr.ToString("F4"));
+							measuredField.ToString("F4"));
 					}
 				}
 
