@@ -1985,7 +1985,7 @@ namespace x12TestsApp
 			// Damping factors, indexed by iteration count. The first guess is applied at half
 			// strength and the second at 90%, so a wrong resistance reading cannot drive the
 			// source straight to its limit. Later passes use the full computed value.
-			float[] steert = new float[] { 0.5f, 0.9f, 1, 1, 1, 1 };
+			float[] dampingFactors = new float[] { 0.5f, 0.9f, 1, 1, 1, 1 };
 			short stCount = 0;
 
 			// saved copy
@@ -2111,7 +2111,7 @@ namespace x12TestsApp
 
 							// Voltage mode. I[mA] = V[mV]/R[Ω]. For example, 100 mV across 50 Ω
 							// gives 2 mA, or 1 mA on the first pass with damping 0.5.
-							ReadBias = reqWmW / nV * (steert[stCount]);
+							ReadBias = reqWmW / nV * (dampingFactors[stCount]);
 							// Keeps at least 0.001 in the requested direction, so the next pass
 							// still drives the head and measures a real resistance.
 							if (Math.Abs(ReadBias) < 0.001) { ReadBias = System.Convert.ToSingle(oldprogress * 0.001); }
@@ -2189,7 +2189,7 @@ namespace x12TestsApp
 								// into 40 Ω gives 1000·sqrt(0.01/40) ≈ 15.8 mA, or 7.9 mA on the
 								// first damped pass. The sign follows the sign of the requested
 								// power.
-								ReadBias = (float)(oldprogress * (1000 * Math.Pow((Math.Abs(reqWmW * .001f) / nV), .5)) * (steert[stCount]));
+								ReadBias = (float)(oldprogress * (1000 * Math.Pow((Math.Abs(reqWmW * .001f) / nV), .5)) * (dampingFactors[stCount]));
 
 								if (Math.Abs(ReadBias) < 0.001) { ReadBias = System.Convert.ToSingle(oldprogress * 0.001); }
 
