@@ -317,10 +317,10 @@ public uc12xConstant()
 			             txtBiasRC .Enabled = false;
 			             
 				
-			            OwnerTest.BiasRB = float.Parse(Convert.ToString(txtBiasRA.Text));
+			            OwnerTest.BiasRB = float.Parse(txtBiasRA.Text);
 			            txtBiasRB.Text = OwnerTest.BiasRB.ToString();
 			            
-				OwnerTest.BiasRC = float.Parse(Convert.ToString(txtBiasRA.Text));
+				OwnerTest.BiasRC = float.Parse(txtBiasRA.Text);
 			            txtBiasRC.Text = OwnerTest.BiasRC.ToString();
 			            
 			            OwnerTest.biasRangeRC = (x12core.x12BiasSource.ERange)cmbBiasRangeRA.SelectedIndex;
@@ -530,10 +530,10 @@ public MethodInvoker Activate
 				 txtBiasRC .Enabled = false;
 				 
 	             
-				OwnerTest.BiasRB = float.Parse(Convert.ToString(txtBiasRA.Text));
+				OwnerTest.BiasRB = float.Parse(txtBiasRA.Text);
                 txtBiasRB.Text = OwnerTest.BiasRB.ToString();
                 
-	            OwnerTest.BiasRC = float.Parse(Convert.ToString(txtBiasRA.Text));
+	            OwnerTest.BiasRC = float.Parse(txtBiasRA.Text);
                 txtBiasRC.Text = OwnerTest.BiasRC.ToString();
                 
 				OwnerTest.biasRangeRC = (x12core.x12BiasSource.ERange)cmbBiasRangeRA.SelectedIndex;
@@ -571,10 +571,10 @@ public MethodInvoker Activate
 				 txtBiasELGD .Enabled = false;
 				 
 	             
-				OwnerTest.BiasELG = float.Parse(Convert.ToString(txtBiasAux.Text));
+				OwnerTest.BiasELG = float.Parse(txtBiasAux.Text);
                 txtBiasELG.Text = OwnerTest.BiasELG.ToString();
                 
-	            OwnerTest.BiasELGD = float.Parse(Convert.ToString(txtBiasAux.Text));
+	            OwnerTest.BiasELGD = float.Parse(txtBiasAux.Text);
                 txtBiasELGD.Text = OwnerTest.BiasELGD.ToString();
                 
 				OwnerTest.biasRangeELG = (x12core.x12BiasSource.ERange)cmbBiasRangeAux.SelectedIndex;
@@ -781,9 +781,9 @@ public MethodInvoker Activate
 			txtBiasRA.Text = OwnerTest.BiasRA.ToString();
 			 if (chkSyncReaders.Checked) 
                                { 
-		OwnerTest.BiasRB = float.Parse(Convert.ToString(txtBiasRA.Text));
+		OwnerTest.BiasRB = float.Parse(txtBiasRA.Text);
 			txtBiasRB.Text = OwnerTest.BiasRB.ToString();
-			OwnerTest.BiasRC = float.Parse(Convert.ToString(txtBiasRA.Text));
+			OwnerTest.BiasRC = float.Parse(txtBiasRA.Text);
 			txtBiasRC.Text = OwnerTest.BiasRC.ToString();}
      }
         private void txtBiasRB_Leave(System.Object sender, System.EventArgs e)

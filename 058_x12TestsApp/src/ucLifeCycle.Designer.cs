@@ -879,7 +879,7 @@ namespace x12TestsApp
 		private void txtStartingTime_Leave(System.Object eventSender, System.EventArgs eventArgs)
 		{
 			float startVal;
-			if (float.TryParse(Convert.ToString(txtStartingTime.Text), out startVal))
+			if (float.TryParse(txtStartingTime.Text, out startVal))
 				OwnerTest.StartingTime = startVal;
 			txtStartingTime.Text = OwnerTest.StartingTime.ToString();
 		}

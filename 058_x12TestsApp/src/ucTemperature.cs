@@ -158,7 +158,7 @@ namespace x12TestsApp
         private void txtTemperature_Leave(System.Object eventSender, System.EventArgs eventArgs)
         {
             float temperature;
-            if (float.TryParse(System.Convert.ToString(this.txtTemperature.Text), out temperature))
+            if (float.TryParse(this.txtTemperature.Text, out temperature))
                 OwnerTest.Temperature = temperature;
             txtTemperature.Text = OwnerTest.Temperature.ToString();
         }
@@ -167,7 +167,7 @@ namespace x12TestsApp
         {
             // Timeout must be a whole number. Text like "3600.5" is ignored and the stored value is kept.
             int timeout;
-            if (int.TryParse(System.Convert.ToString(txtTimeout.Text), out timeout))
+            if (int.TryParse(txtTimeout.Text, out timeout))
                 OwnerTest.Timeout = timeout;
             txtTimeout.Text = OwnerTest.Timeout.ToString();
         }
