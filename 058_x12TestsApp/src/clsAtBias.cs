@@ -673,7 +673,7 @@ namespace x12TestsApp
             List<float> steps = new List<float>();
             // Splits the stored ";"-separated list of step percentages; an empty or null string
             // gives no steps, so only the final 100% pass is made.
-            string[] x = (_biasSteps ?? "").Split(new char[] { Convert.ToChar(";") }, StringSplitOptions.RemoveEmptyEntries);
+            string[] x = (_biasSteps ?? "").Split(new char[] { ';' }, StringSplitOptions.RemoveEmptyEntries);
             for (int i = 0; i < x.Length; i++)
             {
                 // Each entry is a percentage of the target, so "25;50;75" becomes 0.25, 0.5, 0.75,

@@ -727,7 +727,7 @@ namespace x12TestsApp
                         // Example: "0;1;0.25" gives 0, 0.25, 0.5, 0.75, 1. A step of 0 or below
                         // never ends the loop.
                         discretevalues = new float[10001];
-                        string[] teststr = Convert.ToString(NodeAr[IDX].LoopValue).Split(new char[] { Convert.ToChar(";") });
+                        string[] teststr = Convert.ToString(NodeAr[IDX].LoopValue).Split(new char[] { ';' });
                         dMin = float.Parse(teststr[0]);
                         dMax = float.Parse(teststr[1]);
                         dStep = float.Parse(teststr[2]);
@@ -775,7 +775,7 @@ namespace x12TestsApp
                     else if (NodeAr[IDX].LoopOption == LoopOptions.lDiscrete)
                     {
                         initval = 0;
-                        string[] teststr2 = Convert.ToString(NodeAr[IDX].LoopValue).Split(new char[] { Convert.ToChar(";") });
+                        string[] teststr2 = Convert.ToString(NodeAr[IDX].LoopValue).Split(new char[] { ';' });
                         discretevalues = new float[teststr2.Length];
                         foreach (var s in teststr2)
                         {
@@ -1101,7 +1101,7 @@ namespace x12TestsApp
                     {
                         // Sized for up to 10001 values, as in RunLifeStressProc.
                         discretevalues = new float[10001];
-                        string[] teststr = Convert.ToString(NodeAr[idx].LoopValue).Split(new char[] { Convert.ToChar(";") });
+                        string[] teststr = Convert.ToString(NodeAr[idx].LoopValue).Split(new char[] { ';' });
                         dMin = float.Parse(teststr[0]);
                         dMax = float.Parse(teststr[1]);
                         dStep = float.Parse(teststr[2]);
@@ -1144,7 +1144,7 @@ namespace x12TestsApp
                     else if (NodeAr[idx].LoopOption == LoopOptions.lDiscrete)
                     {
                         initval = 0;
-                        string[] teststr2 = Convert.ToString(NodeAr[idx].LoopValue).Split(new char[] { Convert.ToChar(";") });
+                        string[] teststr2 = Convert.ToString(NodeAr[idx].LoopValue).Split(new char[] { ';' });
                         discretevalues = new float[teststr2.Length];
                         foreach (var s in teststr2)
                         {
