@@ -67,6 +67,11 @@ namespace x12TestsApp
 		private float _biasELGD = 1f;
 		private float _biasWR = 40f;
 		private int LastReadjustStressHd = -1;
+		// Saved by the start of a stress for its finish, which may come in a later call. The
+		// watch is null when no started stress waits for its finish.
+		private CStopWatchMM _stressWatch;
+		private float[] _stressStartTimes = new float[6];
+		private float _stressPeriod;
 
 
 		public x12BiasSource.ERange biasRangeRA { get; set; }
@@ -318,8 +323,7 @@ namespace x12TestsApp
 					{
 						if (modMain.ValidateItem(
 							ref value, "RB Bias",
-							System.Convert.ToSingle(modMain.qst.x12HGA.RB_CH.Src.Min),
-							System.Convert.ToSingle(modMain.qst.x12HGA.RB_CH.Src.Max)))
+							minrange, maxrange))
 						{
 							_biasRB = value;
 						}
@@ -371,8 +375,7 @@ namespace x12TestsApp
 					{
 						if (modMain.ValidateItem(
 							ref value, "RC Bias",
-							System.Convert.ToSingle(modMain.qst.x12HGA.RC_CH.Src.Min),
-							System.Convert.ToSingle(modMain.qst.x12HGA.RC_CH.Src.Max)))
+							minrange, maxrange))
 						{
 							_biasRC = value;
 						}
@@ -662,16 +665,16 @@ namespace x12TestsApp
 
 			int i;
 
-			CStopWatchMM lWatch = new CStopWatchMM();
+			CStopWatchMM lWatch = (DoPartial < 0 && _stressWatch != null) ? _stressWatch : new CStopWatchMM();
 			float Period = 0;
-			float[] Time = new float[6];
+			float[] Time = (DoPartial < 0 && _stressWatch != null) ? _stressStartTimes : new float[6];
 
 			float time3 = 0;
 			bool[] EnHead = new bool[2];
 
 			float w;
 			float FinalTime = 0;
-			float qrrrr;
+			float measuredField;
 
 			bool NewStart;
 			float qq, qt;
@@ -707,6 +710,9 @@ namespace x12TestsApp
 					AbortTest = false;
 					Period = System.Convert.ToSingle(
 						modMain.qst.SynthBoardParameters.Frequency);
+					_stressPeriod = Period;
+					_stressWatch = lWatch;
+					_stressStartTimes = Time;
 					modMain.qst.QSTHardware.BiasOnDuringWrite = true;
 					if (WriteFrequency != 0)
 					{
@@ -1293,17 +1299,17 @@ namespace x12TestsApp
 
 					// The field is read back after setting, so the reported value is what was
 					// measured, not what was requested.
-					qrrrr = System.Convert.ToSingle(
+					measuredField = System.Convert.ToSingle(
 						modMain.qst.QSTHardware.GetField(modMain.qst.QSTHardware.FieldChannel));
 
 					for (int hdindex = 0; hdindex <= 11; hdindex += 2)
 					{
 						AllResults[hdindex].AddResult2(
 							myNV.MagField,
-							qrrrr.ToString("F4"));
+							measuredField.ToString("F4"));
 						AllResults[hdindex + 1].AddResult2(
 							myNV.MagField,
-							qrrrr.ToString("F4"));
+							measuredField.ToString("F4"));
 					}
 				}
 
@@ -1492,9 +1498,11 @@ namespace x12TestsApp
 						// to stop lower resistance heads
 						while (lWatch.ElapsedTimems() - Time[hdindex / 2] < w
 							&& !AbortTest
+							&& modMain.qst.QuasiParameters.AbortTest == false
 							&& DoPartial == 0)
 						{
 							qt = lWatch.ElapsedTimems();
+							System.Windows.Forms.Application.DoEvents();
 						}
 
 						qt = lWatch.ElapsedTimems() - Time[hdindex / 2];
@@ -1534,13 +1542,14 @@ namespace x12TestsApp
 					}
 				}
 
-				if (DoPartial == 0)
+				if (DoPartial <= 0 && _stressWatch != null)
 				{
 					// The synthesizer frequency saved at the start is restored, and
 					// bias-during-write goes back to the system setting.
-					modMain.qst.SynthBoardParameters.Frequency = Period;
+					modMain.qst.SynthBoardParameters.Frequency = _stressPeriod;
 					modMain.qst.QSTHardware.BiasOnDuringWrite =
 						modMain.qst.SystemParameters.BiasOnInWriteMode;
+					_stressWatch = null;
 				}
 
 				if ((DoPartial <= 0))
@@ -1580,6 +1589,7 @@ namespace x12TestsApp
 			catch (Exception ex)
 			{
 				modMain.ExceptionHandler(nameof(RunStress), ex, ErrModID);
+				ShutdownStress();
 				return 0;
 			}
 			finally
@@ -1604,6 +1614,29 @@ namespace x12TestsApp
 			}
 
 			return functionReturnValue;
+		}
+
+		// Used by RunStress
+		private void ShutdownStress()
+		{
+			try
+			{
+				modMain.qst.QSTHardware.OscSwitch = false;
+				if (mvarMagneticField != 0)
+				{
+					modMain.qst.QSTHardware.SetField(
+						modMain.qst.QSTHardware.FieldChannel, 0);
+				}
+				for (int hdindex = 0; hdindex < 12; hdindex += 2)
+				{
+					modMain.qst.x12HGA.AssignHeadPairToChannels(hdindex);
+					EnableBias(false);
+				}
+			}
+			catch (Exception ex)
+			{
+				modMain.ExceptionHandler(nameof(ShutdownStress), ex, ErrModID);
+			}
 		}
 
 		// Used by RunStress
@@ -1952,7 +1985,7 @@ namespace x12TestsApp
 			// Damping factors, indexed by iteration count. The first guess is applied at half
 			// strength and the second at 90%, so a wrong resistance reading cannot drive the
 			// source straight to its limit. Later passes use the full computed value.
-			float[] steert = new float[] { 0.5f, 0.9f, 1, 1, 1, 1 };
+			float[] dampingFactors = new float[] { 0.5f, 0.9f, 1, 1, 1, 1 };
 			short stCount = 0;
 
 			// saved copy
@@ -2078,7 +2111,7 @@ namespace x12TestsApp
 
 							// Voltage mode. I[mA] = V[mV]/R[Ω]. For example, 100 mV across 50 Ω
 							// gives 2 mA, or 1 mA on the first pass with damping 0.5.
-							ReadBias = reqWmW / nV * (steert[stCount]);
+							ReadBias = reqWmW / nV * (dampingFactors[stCount]);
 							// Keeps at least 0.001 in the requested direction, so the next pass
 							// still drives the head and measures a real resistance.
 							if (Math.Abs(ReadBias) < 0.001) { ReadBias = System.Convert.ToSingle(oldprogress * 0.001); }
@@ -2156,7 +2189,7 @@ namespace x12TestsApp
 								// into 40 Ω gives 1000·sqrt(0.01/40) ≈ 15.8 mA, or 7.9 mA on the
 								// first damped pass. The sign follows the sign of the requested
 								// power.
-								ReadBias = (float)(oldprogress * (1000 * Math.Pow((Math.Abs(reqWmW * .001f) / nV), .5)) * (steert[stCount]));
+								ReadBias = (float)(oldprogress * (1000 * Math.Pow((Math.Abs(reqWmW * .001f) / nV), .5)) * (dampingFactors[stCount]));
 
 								if (Math.Abs(ReadBias) < 0.001) { ReadBias = System.Convert.ToSingle(oldprogress * 0.001); }
 
@@ -2996,7 +3029,7 @@ namespace x12TestsApp
 			if (stressRB)
 			{
 				modMain.qst.x12HGA.RB_CH.Src.set_Level(ch, 0);
-				modMain.qst.x12HGA.RB_CH.BiasRange = sysGhost.ReadBiasMode;
+				modMain.qst.x12HGA.RB_CH.BiasRange = sysGhost.ReadBiasModeRB;
 				modMain.qst.x12HGA.RB_CH.RWMode = LegacytoRWMode(
 					Convert.ToInt32(stressRB),
 					sysGhost.BiasOnInWriteMode);
@@ -3015,7 +3048,7 @@ namespace x12TestsApp
 			if (stressRC)
 			{
 				modMain.qst.x12HGA.RC_CH.Src.set_Level(ch, 0);
-				modMain.qst.x12HGA.RC_CH.BiasRange = sysGhost.ReadBiasMode;
+				modMain.qst.x12HGA.RC_CH.BiasRange = sysGhost.ReadBiasModeRC;
 				modMain.qst.x12HGA.RC_CH.RWMode = LegacytoRWMode(
 					Convert.ToInt32(stressRC),
 					sysGhost.BiasOnInWriteMode);

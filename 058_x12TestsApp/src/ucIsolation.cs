@@ -496,7 +496,9 @@ namespace x12TestsApp
             System.Windows.Forms.Application.DoEvents();
             // The EMF size is in hundredths of a millimetre: 50 mm becomes 5000.
             var ImageStream = grfData.PeFunction.Image.EmfToStream(100 * SizeXmm, 100 * SizeYmm, (EmfType)0, (EmfDC)1, true);
-            Image img = Image.FromStream(ImageStream);
+            // The image is built from a copy of the stream, so closing the original stream
+            // right after does not affect later use of the returned image.
+            Image img = Image.FromStream(new System.IO.MemoryStream(ImageStream.ToArray()));
             ImageStream.Close();
             return img;
         }
@@ -569,22 +571,21 @@ namespace x12TestsApp
 
         private void txtCycles_Leave(object sender, EventArgs e)
         {
-            // int.Parse throws FormatException on non-numeric text. Writing back shows the value
-            // the test actually holds.
-            OwnerTest.Cycles = int.Parse(txtCycles.Text);
+            // Non-numeric text is ignored. Writing back shows the value the test actually holds.
+            if (int.TryParse(txtCycles.Text, out int cycles)) OwnerTest.Cycles = cycles;
             txtCycles.Text = OwnerTest.Cycles.ToString();
         }
 
         private void txtAvg_Leave(object sender, EventArgs e)
         {
-            // Averages is a short, so values outside -32768..32767 throw OverflowException.
-            OwnerTest.Averages = short.Parse(txtAvg.Text);
+            // Averages is a short, so values outside -32768..32767 are ignored too.
+            if (short.TryParse(txtAvg.Text, out short avg)) OwnerTest.Averages = avg;
             txtAvg.Text = OwnerTest.Averages.ToString();
         }
 
         private void txtTrimRes_Leave(object sender, EventArgs e)
         {
-            OwnerTest.TrimResistance = float.Parse(txtTrimRes.Text);
+            if (float.TryParse(txtTrimRes.Text, out float trimRes)) OwnerTest.TrimResistance = trimRes;
             txtTrimRes.Text = OwnerTest.TrimResistance.ToString();
         }
     }

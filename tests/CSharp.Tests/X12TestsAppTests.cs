@@ -45,11 +45,126 @@ namespace CSharp.Tests
         [Fact]
         public void Constant12x() { AddStoreRun<cls12xConstant>(cls12xConstant.SharedTestID, t => t.StressTime = 7, b => Assert.Equal(7f, b.StressTime), typeof(uc12xConstant)); }
 
+        /// <summary>
+        /// Runs stress calls with START pressed on the 12x HGA tester configuration (9), whose twelve heads the stresses
+        /// drive; remote mode answers the configurations' add-in prompts.
+        /// </summary>
+        private void OnStarted12xHGA(Action run)
+        {
+            short config = F.Qst.SystemParameters.TesterConfig;
+            F.Qst.RemoteMode = 1;
+            F.Qst.SystemParameters.TesterConfig = 9;
+            F.Qst.RemoteMode = 0;
+            F.Qst.QuasiParameters.Start = true;
+            try
+            {
+                run();
+            }
+            finally
+            {
+                F.Qst.QuasiParameters.Start = false;
+                F.Qst.RemoteMode = 1;
+                F.Qst.SystemParameters.TesterConfig = config;
+                F.Qst.RemoteMode = 0;
+            }
+        }
+
+        private static float Result(Quasi97.clsQSTTestNET t, string name)
+        {
+            t.RunTest();
+            return Convert.ToSingle(t.colResults[0].Results.Rows.Cast<System.Data.DataRow>().Single(r => (string)r[0] == name)[1]);
+        }
+
+        /// <summary>
+        /// Stress ON and, a while later, Stress OFF on the constant stress screen: the stress drives the chosen ELG pin and
+        /// read B in its own range, its duration counts from Stress ON, and Stress OFF puts the synthesizer back from the
+        /// stress's write frequency.
+        /// </summary>
         [Fact]
-        public void Pulsed12x() { AddStoreRun<cls12xPulsed>(cls12xPulsed.SharedTestID, t => t.OnTime = 50, b => Assert.Equal(50f, b.OnTime), typeof(ucPulsedBias)); }
+        public void Constant12xStressOnThenOff()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var t = (cls12xConstant)F.AddTest(cls12xConstant.SharedTestID);
+            float frequency = F.Qst.SynthBoardParameters.Frequency;
+            t.WriteFrequency = frequency + 50;
+            t.stressELG = true;
+            t.biasRangeRA = x12core.x12BiasSource.ERange.idx20mA;
+            t.biasRangeRB = x12core.x12BiasSource.ERange.idx2mA;
+            t.stressRB = true;
+            t.StartDate = DateTime.Now;
+            OnStarted12xHGA(() =>
+            {
+                t.RunStress(1);
+                Assert.True(F.Qst.x12HGA.EA_ch.Src.get_Output(0));
+                Assert.Equal((short)x12core.x12BiasSource.ERange.idx2mA, F.Qst.x12HGA.RB_CH.BiasRange);
+                System.Threading.Thread.Sleep(400);
+                t.RunStress(-1);
+            });
+            Assert.Equal(frequency, F.Qst.SynthBoardParameters.Frequency);
+            Assert.InRange(Result(t, "Duration (s)"), 0.4f, 10f);
+        }
+
+        /// <summary>
+        /// Stress ON and Stress OFF on the pulsed stress screen: the read sources take the bias percentage and each read
+        /// channel's own range, Stress OFF puts back the read mode found at Stress ON, and the duration is in seconds.
+        /// </summary>
+        [Fact]
+        public void Pulsed12xStressOnThenOff()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var t = (cls12xPulsed)F.AddTest(cls12xPulsed.SharedTestID);
+            t.OnTime = 100;
+            t.OffTime = 100;
+            t.Cycles = 1000;
+            t.BiasPercent = 50;
+            t.biasRangeRA = x12core.x12BiasSource.ERange.idx20mA;
+            t.biasRangeRB = x12core.x12BiasSource.ERange.idx2mA;
+            t.stressRA = true;
+            t.stressRB = true;
+            t.BiasRA = 1;
+            t.StartDate = DateTime.Now;
+            var hga = F.Qst.x12HGA;
+            OnStarted12xHGA(() =>
+            {
+                // Heads 2 and 3: Stress OFF leaves the current head's pair to the system settings.
+                hga.AssignHeadPairToChannels(2);
+                int mode = hga.RA_CH.RWMode;
+                t.RunStress(1);
+                Assert.Equal(0.5, hga.RA_CH.Src.get_Level(0), 3);
+                Assert.Equal((short)x12core.x12BiasSource.ERange.idx2mA, hga.RB_CH.BiasRange);
+                t.RunStress(-1);
+                hga.AssignHeadPairToChannels(2);
+                Assert.Equal(mode, hga.RA_CH.RWMode);
+                hga.ResetCurrentPair();
+            });
+            Assert.Equal(0.2f, Result(t, "Duration (s)"), 3);
+        }
+
+        [Fact]
+        public void Pulsed12x()
+        {
+            AddStoreRun<cls12xPulsed>(cls12xPulsed.SharedTestID, t => { t.OnTime = 50; t.BiasPercent = 80; },
+                b => { Assert.Equal(50f, b.OnTime); Assert.Equal(80f, b.BiasPercent); }, typeof(ucPulsedBias));
+        }
 
         [Fact]
         public void AtBias() { AddStoreRun<clsAtBias>(clsAtBias.SharedTestID, t => { }, b => { }, typeof(ucAtBias)); }
+
+        [Fact]
+        public void AtBiasRestoresItsBiasOnACommaLocale()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var t = (clsAtBias)F.AddTest(clsAtBias.SharedTestID);
+            var culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+            System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
+            try
+            {
+                t.Bias = 0.5;
+                t.StoreParameters();
+                Assert.Equal(0.5, ((clsAtBias)F.Reload(t)).Bias);
+            }
+            finally { System.Threading.Thread.CurrentThread.CurrentCulture = culture; }
+        }
 
         [Fact]
         public void Isolation() { AddStoreRun<clsIsolation>(clsIsolation.SharedTestID, t => { }, b => { }, typeof(ucIsolation)); }
@@ -68,6 +183,38 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void LifeCycleKeepsOtherNodesWhenTestsChange()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var iso = F.AddTest(clsIsolation.SharedTestID);
+            var lc = (clsLifeCycle)F.AddTest(clsLifeCycle.SharedTestID);
+            lc.NodeAr.Add(new clsLifeCycle.NodeArE { UniqueID = "~1", LoopOption = clsLifeCycle.LoopOptions.lRun, TestSetup = 1 });
+            lc.NodeAr.Add(new clsLifeCycle.NodeArE { UniqueID = "~2", LoopOption = clsLifeCycle.LoopOptions.lRun, lTestID = iso.TestID, TestSetup = iso.Setup });
+            bool told = false;
+            lc.TestsUpdated += (s, e) => told = true;
+            // Adding a test tells every test, with an empty key.
+            F.AddTest(clsIsolation.SharedTestID);
+            Assert.True(told);
+            Assert.Equal(2, lc.NodeAr.Count);
+            // Removing a test: the program tells each test that uses it while it is still listed.
+            string key = iso.Key, none = "";
+            lc.QuasiTestsUpdated(ref key, ref none);
+            Assert.Equal("~1", lc.NodeAr.Single().UniqueID);
+        }
+
+        [Fact]
+        public void LifeCycleLoopStartsAtItsFirstEnabledChild()
+        {
+            var nodes = new System.Collections.Generic.List<clsLifeCycle.NodeArE>
+            {
+                new clsLifeCycle.NodeArE { UniqueID = "~1", LoopOption = clsLifeCycle.LoopOptions.lRepeat, LoopValue = "2" },
+                new clsLifeCycle.NodeArE { UniqueID = "~2", ParentUID = "~1", Enabled = false },
+                new clsLifeCycle.NodeArE { UniqueID = "~3", ParentUID = "~1" },
+            };
+            Assert.Equal(2, clsLifeCycle.NodeArE.xdbFirstChild(nodes, 0));
+        }
+
+        [Fact]
         public void PreTest()
         {
             F.LoadModule("x12TestsApp.Application");
@@ -78,10 +225,68 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void PreTestGradeNamesTheLimitCrossed()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var iso = F.AddTest(clsIsolation.SharedTestID);
+            var pre = (clsPreTest)F.AddTest(clsPreTest.SharedTestID);
+            // The row as the pre-test copies it from the isolation test's results: "UserName.Result - TestID".
+            var measured = new Quasi97.ResultNet().Results;
+            measured.Rows.Add(iso.UserName + ".R - " + iso.TestID, "5");
+            var rules = new System.Collections.Generic.List<clsPreTest.PreTestFE>
+                { new clsPreTest.PreTestFE { pEnable = true, pTestkey = iso.Key, pResult = "R", pMin = 10, pmax = 20 } };
+            var below = pre.TestOneResult(measured, rules).Single();
+            Assert.Equal("<", below.Oper);
+            Assert.Equal("10", below.Value);
+            measured.Rows[0][1] = "25";
+            var above = pre.TestOneResult(measured, rules).Single();
+            Assert.Equal(">", above.Oper);
+            Assert.Equal("20", above.Value);
+        }
+
+        [Fact]
         public void RSampling() { AddStoreRun<clsRSamplingTest>(clsRSamplingTest.SharedTestID, t => { }, b => { }, typeof(ucRSampling)); }
 
         [Fact]
-        public void Temperature() { AddStoreRun<clsTemperature>(clsTemperature.SharedTestID, t => { }, b => { }, typeof(ucTemperature)); }
+        public void RSamplingOnBothChannels()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var t = (clsRSamplingTest)F.AddTest(clsRSamplingTest.SharedTestID);
+            t.Cycles = 3;
+            var shell = F.Qst.QuasiParameters.TestListLegacy[t.Key];
+            F.Qst.QuasiParameters.AbortTest = false;
+            try
+            {
+                // The first head of a pair samples both channels, as the sequence runs it ...
+                F.Qst.QuasiParameters.CaptureBothChannels = true;
+                shell.RunTest();
+                Assert.Equal(3, t.colResults[0].Data.Rows.Count);
+                // ... and the second head, run in dual-channel mode, takes over the second channel's samples.
+                F.Qst.QuasiParameters.CaptureBothChannels = false;
+                F.Qst.QSTHardware.DualChanMode = true;
+                shell.RunTest();
+                Assert.Equal(3, t.colResults[0].Data.Rows.Count);
+                Assert.NotEqual(DBNull.Value, t.colResults[0].Data.Rows[2][1]);
+            }
+            finally
+            {
+                F.Qst.QSTHardware.DualChanMode = false;
+                F.Qst.QuasiParameters.CaptureBothChannels = false;
+            }
+        }
+
+        [Fact]
+        public void Temperature()
+        {
+            var back = AddStoreRun<clsTemperature>(clsTemperature.SharedTestID, t => t.Temperature = 40, b => Assert.Equal(40f, b.Temperature), typeof(ucTemperature));
+            // Leaving the temperature box empty keeps the stored value and shows it again.
+            var screen = (ucTemperature)F.Qst.QuasiParameters.TestControls[back.Key];
+            screen.txtTemperature.Text = "";
+            typeof(System.Windows.Forms.Control).GetMethod("OnLeave", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+                .Invoke(screen.txtTemperature, new object[] { EventArgs.Empty });
+            Assert.Equal(40f, screen.OwnerTest.Temperature);
+            Assert.Equal("40", screen.txtTemperature.Text);
+        }
 
         [Fact]
         public void Sim12xRunsAsAStressStep()
