@@ -232,6 +232,7 @@ Public Class clsHOption
         gnethostCallBack = Nothing
 
         curHDW = Nothing
+        If IsNothing(Me.QSTOpt) = False Then Me.QSTOpt.GetHandle.RemoveNotifier(MSGTransf)
         Me.QSTOpt = Nothing
         qst = Nothing
     End Sub
@@ -248,7 +249,7 @@ Public Class clsHOption
         If qst.QSTHardware.TesterConfig <> curHDW.LastProgramLoadT_Config Or _
             curHDW.LastDetectedT_SN <> curHDW.LastProgramLoadT_SN Then
             ' When the tooling is not present, this is False and the check passes.
-            If curHDW.Present And Not curHDW.LoadProgram2(qst.QSTHardware.TesterConfig) Then
+            If curHDW.Present AndAlso Not curHDW.LoadProgram2(qst.QSTHardware.TesterConfig) Then
                 '//Mandring cal of cable offsets
                 Dim uiresult As MsgBoxResult = MsgBox("Cable offset data does not exist for this tester config and tooling serial number. Do you wish to zero-out the tooling now?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo)
                 If uiresult = MsgBoxResult.Yes Then
