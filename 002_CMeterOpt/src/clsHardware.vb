@@ -139,7 +139,7 @@ Public Class clsHardware
         End Get
         Set(ByVal value As Single)
             If value >= ResTimeoutMin And value <= ResTimeoutMax Then
-                mvarResTimeout = (value - ResTimeoutMin) / ((ResTimeoutMax - ResTimeoutMin) / ResTimeoutSteps)
+                mvarResTimeout = Math.Min((value - ResTimeoutMin) / ((ResTimeoutMax - ResTimeoutMin) / ResTimeoutSteps), Byte.MaxValue)
             End If
         End Set
     End Property
@@ -223,6 +223,7 @@ Public Class clsHardware
     Public Sub CalibrateCap()
         Const subName As String = "CalibrateCap"
         Dim bGainComplete As Boolean
+        Dim bPrevRead As Boolean
         Dim fGainPrev As Single
         Dim sngAttVal As Single
         Dim coffset As Single
@@ -240,6 +241,7 @@ Public Class clsHardware
             fGainPrev = CapGain
             sngAttVal = CapOffset(0)
             coffset = CapOffset(4)
+            bPrevRead = True
             ' A neutral gain and zero offsets make GetCapacitance return raw counts for the
             ' regression.
             CapGain = 1
@@ -290,9 +292,9 @@ Public Class clsHardware
         Catch ex As Exception
             ExceptionHandler(subName, ex, errModID)
         Finally
-            ' On failure only the gain and the channel 0 parasitic are put back. These setters
+            ' On failure the gain, the channel 0 parasitic and the reference offset are put back. These setters
             ' change only the EEPROM image.
-            If bGainComplete = False Then CapGain = fGainPrev : CapOffset(0) = sngAttVal
+            If bGainComplete = False AndAlso bPrevRead Then CapGain = fGainPrev : CapOffset(0) = sngAttVal : CapOffset(4) = coffset
         End Try
     End Sub
 
