@@ -47,6 +47,9 @@ Public Class frmCmeterUser
 
         Catch ex As Exception
             ExceptionHandler("cmdeeBackup", ex, ErrModID)
+            If IO.File.Exists(AppDataPath & "\EEPROMS\prev_AllQST.xml") AndAlso Not IO.File.Exists(AppDataPath & "\EEPROMS\AllQST.xml") Then
+                IO.File.Move(AppDataPath & "\EEPROMS\prev_AllQST.xml", AppDataPath & "\EEPROMS\AllQST.xml")
+            End If
         End Try
 
 
@@ -73,12 +76,14 @@ Public Class frmCmeterUser
                 CType(DeviceObj.EEMain, EEPROM).EEReadFromFile = True
             End If
 
-            DeviceObj.EEMain.EESend(False)
-
-            ' The restore is needed only when the flag was forced above.
-            If Not chkEEFile.CheckState = CheckState.Unchecked Then
-                CType(DeviceObj.EEMain, EEPROM).EEReadFromFile = readfromFile
-            End If
+            Try
+                DeviceObj.EEMain.EESend(False)
+            Finally
+                ' The restore is needed only when the flag was forced above.
+                If Not chkEEFile.CheckState = CheckState.Unchecked Then
+                    CType(DeviceObj.EEMain, EEPROM).EEReadFromFile = readfromFile
+                End If
+            End Try
 
             grdEEProm.Refresh()
 
@@ -116,10 +121,12 @@ Public Class frmCmeterUser
                 CType(DeviceObj.EEMain, EEPROM).EEReadFromFile = True
             End If
 
-            DeviceObj.EEMain.EEReceive()
-
-            ' Restored unconditionally, which is harmless when the flag was not changed.
-            CType(DeviceObj.EEMain, EEPROM).EEReadFromFile = readfromFile
+            Try
+                DeviceObj.EEMain.EEReceive()
+            Finally
+                ' Restored unconditionally, which is harmless when the flag was not changed.
+                CType(DeviceObj.EEMain, EEPROM).EEReadFromFile = readfromFile
+            End Try
 
             grdEEProm.Refresh()
 
@@ -153,11 +160,11 @@ Public Class frmCmeterUser
 
             End If
 
-            cmdEraseEE.Enabled = True
-
         Catch ex As Exception
             ExceptionHandler("cmeEraseEE", ex, ErrModID)
         End Try
+
+        cmdEraseEE.Enabled = True
 
     End Sub
     '--------------------------------------------------------------------- 
@@ -197,7 +204,7 @@ Public Class frmCmeterUser
             TConfigLookup.Add(1, "HSA / HDA")
             TConfigLookup.Add(8, "2xBar_G3 / 2xHGA_G3")
 
-            For index As Integer = 0 To 3
+            For index As Integer = 1 To 3
                 AddHandler txtcurCableOffs(index).LostFocus, AddressOf txtCurCableOffs_LostFocus
             Next
 
@@ -447,6 +454,7 @@ Public Class frmCmeterUser
             ' Runs on every exit from the Try, including the cancel and tooling-detected exits, so
             ' Start is always cleared once the check has begun.
             QST.QuasiParameters.Start = False
+            QST.QSTHardware.RelaysSwitch = TesterConfig_Cur
             cmdCalibrateCap.Enabled = True
         End Try
     End Sub
