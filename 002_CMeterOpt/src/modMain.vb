@@ -83,8 +83,8 @@ Module modMain
             For Ndx = 0 To UBound(Files)
 
                 ' File.Copy without overwrite throws if the target exists, so the old copy is
-                ' deleted first. If the source is missing, the target is still removed.
-                If IO.File.Exists(toloc & "\" & Files(Ndx)) Then
+                ' deleted first. If the source is missing, the target is kept.
+                If IO.File.Exists(toloc & "\" & Files(Ndx)) And IO.File.Exists(fromloc & "\" & Files(Ndx)) Then
                     IO.File.Delete(toloc & "\" & Files(Ndx))
                 End If
                 If IO.File.Exists(fromloc & "\" & Files(Ndx)) Then
@@ -93,7 +93,8 @@ Module modMain
             Next
         Catch ex
             ' The first failure ends the loop, so the files after it are not copied.
-            MsgBox("ModMain: CopysupportDataFiles")
+            ExceptionHandler("CopysupportDataFiles", ex, ErrModId)
+            Throw
 
         End Try
     End Sub
