@@ -476,6 +476,7 @@ Public Class Driver
                 End If
             Next
         End With
+        nwd.CloseDbase()
         BlockNames = lstBls.ToArray
     End Sub
 
@@ -1271,7 +1272,7 @@ Public Class Driver
             gfrmMain.AllowClose = True
             gfrmMain.Close()
 
-            gFrmDiag.Close()
+            If gFrmDiag IsNot Nothing Then gFrmDiag.Close()
             gFrmWaferDescr.Close()
             gFrmWaferSM.Close()
             gFrmWaferSetup.Close()
