@@ -2150,10 +2150,10 @@ Public Class clsProber
             BarSetPt1Y = rsltY
             SetBBModeXY = True
         Else
-            ' Both axes must differ from set point 1, so a bar lying exactly along X or Y is
-            ' rejected. Example: set point (1000, 2000), second point (1900, 2450) and 10 sliders
+            ' At least one axis must differ from set point 1, so a bar lying exactly along X or Y
+            ' is accepted. Example: set point (1000, 2000), second point (1900, 2450) and 10 sliders
             ' give pitches of 100 and 50.
-            If (rsltx - BarSetPt1X) <> 0 And (rsltY - BarSetPt1Y) <> 0 Then
+            If (rsltx - BarSetPt1X) <> 0 Or (rsltY - BarSetPt1Y) <> 0 Then
                 BrokenBarXPitch = (rsltx - BarSetPt1X) / (BrokenBarNumSliders - 1)
                 BrokenBarYPitch = (rsltY - BarSetPt1Y) / (BrokenBarNumSliders - 1)
                 SetBBModeXY = True
