@@ -106,16 +106,15 @@ Public Class clsTester
         ' copy throws. Once moved, later calls skip this step.
         If Not System.IO.File.Exists(filepath) Then
             If System.IO.File.Exists(filepath2) Then
-                System.IO.File.Copy(filepath2, filepath)
+                System.IO.File.Copy(filepath2, AppDataPath & "\EGSetup.ini")
                 System.IO.File.Delete(filepath2)
             End If
         End If
         ConvertINItoXML(AppDataPath, "EGSetup")
 
-        ' GetAttributes throws if the file does not exist at this point, and there is no Try in
-        ' this method. The check comes before any read or write, so a read-only file is left
-        ' untouched and no setting is saved.
-        If (System.IO.File.GetAttributes(filepath) And System.IO.FileAttributes.ReadOnly) <> 0 Then
+        ' GetAttributes is only called when the file exists at this point. The check comes
+        ' before any read or write, so a read-only file is left untouched and no setting is saved.
+        If System.IO.File.Exists(filepath) AndAlso (System.IO.File.GetAttributes(filepath) And System.IO.FileAttributes.ReadOnly) <> 0 Then
             gUserMSGBox("The EGSetup.xml is read-only. settings were not saved.", MsgBoxStyle.OkOnly, "EGWafer")
             Exit Sub
         End If
@@ -123,7 +122,7 @@ Public Class clsTester
         ds = New DataSet
         ' The existing file is loaded and then updated entry by entry. This keeps entries that
         ' this method does not set, such as ErrorLog when it is True, through the rewrite.
-        ds.ReadXml(filepath, XmlReadMode.Auto)
+        If System.IO.File.Exists(filepath) Then ds.ReadXml(filepath, XmlReadMode.Auto) Else ds = ADOUtils.initXMLDataSet()
 
         ADOUtils.SetXMLitem(ds, "Broken Bar", "NumSliders", objProber.BrokenBarNumSliders)
         ADOUtils.SetXMLitem(ds, "Broken Bar", "BarSetPt1X", objProber.BarSetPt1X)
@@ -192,7 +191,7 @@ Public Class clsTester
             filepath2 = My.Application.Info.DirectoryPath & "\EGSetup.ini"
             If Not System.IO.File.Exists(filepath) Then
                 If System.IO.File.Exists(filepath2) Then
-                    System.IO.File.Copy(filepath2, filepath)
+                    System.IO.File.Copy(filepath2, AppDataPath & "\EGSetup.ini")
                     System.IO.File.Delete(filepath2)
                 End If
             End If
