@@ -167,7 +167,7 @@ Public Class clsWaferDesc
         End If
 
         'If a specific structure has been identified, remove it from the collection
-        If idx > 0 And idx < WGrids.Count Then
+        If idx >= 0 And idx < WGrids.Count Then
 
             'Shift all elements in the collection after the one to be deleted 
             'down one slot in the collection
@@ -191,7 +191,7 @@ Public Class clsWaferDesc
         Next
 
         k = 0
-        Do
+        Do While k < WGrids.Count
             ' Removing a structure can orphan its children, so the scan restarts from 0 after
             ' every removal. It ends only when no structure names a missing parent.
             If WGrids(k).ParentStructure <> "" And Not s.Contains(WGrids(k).ParentStructure) Then
@@ -204,7 +204,7 @@ Public Class clsWaferDesc
             Else
                 k += 1
             End If
-        Loop Until k > WGrids.Count - 1
+        Loop
     End Sub
 
     Public Sub GetRealFromUserSTR(ByVal userrow As String, ByVal userCol As String, ByRef realRow As Short, ByRef realCol As Short, ByVal lblock As String)
@@ -401,7 +401,7 @@ Public Class clsWaferDesc
                         ' The structure list is rebuilt entirely from the table. An empty table
                         ' first gets a single 'Block1' row, so there is always at least one
                         ' structure.
-                        WGrids.Clear()
+                        Dim loaded As New List(Of clsBlockInfo)()
                         If Not dbRdr.HasRows Then
                             dbRdr.Close()
                             Dim tempCmd As New OleDb.OleDbCommand("INSERT INTO WFStructures (StrName,StrColor) VALUES ('Block1',0)", dBasePTR)
@@ -427,10 +427,12 @@ Public Class clsWaferDesc
                             objGrid.FirstLoc = dbRdr("FirstLoc")
                             objGrid.SecondLoc = dbRdr("SecondLoc")
                             objGrid.ThirdLoc = dbRdr("ThirdLoc")
-                            WGrids.Add(objGrid)
+                            loaded.Add(objGrid)
                         End While
                         dbRdr.Close()
-                    Catch
+                        WGrids = loaded
+                    Catch ex As Exception
+                        ExceptionHandler("RestoreParams2", ex, ErrModId)
                     End Try
 
 
@@ -539,7 +541,7 @@ Public Class clsWaferDesc
                 '*************************************
                 'Set the general variables in the WFMain table
                 '*************************************
-                setupCmd.CommandText = "INSERT INTO WFMain (OperatorDescription, WaferDiameter,WaferSNUtility,ProbeCardBlock,ProbeCardDieX,ProbeCardDieY,ProductionTestOrder,RefDieXOffs,RefDieYOffs) VALUES (?," & WaferDiameter & ",?," & BlockRef & "," & XRef & "," & YRef & "," & ProductionOrder & "," & RefDieXOffs & "," & RefDieYOffs & ")"
+                setupCmd.CommandText = "INSERT INTO WFMain (OperatorDescription, WaferDiameter,WaferSNUtility,ProbeCardBlock,ProbeCardDieX,ProbeCardDieY,ProductionTestOrder,RefDieXOffs,RefDieYOffs) VALUES (?," & SqlNum(WaferDiameter) & ",?," & BlockRef & "," & XRef & "," & YRef & "," & ProductionOrder & "," & SqlNum(RefDieXOffs) & "," & SqlNum(RefDieYOffs) & ")"
                 ' OleDb parameters are positional, so the order of AddWithValue calls must match
                 ' the order of the "?" markers. The parameter names are not used for matching.
                 setupCmd.Parameters.Clear()
@@ -554,7 +556,7 @@ Public Class clsWaferDesc
                 tempCmd.ExecuteNonQuery()
                 For k = 0 To WGrids.Count - 1
                     objGrid = WGrids(k)
-                    setupCmd.CommandText = "INSERT INTO " & WFStructures & " (StrName,StrComment,Prefix,StrColor,[Columns],[Rows],ColPitch,RowPitch,ColRef,RowRef,ColRefPos,RowRefPos,[ParentName],Radius,FirstLoc,SecondLoc,ThirdLoc) VALUES (?, ?, ?, " & objGrid.StrColor & ", " & objGrid.Columns & ", " & objGrid.Rows & ", " & objGrid.ColPitch & ", " & objGrid.RowPitch & ", " & objGrid.ColRef & ", " & objGrid.RowRef & ", " & objGrid.ColRefOffset & ", " & objGrid.RowRefOffset & ", ?, " & objGrid.Radius & ", ?, ?, ?)"
+                    setupCmd.CommandText = "INSERT INTO " & WFStructures & " (StrName,StrComment,Prefix,StrColor,[Columns],[Rows],ColPitch,RowPitch,ColRef,RowRef,ColRefPos,RowRefPos,[ParentName],Radius,FirstLoc,SecondLoc,ThirdLoc) VALUES (?, ?, ?, " & objGrid.StrColor & ", " & objGrid.Columns & ", " & objGrid.Rows & ", " & SqlNum(objGrid.ColPitch) & ", " & SqlNum(objGrid.RowPitch) & ", " & objGrid.ColRef & ", " & objGrid.RowRef & ", " & SqlNum(objGrid.ColRefOffset) & ", " & SqlNum(objGrid.RowRefOffset) & ", ?, " & SqlNum(objGrid.Radius) & ", ?, ?, ?)"
                     setupCmd.Parameters.Clear()
                     setupCmd.Parameters.AddWithValue("@StrName", If(objGrid.StrName, ""))
                     setupCmd.Parameters.AddWithValue("@StrComment", If(objGrid.StrComment, ""))
@@ -635,6 +637,10 @@ Public Class clsWaferDesc
             If BlnLogErrors Then LogErrors("Driver:StoreParameters2 <<<<<")
         End Try
     End Sub
+
+    Private Shared Function SqlNum(ByVal v As Object) As String
+        Return Convert.ToString(v, Globalization.CultureInfo.InvariantCulture)
+    End Function
 
     Sub CloseDbase()
         If dBasePTR IsNot Nothing Then dBasePTR.Close()
@@ -913,7 +919,7 @@ Public Class clsWaferDesc
                 If found Then Exit Do
 
                 'move to the next block
-                k += 1S : j = 0
+                k += 1S : j = 0 : i = 0
             Loop Until k > Blocks.Length - 1S
 
         Else
@@ -1254,13 +1260,14 @@ Public Class clsWaferDesc
 
         If dBasePTR Is Nothing Then Throw New Exception("DBasePTR has not been set")
         Dim connWasClosed As Boolean = dBasePTR.State = ConnectionState.Closed
-        Dim ncmd As New OleDb.OleDbCommand("SELECT COUNT(*) FROM " & DieMapOld, dBasePTR)
+        Dim ncmd As New OleDb.OleDbCommand("SELECT COUNT(*) FROM " & DieMapOld & " WHERE MapNumber=?", dBasePTR)
+        ncmd.Parameters.AddWithValue("@MapNumber", objTester.WaferMapNumber)
         Dim f As frmMigrate = Nothing
 
         Try
             If connWasClosed Then dBasePTR.Open()
-            ' An empty old-format table means there is nothing to migrate. Only rows for the
-            ' current WaferMapNumber are converted.
+            ' With no old-format rows for the current WaferMapNumber there is nothing to migrate.
+            ' Only those rows are converted.
             If CType(ncmd.ExecuteScalar, Long) = 0 Then Exit Sub
 
             f = New frmMigrate
