@@ -165,9 +165,8 @@ Friend Class frmMain
                         bChangedZ = True
                     End If
 
-                    ' The block comes from the combo selection. RefreshCurBlockRowCol keeps that
-                    ' selection on CurrentBlock whenever the block is listed.
-                    GoToSlider(CrossRefAr(cmbMoveToBlock.SelectedIndex), .CurDieVector.X, tmpCurCol)
+                    ' The move stays in CurrentBlock, the block the bounds and map checks above use.
+                    GoToSlider(.CurrentBlock, .CurDieVector.X, tmpCurCol)
 
                     If bChangedZ Then objProber.Probe(True)
                 End If
@@ -219,6 +218,7 @@ Friend Class frmMain
     Private Sub cmdProbe_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdProbe.Click
         Dim Temperature As Double
         Try
+            Temperature = objProber.GetWaferTemp
 
             If Temperature > 50 Then
                 Dim msg As String
@@ -350,10 +350,10 @@ Friend Class frmMain
         Dim a, CurIndex, CurBlckId As Short
         Dim tmp As String
         With objWaferDesc
-            ReDim CrossRefAr(.Blocks.Length - 1)
-            If (cmbMoveToBlock.SelectedIndex >= 0) Then
+            If (cmbMoveToBlock.SelectedIndex >= 0) AndAlso CrossRefAr IsNot Nothing Then
                 If UBound(CrossRefAr) >= cmbMoveToBlock.SelectedIndex Then CurBlckId = CrossRefAr(cmbMoveToBlock.SelectedIndex)
             End If
+            ReDim CrossRefAr(.Blocks.Length - 1)
             CurIndex = 0
             cmbMoveToBlock.Items.Clear()
             For a = 0 To .Blocks.Length - 1
@@ -848,7 +848,7 @@ Friend Class frmMain
                             If objProber.CurDieVector.X <> realR Then WrongSliderPositioned = True
                         Else
                             SNumberPresent = realR                             ' Plus, it is itertive
-                            DiffSign = Math.Sign(SNumberPresent - objProber.CurDieVector.Y)
+                            DiffSign = Math.Sign(SNumberPresent - objProber.CurDieVector.X)
                             If objWaferDesc.Blocks(Block).About.RowPitch > 0.0# Then
                                 ' The pitch sign sets the parity. With StepNSliders 2 and realR 5,
                                 ' a positive pitch gives slider 1 and any other pitch gives (5 +
@@ -877,7 +877,9 @@ Friend Class frmMain
                     QST.QuasiParameters.ConnectDevice(0)
                     objProber.CurrentBlock = Block
                     objProber.MoveToSliderXYinBlockDualChan(New System.Drawing.Point(realR, realC), MoveBackwards)
-                    objProber.GetXYPositionInBlock(New Drawing.PointF(UserX, UserY))
+                    Dim UserPos As New Drawing.PointF(UserX, UserY)
+                    objProber.GetXYPositionInBlock(UserPos)
+                    UserX = UserPos.X : UserY = UserPos.Y
                     ' The reference has the form "X=<UserX>;Y=<UserY>;" and is stored under the
                     ' channel that hdSelect(SNumberToProbe, 5) names.
                     QST.QuasiParameters.PartReference(QST.OptionsParameters.hdSelect(SNumberToProbe, 5)) = "X=" & CStr(UserX) & ";Y=" & CStr(UserY) & ";"
