@@ -219,6 +219,7 @@ Friend Class frmProbeCardAlign
           ' sets the caption back to "Soak". The soak loop does not run a second time.
           cmdSoak.Checked = False
         Else
+          AbortSoak = True
           cmdSoak.Text = "Soak"
         End If
 
