@@ -190,7 +190,11 @@ Friend Class frmTesterOptions
     End Sub
 
     Private Sub txtGPIBAddress_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtGPIBAddress.Leave
-        objTester.GPIBaddress = CType(Val(txtGPIBAddress.Text), Short)
+        Try
+            objTester.GPIBaddress = CType(Val(txtGPIBAddress.Text), Short)
+        Catch ex As Exception
+            ExceptionHandler("txtGPIBAddress_Leave", ex, ErrModId)
+        End Try
     End Sub
 
     Private Sub txtPreprobeYOffset_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtPreprobeYOffset.Leave
