@@ -278,10 +278,14 @@ Friend Class frmWaferDescription
 
             Dim NewMapNumber As Short
             ' Picks the lowest number from 1 to 32 not yet used. If all 32 are taken, the loop
-            ' finishes with NewMapNumber at 33, and that is what gets added.
+            ' finishes with NewMapNumber at 33, and no map is added.
             For NewMapNumber = 1 To 32
                 If objWaferDesc.MapCrossRefXAR.Exists(Function(o As clsWaferDesc.clsWaferMapItem) o.MapNumber = NewMapNumber) = False Then Exit For
             Next
+            If NewMapNumber > 32 Then
+                gUserMSGBox("All 32 map numbers are in use.", MsgBoxStyle.OkOnly, "EGWafer")
+                Exit Sub
+            End If
             ' 1-18-2010 using the code above means the map number might not == mapNameLoc
             objWaferDesc.MapCrossRefXAR.Add(New clsWaferDesc.clsWaferMapItem With {.MapName = mapNameLoc, .MapNumber = NewMapNumber})
             ' The new number becomes current before the store.
@@ -335,6 +339,8 @@ Friend Class frmWaferDescription
         ' If they entered a name use it otherwise use default
         If RenameBlock(eventArgs.Label) Then
             txtBlockName.Text = CurWS.StrName
+        Else
+            eventArgs.CancelEdit = True
         End If
 
     End Sub
