@@ -82,6 +82,9 @@ Friend Class frmWaferSetup
         Dim Block As Short
         Dim ot, oy As Short
         Try
+            ' With no reference block selected the current X/Y lists and picks are kept as they
+            ' are.
+            If cmbRefBlock.SelectedIndex = -1 Then Exit Sub
             ' Read the current X/Y picks before clearing, because Items.Clear drops the selection.
             ot = CShort(cmbXRef.SelectedIndex)
             oy = CShort(cmbYRef.SelectedIndex)
@@ -270,7 +273,7 @@ Friend Class frmWaferSetup
 
     Private Sub tdbWaferSetup_RowEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles tdbWaferSetup.RowEnter
         If tdbWaferSetup.CurrentCell IsNot Nothing Then
-            ShowWafPos(CShort(tdbWaferSetup.CurrentCell.RowIndex))
+            ShowWafPos(CShort(e.RowIndex))
         End If
     End Sub
 End Class
