@@ -371,7 +371,7 @@ Friend Class frmWaferSliderMap
         BlockX = Me.grdDieMap.CurrentCell.RowIndex
         ' The grid cell's labels are converted to real block coordinates. The child is the block
         ' whose ParentBlock is the current block and whose BlockPt matches them.
-        BlockY = Me.grdDieMap.CurrentCell.ColumnIndex + 1
+        BlockY = Me.grdDieMap.CurrentCell.ColumnIndex
 
         'Get COLUMN ROW
         DymapR = DieMapXAR.Rows(BlockX).Item(0)
@@ -460,7 +460,7 @@ Friend Class frmWaferSliderMap
 
         If idx < objWf.Blocks.Length Then
             RefBlkId = idx
-            For idx = 0 To objWf.Blocks.Length - 1
+            For idx = 0 To cmbBlockList.Items.Count - 1
                 If CrossRefAr(idx) = RefBlkId Then
 
                     ' The current block's position is turned into the parent's row and column
@@ -685,6 +685,9 @@ Friend Class frmWaferSliderMap
             viewingDynamic = False
             ' Writes the grid's block back before the form goes away.
             objWaferDesc.StoreParameters(CrossRefAr(Me.cmbBlockList.SelectedIndex))
+            If NeedRestoreDefault Then
+                objWaferDesc.RestoreDefaultMap()
+            End If
             DisplayingDynamic = False
             NeedRestoreDefault = False
             DymapLoadedShowDefault = False
@@ -826,7 +829,7 @@ Friend Class frmWaferSliderMap
     End Sub
 
     Private Sub grdDieMap_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdDieMap.CurrentCellChanged
-        Dim Col As Short, Row As Short
+        Dim Col As Short, Row As Short, RealR As Short, RealC As Short
 
         If grdDieMap.CurrentCell Is Nothing Then
             Return
@@ -836,8 +839,9 @@ Friend Class frmWaferSliderMap
         Col = grdDieMap.CurrentCell.ColumnIndex
         If Col > 0 And Row >= 0 Then
             With (DieMapXAR.Rows(Row))
-                ' The row label and header text are passed as the die position.
-                ShowWafPos(PrevIndex, .Item(0), CShort(Me.grdDieMap.Columns(Col).HeaderText))
+                ' The row label and header text are converted to the real die position.
+                objWaferDesc.GetRealFromUserSTR(CStr(.Item(0)), Me.grdDieMap.Columns(Col).HeaderText, RealR, RealC, objWaferDesc.Blocks(PrevIndex).BlockName())
+                ShowWafPos(PrevIndex, RealR, RealC)
             End With
         End If
     End Sub
