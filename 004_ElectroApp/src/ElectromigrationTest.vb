@@ -238,6 +238,7 @@ Public Class ElectromigrationTest
             Loop While DateDiff(DateInterval.Second, Start, Now) < 3600 * mvarTestDuration
         Catch ex As Exception
             ExceptionHandler("DoRunTest", ex, ErrMOdId)
+            Throw
         Finally
             qst.QstStatus.Clear()
             qst.Hardware.SensorsEnabled = True
@@ -390,6 +391,7 @@ Public Class ElectromigrationTest
             rslt.AddParameters(colParameters)
             colResults.Insert(0, rslt)
             qst.Hardware.SetBias(qst.SystemParameters.MRChannel, mvarBiasCurrent)
+            Dim BiasRead As Single = qst.Hardware.HReadBias(qst.SystemParameters.MRChannel, mvarAverage)
             Dim proc As Short
             proc = DoRunTest(rslt, RE, [ME], DR, MxR)
             rslt.AddResult(rslt.Data.Columns.Item(1).ColumnName, 0, ResGroup)
@@ -397,7 +399,7 @@ Public Class ElectromigrationTest
             rslt.AddResult(rslt.Data.Columns.Item(3).ColumnName, 0, ResGroup)
             rslt.CalcStats("Data", 1)
             ' Multiplied by 1000 to match the mA unit in the result name.
-            rslt.AddResult(myNV.BCur, CStr(qst.Hardware.HReadBias(qst.SystemParameters.MRChannel, mvarAverage) * 1000), ResGroup, False)
+            rslt.AddResult(myNV.BCur, CStr(BiasRead * 1000), ResGroup, False)
             rslt.AddResult(myNV.InitRes, RE, ResGroup, False)
             rslt.AddResult(myNV.MaxResD, DR, ResGroup, False)
             rslt.AddResult(myNV.FinalRes, [ME], ResGroup, False)
