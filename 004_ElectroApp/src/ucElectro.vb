@@ -197,42 +197,52 @@ Partial Public Class ucElectro
         End Try
     End Sub
     Private Sub txtAvg_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAvg.Leave
-        ' Short.Parse throws on empty, non-numeric, or out-of-range text (outside -32768 to
-        ' 32767). The value is written only when it differs.
-        If OwnerTest.Average <> Short.Parse(txtAvg.Text) Then
-            OwnerTest.Average = Short.Parse(txtAvg.Text)
+        ' Empty, non-numeric, or out-of-range text (outside -32768 to 32767) is rejected and the
+        ' current value is shown again. The value is written only when it differs.
+        Dim newAvg As Short
+        If Not Short.TryParse(txtAvg.Text, newAvg) Then
+            txtAvg.Text = OwnerTest.Average
+        ElseIf OwnerTest.Average <> newAvg Then
+            OwnerTest.Average = newAvg
             txtAvg.Text = OwnerTest.Average
         End If
     End Sub
     Private Sub txtBias_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtBias.Leave
-        ' Single.Parse uses the current culture's decimal separator. Writing the property back
+        ' Single.TryParse uses the current culture's decimal separator. Writing the property back
         ' shows the value as the test holds it.
-        OwnerTest.BiasCurrent = Single.Parse(txtBias.Text)
+        Dim newValue As Single
+        If Single.TryParse(txtBias.Text, newValue) Then OwnerTest.BiasCurrent = newValue
         txtBias.Text = OwnerTest.BiasCurrent
     End Sub
     Private Sub txtDeltaRes_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDeltaRes.Leave
-        OwnerTest.DeltaResistance = Single.Parse(txtDeltaRes.Text)
+        Dim newValue As Single
+        If Single.TryParse(txtDeltaRes.Text, newValue) Then OwnerTest.DeltaResistance = newValue
         txtDeltaRes.Text = OwnerTest.DeltaResistance
     End Sub
     Private Sub txtDeltaResInt_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDeltaResInt.Leave
-        OwnerTest.DeltaResistanceInterval = Single.Parse(txtDeltaResInt.Text)
+        Dim newValue As Single
+        If Single.TryParse(txtDeltaResInt.Text, newValue) Then OwnerTest.DeltaResistanceInterval = newValue
         txtDeltaResInt.Text = OwnerTest.DeltaResistanceInterval
     End Sub
     Private Sub txtMaxRes_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMaxRes.Leave
-        OwnerTest.MaxResistance = Single.Parse(txtMaxRes.Text)
+        Dim newValue As Single
+        If Single.TryParse(txtMaxRes.Text, newValue) Then OwnerTest.MaxResistance = newValue
         txtMaxRes.Text = OwnerTest.MaxResistance
     End Sub
     Private Sub txtMaxResChange_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMaxResChange.Leave
-        OwnerTest.MaxResistanceChange = Single.Parse(txtMaxResChange.Text)
+        Dim newValue As Single
+        If Single.TryParse(txtMaxResChange.Text, newValue) Then OwnerTest.MaxResistanceChange = newValue
         txtMaxResChange.Text = OwnerTest.MaxResistanceChange
     End Sub
 
     Private Sub txtMinRes_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMinRes.Leave
-        OwnerTest.MinResistance = Single.Parse(txtMinRes.Text)
+        Dim newValue As Single
+        If Single.TryParse(txtMinRes.Text, newValue) Then OwnerTest.MinResistance = newValue
         txtMinRes.Text = OwnerTest.MinResistance
     End Sub
     Private Sub txtTestDuration_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtTestDuration.Leave
-        OwnerTest.TestDuration = Single.Parse(txtTestDuration.Text)
+        Dim newValue As Single
+        If Single.TryParse(txtTestDuration.Text, newValue) Then OwnerTest.TestDuration = newValue
         txtTestDuration.Text = OwnerTest.TestDuration
     End Sub
 
