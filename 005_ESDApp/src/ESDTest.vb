@@ -240,6 +240,7 @@ Public Class ESDTest
                     tmpFO.BaseVal = 0
                     tmpDataRow.Item(2 + i) = tmpVal
                 End If
+                tmpFO.LastV = tmpFO.BaseVal
 
                 If TypeOf tmpTestPtr Is TransferFunctionTest And CurTestCmd <> ESDVolt Then
                     With tmpTestPtr
