@@ -13,9 +13,15 @@ Friend Class frmWaitDelay
 
 
 	Private Sub cmdContinue_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdContinue.Click
-		' Non-numeric text or a value outside the Short range throws here, before UserIsReady is
-		' set; untouched input returns the -1 written on load.
-		UserChangedDelay = CShort(txtDelay.Text)
+		' Non-numeric text or a value outside the Short range is reported and the dialog stays
+		' open for correction; untouched input returns the -1 written on load.
+		Try
+			UserChangedDelay = CShort(txtDelay.Text)
+		Catch ex As Exception
+			MsgBox("The delay must be a whole number from -32768 to 32767.", MsgBoxStyle.Exclamation)
+			txtDelay.Focus()
+			Exit Sub
+		End Try
 		UserIsReady = True
 		Me.Close()
 	End Sub
