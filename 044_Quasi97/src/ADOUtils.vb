@@ -31,6 +31,7 @@ Public Class ADOUtils
             dbSource.Open()
         Catch ex As OleDbException
             ExceptionHandler(ex, ErrModID, "SynchonizeDatabases ")
+            Return
         End Try
         Try
             db.DataSource = Dest
@@ -38,10 +39,13 @@ Public Class ADOUtils
             dbDest.Open()
         Catch ex As OleDbException
             ExceptionHandler(ex, ErrModID, "SynchonizeDatabases ")
+            dbSource.Close()
+            Return
         End Try
         'loop through tables by getting the table names from the schema of the source.
         '26 Oct 2012 - changed to use the destination schema to iterate through for each table 
         'found in the source db, check if it exists in the dest db. If not, then create it.
+        Try
         Src = dbSource.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
         Dst = dbDest.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
 
@@ -71,8 +75,10 @@ Public Class ADOUtils
                 End Try
             End If
         Next
-        dbSource.Close()
-        dbDest.Close()
+        Finally
+            dbSource.Close()
+            dbDest.Close()
+        End Try
     End Sub
     Public Shared Sub DeleteUnusedFields(ByVal tname As String, ByVal Src As String, ByVal dst As String)
         'Connect to the databases
@@ -106,12 +112,15 @@ Public Class ADOUtils
                 FldRemoveList.Add(drdst("COLUMN_NAME").ToString)
             End If
         Next
-        For Each sfld As String In FldRemoveList
-            cmd.CommandText = "ALTER TABLE [" & tname & "] DROP COLUMN [" & sfld & "]"
-            cmd.ExecuteNonQuery()
-        Next
-        dbDest.Close()
-        dbSource.Close()
+        Try
+            For Each sfld As String In FldRemoveList
+                cmd.CommandText = "ALTER TABLE [" & tname & "] DROP COLUMN [" & sfld & "]"
+                cmd.ExecuteNonQuery()
+            Next
+        Finally
+            dbDest.Close()
+            dbSource.Close()
+        End Try
     End Sub
     Public Shared Sub CopyPrimaryKey(ByRef dbSource As OleDbConnection, ByRef dbDest As OleDbConnection, ByVal tname As String)
         Dim cmd As OleDbCommand = New OleDbCommand()
@@ -216,9 +225,9 @@ Public Class ADOUtils
                     ' makes Update insert every row.
                     drrow.SetAdded()
                     For i As Integer = 0 To UBound(sAr, 1)
-                        ' Null key values become "" so the text comparison below treats them as
-                        ' equal.
-                        If IsDBNull(drrow.Item(sAr(i))) Then
+                        ' Null text key values become "" so the text comparison below treats them
+                        ' as equal. Other null key values already compare as "".
+                        If IsDBNull(drrow.Item(sAr(i))) AndAlso dtend.Columns(sAr(i)).DataType Is GetType(String) Then
                             drrow.Item(sAr(i)) = ""
                         End If
                     Next
@@ -366,7 +375,7 @@ Public Class ADOUtils
                     If CInt(dRow.Item("DATA_TYPE")) = OleDbType.Boolean Then
                         cmdDestAdd.Parameters.Add(New OleDbParameter With {
                                                   .ParameterName = "@fldValue",
-                                                  .Value = If(dRow.Item("COLUMN_DEFAULT").ToString = "No", False, True)})
+                                                  .Value = Array.IndexOf(New String() {"NO", "0", "FALSE"}, dRow.Item("COLUMN_DEFAULT").ToString.ToUpper) < 0})
                     ElseIf CInt(dRow.Item("DATA_TYPE")) = OleDbType.WChar Then
                         cmdDestAdd.Parameters.Add(New OleDbParameter With {
                                                   .ParameterName = "@fldValue",
