@@ -121,6 +121,7 @@ Public Class clsEZZone : Inherits clsWatlow
       End If
       Return result
     Catch ex As Exception
+      Try : modBus.ClosePort() : Catch : End Try
       ExceptionHandler(ex, ErrModID, "EstablishConnection")
       ' Nothing converts to 0 for a Short, which callers cannot tell apart from a model number of
       ' 0.
