@@ -111,7 +111,7 @@ Public Class clsModBus
                 End If
 
                 bytesRead += NumBytesRead
-            Loop Until ((NumBytesRead <= 0) And bytesRead > 6)
+            Loop Until ((NumBytesRead <= 0) And bytesRead > 6 And COMM.BytesToRead = 0)
 
         Catch ex As Exception
 
@@ -133,7 +133,7 @@ Public Class clsModBus
             COMM.Write(btar, 0, btar.Length)
             rt = RecieveBytes(Timeout)
         Catch ex As Exception
-
+            Throw
         Finally
             objMutex.ReleaseMutex()
         End Try
@@ -252,7 +252,7 @@ Public Class clsModBus
         If UBound(btAr) = 0 Then Return 0
         Do
             data_ar = Transmit(btAr, 5 * CharacterDelaymS) 'wait  5 characters to get 3.5
-            If retries < 3 Then 'get some values and return them if all is well
+            If retries < 2 Then 'get some values and return them if all is well
                 Try
                     DataAsUint = ModbusExtractData(MESSAGE_RECEIVED, data_ar)
                     retries = 5
@@ -261,6 +261,7 @@ Public Class clsModBus
                 End Try
             Else 'always throw an exception if we still have a problem
                 DataAsUint = ModbusExtractData(MESSAGE_RECEIVED, data_ar) 'This may throw another exception
+                retries = 5
             End If
         Loop Until retries >= 3
         Return DataAsUint
