@@ -79,8 +79,8 @@ Friend Class ctrlSettleTemp
                 .PeString.XAxisLabel = ""
 
                 .PePlot.Method = SGraphPlottingMethod.Line
-                .PeGrid.Configure.YAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Log
-                .PeGrid.Configure.XAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Log
+                .PeGrid.Configure.YAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
+                .PeGrid.Configure.XAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
 
 
                 .PeFont.FontSize = FontSize.Large
