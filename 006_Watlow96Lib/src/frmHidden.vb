@@ -1,4 +1,5 @@
 Imports Q97Shared
+Imports System.Runtime.InteropServices
 
 Friend Class frmHidden
     Const ErrModID As String = "frmHidden: "
@@ -10,6 +11,28 @@ Friend Class frmHidden
 
     Private curIcon As Integer = -1
 
+    Private trayIcon As Icon
+
+    <DllImport("user32.dll", SetLastError:=True)>
+    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+    End Function
+
+    Private Sub SetTrayIcon(ByVal bmp As Bitmap)
+        Dim hIcon As IntPtr = bmp.GetHicon()
+        Try
+            Dim oldIcon As Icon = trayIcon
+            Using tmp As Icon = Icon.FromHandle(hIcon)
+                trayIcon = CType(tmp.Clone(), Icon)
+            End Using
+            sysTrayIcon.Icon = trayIcon
+            If oldIcon IsNot Nothing Then oldIcon.Dispose()
+        Finally
+            ' Under Mono user32 is absent and the handle is not a Win32 icon.
+            If Type.GetType("Mono.Runtime") Is Nothing Then DestroyIcon(hIcon)
+            bmp.Dispose()
+        End Try
+    End Sub
+
     Public Sub ModIcon(ByRef Status As Short, ByRef Temperature As String, ByRef Power As String)
         sysTrayIcon.Text = "Temperature " & Temperature & "; " & Power & "%."
 
@@ -19,13 +42,13 @@ Friend Class frmHidden
 
         Select Case Status
             Case 0 'power off
-                sysTrayIcon.Icon = Icon.FromHandle(My.Resources.pct4.GetHicon())
+                SetTrayIcon(My.Resources.pct4)
             Case 1 'out of range
-                sysTrayIcon.Icon = Icon.FromHandle(My.Resources.pct1.GetHicon())
+                SetTrayIcon(My.Resources.pct1)
             Case 2 'temp ok & power
-                sysTrayIcon.Icon = Icon.FromHandle(My.Resources.pct2.GetHicon())
+                SetTrayIcon(My.Resources.pct2)
             Case Else
-                sysTrayIcon.Icon = Icon.FromHandle(My.Resources.pct3.GetHicon())
+                SetTrayIcon(My.Resources.pct3)
         End Select
 
         curIcon = Status
