@@ -17,13 +17,18 @@ Friend Class frmMainUI
 
   Private Sub btnCalibrate_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnCalibrate.Click
     EnableButtons(False)
-    ' txtTo is still read when it is hidden for 1-Pt, so it must hold a number.
-    DeviceObj.CalibrateTemperature(CDbl(txtFrom.Text), CDbl(txtTo.Text))
-    DeviceObj.StoreXML("")
-    grdParams.DataSource = Nothing
-    ' Binding again shows the new coefficients in the grid.
-    grdParams.DataSource = DeviceObj.MyDataSet.Tables(0)
-    EnableButtons(True)
+    Try
+      ' txtTo is still read when it is hidden for 1-Pt, so it must hold a number.
+      DeviceObj.CalibrateTemperature(CDbl(txtFrom.Text), CDbl(txtTo.Text))
+      DeviceObj.StoreXML("")
+      grdParams.DataSource = Nothing
+      ' Binding again shows the new coefficients in the grid.
+      grdParams.DataSource = DeviceObj.MyDataSet.Tables(0)
+    Catch ex As Exception
+      ExceptionHandler(ex, ErrModID, "Calibrate")
+    Finally
+      EnableButtons(True)
+    End Try
   End Sub
 
   Private Sub btnHeaterOff_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnHeaterOff.Click
@@ -35,6 +40,8 @@ Friend Class frmMainUI
 
   Private Sub btnHeaterOn_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnHeaterOn.Click
     Try
+      ' A non-numeric set point throws here, before the heater is switched on, and is reported by the handler below.
+      Dim setPoint As Single = CSng(txtSetPoint.Text)
       DeviceObj.Abort = False
       ' The peak is seeded from the last polled temperature before heating starts.
       DeviceObj.LastTemperaturePeak = DeviceObj.LastPoll.Temp
@@ -42,8 +49,8 @@ Friend Class frmMainUI
       ' Repaints the disabled buttons before the heater call runs.
       Refresh()
       If DeviceObj.HeaterOn = True Then
-        ' A non-numeric set point throws here and is reported by the handler below.
-        DeviceObj.SetTemperature(CSng(txtSetPoint.Text))
+        ' The set point was converted before the heater was switched on.
+        DeviceObj.SetTemperature(setPoint)
         DeviceObj.LastUnsettledMeasuredAt = Now
         DeviceObj.NeedsSettling = True
       Else
@@ -181,7 +188,7 @@ Friend Class frmMainUI
 
   Private Sub txtSetPoint_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtSetPoint.Leave
     If Not ValidateCtl(txtSetPoint, Val(txtSetPoint.Text), DeviceObj.LowTemperatureLimit, DeviceObj.HighTemperatureLimit) Then
-      txtSetPoint.Text = CStr(IIf(DeviceObj.SetPoint > DeviceObj.LowTemperatureLimit And DeviceObj.SetPoint < DeviceObj.HighTemperatureLimit, DeviceObj.SetPoint, (DeviceObj.HighTemperatureLimit - DeviceObj.LowTemperatureLimit) / 2))
+      txtSetPoint.Text = CStr(IIf(DeviceObj.SetPoint > DeviceObj.LowTemperatureLimit And DeviceObj.SetPoint < DeviceObj.HighTemperatureLimit, DeviceObj.SetPoint, (DeviceObj.HighTemperatureLimit + DeviceObj.LowTemperatureLimit) / 2))
     End If
   End Sub
 
@@ -260,13 +267,14 @@ Friend Class frmMainUI
   End Sub
 
   Public Sub ReadTemplates()
+    Dim cn As OleDbConnection = Nothing
     Try
       Dim builder As New OleDbConnectionStringBuilder
       builder.DataSource = AppPath & "\Watlow.mds"
       builder.Provider = "Microsoft.Jet.OLEDB.4.0"
 
 
-      Dim cn As New OleDbConnection(builder.ConnectionString)
+      cn = New OleDbConnection(builder.ConnectionString)
       cn.Open()
 
       Dim dt As New DataTable
@@ -288,6 +296,10 @@ Friend Class frmMainUI
 
     Catch ex As Exception
       MsgBox(ex.Message)
+    Finally
+      If Not cn Is Nothing AndAlso cn.State = ConnectionState.Open Then
+        cn.Close()
+      End If
     End Try
   End Sub
 
