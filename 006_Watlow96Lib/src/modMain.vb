@@ -342,6 +342,8 @@ Module modMain
 
         ' Get the decomposition and reset d, which is not used here.
         MATLUD(A, N, index, d)
+        ' MATLUD fills index only when it runs to the end; a singular matrix leaves it at zero.
+        If index(N) = 0 Then Exit Sub
 
         ' Solve for the right hand side
         Matlub(A, N, index, B)
