@@ -887,6 +887,7 @@ Public Class clsKelvinTest
         End If
         If HDWConfigured = True Then
             MyMesgBox("Can not run, recursive call detected.", MsgBoxStyle.OkOnly, "KelvinTest")
+            Exit Sub
         End If
 
         Dim writeRdMode As Short
@@ -973,6 +974,7 @@ Public Class clsKelvinTest
                 rslt.Data.Rows.Add((cycle + 1).ToString)
             Next
             '-----------------RUN THE MEASUREMENTS IN CONFIG TABLE 
+            Dim colidx As Integer = 0
             For measidx As Short = 0 To Measurements.Count - 1
                 ReDim vardata(Cycles - 1)
 
@@ -1003,9 +1005,9 @@ Public Class clsKelvinTest
                         If ExeCustomFormula(vardata(cycle), SingleMeasurement) Then
                             ' Column 0 is Sample #, so data columns start at 1. A sample whose
                             ' formula fails is written as 0.
-                            rslt.Data.Rows(cycle).Item(1 + measidx) = SingleMeasurement.CalculatedV
+                            rslt.Data.Rows(cycle).Item(1 + colidx) = SingleMeasurement.CalculatedV
                         Else
-                            rslt.Data.Rows(cycle).Item(1 + measidx) = 0
+                            rslt.Data.Rows(cycle).Item(1 + colidx) = 0
                         End If
                         ' The running sum uses the raw samples, not the formula results, so the
                         ' variable defined below holds the raw mean. Example: 3 cycles of 1, 2 and
@@ -1024,9 +1026,9 @@ Public Class clsKelvinTest
                     Catch
                     End Try
                     rslt.AddResult2(Measurements(measidx).ResultName, "", 1, False)
+                    colidx += 1
+                    RaiseNewDataAvailable(colResults.Count, colidx, -1, colidx - 1)
                 End If
-
-                RaiseNewDataAvailable(colResults.Count, measidx + 1, -1, measidx)
             Next
             ConfigureHardware(False)
 
@@ -1046,6 +1048,11 @@ Public Class clsKelvinTest
 
         Catch ex As Exception
             ExceptionHandler("RunTest", ex, ErrModID)
+            Try
+                If HDWConfigured Then ConfigureHardware(False)
+            Catch ex2 As Exception
+                ExceptionHandler("RunTest", ex2, ErrModID)
+            End Try
         End Try
 
         ' This runs outside the Try, so the stress unload also happens after an exception in the
@@ -1166,8 +1173,8 @@ Public Class clsKelvinTest
                                              "ELGA-", "ELGB+", "ELGB-", "ELGC+", "ELGC-", _
                                                       "ELGD+", "W+"}
     Friend ElgPathLabels() As String = New String() {"NONE", "ELGA", "ELGB", "ELGC", _
-                                             "ELGD", "READER", "isoAUX", "isoELGA", "isoELGB", _
-                                              "isoELGC", "isoELGD", "isoRD", "isoWR"}
+                                             "ELGD", "READER", "isoAUX", "isoWR", "isoELGA", _
+                                              "isoELGB", "isoELGC", "isoELGD", "isoRD"}
     Friend AuxPathLabels() As String = New String() {"NONE", "AUX", "WRITER"}
     Friend SourceRangeLabels() As String = New String() {"+/-20mA", "+/-2mA", "+/-50mA", _
                                                  "+/-5mA", "+/-5000mV"}
