@@ -63,11 +63,11 @@ Module modParser
     MyParser.SetThousandsSep(Nothing) ' no thousands separator
     MyParser.SetDecSep("."c)
     MyParser.SetArgSep(","c)
-    ' & and | bind at level 1, below %, // and <> at level 2.
+    ' & and | bind at level 1, below <> at level 2; % and // bind at level 4, like * and /.
     MyParser.DefineOprt("&", AddressOf logicand, 1)        '--logical AND
     MyParser.DefineOprt("|", AddressOf logicor, 1)      '--logical OR
-    MyParser.DefineOprt("%", AddressOf modulus, 2)     ' modulus
-    MyParser.DefineOprt("//", AddressOf intdivide, 2)      ' integer division
+    MyParser.DefineOprt("%", AddressOf modulus, 4)     ' modulus
+    MyParser.DefineOprt("//", AddressOf intdivide, 4)      ' integer division
     MyParser.DefineOprt("<>", AddressOf opnotEqual, 2)      ' not equal
     ' add in some Basic functions
     MyParser.DefineFun("int", AddressOf fInt, True)
