@@ -174,14 +174,14 @@ Friend Class ucKelvinTest
     Private Sub btnStress_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnStress.Click
         OwnerTest.Stress.ShowForm()
         ' The image is refreshed from the stress items' state once ShowForm returns.
-        btnStress.Image = IIf(OwnerTest.Stress.HasEnabledStressItems, My.Resources.unchecked, My.Resources.checked)
+        btnStress.Image = IIf(OwnerTest.Stress.HasEnabledStressItems, My.Resources.checked, My.Resources.unchecked)
     End Sub
 
     Private Sub myActivate()
         Try
 
             If Me.Visible Then
-                btnStress.Image = IIf(OwnerTest.Stress.HasEnabledStressItems, My.Resources.unchecked, My.Resources.checked)
+                btnStress.Image = IIf(OwnerTest.Stress.HasEnabledStressItems, My.Resources.checked, My.Resources.unchecked)
             End If
             Me.Text = OwnerTest.TestID & "." & OwnerTest.UserName
 
