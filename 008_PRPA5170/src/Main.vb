@@ -433,8 +433,8 @@ Module Main
         Dim lowpart As Long
         Dim highpart As Long
     End Structure
-    Public Declare Function QueryPerformanceCounter Lib "kernel32" (ByVal lpPerformanceCount As LARGE_INTEGER) As Long
-    Public Declare Function QueryPerformanceFrequency Lib "kernel32" (ByVal lpFrequency As LARGE_INTEGER) As Long
+    Public Declare Function QueryPerformanceCounter Lib "kernel32" (ByRef lpPerformanceCount As LARGE_INTEGER) As Long
+    Public Declare Function QueryPerformanceFrequency Lib "kernel32" (ByRef lpFrequency As LARGE_INTEGER) As Long
     Public PRExt As New clsPrTemplate
     ''' <summary>
     ''' Every clsPreampIO instance shares this object, and all serial transfers plus the SetRegBits
