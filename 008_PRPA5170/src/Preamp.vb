@@ -321,6 +321,7 @@ Public Class Preamp
             ' The sensor bias is 50 mV plus 6 mV per code in a 5-bit field. Code 31 gives 236, the
             ' SensMax, and 110 mV gives code 10.
             Code = CInt((Value - SensMin) / SensInc)
+            If Code < 0 Then Code = 0
             If Value > 0.0# Then
                 mvarSensBias = Code * SensInc + SensMin
             Else
@@ -735,8 +736,8 @@ vdPRBiasTestsSetTestPoints_Default_1_Handler:
             ' For example, 30 mA gives (30 - 8.3) / 3.85 = 5.64, which becomes code 6 and is
             ' stored as 31.4. WriteCurrentMax 66.05 is code 15.
             Code = CInt((Value - mvarWriteCurrentMin) / mvarWriteCurrentRes)
-            mvarWriteCurrent = Code * mvarWriteCurrentRes + mvarWriteCurrentMin
             If Code < 0 Then Code = 0
+            mvarWriteCurrent = Code * mvarWriteCurrentRes + mvarWriteCurrentMin
             pIO.SetRegBits(5, &H3FS, CShort(Code))
         End Set
     End Property
