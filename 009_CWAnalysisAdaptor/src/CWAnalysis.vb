@@ -109,6 +109,7 @@ Public Class CWAnalysis
     Private Function Tri(ByVal p As Double) As Double
         'Returns the triangle wave amplitude for the input angle p (degrees)
         p = p Mod 360
+        If p < 0 Then p = p + 360
 
         If p >= 0 And p < 90 Then ' 0-90deg
             Return 2 * p / 180
