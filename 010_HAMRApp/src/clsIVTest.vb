@@ -821,30 +821,30 @@ Public Class clsIVTest
 				' value, and it is passed to SafeSwitch as well.
 				auxbias(CInt(activeCh)) = sweepset
 				SetNMeas(mvarSweepChnl, auxch0N32, myAuxRange, activeCh, auxbias, measI, measV)
-				curr.Item(0) = measI : curr.Item(1) = measV + 0.0000001
+				curr.Item(0) = measI : curr.Item(1) = CSng(curr.Item(1)) + measV + 0.0000001
 
 				' This is overwritten at every point, so it ends holding the last point's V/I.
 				' Zero current skips the division and keeps the earlier value.
-				If curr.Item(0) <> 0 Then regRslt.resSweep = CDbl(curr.Item(1) / curr.Item(0))
+				If curr.Item(0) <> 0 Then regRslt.resSweep = CDbl(CSng(measV + 0.0000001) / curr.Item(0))
 				' The fitted columns hold the measured value only until the fit is done. After
 				' the sweep they are overwritten with the fitted line.
 				curr.Item(2) = curr.Item(1)
 
 				sensoryI(repeat) = CDbl(curr.Item(0))
-				sensoryV(repeat) = CDbl(curr.Item(1))
+				sensoryV(repeat) = CDbl(CSng(measV + 0.0000001))
 
 				If (mvarEnbSecChnl) Then
 					' The secondary bias takes the active slot for this measurement. The next
 					' pass sets the sweep value again before measuring.
 					auxbias(activeCh) = mvarSecBias
 					SetNMeas(mvarSecChnl, auxch1N32, myAuxRange, activeCh, auxbias, measI, measV)
-					curr.Item(3) = measV + 0.0000001
+					curr.Item(3) = CSng(curr.Item(3)) + measV + 0.0000001
 					' resSec sums the secondary voltage over every point. After the sweep it
 					' becomes mean voltage divided by SecBias; for example, a mean of 0.5 V at
 					' bias 2 gives 0.25, reported as 250.
-					regRslt.resSec += curr.Item(3)
+					regRslt.resSec += CSng(measV + 0.0000001)
 					curr.Item(4) = curr.Item(3)
-					seclist(repeat) = CDbl(curr.Item(3))
+					seclist(repeat) = CDbl(CSng(measV + 0.0000001))
 				End If
 				repeat += 1
 				' Progress runs over all cycles. For example, point 5 of 17 in cycle 1 of 1
@@ -875,8 +875,8 @@ Public Class clsIVTest
 
 			For repeat = 0 To rslt.Data.Rows.Count - 1
 				Dim row = rslt.Data.Rows(repeat)
-				row.Item(2) = row.Item(0) * regRslt.slopeSweep + regRslt.interceptSweep
-				If (mvarEnbSecChnl) Then row.Item(4) = row.Item(0) * regRslt.slopeSec + regRslt.interceptSec
+				row.Item(2) = (row.Item(0) * regRslt.slopeSweep + regRslt.interceptSweep) * cycle
+				If (mvarEnbSecChnl) Then row.Item(4) = (row.Item(0) * regRslt.slopeSec + regRslt.interceptSec) * cycle
 			Next
 
 		Catch pError As Exception
