@@ -178,6 +178,7 @@ Partial Public Class ucIVTest
 
             Catch ex As Exception
 
+                GValidateOption = ValidateOptions.eNormal
                 ExceptionHandler("cmbBiasRange", ex, ERRModID)
 
             End Try
