@@ -472,7 +472,8 @@ Public Class clsHighFieldParameters
                 End If
             End If
         Catch ex As Exception
-
+            userdescr = ex.Message
+            CheckHealth = 1
         End Try
 
     End Function
@@ -509,7 +510,7 @@ Public Class clsHighFieldParameters
         oConnStrBuilder.Provider = "Microsoft.Jet.OLEDB.4.0"
         Try
             If DbStr = "" Then   'delete connection
-                If dbPtr.State = ConnectionState.Closed Then dbPtr.Close()
+                If dbPtr IsNot Nothing AndAlso dbPtr.State <> ConnectionState.Closed Then dbPtr.Close()
                 dbPtr = Nothing
             Else
                 ' Only the connection string is built here. StoreParameters and RestoreParameters
