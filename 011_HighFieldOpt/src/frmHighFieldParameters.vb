@@ -82,6 +82,7 @@ Public Class frmHighFieldParameters
             ' back what was read.
             OwnerDevice.Interf.EEReceive()
             OwnerDevice.Interf.EEImageCopyReadToWrite()
+            DGVRebind(grdEEProm)
         End If
     End Sub
     Private Sub cmdSaveToEEPROM_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSaveToEEPROM.Click
