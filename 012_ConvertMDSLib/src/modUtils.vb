@@ -108,11 +108,19 @@ Public Module modUtils
                 rs.Update(1)
             End If
             db.Close()
+            db = Nothing
 		Catch ex As Exception
 			' Any failure is rethrown with the file name; the backup copy is left in place.
 			msg = ex.Message
 			Throw New ConvertFailedException(msg, srcFile)
         Finally
+            If Not db Is Nothing Then
+                Try
+                    db.Close()
+                Catch
+                End Try
+                db = Nothing
+            End If
             Cursor.Current = Cursors.Default
         End Try
 	End Sub
