@@ -28,6 +28,7 @@ Public Class FIFOCheck
         IscTolerance = 0.15
         With CurHdw
             For cycle = 1S To test.Cycles
+                Pass = True
                 GenerateTriangleWave(-700.0, 700.0, 1, Symmetrical, FieldPolarity)
                 ReDim FieldBuff(UBound(Fieldbuf))
                 CaptureWaveform(Fieldbuf, VoltBuf, 10)
