@@ -24,6 +24,8 @@ Public Class IOCheck
         test.RegisterResult("SCLK Check")
         test.RegisterResult("SDATA Check")
         test.RegisterResult("SDEN Check")
+        test.RegisterResult("EXT1 Check")
+        test.RegisterResult("EXT2 Check")
         test.RegisterResult("HS3 Check")
 
     End Sub
@@ -100,9 +102,9 @@ Public Class IOCheck
                 Next
                 If IOTestPass = True Then
                     ' Results always go to cycle 1, whatever the test's cycle count.
-                    test.colResults.Item(1).AddResult(PinNames(i), "OK", 1)
+                    test.colResults.Item(1).AddResult(PinNames(i) & " Check", "OK", 1)
                 Else
-                    test.colResults.Item(1).AddResult(PinNames(i), "Fail", 1)
+                    test.colResults.Item(1).AddResult(PinNames(i) & " Check", "Fail", 1)
                 End If
                 ' Reset for each pin, so a failure is reported only against the pin that caused
                 ' it.
