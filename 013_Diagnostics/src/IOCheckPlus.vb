@@ -58,14 +58,14 @@ Public Class IOCheckPlus
                         CurHdw.SetRegBits(&HF0, &H801FS, CShort(i))
                         'read input pin on card
                         v = CurHdw.HReadADC(0, 1, 100) / 4S
-                        ' The ADC reading is divided by 4. Pass is set if the high read is below 4
-                        ' or the low read is above 1, so either check alone is enough.
-                        If v < 4 Then pass = True
+                        ' The ADC reading is divided by 4. Pass is set only if the high read is at
+                        ' least 4 and the low read is at most 1, so both checks must succeed.
+                        If v >= 4 Then pass = True
                         'set bit lo
                         CurHdw.SetRegBits(&HA0, 1S << (IOArray(i).Pin And &HF), 0)
                         'read input pin on card
                         v = CurHdw.HReadADC(0, 1, 100) / 4S
-                        If v > 1 Then pass = True
+                        If v > 1 Then pass = False
                         If pass Then
                             test.colResults.Item(1).AddResult(IOArray(i).Label, "OK", j)
                         Else
