@@ -28,16 +28,23 @@ Public Class OffsetDACCheck
         Dim ErrAdd2 As String = ""
         Dim ErrAdd3 As String = ""
         Dim ErrAdd4 As String = ""
+        Dim Dev As QST2001Plus = Nothing
+        Dim clp As Boolean
+        Dim biasHeld As Boolean = False
         Try
-            Dim Dev As QST2001Plus = CurHdw
-            Dim clp As Boolean
+            Dev = CurHdw
             Dim SetPoint, Meas As Double
             Dim i As Short
             ' BiasSwitch is held off for the sweep, and its prior value is put back after the last
             ' cycle.
             clp = Dev.BiasSwitch
             Dev.BiasSwitch = False
+            biasHeld = True
             For i = 1 To test.Cycles
+                ErrAdd = ""
+                ErrAdd2 = ""
+                ErrAdd3 = ""
+                ErrAdd4 = ""
                 ' Adding 0.1 over and over drifts in binary floating point. The points are near,
                 ' not exactly on, multiples of 0.1, and rounding decides whether the +10 end is
                 ' tested (200 or 201 points).
@@ -109,9 +116,11 @@ Public Class OffsetDACCheck
                 End If
             Next
             Dev.BiasSwitch = clp
+            biasHeld = False
             Dev = Nothing
         Catch ex As Exception
             ExceptionHandler(ex, "Execute")
+            If biasHeld Then Dev.BiasSwitch = clp
         End Try
     End Sub
 
