@@ -34,6 +34,7 @@ Public Class PatGenVerify
             End If
 
             For i = 1 To nstp
+                fSuc = 0
                 PGV = -10
                 SetField(Dev.FieldChannel, CSng(PGV * Dev.FieldGain * Dev.FieldDacGain + Dev.FieldOffset))
                 LastMeasure = CurHdw.HReadADC(1, 255, 100)
