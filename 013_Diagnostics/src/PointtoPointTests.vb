@@ -43,6 +43,8 @@ Public Class PointtoPointTests
             ' cleared.
             For Cycles = 1 To test.Cycles
                 lngTemp = ""
+                PPResultString = "OK"
+                PGResultString = "OK"
 
                 ' Lets the abort button be handled between readings, since the loops hold the UI
                 ' thread.
@@ -143,6 +145,7 @@ Public Class PointtoPointTests
 
 
                 lngTemp = ""
+                PGResultString = "OK"
                 ' Ties the board to ground so the next pass can expect every pin to read through
                 ' to ground.
                 GroundDUT(True)
