@@ -45,10 +45,10 @@ Public Class Preamp
             Else
                 If (Value < 2) Then
                     CurHdw.MiscIO(Value)
+                    mvarHeadSelect = Value
                 Else
                     MsgBox("Head out of range (0-2).")
                 End If
-                mvarHeadSelect = Value
             End If
         End Set
     End Property
