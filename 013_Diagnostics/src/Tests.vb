@@ -71,6 +71,8 @@ Public Class SerialInterfaceCheck
 
     Public Sub Initialize(ByRef test As Object) Implements PreampBaseNET.iPreampTest.Initialize
         test.RegisterResult("Serial Interface")
+        test.RegisterResult("GND Ref Value")
+        test.RegisterResult("+5 Ref Value")
     End Sub
 
 
@@ -160,6 +162,13 @@ Public Class VRShortCheck
     Public Sub Initialize(ByRef test As Object) Implements PreampBaseNET.iPreampTest.Initialize
         test.RegisterResult("VR Voltage")
         test.RegisterResult("VR Current")
+        Dim i As Short
+        For i = 1 To 4
+            test.RegisterResult("PRESHORT VR " & Str(i) & " Voltage (V)")
+            test.RegisterResult("PRESHORT VR " & Str(i) & " Current (mA)")
+            test.RegisterResult("POSTSHORT VR " & Str(i) & " Voltage (V)")
+            test.RegisterResult("POSTSHORT VR " & Str(i) & " Current (mA)")
+        Next
     End Sub
 
     ''' <summary>
