@@ -39,11 +39,11 @@ Public Class VRSweepCheck
                 Next
                 qhdw.SetVoltReg(ch, 0)
                 If pass Then
-                    test.colResults.Item(1).AddResult("VR " & Str(ch) & ":", "OK", i)
+                    test.colResults.Item(1).AddResult("VR " & CStr(ch) & ":", "OK", i)
                 Else
                     ' Curr still holds the failing set point here, because Exit For leaves before
                     ' the loop steps it.
-                    test.colResults.Item(1).AddResult("VR " & Str(ch) & ":", "Fail", i) : test.colResults.Item(1).AddResult("VR " & Str(ch) & " Failure (set, meas):", Str(Curr) & ", " & Str(ReadV), i)
+                    test.colResults.Item(1).AddResult("VR " & CStr(ch) & ":", "Fail", i) : test.colResults.Item(1).AddResult("VR " & CStr(ch) & " Failure (set, meas):", Str(Curr) & ", " & Str(ReadV), i)
 
 
                 End If
@@ -51,7 +51,7 @@ Public Class VRSweepCheck
                 If ch <> 4 Then qhdw.SetVoltReg(ch, 5) Else qhdw.SetVoltReg(ch, -5)
                 Current = CurHdw.HReadVoltRegCurrent(ch, 1)
 
-                test.colResults.Item(1).AddResult("VR " & Str(ch) & " Current:", Current, i)
+                test.colResults.Item(1).AddResult("VR " & CStr(ch) & " Current:", Current, i)
 
             Next
         Next
