@@ -28,6 +28,8 @@ Public Class DBHVTest
         ' WriteStopPolarity is restored after all cycles.
         SaveWR = qst.SynthBoardParameters.WriteStopPolarity
 
+        Call Pr.Fault_BHV_Mode(1)
+
         For cycles = 1 To test.Cycles
 
             Hdw.PrWrRdMode = 1 'test read
