@@ -63,7 +63,7 @@ Public Class FHDTest
         For k = 1 To test.Cycles
             'Calibrate DAC using fault
             'Find the first fail
-            If FHDVSave = 0 Then Pr.ReadFHDV = 1  'in the middle of testing on the prb, incase location tracker did not stop during specific test
+            If FHDVSave = 0 Then Pr.ReadFHDV = 1 Else Pr.ReadFHDV = FHDVSave 'in the middle of testing on the prb, incase location tracker did not stop during specific test
             Main.gTimer.Wait(1)        'Wait for big ramp
             FHD_2High = 127         'Set search window to full span
             FHD_1Low = 0
@@ -105,7 +105,7 @@ Public Class FHDTest
             ' or 0.8 * 63 - 1.1 = 49.3 mA on the C part.
             IHD1 = FHD_FI * (Dac1 - 1) - FHD_FIO
 
-            test.colResults.Item(1).AddResult("FHD Read Voltage (V)", VHD1, k)
+            test.colResults.Item(1).AddResult("FHD Read Voltage(V)", VHD1, k)
 
             test.colResults.Item(1).AddResult("FHD Read Current (mA)", IHD1, k)
 
