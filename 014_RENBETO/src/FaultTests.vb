@@ -84,13 +84,9 @@ Private mvarID As String = "Fault Tests"
 
     Sub Initialize(ByRef test As Object) Implements iPreampTest.Initialize
         'Output header
-        If Not Hdw.TesterConfig = 8 Then
-            test.RegisterResult("Read Fault")
-        End If
+        test.RegisterResult("Read Fault")
         test.RegisterResult("Read Fault Reg")
-        If Not Hdw.TesterConfig = 8 Then
-            test.RegisterResult("Write Fault")
-        End If
+        test.RegisterResult("Write Fault")
         test.RegisterResult("Write Fault Reg")
         test.RegisterResult("Fault Register")
         test.RegisterResult("Placeholder (HEAD)")
