@@ -215,9 +215,9 @@ Public Class Preamp
             ' WriteCurrentMax is exactly step 15. On the G3 path the step must stay within bits
             ' 0-3, because bits 4-7 carry the oscillator range and rate.
             RegVal = CShort((Value - WriteCurrentMin) / WriteCurrentRes)
-            mvarWriteCurrent = RegVal * WriteCurrentRes + WriteCurrentMin
-
             If RegVal < 0 Then RegVal = 0
+
+            mvarWriteCurrent = RegVal * WriteCurrentRes + WriteCurrentMin
 
             ' The else branch runs only on the G3 writer board and only when a WriteCurrentControl
             ' table exists.
