@@ -127,6 +127,7 @@ Public Class PreampPTPT
         Hdw.PrWrRdMode = 1S
         Hdw.OscSwitch = False
         HtoW = HWCmpCode
+        Pr.WriteFHDV = clip_time
 
         Call Pr.Fault_BHV_Mode(0)
 
