@@ -226,10 +226,12 @@ Public Class VCCTests
     Private Sub VCCVoltMeter(ByRef Hdw As Object, ByRef IC As Double, ByRef ID As Double, ByRef PC As Double, ByRef PD As Double)
         With Hdw
             ' IC sums the currents of supplies 1 and 2; ID is supply 4 alone.
-            IC = CSng(.HReadVoltRegCurrent(1, 10)) + CSng(.HReadVoltRegCurrent(2, 10))
+            Dim I1 As Single = CSng(.HReadVoltRegCurrent(1, 10))
+            Dim I2 As Single = CSng(.HReadVoltRegCurrent(2, 10))
+            IC = I1 + I2
 
             ID = .HReadVoltRegCurrent(4, 10)
-            PC = IC * (CSng(.HReadVoltRegVoltage(1, 10)) + CSng(.HReadVoltRegVoltage(2, 10)))
+            PC = I1 * CSng(.HReadVoltRegVoltage(1, 10)) + I2 * CSng(.HReadVoltRegVoltage(2, 10))
 
             PD = ID * .HReadVoltRegVoltage(4, 10)
         End With
