@@ -19,14 +19,15 @@ Public Class ucWriteProfile
             cmdCheck.Enabled = False
             Dim t01 As Date = Now
 
+            ' Saved before it is overwritten so the Finally block can put it back.
+            myDefaultWriteFrequency = Wqst.SystemParameters.DefaultWriteFrequency
+
             ' Cleared first so an abort left over from an earlier run does not end the tryout at
             ' once.
             Wqst.QuasiParameters.AbortTest = False
             Wqst.QSTHardware.OscSwitch = True
             Wqst.QSTHardware.PrWrRdMode = 0
 
-            ' Saved before it is overwritten so the Finally block can put it back.
-            myDefaultWriteFrequency = Wqst.SystemParameters.DefaultWriteFrequency
             Wqst.SystemParameters.DefaultWriteFrequency = System.Single.Parse(txtWriteFrequency.Text)
             Wqst.CurPreampParameters.WriteCurrent = Single.Parse(txtWriteCurrent.Text)
 
@@ -77,7 +78,8 @@ Public Class ucWriteProfile
         Try
             ' If storing fails, the reference to the test is dropped.
             OwnerTest.StoreParameters()
-        Catch
+        Catch ex As Exception
+            ExceptionHandler(ex, "Disposed", "")
             OwnerTest = Nothing
         End Try
     End Sub
