@@ -232,7 +232,7 @@ Public Class clsShell
         Dim BothEnb As Boolean = QST.QuasiParameters.CaptureBothChannels
         Dim intOption As Integer = QST.OptionsParameters.MiscOptions
         Dim Grading As Boolean = QST.OptionsParameters.Grading
-        Dim ServoMode As Boolean = QST.Barx2G3Parameters.ServoMode
+        Dim ServoMode As Boolean = QST.Barx2G3Parameters IsNot Nothing AndAlso QST.Barx2G3Parameters.ServoMode
         Try
             'Get a pointer to the subtest
             Dim sub1test As Quasi97.clsQSTTestNET = SubTest()
@@ -309,6 +309,7 @@ Public Class clsShell
             ExceptionHandler("RunTest", ex, ErrModID)
         Finally
             QST.OptionsParameters.MiscOptions = intOption
+            QST.OptionsParameters.Grading = Grading
             ' With SELECTED the channel was never changed, so it is left as it is.
             If Channel <> selectedChanConst Then QST.TConfig.CurrentChannel = DefChan
             QST.QSTHardware.DualChanMode = DualChanEnb
