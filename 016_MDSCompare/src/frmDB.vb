@@ -182,7 +182,7 @@ Friend Class frmDB
             ' No table selected (Mono raises SelectedIndexChanged when the list is cleared): nothing to show.
             If cmbTable1.Text = "" Then Exit Sub
             ' In single-file mode the grid shows the table ordered by its primary keys. dEdit is
-            ' filled without ordering.
+            ' a copy of it, in the same order.
             If modeSingle() Then
                 db(0).Open()
                 Dim select1 As OleDbCommand = New OleDbCommand("SELECT * FROM [" & cmbTable1.Text & "]", db(0))
@@ -207,6 +207,7 @@ Friend Class frmDB
                 da = New OleDbDataAdapter(select2)
                 ds = New DataTable
                 da.Fill(ds)
+                dEdit = ds.Copy
             Else
                 Dim table As String = cmbTable1.Text
 
@@ -383,10 +384,14 @@ Friend Class frmDB
 
         ' The previous position is restored by index, not by name, into a list that was just
         ' rebuilt.
-        cmbTable1.SelectedIndex = prevSelected
-        ' Setting the index raises SelectedIndexChanged, which fills txtTotal before it is read on
-        ' the next line.
-        lstShowDiffin.SelectedIndex = 0
+        If prevSelected < cmbTable1.Items.Count Then cmbTable1.SelectedIndex = prevSelected
+        ' Selecting the first view, or refreshing it when it is already selected, fills txtTotal
+        ' before it is read on the next line.
+        If lstShowDiffin.SelectedIndex = 0 Then
+            RefreshCompareGrid()
+        Else
+            lstShowDiffin.SelectedIndex = 0
+        End If
         If txtTotal.Text = "0" Then lstStatus.Items.Insert(0, "Files are the same.")
     End Sub
 
@@ -510,6 +515,7 @@ Friend Class frmDB
 
         ' Jumping to a record only works from the Row Changes view.
         If lstShowDiffin.SelectedIndex <> 0 Then Exit Sub
+        If e.RowIndex < 0 Then Exit Sub
         Dim dr As DataRowView = CType(grdCompare.Rows(e.RowIndex).DataBoundItem, DataRowView)
         Dim tName As String = CStr(dr("Table"))
         Dim tExists As Boolean = False
@@ -631,14 +637,14 @@ Friend Class frmDB
                 Exit Sub
             End Try
 
-            ' dEdit has no rows for "-" records, so the grid row index is shifted down by the
-            ' number of "-" rows above it. With rows "=", "-", "+", editing grid row 2 writes
-            ' dEdit row 1. This assumes grid row order matches ds row order.
+            ' dEdit has no rows for "-" records, so the row's index in ds is shifted down by the
+            ' number of "-" rows above it. With rows "=", "-", "+", editing ds row 2 writes
+            ' dEdit row 1.
             Dim er As Integer = 0
-            er = e.RowIndex
+            er = ds.Rows.IndexOf(dr)
             If Not modeSingle() Then
                 Dim ii As Integer
-                For ii = e.RowIndex - 1 To 0 Step -1
+                For ii = er - 1 To 0 Step -1
                     If ds.Rows(ii).Item(COMPOUTCOMECOLUMN) = "-" Then er -= 1
                 Next
             End If
@@ -650,7 +656,7 @@ Friend Class frmDB
             Dim S As String = grdMain.Columns(e.ColumnIndex).DataPropertyName
 
             'dEdit is a mirror of ds but does not have an extra column. We update dEdit from ds and update the dataadapter from dEdit
-            dEdit.Rows(er)(S) = ds.Rows(e.RowIndex)(S)
+            dEdit.Rows(er)(S) = dr(S)
 
             ' Only the changed row is written, through the update command built from the same
             ' SELECT. It goes into the working copy; the user's file changes only when the edits
@@ -921,10 +927,10 @@ Friend Class frmDB
                 While Not sR.EndOfStream
                     strDataLine = ""
                     strDataLine = sR.ReadLine
-                    ' Only the first two parts are used. A line with no comma throws here, and any
+                    ' Only the first two parts are used. A line with no comma is skipped, and any
                     ' text after a second comma is dropped.
                     strDataArray = strDataLine.Split(colDelimiters)
-                    ExclusionList.Add(New KeyValuePair(Of String, String)(strDataArray(0), strDataArray(1)))
+                    If strDataArray.Length > 1 Then ExclusionList.Add(New KeyValuePair(Of String, String)(strDataArray(0), strDataArray(1)))
                 End While
             End Using
 
