@@ -17,10 +17,10 @@
         Set(ByVal value As Object)
 
             If Not IsNumeric(varIndex) Then
-                If genCol.Contains(CStr(value)) Then genCol.Remove(CStr(value))
+                If genCol.Contains(CStr(varIndex)) Then genCol.Remove(CStr(varIndex))
             Else
 
-                If CInt(varIndex) < (genCol.Count) Then genCol.Remove(CInt(varIndex))
+                If CInt(varIndex) <= (genCol.Count) Then genCol.Remove(CInt(varIndex))
             End If
             ' The new value is appended at the end with no key, not put back at the old position.
             genCol.Add(value)
