@@ -37,8 +37,11 @@
             ' image already updated.
             RegImage(addr) = BitConverter.ToUInt16(BitConverter.GetBytes(data), 0)
             Hdw.SerialEnable(SERDEVICEHSA, -1)
-            Hdw.SerialWrite(buf)
-            Hdw.SerialEnable(SERDEVICEHSA, 0)
+            Try
+                Hdw.SerialWrite(buf)
+            Finally
+                Hdw.SerialEnable(SERDEVICEHSA, 0)
+            End Try
 
         Catch ex As Exception
             ExceptionHandler("SetRegister", ex, ErrModID)
@@ -49,10 +52,13 @@
 
         Try
             Hdw.SerialEnable(SERDEVICEHSA, -1)
-            ' The address words must go out before the reply is read into rdbuf.
-            Hdw.SerialWrite(addrbuf)
-            Hdw.SerialRead(rdbuf)
-            Hdw.SerialEnable(SERDEVICEHSA, 0)
+            Try
+                ' The address words must go out before the reply is read into rdbuf.
+                Hdw.SerialWrite(addrbuf)
+                Hdw.SerialRead(rdbuf)
+            Finally
+                Hdw.SerialEnable(SERDEVICEHSA, 0)
+            End Try
 
         Catch ex As Exception
             ExceptionHandler("GetRegister", ex, ErrModID)
