@@ -408,6 +408,7 @@ Public MustInherit Class clsPreampBase
             Return True
         End If
         AvoidReEntry = True
+        Try
         SavedCode = ""
         ' Machine-wide file in common application data, holding one line with the last code.
         ConfigFile = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\RenmeMex\Quasi97\HSAConfig.txt"
@@ -437,7 +438,9 @@ Public MustInherit Class clsPreampBase
             End Using
             ValidateDTCard()
         End If
-        AvoidReEntry = False
+        Finally
+            AvoidReEntry = False
+        End Try
         If DTCardInvalidError <> 0 Then
             ThrowError(DTCardInvalidError)
             Return False
