@@ -94,50 +94,54 @@ Public Class MainWindow
 
     ' a separate thread for initialization 
     Private Sub InitLib(param As InitParam)
+        Dim obj As Object = Nothing
         Try
             Dim tokens = param.m_modName.Split("."c)
             ' With "product.class", the assembly is "product" and the type is "product.class". A
             ' name with no dot fails on tokens(1) and falls through to the COM attempt with the
             ' full name as ProgID.
-            hopt = Activator.CreateInstance(tokens(0), tokens(0) & "." & tokens(1)).Unwrap
+            obj = Activator.CreateInstance(tokens(0), tokens(0) & "." & tokens(1)).Unwrap
         Catch ex As Exception
             UpdateStatus("cmdInit: Failed to init NET. Trying COM...")
             Try
-                hopt = CreateObject(param.m_modName)
+                obj = CreateObject(param.m_modName)
             Catch ex2 As Exception
                 UpdateStatus("cmdInit " & ex2.Message)
             End Try
         End Try
         ' if either .net or com control is invoked
-        If Not hopt Is Nothing Then
+        If Not obj Is Nothing Then
             Try
-                hopt.NetHostCallBack = objCom
+                obj.NetHostCallBack = objCom
                 ' 1020c => pid = 1020, addr=c
                 ' 0xF002 => F002
-                hopt.addnotifier(objCom)
+                obj.addnotifier(objCom)
                 ' The hex prefix makes "F002" become &HF002 = 61442. Text that is not hex throws,
                 ' which skips the rest of the setup and is reported in the status list.
-                hopt.ProductID = CUInt("&H" & param.m_prodID)
-                hopt.Address1 = CUInt("&H" & param.m_addr1)
-                hopt.Address2 = CUInt("&H" & param.m_addr2)
-                hopt.EEPType = CInt(param.m_eepType)
-                hopt.EEPAddress = CUInt("&H" & param.m_eepAddr)
-                hopt.EEPAddrWidth = CUInt(param.m_eepAddrWidth)
+                obj.ProductID = CUInt("&H" & param.m_prodID)
+                obj.Address1 = CUInt("&H" & param.m_addr1)
+                obj.Address2 = CUInt("&H" & param.m_addr2)
+                obj.EEPType = CInt(param.m_eepType)
+                obj.EEPAddress = CUInt("&H" & param.m_eepAddr)
+                obj.EEPAddrWidth = CUInt(param.m_eepAddrWidth)
                 Dim names(0) As String
-                hopt.DetectAllNew(names)
+                obj.DetectAllNew(names)
                 ' Only an array that comes back with more than one slot counts as a detection. The
                 ' first device name is read from slot 1, and slot 0 is never used as a name.
                 If UBound(names) > 0 Then
-                    hopt.initialize3(names(1), Nothing)
+                    obj.initialize3(names(1), Nothing)
                 Else
                     UpdateStatus("cmdInit: Could not detect any devices.")
-                    hopt.initialize3("", Nothing)
+                    obj.initialize3("", Nothing)
                 End If
             Catch ex As Exception
                 UpdateStatus("cmdInit " & ex.Message)
             End Try
             ' tell UI thread to do stuff
-            Me.Dispatcher.Invoke(New System.Windows.Forms.MethodInvoker(Sub() hopt.ShowDiagnostics()))
+            Me.Dispatcher.Invoke(New System.Windows.Forms.MethodInvoker(Sub()
+                                                                             hopt = obj
+                                                                             hopt.ShowDiagnostics()
+                                                                         End Sub))
         End If
     End Sub
     Private Sub chkHealthPoll_Checked(sender As Object, e As System.Windows.RoutedEventArgs) Handles chkHealthPoll.Checked, chkHealthPoll.Unchecked
@@ -269,6 +273,7 @@ Public Class MainWindow
                         ad.Update()
                         MessageBox.Show("The application has been upgraded, and will now restart.")
                         System.Windows.Forms.Application.Restart()
+                        System.Windows.Application.Current.Shutdown()
 
                     Catch dde As System.Deployment.Application.DeploymentDownloadException
                         MessageBox.Show("Cannot install the latest version of the application. " &
