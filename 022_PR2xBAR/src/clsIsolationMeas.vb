@@ -20,10 +20,10 @@ Imports System.Runtime.InteropServices
         Dim ShieldOffs As Single
         Dim ShldResistance As Single
 
+        If Main.qst.Barx2ParametersNEW.boardtype = 0 Then Exit Sub
+
         Try
             With Main.qst.Barx2ParametersNEW
-                If .boardtype = 0 Then Exit Sub
-
                 ChNum = Main.qst.QSTHardware.MRChannel
                 ' Example: channel 0 selects head 1, and channel 1 selects head 0. The Finally
                 ' block sets HeadSelect back to ChNum, not to this value.
@@ -93,7 +93,7 @@ Imports System.Runtime.InteropServices
         Catch ex As Exception
             ExceptionHandler(ex, "Execute", ID)
         Finally
-            ' This block runs after success, after an exception and after Exit Sub. AuxBiasGND and
+            ' This block runs after success and after an exception. AuxBiasGND and
             ' ReadBias are set to fixed values here, not to their earlier ones.
             With Main.qst.Barx2ParametersNEW
                 .AuxBiasGND = 1
