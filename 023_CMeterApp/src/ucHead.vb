@@ -79,17 +79,21 @@ Friend Class ucHead
     Private Sub txtDelayBetweenCycles_Validating(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles txtDelayBetweenCycles.Validating
         ' Cancel is passed through unchanged, so this handler never keeps focus in the box.
         Dim Cancel As Boolean = eventArgs.Cancel
-        ' Short.Parse throws on empty or non-numeric text or on a value outside -32768 to 32767.
-        ' Nothing here catches it.
-        If OwnerTest.DelayBetweenCycles <> Short.Parse(txtDelayBetweenCycles.Text) Then
-            OwnerTest.DelayBetweenCycles = Short.Parse(txtDelayBetweenCycles.Text)
+        ' Empty or non-numeric text, or a value outside -32768 to 32767, is replaced by the
+        ' stored value.
+        Dim NewDelay As Short
+        If Not Short.TryParse(txtDelayBetweenCycles.Text, NewDelay) Then
+            txtDelayBetweenCycles.Text = OwnerTest.DelayBetweenCycles
+        ElseIf OwnerTest.DelayBetweenCycles <> NewDelay Then
+            OwnerTest.DelayBetweenCycles = NewDelay
             txtDelayBetweenCycles.Text = OwnerTest.DelayBetweenCycles
         End If
         eventArgs.Cancel = Cancel
     End Sub
 
     Private Sub txtCycles_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCycles.Leave
-        OwnerTest.Cycles = Integer.Parse(txtCycles.Text)
+        Dim NewCycles As Integer
+        If Integer.TryParse(txtCycles.Text, NewCycles) Then OwnerTest.Cycles = NewCycles
         txtCycles.Text = OwnerTest.Cycles
     End Sub
 
