@@ -64,8 +64,11 @@ Friend Class ucStatic
 
 
 		' The text must parse as a Short (-32768 to 32767).
-		If OwnerTest.DelayBetweenCycles <> Short.Parse(txtDelayBetweenCycles.Text) Then
-			OwnerTest.DelayBetweenCycles = Short.Parse(txtDelayBetweenCycles.Text)
+		Dim NewDelay As Short
+		If Not Short.TryParse(txtDelayBetweenCycles.Text, NewDelay) Then
+			txtDelayBetweenCycles.Text = OwnerTest.DelayBetweenCycles
+		ElseIf OwnerTest.DelayBetweenCycles <> NewDelay Then
+			OwnerTest.DelayBetweenCycles = NewDelay
 			' Reloaded from the property so the box shows the value as stored.
 			txtDelayBetweenCycles.Text = OwnerTest.DelayBetweenCycles
 		End If
@@ -76,19 +79,22 @@ Friend Class ucStatic
 
 	Private Sub txtCycles_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCycles.Leave
 
-		OwnerTest.Cycles = Integer.Parse(txtCycles.Text)
+		Dim NewCycles As Integer
+		If Integer.TryParse(txtCycles.Text, NewCycles) Then OwnerTest.Cycles = NewCycles
 		txtCycles.Text = OwnerTest.Cycles
 	End Sub
 
     Private Sub txtMaxRes_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMaxRes.Leave
 
-        OwnerTest.MaxResistance = Single.Parse(txtMaxRes.Text)
+        Dim NewMaxRes As Single
+        If Single.TryParse(txtMaxRes.Text, NewMaxRes) Then OwnerTest.MaxResistance = NewMaxRes
         txtMaxRes.Text = OwnerTest.MaxResistance
     End Sub
 
     Private Sub txtResTimeout_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtResTimeout.Leave
 
-        OwnerTest.ResTimeout = Single.Parse(txtResTimeout.Text)
+        Dim NewResTimeout As Single
+        If Single.TryParse(txtResTimeout.Text, NewResTimeout) Then OwnerTest.ResTimeout = NewResTimeout
         txtResTimeout.Text = OwnerTest.ResTimeout
     End Sub
 
