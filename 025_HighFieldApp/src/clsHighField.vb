@@ -336,6 +336,11 @@ Public Class clsHighField
 
                 ExceptionHandler(ex, "CheckRecords ", ErrModID)
 
+            Finally
+
+                If DbDReader IsNot Nothing Then DbDReader.Close()
+                If Dbase IsNot Nothing AndAlso Dbase.State <> ConnectionState.Closed Then Dbase.Close()
+
             End Try
 
         End If
@@ -490,7 +495,7 @@ Public Class clsHighField
 
             For i = 0 To FieldSweepArr.Count - 1
 
-                DsCommand.CommandText = "INSERT INTO " & tableName & "(SortIndex,ToOe,IncOe,Averages,[Setup],Cycles,[Dir]) VALUES (" & CStr(i.ToString) & ", " & FieldSweepArr(i).swTo.ToString & ", " & CType(FieldSweepArr(i).swInc, String) & ", " & CType(Averages, String) & ", " & CStr(Setup) & ", " & Cycles & ", " & FieldSweepArr(i).swdir.ToString & ")"
+                DsCommand.CommandText = "INSERT INTO " & tableName & "(SortIndex,ToOe,IncOe,Averages,[Setup],Cycles,[Dir]) VALUES (" & CStr(i.ToString) & ", " & FieldSweepArr(i).swTo.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & FieldSweepArr(i).swInc.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & CType(Averages, String) & ", " & CStr(Setup) & ", " & Cycles & ", " & FieldSweepArr(i).swdir.ToString & ")"
 
                 DsCommand.ExecuteNonQuery()
 
@@ -623,7 +628,7 @@ Public Class clsHighField
             newResult.AddStressParameters(Stress, Stress.ID)
 
 
-            qst.QSTHardware.SetField(0, -FieldArr(Idx))
+            qst.QSTHardware.SetField(0, MaxNegField)
 
             qst.QSTHardware.SetField(0, 0)
 
@@ -667,6 +672,9 @@ Public Class clsHighField
                 ' Column 0 is the field, and cycle n uses columns 1 + 2n (Forw) and 2 + 2n (Rev),
                 ' in the order the columns were added above.
                 dataIndex = 1 + 2 * CycleIdx
+
+                ' With no positive part the sweep starts by descending, so it fills the Rev column.
+                If RevSweepStart = 0 Then dataIndex += 1
 
                 listIdx = 0
 
@@ -791,6 +799,8 @@ Public Class clsHighField
 
                 qst.QSTHardware.SetField(0, 0)
 
+                dataIndex = 1 + 2 * CycleIdx
+
                 Dim nIndex, rowIndex As Integer
 
                 rowIndex = 0
@@ -809,10 +819,9 @@ Public Class clsHighField
 
                     Next
 
-                    ' After a sweep that ends on the negative leg, dataIndex is back on this
-                    ' cycle's forward column, so dataIndex and dataIndex + 1 are its Forw and Rev.
-                    ' Both are shifted by their mean at the near-zero row: 12 and 8 uV there means
-                    ' 10 uV is subtracted from every row.
+                    ' dataIndex and dataIndex + 1 are this cycle's Forw and Rev columns. Both are
+                    ' shifted by their mean at the near-zero row: 12 and 8 uV there means 10 uV is
+                    ' subtracted from every row.
                     Dim f_amp, r_amp, voltage As Single
 
                     f_amp = CSng(.Item(rowIndex).Item(dataIndex))
