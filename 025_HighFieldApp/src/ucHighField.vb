@@ -135,17 +135,23 @@ Partial Public Class ucHighField
     End Sub
 #End Region
     Private Sub txtAvg_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAvg.LostFocus
-        ' Short.Parse throws on empty or non-numeric text and on values outside -32768..32767.
-        If OwnerTest.Averages <> Short.Parse(txtAvg.Text) Then
-            OwnerTest.Averages = Short.Parse(txtAvg.Text)
+        ' Short.TryParse fails on empty or non-numeric text and on values outside -32768..32767.
+        Dim newAvg As Short
+        If Not Short.TryParse(txtAvg.Text, newAvg) Then
+            txtAvg.Text = CStr(OwnerTest.Averages)
+        ElseIf OwnerTest.Averages <> newAvg Then
+            OwnerTest.Averages = newAvg
             ' Show the value the property actually kept.
             txtAvg.Text = CStr(OwnerTest.Averages)
         End If
     End Sub
 
     Private Sub txtCycles_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtCycles.LostFocus
-        If OwnerTest.Cycles <> Short.Parse(txtCycles.Text) Then
-            OwnerTest.Cycles = Short.Parse(txtCycles.Text)
+        Dim newCycles As Short
+        If Not Short.TryParse(txtCycles.Text, newCycles) Then
+            txtCycles.Text = CStr(OwnerTest.Cycles)
+        ElseIf OwnerTest.Cycles <> newCycles Then
+            OwnerTest.Cycles = newCycles
             txtCycles.Text = CStr(OwnerTest.Cycles)
         End If
     End Sub
