@@ -265,7 +265,9 @@ Public Class EEFEI2C
                         ' dropped.
                         If (32 * k + fieldStart > lastBin) Or (32 * k + fieldStart > Me.MaxFields) Then
                             eof = True
-                            Me.EEImg.Rows.RemoveAt(Me.EEImg.Rows.Count - 1)
+                            If 32 * k + fieldStart > lastBin Then
+                                Me.EEImg.Rows.RemoveAt(Me.EEImg.Rows.Count - 1)
+                            End If
 
                         ElseIf (32 * k + fieldStart) = lastBin Then
                             eof = True
@@ -307,6 +309,7 @@ Public Class EEFEI2C
     End Function
 
     Private Function EEI2CSpecial(ByRef State As eI2C) As Boolean
+        Dim ack As Boolean = True
 
         With Me.qstIF.objIF
             Select Case State
@@ -319,7 +322,7 @@ Public Class EEFEI2C
                     .SetRegB(Me.SerCTRLReg, Me.CLKBit, Me.CLKBit)
                 Case eI2C.eAcknowledge
                     .SetRegB(Me.SerCTRLReg, CUShort(CLKBit Or WREnableBit), 0)
-                    .GetRegB(Me.SerCTRLReg, Me.RDDataBit)
+                    ack = Not CBool(.GetRegB(Me.SerCTRLReg, Me.RDDataBit))
                     .SetRegB(Me.SerCTRLReg, CUShort(CLKBit Or WREnableBit), Me.CLKBit)
                 Case eI2C.estop
                     .SetRegB(Me.SerCTRLReg, CUShort(Me.CLKBit Or WrDataBit Or WREnableBit), CUShort(Me.CLKBit Or WREnableBit))
@@ -346,7 +349,7 @@ Public Class EEFEI2C
 
             End Select
         End With
-        Return True
+        Return ack
     End Function
 
 
