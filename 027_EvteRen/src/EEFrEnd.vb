@@ -138,7 +138,7 @@ Public Class EEFrEnd
                     Case EEFieldTypes.IntField
                         BitWise.SetInt16(CommandCycle, bitbuffidx, CShort(Math.Round(Val(EEImg.Rows(eeimgrowIdx)(1)), 0)))
                     Case EEFieldTypes.SingleField
-                        BitWise.SetInt16(CommandCycle, bitbuffidx, CShort(EEImg.Rows(eeimgrowIdx)(1)))
+                        BitWise.SetSingle(CommandCycle, bitbuffidx, CSng(EEImg.Rows(eeimgrowIdx)(1)))
                 End Select
                 Select Case AddressType
                     Case EETYPE.EEEXTHS
@@ -216,7 +216,7 @@ Public Class EEFrEnd
                 qstIF.DutInterface = EvteRen.clsQSTG5.DUTINTERFMODE.NORMALUNGND
                 Thread.Sleep(100)
             End If
-            Raise_Event(2)
+            Raise_Event(0)
             AccumResultbits = 0
             For eeimgrowidx = 0 To EEImg.Rows.Count - 1
                 AccumResultbits = AccumResultbits + CShort(EEImg.Rows(eeimgrowidx)(4))
@@ -244,7 +244,11 @@ Public Class EEFrEnd
             ' there.
             ReDim CommandCycle(15)
             bitbuffidx = 0
-            EESetByte(&H3, CommandCycle, bitbuffidx)
+            If addr > 255 Then
+                EESetByte(&HB, CommandCycle, bitbuffidx)
+            Else
+                EESetByte(&H3, CommandCycle, bitbuffidx)
+            End If
             EESetByte(addr, CommandCycle, bitbuffidx)
             qstIF.SerialWrite(CommandCycle) 'this effectively sets up the addr to read from
 
@@ -284,6 +288,7 @@ Public Class EEFrEnd
                         EEImg.Rows(eeimgrowidx)(4) = IIf(AccumResultbits + 4 < EESizeVal, 4, EESizeVal - AccumResultbits) 'i4thcol
                         AccumResultbits = AccumResultbits + CShort(EEImg.Rows(eeimgrowidx)(4))
                     Next
+                    numaddrstoRead = EEImg.Rows.Count - 1
                 Else 'first pass
                     AcqBytesOK = 0
                 End If
@@ -346,7 +351,7 @@ Public Class EEFrEnd
         Catch E As Exception
             ExceptionHandler(E, ErrModID, "EEReceive")
         Finally
-            Raise_Event(3)
+            Raise_Event(1)
             Select Case AddressType
                 Case EETYPE.EEEXTHS
                     qstIF.MiscIO(0)
