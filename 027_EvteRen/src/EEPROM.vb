@@ -422,6 +422,9 @@ Public Class EEPROM
                 ' the row's width column and only chooses between EEWRITE and EEWRHIADDR.
                 CurrentAddr += EEImg.Rows.Item(k).Item(4)
             Next k
+            If (SubAddress <> 0) Then
+                objIF.SetRegB(Address, &H70S, 0)
+            End If
             EESPISend = 1
         Catch ex As Exception
             ExceptionHandler(ex, errModID, "EESPISend")
@@ -919,6 +922,7 @@ End Sub
 
         Catch ex As Exception
             ExceptionHandler(ex, errModID, "EEI2CSend")
+            Return 0
         End Try
         EEI2CSend = 1
     End Function
