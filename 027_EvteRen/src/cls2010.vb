@@ -315,12 +315,12 @@ Public Class cls2010
         End If
 
         If targetSN <> "" Then
-            ' Locate the target SN of the 2010
+            ' Locate the target SN of the 2010. A target that names no board found (the option
+            ' passes "-" when no board was chosen) takes the first board, as an empty name does.
             For idx = 1 To UBound(usbstr)
-                objRoot.Initialize(usbstr(idx), mvarPID)
-                objRoot.VerifyBus(mvarAddr1, mvarAddr2, "")
+                If usbstr(idx) = targetSN Then qst2010 = targetSN
             Next
-            objRoot.Initialize("", mvarPID)
+            objRoot.Initialize(If(qst2010, ""), mvarPID)
             Return True
         ElseIf UBound(usbstr) > 0 Then
             objRoot.Initialize(usbstr(1), mvarPID)
@@ -394,8 +394,8 @@ Public Class cls2010
                 Present = False
             End If
 
-            ' Both bits (mask &HC000) must read back set, otherwise an issue is reported.
-            If objRoot.GetRegB(DEFUSB.CONT0, CONT0_.PWR_Drop Or CONT0_.PWR_ON) <> (CONT0_.PWR_Drop Or CONT0_.PWR_ON) Then
+            ' Under mask &HC000, PWR_ON must read back set and PWR_Drop clear, otherwise an issue is reported.
+            If objRoot.GetRegB(DEFUSB.CONT0, CONT0_.PWR_Drop Or CONT0_.PWR_ON) <> CONT0_.PWR_ON Then
                 issuespresent = True
             End If
         End If
