@@ -415,7 +415,7 @@ Partial Public Class cls2xBarHighLev
                         If Feature(EEData1, 2) Then
                             .AuxBiasEnable(cls2xBarG3.eDACCHAN.dfh0) = False
                         End If
-                        If Feature(EEData1, 3) Or Feature(EEData1, 4) Or Feature(EEData1, 5) Then
+                        If Feature(EEData1, 3) Or Feature(EEData1, 4) Or Feature(EEData1, 5) Or .ELGPins(cls2xBarG3.eDACCHAN.elg0) = cls2xBarG3.eELGPins.RD Then
                             .AuxBiasEnable(cls2xBarG3.eDACCHAN.elg0) = False
                         End If
                     End If
@@ -807,8 +807,8 @@ Partial Public Class cls2xBarHighLev
                     ' Width and delay must be 5 to 64000. A value outside that range is replaced
                     ' by the nearer limit, and IsValidParam reports False. For example, "2"
                     ' becomes "5".
-                    If (System.Math.Abs(Val(StressParam)) <= 64000) Then
-                        If (System.Math.Abs(Val(StressParam)) >= 5) Then
+                    If (Val(StressParam) <= 64000) Then
+                        If (Val(StressParam) >= 5) Then
                             IsValidParam = True
                         Else
                             StressParam = 5
@@ -819,8 +819,8 @@ Partial Public Class cls2xBarHighLev
                         IsValidParam = False
                     End If
                 Case PulseBias_SID
-                    If (System.Math.Abs(Val(StressParam)) <= 65000) Then
-                        If (System.Math.Abs(Val(StressParam)) >= 1) Then
+                    If (Val(StressParam) <= 65000) Then
+                        If (Val(StressParam) >= 1) Then
                             IsValidParam = True
                         Else
                             StressParam = 1
@@ -831,8 +831,8 @@ Partial Public Class cls2xBarHighLev
                         IsValidParam = False
                     End If
                 Case PulseBiasPercent_SID
-                    If (System.Math.Abs(Val(StressParam)) <= 10000) Then
-                        If (System.Math.Abs(Val(StressParam)) >= 1) Then
+                    If (Val(StressParam) <= 10000) Then
+                        If (Val(StressParam) >= 1) Then
                             IsValidParam = True
                         Else
                             StressParam = 1
