@@ -527,7 +527,7 @@ Partial Public Class cls2xMB16
             ' When the magnitude grows, polarity is switched before the DAC is raised; when it
             ' shrinks, the DAC is lowered before polarity is switched. Keep this order when
             ' editing either branch.
-            If Math.Abs(BiasDif) > Math.Abs(mvarCurBias) Then
+            If Math.Abs(BiasDif) > Math.Abs(mvarCurBias * mvarBiasDir * BiasGain() + BiasOffset()) Then
                 objIF.SetRegB(mvarBaseAddr + MB16SL0.cont1, Cont1_.CurntPos, polbit)
                 ' The DAC code is clamped to 0..65535, so the low two bytes of the Integer carry
                 ' the whole value on a little-endian host.
@@ -538,7 +538,7 @@ Partial Public Class cls2xMB16
             End If
             ' This recomputes the magnitude from the rounded and clamped DAC code, so GetBias
             ' reports what was actually set, not what was asked for.
-            mvarCurBias = (BiasDACVal * BIASVPERBIT - BiasOffset()) / BiasGain()
+            mvarCurBias = (BiasDACVal * BIASVPERBIT - If(polbit <> 0, 1, -1) * BiasOffset()) / BiasGain()
             If polbit Then
                 mvarBiasDir = 1
             Else
@@ -587,7 +587,7 @@ Partial Public Class cls2xMB16
                 retval = CInt(tempword(1)) << 16 Or tempword(0)
                 RetArray(cntr) = -(retval * (16 / 32768))
                 hexval = retval
-                SumP1 -= retval * 1
+                SumP1 += retval * 1
 
                 GTimer.Wait(3)
             Next
