@@ -100,7 +100,7 @@ Public Class clsBackPlane
         Get
             Select Case purpose
                 Case 0
-                    DeviceName = "[" & SlotNumber & "] " & BRDIDs(0, 1)
+                    DeviceName = "[" & SlotNumber & "] " & BRDIDs(BoardType, 1)
                 Case 1
                     DeviceName = "EvteRen.clsBackPlane"
                 Case Else
