@@ -235,7 +235,7 @@ Partial Public Class clsNoiseSource
 
     Public Overloads Sub Initialize(ByRef mboard As cls2xMB16, ByRef DTNum As Short)
         Try
-            MyBase.Initialize(MotherBoard.objIF, DTNum)
+            MyBase.Initialize(mboard.objIF, DTNum)
             MotherBoard = mboard
             SlotNumber = DTNum
             ' Each daughter slot gets its own 0x30-wide window: slot 0 gives &HE011, slot 1 gives
