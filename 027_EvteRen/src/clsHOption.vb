@@ -259,7 +259,7 @@ Public Class clsHOption
     Public Function CheckHealth(ByRef usrDescr As String, ByRef PartLoadedState As Byte) As Short
         Try
 
-            ' Returns 1001 on power loss and 0 otherwise; an exception also yields 0. DeadUnrec
+            ' Returns 1001 on power loss or when the check throws, and 0 otherwise. DeadUnrec
             ' makes the next Recover reinitialize the hardware.
             If obj2010.VerifyPower(True) = 0 Then
                 ' looks like we lost power !!!
@@ -274,6 +274,13 @@ Public Class clsHOption
                 HDWSuspended = HDWOptStat.DeadUnrec
             End If
         Catch ex As Exception
+            CheckHealth = 1001
+            usrDescr = ex.Message
+            ExceptionHandler(ex, ErrModID, "CheckHealth")
+            For Each Subscriber In Notifier
+                Subscriber.DoEvent(Me, "SuspendFlag", True)
+            Next
+            HDWSuspended = HDWOptStat.DeadUnrec
         End Try
     End Function
     ''' <summary>
