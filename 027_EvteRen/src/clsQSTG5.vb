@@ -367,7 +367,7 @@ Partial Public Class clsQSTG5
         If disabled Then
             v1 = GetVoltReg(VRegs.vReg1)
             v3 = GetVoltReg(VRegs.vReg2)
-            v4 = GetVoltReg(VRegs.vReg3)
+            v4 = GetVoltReg(VRegs.vReg4)
             Dim vrefH = GetVoltReg(VRegs.vReg4)
 
             SetVoltReg(VRegs.vReg1, 0)
@@ -1022,7 +1022,7 @@ Partial Public Class clsQSTG5
         Try
             ' Returns True without measuring unless bits 8 and 9 (ENADUTIF, ENAIFPOWER) of the
             ' value read are both set.
-            If (objIF.RegValue(Regs.PPtMuxMSB, (CType(3, UShort) << 8)) <> CType(3, UShort) << 8) Then
+            If (objIF.RegValue(mvarBaseAddr + Regs.PPtMuxMSB, (CType(3, UShort) << 8)) <> CType(3, UShort) << 8) Then
                 Return (True)
             End If
             Dim actual As Double
@@ -1054,6 +1054,7 @@ Partial Public Class clsQSTG5
     Public Function HReadVoltRegVoltage(ByVal VoltReg As VRegs, ByVal Avg As Short) As Double
 
         If Not Present Then Return 0
+        Dim savedVB1 As Byte = _aDCSource(ADCSources.ADCVB1)
 
         Try
 
@@ -1078,7 +1079,7 @@ Partial Public Class clsQSTG5
             Call ExceptionHandler("HReadVoltRegVoltage", ex, ErrModID)
             Return 0
         Finally
-            ADCSource(ADCSources.ADCVB1) = _aDCSource(ADCSources.ADCVB1)
+            ADCSource(ADCSources.ADCVB1) = savedVB1
         End Try
     End Function
 
