@@ -251,7 +251,7 @@ Partial Public Class clsRIA
     Public Overrides Sub Initialize(ByRef mboard As cls2xMB16, ByVal DTNum As Short)
         Try
             Dim logText As String
-            MyBase.Initialize(MotherBoard.objIF, DTNum)
+            MyBase.Initialize(mboard.objIF, DTNum)
             MotherBoard = mboard
             SlotNumber = DTNum
             ' Card group in bit 9 upward, mainboard slot * 3 + 1 in bits 4 upward, low bit set.
@@ -359,6 +359,7 @@ Partial Public Class clsRIA
 
             ' Factors are reset to 0 and 1 so Inductance returns uncalibrated readings for the
             ' fit.
+            Dim prevOffset As Double = InductanceCalFactors(0), prevGain As Double = InductanceCalFactors(1)
             InductanceCalFactors(0) = 0 'Clear off previous cal factors
             InductanceCalFactors(1) = 1
 
@@ -369,7 +370,11 @@ Partial Public Class clsRIA
             Dim s As String
             For i = 0 To NumRtns
                 s = "Connect Inductor #" & (i) & ", then click OK to continue"
-                gUserMsgBox(s, MsgBoxStyle.OkCancel, "EvteRen")
+                If gUserMsgBox(s, MsgBoxStyle.OkCancel, "EvteRen") = MsgBoxResult.Cancel Then
+                    InductanceCalFactors(0) = prevOffset
+                    InductanceCalFactors(1) = prevGain
+                    Exit Function
+                End If
 
                 'Read the Inductance
                 VCOReads(i) = Inductance(255, Nothing)
