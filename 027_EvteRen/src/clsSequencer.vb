@@ -196,6 +196,10 @@ Partial Public Class clsSequencer
 
             EEPROMS.Add(eeSPIPG)
             'QMS Read inputs -  X, Y and Z
+            For Each qm In QMSList
+                qm.Dispose()
+            Next
+            QMSList.Clear()
             QMSList.Add(New clsQMS With {.ID = 0, .IDlbl = "X"})
             QMSList.Add(New clsQMS With {.ID = 1, .IDlbl = "Y"})
             QMSList.Add(New clsQMS With {.ID = 2, .IDlbl = "Z"})
@@ -517,7 +521,7 @@ Partial Public Class clsSequencer
             ' actually set.
             _DCField(axs) = DACOutput(axs) * 0.001 * rVal + rOff
             If SkipDelay = False Then
-                waittime = tmpfld - _DCField(axs)
+                waittime = Math.Abs(tmpfld - _DCField(axs))
                 GTimer.Wait(waittime)
             End If
         End Set
