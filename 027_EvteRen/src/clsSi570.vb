@@ -31,7 +31,7 @@ Public Class clsSi570
         Try
             ' Reads six bytes starting at register 7. The byte count comes from d, which has
             ' elements 0..5.
-            GetI2CWord(7, d)
+            If Not CBool(GetI2CWord(7, d)) Then Return 0
             ' Masked values are exact multiples of 32, 64 and 16, so these divisions leave no
             ' fraction. Example: d(0)=&H60 gives N1 = 4 + 3 = 7.
             N1 = 4 + (d(0) And &HE0) / 32
@@ -90,6 +90,8 @@ Public Class clsSi570
                 Dim ActualF As Double
                 Dim N1, N2 As Int32
                 Dim udr(0) As Byte
+                dcoCalc.OptimizedFindDCODenum(4850 / value, N1, N2)
+                If N1 = 0 Then Throw New ArgumentOutOfRangeException("value")
                 udr(0) = 16
                 ' Registers 137 and 135 are written before the six divider bytes and written back
                 ' after them. Keep the divider write between the two pairs.
@@ -97,8 +99,7 @@ Public Class clsSi570
                 udr(0) = 32
                 SetI2CWord(135, udr)
                 '
-                dcoCalc.OptimizedFindDCODenum(4850 / value, N1, N2)
-                ' Division precedence gives round(4850/value). For value=100, 48.5 rounds to 49,
+                ' Division precedence gives the ceiling of 4850/value. For value=100, 48.5 goes up to 49,
                 ' and the smallest product at or above that is 50, so N1=10 and N2=5. N2 lands in
                 ' 4..11 and is stored as N2-4 in the top three bits.
                 d0 = (N2 - 4) << 5
@@ -126,15 +127,15 @@ Public Class clsSi570
                 ' Fint bits 4-9 fill the low six bits of d(1).
                 d(1) = d2 Or ((Fint And &H3F0) >> 4)
                 d(0) = d0 Or d1
-                SetI2CWord(7, d)
+                Dim written As Boolean = SetI2CWord(7, d)
 
                 udr(0) = 0
                 SetI2CWord(137, udr)
                 udr(0) = 64
                 SetI2CWord(135, udr)
-                mvarFrequencyMHz = ActualF
+                If written Then mvarFrequencyMHz = ActualF
             Catch E As Exception
-                ExceptionHandler(E, "Frequency", ErrModID)
+                ExceptionHandler(E, ErrModID, "Frequency")
             End Try
         End Set
     End Property
@@ -338,8 +339,8 @@ Public Class clsSi570
 
         Public Sub OptimizedFindDCODenum(Denom As Double, ByRef N As Integer, ByRef H As Integer)
             If DCOSList.Count = 0 Then Throw New Exception("call Initialize DCO First")
-            ' Halves round away from zero, so 48.5 gives 49.
-            Dim idx As Integer = Math.Round(Denom, 0, MidpointRounding.AwayFromZero)
+            ' Any fraction rounds up, so 48.5 gives 49.
+            Dim idx As Integer = Math.Ceiling(Denom)
             Dim oDCO As DCOHelper = DCOSList.Find(Function(o1 As DCOHelper) o1.DivSum >= idx)
             If oDCO IsNot Nothing Then
                 N = oDCO.NDiv
