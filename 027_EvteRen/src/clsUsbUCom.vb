@@ -226,6 +226,7 @@ Private Shared Sub SetA3Instr(ByVal uHandle As UInt32, ByVal ValToSet As Boolean
                 mvarPresent = True
                 If GetDevDescr(hDriver, vid, pid) = False Then
                     ' When called from Initialize, this exception goes to its handler.
+                    CloseUSBHandle(hDriver)
                     Throw New Exception("Could not get USB Device Descriptor")
                 End If
                 If vid = Me.VendorID And pid = prodID Then
@@ -277,6 +278,7 @@ Private Shared Sub SetA3Instr(ByVal uHandle As UInt32, ByVal ValToSet As Boolean
             End If
 
         Catch myErr As Exception
+            mvarPresent = False
             modMain.ExceptionHandler(myErr, ErrModID, "Initialize ")
         End Try
     End Sub
