@@ -75,6 +75,7 @@ Public Class clsx6FE
     ''' Call only after New, which creates every memory and card used here.
     ''' </summary>
     Public Sub initialize(ByVal objif As clsRootCOM, ByVal eeproms As List(Of EEPROM))
+        _present = False
         Dim tmpeeproms As New List(Of EEPROM)({mySPIEE})
         For Each ee As EEPROM In wrEE
             tmpeeproms.Add(ee)
@@ -90,7 +91,7 @@ Public Class clsx6FE
             If (ee.Initialized = EEPROM.EEINIT.SUCCESS And ee.EEGetReadField(0) = ee.EEGetField(0)) Then
                 ee.EEImageCopyReadToWrite()
                 _present = True
-                objif.UpdateUserStatus(mySPIEE.ID & " was detected")
+                objif.UpdateUserStatus(ee.ID & " was detected")
             End If
             ' Every memory is added to the shared list, detected or not.
             eeproms.Add(ee)
