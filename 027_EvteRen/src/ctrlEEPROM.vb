@@ -103,10 +103,10 @@ Public Class ctrlEEPROM
         Try
             cmdEEBackup.Enabled = False
             ColEEPROMS.Item(cmbEEPROM.SelectedIndex).BackUPEEPROM()
-            cmdEEBackup.Enabled = True
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "cmdeeBackup")
         End Try
+        cmdEEBackup.Enabled = True
     End Sub
 
     Private Sub cmdEraseEE_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdEraseEE.Click
@@ -123,10 +123,10 @@ Public Class ctrlEEPROM
                 ' The read handler re-enables Read and Write itself.
                 btnEERead_Click(btnEERead, New System.EventArgs)
             End If
-            cmdEraseEE.Enabled = True
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "cmeEraseEE")
         End Try
+        cmdEraseEE.Enabled = True
     End Sub
 
     Private Sub cmbEEPROM_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbEEPROM.SelectedIndexChanged
@@ -150,20 +150,23 @@ Public Class ctrlEEPROM
             ' The File checkbox only overrides EEReadFromFile for this one transfer. The chip's
             ' own setting is put back afterwards.
             oldFlag = ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EEReadFromFile
-            If chkEEFile.CheckState Then
-                ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EEReadFromFile = True
-            End If
-            ' IgnoreAcq is set from the checkbox just for this send and reset to False after it.
-            ColEEPROMS.Item(cmbEEPROM.SelectedIndex).IgnoreAcq = chkIgnoreAck.Checked
-            If ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EESend Then
-                RaiseEvent UpdateStatus(Me, New UpdateStatusEventArgs("Write EEPROM - OK"))
-            Else
-                RaiseEvent UpdateStatus(Me, New UpdateStatusEventArgs("Write EEPROM - FAIL"))
-            End If
-            ColEEPROMS.Item(cmbEEPROM.SelectedIndex).IgnoreAcq = False
-            If chkEEFile.CheckState Then
-                ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EEReadFromFile = oldFlag
-            End If
+            Try
+                If chkEEFile.CheckState Then
+                    ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EEReadFromFile = True
+                End If
+                ' IgnoreAcq is set from the checkbox just for this send and reset to False after it.
+                ColEEPROMS.Item(cmbEEPROM.SelectedIndex).IgnoreAcq = chkIgnoreAck.Checked
+                If ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EESend Then
+                    RaiseEvent UpdateStatus(Me, New UpdateStatusEventArgs("Write EEPROM - OK"))
+                Else
+                    RaiseEvent UpdateStatus(Me, New UpdateStatusEventArgs("Write EEPROM - FAIL"))
+                End If
+            Finally
+                ColEEPROMS.Item(cmbEEPROM.SelectedIndex).IgnoreAcq = False
+                If chkEEFile.CheckState Then
+                    ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EEReadFromFile = oldFlag
+                End If
+            End Try
             grdEEProm.Refresh()
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "btnEEWrite:Click")
@@ -176,6 +179,7 @@ Public Class ctrlEEPROM
     End Sub
 
     Private Sub btnCopy_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnCopy.Click
+        If cmbEEPROM.SelectedIndex = -1 Then Exit Sub
         ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EEImageCopyReadToWrite()
         grdEEProm.Refresh()
     End Sub
@@ -187,17 +191,20 @@ Public Class ctrlEEPROM
             btnEEWrite.Enabled = False
             Dim oldFlag As Boolean
             oldFlag = ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EEReadFromFile
-            If chkEEFile.CheckState Then
-                ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EEReadFromFile = True
-            End If
-            ColEEPROMS.Item(cmbEEPROM.SelectedIndex).IgnoreAcq = chkIgnoreAck.Checked
-            If ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EEReceive Then
-                RaiseEvent UpdateStatus(Me, New UpdateStatusEventArgs("Read EEPROM - OK"))
-            Else
-                RaiseEvent UpdateStatus(Me, New UpdateStatusEventArgs("Read EEPROM - FAIL"))
-            End If
-            ColEEPROMS.Item(cmbEEPROM.SelectedIndex).IgnoreAcq = False
-            ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EEReadFromFile = oldFlag
+            Try
+                If chkEEFile.CheckState Then
+                    ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EEReadFromFile = True
+                End If
+                ColEEPROMS.Item(cmbEEPROM.SelectedIndex).IgnoreAcq = chkIgnoreAck.Checked
+                If ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EEReceive Then
+                    RaiseEvent UpdateStatus(Me, New UpdateStatusEventArgs("Read EEPROM - OK"))
+                Else
+                    RaiseEvent UpdateStatus(Me, New UpdateStatusEventArgs("Read EEPROM - FAIL"))
+                End If
+            Finally
+                ColEEPROMS.Item(cmbEEPROM.SelectedIndex).IgnoreAcq = False
+                ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EEReadFromFile = oldFlag
+            End Try
             grdEEProm.Refresh()
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "btnEERead")
