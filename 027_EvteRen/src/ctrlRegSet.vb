@@ -255,10 +255,10 @@ Public Class ctrlRegSet
 
             DGVRebind(grdFECtlReg)
 
-            cmdRegisterRefresh.Enabled = True
-
         Catch ex As Exception
             ExceptionHandler(ex, errModID, "cmdRegisterRefresh")
+        Finally
+            cmdRegisterRefresh.Enabled = True
         End Try
     End Sub
     Private Sub grdFECtlReg_DblClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles grdFECtlReg.DoubleClick
