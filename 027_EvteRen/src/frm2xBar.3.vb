@@ -69,7 +69,7 @@ Partial Friend Class frm2xBar
             DeviceObj.BarInterfEE.EESetField(eBarIntEEFields.di_Vp2, FormatEENum(fVal, 8))
             RaiseEvent UpdateProgress(45.0F)
 
-            gUserMsgBox("Connect the voltmeter to NEGATIVE (-) Test Reference output", MsgBoxStyle.OkCancel, "EvteRen")
+            If gUserMsgBox("Connect the voltmeter to NEGATIVE (-) Test Reference output", MsgBoxStyle.OkCancel, "EvteRen") = MsgBoxResult.Cancel Then Exit Sub
             ' No range register write comes before this prompt, so the ~-20 mV reading reuses the
             ' &H4000 setting left by the last positive step. The negative ranges therefore run 20,
             ' 200, 2000, the reverse of the positive order.
@@ -202,6 +202,7 @@ Partial Friend Class frm2xBar
             cmdRunStressBias.Enabled = True
         Catch ex As Exception
             ExceptionHandler("cmdRunStressBias_Click", ex, ErrModID)
+            cmdRunStressBias.Enabled = True
         End Try
         ' Runs after the Try, so both channel bits are cleared even after an exception.
         DeviceObj.SetRegB(&H48S, &H3S, 0) '72,11,Run Stress on Both Mod
