@@ -28,6 +28,7 @@ Partial Friend Class frm2xBar
             End If
             DeviceObj.DisableSenseRescompforCalibration = False
         Catch ex As Exception
+            DeviceObj.DisableSenseRescompforCalibration = False
             ExceptionHandler("chkUseDefADCCalib", ex, ErrModID)
         End Try
     End Sub
@@ -483,6 +484,7 @@ Partial Friend Class frm2xBar
             Me.lblBarg3Res.Text = CSng(ADC / (Val((Me.txtBarg3I.Text)))).ToString("F3")
             DeviceObj.DisableSenseRescompforCalibration = False
         Catch ex As Exception
+            DeviceObj.DisableSenseRescompforCalibration = False
             ExceptionHandler("cmdMeasureV_Click", ex, ErrModID)
         Finally
             Me.cmdMEasureV.Enabled = True
