@@ -30,6 +30,7 @@ Partial Friend Class frm2xBar
 
             cmdReapply.Enabled = True
         Catch ex As Exception
+            cmdReapply.Enabled = True
             ExceptionHandler("cmdReapoly_Click", ex, ErrModID)
         End Try
     End Sub
@@ -75,6 +76,7 @@ Partial Friend Class frm2xBar
             cmdRegisterRefresh.Enabled = True
 
         Catch ex As Exception
+            cmdRegisterRefresh.Enabled = True
             ExceptionHandler("cmdRegisterRefresh", ex, ErrModID)
         End Try
     End Sub
@@ -126,6 +128,7 @@ Partial Friend Class frm2xBar
             cmdRegisterSet.Enabled = True
 
         Catch ex As Exception
+            cmdRegisterSet.Enabled = True
             ExceptionHandler("cmdRegisterSet", ex, ErrModID)
         End Try
     End Sub
@@ -374,6 +377,7 @@ Partial Friend Class frm2xBar
         DeviceObj.AuxBiasEnable(dacchan) = True
         DeviceObj.AuxBiasOnInReadMode(dacchan) = True
 
+        Try
         If chkUseFile.Checked Then
             CalibrationData = New StreamWriter(AppDataUserPath & "\BarG3Cal.csv", True)
             CalibrationData.WriteLine("")
@@ -414,11 +418,11 @@ Partial Friend Class frm2xBar
             End If
 
             If Not lstFeedBack Is Nothing Then _
-                lstFeedBack.Items.Insert(0, "Value accepted: " & FormatEENum(Single.Parse(tmpStr), 8))
+                lstFeedBack.Items.Insert(0, "Value accepted: " & FormatEENum(CSng(Val(tmpStr)), 8))
 
             'must be placed after the test for negative values, since the return string
             'is capuped by the leading negative sign already
-            curptr(I) = Val(CStr(OSF * CDbl(tmpStr)))
+            curptr(I) = Val(CStr(OSF * Val(tmpStr)))
             ' Progress shows 0 and then 50; it is reset to 0 at the end.
             RaiseEvent UpdateProgress(I / ptshf * 100)
 
@@ -442,8 +446,9 @@ Partial Friend Class frm2xBar
             lstFeedBack.Items.Insert(0, "Gain (" & FormatEENum(Gain, 8) & ") is SET")
             DeviceObj.AuxBiasDACGain(dacchan, ConvDacBKtoAuxMode(biasmode Mod 4), 1) = Gain
         End If
-        If chkUseFile.Checked Then _
-            CalibrationData.Close()
+        Finally
+            If CalibrationData IsNot Nothing Then CalibrationData.Close()
+        End Try
 
         RaiseEvent UpdateProgress(0)
     End Sub
@@ -509,6 +514,7 @@ Partial Friend Class frm2xBar
             End Select
             DeviceObj.LowGainExcludeCurOffsetComp = False
         Catch ex As Exception
+            DeviceObj.LowGainExcludeCurOffsetComp = False
             ExceptionHandler("grdADCCalibration_AfterColUpdate", ex, ErrModID)
         End Try
     End Sub
@@ -624,14 +630,21 @@ Partial Friend Class frm2xBar
                     ' switched only when it differs from the first configuration.
                     curCfg = IIf(DeviceObj.SliderType = 1, 0, 2)
 
-                    ' Only Retry on the follow-up prompt repeats the loop; Abort and Ignore go on
-                    ' to the readings with curCfg as last read.
+                    ' Retry on the follow-up prompt repeats the loop, Abort leaves, and Ignore takes
+                    ' the switch as done and fills the other half.
                     If curOffs <> curCfg Then
                         Exit Do
                     End If
 
-                Loop While gUserMsgBox("Config did not change", _
-                                    MsgBoxStyle.AbortRetryIgnore, "EvteRen") = MsgBoxResult.Retry
+                    Select Case gUserMsgBox("Config did not change", _
+                                    MsgBoxStyle.AbortRetryIgnore, "EvteRen")
+                        Case MsgBoxResult.Abort
+                            Exit Sub
+                        Case MsgBoxResult.Ignore
+                            curCfg = 2 - curOffs
+                            Exit Do
+                    End Select
+                Loop
 
                 .MuxAddr = IIf(DeviceObj.SliderType = 1, cls2xBarG3.MUXCOMBO.rddown, cls2xBarG3.MUXCOMBO.rdup)
 
