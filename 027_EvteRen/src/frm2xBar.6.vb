@@ -58,7 +58,7 @@ Partial Friend Class frm2xBar
         End Try
     End Sub
     Private Sub cmdWrCalCalc_Click(sender As System.Object, e As System.EventArgs) Handles cmdWrCalCalc.Click
-        If wrCalVals.Count < 0 Then
+        If wrCalVals.Count < 3 Then
             gUserMsgBox("Not enought data points for writer calibration. Please add more points.")
             Exit Sub
         End If
@@ -77,7 +77,7 @@ Partial Friend Class frm2xBar
         End Try
     End Sub
     Private Sub cmdCalcWrCalOne_Click(sender As System.Object, e As System.EventArgs) Handles cmdCalcWrCalOne.Click
-        If wrCalVals.Count < 0 Then
+        If wrCalVals.Count < 3 Then
             gUserMsgBox("Not enought data points for writer calibration. Please add more points.")
             Exit Sub
         End If
@@ -180,6 +180,7 @@ Partial Friend Class frm2xBar
                 lstFeedBack.Items.Add("G AUX_0: " & .ReadVolt(0, 10).ToString("F2") & "V")
                 lstFeedBack.Items.Add("G AUX_1: " & .ReadVolt(1, 10).ToString("F2") & "V")
 
+                .ISOGroundOutputs = 0 ''set to floating
                 .MuxAddr = 253
                 lstFeedBack.Items.Add("F ELGA_0: " & .ReadVolt(0, 10).ToString("F2") & "V")
                 lstFeedBack.Items.Add("F ELGA_1: " & .ReadVolt(1, 10).ToString("F2") & "V")
@@ -348,15 +349,27 @@ Partial Friend Class frm2xBar
     Private Sub txtISOMeasGain_lostfocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtISOMeasGain.LostFocus
         ' The selected shield picks which entry is written, so cmbShield must be set before
         ' editing. A value that does not parse throws from Single.Parse.
-        DeviceObj.ISOMeasureGain(CShort(cmbShield.SelectedIndex)) = Single.Parse(txtISOMeasGain.Text)
+        Try
+            DeviceObj.ISOMeasureGain(CShort(cmbShield.SelectedIndex)) = Single.Parse(txtISOMeasGain.Text)
+        Catch ex As Exception
+            modMain.ExceptionHandler("txtISOMeasGain ", ex, ErrModID)
+        End Try
     End Sub
 
     Private Sub txtISOMeasOffs_lostfocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtISOMeasOffs.LostFocus
-        DeviceObj.ISOMeasureOffset(CShort(cmbShield.SelectedIndex)) = Single.Parse(txtISOMeasOffs.Text)
+        Try
+            DeviceObj.ISOMeasureOffset(CShort(cmbShield.SelectedIndex)) = Single.Parse(txtISOMeasOffs.Text)
+        Catch ex As Exception
+            modMain.ExceptionHandler("txtISOMeasOffs ", ex, ErrModID)
+        End Try
     End Sub
 
     Private Sub txtISOAmpOffs_lostfocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtISOAmpOffs.LostFocus
-        DeviceObj.ISOAmpOffset(CShort(cmbShield.SelectedIndex)) = Single.Parse(txtISOAmpOffs.Text)
+        Try
+            DeviceObj.ISOAmpOffset(CShort(cmbShield.SelectedIndex)) = Single.Parse(txtISOAmpOffs.Text)
+        Catch ex As Exception
+            modMain.ExceptionHandler("txtISOAmpOffs ", ex, ErrModID)
+        End Try
     End Sub
 
     Public Sub New()
