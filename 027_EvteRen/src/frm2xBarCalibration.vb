@@ -137,6 +137,9 @@ Partial Friend Class frm2xBar
             ADCCalibration.ResetBindings()
         Catch ex As Exception
             ExceptionHandler("cmdDeviceSelection ", ex, ErrModID)
+        Finally
+            DeviceObj.LowGainExcludeCurOffsetComp = False
+            DeviceObj.DisableSenseRescompforCalibration = False
         End Try
     End Sub
 
@@ -199,6 +202,7 @@ Partial Friend Class frm2xBar
 
         ' Captured before the Try so the Finally block can restore the ADC choice.
         presADCState = DeviceObj.UseQSTADC
+        PresMuxAddr = DeviceObj.MuxAddr
         Try
             selChan = curHDW.MRChannel
             minmarker = grdADCCalibration.CurrentCell.RowIndex
@@ -211,8 +215,6 @@ Partial Friend Class frm2xBar
                 file2save = New IO.StreamWriter(AppDataUserPath & "\BarG3Cal.csv", True)
                 file2save.WriteLine("")
             End If
-
-            PresMuxAddr = DeviceObj.MuxAddr
 
             'disable button controls
             cmdCalFineOffsADCOne.Enabled = False
@@ -255,7 +257,7 @@ Partial Friend Class frm2xBar
                 osciCurrent = 1000 * curHDW.ReadVoltLowGain(CType((i \ 5) Mod 2, Byte), 100) * DeviceObj.DCGain(CType((i \ 5) Mod 2, Short), CType(i \ 10, Short), -1)
 
                 If chkUseFile.CheckState = CheckState.Checked Then
-                    file2save.WriteArray(highOffs(j), lowOffs(j))
+                    file2save.WriteArray(i, osciCurrent)
                 End If
 
                 DeviceObj.LowGainOffs(CType((i \ 5) Mod 2, Short), CType(i \ 10, Short), DeviceObj.DCGainSelect) = FormatEENum(osciCurrent, 8)
@@ -324,6 +326,8 @@ Partial Friend Class frm2xBar
         Dim iVclampAdcMeas As Single
         Dim PresUseQstSate As Boolean
 
+        PresUseQstSate = DeviceObj.UseQSTADC
+        Try
         Dim presVref As Byte = ADCCalibration.Item(BkMark).refvoltage
 
         '----limit Vref
@@ -354,7 +358,6 @@ Partial Friend Class frm2xBar
 
         '----read vclamp current
 
-        PresUseQstSate = DeviceObj.UseQSTADC
         ' Two readings are taken, at mux addresses 240 and 241, each after a 100 ms wait. Only the
         ' second one is kept as currentvoltage.
         DeviceObj.MuxAddr = 240
@@ -390,9 +393,11 @@ Partial Friend Class frm2xBar
         ADCCalibration.Item(BkMark).currentvoltage = msg
         ADCCalibration.Item(BkMark).Offs = FormatEENum(DeviceObj.LowGainOffs(BkMark \ 5, devicenum, BkMark Mod 5), 8)
 
-        ' Reached only when no step above throws. An exception leaves sense compensation disabled.
-        DeviceObj.DisableSenseRescompforCalibration = False
-        DeviceObj.UseQSTADC = PresUseQstSate
+        Finally
+            ' Runs whether or not a step above throws.
+            DeviceObj.DisableSenseRescompforCalibration = False
+            DeviceObj.UseQSTADC = PresUseQstSate
+        End Try
     End Sub
 
     Private Sub cmdCalibrateAllADC_Click(ByVal eventSender As System.Windows.Forms.Button, ByVal eventArgs As EventArgs) Handles cmdCalibrateAllADC.Click
@@ -401,9 +406,8 @@ Partial Friend Class frm2xBar
             gUserMsgBox("Bias has to be turned on.", MsgBoxStyle.OkOnly, "EvteRen")
             Exit Sub
         End If
+        presMuxAddr = DeviceObj.MuxAddr
         Try
-
-            presMuxAddr = DeviceObj.MuxAddr
 
             devicenum = cmbDeviceSelection.SelectedIndex
 
@@ -420,6 +424,8 @@ Partial Friend Class frm2xBar
             DGVRebind(grdADCCalibration)
         Catch ex As Exception
             ExceptionHandler("cmdCalibrateAllADC_Click", ex, ErrModID)
+        Finally
+            DeviceObj.MuxAddr = presMuxAddr
         End Try
 
         ' Runs after the Try as well, so progress is reset to 0 even when a row fails.
