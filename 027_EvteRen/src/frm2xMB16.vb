@@ -97,6 +97,8 @@ Friend Class frm2xMB16
 
         Dim avgnum As Short
         Dim KKK As Integer
+        Dim oldADCGain, oldADCOffs As Single
+        Dim ADCCleared As Boolean = False
         Try
             Dim SetValues(), avg() As Double
             ' The entry minus one is the last array index. The default 5 gives AvgTime 4, which is
@@ -127,6 +129,9 @@ Friend Class frm2xMB16
 
             ' The ADC correction is cleared so the fit uses raw readings. The fitted values
             ' replace it at the end.
+            oldADCGain = DeviceObj.ADCGain
+            oldADCOffs = DeviceObj.ADCOffset
+            ADCCleared = True
             DeviceObj.ADCGain = 1
             DeviceObj.ADCOffset = 0
             DeviceObj.BiasEna = 0
@@ -190,6 +195,7 @@ Friend Class frm2xMB16
             RaiseEvent UpdateStatus("Gain (" & CStr(FormatEENum(gain, 8)) & ") is SET")
             DeviceObj.ADCGain = CSng(gain)
             DeviceObj.ADCOffset = CSng(offset)
+            ADCCleared = False
             cmdCalibrateBiasGain.Enabled = True
 
             ' Disconnect = True closes the serial port or drops the COM object. The empty message
@@ -199,6 +205,10 @@ Friend Class frm2xMB16
             ExceptionHandler(ex, ErrModID, "cmdCalibrateADC")
         Finally
             If FileOutput IsNot Nothing Then FileOutput.Close()
+            If ADCCleared Then
+                DeviceObj.ADCGain = oldADCGain
+                DeviceObj.ADCOffset = oldADCOffs
+            End If
             ' Re-running the handler reloads the text boxes from the new device values while
             ' calibration is checked.
             chkUseCalibration_CheckStateChanged(chkUseCalibration, New System.EventArgs)
@@ -208,6 +218,8 @@ Friend Class frm2xMB16
     End Sub
     Private Sub cmdCalibrateBiasGain_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCalibrateBiasGain.Click
         Dim FileOutput As StreamWriter = Nothing
+        Dim oldBiasGain, oldBiasOffs As Single
+        Dim BiasCleared As Boolean = False
 
         Try
             Dim LogValues(), SetValues(), avg() As Double
@@ -242,6 +254,9 @@ Friend Class frm2xMB16
 
             ' The correction is set to identity so SetBias sends the set points uncorrected while
             ' the readings are taken.
+            oldBiasGain = DeviceObj.BiasGain(-1)
+            oldBiasOffs = DeviceObj.BiasOffset(-1)
+            BiasCleared = True
             DeviceObj.BiasGain(-1) = 1
             DeviceObj.BiasOffset(-1) = 0
 
@@ -296,14 +311,15 @@ Friend Class frm2xMB16
             ' Meter readings are first and set points second, the reverse order of the ADC fit.
             regress.RegressionLin2(avg, LogValues, BIASLIMITPNT, offset, gain, 0)
 
-            ' A gain outside 0..250 is reported but not stored, so the device keeps gain 1 and
-            ' offset 0 from above.
+            ' A gain outside 0..250 is reported but not stored, so the device gets its previous
+            ' gain and offset back.
             If gain < 0 Or gain > 250 Then
                 RaiseEvent UpdateStatus("Gain (" & CStr(FormatEENum(gain, 8)) & ") is OUT OF SPEC")
             Else
                 RaiseEvent UpdateStatus("Gain (" & CStr(FormatEENum(gain, 8)) & ") is SET")
                 DeviceObj.BiasGain(-1) = CSng(gain)
                 DeviceObj.BiasOffset(-1) = CSng(offset)
+                BiasCleared = False
             End If
 
             cmdCalibrateBiasGain.Enabled = True
@@ -314,6 +330,10 @@ Friend Class frm2xMB16
             ExceptionHandler(ex, ErrModID, "cmdCalibrateBiasGain_Click")
         Finally
             If FileOutput IsNot Nothing Then FileOutput.Close()
+            If BiasCleared Then
+                DeviceObj.BiasGain(-1) = oldBiasGain
+                DeviceObj.BiasOffset(-1) = oldBiasOffs
+            End If
             chkBiasUseCalibration_CheckStateChanged(chkBiasUseCalibration, New System.EventArgs)
         End Try
 
@@ -334,7 +354,7 @@ Friend Class frm2xMB16
 
             DeviceObj.BiasRange = CShort(cmbBiasRange.SelectedIndex)
 
-            ' The button is enabled again only at the end of the path that writes the offset.
+            ' The button is enabled again when the handler leaves the Try.
             cmdCalibrateBiasOffset.Enabled = False
 
             Select Case Me.cmbManual.SelectedIndex
@@ -393,9 +413,8 @@ Friend Class frm2xMB16
                 Else
                     RaiseEvent UpdateStatus("Value accepted: " & FormatEENum(TrimmedString, 8))
                 End If
-                ' The sign is compared on the point at index 1. MsbAvg applies from that point on,
-                ' and index 0 is stored as read.
-                If KKK = 1 Then
+                ' The sign is compared on the first point, and MsbAvg applies to every point.
+                If KKK = 0 Then
                     If Not ((Val(TrimmedString) < 0) = (LogValues(KKK) < 0)) Then
                         MsbAvg = -1
                     End If
@@ -411,9 +430,9 @@ Friend Class frm2xMB16
 
             Dim offset As Double
 
-            ' The regression runs only when KKK ends above 2, meaning three or more points.
+            ' The regression runs only when KKK ends above 1, meaning two or more points.
             ' Otherwise offset keeps its initial 0, and that 0 is written.
-            If KKK > 2 Then
+            If KKK > 1 Then
                 ' Only the offset result is kept; nothing holds the gain output.
                 regress.RegressionLin2(avg, LogValues, CShort(KKK - 1), offset, 0, 0)
             End If
@@ -426,6 +445,9 @@ Friend Class frm2xMB16
 
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "cmdCalibrateOffset")
+        Finally
+            If FileOutput IsNot Nothing Then FileOutput.Close()
+            cmdCalibrateBiasOffset.Enabled = True
         End Try
         ' This is outside the Try, so it runs after a caught exception but not after an Exit Sub
         ' inside the Try.
