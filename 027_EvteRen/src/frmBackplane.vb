@@ -40,7 +40,7 @@ Public Class frmBackplane : Implements frmMain.subForm
             ' behind it.
             tmrADCRefresh.Enabled = False
             RefreshADC()
-            tmrADCRefresh.Enabled = True
+            tmrADCRefresh.Enabled = chkAutoRefresh.Checked
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "TmrADCRefresh")
         End Try
@@ -92,6 +92,7 @@ Public Class frmBackplane : Implements frmMain.subForm
             txtminus15p.Text = Math.Abs(Me.DeviceObj.ADCData(2).CalcVal * Me.DeviceObj.ADCData(6).CalcVal).ToString("F3") & "W"
 
         Catch ex As Exception
+            chkAutoRefresh.Checked = False
             ExceptionHandler(ex, ErrModID, "TmrADCRefresh")
         End Try
     End Sub
