@@ -152,7 +152,7 @@ Friend Class frmDigitizer
             cmdSaveDataToFile.Enabled = False
 
             ' The local YVals hides the field, so saving does not disturb the plotted data.
-            DeviceObj.GetRawData(sel, XVals, YVals, True)
+            DeviceObj.GetRawData(sel + 1, XVals, YVals, True)
 
             ' The name has one-second resolution, and the writer overwrites. Two saves within the
             ' same second therefore keep only the last one.
@@ -420,7 +420,7 @@ Friend Class frmDigitizer
         Dim UBYVals As Integer
         Dim GND As Single = Nothing
         Dim i As Integer
-        Dim plotSubsets As Short
+        Dim plotSubsets As Short = 1
         Dim numSubsets As Short
         Dim startSubset As Short
         Dim gain As Single
@@ -522,10 +522,12 @@ Friend Class frmDigitizer
     Private Sub txtFrontEndGain_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFrontEndGain.TextChanged
         ' An empty, non-numeric or zero entry stores a gain of 1, so FrontEndGain is never set to
         ' 0 from this box.
-        If CDbl(VB.Val(txtFrontEndGain.Text)) = 0 Then
+        Dim g As Single
+        If Not Single.TryParse(txtFrontEndGain.Text, Globalization.NumberStyles.Float, Globalization.CultureInfo.CurrentCulture, g) Then g = CSng(VB.Val(txtFrontEndGain.Text))
+        If g = 0 Then
             DeviceObj.FrontEndGain = 1
         Else
-            DeviceObj.FrontEndGain = Single.Parse(txtFrontEndGain.Text)
+            DeviceObj.FrontEndGain = g
         End If
     End Sub
 
