@@ -381,6 +381,7 @@ Friend Class frmHSD500
         Dim v As Double
         ' Cancel returns an empty string, which Val turns into 0.
         v = Val(InputBox("Please enter the actual frequency MHz output from the DCO", "", 150))
+        If v = 0 Then Exit Sub
         txtFxTal.Text = DeviceObj.si570.DCODetermineFXtal(v)
         DeviceObj.si570.DCOFxtal = CDbl(txtFxTal.Text)
     End Sub
@@ -492,7 +493,8 @@ Friend Class frmHSD500
     End Sub
 
     Private Sub txtSlaveAddr_lostFocus(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtSlaveAddr.LostFocus
-        DeviceObj.si570.I2CDevAddr = UShort.Parse(txtSlaveAddr.Text, Globalization.NumberStyles.HexNumber)
+        Dim a As UShort
+        If UShort.TryParse(txtSlaveAddr.Text, Globalization.NumberStyles.HexNumber, Nothing, a) Then DeviceObj.si570.I2CDevAddr = a
     End Sub
 
     Private Sub btnCapture_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCapture.Click
