@@ -68,7 +68,7 @@ Friend Class frmIntrf
             '-- Convert the string input to a UShort array
             idx = 0
             ' Reads 4-digit hex groups from the right end, so DataArray(0) holds the lowest 16
-            ' bits. With 6 digits only characters 3 to 6 are read, and the first two are not.
+            ' bits. With 6 digits characters 3 to 6 are read, and the first two fill the next slot.
             Cntr = Len(RawData) - 3
             While Cntr >= 1
                 TmpStr = Mid(RawData, Cntr, 4)
@@ -76,13 +76,16 @@ Friend Class frmIntrf
                 idx = idx + 1
                 Cntr = Cntr - 4
             End While
+            If Cntr > -3 Then
+                DataArray(idx) = UShort.Parse(Mid(RawData, 1, Cntr + 3), Globalization.NumberStyles.HexNumber)
+            End If
 
             lstExtractData.Items.Clear()
 
-            ' Runs Len*4\BitLen + 1 times. For example, 8 digits with length 8 give 5 fields. A
-            ' length of 0 throws and lands in the handler.
-            For Cntr = 0 To (Len(RawData) * 4) \ BitLen
-                lstExtractData.Items.Add(Hex(ExtractData(DataArray, Cntr * BitLen, BitLen)))
+            ' Runs once per BitLen bits from the start bit, counting a partial last field. For
+            ' example, 8 digits with length 8 give 4 fields. A length of 0 throws and lands in the handler.
+            For Cntr = 0 To (Len(RawData) * 4 - BitStart - 1) \ BitLen
+                lstExtractData.Items.Add(Hex(ExtractData(DataArray, BitStart + Cntr * BitLen, BitLen)))
             Next Cntr
 
         Catch ex As Exception
