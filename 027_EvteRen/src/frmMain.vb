@@ -136,7 +136,7 @@ Friend Class frmMain
                 End With
                 frmSD.ShowDialog()
                 If frmSD.dlgSelectDeviceResponse >= 0 Then
-                    If TrBoards.SelectedNode.Tag.ToString <> "" And Val(TrBoards.SelectedNode.Tag) > 0 Then
+                    If IsNumeric(TrBoards.SelectedNode.Tag) Then
                         pIOCardSlot = CShort(TrBoards.SelectedNode.Tag)
                         slotID = OwnerQST.HdwModules(pIOCardSlot).SlotNumber
                         OwnerQST.HdwModules(pIOCardSlot).ShutDownDevice()
@@ -162,6 +162,8 @@ Friend Class frmMain
             End If
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "TRBoards_MouseUp")
+        Finally
+            frmSD.Dispose()
         End Try
 
     End Sub
@@ -309,7 +311,9 @@ Friend Class frmMain
                 nMenu.Dock = DockStyle.Fill
                 c1Dock.TabPages.Add(subPage)
                 Dim bmp As New Bitmap(16, 16)
-                Graphics.FromImage(bmp).DrawImage(nMenu.Icon.ToBitmap, 0, 0, bmp.Width + 1, bmp.Height + 1)
+                Using g As Graphics = Graphics.FromImage(bmp), ico As Bitmap = nMenu.Icon.ToBitmap
+                    g.DrawImage(ico, 0, 0, bmp.Width + 1, bmp.Height + 1)
+                End Using
                 subPage.Image = bmp
 
                 nMenu.Show()
@@ -317,7 +321,7 @@ Friend Class frmMain
                 If DLLVersion <> "" Then nMenu.Text = nMenu.Text & " | v." & DLLVersion
                 subPage.Text = nMenu.Text
                 'add the ee menu if the device has an ee
-                chkEEproms_CheckedChanged(chkRegs, New System.EventArgs)
+                chkEEproms_CheckedChanged(chkEEproms, New System.EventArgs)
 
             End If
         Catch ex As Exception
