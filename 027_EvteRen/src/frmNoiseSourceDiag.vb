@@ -46,13 +46,16 @@ Friend Class frmNoiseSourceDiag
         End If
         ' Hardware capture is turned off for this single-frequency trace and turned back on only
         ' if this handler was the one that turned it off.
-        Me.DeviceObj.GetTrace(freq, freq, 0, 32, power, volt, Me.DeviceObj.MRResistance)
-        txtVoltage.Text = volt(1, 0).ToString("F3")
-        ' The amplitude units are put back to their value from before the trace.
-        Me.DeviceObj.AmpUnits = OrigScaleUnit
-        If changed Then
-            Me.DeviceObj.UseHardwareCapture = True
-        End If
+        Try
+            Me.DeviceObj.GetTrace(freq, freq, 0, 32, power, volt, Me.DeviceObj.MRResistance)
+            txtVoltage.Text = volt(1, 0).ToString("F3")
+        Finally
+            ' The amplitude units are put back to their value from before the trace.
+            Me.DeviceObj.AmpUnits = OrigScaleUnit
+            If changed Then
+                Me.DeviceObj.UseHardwareCapture = True
+            End If
+        End Try
     End Sub
 
     Private Sub frmNoiseSourceDiag_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Load
@@ -61,7 +64,7 @@ Friend Class frmNoiseSourceDiag
             Me.reg.Intrf = Me.DeviceObj.NSource
             Me.reg.InitControl()
 
-            If Not DeviceObj Is Nothing Then
+            If Me.DeviceObj.NSource IsNot Nothing Then
                 Me.Text = DeviceObj.NSource(0) & "   <" & Me.DeviceObj.NSource.objIF.TAG & ">"
             Else
                 Me.Text = "Onboard noise source diagnostics"
