@@ -43,6 +43,7 @@ Friend Class frmPGen
     Private Sub frmPGen_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Stop polling so no tick runs against the closing form.
         tmrAutoUpdate.Enabled = False
+        tmrLocalPollForTestStop.Enabled = False
     End Sub
 
     Private Sub frmPGen_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
@@ -281,27 +282,34 @@ Friend Class frmPGen
 #Region "start MB"
 
     Private Sub btnConfigSEQ_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConfigSEQ.Click
-        'configure internal sequence table
-        Dim SigGenPGAvgs As UInt16 = UInt16.Parse(txtAverages.Text)
-        ' The sequencer table is configured before the sig-gens get their average setting.
-        DeviceObj.ConfigurePGSeq(UInt16.Parse(txtNumSteps.Text), Single.Parse(txtStepDelay.Text), SigGenPGAvgs)
+        Try
+            'configure internal sequence table
+            Dim SigGenPGAvgs As UInt16 = UInt16.Parse(txtAverages.Text)
+            Dim NumSteps As UInt16 = UInt16.Parse(txtNumSteps.Text)
+            Dim StepDelay As Single = Single.Parse(txtStepDelay.Text)
+            ' The sig-gen takes the average count as a power of two: 16 averages writes 4.
+            ' Other counts are rounded by CUShort. A count of 0 gives negative infinity,
+            ' which CUShort cannot convert, so it throws.
+            Dim AvgPow As UShort = CUShort(Math.Log(SigGenPGAvgs, 2.0))
+            ' The sequencer table is configured before the sig-gens get their average setting.
+            DeviceObj.ConfigurePGSeq(NumSteps, StepDelay, SigGenPGAvgs)
 
-        'Also Configure sig-gen's internal averages
-        For Each bp As clsUnknownDevice In RootObj.HdwModules
-            If TypeOf bp Is clsQSTG5 Then
-                With CType(bp, clsQSTG5)
-                    ' The sig-gen takes the average count as a power of two: 16 averages writes 4.
-                    ' Other counts are rounded by CUShort. A count of 0 gives negative infinity,
-                    ' which CUShort cannot convert, so it throws.
-                    .objIF.SetRegB(.BaseAddress + 7, 15, CUShort(Math.Log(SigGenPGAvgs, 2.0)))
-                End With
-            End If
-        Next
+            'Also Configure sig-gen's internal averages
+            For Each bp As clsUnknownDevice In RootObj.HdwModules
+                If TypeOf bp Is clsQSTG5 Then
+                    With CType(bp, clsQSTG5)
+                        .objIF.SetRegB(.BaseAddress + 7, 15, AvgPow)
+                    End With
+                End If
+            Next
 
-        RefreshConfigSeq()
-        ' Gray text marks the settings as sent. Only edits to the step count or delay turn it
-        ' black again, not edits to the average count.
-        btnConfigSEQ.ForeColor = SystemColors.GrayText
+            RefreshConfigSeq()
+            ' Gray text marks the settings as sent. Only edits to the step count or delay turn it
+            ' black again, not edits to the average count.
+            btnConfigSEQ.ForeColor = SystemColors.GrayText
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "btnConfigSEQ")
+        End Try
     End Sub
 
     Private Sub txtNumSteps_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtNumSteps.TextChanged, txtStepDelay.TextChanged
@@ -336,21 +344,25 @@ Friend Class frmPGen
 
     Private Sub txtVal_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtVal1.KeyUp, txtVal2.KeyUp, txtVal3.KeyUp
         ' The array order maps txtVal1-3 to channel 0-2 and to EEPROM fields 1-3 and 4-6.
-        Dim index As Integer = Array.IndexOf(New TextBox() {txtVal1, txtVal2, txtVal3}, sender)
-        Dim DACLSB As Single = Single.Parse(DeviceObj.eeSPIPG.EEGetField(4 + index))
-        Dim DACOS As Single = Single.Parse(DeviceObj.eeSPIPG.EEGetField(1 + index))
-        If e.KeyCode = Keys.Enter Then
-            'Write the PG value
-            Dim OBJ As TextBox = CType(sender, TextBox)
-            Dim str As String = OBJ.Text
-            ' Inverse of the level calculation: code = 1000 * (level - offset) / scale. Example:
-            ' level 2.5, offset 0.5, scale 2 gives 1000.
-            DeviceObj.DACOutput(CType(index, clsSequencer.DACChan)) = (1000.0F * (Single.Parse(str) - DACOS) / DACLSB)
-            ' Rewrite the box from what DACOutput returns, so it shows the level the channel holds
-            ' rather than the typed text.
-            OBJ.Text = (DeviceObj.DACOutput(CType(index, clsSequencer.DACChan)) * DACLSB * 0.001 + DACOS).ToString("F2")
-            e.Handled = True
-        End If
+        Try
+            If e.KeyCode = Keys.Enter Then
+                Dim index As Integer = Array.IndexOf(New TextBox() {txtVal1, txtVal2, txtVal3}, sender)
+                Dim DACLSB As Single = Single.Parse(DeviceObj.eeSPIPG.EEGetField(4 + index))
+                Dim DACOS As Single = Single.Parse(DeviceObj.eeSPIPG.EEGetField(1 + index))
+                'Write the PG value
+                Dim OBJ As TextBox = CType(sender, TextBox)
+                Dim str As String = OBJ.Text
+                ' Inverse of the level calculation: code = 1000 * (level - offset) / scale. Example:
+                ' level 2.5, offset 0.5, scale 2 gives 1000.
+                DeviceObj.DACOutput(CType(index, clsSequencer.DACChan)) = (1000.0F * (Single.Parse(str) - DACOS) / DACLSB)
+                ' Rewrite the box from what DACOutput returns, so it shows the level the channel holds
+                ' rather than the typed text.
+                OBJ.Text = (DeviceObj.DACOutput(CType(index, clsSequencer.DACChan)) * DACLSB * 0.001 + DACOS).ToString("F2")
+                e.Handled = True
+            End If
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtVal_KeyUp")
+        End Try
     End Sub
 
     Private Sub txtVal_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtVal1.MouseDoubleClick, txtVal2.MouseDoubleClick, txtVal3.MouseDoubleClick
