@@ -559,7 +559,7 @@ Partial Class frmQST2010
         '
         'hp1
         '
-        Me.hp1.HelpNamespace = "C:\Users\jsmith\Documents\DrExplain projects\VELVOVO2010 Documentation.chm"
+        Me.hp1.HelpNamespace = System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "VELVOVO2010 Documentation.chm")
         '
         'GroupBox1
         '
