@@ -84,24 +84,28 @@ Friend Class frmQST2010
     Private Sub btnSingleRead_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnSingleRead.Click
         btnSingleRead.Enabled = False
         Cursor.Current = Windows.Forms.Cursors.WaitCursor
-        If chkBurstMode.Checked Then
-            ' One word per Count, read as one block from consecutive addresses. Only the last word
-            ' is displayed.
-            Dim Value(Int32.Parse(txtCount.Text) - 1) As UInt16
-            OwnerQST.objRoot.GetRegBlock(UInt16.Parse(txtAddr.Text, System.Globalization.NumberStyles.HexNumber), Value, 1)
-            lblSingleRead.Text = Value(Integer.Parse(txtCount.Text) - 1).ToString("X4")
-        Else
-            Dim Value As UInt16
-            Dim I As Integer
-            ' Reads the same address Count times. The label keeps only the final value.
-            For I = 0 To Int32.Parse(txtCount.Text) - 1
-                Value = OwnerQST.objRoot.GetRegWord(UInt16.Parse(txtAddr.Text, System.Globalization.NumberStyles.HexNumber))
-                lblSingleRead.Text = Value.ToString("X4")
-            Next
-        End If
-
-        Cursor.Current = Windows.Forms.Cursors.Default
-        btnSingleRead.Enabled = True
+        Try
+            If chkBurstMode.Checked Then
+                ' One word per Count, read as one block from consecutive addresses. Only the last
+                ' word is displayed.
+                Dim Value(Int32.Parse(txtCount.Text) - 1) As UInt16
+                OwnerQST.objRoot.GetRegBlock(UInt16.Parse(txtAddr.Text, System.Globalization.NumberStyles.HexNumber), Value, 1)
+                lblSingleRead.Text = Value(Integer.Parse(txtCount.Text) - 1).ToString("X4")
+            Else
+                Dim Value As UInt16
+                Dim I As Integer
+                ' Reads the same address Count times. The label keeps only the final value.
+                For I = 0 To Int32.Parse(txtCount.Text) - 1
+                    Value = OwnerQST.objRoot.GetRegWord(UInt16.Parse(txtAddr.Text, System.Globalization.NumberStyles.HexNumber))
+                    lblSingleRead.Text = Value.ToString("X4")
+                Next
+            End If
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "btnSingleRead_Click")
+        Finally
+            Cursor.Current = Windows.Forms.Cursors.Default
+            btnSingleRead.Enabled = True
+        End Try
         btnSingleRead.Select()
     End Sub
 
@@ -190,20 +194,25 @@ Friend Class frmQST2010
         ' Lets the disabled form repaint before the blocking bus calls.
         Application.DoEvents()
         Cursor.Current = Cursors.WaitCursor
-        If chkBurstMode.Checked Then
-            Dim Value(Int32.Parse(txtCount.Text) - 1) As UInt16
-            For I As Integer = 0 To Int32.Parse(txtCount.Text) - 1
-                ' Burst mode writes the same data word Count times as one block.
-                Value(I) = UInt16.Parse(txtData.Text, System.Globalization.NumberStyles.HexNumber)
-            Next
-            OwnerQST.objRoot.SetRegBlock(UInt16.Parse(txtAddr.Text, System.Globalization.NumberStyles.HexNumber), Value, 1)
-        Else
-            For I As Integer = 0 To Int32.Parse(txtCount.Text) - 1
-                OwnerQST.objRoot.SetRegWord(UInt16.Parse(txtAddr.Text, System.Globalization.NumberStyles.HexNumber), UInt16.Parse(txtData.Text, System.Globalization.NumberStyles.HexNumber))
-            Next
-        End If
-        Cursor.Current = Cursors.Default
-        Me.Enabled = True
+        Try
+            If chkBurstMode.Checked Then
+                Dim Value(Int32.Parse(txtCount.Text) - 1) As UInt16
+                For I As Integer = 0 To Int32.Parse(txtCount.Text) - 1
+                    ' Burst mode writes the same data word Count times as one block.
+                    Value(I) = UInt16.Parse(txtData.Text, System.Globalization.NumberStyles.HexNumber)
+                Next
+                OwnerQST.objRoot.SetRegBlock(UInt16.Parse(txtAddr.Text, System.Globalization.NumberStyles.HexNumber), Value, 1)
+            Else
+                For I As Integer = 0 To Int32.Parse(txtCount.Text) - 1
+                    OwnerQST.objRoot.SetRegWord(UInt16.Parse(txtAddr.Text, System.Globalization.NumberStyles.HexNumber), UInt16.Parse(txtData.Text, System.Globalization.NumberStyles.HexNumber))
+                Next
+            End If
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "btnSingleWrite_Click")
+        Finally
+            Cursor.Current = Cursors.Default
+            Me.Enabled = True
+        End Try
 
     End Sub
 
@@ -225,7 +234,7 @@ Friend Class frmQST2010
                 Char1 = Mid(s, i, 1)
                 If IsNumeric(Char1) Then
                     If Val(Char1) = 0 Then
-                        Value(j) = regVal And &HFE
+                        Value(j) = regVal And &HFFFE
                     Else
                         Value(j) = regVal Or 1
                     End If
