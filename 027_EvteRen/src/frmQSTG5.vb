@@ -40,15 +40,17 @@ Friend Class frmQSTG5
             '****** Init form with current value from IFC *******
             'ADC control registers are automatically done in class
 
-            cmbVA1.SelectedIndex = DeviceObj(clsQSTG5.ADCSources.ADCVA1) And &H7
+            Dim va1 As Integer = CInt(DeviceObj(clsQSTG5.ADCSources.ADCVA1))
+            cmbVA1.SelectedIndex = va1 And &H7
             ' Bit 3 of the VA1 source register is the ON flag and the low three bits select one of
             ' the eight sources in cmbVA1.
-            If (DeviceObj(clsQSTG5.ADCSources.ADCVA1) >> 3) And &H1 Then
+            If (va1 >> 3) And &H1 Then
                 chkVA1ON.Checked = True
             End If
 
-            cmbVA2.SelectedIndex = DeviceObj(clsQSTG5.ADCSources.ADCVA2) And &H7
-            If (DeviceObj(clsQSTG5.ADCSources.ADCVA2) >> 3) And &H1 Then
+            Dim va2 As Integer = CInt(DeviceObj(clsQSTG5.ADCSources.ADCVA2))
+            cmbVA2.SelectedIndex = va2 And &H7
+            If (va2 >> 3) And &H1 Then
                 chkVA2ON.Checked = True
             End If
 
@@ -300,7 +302,7 @@ Friend Class frmQSTG5
             grfData.PeFunction.ReinitializeResetImage()
             grfData.Invalidate()
             Dim txtADCs() As TextBox = {txtADC1, txtADC0, txtADC2, txtADC3, txtADC4, txtADC5, txtADC6, txtADC7}
-            txtADCs(adcchan).Text = (1000 * Mean).ToString("F3")
+            txtADCs(Array.IndexOf(chkADCChannels, adcu(adcchan))).Text = (1000 * Mean).ToString("F3")
 
         Next
     End Sub
