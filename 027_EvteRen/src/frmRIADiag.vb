@@ -158,11 +158,14 @@ Friend Class frmRIADiag
         ' afterwards.
         bias_state = DeviceObj.BiasEna 'added 1/24/09
         DeviceObj.BiasEna = True 'added 1/24/09
-        n = Short.Parse(cmbSamples.Text)
-        Value = DeviceObj.MeasRes(n)
-        lblRes.Text = Value.ToString("F2")
-        RaiseEvent UpdateStatus("Resistance [avg " & n & "]: " & lblRes.Text)
-        DeviceObj.BiasEna = bias_state 'added 1/24/09
+        Try
+            n = Short.Parse(cmbSamples.Text)
+            Value = DeviceObj.MeasRes(n)
+            lblRes.Text = Value.ToString("F2")
+            RaiseEvent UpdateStatus("Resistance [avg " & n & "]: " & lblRes.Text)
+        Finally
+            DeviceObj.BiasEna = bias_state 'added 1/24/09
+        End Try
     End Sub
 
     Private Sub btnVCO_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnVCO.Click
