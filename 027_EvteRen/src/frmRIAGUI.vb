@@ -84,9 +84,12 @@ Const ErrModID As String = "frmRIAGUI: " 'Gets pre-pended to routine name in err
 		Dim samples As Short
 		Dim outInductance As Double
 		
-		' cmbSamples accepts typed text, so Short.Parse throws when the text is not a whole
-		' number.
-		samples = Short.Parse(cmbSamples.text)
+		' cmbSamples accepts typed text, so text that is not a whole number is reported and
+		' nothing is measured.
+		If Not Short.TryParse(cmbSamples.text, samples) Then
+			UpdateStatus1("Invalid sample count.")
+			Exit Sub
+		End If
 		outInductance = DeviceObj.Inductance(samples, Nothing)
 		lblInductance.text = CStr(System.Math.Round(outInductance, 3))
 		
@@ -181,7 +184,11 @@ Const ErrModID As String = "frmRIAGUI: " 'Gets pre-pended to routine name in err
 		Bias = DeviceObj.BiasEna
 		DeviceObj.BiasEna = True
 		
-		samples = Short.Parse(cmbSamples.text)
+		If Not Short.TryParse(cmbSamples.text, samples) Then
+			DeviceObj.BiasEna = Bias
+			UpdateStatus1("Invalid sample count.")
+			Exit Sub
+		End If
 		
 		Res = DeviceObj.MeasRes(samples)
 		lblRes.text = Res.ToString("F5")
