@@ -25,8 +25,9 @@ Friend Class frmSeq4xWD
         End If
     End Sub
     Private Sub txtFrequency_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFrequency.Leave
-        ' Double.Parse uses the current culture and throws on empty or non-numeric text.
-        DeviceObj.WDFrequency = Double.Parse(txtFrequency.Text)
+        ' Double.TryParse uses the current culture; empty or non-numeric text keeps the device value.
+        Dim freq As Double
+        If Double.TryParse(txtFrequency.Text, freq) Then DeviceObj.WDFrequency = freq
         ' Show the value as the device now holds it, with two decimals; for example, 1 becomes
         ' "1.00".
         txtFrequency.Text = DeviceObj.WDFrequency.ToString("F2")
