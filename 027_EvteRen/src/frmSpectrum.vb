@@ -314,7 +314,7 @@ Partial Friend Class frmSpectrum
             End Using
 
             'we can now knoow the array size
-            Using objReader As New StreamReader((AppDataPath & "\NoiseSourceRef.csv"))
+            Using objReader As New StreamReader((AppDataPath & "\OBSARIACal\NoiseSourceRef.csv"))
                 ' Each data row needs at least two comma-separated fields. Fields 0 and 1 go to
                 ' rows 0 and 1.
                 ReDim noisesource(1, numpoints - 1)
@@ -483,11 +483,16 @@ Partial Friend Class frmSpectrum
                         ReDim SumY(UBound(Freqs))
                         ReDim SumYB(UBound(Freqs))
                         ReDim SumYC(UBound(Freqs))
+                        ReDim XVals(UBound(Freqs))
+                        ReDim YVals(UBound(Freqs))
+                        ReDim YValsBOFF(UBound(Freqs))
+                        ReDim YValsBON(UBound(Freqs))
                         'before 4.0.9.5  the points was set at the first
                         ', but this causes the af puls of the scanner to affect
                         ' the results..
                         For i = 0 To UBound(Freqs)
                             TempVals(i) = Freqs(i)
+                            XVals(i) = Freqs(i)
                         Next i
                     End If
 
@@ -507,8 +512,8 @@ Partial Friend Class frmSpectrum
                         Next i
                     Else
                         ' Running mean over the passes so far. Passes giving 1, 2 and 3 yield SumY
-                        ' 6 and YVals 2. The Y arrays are not resized in this path, so they must
-                        ' already hold at least as many points as the sweep.
+                        ' 6 and YVals 2. The X and Y arrays are sized from the first trace of this
+                        ' Start.
                         nmrptAVE = nmrptAVE + 1
                         For i = 0 To UBound(TempVals)
                             SumY(i) = SumY(i) + cals(0, i)
