@@ -118,7 +118,7 @@ Friend Class frmSpectrumGUI
         If res = 0 Then
             UpdateStatus1("Calibration Success (" & Math.Round(CDec(DirectCast(sw, Stopwatch).ElapsedMilliseconds)) & ")")
         Else
-            lstStatus.Items.Add("Calibration Failed")
+            UpdateStatus1("Calibration Failed")
         End If
         ' The boxes are refreshed from the device whether calibration succeeded or failed.
         txtGain.Text = CStr(DeviceObj.FreqSlope)
@@ -128,6 +128,7 @@ Friend Class frmSpectrumGUI
     Private Sub cmdRereadFMRCalibration_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRereadFMRCalibration.Click
         Dim ErrMsg As String = ""
         DeviceObj.ReadCalibrationFile(ErrMsg)
+        If ErrMsg <> "" Then UpdateStatus1(ErrMsg)
     End Sub
 
     Private Sub cmdSaveToEEPROM_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSaveToEEPROM.Click
@@ -178,7 +179,7 @@ Friend Class frmSpectrumGUI
             cmbSamples.Items.Add("32")
             cmbSamples.Items.Add("64")
             cmbSamples.Items.Add("128")
-            Me.Text = DeviceObj.DeviceName(0) & "   <" & DeviceObj.objIF.TAG & ">"
+            If DeviceObj.objIF IsNot Nothing Then Me.Text = DeviceObj.DeviceName(0) & "   <" & DeviceObj.objIF.TAG & ">" Else Me.Text = DeviceObj.DeviceName(0)
 
             cmbDCGain.Items.Clear()
             cmbDCGain.Items.Add(CStr(DeviceObj.DCGain(0)))
@@ -233,12 +234,15 @@ Friend Class frmSpectrumGUI
             ' put back afterwards.
             curEna = DeviceObj.BiasEna
             DeviceObj.BiasEna = True
-            ' Text that is not a number is sent to ExceptionHandler before anything is measured.
-            NumSamp = Short.Parse(cmbSamples.Text)
-            Res = DeviceObj.MeasRes(NumSamp)
-            lblRes.Text = Res.ToString("F3")
-            UpdateStatus1("Resistance [avg " & NumSamp & "]: " & lblRes.Text)
-            DeviceObj.BiasEna = curEna
+            Try
+                ' Text that is not a number is sent to ExceptionHandler before anything is measured.
+                NumSamp = Short.Parse(cmbSamples.Text)
+                Res = DeviceObj.MeasRes(NumSamp)
+                lblRes.Text = Res.ToString("F3")
+                UpdateStatus1("Resistance [avg " & NumSamp & "]: " & lblRes.Text)
+            Finally
+                DeviceObj.BiasEna = curEna
+            End Try
         Catch exp As Exception
             ExceptionHandler(exp, ErrModID, "btnres_click")
         End Try
