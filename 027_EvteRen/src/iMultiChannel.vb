@@ -105,11 +105,12 @@ Module Extentions
         Dim IRead As Double
         Dim adjFact As Double
         Do
-            IRead = ch.ReadResistance(avg, subch)
+            IRead = ch.ReadVoltage(avg, subch)
             adjFact = targVBias / IRead
             If i < stepflts.Length Then
                 adjFact *= stepflts(i)
             End If
+            ch.Bias = CSng(ch.Bias * adjFact)
             i += 1
         Loop While Math.Abs(IRead * adjFact - targVBias) > 1
     End Sub
