@@ -76,7 +76,7 @@ Module modMain
         Dim timer_Renamed As New Quasi97.CStopWatchMM
         Try
             COM232.DiscardInBuffer()
-            COM232.WriteLine(command_Renamed & vbCrLf)
+            COM232.WriteLine(command_Renamed)
             timer_Renamed.Reset()
             Do
             Loop While timer_Renamed.ElapsedTime < 100
