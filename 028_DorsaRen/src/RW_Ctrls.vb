@@ -193,6 +193,7 @@ Public Class clsBatchParser : Implements IDisposable
 		If Not Me.disposedValue Then
 			If disposing Then
 
+				BatchOp = Nothing
 				' A Nothing parent means the controls were already removed from any table.
 				PrntTable = SCLabel.Parent
 				If Not PrntTable Is Nothing Then
@@ -205,6 +206,13 @@ Public Class clsBatchParser : Implements IDisposable
 					PrntTable.Controls.Remove(SCValue)
 					PrntTable.Controls.Remove(SCFormula)
 					PrntTable.Controls.Remove(SCRemove)
+					SCLabel.Dispose()
+					SCFrom.Dispose()
+					SCTo.Dispose()
+					SCHex.Dispose()
+					SCValue.Dispose()
+					SCFormula.Dispose()
+					SCRemove.Dispose()
 					' After this row's style is removed, every control below it moves up one row
 					' to close the gap.
 					PrntTable.RowStyles.RemoveAt(sRow)
@@ -491,6 +499,14 @@ Public Class clsSingleWriteCtrls : Implements IDisposable
 					PrntTable.Controls.Remove(SCHex)
 					PrntTable.Controls.Remove(SCValue)
 					PrntTable.Controls.Remove(SCFormula)
+					SCName.Dispose()
+					SCAddr.Dispose()
+					SCMAsk.Dispose()
+					SCDoIT.Dispose()
+					SCHex.Dispose()
+					SCValue.Dispose()
+					SCFormula.Dispose()
+					ContMenuDoIt.Dispose()
 					PrntTable.RowStyles.RemoveAt(sRow)
 					For Each wCtrl In PrntTable.Controls
 						Dim wctrlRow As Integer
