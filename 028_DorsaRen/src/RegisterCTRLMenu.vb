@@ -95,7 +95,7 @@ Public Class RegisterCTRLMenu
         Try
 
             DBPtr.Open()
-            cmdAddr = New OleDb.OleDbCommand("SELECT * FROM " & AddrTable & " WHERE " & WHEREClause & " ORDER BY Addr")
+            cmdAddr = New OleDb.OleDbCommand("SELECT * FROM " & AddrTable & If(WHEREClause = "", "", " WHERE " & WHEREClause) & " ORDER BY Addr")
             cmdAddr.Connection = DBPtr
             Dim ab As OleDb.OleDbCommand = cmdAddr
 
@@ -154,7 +154,7 @@ Public Class RegisterCTRLMenu
 
         i = cmbAddrSelection.SelectedIndex
         Dim ad As AddrType = Nothing
-        If i < KnownAddresses.Count Then ad = KnownAddresses.Item(i)
+        If i >= 0 AndAlso i < KnownAddresses.Count Then ad = KnownAddresses.Item(i)
 
         If ad Is Nothing Then Return
 
@@ -235,6 +235,7 @@ Public Class RegisterCTRLMenu
     Private Sub AddToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AddToolStripMenuItem.Click
         Dim nn As String
         nn = InputBox("Enter the name for the tab", , "BatchWr2")
+        If nn = "" Then Exit Sub
         AddBurstPage(nn)
     End Sub
 
@@ -242,7 +243,10 @@ Public Class RegisterCTRLMenu
         If tb Is Nothing Then
             tb = BatchGroup.SelectedTab
         End If
+        If tb Is Nothing Then Return
+        Dim ctl As Control = tb.Controls(0)
         tb.Controls.RemoveAt(0)
+        ctl.Dispose()
         BatchGroup.TabPages.Remove(tb)
     End Sub
 
@@ -257,6 +261,7 @@ Public Class RegisterCTRLMenu
     Private Sub cmbAddrSelection_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbAddrSelection.SelectedIndexChanged
 
         LoadBitTable()
+        If cmbAddrSelection.SelectedIndex < 0 Then Return
         Dim ad As AddrType = KnownAddresses.Item(cmbAddrSelection.SelectedIndex)
         grdBits.Columns("Read").Visible = ad.ReadAccess
         grdBits.Columns("Write").Visible = ad.WriteAccess
