@@ -53,9 +53,10 @@ Public Class clsBatchOper
             MsgBox("Could not parse the address. Please check and try again")
             Exit Sub
         End If
-        ' Total bits is parsed as decimal, unlike the hex address, and Integer.Parse throws on
-        ' non-numeric text.
-        tb = Integer.Parse(txtTotalBits.Text)
+        ' Total bits is parsed as decimal, unlike the hex address. Non-numeric text counts as 0.
+        If Not Integer.TryParse(txtTotalBits.Text, tb) Then
+            tb = 0
+        End If
         If tb = 0 Then
             MsgBox("Please set total bits to read and try again")
             Exit Sub
@@ -154,6 +155,10 @@ Public Class clsBatchOper
         For Each DelItem In DelRecAr
             dbCom.CommandText = "DELETE * FROM BurstOp WHERE BurstOpID=" & CStr(DelItem)
             dbCom.ExecuteNonQuery()
+            dbCom.CommandText = "DELETE * FROM BurstParser WHERE BurstOpID=?"
+            AddParameter(dbCom, CStr(DelItem))
+            dbCom.ExecuteNonQuery()
+            dbCom.Parameters.Clear()
         Next
         dbCom.CommandText = "INSERT INTO BurstOp (SetupName,BoardIdentifier,SortIndex,Label,Addr,TotalWords,HexValue) " & _
         "VALUES (?,?," & CStr(sord) & _
