@@ -161,6 +161,7 @@ Public Class Application
                 If v Then
                     RemoveMSGTransf(QSplitOpt)
                     FieldSplit = Nothing
+                    FSPresent = False
                 Else
                     InitSplitter()
                 End If
