@@ -327,6 +327,7 @@ Partial Public Class clsAngleIBias
                                 ' Cycle repeatability needs every cycle's data, so it runs only on
                                 ' the last cycle.
                                 If algStep.Cycle = _Cycles Then
+                                    tmpRs.Results.Rows.Clear()
                                     CalcCycleRep(currRt.TypeName, CStr(_FineSweep), FinePrefix, rsOut.Data, ResultDefs, _SweepCenter, tmpRs)
                                     ' Turning the flag off here makes the generic copy below skip,
                                     ' because cycle repeatability rows were already added to every
