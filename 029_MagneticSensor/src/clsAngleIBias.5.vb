@@ -253,7 +253,7 @@ Inherits clsQSTTestNET
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, modTransvCalc.GurAtTest.Min, minV.ToString("F3"), cycleNum, True)
 
             '**  asymmetry
-            Dim hCenter As Double = _SweepCenter + (hStart + hEnd) / 2
+            Dim hCenter As Double = (hStart + hEnd) / 2
             Dim asymDen, diffBest As Double
             Dim j As Integer
             Dim slopeBuf() As Double
