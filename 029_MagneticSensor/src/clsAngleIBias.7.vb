@@ -46,6 +46,8 @@ Partial Public Class clsAngleIBias
         Dim StaticFieldStored = FieldSplit.StaticField(OfsFldAxis(SweepPlane))
         Dim DMS As Boolean = PrevHrdwrState.DualChanMode
         Dim CBoth As Boolean = qst.QuasiParameters.CaptureBothChannels
+        TempRestInputs = MRChan
+        TempRestInputs2 = qst.QSTHardware.MRChannel
         Try
             If FSPresent Then FieldSplit.GetFieldAngle(sv(0), sv(1))
 
@@ -642,7 +644,7 @@ Partial Public Class clsAngleIBias
             End If
             .AddParameters(colParameters)
             .AddStressParameters(Precond, Precond.ID)
-            .AddStressParameters(Stress, Precond.ID)
+            .AddStressParameters(Stress, Stress.ID)
 
         End With
     End Sub
