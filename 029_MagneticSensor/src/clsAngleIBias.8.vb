@@ -397,9 +397,9 @@ Partial Public Class clsAngleIBias
         Dim deltaMR2 As Double = Math.Abs(clsTempVar.MRV(0) - min / 1000)
         Dim delta As Double = Math.Max(deltaMR, deltaMR2) * 1.05
         ' VoltBuf is in microvolts, so dividing by 1000 gives millivolts, and 5% is added as
-        ' headroom. For example, a max of 250000 gives r = 262.5, which picks range 300 with
-        ' gain select 2.
-        Dim r As Double = max / 1000 * 1.05
+        ' headroom. For example, a peak magnitude of 250000 gives r = 262.5, which picks range
+        ' 300 with gain select 2.
+        Dim r As Double = Math.Max(absmax, absmin) / 1000 * 1.05
         If r > 3000 Then
             qst.Barx2G3Parameters.ResistanceGainSelect = 4
             UsedMeasureRange = 6500
