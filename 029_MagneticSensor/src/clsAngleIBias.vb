@@ -385,6 +385,7 @@ Partial Public Class clsAngleIBias
         Dim Index As Integer
         Dim qstHW As QST2001Plus = qst.QSTHardware
         Dim SaveMRC As Short = qstHW.MRChannel
+        Dim SkipHPSave As Boolean = qstHW.SkipAutoLoGainCal
         Dim stopWatch As New CStopWatchMM
         Dim ratioBase As Single = 100
 
@@ -400,7 +401,6 @@ Partial Public Class clsAngleIBias
 
             ' In dual-channel mode no sweep is run here, and MeasureV also returns at once.
             If Not qstHW.DualChanMode Then
-                Dim SkipHPSave As Boolean
                 Dim ratio As Single 'represents the field ratio at the currrent field strength relative to the maximum field
                 ' Auto low-gain calibration is suppressed for the whole sweep and the previous
                 ' setting is put back afterwards.
@@ -456,6 +456,7 @@ Partial Public Class clsAngleIBias
             ExceptionHandler("DoRunAngleTransfer", ex, ErrModID)
         Finally
             qstHW.MRChannel = SaveMRC
+            qstHW.SkipAutoLoGainCal = SkipHPSave
         End Try
     End Sub
     '   -------------------------------
@@ -653,9 +654,14 @@ Partial Public Class clsAngleIBias
 
             End If
 
-            ' absXYArray is filled only in the hysteresis block above, so these results depend
-            ' on that block running. MaxHcInd indexes the first half of FieldVals.
+            ' absXYArray is filled in the hysteresis block above, or here when that block did
+            ' not run. MaxHcInd indexes the first half of FieldVals.
             If ResultDefs.NativeResultsEnabled(myNV.MaxHyst, myNV.MaxHystAt) Then
+                If absXYArray Is Nothing Then
+                    up = gFrCW.Subset1D(voltVal, 0, axesBounds)
+                    down = gFrCW.Reverse1D(gFrCW.Subset1D(voltVal, axesBounds, axesBounds))
+                    absXYArray = gFrCW.AbsArray(gFrCW.SubArray(up, down))
+                End If
                 gFrCW.MaxMin1D(absXYArray, hmax, MaxHcInd, 0, 0, 0, -1)
                 HmaxLoc = FieldVals(MaxHcInd)
                 ResultDefs.AddNativeResult(rslt, myNV.MaxHyst, hmax.ToString("F3"), myCycle)
@@ -704,10 +710,10 @@ Partial Public Class clsAngleIBias
             ' Units other than PercentFR and Ohm leave DRR and drrMin at 0.
             Select Case _AmpUnits
                 Case UnitsEnum.mV
-                    DRR = 100 * RemoveBleedOff.Invoke(PkpKAmp / IBias) / resist
+                    If IBias <> 0.0! Then DRR = 100 * RemoveBleedOff.Invoke(PkpKAmp / IBias) / resist
                     drrMin = 100 * (0.001 * FrAmpMax - 0.001 * FrAmpMin) / (0.001! * FrAmpMin + tv.MRV(MRChannel))
                 Case UnitsEnum.Ohm
-                    DRR = 100 * RemoveBleedOff.Invoke(PkpKAmp / resist)
+                    If IBias <> 0.0! Then DRR = 100 * RemoveBleedOff.Invoke(PkpKAmp / resist)
                     drrMin = 100 * (PkpKAmp / FrAmpMin)
                 Case Else
             End Select
