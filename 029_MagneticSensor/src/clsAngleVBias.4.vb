@@ -352,6 +352,7 @@ Partial Public Class clsAngleVBias
                             ' SkipUnitSet is cleared so the copy after this Select does not add it
                             ' again at the current cycle.
                             If algStep.Cycle = _Cycles Then
+                                rs0.Results.Rows.Clear()
                                 CalcCycleRep(slpVal.TypeName, CStr(_FineSweep), FinePrefix, RSOut.Data, ResultDefs, _SweepCenter, rs0)
                                 SkipUnitSet = False
                                 For o = 0 To rs0.Results.Rows.Count - 1
