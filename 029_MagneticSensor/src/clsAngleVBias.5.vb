@@ -36,6 +36,7 @@ Partial Public Class clsAngleVBias
 
                     With ResultDefs
                         For Each Func As String In New String() {myRsType.slp, myRsType.atTest, myRsType.HcMax, myRsType.CycleRep}
+                            ResIn = New ResultNet
                             ' Pad ResIn to RSOut's column count so rows built here match the
                             ' output table's layout.
                             While (ResIn.Results.Columns.Count < RSOut.Results.Columns.Count)
@@ -114,6 +115,7 @@ Partial Public Class clsAngleVBias
 
                     With ResultDefs
                         For Each Func As String In New String() {myRsType.slp, myRsType.atTest, myRsType.HcMax, myRsType.CycleRep}
+                            ResIn = New ResultNet
                             While (ResIn.Results.Columns.Count < RSOut.Results.Columns.Count)
                                 ResIn.Results.Columns.Add()
                             End While
@@ -242,7 +244,7 @@ Partial Public Class clsAngleVBias
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Max, fMaxRight.ToString("F3"), cycleNum, True)
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Min, fMinRight.ToString("F3"), cycleNum, True)
 
-            Dim FieldatHR As Double = _SweepCenter + (subrng0 + subrng1) / 2
+            Dim FieldatHR As Double = (subrng0 + subrng1) / 2
 
             'Find the points nearest the mid-range field on each half of the sweep
             For i As Integer = 0 To Fbuf1D.GetUpperBound(0) \ 2
@@ -346,7 +348,7 @@ Partial Public Class clsAngleVBias
 
             If tv.MRI(ch) = 0 Then
                 drrP = 0
-            End If
+            Else
             ' drr is MRV / MRI for the channel chosen by the hardware.
             Dim drr As Single = CSng(tv.MRV(ch) / tv.MRI(ch))
             If _AmpUnits = UnitsEnum.uV Then
@@ -358,6 +360,7 @@ Partial Public Class clsAngleVBias
             Else
                 ' In other units, VPkPk is divided by drr directly, with no current division.
                 drrP = 100 * (VPkPk / drr)
+            End If
             End If
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.drr, Math.Round(drrP, 3), cycleNum, True)
 
