@@ -115,7 +115,7 @@ Partial Public Class clsAngleVBias
             AddUserResult(rslt, Func, usrPrefix, modTransvCalc.GurAtTest.Max, Max.ToString("F3"), cycleNum, True)
             AddUserResult(rslt, Func, usrPrefix, modTransvCalc.GurAtTest.Min, min.ToString("F3"), cycleNum, True)
 
-            centerField = _SweepCenter + (userSpan + userSpanEnd) / 2
+            centerField = (userSpan + userSpanEnd) / 2
             ' This finds the nearest sample to centerField in each half. Both indices start at 0,
             ' and ties keep the earlier index because the comparison is strict.
             For j = 0 To tmpBufVolt.GetUpperBound(0) \ 2
