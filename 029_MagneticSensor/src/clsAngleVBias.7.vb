@@ -203,7 +203,7 @@ Partial Public Class clsAngleVBias
         End If
         rslt.AddParameters(colParameters)
         rslt.AddStressParameters(Precond, Precond.ID)
-        rslt.AddStressParameters(Stress, Precond.ID)
+        rslt.AddStressParameters(Stress, Stress.ID)
 
     End Sub
 
@@ -438,7 +438,7 @@ Partial Public Class clsAngleVBias
             Next
         End If
         'One row for angle, two for each cycle,For Rev, (Ch0.For, Ch0.Rev, Ch1.For, Ch1.Rev if two coils)
-        Dim CalRowch0f As Integer = 1 + ((algStep.Cycle - 1) * 2)
+        Dim CalRowch0f As Integer = 1 + ((algStep.Cycle - 1) * If(Me.MRChan = eMRChan.BOTH, 4, 2))
         Dim CalRowch0r As Integer = CalRowch0f + 1
         Dim CalRowch1f As Integer = CalRowch0r + 1
         Dim CalRowch1r As Integer = CalRowch1f + 1
