@@ -609,6 +609,7 @@ Partial Public Class clsAngleVBias
 
             If ResultDefs.NativeResultsEnabled(myNV.MaxHyst, myNV.MaxHystAt) Then
                 Dim mHAt As Double, MH1 As Integer
+                If AbsRs3 Is Nothing Then AbsRs3 = gFrCW.AbsArray(gFrCW.SubArray(gFrCW.Subset1D(Dtc, 0, IntHR), gFrCW.Reverse1D(gFrCW.Subset1D(Dtc, IntHR, IntHR))))
                 gFrCW.MaxMin1D(AbsRs3, mH, MH1, 0, 0, 0, -1)
 
                 ' MH1 indexes AbsRs3, which follows forward-half indexing, so Htc(MH1) is the
@@ -656,7 +657,6 @@ Partial Public Class clsAngleVBias
 
 
             Dim DrperMohms As Double, DrRmin As Double
-            If tv.MRI(SaveMR) = 0 Then DrperMohms = 0
             Dim MinZeroOffs_A As Single = RemoveBleedOff(tv.MRV(SaveMR) / tv.MRI(SaveMR))
 
             If _AmpUnits = UnitsEnum.uA Then 'Two point measurement
@@ -672,6 +672,7 @@ Partial Public Class clsAngleVBias
                 DrperMohms = 100 * (RemoveBleedOff(Amp) / MinZeroOffs_A)
                 DrRmin = 100 * (Amp / Min1)
             End If
+            If tv.MRI(SaveMR) = 0 Then DrperMohms = 0
             ResultDefs.AddNativeResult(rslt, myNV.Drr, DrperMohms, cycle)
             ResultDefs.AddNativeResult(rslt, myNV.DrRmin, DrRmin, cycle)
 
