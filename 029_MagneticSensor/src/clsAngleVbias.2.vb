@@ -142,8 +142,9 @@ Partial Public Class clsAngleVBias
                     End If
 
                     If ResultDefs.NativeResultsEnabled(myNVdual.MaxHyst_0, myNVdual.MaxHystAt_0) Then
-                        ' AbsFArray comes from the hysteresis block above, so this result needs
-                        ' that block to have run.
+                        ' AbsFArray comes from the hysteresis block above, or is built here the
+                        ' same way when that block did not run.
+                        If AbsFArray Is Nothing Then AbsFArray = gFrCW.AbsArray(gFrCW.SubArray(gFrCW.Subset1D(nTail, 0, NumPts), gFrCW.Reverse1D(gFrCW.Subset1D(nTail, NumPts, NumPts))))
                         gFrCW.MaxMin1D(AbsFArray, MaxHystValue, MaxHystIndex, 0, 0, 0, -1)
                         MaxHystAt = nHead(MaxHystIndex)
                         ResultDefs.AddNativeResult(rslt, myNVdual.MaxHyst_0, MaxHystValue.ToString("F3"), currentCycle)    'Added 1/30/06
@@ -188,7 +189,6 @@ Partial Public Class clsAngleVBias
                         ResultDefs.AddNativeResult(rslt, myNVdual.BJumpAt_0, Math.Round(BJumpAt, 3), currentCycle)
                     End If
 
-                    If tv.MRI(pA) = 0 Then HrrPct = 0
                     HrrPctRmin = RemoveBleedOff(tv.MRV(pA) / tv.MRI(pA))
                     ' Each branch gives the swing as a percentage of the bias resistance for the
                     ' amplitude unit in use. If no branch matches, both values keep their earlier
@@ -209,6 +209,7 @@ Partial Public Class clsAngleVBias
                         tDanResVoltRmin = 100 * (PeakValue / MinValue)
                     End If
 
+                    If tv.MRI(pA) = 0 Then HrrPct = 0
                     ResultDefs.AddNativeResult(rslt, myNVdual.Drr_0, HrrPct, currentCycle)
                     ResultDefs.AddNativeResult(rslt, myNVdual.DrRmin_0, tDanResVoltRmin, currentCycle)
                     ResultDefs.AddNativeResult(rslt, myNVdual.MeanAmp_0, Math.Round((MaxVal + MinValue) / 2, 3), currentCycle)
@@ -329,7 +330,9 @@ Partial Public Class clsAngleVBias
                     End If
 
                     If ResultDefs.NativeResultsEnabled(myNVdual.MaxHyst_1, myNVdual.MaxHystAt_1) Then
-                        ' This relies on AbsFArray from the channel 1 hysteresis block above.
+                        ' This uses AbsFArray from the channel 1 hysteresis block above, or
+                        ' builds it the same way when that block did not run.
+                        If AbsFArray Is Nothing Then AbsFArray = gFrCW.AbsArray(gFrCW.SubArray(gFrCW.Subset1D(nTail, 0, NumPts), gFrCW.Reverse1D(gFrCW.Subset1D(nTail, NumPts, NumPts))))
                         gFrCW.MaxMin1D(AbsFArray, MaxHystValue, MaxHystIndex, 0, 0, 0, -1)
                         MaxHystAt = nHead(MaxHystIndex)
                         ResultDefs.AddNativeResult(rslt, myNVdual.MaxHyst_1, MaxHystValue.ToString("F3"), currentCycle)    'Added 1/30/06
@@ -369,7 +372,6 @@ Partial Public Class clsAngleVBias
                         ResultDefs.AddNativeResult(rslt, myNVdual.BJumpAt_1, Math.Round(BJumpAt, 3), currentCycle)
                     End If
 
-                    If tv.MRI(pB) = 0 Then HrrPct = 0
                     HrrPctRmin = RemoveBleedOff(tv.MRV(pB) / tv.MRI(pB))
 
                     If _AmpUnits = 0 Then           'ohms
@@ -386,6 +388,7 @@ Partial Public Class clsAngleVBias
                         tDanResVoltRmin = 100 * (PeakValue / MinValue)
                     End If
 
+                    If tv.MRI(pB) = 0 Then HrrPct = 0
                     ResultDefs.AddNativeResult(rslt, myNVdual.Drr_1, HrrPct, currentCycle)
                     ResultDefs.AddNativeResult(rslt, myNVdual.DrRmin_1, tDanResVoltRmin, currentCycle)
                     ResultDefs.AddNativeResult(rslt, myNVdual.MeanAmp_1, Math.Round((MaxVal + MinValue) / 2, 3), currentCycle)
