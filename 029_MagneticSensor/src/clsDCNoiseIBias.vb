@@ -1226,7 +1226,7 @@ Public Class clsDCNoiseIBias
                     For i = 0 To VoltBuf.GetUpperBound(0)
                         rmsVal += VoltBuf(i) ^ 2
                     Next
-                    rmsVal = Math.Sqrt(rmsVal / _Samples)
+                    rmsVal = Math.Sqrt(rmsVal / (VoltBuf.GetUpperBound(0) + 1))
                     rn.AddResult2(myNV.ampRMS, Math.Round(rmsVal, 3), 1, False)
                 End If
 
