@@ -228,7 +228,7 @@ Public Class clsDCNoiseVBias
                 v += ";"
             Next
             ' Each kept entry ends with ";", and the last one is cut off here, e.g. "100/10;200".
-            _Field = v.Substring(0, v.Length - 1)
+            If v <> "" Then _Field = v.Substring(0, v.Length - 1)
         End Set
     End Property
 
@@ -622,10 +622,12 @@ Public Class clsDCNoiseVBias
                 End Select
 
             Catch
+                Throw
             End Try
 
         Catch ex As Exception
             ExceptionHandler("RescaleY", ex, ErrModID)
+            Throw
         End Try
 
     End Sub
@@ -759,8 +761,8 @@ Public Class clsDCNoiseVBias
         If Not CheckMuxMode(_Device, 6, _DevicelName, ErrModID, isWriter) Then Exit Sub
         lChanDevice = _Device
         lChanName = qst.ChannelManager.CurrentCustomChannel
+        If qst.QuasiParameters.CurrentHead = -1 Then Exit Sub
         Try
-            If qst.QuasiParameters.CurrentHead = -1 Then Exit Sub
             With lres
                 With .Data.Columns
                     .Clear()
@@ -994,7 +996,7 @@ Public Class clsDCNoiseVBias
                 For i = 0 To VoltBuf.GetUpperBound(0)
                     RMS += Math.Pow(VoltBuf(i), 2)
                 Next
-                RMS = Math.Sqrt(RMS / (_Samples))
+                RMS = Math.Sqrt(RMS / (VoltBuf.GetUpperBound(0) + 1))
                 lres.AddResult2(myNV.ampRMS, Math.Round(RMS, 3), 1, False)
             End If
 
