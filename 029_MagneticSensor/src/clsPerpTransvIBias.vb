@@ -919,7 +919,7 @@ Public Class clsPerpTransvIBias
 
     ''' <summary>
     ''' Runs after the first sweep at the highest gain when UseBestRange is set. Takes the largest
-    ''' value from both columns of tv.VoltBuf (the scaled capture, not yet rescaled), divides by
+    ''' magnitude from both columns of tv.VoltBuf (the scaled capture, not yet rescaled), divides by
     ''' 1000 and adds 5 % headroom: 2,000,000 becomes 2100, which selects gain 0 and a range of
     ''' 3000.
     ''' </summary>
@@ -943,7 +943,7 @@ Public Class clsPerpTransvIBias
         MaxMRMeasuredV = Math.Abs(MaxMRV / 1000.0# - tv.MRV(0))
         MinMRMeasuredV = Math.Abs(tv.MRV(0) - MinMRV / 1000.0#)
         MaxOscillation = Math.Max(MaxMRMeasuredV, MinMRMeasuredV) * 1.05
-        CurrentMeasRange = MaxMRV / 1000.0# * 1.05
+        CurrentMeasRange = Math.Max(AbsMaxMRV, AbsMinMRV) / 1000.0# * 1.05
         If CurrentMeasRange > 3000 Then 'High Range
             qst.Barx2G3Parameters.ResistanceGainSelect = 4
             UsedMeasureRange = 6500
@@ -1615,7 +1615,7 @@ Public Class clsPerpTransvIBias
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.PkPk, deltV1.ToString("F3"), cycle, True)
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Max, posHalf.ToString("F3"), cycle, True)
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Min, negHalf.ToString("F3"), cycle, True)
-            Ward = CSng(_SweepCenter + (varBuf(0) + varBuf(1)) / 2)
+            Ward = CSng((varBuf(0) + varBuf(1)) / 2)
             For BreakIdx = 0 To arrFBuf.GetUpperBound(0) \ 2
                 If Math.Abs(arrFBuf(BreakIdx) - Ward) < Math.Abs(arrFBuf(mnIdx) - Ward) Then mnIdx = BreakIdx
             Next BreakIdx
@@ -1861,7 +1861,7 @@ Public Class clsPerpTransvIBias
 
         Dim savedMute As Single
         Dim FieldSetupInfo As TransvFieldSetup
-        Dim Rtr As Short
+        Dim Rtr As Short = -1
         Dim int_chan As Short
         savedMute = iBias
         If iterFound Then
@@ -1872,17 +1872,19 @@ Public Class clsPerpTransvIBias
             Dim savedChnlName As String = qst.ChannelManager.CurrentCustomChannel
             If Not CBool(FieldSplit.GetCustom("ZAvailable", Nothing)) Then
                 qst.UserMsgBox("The current magnet hardware/configuration does not support the test.", MsgBoxStyle.OkOnly, "Magnetic Sensor: " & SharedTestID, 0)
+                iBias = savedMute : ParameterList = Nothing
                 Return
             End If
 
-            If AbortTest Then Return
-            If qst.QuasiParameters.CurrentHead = -1 Then Exit Sub
+            If AbortTest Then iBias = savedMute : ParameterList = Nothing : Return
+            If qst.QuasiParameters.CurrentHead = -1 Then iBias = savedMute : ParameterList = Nothing : Exit Sub
             ' Thermal compensation corrects only the points from MaxPoint on, while the continuous
             ' forward curve starts at index 0.
             If ThermalComp And ForwardCurveOption = eForwCurveOpt.Continuous Then
                 qst.UserMsgBox("Thermal Compensation cannot be used with Continuous FORW Curve option." & vbCrLf &
                                "Please disable one of them and restart the test.",
                                  MsgBoxStyle.OkOnly, "Magnetic Sensor: " & SharedTestID, 0)
+                iBias = savedMute : ParameterList = Nothing
                 Return
             End If
             qstHw = qst.QSTHardware
@@ -2113,6 +2115,7 @@ Public Class clsPerpTransvIBias
                         SelectMeasRange(Rtr)
 
                         SelectDeviceUnderTest(_DeviceType, SavedVals, True, False)
+                        Rtr = -1
                         .SetField(.FieldChannel, savedFieldChan)
                     End If
 
@@ -2136,6 +2139,10 @@ Public Class clsPerpTransvIBias
                         FieldSplit.StaticFieldY = vr(1)
 
                     End If
+                    If Rtr >= 0 Then
+                        SelectMeasRange(Rtr)
+                        SelectDeviceUnderTest(_DeviceType, SavedVals, True, False)
+                    End If
                     qstHw.DualChanMode = notbool
                     qstHw.SensorsEnabled = sws
                     MRChan = int_chan
@@ -2149,6 +2156,8 @@ Public Class clsPerpTransvIBias
                     End If
                 End Try
             End With
+        Else
+            iBias = savedMute : ParameterList = Nothing
         End If
 
     End Sub
@@ -2750,7 +2759,7 @@ Public Class clsPerpTransvIBias
             Next
         Else
             For Index = index0 To index1
-                voltVals(Index) -= (voltspan / 2 + cntr * volIncrement)
+                voltVals(Index) -= (voltspan / 2 - cntr * volIncrement)
                 cntr += 1
             Next
         End If
