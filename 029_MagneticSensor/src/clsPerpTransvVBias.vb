@@ -781,11 +781,11 @@ Public Class clsPerpTransvVBias
         Dim Idx2 As Short
         Dim tmp As Double
         Idx2 = 0
-        For idx1 = CShort(vbuf.GetUpperBound(0)) To 0 Step -1
-            tmp = CSng(vbuf(Idx2, 0))
+        For idx1 = CShort(vbuf.GetUpperBound(0)) To CShort((vbuf.GetUpperBound(0) + 1) \ 2) Step -1
+            tmp = vbuf(Idx2, 0)
             vbuf(Idx2, 0) = vbuf(idx1, 0)
             vbuf(idx1, 0) = tmp
-            tmp = CSng(vbuf(Idx2, 1))
+            tmp = vbuf(Idx2, 1)
             vbuf(Idx2, 1) = vbuf(idx1, 1)
             vbuf(idx1, 1) = tmp
             Idx2 += 1
@@ -1090,6 +1090,7 @@ Public Class clsPerpTransvVBias
                                 ' CycleRep runs only after the last cycle, and its values are
                                 ' copied into every cycle column.
                                 If rsLast = _Cycles Then
+                                    tmpRS.Results.Rows.Clear()
                                     CalcCycleRep(rs.TypeName, _FineSweep, FinePrefix, RSOut.Data, ResultDefs, _SweepCenter, tmpRS)
                                     SkipUnitSet = False
                                     For idx = 0 To tmpRS.Results.Rows.Count - 1
@@ -1242,7 +1243,7 @@ Public Class clsPerpTransvVBias
                 .AddUserResult(rslt, Func, usrPrefix, GurAtTest.Min, minV.ToString("F3"), rsLast, True)
 
                 ' find zero field
-                Dim centerField As Single = CSng(_SweepCenter + (val + vend) / 2)
+                Dim centerField As Single = CSng((val + vend) / 2)
                 Dim asymDenom As Double
                 Dim dhtmp As Double
                 Dim i1 As Integer
@@ -1565,6 +1566,7 @@ Public Class clsPerpTransvVBias
 
                                 If Not GenNProgTCFieldPattern(tmpTCSetup, Args, False, algStep.FieldBuf, SwMode = QPSSplitLib.iSweepFieldIntrf.SweepMode.ParallelFullSet) Then
                                     AbortTest = True
+                                    Exit Sub
                                 End If
 
                                 .TCSplitSetAvg(_Average)
@@ -2509,7 +2511,7 @@ Public Class clsPerpTransvVBias
     ''' <summary>
     ''' Linear drift correction applied from index0 to the last point. When the last point is
     ''' higher, the amount added starts at EndOffset/2 and drops by EndDeltaV per point. Otherwise
-    ''' the amount subtracted starts at EndOffset/2 and grows by EndDeltaV per point. Example:
+    ''' the amount subtracted starts at EndOffset/2 and drops by EndDeltaV per point. Example:
     ''' index0 0, five points, V(0) = 0 and V(4) = 10 give EndOffset 10, EndDeltaV 2 and added
     ''' amounts 5, 3, 1, -1, -3.
     ''' </summary>
@@ -2532,7 +2534,7 @@ Public Class clsPerpTransvVBias
             Next
         Else
             For index As Integer = index0 To length
-                voltvals(index) -= (EndOffset / 2 + DeltaVCount * EndDeltaV)
+                voltvals(index) -= (EndOffset / 2 - DeltaVCount * EndDeltaV)
                 DeltaVCount += 1
             Next
         End If
