@@ -202,7 +202,7 @@ Public Class clsResultsDefinition
                     For RIdx = 0 To RsList.Count - 1
                         rsltName = RsList(RIdx)
                         RaiseEvent CheckUnits(rsltName, UserResults(idx).ResultType)
-                        colResultNames.Add(New Quasi97.ResultName(UserResults(idx).Prefix & " " & rsltName))
+                        colResultNames.Add(New Quasi97.ResultName(If(UserResults(idx).Prefix <> "", UserResults(idx).Prefix & " ", "") & rsltName))
                     Next
                 Else
                     rsltName = UserResults(idx).ResultType
