@@ -1204,7 +1204,7 @@ Public Class clsTransverseIBias
 	End Sub
 
     ''' <summary>
-    ''' Chooses the gain from the largest value in VoltBuf. At this point VoltBuf holds the
+    ''' Chooses the gain from the largest magnitude in VoltBuf. At this point VoltBuf holds the
     ''' best-range sweep in the 1e6-scaled units of pdBufferSub, because RescaleY has not run, which
     ''' is why the value is divided by 1000. 5 % headroom is added: a peak of 250000 gives 262.5,
     ''' range 300 and select 2.
@@ -1227,11 +1227,11 @@ Public Class clsTransverseIBias
         Dim alv1 As Double = Math.Abs(vtc2)
         Dim alv2 As Double = Math.Abs(maxVtc)
 
-        Dim vtc1 As Double = Math.Abs(vtc2 / 1000 - DirectCast(tempVars, clsTempVar).MRV(0))
-        Dim vtc3 As Double = Math.Abs(DirectCast(tempVars, clsTempVar).MRV(0) - maxVtc / 1000)
+        Dim vtc1 As Double = Math.Abs(vtc2 / 1000 - DirectCast(tempVars, clsTempVar).MRV(algStep.CurChan))
+        Dim vtc3 As Double = Math.Abs(DirectCast(tempVars, clsTempVar).MRV(algStep.CurChan) - maxVtc / 1000)
         Dim vtcalv As Double = Math.Max(vtc1, vtc3) * 1.05
         Dim vtc As Double
-        vtc = vtc2 / 1000 * 1.05
+        vtc = Math.Max(alv1, alv2) / 1000 * 1.05
 
         Select Case vtc
             Case Is > 3000
@@ -1252,7 +1252,7 @@ Public Class clsTransverseIBias
         End Select
 		qst.Barx2G3Parameters.AmplitudeGainSelect = qst.Barx2G3Parameters.ResistanceGainSelect
 
-        ' When the swing of the extremes around MRV(0), plus 5 % headroom, fits below the chosen
+        ' When the swing of the extremes around the measured channel's MRV, plus 5 % headroom, fits below the chosen
         ' range divided by LowRangeThreshold, the range switches to its scaled low form. A swing
         ' of 2 under range 300 makes UsedMeasureRange 3, which later selects the low-range input.
         If vtcalv < CSng(UsedMeasureRange / LowRangeThreshold) Then
@@ -1950,7 +1950,7 @@ Public Class clsTransverseIBias
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Min, MdHandH.ToString("F3"), cyclNum, True)
 
             'Calculate asymmetry percentage
-            CoorVal = _SweepCenter + (fromF + toF) / 2
+            CoorVal = (fromF + toF) / 2
             For maxIdxTmp = 0 To X1D2.GetUpperBound(0) \ 2
                 If Math.Abs(X1D2(maxIdxTmp) - CoorVal) < Math.Abs(X1D2(FirstIdx) - CoorVal) Then
                     FirstIdx = maxIdxTmp
@@ -2251,13 +2251,15 @@ Public Class clsTransverseIBias
         Dim ibiasSaved As Single
         Dim overrideCurrent As Boolean
         Dim cycle As Short
-        ' A controller-supplied iBias replaces the setup value for this run. The Finally puts the
-        ' saved value back and clears ParameterList, so each override lasts exactly one run.
+        ' A controller-supplied iBias replaces the setup value for this run. ParameterList is
+        ' cleared here and the Finally puts the saved value back, so each override lasts exactly one run.
         overrideCurrent = (ParameterList IsNot Nothing) AndAlso ParameterList.ContainsKey(iQSTControlledParameters.Parameters.iBias)
         ibiasSaved = iBias
+        Dim overrideBias As Single
         If overrideCurrent Then
-            iBias = ParameterList(iQSTControlledParameters.Parameters.iBias)
+            overrideBias = ParameterList(iQSTControlledParameters.Parameters.iBias)
         End If
+        ParameterList = Nothing
 
 		If CheckMuxMode(DeviceType, 6, DeviceName, ErrModID, ReaderSelected) Then
 			deviceTypeSaved = _DeviceType
@@ -2287,6 +2289,7 @@ Public Class clsTransverseIBias
 				Try
                     ' CaptureBothChannels is honoured only outside dual-channel mode.
                     Dim CaptureBothChannels As Boolean = qst.QuasiParameters.CaptureBothChannels And Not qst.Hardware.DualChanMode
+                    If overrideCurrent Then iBias = overrideBias
 
 					qst2001.SensorsEnabled = False
 					' RemoveBleedOff must be set before any result calculation, because the
@@ -2422,14 +2425,13 @@ Public Class clsTransverseIBias
                         If StressNeedStress Then Stress.RunStress2(clsStress.StressMode.strStoreParams)
 
                     End If
-                    ' Both ends of the coarse sweep must be valid fields. Otherwise the test exits
-                    ' before any sweep, and the Finally restores state.
+                    ' Both ends of the coarse sweep must be valid fields. Otherwise the cycle loop
+                    ' exits before any sweep, and the state is restored.
                     If Not modMain.ValidateField(_SweepCenter - _CoarseSweep) Or Not modMain.ValidateField(_SweepCenter + _CoarseSweep) Then
                         AbortTest = True
-                        Exit Sub
                     End If
                     For cycle = 1 To _Cycles
-                        If AbortTest Then Exit Sub
+                        If AbortTest Then Exit For
                         algStep.Cycle = cycle
 
                         'Go stress between cycles
@@ -2539,7 +2541,7 @@ Public Class clsTransverseIBias
                         Precond.RunStress2(clsStress.StressMode.strrestoreparams)
                         StressNeeedPrecond = False
                     End If
-                    Iterator.IterateAction(AddressOf endoftest, True)
+                    If cycle > _Cycles Then Iterator.IterateAction(AddressOf endoftest, True)
                     'Restore values
                     If Not qst.QSTHardware.DualChanMode Then
                         ' Restore order is gain, then device, then field.
@@ -3238,7 +3240,7 @@ Public Class clsTransverseIBias
             Next
         Else
             For i = index0 To lasIdx
-                vb(i) -= (DR / 2 + (j * tLen))
+                vb(i) -= (DR / 2 - (j * tLen))
                 j += 1
             Next
 
