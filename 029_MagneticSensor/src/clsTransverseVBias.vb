@@ -1135,6 +1135,7 @@ Public Class clsTransverseVBias
                                 ' cycle. It copies its values to all cycles and clears SkipUnitSet
                                 ' itself, which skips the generic copy below.
                                 If CycleNum = _Cycles Then
+                                    tmpResult.Results.Rows.Clear()
                                     CalcCycleRep(rstp.TypeName, CStr(_FineSweep), FinePrefix, RSOut.Data, ResultDefs, _SweepCenter, tmpResult)
                                     SkipUnitSet = False
                                     For i = 0 To tmpResult.Results.Rows.Count - 1
@@ -1278,7 +1279,7 @@ Public Class clsTransverseVBias
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Min, Min.ToString("F3"), CurCycl, True)
 
             'Calculate AsymmtryPercvalue 
-            Dim PtHc As Single = _SweepCenter + (startField + EndField) / 2
+            Dim PtHc As Single = (startField + EndField) / 2
             For i = 0 To Ifieldvals.GetUpperBound(0) \ 2
                 If Math.Abs(Ifieldvals(i) - PtHc) < Math.Abs(Ifieldvals(minJ) - PtHc) Then
                     minJ = i
@@ -2643,7 +2644,7 @@ Public Class clsTransverseVBias
             Next
         Else
             For i2 = index0 To index1
-                voltvals(i2) = voltvals(i2) - (diff / 2 + tmpInt * vincr)
+                voltvals(i2) = voltvals(i2) - (diff / 2 - tmpInt * vincr)
                 tmpInt += 1
             Next
         End If
