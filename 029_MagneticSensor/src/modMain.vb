@@ -446,6 +446,8 @@ Module modMain
             End If
             'Reverse the sweep to map out the entire +2sigma angle range.
             'Variable direction of pinc(1) and (-)pinc(0) determine correctrate buffer direction
+            ReDim Preserve angleSeq(sweepIdx + bufPointer)
+            ReDim Preserve fieldAngles(1, sweepIdx + bufPointer)
             For aIdx = bufPointer To 0 Step -1
                 angleSeq(sweepIdx) = angleSeq(aIdx)
                 fieldAngles(XYIdx, sweepIdx) = angleSeq(sweepIdx)
