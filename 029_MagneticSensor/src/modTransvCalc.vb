@@ -530,6 +530,7 @@ Module modTransvCalc
                 Next
                 If HCup(i) = HCup(i + 1) Then
                     hcFlat = hc(i)
+                    hInterp = hcFlat
                 Else
                     slope = (hc(i + 1) - hc(i)) / (HCup(i + 1) - HCup(i))
                     ' Linear interpolation gives the field at which the reverse branch reaches the
@@ -628,10 +629,12 @@ Module modTransvCalc
                 rv1(2, varLen) = (rv1(1, varLen) + rv1(0, varLen)) / 2
                 varLen += 1
             Next
-            ' The fresh arrays start at zero and the scan begins at index 1, so zero always lies
-            ' within the range from mnVal to mxval.
+            ' Each branch's range is seeded from its first reading and the scan continues from
+            ' index 1.
             ReDim mnVal(2), mxval(2)
             For c = 0 To 2
+                mxval(c) = rv1(c, 0)
+                mnVal(c) = rv1(c, 0)
                 For r = 1 To varLen - 1
                     If rv1(c, r) > mxval(c) Then mxval(c) = rv1(c, r)
                     If rv1(c, r) < mnVal(c) Then mnVal(c) = rv1(c, r)
@@ -700,8 +703,7 @@ Module modTransvCalc
 
             ' reps is the last index of the first half of fBuf.
             reps = fBuf.Length \ 2 - 1
-            ' A FuncArg that is not a number posts zeros first. The calculation then still runs
-            ' with pcx at zero, so the threshold equals the maximum.
+            ' A FuncArg that is not a number posts zeros and the calculation is skipped.
             If Single.TryParse(FuncArg, pcx) Then
                 pcx = Single.Parse(FuncArg)
             Else
@@ -714,6 +716,7 @@ Module modTransvCalc
                     ResultDefs.AddUserResult(rslt, Func, usrPrefix, resNat(1), 0, cycleNum, True)
                     ResultDefs.AddUserResult(rslt, Func, usrPrefix, resNat(2), 0, cycleNum, True)
                 End If
+                Exit Sub
             End If
 
 
@@ -722,7 +725,7 @@ Module modTransvCalc
             Dim fNsat(ndToMx) As Double
             Dim rv1(2, fNsat.GetUpperBound(0)) As Double
             p = 0
-            For r = 0 To ndToMx - 1
+            For r = 0 To ndToMx
                 fNsat(p) = fBuf(r)
                 rv1(0, p) = vbuf(r, 0)
                 rv1(1, p) = vbuf(r, 1)
@@ -879,6 +882,8 @@ Module modTransvCalc
                 'p At max,min
                 vMax = (vbuf2(0, 0) + vbuf2(0, 1)) / 2.0#
                 vMin = vMax
+                v1p = fBuf2(0)
+                v2p = fBuf2(0)
                 For r = 0 To vbuf2.GetUpperBound(0)
                     p = (vbuf2(r, 0) + vbuf2(r, 1)) / 2.0#
                     If p > vMax Then
@@ -1317,7 +1322,7 @@ Module modTransvCalc
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, gurSTTParams.hhatzero, Math.Round(hoffsP, 3), cycleNum, True)
 
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, gurSTTParams.hoffsatzero, Math.Round((hoffsP + HoffsMinus) / 2, 1), cycleNum, True)
-            ResultDefs.AddUserResult(rslt, Func, usrPrefix, gurSTTParams.hcatzero, Math.Round((HcPminus - HcNminus) / 2, 1), cycleNum, True)
+            ResultDefs.AddUserResult(rslt, Func, usrPrefix, gurSTTParams.hcatzero, Math.Round((hoffsP - HoffsMinus) / 2, 1), cycleNum, True)
             If HcNP = 0.0# Then
                 ResultDefs.AddUserResult(rslt, Func, usrPrefix, gurSTTParams.tmr, 0, cycleNum, True)
                 ResultDefs.AddUserResult(rslt, Func, usrPrefix, gurSTTParams.tmratzero, 0, cycleNum, True)
