@@ -220,7 +220,7 @@ Public Class ucAngleIBias
                 gFrCW.MaxMin1D(y, MaxD, 0, Mind, 0)
                 If Mind < myPolarMin Then
                     myPolarMin = Mind
-                    .PeGrid.Configure.ManualMinY = myPolarMin * 0.95
+                    .PeGrid.Configure.ManualMinY = myPolarMin - Math.Abs(myPolarMin) * 0.05
                 End If
                 If MaxD > mypolarMax Then
                     mypolarMax = MaxD
@@ -623,7 +623,8 @@ Public Class ucAngleIBias
 
     '3/2012
     Private Sub txtFineSweep_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFineSweep.Leave
-        OwnerTest.FineSweep = Single.Parse(txtFineSweep.Text)
+        Dim newFineSweep As Single
+        If Single.TryParse(txtFineSweep.Text, newFineSweep) Then OwnerTest.FineSweep = newFineSweep
         txtFineSweep.Text = OwnerTest.FineSweep
     End Sub
 
@@ -716,9 +717,9 @@ Public Class ucAngleIBias
     End Sub
 
     Private Sub txtOffsFld_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtOffsFld.Leave
+        CheckField()
         OwnerTest.OffsetField = Single.Parse(txtOffsFld.Text)
         txtOffsFld.Text = OwnerTest.OffsetField
-        CheckField()
     End Sub
 
     Private Sub chkHystComp_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkHystComp.CheckedChanged
