@@ -67,7 +67,7 @@ Public Class ucAngleVBias
             System.Windows.Forms.Application.DoEvents()
             ' Sizes are passed at 100 units per millimetre. A 150 mm width becomes 15000.
             Dim memstrm As System.IO.MemoryStream = grfPolar.PeFunction.Image.EmfToStream(100 * SizeXmm, 100 * SizeYmm, CType(0, Gigasoft.ProEssentials.Enums.EmfType), CType(1, Gigasoft.ProEssentials.Enums.EmfDC), True)
-            Dim img As Image = Image.FromStream(memstrm)
+            Dim img As Image = Image.FromStream(New System.IO.MemoryStream(memstrm.ToArray()))
             memstrm.Close()
             Return img
         End If
@@ -154,7 +154,7 @@ Public Class ucAngleVBias
 
             ' Rebuilds every subset when the point count has grown, unless the selection is just
             ' result 0.
-            If NumberOfPointsChanged And (rslist.GetUpperBound(0) > 1 OrElse rslist(0) <> 0) Then
+            If NumberOfPointsChanged And (rslist.GetUpperBound(0) > 0 OrElse rslist(0) <> 0) Then
                 nmbrpnts = grfdata.PeData.Points
                 grfPolar.PeData.Subsets = 1
                 grfPolar.PeData.X.Clear()
@@ -747,9 +747,9 @@ Public Class ucAngleVBias
 
 
     Private Sub txtOffsFld_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtOffsFld.Leave
+        CheckField()
         OwnerTest.OffsetField = Single.Parse(txtOffsFld.Text)
         txtOffsFld.Text = CStr(OwnerTest.OffsetField)
-        CheckField()
     End Sub
 
     Public Sub RefreshucITImage(ByVal sender As System.Object, ByVal e As System.EventArgs)
