@@ -946,7 +946,7 @@ Public Class clsWaferDesc
                 If found Then Exit Do
 
                 'move to the next block
-                k += 1S : i = 0
+                k += 1S : i = 0 : j = 0
             Loop Until k > Blocks.Length - 1S
         End If
 
