@@ -1106,6 +1106,7 @@ Public Class clsWaferDesc
                 End If
                 BlockNum += 1S
                 rowcnt = 0
+                diecnt = 0
             Loop Until BlockNum > Blocks.Length - 1
 
         Else
@@ -1132,6 +1133,7 @@ Public Class clsWaferDesc
                 End If
                 BlockNum += 1S
                 diecnt = 0
+                rowcnt = 0
             Loop Until BlockNum > Blocks.Length - 1
 
         End If
