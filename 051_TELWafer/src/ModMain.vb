@@ -24,7 +24,7 @@ Module ModMain
     Public SuppressTemp As Boolean = false
     Public BlockNameList As Boolean = False
     Public DynamicEnabled As Boolean
-    Public WaferList As string
+    Public WaferList As string = ""
     Public objProber As New clsTELProber
     Public objVideo As New clsVideo
     Public Const Manufacturer As string = "Northwind Metrology"

@@ -117,7 +117,7 @@ Public Class clsTester
 
         ' If there's an old setup file and no new one, move it over
         If Not System.IO.File.Exists(ininame) AndAlso System.IO.File.Exists(oldininame) Then
-            System.IO.File.Copy(oldininame, ininame)
+            System.IO.File.Copy(oldininame, AppDataPath & "\TELSetup.ini")
             ' delete old file if copy was successful
             System.IO.File.Delete(oldininame)
         End If
@@ -125,9 +125,8 @@ Public Class clsTester
         ' If there's an old TELSetup.ini file, convert it to the new xml format
         ConvertINItoXML(AppDataPath, "TELSetup")
 
-        ' GetAttributes throws if the file is still missing after the migration step. Nothing here
-        ' catches it, so the exception reaches the caller.
-        If (System.IO.File.GetAttributes(ininame) And System.IO.FileAttributes.ReadOnly) <> 0 Then
+        ' GetAttributes is only called when the file exists after the migration step.
+        If System.IO.File.Exists(ininame) AndAlso (System.IO.File.GetAttributes(ininame) And System.IO.FileAttributes.ReadOnly) <> 0 Then
             gUserMSGBox("The TELSetup.xml is read-only. settings were not saved.", MsgBoxStyle.OkOnly, "TELWafer")
             Exit Sub
         End If
@@ -137,7 +136,7 @@ Public Class clsTester
         xmlinput = New DataSet()
         ' Loads the current file contents so the SetXMLitem calls below update it instead of
         ' building a new document.
-        xmlinput.ReadXml(ininame, System.Data.XmlReadMode.Auto)
+        If System.IO.File.Exists(ininame) Then xmlinput.ReadXml(ininame, System.Data.XmlReadMode.Auto) Else xmlinput = initXMLDataSet()
 
         SetXMLitem(Of Short)(xmlinput, "Broken Bar", "NumSliders", objProber.BrokenBarNumSliders)
         SetXMLitem(Of Integer)(xmlinput, "Broken Bar", "BarSetPt1X", objProber.BarSetPt1X)
@@ -199,7 +198,7 @@ Public Class clsTester
 
             ' If there's an old setup file and no new one, move it over
             If Not System.IO.File.Exists(ininame) AndAlso System.IO.File.Exists(oldininame) Then
-                System.IO.File.Copy(oldininame, ininame)
+                System.IO.File.Copy(oldininame, AppDataPath & "\TELSetup.ini")
                 ' delete old file if copy was successful
                 System.IO.File.Delete(oldininame)
             End If
