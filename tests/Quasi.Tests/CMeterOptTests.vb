@@ -138,4 +138,24 @@ Public Class CMeterOptTests
         Assert.Equal(-2.0!, hdw.GetCapacitance(0))
         Assert.Equal(-2.0!, hdw.GetResistance(0))
     End Sub
+
+    <Fact>
+    Public Sub TimeoutTakesTheTopOfItsRange()
+        Dim hdw = CType(AddOption(F).GetHandle().Hardware, CMeterOpt.clsHardware)
+        hdw.ResTimeout = hdw.ResTimeoutMax
+        Assert.InRange(hdw.ResTimeout, hdw.ResTimeoutMax - (hdw.ResTimeoutMax - hdw.ResTimeoutMin) / hdw.ResTimeoutSteps, hdw.ResTimeoutMax)
+    End Sub
+
+    <Fact>
+    Public Sub RefusedCalibrationKeepsTheCalibrationFields()
+        Dim hdw = CType(AddOption(F).GetHandle().Hardware, CMeterOpt.clsHardware)
+        Dim fields = {CMeterOpt.clsHardware.eeFields.eCapGain, CMeterOpt.clsHardware.eeFields.ecapoffset, CMeterOpt.clsHardware.eeFields.ecapoffset1}
+        For Each fld In fields
+            hdw.EEMain.EEImg.Table.Rows(fld)(1) = "2.5"
+        Next
+        ' No tester, so the bias is off and the calibration stops before it measures.
+        Assert.False(F.Qst.QSTHardware.BiasSwitch)
+        hdw.CalibrateCap()
+        Assert.Equal({"2.5", "2.5", "2.5"}, fields.Select(Function(fld) hdw.EEMain.EEGetField(fld)).ToArray)
+    End Sub
 End Class
