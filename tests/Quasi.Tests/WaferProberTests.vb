@@ -136,6 +136,50 @@ Public Class TELWaferTests
         Assert.True(w.FindNextEnabledSlider(b, r, d))
         Assert.Equal({0S, 1S, 1S}, {b, r, d})
     End Sub
+
+    <Fact>
+    Public Sub NextDieSearchStartsTheNextBlockAtItsFirstDie()
+        Dim w As New TELWafer.clsWaferDesc
+        w.SetDBase(NewSetupFile())
+        w.RestoreParameters(-1)
+        With w.GetWaferStructure(0)
+            .Rows = 2
+            .Columns = 2
+        End With
+        With w.AddWFStructure()
+            .StrName = "Sub"
+            .ParentStructure = w.GetWaferStructure(0).StrName
+            .Rows = 2
+            .Columns = 2
+        End With
+        w.UpdateWGridsHS()
+        w.BuildWaferMap()
+        ' Block 0 is a parent, so the search goes on in its first child block.
+        Dim b, r, d As Short
+        w.ProductionOrder = TELWafer.clsWaferDesc.ProdOrder.ColThenRow
+        b = 0 : r = 0 : d = 1
+        Assert.True(w.FindNextEnabledSlider(b, r, d))
+        Assert.Equal({1S, 0S, 0S}, {b, r, d})
+        w.ProductionOrder = TELWafer.clsWaferDesc.ProdOrder.RowThenCol
+        b = 0 : r = 1 : d = 0
+        Assert.True(w.FindNextEnabledSlider(b, r, d))
+        Assert.Equal({1S, 0S, 0S}, {b, r, d})
+    End Sub
+
+    <Fact>
+    Public Sub SettingsSavedWhenTELSetupIsMissing()
+        JoinDriver("TELWafer.Driver")
+        Dim xml = (TELWafer.ModMain.AppDataPath & "\TELSetup.xml").Replace("\", Path.DirectorySeparatorChar)
+        Dim kept = If(File.Exists(xml), File.ReadAllBytes(xml), Nothing)
+        Try
+            File.Delete(xml)
+            TELWafer.ModMain.objTester.StoreParameters()
+            Assert.True(File.Exists(xml))
+            Assert.True(TELWafer.ModMain.objTester.RestoreParameters())
+        Finally
+            If kept Is Nothing Then File.Delete(xml) Else File.WriteAllBytes(xml, kept)
+        End Try
+    End Sub
 End Class
 
 <Collection("Quasi")>
@@ -214,5 +258,85 @@ Public Class EGWaferNETTests
         ' The simulated prober answers each move with "MC" (GoToDie returns True on error).
         EGWaferNET.modGPIB.Simulate = True
         Assert.False(EGWaferNET.modMain.objProber.GoToDie(r, d))
+    End Sub
+
+    <Fact>
+    Public Sub NextDieSearchStartsTheNextBlockAtItsFirstDie()
+        Dim w As New EGWaferNET.clsWaferDesc
+        w.SetDBase(NewSetupFile())
+        w.RestoreParameters(-1)
+        With w.GetWaferStructure(0)
+            .Rows = 2
+            .Columns = 2
+        End With
+        With w.AddWFStructure()
+            .StrName = "Sub"
+            .ParentStructure = w.GetWaferStructure(0).StrName
+            .Rows = 2
+            .Columns = 2
+        End With
+        w.UpdateWGridsHS()
+        w.BuildWaferMap()
+        ' Block 0 is a parent, so the search goes on in its first child block.
+        Dim b, r, d As Short
+        w.ProductionOrder = EGWaferNET.clsWaferDesc.ProdOrder.ColThenRow
+        b = 0 : r = 0 : d = 1
+        Assert.True(w.FindNextEnabledSlider(b, r, d))
+        Assert.Equal({1S, 0S, 0S}, {b, r, d})
+        w.ProductionOrder = EGWaferNET.clsWaferDesc.ProdOrder.RowThenCol
+        b = 0 : r = 1 : d = 0
+        Assert.True(w.FindNextEnabledSlider(b, r, d))
+        Assert.Equal({1S, 0S, 0S}, {b, r, d})
+    End Sub
+
+    <Fact>
+    Public Sub FirstBlockIsRemoved()
+        Dim w As New EGWaferNET.clsWaferDesc
+        w.SetDBase(NewSetupFile())
+        w.RestoreParameters(-1)
+        w.AddWFStructure().StrName = "B2"
+        w.UpdateWGridsHS()
+        w.BuildWaferMap()
+        w.RemoveWFStructure(0, w.GetWaferStructure(0).StrName)
+        Assert.Equal(1S, w.NumberOfStructures)
+        Assert.Equal("B2", w.GetWaferStructure(0).StrName)
+    End Sub
+
+    <Fact>
+    Public Sub WaferSetupSavedUnderADecimalCommaCulture()
+        Dim file = NewSetupFile()
+        Dim w As New EGWaferNET.clsWaferDesc
+        w.SetDBase(file)
+        w.RestoreParameters(-1)
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            w.WaferDiameter = 200.5
+            w.GetWaferStructure(0).ColPitch = 1000.5
+            w.StoreParameters(-1)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+
+        Dim r As New EGWaferNET.clsWaferDesc
+        r.SetDBase(file)
+        r.RestoreParameters(-1)
+        Assert.Equal(200.5F, r.WaferDiameter)
+        Assert.Equal(1000.5F, r.GetWaferStructure(0).ColPitch)
+    End Sub
+
+    <Fact>
+    Public Sub SettingsSavedWhenEGSetupIsMissing()
+        JoinDriver("EGWaferNET.Driver")
+        Dim xml = (EGWaferNET.modMain.AppDataPath & "\EGSetup.xml").Replace("\", Path.DirectorySeparatorChar)
+        Dim kept = If(File.Exists(xml), File.ReadAllBytes(xml), Nothing)
+        Try
+            File.Delete(xml)
+            EGWaferNET.modMain.objTester.StoreParameters()
+            Assert.True(File.Exists(xml))
+            Assert.True(EGWaferNET.modMain.objTester.RestoreParameters())
+        Finally
+            If kept Is Nothing Then File.Delete(xml) Else File.WriteAllBytes(xml, kept)
+        End Try
     End Sub
 End Class
