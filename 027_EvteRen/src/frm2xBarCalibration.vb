@@ -301,20 +301,21 @@ Partial Friend Class frm2xBar
             Exit Sub
         End If
 
+        presMuxAddr = DeviceObj.MuxAddr
         Try
-            presMuxAddr = DeviceObj.MuxAddr
             BkMark = CShort(grdADCCalibration.CurrentRow.Index)
             If BkMark < 0 Then
                 Exit Sub
             Else
                 CalibrateSingleRow(BkMark, cmbDeviceSelection.SelectedIndex)
-                ' The mux address is restored after the single row completes.
-                DeviceObj.MuxAddr = presMuxAddr
                 DGVRebind(grdADCCalibration)
             End If
 
         Catch ex As Exception
             ExceptionHandler("cmdCalibrateADC_Click", ex, ErrModID)
+        Finally
+            ' The mux address is restored after the single row, also when it fails.
+            DeviceObj.MuxAddr = presMuxAddr
         End Try
     End Sub
 
