@@ -89,7 +89,7 @@ Module modMain
     End Function
 
     Public Sub FlukeWrite(ByRef command_Renamed As String)
-        COM232.WriteLine(command_Renamed & vbCrLf)
+        COM232.WriteLine(command_Renamed)
     End Sub
 
     Public Sub gShowForm(ByRef frPtr As Form)
