@@ -145,4 +145,34 @@ Public Class EvteRenTests
         Assert.Equal(expected, synth.WDFrequency, 12)
         Assert.InRange(Math.Abs(synth.WDFrequency - 10), 0, 0.000001)
     End Sub
+
+    <Fact>
+    Public Sub WriterCalibrationWithoutPointsKeepsTheStoredFactors()
+        Dim opt = CType(F.Qst.HOptionManager.GetPointerByFunctionNET("OBSARIA"), Quasi97.clsHardwareOption)
+        If opt Is Nothing Then
+            Assert.True(F.Qst.HOptionManager.AddModule("EvteRen.clsHOption", "SIMULATION", "OBSARIA", "0"))
+            opt = CType(F.Qst.HOptionManager.GetPointerByFunctionNET("OBSARIA"), Quasi97.clsHardwareOption)
+        End If
+        Dim rack = CType(opt.GetHandle().Hardware(), EvteRen.cls2010)
+        Dim idx = rack.HdwModules.FindIndex(Function(m) TypeOf m Is EvteRen.cls2xBarG3)
+        Dim card = CType(rack.HdwModules(idx), EvteRen.cls2xBarG3)
+        card.WriteCalibrationFactor(0, 0) = 0.125F
+        rack.ShowControlMenu(idx & ",0")
+        Windows.Forms.Application.DoEvents()
+        Dim form = Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Single(Function(w) w.GetType.FullName = "EvteRen.frm2xBar" AndAlso w.Visible)
+        ' Calc with no points added: the fit has nothing to work on, so the stored factors stay.
+        form.GetType.GetMethod("cmdWrCalCalc_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, {Nothing, EventArgs.Empty})
+        form.Close()
+        Assert.Equal(0.125F, card.WriteCalibrationFactor(0, 0))
+    End Sub
+
+    <Fact>
+    Public Sub NegativeBiasIsReportedAsSetOnAMotherboardWithABiasOffset()
+        LibDataPath()
+        Dim mb As New EvteRen.cls2xMB16
+        mb.Initialize(New EvteRen.clsRootCOM, 0S)
+        mb.EEMBSPI.EESetField(6, "50") ' Bias Offs 0, the current range's offset
+        mb.SetBias(-100)
+        Assert.InRange(mb.GetBias, -100.05F, -99.95F)
+    End Sub
 End Class
