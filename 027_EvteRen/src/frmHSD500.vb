@@ -488,7 +488,7 @@ Friend Class frmHSD500
         Dim Shift As Short = CShort(eventArgs.KeyData \ &H10000)
         If (eventArgs.KeyCode = System.Windows.Forms.Keys.Return) Then
             ' The address is hex, in the same form cmdCheckAddr writes into this box.
-            DeviceObj.si570.I2CDevAddr = UShort.Parse(txtSlaveAddr.Text, Globalization.NumberStyles.HexNumber)
+            txtSlaveAddr_lostFocus(txtSlaveAddr, eventArgs)
         End If
     End Sub
 
