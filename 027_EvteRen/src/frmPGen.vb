@@ -109,6 +109,7 @@ Friend Class frmPGen
             txtPGRdCount.Text = DeviceObj.objIF.GetRegWord(&HF461).ToString("X4")
 
         Catch ex As Exception
+            chkAutoSeq.Checked = False
             ExceptionHandler(ex, ErrModID, "btnRefresh")
         End Try
     End Sub
@@ -186,6 +187,7 @@ Friend Class frmPGen
         Try
             ADCRowBindingSource.DataSource = DeviceObj.ReadADCs()
         Catch ex As Exception
+            chkAutoADC.Checked = False
             ExceptionHandler(ex, ErrModID, "btnRefreshADC")
 
         End Try

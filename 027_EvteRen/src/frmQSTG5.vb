@@ -181,6 +181,7 @@ Friend Class frmQSTG5
                 txtADCs(Ndx).Text = (1000 * res(Ndx)).ToString("F3")
             Next
         Catch ex As Exception
+            chkMeasureADC.Checked = False
             ExceptionHandler(ex, ErrModID, "cmdMeasureADCOnce")
         End Try
     End Sub
@@ -196,7 +197,8 @@ Friend Class frmQSTG5
 
     Private Sub tmrReadADC_Tick(sender As Object, e As System.EventArgs) Handles tmrReadADC.Tick
         Try
-            ' The click handler catches its own errors, so a failed read does not stop the timer.
+            ' The click handler catches its own errors; a failed read unticks repeat, which stops
+            ' the timer.
             cmdMeasureADCOnce_Click(cmdMeasureADCOnce, New EventArgs)
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "Repeat Read ADC")
