@@ -7,7 +7,9 @@ Imports Xunit
 ''' Configuration does, on the code's own SIMULATION path (no rack is attached: the USB stand-in
 ''' answers "no device"), its menus, and the jobs whose logic runs without the rack: a board's EEPROM
 ''' layout encoded to its image and decoded back, a register set stored and restored through the
-''' register-set control, and the Si570 synthesizer's frequency computation.
+''' register-set control, the Si570 synthesizer's frequency computation, and the board screens' jobs
+''' that need no rack: the sig-gen screen opening on the board's sources, the controller screen's
+''' serial bit writes, and the interface screen's field extraction.
 ''' </summary>
 <Collection("Quasi")>
 Public Class EvteRenTests
@@ -146,14 +148,73 @@ Public Class EvteRenTests
         Assert.InRange(Math.Abs(synth.WDFrequency - 10), 0, 0.000001)
     End Sub
 
-    <Fact>
-    Public Sub WriterCalibrationWithoutPointsKeepsTheStoredFactors()
+    ''' <summary>The rack of the SIMULATION option, added as the first test adds it.</summary>
+    Private Function SimulatedRack() As EvteRen.cls2010
         Dim opt = CType(F.Qst.HOptionManager.GetPointerByFunctionNET("OBSARIA"), Quasi97.clsHardwareOption)
         If opt Is Nothing Then
             Assert.True(F.Qst.HOptionManager.AddModule("EvteRen.clsHOption", "SIMULATION", "OBSARIA", "0"))
             opt = CType(F.Qst.HOptionManager.GetPointerByFunctionNET("OBSARIA"), Quasi97.clsHardwareOption)
         End If
-        Dim rack = CType(opt.GetHandle().Hardware(), EvteRen.cls2010)
+        Return CType(opt.GetHandle().Hardware(), EvteRen.cls2010)
+    End Function
+
+    Private Shared Function Ctl(Of T As Windows.Forms.Control)(ByVal w As Windows.Forms.Control, ByVal name As String) As T
+        Return CType(w.Controls.Find(name, True).Single, T)
+    End Function
+
+    <Fact>
+    Public Sub SigGenScreenOpensOnTheSourceAndSwitchTheBoardHolds()
+        Dim rack = SimulatedRack()
+        Dim i = rack.HdwModules.FindIndex(Function(m) TypeOf m Is EvteRen.clsQSTG5)
+        Dim sg = CType(rack.HdwModules(i), EvteRen.clsQSTG5)
+        ' VA1 switched on (bit 3), source 5.
+        sg(EvteRen.clsQSTG5.ADCSources.ADCVA1) = 13
+        rack.ShowControlMenu(i & ",0")
+        Windows.Forms.Application.DoEvents()
+        Dim w = Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Single(Function(x) x.GetType.FullName = "EvteRen.frmQSTG5")
+        Try
+            Assert.Equal(5, Ctl(Of Windows.Forms.ComboBox)(w, "cmbVA1").SelectedIndex)
+            Assert.True(Ctl(Of Windows.Forms.CheckBox)(w, "chkVA1ON").Checked)
+            Assert.Equal(CByte(13), sg(EvteRen.clsQSTG5.ADCSources.ADCVA1))
+        Finally
+            w.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SerialBitsWrittenFromTheControllerScreenKeepTheRegisterHighByte()
+        Dim rack = SimulatedRack()
+        rack.objRoot.SetRegWord(&H40US, &H1234US)
+        rack.ShowControlMenu("q")
+        Windows.Forms.Application.DoEvents()
+        Dim w = Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Single(Function(x) x.GetType.FullName = "EvteRen.frmQST2010")
+        Try
+            Ctl(Of Windows.Forms.TextBox)(w, "txtAddr").Text = "40"
+            ' One word a bit: 1 sets bit 0 of the register's value, 0 clears it.
+            Ctl(Of Windows.Forms.TextBox)(w, "txtSDIWrite").Text = "10"
+            w.GetType.GetMethod("cmdSDIWrite_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(w, {Nothing, EventArgs.Empty})
+            Assert.Equal(&H1234US, rack.objRoot.RegValue(&H40US, &HFFFFUS))
+        Finally
+            w.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub InterfaceFieldsAreExtractedFromTheStartBitOverEveryHexDigit()
+        Dim w = CType(Activator.CreateInstance(GetType(EvteRen.clsHOption).Assembly.GetType("EvteRen.frmIntrf"), True), Windows.Forms.Form)
+        Using w
+            Ctl(Of Windows.Forms.TextBox)(w, "txtRawData").Text = "123456"
+            Ctl(Of Windows.Forms.TextBox)(w, "txtBitFrom").Text = "4"
+            Ctl(Of Windows.Forms.TextBox)(w, "txtBitLength").Text = "8"
+            w.GetType.GetMethod("cmdExtractData_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(w, {Nothing, EventArgs.Empty})
+            ' 123456h from bit 4 in 8-bit fields; the last holds the four bits left.
+            Assert.Equal({"45", "23", "1"}, Ctl(Of Windows.Forms.ListBox)(w, "lstExtractData").Items.Cast(Of Object).Select(Function(x) CStr(x)).ToArray)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WriterCalibrationWithoutPointsKeepsTheStoredFactors()
+        Dim rack = SimulatedRack()
         Dim idx = rack.HdwModules.FindIndex(Function(m) TypeOf m Is EvteRen.cls2xBarG3)
         Dim card = CType(rack.HdwModules(idx), EvteRen.cls2xBarG3)
         card.WriteCalibrationFactor(0, 0) = 0.125F
