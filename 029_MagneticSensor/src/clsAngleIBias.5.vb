@@ -89,6 +89,7 @@ Inherits clsQSTTestNET
                                         ' Cycle repeatability runs only on the last cycle, and its
                                         ' rows are written to every cycle 1.._Cycles.
                                         If algStep.Cycle = _Cycles Then
+                                            tmpRslt.Results.Rows.Clear()
                                             modTransvCalc.CalcCycleRep(rt.TypeName, CStr(_FineSweep), "CH0.Fine", rsOut.Data, ResultDefs, _SweepCenter, tmpRslt)
                                             ' Cleared so the rows are not copied a second time for
                                             ' the current cycle below.
@@ -145,6 +146,7 @@ Inherits clsQSTTestNET
                                         modTransvCalc.CalcHSat(rt.TypeName, CStr(_FineSweep), "CH1.Fine", fBuf, dualChanVoltBuf, 1, ResultDefs, _SweepCenter, tmpRslt, tv.HCs)
                                     Case myRsType.CycleRep
                                         If algStep.Cycle = _Cycles Then
+                                            tmpRslt.Results.Rows.Clear()
                                             modTransvCalc.CalcCycleRep(rt.TypeName, CStr(_FineSweep), "CH1.Fine", rsOut.Data, ResultDefs, _SweepCenter, tmpRslt)
                                             SkipUnitSet = False
                                             For i = 0 To tmpRslt.Results.Rows.Count - 1

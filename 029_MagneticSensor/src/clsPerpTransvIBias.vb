@@ -1482,6 +1482,7 @@ Public Class clsPerpTransvIBias
                             ' Cycle repeatability needs every cycle, so it runs on the last cycle
                             ' only and writes its values into every cycle column.
                             If cycle = _Cycles Then
+                                rsSlope.Results.Rows.Clear()
                                 CalcCycleRep(rType.TypeName, CStr(_FineSweep), FinePrefix, rsOut.Data, ResultDefs, _SweepCenter, rsSlope)
                                 SkipUnitSet = False
                                 'we could create a call for custom objects here (OnSelectResult). That way the percycleresults will be automatically set by the object

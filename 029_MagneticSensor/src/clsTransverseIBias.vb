@@ -1792,6 +1792,7 @@ Public Class clsTransverseIBias
                                     ' CycleRep needs every cycle, so it runs only on the last
                                     ' cycle, and its value is written into every cycle column.
                                     If cycle = _Cycles Then
+                                        madeResults.Results.Rows.Clear()
                                         CalcCycleRep(.TypeName, CStr(_FineSweep), FinePrefix, rsOut.Data, Me.ResultDefs, _SweepCenter, madeResults)
                                         SkipUnitSet = False
                                         For i = 0 To madeResults.Results.Rows.Count - 1
