@@ -725,8 +725,8 @@ Public Class clsTransverseVBias
 
 
     ''' <summary>
-    ''' Chooses the measurement gain from the first sweep. requiredGain adds 5% headroom above MaxV
-    ''' / 1000.
+    ''' Chooses the measurement gain from the first sweep. requiredGain adds 5% headroom above the
+    ''' largest magnitude / 1000.
     ''' </summary>
     Private Sub SelectBestMeasRange2(rslt As Quasi97.ResultNet, tempVars As Object, statechanged As Boolean, rsltIDX As Short, mux As clsMuxState)
         Dim tv As clsTempVar = tempVars
@@ -759,7 +759,7 @@ Public Class clsTransverseVBias
         ScaleX = Math.Max(DeltaScaleX1, DeltaScaleX2)
         ScaleX *= 1.05
 
-        Dim requiredGain = (MaxV / 1000) * 1.05
+        Dim requiredGain = (Math.Max(AmaxV, AminV) / 1000) * 1.05
 
         'Select gain that fits needed
         If requiredGain > 3000 Then
