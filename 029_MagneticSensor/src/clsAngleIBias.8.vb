@@ -391,10 +391,10 @@ Partial Public Class clsAngleIBias
         Next
         Dim absmax As Double = Math.Abs(max)
         Dim absmin As Double = Math.Abs(min)
-        ' The swing is measured against the baseline MRV(0) in both directions, again with 5%
+        ' The swing is measured against the channel's baseline MRV in both directions, again with 5%
         ' headroom.
-        Dim deltaMR As Double = Math.Abs(max / 1000 - clsTempVar.MRV(0))
-        Dim deltaMR2 As Double = Math.Abs(clsTempVar.MRV(0) - min / 1000)
+        Dim deltaMR As Double = Math.Abs(max / 1000 - clsTempVar.MRV(algStep.CurChan))
+        Dim deltaMR2 As Double = Math.Abs(clsTempVar.MRV(algStep.CurChan) - min / 1000)
         Dim delta As Double = Math.Max(deltaMR, deltaMR2) * 1.05
         ' VoltBuf is in microvolts, so dividing by 1000 gives millivolts, and 5% is added as
         ' headroom. For example, a peak magnitude of 250000 gives r = 262.5, which picks range

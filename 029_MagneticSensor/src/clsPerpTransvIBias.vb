@@ -940,8 +940,8 @@ Public Class clsPerpTransvIBias
 
         AbsMaxMRV = Math.Abs(MaxMRV)
         AbsMinMRV = Math.Abs(MinMRV)
-        MaxMRMeasuredV = Math.Abs(MaxMRV / 1000.0# - tv.MRV(0))
-        MinMRMeasuredV = Math.Abs(tv.MRV(0) - MinMRV / 1000.0#)
+        MaxMRMeasuredV = Math.Abs(MaxMRV / 1000.0# - tv.MRV(qst.QSTHardware.MRChannel))
+        MinMRMeasuredV = Math.Abs(tv.MRV(qst.QSTHardware.MRChannel) - MinMRV / 1000.0#)
         MaxOscillation = Math.Max(MaxMRMeasuredV, MinMRMeasuredV) * 1.05
         CurrentMeasRange = Math.Max(AbsMaxMRV, AbsMinMRV) / 1000.0# * 1.05
         If CurrentMeasRange > 3000 Then 'High Range

@@ -754,8 +754,8 @@ Public Class clsTransverseVBias
 
         Dim ScaleX As Double, DeltaScaleX2 As Double, DeltaScaleX1 As Double
 
-        DeltaScaleX1 = Math.Abs(MaxV / 1000.0 - tv.MRV(0))
-        DeltaScaleX2 = Math.Abs(tv.MRV(0) - MinV / 1000.0)
+        DeltaScaleX1 = Math.Abs(MaxV / 1000.0 - tv.MRV(qst.QSTHardware.MRChannel))
+        DeltaScaleX2 = Math.Abs(tv.MRV(qst.QSTHardware.MRChannel) - MinV / 1000.0)
         ScaleX = Math.Max(DeltaScaleX1, DeltaScaleX2)
         ScaleX *= 1.05
 
