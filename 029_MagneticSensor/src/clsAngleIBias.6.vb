@@ -77,7 +77,7 @@ Partial Public Class clsAngleIBias
             Me.ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Min, Vmin.ToString("F3"), cycleNum, True)
 
             'calculate asymetry
-            Dim fOffset As Double = _SweepCenter + (myStart + myEnd) / 2
+            Dim fOffset As Double = (myStart + myEnd) / 2
             'need to locate the indexes nearest zero offset
             Dim Idx As Integer
             Dim AdjField As Double
