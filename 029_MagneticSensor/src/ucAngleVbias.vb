@@ -254,7 +254,7 @@ Public Class ucAngleVBias
             ' limits become 1.9 and 10.5.
             If dataMin < myPolarMin Then
                 myPolarMin = dataMin
-                grf.PeGrid.Configure.ManualMinY = myPolarMin * 0.95
+                grf.PeGrid.Configure.ManualMinY = myPolarMin - Math.Abs(myPolarMin) * 0.05
             End If
             If dataMax > mypolarMax Then
                 mypolarMax = dataMax
