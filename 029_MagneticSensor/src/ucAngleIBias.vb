@@ -38,7 +38,7 @@ Public Class ucAngleIBias
             System.Windows.Forms.Application.DoEvents()
             ' The size is in hundredths of a millimetre: 150 mm becomes 15000.
             Dim emfStream As System.IO.MemoryStream = grfPolar.PeFunction.Image.EmfToStream(100 * SizeXmm, 100 * SizeYmm, Gigasoft.ProEssentials.Enums.EmfType.EmfOnly, Gigasoft.ProEssentials.Enums.EmfDC.Display, True)
-            Dim outImage As Drawing.Image = Drawing.Image.FromStream(emfStream)
+            Dim outImage As Drawing.Image = Drawing.Image.FromStream(New System.IO.MemoryStream(emfStream.ToArray()))
             emfStream.Close()
             Return outImage
         Else
