@@ -116,9 +116,9 @@ Public Class ucAngleIBias
                 grfPolar.PeData.RandomSubsetsToGraph(-1) = 0
 
                 ' Rebuild only when the point count changed. The list must also be more than the
-                ' first result alone, meaning three or more entries or a first entry other than 0.
+                ' first result alone, meaning two or more entries or a first entry other than 0.
                 ' The rebuild takes its point count from grfdata.
-                If NumberOfPointsChanged And (rslist.GetUpperBound(0) > 1 OrElse rslist(0) <> 0) Then
+                If NumberOfPointsChanged And (rslist.GetUpperBound(0) > 0 OrElse rslist(0) <> 0) Then
                     ActualPts = grfdata.PeData.Points
                     grfPolar.PeData.Subsets = 1
                     grfPolar.PeData.X.Clear()
