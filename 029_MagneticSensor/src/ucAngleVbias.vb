@@ -678,7 +678,8 @@ Public Class ucAngleVBias
     End Sub
 
     Private Sub txtFineSweep_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFineSweep.Leave
-        OwnerTest.FineSweep = Single.Parse(txtFineSweep.Text)
+        Dim newFineSweep As Single
+        If Single.TryParse(txtFineSweep.Text, newFineSweep) Then OwnerTest.FineSweep = newFineSweep
         txtFineSweep.Text = CStr(OwnerTest.FineSweep)
     End Sub
 
