@@ -1205,7 +1205,7 @@ Public Class clsPerpTransvIBias
     ''' </summary>
     Private Sub MirrorTransfer(ByRef vbuf(,) As Double)
         Dim Idx1 As Short
-        Dim SwapVar As Single
+        Dim SwapVar As Double
         Idx1 = 0
         For Idx2 As Short = vbuf.GetUpperBound(0) To 0 Step -1
             If Idx1 >= Idx2 Then Exit For

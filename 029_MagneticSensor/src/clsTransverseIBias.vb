@@ -1508,7 +1508,7 @@ Public Class clsTransverseIBias
 	''' most 32768 rows.
 	''' </summary>
 	Private Sub MirrorTransfer(ByRef vbuf(,) As Double)
-		Dim sw As Single
+		Dim sw As Double
 		Dim indxb As Short
 		Dim indxe As Short
 		indxb = 0

@@ -827,10 +827,10 @@ Public Class clsTransverseVBias
         Dim j As Short = 0
         For i As Short = vbuf.GetUpperBound(0) To 0 Step -1
             If j >= i Then Exit For
-            Dim tmpV As Double = CSng(vbuf(j, 0))
+            Dim tmpV As Double = vbuf(j, 0)
             vbuf(j, 0) = vbuf(i, 0)
             vbuf(i, 0) = tmpV
-            tmpV = CSng(vbuf(j, 1))
+            tmpV = vbuf(j, 1)
             vbuf(j, 1) = vbuf(i, 1)
             vbuf(i, 1) = tmpV
             j += 1
