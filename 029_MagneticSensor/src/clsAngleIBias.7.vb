@@ -206,7 +206,7 @@ Partial Public Class clsAngleIBias
                                 ' A range below 100 is in the scaled form that SelectMeasRange
                                 ' multiplies by 100, and it selects the other input.
                                 PrevHrdwrState.TCSplitSelectInput(UsedMeasureRange < 100)
-                                If Not GenerateAnglePattern(AngleS, False, True, algStep.AngleBuf, algStep.FieldAngles) Then AbortTest = True
+                                If Not GenerateAnglePattern(AngleS, False, True, algStep.AngleBuf, algStep.FieldAngles) Then AbortTest = True : Exit For
                                 Iterator.IterateAction(AddressOf ReDimPDBuffer, True)
                                 '' now set the angle to the coarsesweep and measure the voltage and reset to 0
                                 'first go to the coarse sweep angle and measure the voltage
@@ -225,7 +225,7 @@ Partial Public Class clsAngleIBias
                             ' range change, so the sweep runs with the final gain.
                             Iterator.IterateAction(AddressOf AdjustOffsetMeasureR, False)
                             PrevHrdwrState.TCSplitSelectInput(UsedMeasureRange < 100)
-                            If Not GenerateAnglePattern(AngleS, False, False, algStep.AngleBuf, algStep.FieldAngles) Then AbortTest = True
+                            If Not GenerateAnglePattern(AngleS, False, False, algStep.AngleBuf, algStep.FieldAngles) Then AbortTest = True : Exit For
                             Iterator.IterateAction(AddressOf ReDimPDBuffer, True)
                         End With
 

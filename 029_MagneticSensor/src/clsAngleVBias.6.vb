@@ -680,6 +680,7 @@ Partial Public Class clsAngleVBias
                             End With
                             If Not GenerateAnglePattern(SetupInfo, True, False, algStep.AngleBuf, algStep.FieldAngles) Then
                                 AbortTest = True
+                                Exit For
                             End If
                             Iterator.IterateAction(AddressOf ReDimPDBuffer, True)
 

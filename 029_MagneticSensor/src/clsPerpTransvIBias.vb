@@ -2063,7 +2063,7 @@ Public Class clsPerpTransvIBias
                                     Iterator.IterateAction(AddressOf AdjustOffsetMeasureR, False)
                                     .TCSplitSelectInput(UsedMeasureRange < LowRangeThreshold)
 
-                                    If Not GenNProgTCFieldPattern(TechTrans2, FieldSetupInfo, True, algStep.FieldBuf, SwMode = QPSSplitLib.iSweepFieldIntrf.SweepMode.Single) Then AbortTest = True
+                                    If Not GenNProgTCFieldPattern(TechTrans2, FieldSetupInfo, True, algStep.FieldBuf, SwMode = QPSSplitLib.iSweepFieldIntrf.SweepMode.Single) Then AbortTest = True : Exit Sub
                                     .TCSplitSetAvg(_Average)
                                     Iterator.IterateAction(AddressOf ReDimPDBuffer2, True)
                                     DoRunTransfer(cycle)
@@ -2077,7 +2077,7 @@ Public Class clsPerpTransvIBias
                                 Iterator.IterateAction(AddressOf AdjustOffsetMeasureR, False)
                                 .TCSplitSelectInput(UsedMeasureRange < LowRangeThreshold)
 
-                                If Not GenNProgTCFieldPattern(TechTrans2, FieldSetupInfo, False, algStep.FieldBuf, SwMode = QPSSplitLib.iSweepFieldIntrf.SweepMode.Single) Then AbortTest = True
+                                If Not GenNProgTCFieldPattern(TechTrans2, FieldSetupInfo, False, algStep.FieldBuf, SwMode = QPSSplitLib.iSweepFieldIntrf.SweepMode.Single) Then AbortTest = True : Exit Sub
                                 .TCSplitSetAvg(_Average)
                                 Iterator.IterateAction(AddressOf ReDimPDBuffer2, True)
 

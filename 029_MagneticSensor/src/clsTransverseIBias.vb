@@ -2475,7 +2475,7 @@ Public Class clsTransverseIBias
                                     If Not GenNProgTCFieldPattern(tu, TSF, _
                                             True, algStep.FieldBuf, _
                                             SwMode = QPSSplitLib.iSweepFieldIntrf.SweepMode.Classic) _
-                                    Then AbortTest = True
+                                    Then AbortTest = True : Exit For
                                     qst2001.TCSplitSetAvg(_Average)
                                     Iterator.IterateAction(AddressOf ReDimPDBuffer2, True)
                                     DoRunTransfer(cycle)
@@ -2500,7 +2500,7 @@ Public Class clsTransverseIBias
                                 If Not GenNProgTCFieldPattern(tu, TSF, _
                                     False, algStep.FieldBuf, _
                                     SwMode = QPSSplitLib.iSweepFieldIntrf.SweepMode.Classic) _
-                                Then AbortTest = True           '15% run time
+                                Then AbortTest = True : Exit For           '15% run time
 
                                 qst2001.TCSplitSetAvg(_Average)
                                 Iterator.IterateAction(AddressOf ReDimPDBuffer2, True)

@@ -1723,6 +1723,7 @@ Public Class clsTransverseVBias
                                     .TCSplitSelectInput(UsedMeasureRange < UTILS.ISOLowRangeThreshold)
                                     If Not (GenNProgTCFieldPattern(PatSet, FieldSetup, True, algStep.FieldBuf, SwMode = QPSSplitLib.iSweepFieldIntrf.SweepMode.KeySight2D)) Then
                                         AbortTest = True
+                                        Return
                                     End If
                                     .TCSplitSetAvg(_Average)
                                     Iterator.IterateAction(AddressOf ReDimPDBuffer2, True)
@@ -1737,6 +1738,7 @@ Public Class clsTransverseVBias
                                 .TCSplitSelectInput(UsedMeasureRange < UTILS.ISOLowRangeThreshold)
                                 If Not (GenNProgTCFieldPattern(PatSet, FieldSetup, False, algStep.FieldBuf, SwMode = QPSSplitLib.iSweepFieldIntrf.SweepMode.KeySight2D)) Then
                                     AbortTest = True
+                                    Return
                                 End If
                                 .TCSplitSetAvg(_Average)
                                 Iterator.IterateAction(AddressOf ReDimPDBuffer2, True)
