@@ -321,4 +321,33 @@ Public Class MagneticSensorTests
         Assert.Equal(38.44, Result(r, "HSat Avg (Oe)"), 1)
         Assert.Equal(Result(r, "HSat Forw (Oe)"), Result(r, "HSat Rev (Oe)"))
     End Sub
+
+    <Fact>
+    Public Sub HSatOfAPositiveCurveIsThatOfTheSameCurveAroundZero()
+        ' The same saturating curve read on a baseline of 20 (every reading positive): only the
+        ' curve's own extremes normalise it, so HSat stays 38.44 Oe.
+        Dim vbuf(,) As Double = Nothing
+        Dim fbuf = Curve(200, 1, 0, vbuf)
+        For i = 0 To fbuf.GetUpperBound(0)
+            vbuf(i, 0) = 10 / (1 + Math.Exp(-fbuf(i) / 20)) + 15
+            vbuf(i, 1) = vbuf(i, 0)
+        Next
+        Dim r As New Quasi97.ResultNet
+        CalcHSat("HSat", "", "", fbuf, vbuf, 1, New clsResultsDefinition, 0, r, {0.0, 0.0})
+        Assert.Equal(38.44, Result(r, "HSat Avg (Oe)"), 1)
+    End Sub
+
+    <Fact>
+    Public Sub AnAnglePatternOfFineStepsSweepsForwardAndBack()
+        ' A half turn in 0.02 degree steps: 9001 angles forward, the same angles back.
+        Dim setup As New AngPatSetup With {.CoarseSweep = 90, .CoarseInc = 0.02}
+        Dim angles() As Double = Nothing, fieldAngles(,) As Double = Nothing
+        Assert.True(GenerateAnglePattern(setup, False, False, angles, fieldAngles))
+        Assert.Equal(2 * 9001, angles.Length)
+        Assert.Equal(angles.Length, fieldAngles.GetLength(1))
+        For i = 0 To 9000
+            Assert.Equal(angles(i), angles(angles.Length - 1 - i))
+        Next
+        Assert.Equal(90.0, angles(9000), 1)
+    End Sub
 End Class
