@@ -322,6 +322,7 @@ Public Class EEI2C
     ''' bit 16 is read back. Reordering the writes changes the condition the device sees.
     ''' </summary>
     Private Function EEI2CSpecial(ByRef State As eI2C) As Boolean
+        Dim ack As Boolean = True
         Select Case State
             Case eI2C.estart
                 'Clocked start?
@@ -335,7 +336,7 @@ Public Class EEI2C
                 Call CurHdw.SetRegBits(160, 4, 4)
             Case eI2C.eAcknowledge
                 Call CurHdw.SetRegBits(160, 132, 0)
-                Call CurHdw.GetRegBits(176, 16)
+                ack = CurHdw.GetRegBits(176, 16) = 0
                 Call CurHdw.SetRegBits(160, 132, 4)
             Case eI2C.estop
                 ' adjusted for timing
@@ -356,7 +357,7 @@ Public Class EEI2C
                 Next
                 Call CurHdw.SetRegBits(160, 132, 4)
         End Select
-        Return True
+        Return ack
     End Function
 
     Public Property I2cType() As EEI2C.eI2cType
