@@ -72,7 +72,22 @@ Public Class PreampDriversTests
     Public Sub Diagnostics_ChosenRunsItsSystemChecks()
         Assert.Contains("Bias Sweep", Choose("Diagnostics", "Diagnostics"))
         Assert.Contains("GND Ref Value Ch 0", RunStatic("SanityCheck"))
+        ' The regulators' results go under the names they are registered with.
+        Assert.Contains("VR 1:", RunStatic("VR Sweep Tests"))
+        ' With no tester a pin driven high reads 0, so the IO check fails it.
+        RunStatic("IO Check")
+        Assert.Equal("Fail", LastStaticResult("RW"))
+        ' Every pin reads as grounded: the floating pass fails, the grounded pass has no failure of its own.
+        RunStatic("Pt-Pt Board Tests")
+        Assert.Equal("FAIL", LastStaticResult("P/G"))
+        Assert.Equal("OK", LastStaticResult("P/G Grounded"))
     End Sub
+
+    ''' <summary>The first cycle of a result of the Static Tests run last.</summary>
+    Private Function LastStaticResult(ByVal Name As String) As String
+        Dim st = Q.Qst.QuasiParameters.TestList.Values.OfType(Of Quasi97.StaticTests).OrderBy(Function(t) t.Setup).Last
+        Return CStr(st.colResults(0).Results.Rows.Cast(Of DataRow).Single(Function(r) CStr(r(0)) = Name)(8))
+    End Function
 
     <Fact>
     Public Sub PRTC5275_ChosenAfterItsNoticeRunsFaultTests()
