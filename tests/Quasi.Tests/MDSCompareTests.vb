@@ -80,4 +80,33 @@ Public Class MDSCompareTests
         Assert.Equal("#,State,Table,Record", report(quasi + 1))
         Assert.True(quasi + 2 = report.Length OrElse report(quasi + 2) = "---")
     End Sub
+
+    <Fact>
+    Public Sub AnEditInSingleFileModeGoesToTheEditedRecord()
+        Dim file1 = Path.Combine(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "mdsedit-" & Guid.NewGuid.ToString("N"))).FullName, "edit.mds")
+        File.Copy(F.SetupFile, file1)
+        ' Stored out of key order; the grid shows them in key order.
+        Exec(file1, "CREATE TABLE [Notes] ([ID] TEXT(10) PRIMARY KEY, [Note] TEXT(50))")
+        Exec(file1, "INSERT INTO [Notes] VALUES (?, ?)", "b", "second")
+        Exec(file1, "INSERT INTO [Notes] VALUES (?, ?)", "a", "first")
+        Dim frm As New MDSCompare.frmDB
+        Try
+            frm.Show()
+            frm.OpenDB(0, file1)
+            frm.cmbTable1.Items.Add("Notes")
+            frm.cmbTable1.SelectedItem = "Notes"
+            Assert.Equal("a", frm.grdMain.Rows(0).Cells("ID").Value)
+            frm.grdMain.CurrentCell = frm.grdMain.Rows(0).Cells("Note")
+            frm.grdMain.BeginEdit(True)
+            frm.grdMain.EditingControl.Text = "edited"
+            frm.grdMain.EndEdit()
+        Finally
+            frm.Close()
+        End Try
+        Dim notes As New DataTable
+        Using c As New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Path.Combine(frm.WorkFolder, "0.mds"))
+            Call New OleDbDataAdapter("SELECT [ID], [Note] FROM [Notes] ORDER BY [ID]", c).Fill(notes)
+        End Using
+        Assert.Equal({"edited", "second"}, notes.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(1))).ToArray)
+    End Sub
 End Class
