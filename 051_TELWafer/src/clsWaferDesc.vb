@@ -896,7 +896,7 @@ Public Class clsWaferDesc
 
                 If dbName = "" Then
                     If Not dBasePTR Is Nothing Then
-                        If dBasePTR.State = ConnectionState.Closed Then dBasePTR.Close()
+                        If Not dBasePTR.State = ConnectionState.Closed Then dBasePTR.Close()
                     End If
                     dBasePTR = Nothing
                 Else
