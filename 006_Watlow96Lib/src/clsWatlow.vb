@@ -168,6 +168,7 @@ Public Class clsWatlow
             End If
             Return result
         Catch ex As Exception
+            Try : modBus.ClosePort() : Catch : End Try
             If Not quiet Then ExceptionHandler(ex, ErrModID, "EstablishConnection")
             Return 0
         End Try
