@@ -34,6 +34,19 @@ Public Class KelvinTestTests
     End Sub
 
     <Fact>
+    Public Sub Kelvin_RowAfterADisabledRowFillsItsOwnColumn()
+        Dim kt = CType(F.AddTest("Kelvin"), KelvinTest.clsKelvinTest)
+        kt.Cycles = 1
+        kt.Measurements.Clear()
+        kt.Measurements.Add(New KelvinTest.clsKelvinTest.OneMeasurement With {.ResultName = "Off", .Enab = False})
+        ' % binds like * and /: 1 + (5 % 3).
+        kt.Measurements.Add(New KelvinTest.clsKelvinTest.OneMeasurement With {.ResultName = "On", .formula = "1+5%3"})
+        kt.ResultsTableUpdated()
+        kt.RunTest()
+        Assert.Equal(3.0!, CSng(kt.colResults(0).Data.Rows(0)("On")))
+    End Sub
+
+    <Fact>
     Public Sub Kelvin_RegisteredAsStressTakesOnlyZeroOrOne()
         Dim kt = CType(F.AddTest("Kelvin"), KelvinTest.clsKelvinTest)
         kt.RegAsStressItem = True
