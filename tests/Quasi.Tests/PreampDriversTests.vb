@@ -63,6 +63,15 @@ Public Class PreampDriversTests
     End Sub
 
     <Fact>
+    Public Sub PRPA5170_WriteCurrentBelowCodeZeroReadsBackCodeZero()
+        Choose("PRPA5170", "PRPA5170")
+        Dim pc = Q.Qst.CurPreampParameters
+        ' 5 mA lies below the 8.3 mA of code 0, which is what the register gets.
+        pc.WriteCurrent = 5
+        Assert.Equal(pc.WriteCurrentMin, pc.WriteCurrent)
+    End Sub
+
+    <Fact>
     Public Sub Prpa5171_ChosenRunsItsFHDTest()
         Assert.Contains("Fault Tests", Choose("PRPA5171", "prpa5171"))
         Assert.Contains("FHD Resistance (Ohm)", RunStatic("FHD Test"))
