@@ -223,6 +223,7 @@ Public Class Preamp
         Set(ByVal Value As Single)
             Dim Code As Long
             Code = CInt((Value - FHDPMin) / FHDPInc)
+            If Code < 0 Then Code = 0
             If Value > 0.0# Then
                 mvarRFHDP = Code * FHDPInc + FHDPMin
             Else
@@ -261,6 +262,7 @@ Public Class Preamp
         Set(ByVal Value As Single)
             Dim Code As Long
             Code = CInt((Value - FHDPMin) / FHDPInc)
+            If Code < 0 Then Code = 0
             If Value > 0.0# Then
                 mvarWFHDP = Code * FHDPInc + FHDPMin
             Else
