@@ -16,8 +16,8 @@ Friend Module Main
     Public Pr As Preamp
     'Preamp Specific Global ASIC Register bits
     '--------------------------------------------------------------
-    Public Declare Ansi Function QueryPerformanceFrequency Lib "kernel32" (ByVal lpFrequency As LARGE_INTEGER) As Long
-    Public Declare Ansi Function QueryPerformanceCounter Lib "kernel32" (ByVal lpPerformanceCount As LARGE_INTEGER) As Long
+    Public Declare Ansi Function QueryPerformanceFrequency Lib "kernel32" (ByRef lpFrequency As LARGE_INTEGER) As Long
+    Public Declare Ansi Function QueryPerformanceCounter Lib "kernel32" (ByRef lpPerformanceCount As LARGE_INTEGER) As Long
 
     Public Structure LARGE_INTEGER
         Dim lowpart As Long

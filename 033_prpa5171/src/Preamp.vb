@@ -102,11 +102,12 @@ Public Class Preamp
     End Property
 
     ''' <summary>
-    ''' Quantizes Value to the heater step; zero or less writes code 0. V setters write the code, then
+    ''' Quantizes Value to the heater step; below Min writes code 0. V setters write the code, then
     ''' point the mux (register 4 bit 15) at V; P setters point it at P first.
     ''' </summary>
     Private Function FHDCode(ByVal Value As Single, ByVal Min As Single, ByVal Inc As Single, ByRef Stored As Single) As Short
         Dim Code As Long = CInt((Value - Min) / Inc)
+        If Code < 0 Then Code = 0
         If Value > 0.0# Then
             Stored = Code * Inc + Min
         Else
@@ -288,8 +289,8 @@ Public Class Preamp
         End Get
         Set(ByVal Value As Double)
             Dim Code As Long = CInt((Value - WriteCurrentMin) / WriteCurrentRes)
-            mvarWriteCurrent = Code * WriteCurrentRes + WriteCurrentMin
             If Code < 0 Then Code = 0
+            mvarWriteCurrent = Code * WriteCurrentRes + WriteCurrentMin
             pIO.SetRegBits(Reg5.addr, Reg5.IW, CShort(Code))
         End Set
     End Property
