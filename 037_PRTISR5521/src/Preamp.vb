@@ -326,6 +326,7 @@ Public Class Preamp
             ' &HF000. For example, on revision 1, 100 mV gives (100 - 50) / 12 = 4.17, so the code
             ' is 4 and the stored value is 98 mV.
             locIval = CInt((Value - SensMin) / SensInc)
+            If locIval < 0 Then locIval = 0
 
             If Value > 0 Then
                 mvarSensBias = locIval * SensInc + SensMin
