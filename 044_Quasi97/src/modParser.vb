@@ -89,8 +89,8 @@ Module modParser
                 ' first.
                 .DefineOprt("&", AddressOf logicand, 1)
                 .DefineOprt("|", AddressOf logicor, 1)
-                .DefineOprt("%", AddressOf modulus, 2)
-                .DefineOprt("//", AddressOf intdivide, 2)
+                .DefineOprt("%", AddressOf modulus, 4)
+                .DefineOprt("//", AddressOf intdivide, 4)
                 .DefineOprt("<>", AddressOf opnotEqual, 2)
                 .DefineFun("int", AddressOf fInt, True)
                 .DefineFun("frac", AddressOf ffrac, True)
