@@ -1482,10 +1482,11 @@ Module modTransvCalc
     End Function
 
     Private Function Tri(ByVal p As Double) As Double
-        ' Mod keeps the sign of p, so the branches assume phase is not negative. Output runs 0 to
+        ' Mod keeps the sign of p, so a negative phase is moved into 0-360. Output runs 0 to
         ' 1 over 0-90 degrees, 1 to -1 over 90-270, and -1 to 0 over 270-360. 45 gives 0.5 and 300
         ' gives about -0.67.
         p = p Mod 360.0
+        If p < 0 Then p = p + 360
         If (p >= 0) And (p < 90) Then
             Return 2 * p / 180
         ElseIf (p >= 90) And (p < 270) Then

@@ -21,6 +21,7 @@ Module modArrayFunc
     ''' </summary>
     Private Function Tri(ByVal p As Double) As Double
         p = p Mod (360)
+        If p < 0 Then p = p + 360
         If p >= 0 And p < 90 Then
             Return (2 * p / 180)
         ElseIf p >= 90 And p < 270 Then
