@@ -119,8 +119,11 @@ Public Class clsG3IO
             ' writes are skipped. Serial channel 25 + HeadSelect is enabled only around the write.
             If (RegImage(2 * BoardSelect + HeadSelect, addr) <> data) Then
                 qst.Barx2G3Parameters.SerialComPreset(25 + HeadSelect, True)
-                Hdw.SerialWrite(buf)
-                qst.Barx2G3Parameters.SerialComPreset(25 + HeadSelect, False)
+                Try
+                    Hdw.SerialWrite(buf)
+                Finally
+                    qst.Barx2G3Parameters.SerialComPreset(25 + HeadSelect, False)
+                End Try
                 RegImage(2 * BoardSelect + HeadSelect, addr) = data
             End If
 
@@ -128,8 +131,11 @@ Public Class clsG3IO
             ' board, again only when its cached value differs.
             If Not (addr = IndependentRegister) And (RegImage(2 * BoardSelect + (HeadSelect + 1) Mod 2, addr) <> data) Then
                 qst.Barx2G3Parameters.SerialComPreset(25 + (HeadSelect + 1) Mod 2, True)
-                Hdw.SerialWrite(buf)
-                qst.Barx2G3Parameters.SerialComPreset(25 + (HeadSelect + 1) Mod 2, False)
+                Try
+                    Hdw.SerialWrite(buf)
+                Finally
+                    qst.Barx2G3Parameters.SerialComPreset(25 + (HeadSelect + 1) Mod 2, False)
+                End Try
                 RegImage(2 * BoardSelect + (HeadSelect + 1) Mod 2, addr) = data
             End If
 
@@ -149,9 +155,12 @@ Public Class clsG3IO
 
         Try
             qst.Barx2G3Parameters.SerialComPreset(25 + HeadSelect, True)
-            Hdw.SerialWrite(addrbuf)
-            Hdw.SerialRead(rdbuf)
-            qst.Barx2G3Parameters.SerialComPreset(25 + HeadSelect, False)
+            Try
+                Hdw.SerialWrite(addrbuf)
+                Hdw.SerialRead(rdbuf)
+            Finally
+                qst.Barx2G3Parameters.SerialComPreset(25 + HeadSelect, False)
+            End Try
         Catch ex As Exception
             Main.ExceptionHandler(ex, "GetRegister", ErrModID)
         End Try
