@@ -40,12 +40,15 @@ Public Class clsG2IO
             regImage(addr) = data
             If (CurHdw Is Nothing) Then Exit Sub
             CurHdw.SerialEnable(1S, -1)
-            CurHdw.SerialWrite(preamblebuf)
-            ' Uses the same values as HSACNTRLREGWRT and HSASERCLK. The bit is cleared between
-            ' preamble and payload and set again after the transfer.
-            CurHdw.SetRegBits(&HA0S, &H4S, 0)
-            CurHdw.SerialWrite(buf)
-            CurHdw.SerialEnable(1S, 0)
+            Try
+                CurHdw.SerialWrite(preamblebuf)
+                ' Uses the same values as HSACNTRLREGWRT and HSASERCLK. The bit is cleared between
+                ' preamble and payload and set again after the transfer.
+                CurHdw.SetRegBits(&HA0S, &H4S, 0)
+                CurHdw.SerialWrite(buf)
+            Finally
+                CurHdw.SerialEnable(1S, 0)
+            End Try
             CurHdw.SetRegBits(&HA0S, &H4S, &H4S)
         Catch ex As Exception
             ExceptionHandler(ex, "SetRegister", "")
@@ -56,11 +59,14 @@ Public Class clsG2IO
         If (CurHdw Is Nothing) Then Exit Sub
         Try
             CurHdw.SerialEnable(1S, -1)
-            CurHdw.SerialWrite(preamblebuf)
-            CurHdw.SetRegBits(&HA0S, &H4S, 0)
-            CurHdw.SerialWrite(addrbuf)
-            CurHdw.SerialRead(rdbuf)
-            CurHdw.SerialEnable(1S, 0)
+            Try
+                CurHdw.SerialWrite(preamblebuf)
+                CurHdw.SetRegBits(&HA0S, &H4S, 0)
+                CurHdw.SerialWrite(addrbuf)
+                CurHdw.SerialRead(rdbuf)
+            Finally
+                CurHdw.SerialEnable(1S, 0)
+            End Try
         Catch ex As Exception
             ExceptionHandler(ex, "GetRegister", "")
         End Try
