@@ -63,7 +63,7 @@ Public Class FHDTest
             LowV = Pr.RFHDV
             ' 0.000245 A per count. A reading of 100 gives 0.0245 A, recorded as 24500 uA.
             k = CSng(0.000245 * loc.GetRegBits(27, 255))
-            test.colResults(1).AddResult("FHD Read Voltage (V)", LowV, tick)
+            test.colResults(1).AddResult("FHD Read Voltage(V)", LowV, tick)
             test.colResults(1).AddResult("FHD Read Current (uA)", 1000000 * k, tick)
 
             ' Zero current becomes 1 uA so the division stays finite. A 0.5 V reading then records
