@@ -1080,7 +1080,7 @@ Public Class Options
         Dim Builder As New OleDbConnectionStringBuilder With {.Provider = "Microsoft.ACE.OLEDB.12.0"}
         Try
             If DbStr = "" Then
-                If ldbPTR.State = ConnectionState.Closed Then ldbPTR.Close()
+                If ldbPTR IsNot Nothing AndAlso ldbPTR.State <> ConnectionState.Closed Then ldbPTR.Close()
                 ldbPTR = Nothing
             Else
                 ' Not opened here; RestoreParameters and StoreParameters open and close it on each
