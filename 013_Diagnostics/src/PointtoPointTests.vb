@@ -43,6 +43,8 @@ Public Class PointtoPointTests
             ' cleared.
             For Cycles = 1 To test.Cycles
                 lngTemp = ""
+                PPResultString = "OK"
+                PGResultString = "OK"
 
                 ' Lets the abort button be handled between readings, since the loops hold the UI
                 ' thread.
@@ -143,6 +145,7 @@ Public Class PointtoPointTests
 
 
                 lngTemp = ""
+                PGResultString = "OK"
                 ' Ties the board to ground so the next pass can expect every pin to read through
                 ' to ground.
                 GroundDUT(True)
@@ -284,10 +287,13 @@ Public Class PointtoPointTests
         test.RegisterResult("VC Res")
         test.RegisterResult("VC Ind")
         test.RegisterResult("WRRD/SDATA Res")
-        test.RegisterResult("V1 Cap")
-        test.RegisterResult("V2 Cap")
-        test.RegisterResult("EXTPT5 Res")
-        test.RegisterResult("EXTPT4/UNSF Res")
+        test.RegisterResult("V1A/V1B Res")
+        test.RegisterResult("V2A/V2B Res")
+        test.RegisterResult("V4A/V4B Res")
+        test.RegisterResult("V1 Cap (uF)")
+        test.RegisterResult("V2 Cap (uF)")
+        test.RegisterResult("EXTPT5 Res (Ohm)")
+        test.RegisterResult("EXTPT4/UNSF Res (Ohm)")
         test.RegisterResult("Coil Resistance")
         test.RegisterResult("Coil Inductance")
         test.RegisterResult("Coil Polarity")

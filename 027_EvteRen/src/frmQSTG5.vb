@@ -40,15 +40,17 @@ Friend Class frmQSTG5
             '****** Init form with current value from IFC *******
             'ADC control registers are automatically done in class
 
-            cmbVA1.SelectedIndex = DeviceObj(clsQSTG5.ADCSources.ADCVA1) And &H7
+            Dim va1 As Integer = CInt(DeviceObj(clsQSTG5.ADCSources.ADCVA1))
+            cmbVA1.SelectedIndex = va1 And &H7
             ' Bit 3 of the VA1 source register is the ON flag and the low three bits select one of
             ' the eight sources in cmbVA1.
-            If (DeviceObj(clsQSTG5.ADCSources.ADCVA1) >> 3) And &H1 Then
+            If (va1 >> 3) And &H1 Then
                 chkVA1ON.Checked = True
             End If
 
-            cmbVA2.SelectedIndex = DeviceObj(clsQSTG5.ADCSources.ADCVA2) And &H7
-            If (DeviceObj(clsQSTG5.ADCSources.ADCVA2) >> 3) And &H1 Then
+            Dim va2 As Integer = CInt(DeviceObj(clsQSTG5.ADCSources.ADCVA2))
+            cmbVA2.SelectedIndex = va2 And &H7
+            If (va2 >> 3) And &H1 Then
                 chkVA2ON.Checked = True
             End If
 
@@ -179,6 +181,7 @@ Friend Class frmQSTG5
                 txtADCs(Ndx).Text = (1000 * res(Ndx)).ToString("F3")
             Next
         Catch ex As Exception
+            chkMeasureADC.Checked = False
             ExceptionHandler(ex, ErrModID, "cmdMeasureADCOnce")
         End Try
     End Sub
@@ -194,7 +197,8 @@ Friend Class frmQSTG5
 
     Private Sub tmrReadADC_Tick(sender As Object, e As System.EventArgs) Handles tmrReadADC.Tick
         Try
-            ' The click handler catches its own errors, so a failed read does not stop the timer.
+            ' The click handler catches its own errors; a failed read unticks repeat, which stops
+            ' the timer.
             cmdMeasureADCOnce_Click(cmdMeasureADCOnce, New EventArgs)
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "Repeat Read ADC")
@@ -300,7 +304,7 @@ Friend Class frmQSTG5
             grfData.PeFunction.ReinitializeResetImage()
             grfData.Invalidate()
             Dim txtADCs() As TextBox = {txtADC1, txtADC0, txtADC2, txtADC3, txtADC4, txtADC5, txtADC6, txtADC7}
-            txtADCs(adcchan).Text = (1000 * Mean).ToString("F3")
+            txtADCs(Array.IndexOf(chkADCChannels, adcu(adcchan))).Text = (1000 * Mean).ToString("F3")
 
         Next
     End Sub

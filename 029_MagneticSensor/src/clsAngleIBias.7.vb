@@ -46,6 +46,8 @@ Partial Public Class clsAngleIBias
         Dim StaticFieldStored = FieldSplit.StaticField(OfsFldAxis(SweepPlane))
         Dim DMS As Boolean = PrevHrdwrState.DualChanMode
         Dim CBoth As Boolean = qst.QuasiParameters.CaptureBothChannels
+        TempRestInputs = MRChan
+        TempRestInputs2 = qst.QSTHardware.MRChannel
         Try
             If FSPresent Then FieldSplit.GetFieldAngle(sv(0), sv(1))
 
@@ -204,7 +206,7 @@ Partial Public Class clsAngleIBias
                                 ' A range below 100 is in the scaled form that SelectMeasRange
                                 ' multiplies by 100, and it selects the other input.
                                 PrevHrdwrState.TCSplitSelectInput(UsedMeasureRange < 100)
-                                If Not GenerateAnglePattern(AngleS, False, True, algStep.AngleBuf, algStep.FieldAngles) Then AbortTest = True
+                                If Not GenerateAnglePattern(AngleS, False, True, algStep.AngleBuf, algStep.FieldAngles) Then AbortTest = True : Exit For
                                 Iterator.IterateAction(AddressOf ReDimPDBuffer, True)
                                 '' now set the angle to the coarsesweep and measure the voltage and reset to 0
                                 'first go to the coarse sweep angle and measure the voltage
@@ -223,7 +225,7 @@ Partial Public Class clsAngleIBias
                             ' range change, so the sweep runs with the final gain.
                             Iterator.IterateAction(AddressOf AdjustOffsetMeasureR, False)
                             PrevHrdwrState.TCSplitSelectInput(UsedMeasureRange < 100)
-                            If Not GenerateAnglePattern(AngleS, False, False, algStep.AngleBuf, algStep.FieldAngles) Then AbortTest = True
+                            If Not GenerateAnglePattern(AngleS, False, False, algStep.AngleBuf, algStep.FieldAngles) Then AbortTest = True : Exit For
                             Iterator.IterateAction(AddressOf ReDimPDBuffer, True)
                         End With
 
@@ -642,7 +644,7 @@ Partial Public Class clsAngleIBias
             End If
             .AddParameters(colParameters)
             .AddStressParameters(Precond, Precond.ID)
-            .AddStressParameters(Stress, Precond.ID)
+            .AddStressParameters(Stress, Stress.ID)
 
         End With
     End Sub

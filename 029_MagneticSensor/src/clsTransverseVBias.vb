@@ -725,8 +725,8 @@ Public Class clsTransverseVBias
 
 
     ''' <summary>
-    ''' Chooses the measurement gain from the first sweep. requiredGain adds 5% headroom above MaxV
-    ''' / 1000.
+    ''' Chooses the measurement gain from the first sweep. requiredGain adds 5% headroom above the
+    ''' largest magnitude / 1000.
     ''' </summary>
     Private Sub SelectBestMeasRange2(rslt As Quasi97.ResultNet, tempVars As Object, statechanged As Boolean, rsltIDX As Short, mux As clsMuxState)
         Dim tv As clsTempVar = tempVars
@@ -754,12 +754,12 @@ Public Class clsTransverseVBias
 
         Dim ScaleX As Double, DeltaScaleX2 As Double, DeltaScaleX1 As Double
 
-        DeltaScaleX1 = Math.Abs(MaxV / 1000.0 - tv.MRV(0))
-        DeltaScaleX2 = Math.Abs(tv.MRV(0) - MinV / 1000.0)
+        DeltaScaleX1 = Math.Abs(MaxV / 1000.0 - tv.MRV(qst.QSTHardware.MRChannel))
+        DeltaScaleX2 = Math.Abs(tv.MRV(qst.QSTHardware.MRChannel) - MinV / 1000.0)
         ScaleX = Math.Max(DeltaScaleX1, DeltaScaleX2)
         ScaleX *= 1.05
 
-        Dim requiredGain = (MaxV / 1000) * 1.05
+        Dim requiredGain = (Math.Max(AmaxV, AminV) / 1000) * 1.05
 
         'Select gain that fits needed
         If requiredGain > 3000 Then
@@ -827,10 +827,10 @@ Public Class clsTransverseVBias
         Dim j As Short = 0
         For i As Short = vbuf.GetUpperBound(0) To 0 Step -1
             If j >= i Then Exit For
-            Dim tmpV As Double = CSng(vbuf(j, 0))
+            Dim tmpV As Double = vbuf(j, 0)
             vbuf(j, 0) = vbuf(i, 0)
             vbuf(i, 0) = tmpV
-            tmpV = CSng(vbuf(j, 1))
+            tmpV = vbuf(j, 1)
             vbuf(j, 1) = vbuf(i, 1)
             vbuf(i, 1) = tmpV
             j += 1
@@ -1135,6 +1135,7 @@ Public Class clsTransverseVBias
                                 ' cycle. It copies its values to all cycles and clears SkipUnitSet
                                 ' itself, which skips the generic copy below.
                                 If CycleNum = _Cycles Then
+                                    tmpResult.Results.Rows.Clear()
                                     CalcCycleRep(rstp.TypeName, CStr(_FineSweep), FinePrefix, RSOut.Data, ResultDefs, _SweepCenter, tmpResult)
                                     SkipUnitSet = False
                                     For i = 0 To tmpResult.Results.Rows.Count - 1
@@ -1278,7 +1279,7 @@ Public Class clsTransverseVBias
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Min, Min.ToString("F3"), CurCycl, True)
 
             'Calculate AsymmtryPercvalue 
-            Dim PtHc As Single = _SweepCenter + (startField + EndField) / 2
+            Dim PtHc As Single = (startField + EndField) / 2
             For i = 0 To Ifieldvals.GetUpperBound(0) \ 2
                 If Math.Abs(Ifieldvals(i) - PtHc) < Math.Abs(Ifieldvals(minJ) - PtHc) Then
                     minJ = i
@@ -1722,6 +1723,7 @@ Public Class clsTransverseVBias
                                     .TCSplitSelectInput(UsedMeasureRange < UTILS.ISOLowRangeThreshold)
                                     If Not (GenNProgTCFieldPattern(PatSet, FieldSetup, True, algStep.FieldBuf, SwMode = QPSSplitLib.iSweepFieldIntrf.SweepMode.KeySight2D)) Then
                                         AbortTest = True
+                                        Return
                                     End If
                                     .TCSplitSetAvg(_Average)
                                     Iterator.IterateAction(AddressOf ReDimPDBuffer2, True)
@@ -1736,6 +1738,7 @@ Public Class clsTransverseVBias
                                 .TCSplitSelectInput(UsedMeasureRange < UTILS.ISOLowRangeThreshold)
                                 If Not (GenNProgTCFieldPattern(PatSet, FieldSetup, False, algStep.FieldBuf, SwMode = QPSSplitLib.iSweepFieldIntrf.SweepMode.KeySight2D)) Then
                                     AbortTest = True
+                                    Return
                                 End If
                                 .TCSplitSetAvg(_Average)
                                 Iterator.IterateAction(AddressOf ReDimPDBuffer2, True)
@@ -2643,7 +2646,7 @@ Public Class clsTransverseVBias
             Next
         Else
             For i2 = index0 To index1
-                voltvals(i2) = voltvals(i2) - (diff / 2 + tmpInt * vincr)
+                voltvals(i2) = voltvals(i2) - (diff / 2 - tmpInt * vincr)
                 tmpInt += 1
             Next
         End If

@@ -38,7 +38,7 @@ Public Class ucAngleIBias
             System.Windows.Forms.Application.DoEvents()
             ' The size is in hundredths of a millimetre: 150 mm becomes 15000.
             Dim emfStream As System.IO.MemoryStream = grfPolar.PeFunction.Image.EmfToStream(100 * SizeXmm, 100 * SizeYmm, Gigasoft.ProEssentials.Enums.EmfType.EmfOnly, Gigasoft.ProEssentials.Enums.EmfDC.Display, True)
-            Dim outImage As Drawing.Image = Drawing.Image.FromStream(emfStream)
+            Dim outImage As Drawing.Image = Drawing.Image.FromStream(New System.IO.MemoryStream(emfStream.ToArray()))
             emfStream.Close()
             Return outImage
         Else
@@ -116,9 +116,9 @@ Public Class ucAngleIBias
                 grfPolar.PeData.RandomSubsetsToGraph(-1) = 0
 
                 ' Rebuild only when the point count changed. The list must also be more than the
-                ' first result alone, meaning three or more entries or a first entry other than 0.
+                ' first result alone, meaning two or more entries or a first entry other than 0.
                 ' The rebuild takes its point count from grfdata.
-                If NumberOfPointsChanged And (rslist.GetUpperBound(0) > 1 OrElse rslist(0) <> 0) Then
+                If NumberOfPointsChanged And (rslist.GetUpperBound(0) > 0 OrElse rslist(0) <> 0) Then
                     ActualPts = grfdata.PeData.Points
                     grfPolar.PeData.Subsets = 1
                     grfPolar.PeData.X.Clear()
@@ -220,7 +220,7 @@ Public Class ucAngleIBias
                 gFrCW.MaxMin1D(y, MaxD, 0, Mind, 0)
                 If Mind < myPolarMin Then
                     myPolarMin = Mind
-                    .PeGrid.Configure.ManualMinY = myPolarMin * 0.95
+                    .PeGrid.Configure.ManualMinY = myPolarMin - Math.Abs(myPolarMin) * 0.05
                 End If
                 If MaxD > mypolarMax Then
                     mypolarMax = MaxD
@@ -623,7 +623,8 @@ Public Class ucAngleIBias
 
     '3/2012
     Private Sub txtFineSweep_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFineSweep.Leave
-        OwnerTest.FineSweep = Single.Parse(txtFineSweep.Text)
+        Dim newFineSweep As Single
+        If Single.TryParse(txtFineSweep.Text, newFineSweep) Then OwnerTest.FineSweep = newFineSweep
         txtFineSweep.Text = OwnerTest.FineSweep
     End Sub
 
@@ -716,9 +717,9 @@ Public Class ucAngleIBias
     End Sub
 
     Private Sub txtOffsFld_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtOffsFld.Leave
+        CheckField()
         OwnerTest.OffsetField = Single.Parse(txtOffsFld.Text)
         txtOffsFld.Text = OwnerTest.OffsetField
-        CheckField()
     End Sub
 
     Private Sub chkHystComp_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkHystComp.CheckedChanged
