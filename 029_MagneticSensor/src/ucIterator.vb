@@ -64,24 +64,23 @@ Public Class ucIterator
         dobj.ReadyNewMux = False
         ' With five or more tabs, the control on the fifth tab is cast to ucIterator, disposed,
         ' and that tab removed.
-        If ownerTBResults.TabPages.Count < 5 Then
-            Dim ctrls As System.Windows.Forms.Control.ControlCollection
-            tab = New TabPage
-            ownerTBResults.TabPages.Add(tab)
-            tab.Text = "multi-channel"
-            ctrls = tab.Controls
-            ucIT = New ucIterator
-
-            ucIT.dataObj = dobj
-            ctrls.Add(ucIT)
-            ctrls(0).Dock = DockStyle.Fill
-            ctrls(0).BringToFront()
-            ownerTBResults.SelectedTab = tab
-        Else
+        If ownerTBResults.TabPages.Count >= 5 Then
             ucIT = DirectCast(ownerTBResults.TabPages(4).Controls(0), ucIterator)
             If ucIT IsNot Nothing Then ucIT.Dispose()
             ownerTBResults.TabPages.RemoveAt(4)
         End If
+        Dim ctrls As System.Windows.Forms.Control.ControlCollection
+        tab = New TabPage
+        ownerTBResults.TabPages.Insert(Math.Min(4, ownerTBResults.TabPages.Count), tab)
+        tab.Text = "multi-channel"
+        ctrls = tab.Controls
+        ucIT = New ucIterator
+
+        ucIT.dataObj = dobj
+        ctrls.Add(ucIT)
+        ctrls(0).Dock = DockStyle.Fill
+        ctrls(0).BringToFront()
+        ownerTBResults.SelectedTab = tab
 
         ucIT.ClsMuxStateBindingSource.DataSource = dobj.CHList
         dobj.ReadyNewMux = True
