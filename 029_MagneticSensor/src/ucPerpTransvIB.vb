@@ -335,14 +335,16 @@ Partial Public Class ucPerpTransvIB
     End Sub
 
     Private Sub txtFineSweep_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFineSweep.Leave
-        ' Empty or non-numeric text makes Single.Parse throw here, and FineSweep keeps its old
+        ' Empty or non-numeric text is ignored here, and FineSweep keeps its old
         ' value.
-        OwnerTest.FineSweep = Single.Parse(txtFineSweep.Text)
+        Dim fTmp As Single
+        If Single.TryParse(txtFineSweep.Text, fTmp) Then OwnerTest.FineSweep = fTmp
         txtFineSweep.Text = OwnerTest.FineSweep
     End Sub
 
     Private Sub txtFineInc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFineInc.Leave
-        OwnerTest.FineInc = Single.Parse(txtFineInc.Text)
+        Dim fTmp As Single
+        If Single.TryParse(txtFineInc.Text, fTmp) Then OwnerTest.FineInc = fTmp
         txtFineInc.Text = OwnerTest.FineInc
     End Sub
 
@@ -364,12 +366,14 @@ Partial Public Class ucPerpTransvIB
     End Sub
 
     Private Sub txtSweepCenter_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtSweepCenter.Leave
-        OwnerTest.SweepCenter = Single.Parse(txtSweepCenter.Text)
+        Dim fTmp As Single
+        If Single.TryParse(txtSweepCenter.Text, fTmp) Then OwnerTest.SweepCenter = fTmp
         txtSweepCenter.Text = OwnerTest.SweepCenter
     End Sub
 
     Private Sub txtiBias_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtIBias.Leave
-        OwnerTest.iBias = Single.Parse(txtIBias.Text)
+        Dim fTmp As Single
+        If Single.TryParse(txtIBias.Text, fTmp) Then OwnerTest.iBias = fTmp
         txtIBias.Text = OwnerTest.iBias
     End Sub
 
@@ -401,7 +405,8 @@ Partial Public Class ucPerpTransvIB
     End Sub
 
     Private Sub txtVBias_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtVBias.Leave
-        OwnerTest.VBias = Single.Parse(txtVBias.Text)
+        Dim fTmp As Single
+        If Single.TryParse(txtVBias.Text, fTmp) Then OwnerTest.VBias = fTmp
         txtVBias.Text = OwnerTest.VBias.ToString("F1")
     End Sub
 
@@ -414,13 +419,15 @@ Partial Public Class ucPerpTransvIB
     End Sub
 
     Private Sub txtXYAngle_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtXYAngle.Leave
-        OwnerTest.XYAngle = Single.Parse(txtXYAngle.Text)
+        Dim fTmp As Single
+        If Single.TryParse(txtXYAngle.Text, fTmp) Then OwnerTest.XYAngle = fTmp
         txtXYAngle.Text = CStr(OwnerTest.XYAngle)
     End Sub
 
     Private Sub txtXYField_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtXYField.Leave
         Dim dTmp As Single
-        Dim dRng As Single = Single.Parse(txtXYField.Text)
+        Dim dRng As Single
+        If Not Single.TryParse(txtXYField.Text, dRng) Then dRng = OwnerTest.XYField
 
         ' On a rejected field the allowed value comes back in dTmp and replaces the text before it
         ' is stored.
@@ -428,7 +435,7 @@ Partial Public Class ucPerpTransvIB
             txtXYField.Text = dTmp.ToString()
         End If
 
-        OwnerTest.XYField = Single.Parse(txtXYField.Text)
+        If Single.TryParse(txtXYField.Text, dTmp) Then OwnerTest.XYField = dTmp
         txtXYField.Text = CStr(OwnerTest.XYField)
     End Sub
 
