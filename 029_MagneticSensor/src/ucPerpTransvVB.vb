@@ -250,11 +250,11 @@ Partial Public Class ucPerpTransvVB
         txtCycles.Text = CStr(OwnerTest.Cycles)
     End Sub
     Private Sub txtFineSweep_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFineSweep.Leave
-        OwnerTest.FineSweep = Single.Parse(txtFineSweep.Text)
+        Single.TryParse(txtFineSweep.Text, OwnerTest.FineSweep)
         txtFineSweep.Text = CStr(OwnerTest.FineSweep)
     End Sub
     Private Sub txtFineInc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFineInc.Leave
-        OwnerTest.FineInc = Single.Parse(txtFineInc.Text)
+        Single.TryParse(txtFineInc.Text, OwnerTest.FineInc)
         txtFineInc.Text = CStr(OwnerTest.FineInc)
     End Sub
     Private Sub txtCoarseSweep_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCoarseSweep.Leave
@@ -274,11 +274,11 @@ Partial Public Class ucPerpTransvVB
         txtMeasureMRRat.Text = CStr(OwnerTest.MeasureMRRAt)
     End Sub
     Private Sub txtSweepCenter_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtSweepCenter.Leave
-        OwnerTest.SweepCenter = Single.Parse(txtSweepCenter.Text)
+        Single.TryParse(txtSweepCenter.Text, OwnerTest.SweepCenter)
         txtSweepCenter.Text = CStr(OwnerTest.SweepCenter)
     End Sub
     Private Sub txtVBias_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtVBias.Leave
-        OwnerTest.VBias = Single.Parse(txtVBias.Text)
+        Single.TryParse(txtVBias.Text, OwnerTest.VBias)
         txtVBias.Text = CStr(OwnerTest.VBias)
     End Sub
     Private Sub grfdata_Zoomout(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles grfdata.PeZoomOut
@@ -319,18 +319,19 @@ Partial Public Class ucPerpTransvVB
         OwnerTest.ThermalComp = chkThermalComp.Checked
     End Sub
     Private Sub txtXYAngle_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtXYAngle.Leave
-        OwnerTest.XYAngle = Single.Parse(txtXYAngle.Text)
+        Single.TryParse(txtXYAngle.Text, OwnerTest.XYAngle)
         txtXYAngle.Text = CStr(OwnerTest.XYAngle)
     End Sub
     Private Sub txtXYField_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtXYField.Leave
         Dim FieldVal As Single
-        Dim fval As Single = Single.Parse(txtXYField.Text)
+        Dim fval As Single
+        Single.TryParse(txtXYField.Text, fval)
         ' When the field fails validation, the text is replaced by the returned FieldVal before it
         ' is stored.
         If Not modMain.ValidateSweepPlaneField(modMain.eGSweepPlane.XY, fval, FieldVal) Then
             txtXYField.Text = FieldVal.ToString
         End If
-        OwnerTest.XYField = Single.Parse(txtXYField.Text)
+        Single.TryParse(txtXYField.Text, OwnerTest.XYField)
         txtXYField.Text = CStr(OwnerTest.XYField)
     End Sub
     Private Sub cmbChnl_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbChnl.SelectedIndexChanged
