@@ -108,13 +108,14 @@ Public Class ucResExtractor
             .DisplayMember = "Disp"
             .ValueMember = "Value"
             .DataSource = dt
-            .SelectedIndex = iStartTest
+            If dt.Rows.Count > 0 Then .SelectedIndex = iStartTest
         End With
 
     End Sub
 
     Private Sub cmbTest_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cmbTest.SelectedIndexChanged
         ' SelectedValue holds the test Key, which is the lookup key into TestListLegacy.
+        If cmbTest.SelectedValue Is Nothing Then Exit Sub
         Dim ch = qst.QuasiParameters.TestListLegacy.Item(cmbTest.SelectedValue.ToString)
         OwnerTest.subTID = ch.TestID
         OwnerTest.subTSetup = ch.Setup
