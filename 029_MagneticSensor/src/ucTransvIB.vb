@@ -62,9 +62,9 @@ Public Class ucTransvIB
                 .PePlot.PointSize = Gigasoft.ProEssentials.Enums.PointSize.Micro
                 .PeGrid.Configure.ManualScaleControlX = Gigasoft.ProEssentials.Enums.ManualScaleControl.None
                 .PeGrid.Configure.ManualScaleControlY = Gigasoft.ProEssentials.Enums.ManualScaleControl.None
-                ' Both axes start on a log scale.
-                .PeGrid.Configure.XAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Log
-                .PeGrid.Configure.YAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Log
+                ' Both axes start on a linear scale.
+                .PeGrid.Configure.XAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
+                .PeGrid.Configure.YAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
                 .PeUserInterface.Allow.Zooming = Gigasoft.ProEssentials.Enums.AllowZooming.HorzAndVert
                 .PeGrid.Configure.AutoMinMaxPadding = 1
                 .PeConfigure.PrepareImages = True
