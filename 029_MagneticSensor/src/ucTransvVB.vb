@@ -311,13 +311,15 @@ Public Class ucTransvVB
         txtCycles.Text = OwnerTest.Cycles
     End Sub
     Private Sub txtFineSweep_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFineSweep.Leave
-        ' Empty or non-numeric text makes Single.Parse throw before anything is stored. The same
-        ' applies to the other Parse-based Leave handlers.
-        OwnerTest.FineSweep = Single.Parse(txtFineSweep.Text)
+        ' Empty or non-numeric text keeps the stored value, and the box then shows it again. The
+        ' same applies to the other Leave handlers below that check TryParse.
+        Dim v As Single
+        If Single.TryParse(txtFineSweep.Text, v) Then OwnerTest.FineSweep = v
         txtFineSweep.Text = OwnerTest.FineSweep
     End Sub
     Private Sub txtFineInc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFineInc.Leave
-        OwnerTest.FineInc = Single.Parse(txtFineInc.Text)
+        Dim v As Single
+        If Single.TryParse(txtFineInc.Text, v) Then OwnerTest.FineInc = v
         txtFineInc.Text = OwnerTest.FineInc
     End Sub
     Private Sub txtCoarseSweep_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCoarseSweep.Leave
@@ -337,11 +339,13 @@ Public Class ucTransvVB
         txtMeasureMRRat.Text = OwnerTest.MeasureMRRAt
     End Sub
     Private Sub txtSweepCenter_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtSweepCenter.Leave
-        OwnerTest.SweepCenter = Single.Parse(txtSweepCenter.Text)
+        Dim v As Single
+        If Single.TryParse(txtSweepCenter.Text, v) Then OwnerTest.SweepCenter = v
         txtSweepCenter.Text = OwnerTest.SweepCenter
     End Sub
     Private Sub txtVBias_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtVBias.Leave
-        OwnerTest.VBias = Single.Parse(txtVBias.Text)
+        Dim v As Single
+        If Single.TryParse(txtVBias.Text, v) Then OwnerTest.VBias = v
         txtVBias.Text = OwnerTest.VBias
     End Sub
     Private Sub grfdata_Zoomout(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles grfdata.PeZoomOut
@@ -391,7 +395,8 @@ Public Class ucTransvVB
     End Sub
 
     Private Sub txtOffsFld_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtOffsFld.Leave
-        OwnerTest.OffsetField = Single.Parse(txtOffsFld.Text)
+        Dim v As Single
+        If Single.TryParse(txtOffsFld.Text, v) Then OwnerTest.OffsetField = v
         txtOffsFld.Text = OwnerTest.OffsetField
     End Sub
 
@@ -403,7 +408,8 @@ Public Class ucTransvVB
     End Sub
 
     Private Sub txtXYOffsFld_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtXYOffsFld.Leave
-        OwnerTest.XYField = Single.Parse(txtXYOffsFld.Text)
+        Dim v As Single
+        If Single.TryParse(txtXYOffsFld.Text, v) Then OwnerTest.XYField = v
         txtXYOffsFld.Text = OwnerTest.XYField
     End Sub
 
@@ -413,7 +419,8 @@ Public Class ucTransvVB
     End Sub
 
     Private Sub txtXYAngle_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtXYAngle.Leave
-        Dim tmp As Single = Single.Parse(txtXYAngle.Text)
+        Dim tmp As Single
+        If Not Single.TryParse(txtXYAngle.Text, tmp) Then tmp = OwnerTest.XYAngle
         ' The angle is clamped to 0..90, so 120 is stored as 90 and -5 as 0.
         If tmp < 0 Then
             tmp = 0
