@@ -148,7 +148,7 @@ Module NoiseAppFunctions
             ElseIf DataPattern = 6 Then
                 absYvals = gCWAnalysis.AbsArray(yvals)  'abs values of yvals
                 ReDim AbsChanYvals((UBound(yvals) \ 2))
-                For i = 0 To UBound(AbsChanYvals) - 1
+                For i = 0 To UBound(AbsChanYvals)
                     AbsChanYvals(i) = absYvals((i * 2))
                 Next
             ElseIf DataPattern = 5 Then
@@ -254,9 +254,17 @@ Module NoiseAppFunctions
             ReDim MaxCycleXvals(NumP - 1 - skip), MaxCycleYVals(UBound(MaxCycleXvals))
             'copy over points
             k = 0
+            Dim srcIdx As Integer
             For j = cycleIdx * NumP + skip To NumP * (cycleIdx + 1) - 1
-                MaxCycleXvals(k) = xvals(j)
-                MaxCycleYVals(k) = yvals(j)
+                If DataPattern = 6 Then
+                    srcIdx = j * 2
+                ElseIf DataPattern = 5 Then
+                    srcIdx = j * 2 + 1
+                Else
+                    srcIdx = j
+                End If
+                MaxCycleXvals(k) = xvals(srcIdx)
+                MaxCycleYVals(k) = yvals(srcIdx)
                 k = k + 1
 
             Next
