@@ -90,6 +90,7 @@ Public Class clsDCNoise
         Dim lmin As Integer, lmax As Integer, avg As Double, m As Double, k As Double, rmsnorm As Double
         Dim pfieldS As Single
         Dim savMRChannel As Short
+        Dim hwSaved As Boolean = False
         Dim hdxSig As Short
         Dim sw As New CStopWatchMM
 
@@ -130,6 +131,7 @@ Public Class clsDCNoise
             pfieldS = QST.Hardware.GetField(0)
 
             savMRChannel = QST.Hardware.MRChannel
+            hwSaved = True
             Stress.RunStress(3)
             ' This waits for the preheat timer while still pumping UI messages.
             Do While QST.GetMainModNew.tmrPreHeatEnabled
@@ -304,9 +306,11 @@ Public Class clsDCNoise
             ExceptionHandler("RunTest", ex, ErrModID)
         Finally
             Stress.RunStress(2)
-            QST.Hardware.SetField(0, pfieldS)
+            If hwSaved Then
+                QST.Hardware.SetField(0, pfieldS)
 
-            QST.Hardware.MRChannel = savMRChannel
+                QST.Hardware.MRChannel = savMRChannel
+            End If
             QST.QstStatus.Progress = 0
             SetStatusMessage("")
         End Try
@@ -437,7 +441,7 @@ Public Class clsDCNoise
                 command.ExecuteNonQuery()
                 ' CStr on a Boolean writes True or False, and SampRate is stored plus one.
                 StoreString = "INSERT INTO DCNoise (Samples,SampRate,Field,Setup,DistributionAnalysis) VALUES (" & Samples.ToString & "," & (SampRate + 1).ToString & "," _
-                & Field.ToString & "," & Setup.ToString & "," & CStr(DistributionAnalysis) & ")"
+                & Field.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & Setup.ToString & "," & CStr(DistributionAnalysis) & ")"
                 c.CommandText = StoreString
                 c.ExecuteNonQuery()
                 Stress.StoreParametersNew(TestID, Setup)
