@@ -311,7 +311,7 @@ Public Class clsMAN
                         timeArray(indx) = CSng(dRow.Item(0))
                         Integral += timeArray(indx) * CSng(dRow.Item(1))
                         If CSng(dRow.Item(0)) > 0 And CSng(dRow.Item(1)) > maxnoise Then maxnoise = CSng(dRow.Item(1))
-                        rslt.Data.Rows.Add(THData.Rows(indx - 1).Item(2), Integral, maxnoise)
+                        rslt.Data.Rows.Add(dRow.Item(2), Integral, maxnoise)
                         maxnoise = 0
                         Integral = 0
 
@@ -323,7 +323,7 @@ Public Class clsMAN
                 timeArray(indx) = CSng(dRow.Item(0))
                 Integral += timeArray(indx) * CSng(dRow.Item(1))
                 If CSng(dRow.Item(0)) > 0 And CSng(dRow.Item(1)) > maxnoise Then maxnoise = CSng(dRow.Item(1))
-                rslt.Data.Rows.Add(THData.Rows(indx - 1).Item(2), Integral, maxnoise)
+                rslt.Data.Rows.Add(dRow.Item(2), Integral, maxnoise)
 
             End If
         End If
@@ -441,7 +441,8 @@ Public Class clsMAN
             Dim dRow As DataRow
             ' Records one row per threshold, starting from the threshold left by the search and
             ' lowering it by MinThreshJump each pass, until the count per cycle reaches
-            ' mvarMaxCountPercentage. Each row keeps the threshold that produced the count, read
+            ' mvarMaxCountPercentage, the next step would go below 0, or the test is aborted.
+            ' Each row keeps the threshold that produced the count, read
             ' before the decrement.
             Do
                 ConfigureForPopcornCount(True)
@@ -462,7 +463,7 @@ Public Class clsMAN
                 Threshold -= threshStep
                 THData.Rows.Add(dRow)
 
-            Loop While cntperCent < Me.mvarMaxCountPercentage
+            Loop While cntperCent < Me.mvarMaxCountPercentage AndAlso oldThresh - threshStep >= 0 AndAlso Not AbortTest
         Catch ex As Exception
             ExceptionHandler("DoRunMANTest", ex, ErrModID)
         End Try
@@ -579,7 +580,7 @@ Public Class clsMAN
 
             MyBase.colParameters.Add(New clsTestParam("Do Not Write", "NoWrite", Me, GetType(Boolean), False, False, Nothing, Nothing))
 
-            MyBase.colParameters.Add(New clsTestParam("Bias On During Write", "BiasOnDuringWrite", Me, GetType(Single), False, False, Nothing, Nothing))
+            MyBase.colParameters.Add(New clsTestParam("Bias On During Write", "BiasOnDuringWrite", Me, GetType(Boolean), False, False, Nothing, Nothing))
 
             MyBase.colParameters.Add(New clsTestParam("Discrete Sweep", "DiscreteSweep", Me, GetType(Boolean), False, False, Nothing, Nothing))
             MyBase.colParameters.Add(New clsTestParam("Discrete Vals", "DiscreteVals", Me, GetType(String), False, False, Nothing, Nothing))
@@ -812,6 +813,7 @@ Public Class clsMAN
         Dim threshjump As Single
         Dim BiasOffDuringWrite As Boolean
         Dim OldOscSwitch As Boolean
+        Dim HardwareSaved As Boolean
         Try
             FirstThresh = True
 
@@ -822,6 +824,7 @@ Public Class clsMAN
             QST.Normalization.GetAdaptParam(TestID, Setup, "", 0)
 
             If Not ValidateTestParameters() Then Exit Sub
+            HardwareSaved = True
 
             ' DualChanMode is saved in BiasOffDuringWrite and forced off for the run; the Finally
             ' block restores it.
@@ -920,18 +923,21 @@ Public Class clsMAN
 
         Catch ex As Exception
             ExceptionHandler("RunTest", ex, ErrModID)
+            QST.Hardware.PreampABHV(True)
         Finally
-            ' Runs on every exit path, including early exits and exceptions.
-            PreConditioning.RunStress(2)
+            ' Runs on every exit path; the hardware is restored only once the early exits have passed.
+            If HardwareSaved Then
+                PreConditioning.RunStress(2)
 
-            QST.Hardware.DualChanMode = BiasOffDuringWrite
+                QST.Hardware.DualChanMode = BiasOffDuringWrite
 
-            Popcrn.ClampDelay = 0
+                Popcrn.ClampDelay = 0
 
-            If WriteFrequency Then QST.SynthBoardParameters.Frequency = WriteFrequency
-            QST.Hardware.PrWriteCurrent = WriteCurrent
-            QST.Hardware.OscSwitch = OldOscSwitch
-            QST.Hardware.SensorsEnabled = True
+                If WriteFrequency Then QST.SynthBoardParameters.Frequency = WriteFrequency
+                QST.Hardware.PrWriteCurrent = WriteCurrent
+                QST.Hardware.OscSwitch = OldOscSwitch
+                QST.Hardware.SensorsEnabled = True
+            End If
         End Try
     End Sub
 
