@@ -333,8 +333,8 @@ Public Class clsNoiseProfile
             colParameters.Add(New clsTestParam("Threshold", "Threshold", Me, mvarThreshold.GetType, True, True))
             colParameters.Add(New clsTestParam("Filter", "UnivFilter", Me, UnivFilter.GetType, False, False, Nothing, AddressOf fltName))
             colParameters.Add(New clsTestParam("EnableFixedField", "EnableFixedField", Me, EnableFixedField.GetType, False, False))
-            colParameters.Add(New clsTestParam("EnableEarlyAbort", "EnableEarlyAbort", Me, EnaEarlyOut.GetType, False, False))
-            colParameters.Add(New clsTestParam("MaxErrorCount", "MaxErrorCount", Me, MaxErrorCnt.GetType, False, False))
+            colParameters.Add(New clsTestParam("EnableEarlyAbort", "EnaEarlyOut", Me, EnaEarlyOut.GetType, False, False))
+            colParameters.Add(New clsTestParam("MaxErrorCount", "MaxErrorCnt", Me, MaxErrorCnt.GetType, False, False))
             colParameters.Add(New clsTestParam("Gain", "Gain", Me, Gain.GetType, False, False))
             RequiredChannelInterface = {"iACChannel"}
         Catch ex As Exception
@@ -524,9 +524,9 @@ Public Class clsNoiseProfile
             Popcrn.OperMode = 3
             QST.SynthBoardParameters.GenerateRunSeqNew(Me) 'generate wave's
 
-            ' The step is already copied into FieldIncrement, so this changes only the stored
-            ' parameter.
-            If IncField = 0 Then IncField = 1 'prevent trap when IncField =0 and no QST cal filter is selected
+            ' The step was already copied into FieldIncrement, so both the stored parameter and
+            ' FieldIncrement are set here.
+            If IncField = 0 Then IncField = 1 : FieldIncrement = 1 'prevent trap when IncField =0 and no QST cal filter is selected
 
             Const NumColumns As Short = 8
             Dim dc As DataColumnCollection = ResultContainer.Data.Columns
@@ -538,15 +538,17 @@ Public Class clsNoiseProfile
             dc.Add("Count", GetType(Integer))
             Dim Incrmt As Single
             ' A downward sweep always steps negative, whatever the sign of the increment.
-            If ToField > FromField Then Incrmt = FieldIncrement Else Incrmt = -Math.Abs(FieldIncrement)
+            If ToField > FromField Then Incrmt = Math.Abs(FieldIncrement) Else Incrmt = -Math.Abs(FieldIncrement)
             ' Column 8 is removed so that the field columns added below start at index NumColumns.
             ResultContainer.Results.Columns.RemoveAt(8)
             colResults.Insert(0, ResultContainer)
 
             ' From -250 to 250 in steps of 25 gives 500 / 25 = 20, so the loop covers 21 fields
-            ' including both ends. CShort rounds to the nearest whole number; it does not round
-            ' down. With fixed field on, TempSng equals FromField, so only one field is run.
-            NumFields = CShort(Math.Abs((TempSng - FromField) / FieldIncrement))
+            ' including both ends. Math.Floor rounds down, so no field goes past ToField; the
+            ' margin of 0.001 step keeps a whole number of steps (0.9 / 0.3 gives 2.9999998 in
+            ' Single) from losing its last field. With fixed field on, TempSng equals FromField,
+            ' so only one field is run.
+            NumFields = CShort(Math.Floor(Math.Abs((TempSng - FromField) / FieldIncrement) + 0.001))
             For CurrentField = 0 To NumFields
                 Dim fld As Single = FromField + CurrentField * Incrmt 'the coil field
                 ResultContainer.Results.Columns.Add("Field " & fld.ToString("F1"), GetType(System.Single))
@@ -600,7 +602,6 @@ Public Class clsNoiseProfile
                 RaiseEvent LogDigitizerPlots(ResultContainer)
                 If QST.QuasiParameters.ProductionMode = False Then QST.QuasiParameters.LogResults(Me, 1, 1, 1, True)
             End If
-            QST.Hardware.PreampABHV(True)
         Catch EX As Exception
             ExceptionHandler("RunTest", EX, ErrModID)
         Finally
@@ -614,6 +615,7 @@ Public Class clsNoiseProfile
             ' This undoes SetProperClampDelay from the start of the test.
             Popcrn.ClampDelay = 0
             QST.Hardware.SensorsEnabled = True
+            QST.Hardware.PreampABHV(True)
 
         End Try
     End Sub
