@@ -430,6 +430,7 @@ Public Class clsNoiseStability
 
             MyWatch.Reset()
 
+            If IncField = 0 Then IncField = 1
             If EnableFixedField Then
                 Field = mvarFromField
                 FieldSteps = 1
@@ -437,7 +438,6 @@ Public Class clsNoiseStability
                 Field = mvarToField
                 FieldSteps = mvarIncField
             End If
-            If IncField = 0 Then IncField = 1
 
             ' Index of the last field point, e.g. From -100, To 100, Inc 50 gives 4, so five
             ' fields 0..4. With a fixed field, Field equals FromField and this is 0. CShort throws
@@ -454,7 +454,7 @@ Public Class clsNoiseStability
             ' direction, and the step count above uses Math.Abs, so the sign of IncField itself
             ' does not matter.
             If ToField > FromField Then
-                incr = FieldSteps
+                incr = Math.Abs(FieldSteps)
             Else
                 incr = -Math.Abs(FieldSteps)
             End If
