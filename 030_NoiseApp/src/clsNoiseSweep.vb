@@ -62,7 +62,7 @@ Public Class clsNoiseSweep
             dbptr.Open()
             cmd.CommandText = "SELECT Setup FROM NoiseSweep WHERE SweepTestID<>'' ORDER BY Setup"
             cmd.Connection = dbptr
-            ' A failing read is not reported and returns the setups read so far.
+            ' A failing read is passed on to the handler below, which reports it.
             Try
                 rdr = cmd.ExecuteReader
                 Do While rdr.Read
@@ -70,6 +70,7 @@ Public Class clsNoiseSweep
                 Loop
                 rdr.Close()
             Catch
+                Throw
             End Try
         Catch ex As Exception
             ExceptionHandler("CheckRecords", ex, ErrModID)
