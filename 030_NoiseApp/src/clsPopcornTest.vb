@@ -599,7 +599,7 @@ Public Class clsPopcornTest
                         newx(i) = xarray(i * 2)
                         newy(i) = yarray(i * 2)
                     Next
-                    RaiseEvent NewRawDataAvailable(Events, index, newx, yarray, 0, 0)
+                    RaiseEvent NewRawDataAvailable(Events, index, newx, newy, 0, 0)
                 Case 5
                     If Not DigitizePulse Then
                         Exit Select
@@ -613,7 +613,7 @@ Public Class clsPopcornTest
                         newx(i) = xarray(i * 2 + 1)
                         newy(i) = yarray(i * 2 + 1)
                     Next
-                    RaiseEvent NewRawDataAvailable(Events, index, newx, yarray, 0, 0)
+                    RaiseEvent NewRawDataAvailable(Events, index, newx, newy, 0, 0)
             End Select
 
 
@@ -940,8 +940,8 @@ Public Class clsPopcornTest
                                     ' For a larger value checkkeyword stays False and the entry
                                     ' fails. The address must match the text in column 0 of the
                                     ' register image exactly.
+                                    checkkeyword = False
                                     If CInt(Int32.Parse(adjstr, System.Globalization.NumberStyles.HexNumber)) <= 32767 Then
-                                        checkkeyword = False
 
 
                                         For j As Short = 0 To PopPreampRegImg.Rows.Count - 1
@@ -1538,6 +1538,8 @@ Public Class clsPopcornTest
         Dim SWatch As New CStopWatchMM
         Dim ReadBias, Frequency, Field, WriteCurrent, Threshold, MRStart, MREnd, WriteDuration, DelayDuration, ReadDuration As Single
         Dim OrigWriteCurrent As Single
+        Dim OrigField As Single
+        Dim OrigNoWrite As Boolean
         Dim Sensors As Boolean
         Dim sa As Boolean
         Dim logit As Boolean
@@ -1558,6 +1560,8 @@ Public Class clsPopcornTest
             Field = QST.SystemParameters.DefaultField
             WriteCurrent = QST.SystemParameters.DefaultWriteCurrent
             OrigWriteCurrent = mvarWriteCurrent
+            OrigField = mvarField
+            OrigNoWrite = NoWrite
             Threshold = mvarThreshold
             Sensors = QST.Hardware.OscSwitch
             WriteDuration = mvarWriteDuration
@@ -1573,9 +1577,10 @@ Public Class clsPopcornTest
 
                 ' A validation failure leaves through Finally, which still restores hardware
                 ' state.
-                If Not ValidateTestParameters() Then Exit Sub
                 logit = QST.SystemParameters.SystemChanged
                 sa = QST.Hardware.DualChanMode
+                QST.CustomStressParameters.StoreCustomStressParameters(lStressParamLayer)
+                If Not ValidateTestParameters() Then Exit Sub
                 QST.Hardware.DualChanMode = False
 
                 SetPopcornParams()
@@ -1618,7 +1623,6 @@ Public Class clsPopcornTest
 
                 If QST.OptionsParameters.AutoClearResults Then ClearResults()
 
-                QST.CustomStressParameters.StoreCustomStressParameters(lStressParamLayer)
                 Stress.RunStress(1)
                 PreConditioning.RunStress(1)
 
@@ -1798,6 +1802,8 @@ Public Class clsPopcornTest
                     mvarThreshold = Threshold
                     mvarCycles = ocyc
                     mvarWriteCurrent = OrigWriteCurrent
+                    mvarField = OrigField
+                    NoWrite = OrigNoWrite
                     QST.Hardware.OscSwitch = Sensors
                     QST.Hardware.SensorsEnabled = True
                     If TestMode = PopTestMode.POPCORNSWEEP Then
