@@ -503,6 +503,7 @@ Public Class clsSMAN2
         Dim tmpSBW As Short
         Dim tmpSBR As Short
         Dim tmpbs As Boolean
+        Dim tmpDefaultsSet As Boolean = False
         Try
             trw.Reset()
 
@@ -557,6 +558,8 @@ Public Class clsSMAN2
             tmpFreq = QST.SystemParameters.DefaultWriteFrequency
             tmpDefField = QST.SystemParameters.DefaultField
             tmpAMP = QST.SystemParameters.DefaultWriteCurrent
+            tmpbs = QST.Hardware.BiasOnDuringWrite
+            tmpDefaultsSet = True
 
 
             PreConditioning.RunStress(eTestPhase.tpPreTest)
@@ -593,6 +596,7 @@ Public Class clsSMAN2
             Popcrn.OperMode = 3
             QST.SynthBoardParameters.GenerateRunSeqNew(Me)
             If IncField = 0 Then IncField = 1
+            If fldstp = 0 Then fldstp = IncField
 
             ' This is the index of the last step, so there are tmpCntr2 + 1 points. For example,
             ' -500 to 500 Oe in 100 Oe steps gives 10, which is 11 points. With a fixed field it
@@ -604,10 +608,9 @@ Public Class clsSMAN2
 
             Dim tmpfldval As Single
             Dim tmpinitset As Boolean
-            ' The step takes the sign of the sweep direction. Only its magnitude is used for a
-            ' descending sweep.
+            ' The step takes the sign of the sweep direction. Only its magnitude is used.
             If ToField > FromField Then
-                tmpfldval = fldstp
+                tmpfldval = Abs(fldstp)
             Else
                 tmpfldval = -Abs(fldstp)
             End If
@@ -681,6 +684,7 @@ skipandexit:
                         tmpMaxRow = k
                     End If
                 Next k
+                If tmpNewRS.Data.Rows.Count = 0 Then Continue For
                 Select Case i
                     Case 1
                         tmpAmpAtField = CSng(tmpNewRS.Data.Rows(tmpMaxRow)(0))
@@ -724,20 +728,22 @@ skipandexit:
         Finally
             ' Restores preamp, field, frequency, bias, write current and clamp delay even after an
             ' exception or abort.
-            QST.Hardware.PreampABHV(True)
+            If tmpDefaultsSet Then
+                QST.Hardware.PreampABHV(True)
 
-            QST.QSTHardware.SetFieldNoDelay(0, tmpDefField)
+                QST.QSTHardware.SetFieldNoDelay(0, tmpDefField)
 
+                PreConditioning.RunStress(eTestPhase.tpPostRun)
+                QST.SynthBoardParameters.Frequency = tmpFreq
+
+                QST.SynthBoardParameters.SetSynthBiasControl(False, mvarBiasOnDuringWrite, tmpSBW, tmpSBR)
+
+                QST.Hardware.BiasOnDuringWrite =
+                    tmpbs
+                QST.Hardware.PrWriteCurrent = tmpAMP
+                Popcrn.ClampDelay = 0
+            End If
             SetStatusMessage("")
-            PreConditioning.RunStress(eTestPhase.tpPostRun)
-            QST.SynthBoardParameters.Frequency = tmpFreq
-
-            QST.SynthBoardParameters.SetSynthBiasControl(False, mvarBiasOnDuringWrite, tmpSBW, tmpSBR)
-
-            QST.Hardware.BiasOnDuringWrite =
-                tmpbs
-            QST.Hardware.PrWriteCurrent = tmpAMP
-            Popcrn.ClampDelay = 0
             QST.Hardware.SensorsEnabled = True
         End Try
     End Sub
@@ -1114,8 +1120,8 @@ skipandexit:
             ElseIf ParamValues.Length = 2 Then 'Specified the f1 and f2 parameters in the ParamValues 
                 Dim f1 As Double = CDbl(ParamValues(0))
                 Dim f2 As Double = CDbl(ParamValues(1))
-                rtnValidFlag = ValidateItem(f1, FromField, ToField, "ROI")
-                rtnValidFlag = rtnValidFlag And ValidateItem(f2, FromField, ToField, "ROI")
+                rtnValidFlag = ValidateItem(f1, Min(FromField, ToField), Max(FromField, ToField), "ROI")
+                rtnValidFlag = rtnValidFlag And ValidateItem(f2, Min(FromField, ToField), Max(FromField, ToField), "ROI")
                 If rtnValidFlag Then
                     If f1 > f2 Then
                         MyMesgBox("Measure At argument 1 can not be bigger than argument 2", MsgBoxStyle.OkOnly, "NoiseApp")
@@ -1125,7 +1131,7 @@ skipandexit:
                 End If
             ElseIf ParamValues.Length = 1 Then 'Only specified an f1, test if value is within range
                 Dim f1 As Double = CDbl(ParamValues(0))
-                rtnValidFlag = ValidateItem(f1, FromField, ToField, "ROI")
+                rtnValidFlag = ValidateItem(f1, Min(FromField, ToField), Max(FromField, ToField), "ROI")
             End If
 
         End If
