@@ -239,6 +239,8 @@ Public Class clsWindowedDCNoise
         Dim FileNum As Short
         Const fname As String = "test.dat"
         Dim qualify As Boolean
+        Dim stressStarted As Boolean
+        Dim stateSaved As Boolean
 
 
         Dim myresult As New ResultNet
@@ -290,6 +292,7 @@ Public Class clsWindowedDCNoise
             End With
 
             Stress.RunStress(1)
+            stressStarted = True
 
             ' The field in place before the test, which is put back after any saturation, on every
             ' offset retry and in Finally.
@@ -297,6 +300,7 @@ Public Class clsWindowedDCNoise
             ' Holds the channel selection to restore after capture, here and in Finally, because
             ' MRChannel is switched to 2 for the burst.
             WinCount = QST.Hardware.MRChannel
+            stateSaved = True
             Stress.RunStress(3)
             Do While (QST.GetMainModNew.tmrPreHeatEnabled)
                 System.Windows.Forms.Application.DoEvents()
@@ -423,11 +427,13 @@ Public Class clsWindowedDCNoise
         Finally
 
             If FileNum Then FileClose(FileNum)
-            ' Runs on every path after the Try starts, restoring the stress state, field and
-            ' channel.
-            Stress.RunStress(2)
-            QST.Hardware.SetField(0, PreFieldAmplitude)
-            QST.Hardware.MRChannel = WinCount
+            ' Restores the stress state once stress has started, and the field and channel once
+            ' they have been saved.
+            If stressStarted Then Stress.RunStress(2)
+            If stateSaved Then
+                QST.Hardware.SetField(0, PreFieldAmplitude)
+                QST.Hardware.MRChannel = WinCount
+            End If
             QST.QstStatus.Progress = 0
 
             UTILS.SetStatusMessage("")
