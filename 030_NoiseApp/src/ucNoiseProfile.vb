@@ -26,7 +26,7 @@ Friend Partial Class ucNoiseProfile
         ' Val reads the leading number and gives 0 for text without one; for example, "12abc"
         ' gives 12. The box is then rewritten from the stored property, so it shows what the test
         ' kept.
-        OwnerTest.MaxErrorCnt = CShort(Val(txtMaxErrorCnt.Text))
+        OwnerTest.MaxErrorCnt = CShort(Math.Max(Short.MinValue, Math.Min(Short.MaxValue, Val(txtMaxErrorCnt.Text))))
         txtMaxErrorCnt.Text = CStr(OwnerTest.MaxErrorCnt)
     End Sub
     Private Sub txtNumPlots_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtNumPlots.LostFocus
@@ -385,7 +385,7 @@ Friend Partial Class ucNoiseProfile
                 strmimg = grf3d.PeFunction.Image.EmfToStream(100 * SizeXmm, 100 * SizeYmm, EmfType.Metafileplus, EmfDC.HIENGLISH, True)
             End If
 
-            Dim rtn = Image.FromStream(strmimg)
+            Dim rtn = Image.FromStream(New System.IO.MemoryStream(strmimg.ToArray()))
             strmimg.Close()
             Return rtn
         End If
@@ -739,7 +739,7 @@ Friend Partial Class ucNoiseProfile
     Private Sub grdResults_CurrentCellChanged(ByVal sender As Object, ByVal e As EventArgs) Handles grdResults.CurrentCellChanged
         ' Because showDigitizer reads only colResults(0), the digitizer is cleared to a single
         ' point unless the info grid's current row is that newest result.
-        If (grdResults.CurrentCell Is Nothing OrElse OwnerTest.colResults.Count = 0 OrElse grdInfo.CurrentRow.DataBoundItem IsNot OwnerTest.colResults(0)) Then
+        If (grdResults.CurrentCell Is Nothing OrElse OwnerTest.colResults.Count = 0 OrElse grdInfo.CurrentRow Is Nothing OrElse grdInfo.CurrentRow.DataBoundItem IsNot OwnerTest.colResults(0)) Then
             grfDigitizer.PeData.Points = 1
             grfDigitizer.PeData.Subsets = 1
             grfDigitizer.PeData.X(0, 0) = -1
