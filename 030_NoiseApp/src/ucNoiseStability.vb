@@ -222,7 +222,7 @@ Public Class ucNoiseStability
             ' Sizes are passed as 100 times the millimetre arguments. For example, 50 mm becomes
             ' 5000.
             Dim lms As IO.MemoryStream = grfDigitizer.PeFunction.Image.EmfToStream(100 * SizeXmm, 100 * SizeYmm, 0, 1, True)
-            Dim li As Image = Image.FromStream(lms)
+            Dim li As Image = Image.FromStream(New IO.MemoryStream(lms.ToArray()))
             lms.Close()
             Return li
         End If
@@ -253,15 +253,15 @@ Public Class ucNoiseStability
     ''' <param name="rsList">idx[0]= result index in ownertest results</param>
     ''' <remarks></remarks>
     Public Sub DisplayResults(Optional ByVal rsList() As Integer = Nothing)
+        ' This is detached while rebinding, so setting DataSource does not fire a digitizer
+        ' redraw for a half-bound grid. It is reattached in the Finally block.
+        RemoveHandler grdResults.CurrentCellChanged, AddressOf grdResults_CurrentCellChanged
         Try
             ' A missing list means the newest result, at index 0.
             If rsList Is Nothing Then ReDim rsList(0)  'default is display first result
             Dim ldbres As Quasi97.ResultNet
             Dim rslistidx As Integer = rsList(0)
 
-            ' This is detached while rebinding, so setting DataSource does not fire a digitizer
-            ' redraw for a half-bound grid. It is reattached at the end of the Try.
-            RemoveHandler grdResults.CurrentCellChanged, AddressOf grdResults_CurrentCellChanged
             ' An index past the end unbinds every result grid instead of failing.
             If rslistidx < OwnerTest.colResults.Count Then
                 ldbres = OwnerTest.colResults(rslistidx)
@@ -296,9 +296,10 @@ Public Class ucNoiseStability
             End If
 
 
-            AddHandler grdResults.CurrentCellChanged, AddressOf grdResults_CurrentCellChanged
         Catch ex As Exception
             ExceptionHandler("DisplayResults", ex, ErrModID)
+        Finally
+            AddHandler grdResults.CurrentCellChanged, AddressOf grdResults_CurrentCellChanged
         End Try
     End Sub
 
@@ -685,11 +686,11 @@ Public Class ucNoiseStability
     End Sub
 
     ''' <summary>
-    ''' This is not marshalled through Invoke, so AddDataRow runs on whichever thread raises the
-    ''' event.
+    ''' This is marshalled through Invoke, so AddDataRow runs on the UI thread while the raising
+    ''' thread waits.
     ''' </summary>
     Private Sub OwnerTest_NewDataAvailable(ColResultsCount As Short, PointsPerSubset As Short, Xval() As Single) Handles OwnerTest.NewRsltAvailable
-        AddDataRow(ColResultsCount, PointsPerSubset, Xval)
+        Me.Invoke(New MethodInvoker(Sub() AddDataRow(ColResultsCount, PointsPerSubset, Xval)))
     End Sub
 
     Private Sub OwnerTest_NewInfoAvailable() Handles OwnerTest.NewInfoAvailable
