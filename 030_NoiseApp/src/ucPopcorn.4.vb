@@ -344,7 +344,8 @@ Partial Friend Class ucPopcorn
                 mstream = grfdata3d.PeFunction.Image.EmfToStream(100 * SizeXmm, 100 * SizeYmm, Gigasoft.ProEssentials.Enums.EmfType.EmfPlusDual, Gigasoft.ProEssentials.Enums.EmfDC.AutoInches, True)
             End If
 
-            Dim bmp As Image = Image.FromStream(mstream)
+            ' The image reads from its own copy of the data, which must stay open while the image is used.
+            Dim bmp As Image = Image.FromStream(New System.IO.MemoryStream(mstream.ToArray()))
             mstream.Close()
             Return bmp
 
