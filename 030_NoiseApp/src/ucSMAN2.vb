@@ -208,7 +208,11 @@ Friend Class ucSMAN2
     Private Sub txtCycles_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCycles.LostFocus
         ' CInt rounds halves to even, so "2.5" becomes 2 and "3.5" becomes 4. A value outside the
         ' Integer range throws OverflowException.
-        OwnerTest.Cycles = CInt(Val(txtCycles.Text))
+        Try
+            OwnerTest.Cycles = CInt(Val(txtCycles.Text))
+        Catch ex As OverflowException
+            ExceptionHandler("txtCycles_Leave", ex, ErrModID)
+        End Try
         txtCycles.Text = CStr(OwnerTest.Cycles)
     End Sub
 
