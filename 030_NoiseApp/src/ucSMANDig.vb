@@ -188,8 +188,13 @@ Public Class ucSMANDig
     End Sub
     Private Sub txtAbortIf_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAbortIf.LostFocus
         If Not OwnerTest Is Nothing Then
-            ' This throws on empty or non-numeric text. Parsing follows the current culture.
-            OwnerTest.AbortIfMoreThan = Single.Parse(txtAbortIf.Text)
+            ' Empty or non-numeric text restores the stored value. Parsing follows the current culture.
+            Dim abortValue As Single
+            If Single.TryParse(txtAbortIf.Text, abortValue) Then
+                OwnerTest.AbortIfMoreThan = abortValue
+            Else
+                txtAbortIf.Text = CStr(OwnerTest.AbortIfMoreThan)
+            End If
         End If
     End Sub
     Private Sub pnlParams_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlParams.Paint
