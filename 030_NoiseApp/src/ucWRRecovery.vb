@@ -267,7 +267,7 @@ Friend Class ucWRRecovery
                 End If
                 ' Points is only ever raised here and only reset on the reinitialize call, so it
                 ' stays at the longest array seen since the last reset.
-                If .PeData.Points < UBound(xData) Then 'reallocate points per subset
+                If .PeData.Points < UBound(xData) + 1 Then 'reallocate points per subset
                     .PeData.Points = UBound(xData) + 1
                 End If
                 If SubsNum + 1 > .PeData.Subsets Then
