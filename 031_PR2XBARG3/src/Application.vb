@@ -42,13 +42,13 @@ Imports PreampBaseNET
             QSTEventLog = (QST IsNot Nothing)
 
             VividColors(0) = Color.DarkBlue
-            VividColors(1) = Color.FromArgb(&H8800)
-            VividColors(2) = Color.FromArgb(&HCC0000) '   RGB(204, 0, 0)
-            VividColors(3) = Color.FromArgb(&HEE8800)  '  RGB(238, 136, 0) 'brown
-            VividColors(4) = Color.FromArgb(&H8888)   ' RGB(0, 136, 136)
-            VividColors(5) = Color.FromArgb(&HCC0088) ' RGB(204, 0, 136)
-            VividColors(6) = Color.FromArgb(&HFFF00)
-            VividColors(7) = Color.FromArgb(&H0)    ' RGB(0, 0, 0)    'still black, no kidding, maybe lack of white somewhere
+            VividColors(1) = Color.FromArgb(255, Color.FromArgb(&H8800))
+            VividColors(2) = Color.FromArgb(255, Color.FromArgb(&HCC0000)) '   RGB(204, 0, 0)
+            VividColors(3) = Color.FromArgb(255, Color.FromArgb(&HEE8800))  '  RGB(238, 136, 0) 'brown
+            VividColors(4) = Color.FromArgb(255, Color.FromArgb(&H8888))   ' RGB(0, 136, 136)
+            VividColors(5) = Color.FromArgb(255, Color.FromArgb(&HCC0088)) ' RGB(204, 0, 136)
+            VividColors(6) = Color.FromArgb(255, Color.FromArgb(&HFFF00))
+            VividColors(7) = Color.FromArgb(255, Color.FromArgb(&H0))    ' RGB(0, 0, 0)    'still black, no kidding, maybe lack of white somewhere
 
 
             '3174
