@@ -163,32 +163,38 @@ Partial Public Class UCRSampling
     End Sub
 
     Private Sub txtAvg_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAvg.LostFocus
-        OwnerTest.Averages = Short.Parse(txtAvg.Text)
+        Dim avgValue As Short
+        If Short.TryParse(txtAvg.Text, avgValue) Then OwnerTest.Averages = avgValue
         ' Reading the value back shows it as the test stored it after its setter ran.
         txtAvg.Text = OwnerTest.Averages
     End Sub
 
     Private Sub txtBias_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtBias.LostFocus
-        OwnerTest.bias = Single.Parse(txtBias.Text)
+        Dim biasValue As Single
+        If Single.TryParse(txtBias.Text, biasValue) Then OwnerTest.bias = biasValue
         txtBias.Text = OwnerTest.bias
     End Sub
 
     Private Sub txtCycleDelay_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCycleDelay.LostFocus
-        OwnerTest.CycleDelay = Single.Parse(txtCycleDelay.Text)
+        Dim delayValue As Single
+        If Single.TryParse(txtCycleDelay.Text, delayValue) Then OwnerTest.CycleDelay = delayValue
         txtCycleDelay.Text = OwnerTest.CycleDelay
     End Sub
 
     Private Sub txtCycles_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCycles.LostFocus
-        OwnerTest.Cycles = Short.Parse(txtCycles.Text)
+        Dim cyclesValue As Short
+        If Short.TryParse(txtCycles.Text, cyclesValue) Then OwnerTest.Cycles = cyclesValue
         txtCycles.Text = OwnerTest.Cycles
     End Sub
 
     Private Sub txtField_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtField.LostFocus
-        OwnerTest.Field = Single.Parse(txtField.Text)
+        Dim fieldValue As Single
+        If Single.TryParse(txtField.Text, fieldValue) Then OwnerTest.Field = fieldValue
         txtField.Text = OwnerTest.field
     End Sub
     Private Sub txtfirsptdelay_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtfirsptdelay.LostFocus
-        OwnerTest.FirstPtDelay = Single.Parse(txtfirsptdelay.Text)
+        Dim firstDelayValue As Single
+        If Single.TryParse(txtfirsptdelay.Text, firstDelayValue) Then OwnerTest.FirstPtDelay = firstDelayValue
     End Sub
 
     Public Overloads Overrides Sub RunTimeInit(ByRef OwnerTestptr As Quasi97.clsQSTTestNET)
