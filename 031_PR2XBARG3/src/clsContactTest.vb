@@ -157,13 +157,17 @@ Public Class clsContactTest
                 Averages = Reader("Averages")
                 Cycles = Reader("Cycles")
             End If
-            If Fix Then StoreParameters()
+            If Fix Then
+                Reader.Close()
+                Dbptr.Close()
+                StoreParameters()
+            End If
         Catch ex As Exception
             ExceptionHandler("Restoreparameters", ex, Errmodid)
         Finally
             ' A nonzero State means the connection is not Closed; closing in Finally covers the
             ' error path too.
-            If Dbptr.State Then Dbptr.Close()
+            If Dbptr IsNot Nothing AndAlso Dbptr.State Then Dbptr.Close()
         End Try
     End Sub
 
@@ -360,17 +364,17 @@ Public Class clsContactTest
         Catch ex As Exception
             MyMesgBox(ex.Message)
         End Try
-        If Adap.Fill(ts) = 0 Then
-            ts.Rows.Add()
-        End If
-        ts.Rows(0)("Averages") = Averages
-        ts.Rows(0)("Cycles") = Cycles
-        ts.Rows(0)("Setup") = Setup
-        For I = 0 To UBound(TestEnable)
-            ts.Rows(0)("MeasureGain" & I) = TestGains(I)
-            ts.Rows(0)("Include" & I) = TestEnable(I)
-        Next
         Try
+            If Adap.Fill(ts) = 0 Then
+                ts.Rows.Add()
+            End If
+            ts.Rows(0)("Averages") = Averages
+            ts.Rows(0)("Cycles") = Cycles
+            ts.Rows(0)("Setup") = Setup
+            For I = 0 To UBound(TestEnable)
+                ts.Rows(0)("MeasureGain" & I) = TestGains(I)
+                ts.Rows(0)("Include" & I) = TestEnable(I)
+            Next
             Adap.Update(ts)
         Catch ex As Exception
             ExceptionHandler("StoreParameters", ex, Errmodid)
