@@ -27,40 +27,43 @@ Public Class clsRDContactTest
             oldCombo = XP2G3.MuxAddr
             oldGain = XP2G3.ResistanceGainSelect
 
-            ' Only the channel parity matters here.
-            Dim selector As Short = relay.MRChannel Mod 2   'Channel = 0 or 1
-            Dim lh3 As Short = test.Average
-            XP2G3.ResistanceGainSelect = 3
-            upref0 = relay.GetBias(selector)
+            Try
+                ' Only the channel parity matters here.
+                Dim selector As Short = relay.MRChannel Mod 2   'Channel = 0 or 1
+                Dim lh3 As Short = test.Average
+                XP2G3.ResistanceGainSelect = 3
+                upref0 = relay.GetBias(selector)
 
-            Dim gain As Short
-            Dim mux As Short
-            If XP2G3.SliderType = 1 Then
-                gain = 39
-                mux = 227
-            Else
-                gain = 71
-                mux = 229
-            End If
-            maxcyc = test.Cycles
-
-            For refcnt = 1 To maxcyc
-                XP2G3.MuxAddr = gain
-                Dim tref0 As Single = 1000
-                RV1 = tref0 * CorrectForReadSenseResistor(relay.HReadLoGain(selector, lh3))
-                XP2G3.MuxAddr = mux
-                Dim tref1 As Single = 1000
-                RV2 = tref1 * CorrectForReadSenseResistor(relay.HReadLoGain(selector, lh3))
-
-                ' -1 marks an unusable cycle: zero bias, or either reading above 95 in magnitude.
-                If upref0 = 0 Or Math.Abs(RV1) > 95 Or Math.Abs(RV2) > 95 Then
-                    test.colResults.item(1).AddResult("RD Contact (Ohm)", "-1", refcnt)
+                Dim gain As Short
+                Dim mux As Short
+                If XP2G3.SliderType = 1 Then
+                    gain = 39
+                    mux = 227
                 Else
-                    test.colResults.item(1).AddResult("RD Contact (Ohm)", Math.Abs(RV1 / upref0) + Math.Abs(RV2 / upref0), refcnt)
+                    gain = 71
+                    mux = 229
                 End If
-            Next refcnt
-            XP2G3.ResistanceGainSelect = oldGain
-            XP2G3.MuxAddr = oldCombo
+                maxcyc = test.Cycles
+
+                For refcnt = 1 To maxcyc
+                    XP2G3.MuxAddr = gain
+                    Dim tref0 As Single = 1000
+                    RV1 = tref0 * CorrectForReadSenseResistor(relay.HReadLoGain(selector, lh3))
+                    XP2G3.MuxAddr = mux
+                    Dim tref1 As Single = 1000
+                    RV2 = tref1 * CorrectForReadSenseResistor(relay.HReadLoGain(selector, lh3))
+
+                    ' -1 marks an unusable cycle: zero bias, or either reading above 95 in magnitude.
+                    If upref0 = 0 Or Math.Abs(RV1) > 95 Or Math.Abs(RV2) > 95 Then
+                        test.colResults.item(1).AddResult("RD Contact (Ohm)", "-1", refcnt)
+                    Else
+                        test.colResults.item(1).AddResult("RD Contact (Ohm)", Math.Abs(RV1 / upref0) + Math.Abs(RV2 / upref0), refcnt)
+                    End If
+                Next refcnt
+            Finally
+                XP2G3.ResistanceGainSelect = oldGain
+                XP2G3.MuxAddr = oldCombo
+            End Try
         Catch ex As Exception
             ExceptionHandler("Execute", ex, ID)
         End Try
