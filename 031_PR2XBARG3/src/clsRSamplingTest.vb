@@ -142,7 +142,7 @@ Public Class clsRSamplingTest
                 Case eTestTypes.reader14
                     mvarBiasRange = value Mod 2
                 Case Else
-                    If ValidateItem(value, 0, 5) Then
+                    If ValidateItem(value, 0, 4) Then
                         mvarBiasRange = value
                     End If
             End Select
@@ -261,7 +261,7 @@ Public Class clsRSamplingTest
             Return mvarMeasureGain
         End Get
         Set(ByVal value As Int16)
-            If ValidateItem(value, 0, 6) Then
+            If ValidateItem(value, 0, 5) Then
                 mvarMeasureGain = value
             End If
         End Set
@@ -1162,25 +1162,25 @@ Public Class clsRSamplingTest
             Main.MyMesgBox(ex.Message, MsgBoxStyle.OkOnly)
         End Try
 
-        ' When no row exists for this setup, an empty one is added. Setup is written below, so
-        ' Update inserts it with its key.
-        If RSamplingAdapter.Fill(RSamplingTable) = 0 Then
-            RSamplingTable.Rows.Add()
-        End If
-        RSamplingTable.Rows(0).Item("Bias") = Bias
-        RSamplingTable.Rows(0).Item("Averages") = Averages
-        RSamplingTable.Rows(0).Item("Field") = Field
-        RSamplingTable.Rows(0).Item("Cycles") = Cycles
-        RSamplingTable.Rows(0).Item("MeasureGain") = MeasureGain
-        RSamplingTable.Rows(0).Item("TestType") = mvarTestType
-        RSamplingTable.Rows(0).Item("BiasRange") = mvarBiasRange
-        RSamplingTable.Rows(0).Item("CycleDelay") = mvarCycleDelay
-        RSamplingTable.Rows(0).Item("Setup") = Setup
-        RSamplingTable.Rows(0).Item("VoltCurSelect") = voltcurSelect
-        RSamplingTable.Rows(0).Item("Use2Pt") = Use2PT
-        RSamplingTable.Rows(0).Item("TestTypeName") = mvarTestTypeName
-        Stress.StoreParametersNew(TestID, Setup)
         Try
+            ' When no row exists for this setup, an empty one is added. Setup is written below, so
+            ' Update inserts it with its key.
+            If RSamplingAdapter.Fill(RSamplingTable) = 0 Then
+                RSamplingTable.Rows.Add()
+            End If
+            RSamplingTable.Rows(0).Item("Bias") = Bias
+            RSamplingTable.Rows(0).Item("Averages") = Averages
+            RSamplingTable.Rows(0).Item("Field") = Field
+            RSamplingTable.Rows(0).Item("Cycles") = Cycles
+            RSamplingTable.Rows(0).Item("MeasureGain") = MeasureGain
+            RSamplingTable.Rows(0).Item("TestType") = mvarTestType
+            RSamplingTable.Rows(0).Item("BiasRange") = mvarBiasRange
+            RSamplingTable.Rows(0).Item("CycleDelay") = mvarCycleDelay
+            RSamplingTable.Rows(0).Item("Setup") = Setup
+            RSamplingTable.Rows(0).Item("VoltCurSelect") = voltcurSelect
+            RSamplingTable.Rows(0).Item("Use2Pt") = Use2PT
+            RSamplingTable.Rows(0).Item("TestTypeName") = mvarTestTypeName
+            Stress.StoreParametersNew(TestID, Setup)
             RSamplingAdapter.Update(RSamplingTable)
         Catch ex As Exception
             Main.ExceptionHandler("StoreParameters", ex, ErrModID)
