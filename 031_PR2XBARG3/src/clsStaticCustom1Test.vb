@@ -109,6 +109,7 @@ Partial Public Class clsStaticCustom1Test
         Dim oc, occ As Short
         Dim bsw, bchw, abbsw, abachw As cls2xBarG3.eDACCHAN
         Dim va, vareturn, vb, vbreturn As Single
+        Dim saved As Boolean = False
         Dim q2 As cls2xBarG3
         Dim curhdw As Object
         curhdw = QST.QSTHardware
@@ -145,6 +146,7 @@ Partial Public Class clsStaticCustom1Test
 
             qp = QST.QuasiParameters.Start
             fd = QST.SystemParameters.FloatUnselectedChannels
+            saved = True
             q2.ResistanceGainSelect = 3 'both high and low gain elgs on, so both bias's and reads cause the same input voltage
             QST.SystemParameters.FloatUnselectedChannels = True
             ' Start is set again only when it was already on before the changes.
@@ -195,20 +197,22 @@ Partial Public Class clsStaticCustom1Test
         Catch ex As Exception
             ExceptionHandler("Execute", ex, ID)
         Finally
-            QST.SystemParameters.FloatUnselectedChannels = fd
-            ' Start is written only when it differs from the saved value.
-            If qp <> QST.QuasiParameters.Start Then QST.QuasiParameters.Start = qp
-            q2.DeviceType = occ
-            q2.ISOMuxAddr = oc
-            q2.ResistanceGainSelect = i2
-            ' Gain and mux are restored before the bias switches are put back.
-            q2.MuxAddr = i1
-            q2.SafeSwitch(bsw, elga(0), m1e(0), b1(0, 0), b1(0, 1), a1(0))
-            q2.AuxBiasOnInReadMode(bsw) = a2(0)
-            ' Both ELG channels may map to the same DAC channel, and then one restore covers both.
-            If bsw <> abbsw Then
-                q2.SafeSwitch(abbsw, elga(1), m1e(1), b1(1, 0), b1(1, 1), a1(1))
-                q2.AuxBiasOnInReadMode(abbsw) = a2(1)
+            If saved Then
+                QST.SystemParameters.FloatUnselectedChannels = fd
+                ' Start is written only when it differs from the saved value.
+                If qp <> QST.QuasiParameters.Start Then QST.QuasiParameters.Start = qp
+                q2.DeviceType = occ
+                q2.ISOMuxAddr = oc
+                q2.ResistanceGainSelect = i2
+                ' Gain and mux are restored before the bias switches are put back.
+                q2.MuxAddr = i1
+                q2.SafeSwitch(bsw, elga(0), m1e(0), b1(0, 0), b1(0, 1), a1(0))
+                q2.AuxBiasOnInReadMode(bsw) = a2(0)
+                ' Both ELG channels may map to the same DAC channel, and then one restore covers both.
+                If bsw <> abbsw Then
+                    q2.SafeSwitch(abbsw, elga(1), m1e(1), b1(1, 0), b1(1, 1), a1(1))
+                    q2.AuxBiasOnInReadMode(abbsw) = a2(1)
+                End If
             End If
         End Try
         q2 = Nothing
