@@ -153,7 +153,7 @@ Public Class ucAtBias
             ' The channel must be set before the range, because its handler rebuilds the range
             ' list.
             cmbChannel.SelectedIndex = CByte(OwnerTest.TestType)
-            cmbBiasRange.SelectedIndex = OwnerTest.BiasRange
+            cmbBiasRange.SelectedIndex = Math.Min(CInt(OwnerTest.BiasRange), cmbBiasRange.Items.Count - 1)
             txtBias.Text = OwnerTest.Bias
             cmbBiasUnit.SelectedIndex = CByte(OwnerTest.BiasUnits)
             txtSeedBias.Text = OwnerTest.SeedBias
@@ -185,7 +185,8 @@ Public Class ucAtBias
     Private Sub txtAvg_Leave(eventSender As Object, eventArgs As EventArgs) _
         Handles txtAvg.LostFocus
 
-        OwnerTest.Averages = Int16.Parse(txtAvg.Text)
+        Dim NewAvg As Short
+        If Int16.TryParse(txtAvg.Text, NewAvg) Then OwnerTest.Averages = NewAvg
         txtAvg.Text = CStr(OwnerTest.Averages)
     End Sub
 
@@ -257,7 +258,7 @@ Public Class ucAtBias
     Private Sub txtSeedBias_LostFocus(sender As Object, e As EventArgs) _
         Handles txtSeedBias.LostFocus
 
-        OwnerTest.SeedBias = CSng(txtSeedBias.Text)
+        If IsNumeric(txtSeedBias.Text) Then OwnerTest.SeedBias = CSng(txtSeedBias.Text)
         txtSeedBias.Text = OwnerTest.SeedBias
     End Sub
 
@@ -278,7 +279,7 @@ Public Class ucAtBias
                                         e As CancelEventArgs) _
         Handles txtStepDelay.Validating
         ' The value is stored on Validating, and Validated then shows the value the test kept.
-        OwnerTest.StepDelay = CSng(txtStepDelay.Text)
+        If IsNumeric(txtStepDelay.Text) Then OwnerTest.StepDelay = CSng(txtStepDelay.Text)
     End Sub
 
     Private Sub txtSoakTime_Validated(sender As Object,
@@ -291,7 +292,7 @@ Public Class ucAtBias
     Private Sub txtSoakTime_Validating(sender As Object,
                                        e As CancelEventArgs) _
         Handles txtSoakTime.Validating
-        OwnerTest.SoakTime = CSng(txtSoakTime.Text)
+        If IsNumeric(txtSoakTime.Text) Then OwnerTest.SoakTime = CSng(txtSoakTime.Text)
     End Sub
 
     Private Sub txtBias_TextChanged(sender As Object, e As EventArgs) Handles txtBias.TextChanged
