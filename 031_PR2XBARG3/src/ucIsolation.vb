@@ -177,9 +177,7 @@ Public Class ucIsolation
         Dim rsidx, sb As Integer
         Dim j As Integer = 0
         Try
-            ' Reset the visible-subset list before it is rebuilt below.
-            grfData.PeData.RandomSubsetsToGraph(-1) = 0
-            If NumberOfPointsChanged And ((UBound(rslist) > 1) OrElse (rslist(0) <> 0)) Then
+            If NumberOfPointsChanged And ((UBound(rslist) > 0) OrElse (rslist(0) <> 0)) Then
                 ' Kill all subsets but one to recalculating the size of data array
 
                 Dim keepPoints As Integer = grfData.PeData.Points
@@ -203,6 +201,8 @@ Public Class ucIsolation
                 NumberOfPointsChanged = False
             End If
 
+            ' Reset the visible-subset list before it is rebuilt below.
+            grfData.PeData.RandomSubsetsToGraph(-1) = 0
             ' Every subset whose cross-reference is a selected result is listed for drawing,
             ' packed from j = 0 in selection order.
             For rsidx = 0 To UBound(rslist)
@@ -567,9 +567,10 @@ Public Class ucIsolation
     End Sub
 
     Private Sub txtAvg_Leave(eventSender As System.Object, eventArgs As System.EventArgs) Handles txtAvg.LostFocus
-        ' Text that is not a whole number in Int16 range throws here; writing the value back shows
+        ' Text that is not a whole number in Int16 range is ignored; writing the value back shows
         ' what the owner kept.
-        OwnerTest.Averages = Int16.Parse(txtAvg.Text)
+        Dim avgValue As Int16
+        If Int16.TryParse(txtAvg.Text, avgValue) Then OwnerTest.Averages = avgValue
         txtAvg.Text = OwnerTest.Averages
     End Sub
 
@@ -580,18 +581,21 @@ Public Class ucIsolation
 
 
     Private Sub txtReaderEXRes_Leave(eventSender As System.Object, eventArgs As System.EventArgs) Handles txtReaderEXRes.LostFocus
-        OwnerTest.ExcludeRDRes = Single.Parse(txtReaderEXRes.Text)
+        Dim resValue As Single
+        If Single.TryParse(txtReaderEXRes.Text, resValue) Then OwnerTest.ExcludeRDRes = resValue
         txtReaderEXRes.Text = OwnerTest.ExcludeRDRes
     End Sub
 
     Private Sub txtTrimRes_Leave(eventSender As System.Object, eventArgs As System.EventArgs) Handles txtTrimRes.LostFocus
-        OwnerTest.TrimResistance = Single.Parse(txtTrimRes.Text)
+        Dim resValue As Single
+        If Single.TryParse(txtTrimRes.Text, resValue) Then OwnerTest.TrimResistance = resValue
         txtTrimRes.Text = OwnerTest.TrimResistance
     End Sub
 
 
     Private Sub txtWriterEXRes_Leave(eventSender As System.Object, eventArgs As System.EventArgs) Handles txtWriterEXRes.LostFocus
-        OwnerTest.ExcludeWRRes = Single.Parse(txtWriterEXRes.Text)
+        Dim resValue As Single
+        If Single.TryParse(txtWriterEXRes.Text, resValue) Then OwnerTest.ExcludeWRRes = resValue
         txtWriterEXRes.Text = OwnerTest.ExcludeWRRes
     End Sub
 
