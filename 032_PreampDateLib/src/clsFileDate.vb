@@ -49,12 +49,21 @@ Imports Microsoft.Win32
 
             Dim tmpTLB As String
             Dim tmpCnt() As String
-            tmpClsid = CStr(My.Computer.Registry.ClassesRoot.OpenSubKey("PRTemplate.Preamp\CLSID").GetValue(""))
-            tmpTLB = CStr(My.Computer.Registry.ClassesRoot.OpenSubKey("CLSID\" & tmpClsid & "\TypeLib").GetValue(""))
-            tmpCnt = My.Computer.Registry.ClassesRoot.OpenSubKey("TypeLib\" & tmpTLB).GetSubKeyNames
+            Using clsidKey As RegistryKey = My.Computer.Registry.ClassesRoot.OpenSubKey("PRTemplate.Preamp\CLSID")
+                tmpClsid = CStr(clsidKey.GetValue(""))
+            End Using
+            Using tlbKey As RegistryKey = My.Computer.Registry.ClassesRoot.OpenSubKey("CLSID\" & tmpClsid & "\TypeLib")
+                tmpTLB = CStr(tlbKey.GetValue(""))
+            End Using
+            Using cntKey As RegistryKey = My.Computer.Registry.ClassesRoot.OpenSubKey("TypeLib\" & tmpTLB)
+                tmpCnt = cntKey.GetSubKeyNames
+            End Using
             ' Uses only the first version subkey in registry order. With no subkeys, the index
             ' throws and the fallback is kept.
-            Dim tmpPath As String = CStr(My.Computer.Registry.ClassesRoot.OpenSubKey("TypeLib\" & tmpTLB & "\" & tmpCnt(0) & "\0\win32").GetValue(""))
+            Dim tmpPath As String
+            Using pathKey As RegistryKey = My.Computer.Registry.ClassesRoot.OpenSubKey("TypeLib\" & tmpTLB & "\" & tmpCnt(0) & "\0\win32")
+                tmpPath = CStr(pathKey.GetValue(""))
+            End Using
 
 
             FullPath = Path.GetDirectoryName(tmpPath)
