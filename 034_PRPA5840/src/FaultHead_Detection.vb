@@ -108,10 +108,6 @@ End Class
             Dim cum_mult_factor As Single
             Dim cur_src As Short
 
-
-            cumulative_res = 0 'Defined in TESTSPC
-            cum_mult_factor = 100 'Defined in TESTSPC
-
             'we want to measure the last channel since it is the slowest to respond
             '1. save Preamp's state
             FHDV_save = Pr.WFHAV
@@ -123,6 +119,8 @@ End Class
                 Pr.Fault_BHV_Mode(0)
                 Hdw.PrWrRdMode = 1
                 cur_src = 10
+                cumulative_res = 0 'Defined in TESTSPC
+                cum_mult_factor = 100 'Defined in TESTSPC
                 ' Mod 32 keeps the value within 0 to 31, the range covered by mask 31.
                 pio.SetRegBits(0, 31, CShort(cur_src Mod 32))
 
@@ -292,10 +290,6 @@ End Class
             Dim cum_mult_factor As Single
             Dim cur_src As Short
 
-
-            cumulative_res = 0 'Defined in TESTSPC
-            cum_mult_factor = 100 'Defined in TESTSPC
-
             'we want to measure the last channel since it is the slowest to respond
             '1. save Preamp's state
             FHDV_save = Pr.RFHDV
@@ -307,6 +301,8 @@ End Class
                 Pr.Fault_BHV_Mode(0)
                 Hdw.PrWrRdMode = 1
                 cur_src = 10
+                cumulative_res = 0 'Defined in TESTSPC
+                cum_mult_factor = 100 'Defined in TESTSPC
                 pio.SetRegBits(0, 31, CShort(cur_src Mod 32))
 
                 gTimer.Wait(0.003)
