@@ -786,6 +786,7 @@ Module Main
         Dim mi As Double, bj As Double
         Dim CrntOffset As Double
         Dim mFlag As Boolean
+        Dim OffsetZeroed As Boolean
         ' The bias level is saved here and restored in Finally, so the source is left as found
         ' even when a step throws.
         CurrentBias = bs.Level
@@ -803,6 +804,7 @@ Module Main
             cm1 = (bs.Min + (cm2 - bs.Min) / 2)
             ' Get Isink at two current points on bias source
             qst.CurPreampParameters.ABHVOffset = 0
+            OffsetZeroed = True
             ' For the new method
             bs.Level = cm1
             ' Level is read back rather than using cm1 directly, so y follows the level the source
@@ -840,6 +842,7 @@ Module Main
             End If
 
         Catch ex As Exception
+            If OffsetZeroed Then qst.CurPreampParameters.ABHVOffset = CrntOffset
             ExceptionHandler("CalcNewOffset", ex, "modMain")
         Finally
             bs.Level = CurrentBias
