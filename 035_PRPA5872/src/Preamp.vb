@@ -101,6 +101,7 @@ Public Class Preamp
         End Get
         Set(ByVal rxgain As Single)
             Dim i As Integer = RDxRDyGainARR.FindIndex(Function(j As Single) j = rxgain)
+            If i < 0 Then Exit Property
             ' The rxgain must equal one of the RDxRDyGainARR entries exactly; its list index (0-4)
             ' is written into the top four bits of register 0. The byte round trip turns the
             ' literal into a Short mask without an overflow check.
