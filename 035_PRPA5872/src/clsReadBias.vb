@@ -68,7 +68,9 @@ Public Class clsReadBias
     End Function
     Public Overrides Property Output(ByVal subchan As Short) As Boolean
         Get
-            _output = IIf(ChanNumber = 0, 1, 2)
+            ' Register 16 field &HC000 selects one read channel (the setter's sel), so this channel
+            ' is on only while it holds this channel's value.
+            _output = PIO.GetRegBits(16, BitConverter.ToInt16(BitConverter.GetBytes(&HC000S), 0)) = IIf(ChanNumber = 0, 2, 1)
             Return _output
         End Get
         Set(ByVal Value As Boolean)
