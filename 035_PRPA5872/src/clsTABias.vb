@@ -53,6 +53,8 @@ Public Class clsTABias
             Dim l As Short
             If Value < Min Then
                 l = 0
+            ElseIf Value > Max Then
+                l = ((Max - Min) / Resolution)
             Else
                 ' Double-to-Short conversion rounds to the nearest step. For example, 50 gives (50
                 ' - 40) / 9.962 = 1.004, so l = 1 and the stored level is 49.962.
