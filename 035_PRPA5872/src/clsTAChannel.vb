@@ -55,11 +55,16 @@ Public Class clsTAChannel
                 i = VBias / tmp - ResOffset(chan)
                 i = Math.Round(i, 8)
             End If
-            ' Clears the register 3 bits that were set at the start of the measurement.
-            pio.SetRegBits(3, 24, 0)
         Catch ex As Exception
 
             ExceptionHandler("Measure", ex, ErrModID)
+        Finally
+            ' Clears the register 3 bits that were set at the start of the measurement.
+            Try
+                pio.SetRegBits(3, 24, 0)
+            Catch ex As Exception
+                ExceptionHandler("Measure", ex, ErrModID)
+            End Try
         End Try
         Return i
 
