@@ -375,7 +375,7 @@ Module Main
       ETFC2 = &H8000
       TWSFlt = &H4000
       TWSTmr = &H3000
-      TAutoStp = &H8000
+      TAutoStp = &H800
       TWSMax = &H400
       SHTH8 = &H3FF
    End Enum
