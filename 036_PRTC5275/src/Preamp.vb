@@ -29,6 +29,7 @@ Public Class Preamp
     Private SavePreampGain As Double
 
     Public daughterCardCheckFlag As Boolean = True
+    Private cleanupHandlerAdded As Boolean
 
     Private mvarWriteBiasNReadV As Single
     Private mvarReadBiasNReadV As Single
@@ -139,6 +140,7 @@ Public Class Preamp
             Dim tmp As Single = Data 'replace luck in inferring equality in real world
             Dim tmpData As Short
             tmpData = RDxRDyGainARR.FindIndex(Function(x) x = tmp)
+            If tmpData < 0 Then Exit Property
             pIO.SetRegBits(0, &H1C00S, tmpData)
             mvarPreampRdxRdyGain = tmp
         End Set
@@ -381,8 +383,8 @@ Public Class Preamp
             Dim tmp As Integer
             tmp = pIO.GetRegBits(48, &H2000S)
             ' This formula differs from the one in HeadSelect. Whichever setter runs last decides
-            ' PreampGain.
-            Pr.PreampGain = SavePreampGain * 128 / ((1 + 7 * tmp) * mvarReadBias)
+            ' PreampGain. When the bias is 0, PreampGain is left as it was.
+            If mvarReadBias <> 0 Then Pr.PreampGain = SavePreampGain * 128 / ((1 + 7 * tmp) * mvarReadBias)
         End Set
     End Property
 
@@ -447,10 +449,11 @@ Public Class Preamp
         IdleMode(mode)
         pIO.SetRegBits(4, &H1S, 0)
         'MDevice disabled
-        If (Not daughterCardCheckFlag) Then
+        If (cleanupHandlerAdded) Then
             ' This handler is added only when PowerUp fails the daughter-card check, so it is
-            ' removed under the same flag.
+            ' removed only while it is attached.
             RemoveHandler CType(qst, Quasi97.Application).QuasiParameters.StartStopDeviceTerminate, AddressOf StartStopDeviceTerminateCleanup
+            cleanupHandlerAdded = False
         End If
     End Sub
 
@@ -458,7 +461,10 @@ Public Class Preamp
         If (Not MyBase.PowerUpValidateDTCard()) Then
             ' While the card check has failed, the StartStopDeviceTerminate handler keeps clearing
             ' Start.
-            AddHandler CType(qst, Quasi97.Application).QuasiParameters.StartStopDeviceTerminate, AddressOf StartStopDeviceTerminateCleanup
+            If Not cleanupHandlerAdded Then
+                AddHandler CType(qst, Quasi97.Application).QuasiParameters.StartStopDeviceTerminate, AddressOf StartStopDeviceTerminateCleanup
+                cleanupHandlerAdded = True
+            End If
 
             pIO.SetRegBits(4, &H1S, 0)
             daughterCardCheckFlag = False
@@ -466,6 +472,10 @@ Public Class Preamp
             Return
         Else
             daughterCardCheckFlag = True
+            If cleanupHandlerAdded Then
+                RemoveHandler CType(qst, Quasi97.Application).QuasiParameters.StartStopDeviceTerminate, AddressOf StartStopDeviceTerminateCleanup
+                cleanupHandlerAdded = False
+            End If
         End If
 
         Dim i As Short
@@ -767,18 +777,18 @@ Public Class Preamp
     Public Overrides Sub ValidateStressParam(ByVal EventID As Short, ByRef StressParam As String, ByRef isValidParam As Boolean)
         Select Case EventID
             Case ExternalEventNames(ExtEventNames.eenWFHDV).EventID
-                ' 0 is always accepted, even for SensBias, whose setter then clamps it to 40. Val
-                ' returns 0 for text with no leading number, so such text passes. The FHDEN and
-                ' SensEN IDs match no case, so isValidParam keeps its incoming value.
-                isValidParam = (Val(StressParam) = 0) Or (Val(StressParam) >= FHDVMin And Val(StressParam) <= FHDVMax)
+                ' 0 is always accepted, even for SensBias, whose setter then clamps it to 40. Text
+                ' that is not numeric is rejected. The FHDEN and SensEN IDs match no case, so
+                ' isValidParam keeps its incoming value.
+                isValidParam = IsNumeric(StressParam) And ((Val(StressParam) = 0) Or (Val(StressParam) >= FHDVMin And Val(StressParam) <= FHDVMax))
             Case ExternalEventNames(ExtEventNames.eenRFHDV).EventID
-                isValidParam = (Val(StressParam) = 0) Or (Val(StressParam) >= FHDVMin And Val(StressParam) <= FHDVMax)
+                isValidParam = IsNumeric(StressParam) And ((Val(StressParam) = 0) Or (Val(StressParam) >= FHDVMin And Val(StressParam) <= FHDVMax))
             Case ExternalEventNames(ExtEventNames.eenSensBias).EventID
-                isValidParam = (Val(StressParam) = 0) Or (Val(StressParam) >= SensBiasMin And Val(StressParam) <= SensBiasMax)
+                isValidParam = IsNumeric(StressParam) And ((Val(StressParam) = 0) Or (Val(StressParam) >= SensBiasMin And Val(StressParam) <= SensBiasMax))
             Case ExternalEventNames(ExtEventNames.eenRFHDP).EventID
-                isValidParam = (Val(StressParam) = 0) Or (Val(StressParam) >= FHDPMin And Val(StressParam) <= FHDPMax)
+                isValidParam = IsNumeric(StressParam) And ((Val(StressParam) = 0) Or (Val(StressParam) >= FHDPMin And Val(StressParam) <= FHDPMax))
             Case ExternalEventNames(ExtEventNames.eenWFHDP).EventID
-                isValidParam = (Val(StressParam) = 0) Or (Val(StressParam) >= FHDPMin And Val(StressParam) <= FHDPMax)
+                isValidParam = IsNumeric(StressParam) And ((Val(StressParam) = 0) Or (Val(StressParam) >= FHDPMin And Val(StressParam) <= FHDPMax))
         End Select
     End Sub
 
