@@ -158,7 +158,7 @@ Public Class Preamp
             ' two bytes gives the same bit pattern as a signed 16-bit mask, -256. &H8000 becomes
             ' -32768 and &HFFFF becomes -1 the same way.
             pIO.SetRegBits(1, BitConverter.ToInt16(BitConverter.GetBytes(&HFF00), 0), locIval)
-            pIO.SetRegBits(1, BitConverter.ToInt16(BitConverter.GetBytes(&H8000), 0), 1)
+            pIO.SetRegBits(3, BitConverter.ToInt16(BitConverter.GetBytes(&H8000), 0), 1)
         End Set
     End Property
 
@@ -184,8 +184,8 @@ Public Class Preamp
                 locIval = 0
             End If
 
-            ' Power setters clear bit 15 of register 3 before writing the code. The write-voltage
-            ' setter sets that bit after writing.
+            ' Power setters clear bit 15 of register 3 before writing the code. The voltage setters
+            ' set that bit after writing.
             pIO.SetRegBits(3, BitConverter.ToInt16(BitConverter.GetBytes(&H8000), 0), 0)
             pIO.SetRegBits(1, BitConverter.ToInt16(BitConverter.GetBytes(&HFF00), 0), locIval)
 
@@ -387,6 +387,8 @@ Public Class Preamp
             ' the list gives index -1.
             Dim ArrIdx = RDxRDyGainARR.FindIndex(Function(o) o = locRD_RD_Gain)
 
+            If ArrIdx < 0 Then Exit Property
+
             pIO.SetRegBits(4, &H38, ArrIdx)
 
             mvarPreampRdxRdyGain = locRD_RD_Gain
@@ -478,6 +480,7 @@ Public Class Preamp
         ' refused. It also clears the same register 3 bit 0 that PowerDown clears, and skips the
         ' rest of power-up.
         If Not PowerUpValidateDTCard() Then
+            RemoveHandler CType(qst, Quasi97.Application).QuasiParameters.StartStopDeviceTerminate, AddressOf StartStopDeviceTerminateCleanup
             AddHandler CType(qst, Quasi97.Application).QuasiParameters.StartStopDeviceTerminate, AddressOf StartStopDeviceTerminateCleanup
             pIO.SetRegBits(3, 1, 0)
             daughterCardCheckFlag = False
@@ -1048,6 +1051,7 @@ Public Class Preamp
             ' Events are unregistered before the references are released. Any error here is
             ' ignored.
             RegisterMyStressEvents(False)
+            If qst IsNot Nothing Then RemoveHandler CType(qst, Quasi97.Application).QuasiParameters.StartStopDeviceTerminate, AddressOf StartStopDeviceTerminateCleanup
 
             qst = Nothing
 
