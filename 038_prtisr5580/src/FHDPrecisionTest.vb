@@ -22,7 +22,7 @@ Public Class FHDPrecisionTest
         Dim loc As iPreampIO
         loc = Pr.InterfaceObj
 
-        Dim t As Single
+        Dim t As Double
         Dim tick As Integer
         Dim VrfhdSetting As Single
         Dim FHDEN_Setting As Integer
@@ -44,18 +44,18 @@ Public Class FHDPrecisionTest
         For tick = 1 To test.Cycles
             ' Busy-waits at least 1 ms. VB Timer restarts from zero at midnight, so t is reset if
             ' Timer falls below it; otherwise the loop would never end.
-            t = CSng(Timer)
+            t = CDbl(Timer)
             Do Until (Timer - t) >= 0.001
-                If t > Timer Then t = CSng(Timer)
+                If t > Timer Then t = CDbl(Timer)
             Loop
 
             loc.SetRegBits(31, 31, 5)
             loc.SetRegBits(23, 8, 1)
 
             ' settling time
-            t = CSng(Timer)
+            t = CDbl(Timer)
             Do Until (Timer - t) >= 0.001
-                If t > Timer Then t = CSng(Timer)
+                If t > Timer Then t = CDbl(Timer)
             Loop
 
             ' Scaled as 8.5 mV per count plus 10 mV. A reading of 100 gives 860 mV.
@@ -74,7 +74,7 @@ Public Class FHDPrecisionTest
     End Sub
 
     Sub Initialize(ByRef test As Object) Implements iPreampTest.Initialize
-        test.RegisterResult("FHD Precision Voltage(mV)")
+        test.RegisterResult("FHD Precision Voltage (mV)")
         test.RegisterResult("FHD Precision Current (mA)")
         test.RegisterResult("FHD Precision Resistance (Ohm)")
     End Sub
