@@ -162,7 +162,7 @@ Public Class Preamp
         Set(ByVal value As Single)
             ' Same quantization as RFHDV, written to register 29 instead of 28.
             Dim ind As Integer = (value - FHDVMin) / FHDVInc
-            If value > FHDVMin Then
+            If value >= FHDVMin Then
                 mvarWFHDV = ind * FHDVInc + FHDVMin
             Else
                 mvarWFHDV = 0 : ind = 0
@@ -213,7 +213,7 @@ Public Class Preamp
             ' Example with the default limits: 1.0 gives (1.0 - 0.124) / 0.0602 = 14.6, so code 15
             ' and a stored 1.027. SensBiasMax maps to code 63, the full 6-bit field.
             Dim ind As Integer = (value - SensBiasMin) / SensBiasInc
-            If value > 0 Then
+            If value >= SensBiasMin Then
                 mvarSensBias = ind * SensBiasInc + SensBiasMin
             Else
                 mvarSensBias = 0 : ind = 0
@@ -330,6 +330,7 @@ Public Class Preamp
         ' regulator is turned off, and the rest of power-up is skipped, so no cached settings are
         ' written.
         If PowerUpValidateDTCard() = False Then
+            RemoveHandler CType(Main.qst, Quasi97.Application).QuasiParameters.StartStopDeviceTerminate, AddressOf StartStopDeviceTerminateCleanup
             AddHandler CType(Main.qst, Quasi97.Application).QuasiParameters.StartStopDeviceTerminate, AddressOf StartStopDeviceTerminateCleanup
 
             'Power down all preamp regulators since daughterboard validation test failed.
@@ -596,8 +597,8 @@ Public Class Preamp
             ' Example with the constructor limits: 30 gives (30 - 8.3) / 3.85 = 5.6, so code 6 and
             ' a stored 31.4. WriteCurrentMax 66.05 is code 15.
             Dim ind As Integer = (value - mvarWriteCurrentMin) / mvarWriteCurrentRes
-            mvarWriteCurrent = (ind * mvarWriteCurrentRes + mvarWriteCurrentMin)
             If ind < 0 Then ind = 0
+            mvarWriteCurrent = (ind * mvarWriteCurrentRes + mvarWriteCurrentMin)
             ' The code is split: its bit 0 goes to bit 0x40 of register 18 and its bits 1 to 6 go
             ' to the 0x3F field. Code 6 writes 0 and 3.
             pIO.SetRegBits(18, &H40S, ind And 1)
@@ -851,6 +852,7 @@ Public Class Preamp
         ' the host reference is dropped.
         Try
             RegisterMyStressEvents(False)
+            If Main.qst IsNot Nothing Then RemoveHandler CType(Main.qst, Quasi97.Application).QuasiParameters.StartStopDeviceTerminate, AddressOf StartStopDeviceTerminateCleanup
             Main.qst = Nothing
             If Main.Pr.InterfaceObj IsNot Nothing Then
                 Main.Pr.InterfaceObj = Nothing
