@@ -74,6 +74,7 @@ Public Class PressureTest : Implements iPreampTest
             ' transfer from an earlier cycle cannot block the start.
             EEI2CSpecial(eI2C.ereset)
             '********************* reading the ISR5580 with the 8 bit Address *******************************
+            EEI2CSpecial(eI2C.estart)
             Hdw.SerialWrite(SENSORADDRWR)
             EEI2CSpecial(eI2C.eAcknowledge)
             Hdw.SerialWrite(IDREG)
