@@ -57,7 +57,7 @@ Public Class SensorTests
             Do While Timer - sngStartTime < 0.01
                 ' Timer returns to zero at midnight, so moving the start back one day keeps the
                 ' elapsed time right across the rollover.
-                If Timer < sngStartTime Then sngStartTime = Timer - 24 * 60 * 60
+                If Timer < sngStartTime Then sngStartTime = sngStartTime - 24 * 60 * 60
             Loop
 
             'get results
