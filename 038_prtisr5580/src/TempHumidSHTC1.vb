@@ -103,9 +103,9 @@ Public Class TempHumidSHTC1 : Implements iPreampTest
         Dim highTempLimit As Single = 175
         Dim lowHumidLimit As Single = 0
         Dim highHumidLimit As Single = 100
-        Dim TempMSBVal As Byte
+        Dim TempMSBVal As Integer
         Dim TempLSB As Byte
-        Dim HumidMSB As Byte
+        Dim HumidMSB As Integer
         Dim HumidLSBVal As Byte
         Dim Humid As Single
         Dim Temp As Single
