@@ -34,7 +34,7 @@ Public Class FHDTest
 
             For i = 1 To test.Cycles
 
-                If FHDV = 0 Then Pr.RFHDV = 0.5
+                If FHDV = 0 Then Pr.RFHDV = 0.5 Else Pr.RFHDV = FHDV
                 Pr.FHDEN = 1
 
                 ' First current measurement
