@@ -132,6 +132,7 @@ Public Class HeadDetection
                                     opt = "FAIL"
                                 End If
                             End If
+                            If RFHDV = 0 Then Pr.RFHDV = 0.5 Else Pr.RFHDV = RFHDV
                         End If
 
                         ad5250.PrWrRdMode = 1S
@@ -155,6 +156,9 @@ Public Class HeadDetection
             io.SetRegBits(&H1A, 4, 1)
             io.SetRegBits(&H1A, 1, 1)
 
+#If Not siminterface Then
+            Main.Hdw.OscSwitch = False
+#End If
             Pr.ClearFaultRegister()
             Pr.Headselect = headsel
             Pr.PowerUp()
@@ -182,17 +186,19 @@ Public Class PassiveCompTests
         ' last cycle.
         Hdw.PtPtMode = True
 
-        For CYCLE = 1 To test.Cycles
-            chan = 19
-            VCC_CAP_UF = Hdw.HReadCapToGnd(chan)
-            chan = 23
-            VEE_CAP_UF = Hdw.HReadCapToGnd(chan)
+        Try
+            For CYCLE = 1 To test.Cycles
+                chan = 19
+                VCC_CAP_UF = Hdw.HReadCapToGnd(chan)
+                chan = 23
+                VEE_CAP_UF = Hdw.HReadCapToGnd(chan)
 
-            test.colResults.Item(1).AddResult("VCC Cap (uF)", VCC_CAP_UF, CYCLE)
-            test.colResults.Item(1).AddResult("VEE Cap (uF)", VEE_CAP_UF, CYCLE)
-        Next CYCLE
-
-        Hdw.PtPtMode = False
+                test.colResults.Item(1).AddResult("VCC Cap (uF)", VCC_CAP_UF, CYCLE)
+                test.colResults.Item(1).AddResult("VEE Cap (uF)", VEE_CAP_UF, CYCLE)
+            Next CYCLE
+        Finally
+            Hdw.PtPtMode = False
+        End Try
     End Sub
 
     Public ReadOnly Property ID() As String Implements iPreampTest.ID
