@@ -925,7 +925,7 @@ Module Main
 #End Region
 #Region "Reg7"
     Public Enum Reg7
-        addr = &H0
+        addr = &H7
         TI_RSVD = &HF0
     End Enum
 #End Region
