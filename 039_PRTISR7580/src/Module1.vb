@@ -110,8 +110,8 @@ Public Class SensorTests
                 val1 = sensorYLevel + sensorSlope * io.GetRegBits((27), &HFFI)
 
                 'record 
-                Call test.colResults.Item(1).AddResult("Sensor Voltage (mV)", Pr.SensBias, i)
-                Call test.colResults.Item(1).AddResult("Sensor Bias (mA)", val1, i)
+                Call test.colResults.Item(1).AddResult("Sensor Voltage (mV)", val1, i)
+                Call test.colResults.Item(1).AddResult("Sensor Bias (mA)", Pr.SensBias, i)
                 ' Guards the division below; a zero reading is recorded as 1,000,000 instead of
                 ' raising an error.
                 If val1 <> 0 Then
