@@ -63,6 +63,9 @@ Partial Public Class Preamp
     Public daughterCardCheckFlag As Boolean = True
     Public Overrides Sub PowerUp()
         If PowerUpValidateDTCard() = True Then
+            If daughterCardCheckFlag = False Then
+                RemoveHandler CType(qst, Quasi97.Application).QuasiParameters.StartStopDeviceTerminate, AddressOf StartStopDeviceTerminateCleanup
+            End If
             daughterCardCheckFlag = True
             Hdw.PrWrRdMode = CShort(1)
             Hdw.BiasEnable = 0
@@ -130,6 +133,7 @@ Partial Public Class Preamp
         Else
             ' A failed card check keeps the chip powered off and hooks the start/stop event so
             ' tests cannot start. PowerDown removes the hook only while the flag is False.
+            RemoveHandler CType(qst, Quasi97.Application).QuasiParameters.StartStopDeviceTerminate, AddressOf StartStopDeviceTerminateCleanup
             AddHandler CType(qst, Quasi97.Application).QuasiParameters.StartStopDeviceTerminate, AddressOf StartStopDeviceTerminateCleanup
             pIO.SetRegBits(23, 1, 0)
             daughterCardCheckFlag = False
@@ -327,7 +331,7 @@ Partial Public Class Preamp
             SensBiasBits = CShort((Value - SensBiasMin) / SensBiasInc)
             mvarSensBias = SensBiasBits * SensBiasInc + SensBiasMin
             pIO.SetRegBits(CShort(36), CShort(64), CShort(0))
-            pIO.SetRegBits(CShort(39), CShort(128), CShort(SensBiasBits And 64))
+            pIO.SetRegBits(CShort(39), CShort(128), CShort((SensBiasBits And 64) \ 64))
             pIO.SetRegBits(CShort(34), CShort(63), CShort(SensBiasBits And 63))
         End Set
     End Property
