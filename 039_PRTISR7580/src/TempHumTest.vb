@@ -175,6 +175,7 @@ Public Class TempHumTest
             ' test.Cycles is late bound. A value below 1 runs no cycles and records nothing, and a
             ' value above 32767 overflows the Short counter and ends in the handler below.
             For CycleIdx As Short = 1 To test.Cycles
+                Dim bAcked As Boolean = True
                 'Disable buff board
                 qst.HSABuffBoardParams.SetRegBits(1, &H4000, 1)
                 'set-up the Start state
@@ -183,13 +184,13 @@ Public Class TempHumTest
                 '*********************************************************
                 EEI2CSpecial(Main.eI2C.estart)
                 Hdw.SerialWrite(bHI2CFirstWrite)
-                EEI2CSpecial(Main.eI2C.eAcknowledge)
+                bAcked = EEI2CSpecial(Main.eI2C.eAcknowledge) And bAcked
                 Hdw.SerialWrite(bHI2CFifthWrite)
-                EEI2CSpecial(Main.eI2C.eAcknowledge)
+                bAcked = EEI2CSpecial(Main.eI2C.eAcknowledge) And bAcked
                 Hdw.SerialWrite(bHI2CSixthWrite)
                 ' Every written byte is followed by an acknowledge clock before the next byte or
                 ' condition.
-                EEI2CSpecial(Main.eI2C.eAcknowledge)
+                bAcked = EEI2CSpecial(Main.eI2C.eAcknowledge) And bAcked
 
                 '*********************************************************
                 'Input Temp calib times!!!
@@ -197,15 +198,15 @@ Public Class TempHumTest
                 EEI2CSpecial(Main.eI2C.estop)
                 EEI2CSpecial(Main.eI2C.estart)
                 Hdw.SerialWrite(bHI2CFirstWrite)
-                EEI2CSpecial(Main.eI2C.eAcknowledge)
+                bAcked = EEI2CSpecial(Main.eI2C.eAcknowledge) And bAcked
                 Hdw.SerialWrite(bHI2CSeventhWrite)
-                EEI2CSpecial(Main.eI2C.eAcknowledge)
+                bAcked = EEI2CSpecial(Main.eI2C.eAcknowledge) And bAcked
                 Hdw.SerialWrite(bHI2CEighthWrite)
-                EEI2CSpecial(Main.eI2C.eAcknowledge)
+                bAcked = EEI2CSpecial(Main.eI2C.eAcknowledge) And bAcked
                 gTimer.Wait(0.7)
                 EEI2CSpecial(Main.eI2C.estart)
                 Hdw.SerialWrite(bHI2CSecondWrite)
-                EEI2CSpecial(Main.eI2C.eAcknowledge)
+                bAcked = EEI2CSpecial(Main.eI2C.eAcknowledge) And bAcked
                 Hdw.SerialRead(bI2CVariables)
                 EEI2CSpecial(Main.eI2C.eAckSensor)
                 Dim quadaddrp1 As Short
@@ -223,11 +224,11 @@ Public Class TempHumTest
                 'Input unique Hum code here!!!
                 '*********************************************************
                 Hdw.SerialWrite(bHI2CFirstWrite)
-                EEI2CSpecial(Main.eI2C.eAcknowledge)
+                bAcked = EEI2CSpecial(Main.eI2C.eAcknowledge) And bAcked
                 Hdw.SerialWrite(bHI2CThirdWrite)
-                EEI2CSpecial(Main.eI2C.eAcknowledge)
+                bAcked = EEI2CSpecial(Main.eI2C.eAcknowledge) And bAcked
                 Hdw.SerialWrite(bHI2CFourthWrite)
-                EEI2CSpecial(Main.eI2C.eAcknowledge)
+                bAcked = EEI2CSpecial(Main.eI2C.eAcknowledge) And bAcked
                 gTimer.Wait(0.7)
                 EEI2CSpecial(Main.eI2C.estart)
                 Hdw.SerialWrite(bHI2CSecondWrite)
@@ -235,7 +236,7 @@ Public Class TempHumTest
                 gTimer.Wait(0.7)
                 EEI2CSpecial(Main.eI2C.estart)
                 Hdw.SerialWrite(bHI2CSecondWrite)
-                EEI2CSpecial(Main.eI2C.eAcknowledge)
+                bAcked = EEI2CSpecial(Main.eI2C.eAcknowledge) And bAcked
                 Hdw.SerialRead(bI2CVariables)
                 EEI2CSpecial(Main.eI2C.eAckSensor)
                 Dim quadaddrp2 As Short
@@ -263,7 +264,7 @@ Public Class TempHumTest
                 quadaddrp3 = 0
                 tHumidityPure_4 = EEXGetByte(bI2CVariables, quadaddrp3)
                 Hdw.SerialRead(bI2CVariables)
-                EEI2CSpecial(Main.eI2C.eAckSensor)
+                EEI2CSpecial(Main.eI2C.eNAckSensor)
                 EEI2CSpecial(Main.eI2C.estop)
 
                 'Re-enable buff board
@@ -279,8 +280,10 @@ Public Class TempHumTest
                 tHumidityRH = tHumidityMin + tHumidityMax * tHumidityPure / 65536
 
                 ' Each value is stored against its cycle number in the first results collection.
-                test.colResults.Item(1).AddResult("HG Temperature (C)", tTemratureRH, CycleIdx)
-                test.colResults.Item(1).AddResult("Humidity (%RH)", tHumidityRH, CycleIdx)
+                If bAcked Then
+                    test.colResults.Item(1).AddResult("HG Temperature (C)", tTemratureRH, CycleIdx)
+                    test.colResults.Item(1).AddResult("Humidity (%RH)", tHumidityRH, CycleIdx)
+                End If
 
             Next CycleIdx
 
