@@ -86,9 +86,10 @@ Public Class VCCTests : Implements PreampBaseNET.iPreampTest
                     Dim PddReadOn As Double = IddReadOn * .HReadVoltRegVoltage(4, 10)
                     Dim lowVddFltMsg = "FAIL"
                     Dim vccravalFlt = "FAIL"
+                    ii = 0
+                    jj = 0
                     ' The sweeps run only if PrFault is nonzero here. Otherwise both flags stay
-                    ' "FAIL" and ii and jj keep the previous cycle's values, or 0 in the first
-                    ' cycle.
+                    ' "FAIL" and ii and jj stay 0 for this cycle.
                     If .PrFault <> 0 Then
                         'voltage reg fault detection
                         Dim ii1 As Double = 4.75
