@@ -13,6 +13,7 @@ Public Class EEPROM
 	Dim STRING0 As String
 	Dim STRING255 As String
 	Dim noCRC As Boolean
+	Dim xmlWriteFailed As Boolean
 	<System.Runtime.InteropServices.ComVisible(False)>
 	Public EEImg As New System.Data.DataTable
     Public Property EEReadFromFile As Boolean = False
@@ -145,7 +146,7 @@ Public Class EEPROM
                 End Using
                 ' The .DAT file is deleted only after the XML copy has been written.
                 EEWrite_ToFile()
-                File.Delete(fn & oldExt)
+                If Not xmlWriteFailed Then File.Delete(fn & oldExt)
             Else
                 gUserMsgBox("File " & fn & " does not exist", MsgBoxStyle.OkOnly, "QPSSPlitLib")
             End If
@@ -163,6 +164,7 @@ Public Class EEPROM
         End If
 
 
+        xmlWriteFailed = False
         Try
             Dim fn As String = AppDataPath & "\EEPROMS\" & FileName & newExt
             Dim ds As DataSet = initXMLDataSet()
@@ -172,6 +174,7 @@ Public Class EEPROM
             Next
             ds.WriteXml(fn)
         Catch ex As Exception
+            xmlWriteFailed = True
             ExceptionHandler(ex, "EEWrite_ToFile ", ErrModID)
         End Try
     End Sub
@@ -286,7 +289,7 @@ Public Class EEPROM
 				Threading.Thread.Sleep(10)
 				' Field i is written at byte address i*8. TxByte is a Byte, so the image has to
 				' fit in EEDEPTH, which is 256 bytes or 32 fields.
-				TxByte += 8
+				If i < EEImg.Rows.Count - 1 Then TxByte += 8
 			Next
 		Catch ex As Exception
 			ExceptionHandler(ex, ErrModID, "EEXSend")
@@ -327,10 +330,11 @@ Public Class EEPROM
 			End If
 
 			If i <> CRCField Then
-				StrInput += EEImg.Rows(i).Item(1).ToString
+				StrInput += Left(EEImg.Rows(i).Item(1).ToString, EEFIELDWIDTH)
 			End If
 		Next
 		inputCRC = CalcCRC(StrInput, Len(StrInput), crcReversed)
+		If (inputCRC = 0) Then inputCRC = -1
 		' EEErase sets noCRC so the CRC field keeps STRING255 like every other field instead of
 		' getting a computed value.
 		If Not noCRC Then EEImg.Rows(CRCField).Item(1) = Str(inputCRC)
