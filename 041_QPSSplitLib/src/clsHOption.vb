@@ -267,7 +267,7 @@ Public Class clsHOption
 
             ReDim DevAr(0 + DevCol.Count)
             For r As Short = 0 To DevCol.Count - 1
-                DevAr(r) = DevCol(r)
+                DevAr(r + 1) = DevCol(r)
             Next
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "DetectAll")
@@ -331,6 +331,7 @@ Public Class clsHOption
             Dim dbgRes As Integer = 4
 
             Do
+                ret = False
                 'Recheck the power supplies
                 Dim r As Short
                 For r = 0 To curHDW.PSCol.Count - 1
@@ -349,7 +350,7 @@ Public Class clsHOption
                     HDWSuspended = 0
 
                 End If
-            Loop While (dbgRes = 4 And Err.Number <> 0)
+            Loop While (dbgRes = 4 And ret)
 
             If dbgRes = 2 Then HQST.QuasiParameters.Start = False
 
@@ -440,8 +441,10 @@ Public Class clsHOption
             If HQST.PSBoardParameters IsNot Nothing Then
                 HQST.PSBoardParameters.Present = PSPresent
             End If
-            HQST.QSTHardware.FieldGain = oldFieldGain
-            HQST.QSTHardware._MaxFieldExt = 1000000
+            If HQST.QSTHardware IsNot Nothing Then
+                HQST.QSTHardware.FieldGain = oldFieldGain
+                HQST.QSTHardware._MaxFieldExt = 1000000
+            End If
 
             curHDW.QST2001Events = Nothing
             curHDW.CalEvents = Nothing
