@@ -1246,6 +1246,7 @@ Imports Quasi97
         tUsrRes = Single.Parse(MAINEE.EEGetReadField(EEMAINFLDS.HMAGRES1 + channel))
         If tUsrRes > 0 Then
             Do
+                option1 = 0
                 MagRes = Me.MagnetResistance(channel, MAGNETRESISTANCEMEASURECURRENT)
                 If MagRes < Math.Round(tUsrRes * 0.9, 1) Or MagRes > Math.Round(tUsrRes * 1.4, 1) Then
                     Dim Msg As String = "Magnet Resistance (" & MagRes & ") Out Of Range on " & PSCol(channel).Axis & ". " & _
