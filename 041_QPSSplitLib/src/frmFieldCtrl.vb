@@ -122,19 +122,22 @@ Friend Class frmFieldCtrl
     Private Sub cmdSetOutput_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _cmdSetOutput_2.Click, _cmdSetOutput_1.Click, _cmdSetOutput_0.Click
         Dim index As Short = Array.IndexOf(cmdSetOutput, eventSender)
         If curHDW Is Nothing Then Exit Sub
-
-        If cmbOverrideOption(index).SelectedIndex = 2 Then
-            ' In override mode the text is a percent of 10 * FieldGain. For example, a gain of 4
-            ' at 50% gives 20. In static mode the text is taken as Oe directly.
-            curHDW.StaticField(index) = 10 * curHDW.FieldGain(index) * CSng(txtfieldPercent(index).Text) / 100
-        ElseIf cmbOverrideOption(index).SelectedIndex = 1 Then
-            curHDW.StaticField(index) = CSng(txtfieldPercent(index).Text)
-        Else
-            ' Reached only in angle mode, where the button is disabled.
-            curHDW.FieldPercent(index) = CSng(txtfieldPercent(index).Text)
-        End If
-        curHDW.ResetFieldAngle()
-        UpdateTextBoxes()
+        Try
+            If cmbOverrideOption(index).SelectedIndex = 2 Then
+                ' In override mode the text is a percent of 10 * FieldGain. For example, a gain of 4
+                ' at 50% gives 20. In static mode the text is taken as Oe directly.
+                curHDW.StaticField(index) = 10 * curHDW.FieldGain(index) * CSng(txtfieldPercent(index).Text) / 100
+            ElseIf cmbOverrideOption(index).SelectedIndex = 1 Then
+                curHDW.StaticField(index) = CSng(txtfieldPercent(index).Text)
+            Else
+                ' Reached only in angle mode, where the button is disabled.
+                curHDW.FieldPercent(index) = CSng(txtfieldPercent(index).Text)
+            End If
+            curHDW.ResetFieldAngle()
+            UpdateTextBoxes()
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "cmdSetOutput_Click")
+        End Try
     End Sub
 
     Private Sub cmdSetXYAngle_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSetXYAngle.Click
@@ -164,7 +167,7 @@ Friend Class frmFieldCtrl
             If reply > 0 Then
                 ' The delay comes back in microseconds and Interval takes milliseconds, so 250000
                 ' becomes 250.
-                tmrFieldSettling.Interval = CInt(reply / 1000)
+                tmrFieldSettling.Interval = Math.Max(1, CInt(reply / 1000))
                 shpFieldSettling.ForeColor = System.Drawing.Color.Yellow
                 tmrFieldSettling.Enabled = True     'Start the delay timer
             End If
@@ -349,7 +352,7 @@ Friend Class frmFieldCtrl
     End Sub
     Private Sub txtFieldZoom_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFieldZoom.TextChanged
         If curHDW Is Nothing Then Exit Sub
-        curHDW.FieldZoom = CSng(txtFieldZoom.Text)
+        If IsNumeric(txtFieldZoom.Text) Then curHDW.FieldZoom = CSng(txtFieldZoom.Text)
     End Sub
 
     Private Sub txtQSTOutput_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtQSTOutput.TextChanged
@@ -487,6 +490,8 @@ Friend Class frmFieldCtrl
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "FrXY_Paint")
         End Try
+        GridPen.Dispose()
+        ArrowPen.Dispose()
     End Sub
 
     Private Sub frZ_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles frZ.Paint
@@ -510,6 +515,8 @@ Friend Class frmFieldCtrl
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "Frz_Paint")
         End Try
+        GridPen.Dispose()
+        ArrowPen.Dispose()
     End Sub
 
     Private Sub mnuTests_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
