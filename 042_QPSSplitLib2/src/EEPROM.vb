@@ -381,6 +381,7 @@ Public Class EEPROM
 
             Next fieldnum
 
+            objIF.QSTMaster = oldMaster
             Return 1
 
 
@@ -435,6 +436,7 @@ Public Class EEPROM
             Next fieldnum
 
             CRCval = CalcCRC(CRCStr, Len(CRCStr), CRCINITVAL)
+            If CRCval = 0 Then CRCval = -1
             ' EEErase sets noCRC so the CRC field keeps its &HFF erase pattern.
             If Not noCRC Then
                 ' Str gives a leading space for non-negative values. Integer.Parse in
@@ -975,6 +977,7 @@ Public Class EEPROM
 
         Catch ex As Exception
             ExceptionHandler(ex, errModID, "EEI2CSend")
+            Return 0
         End Try
 
         Return 1
