@@ -314,7 +314,15 @@ Public Class clsHOption
         ElseIf HDWSuspended = HDWOptStat.DeadUnrec Then
             ' Initialize creates a new Quasi97 object with CreateObject and replaces curHDW and
             ' NormMagCtrl.
+            If curHDW IsNot Nothing Then
+                curHDW.UnloadHardware()
+                curHDW.QST2001Events = Nothing
+                curHDW.CalEvents = Nothing
+            End If
             Initialize(mvarCurrentApp)
+            curHDW.QST2001Events = HQST.QSTHardware
+            curHDW.CalEvents = HQST.CalibrationParams
+            If Not HQST.Hardware Is Nothing Then HQST.Hardware.FieldNormCtrl = CType(NormMagCtrl, iNormMagCtrl)
             HDWSuspended = 0
             For Each obj As Object In Notifier
                 obj.DoEvent("SuspendFlag", False)
@@ -381,8 +389,10 @@ Public Class clsHOption
                 If Not HQST.PSBoardParameters Is Nothing Then
                     HQST.PSBoardParameters.Present = PSPresent
                 End If
-                HQST.QSTHardware.FieldGain = oldFieldGain
-                HQST.QSTHardware._MaxFieldExt = 1000000
+                If Not HQST.QSTHardware Is Nothing Then
+                    HQST.QSTHardware.FieldGain = oldFieldGain
+                    HQST.QSTHardware._MaxFieldExt = 1000000
+                End If
             End If
             curHDW.QST2001Events = Nothing
             curHDW.CalEvents = Nothing
