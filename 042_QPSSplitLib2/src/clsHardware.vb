@@ -531,7 +531,7 @@ Partial Public Class clsHardware
         End If
         If Math.Round(SinZ, 5) > 0 Then
             If MaxField > 0.0# Then
-                If SinZ > MaxField Then
+                If SinZ < MaxField Then
                     MaxField = SinZ
                     SaturationPoint = GetMagnetSaturationValue(ZQPS_Axis)
                 End If
@@ -1084,6 +1084,7 @@ Partial Public Class clsHardware
                 .CRCField = CShort(EEMAINFLDS.BRDCRC)
             End With
 
+            EEPROMS.RemoveAll(Function(ee As EEPROM) ee.ID = MAINEE.ID)
             EEPROMS.Add(MAINEE)
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "InitEEPROM")
@@ -1269,7 +1270,7 @@ Partial Public Class clsHardware
         Else
             EstimateMagnetSettlingDelay = ApproximateFromLUT(Math.Abs(toAmp), -Math.Abs(toAmp - fromAmp))
         End If
-        If EstimateMagnetSettlingDelay < HQST.QSTHardware.MagnetResp Then
+        If Not HQST Is Nothing AndAlso EstimateMagnetSettlingDelay < HQST.QSTHardware.MagnetResp Then
             EstimateMagnetSettlingDelay = HQST.QSTHardware.MagnetResp
         End If
     End Function
@@ -2033,11 +2034,11 @@ Partial Public Class clsHardware
                 End If
                 Select Case plane
                     Case 0
-                        Return Math.Min(MaxFieldAngle(0, 0), MaxFieldAngle(90, 0) ^ 2.0#)
+                        Return Math.Min(MaxFieldAngle(0, 0), CDbl(MaxFieldAngle(90, 0)))
                     Case 1
-                        Return Math.Min(MaxFieldAngle(0, 0), MaxFieldAngle(0, 90) ^ 2.0#)
+                        Return Math.Min(MaxFieldAngle(0, 0), CDbl(MaxFieldAngle(0, 90)))
                     Case 2
-                        Return Math.Min(MaxFieldAngle(90, 0), MaxFieldAngle(0, 90) ^ 2.0#)
+                        Return Math.Min(MaxFieldAngle(90, 0), CDbl(MaxFieldAngle(0, 90)))
                     Case Else
                         gUserMsgBox("[GetCustom." & id & "] unsupported param (" & param.ToString() & ") value")
                         Return Nothing
@@ -2230,7 +2231,7 @@ Partial Public Class clsHardware
                 End If
                 mvarReg.SetRegBits(RegSweepStartDAC_X.Addr + 2US * CUShort(masterChan), maxDACV, CUShort(dac And &HFFFF))
                 mvarSweepFieldStartDac(masterChan) = dac
-                Me.SetOtherChnls(Of Single)(masterChan, Value, Sub(chan As Short, percVal As Single) SwStartPercent(chan) = percVal, _
+                Me.SetOtherChnls(Of Single)(masterChan, CSng(IIf(positive, Value, -Value)), Sub(chan As Short, percVal As Single) SwStartPercent(chan) = percVal, _
                     mvarFldStartInProgress, "SwStartPercent")
             End If
         End Set
@@ -2260,7 +2261,7 @@ Partial Public Class clsHardware
                 If dac < 1 Then dac = 1
                 mvarReg.SetRegBits(RegSweepStepDAC_X.Addr + 2US * CUShort(masterChan), maxDACV, CUShort(dac And &HFFFF))
                 mvarSweepFieldStepDac(masterChan) = dac
-                Me.SetOtherChnls(Of Single)(masterChan, Value, Sub(chan As Short, percVal As Single) SwStepPercent(chan) = percVal, _
+                Me.SetOtherChnls(Of Single)(masterChan, CSng(IIf(SwFieldDirection(masterChan), Value, -Value)), Sub(chan As Short, percVal As Single) SwStepPercent(chan) = percVal, _
                     mvarFldStepInProgress, "SwStepPercent")
             End If
         End Set
@@ -2348,7 +2349,7 @@ Partial Public Class clsHardware
         ReDim buf(ctx.PGBufLen - 1)
         For i As Integer = 0 To UBound(buf) Step 2
             buf(i) = fieldStep
-            buf(i + 1) = zeroLevel
+            If i < UBound(buf) Then buf(i + 1) = zeroLevel
         Next
 
         normOn = HQST.Hardware.FieldNormCtrl.ApplyNormalization
@@ -2603,6 +2604,7 @@ Partial Public Class clsHardware
             If mvarMagConf <> MagConf.Perp_5K AndAlso mvarMagConf <> MagConf.Inplane_3K Then
                 mvarMagFeatures = mvarMagFeatures Or MagFeatBits.Cooling
                 If Not QST2001Events Is Nothing Then
+                    RemoveHandler QST2001Events.AirCoolMagnet, AddressOf QST2001Events_OnAirCoolMagnet
                     AddHandler QST2001Events.AirCoolMagnet, AddressOf QST2001Events_OnAirCoolMagnet
                 End If
             Else
