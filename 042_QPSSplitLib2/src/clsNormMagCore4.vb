@@ -199,6 +199,7 @@ Public Class clsNormMagCore4
                                             End If
                                         End While
                                         If found Then
+                                            auxAxis = Nothing
                                             ' The '*' header of the next section is already
                                             ' consumed, so the next pass reads its MagConf line
                                             ' directly.
@@ -271,6 +272,15 @@ Public Class clsNormMagCore4
                 m_YValues.Add(CDbl(fldInput(1)))
             End While
 
+            If auxAxis IsNot Nothing Then
+                ' The copies are taken before CalcLUT(Me) scales Me's X, so the aux axis is
+                ' scaled from the raw values with the same gain used. ToList keeps the
+                ' two axes from sharing a list.
+                auxAxis.m_XValues = Me.m_XValues.ToList()
+                auxAxis.m_YValues = Me.m_YValues.ToList()
+                auxAxis.FieldGainUsed = FieldGainUsed
+            End If
+
             CalcLUT(Me)
 
             If auxAxis IsNot Nothing Then
@@ -278,12 +288,6 @@ Public Class clsNormMagCore4
                 auxAxis.LinearTo = LinearTo
                 auxAxis.ExcludedFrom = ExcludedFrom
                 auxAxis.ExcludedTo = ExcludedTo
-                ' The copies are taken after CalcLUT(Me) has scaled Me's X. With IgnoreOptParam
-                ' off, the aux FieldGainUsed is then recomputed as Me's reference. The net effect
-                ' is raw X times the aux reference over the original gain used. ToList keeps the
-                ' two axes from sharing a list.
-                auxAxis.m_XValues = Me.m_XValues.ToList()
-                auxAxis.m_YValues = Me.m_YValues.ToList()
                 CalcLUT(auxAxis)
             End If
 
@@ -373,6 +377,9 @@ Public Class clsNormMagCore4
     Private Function ReadLine(ByRef dataFile As IO.StreamReader, ByRef inLine As String) As Boolean
         Do
             inLine = dataFile.ReadLine()
+            If inLine Is Nothing Then
+                Exit Do
+            End If
             ' Skips blank lines and lines starting with ';'. Returns False with an empty line at
             ' end of stream.
             If inLine.Length <> 0 AndAlso inLine.Substring(0, 1) <> ";" Then
