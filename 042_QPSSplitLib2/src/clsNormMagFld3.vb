@@ -89,6 +89,10 @@ Public Class clsNormMagFld3
 
         ' The input was checked for emptiness, but the filtered lists can still be empty if no X
         ' falls inside the range.
+        If m_XValues.Count = 0 Then
+            Throw New Exception("No data points in the selected X range")
+        End If
+
         RegressionLin2(m_XValues.ToArray, m_YValues.ToArray, m_XValues.Count - 1, m_Intercept, m_Slope, m_R2)
 
     End Sub
