@@ -336,6 +336,7 @@ Public Class frmCalibration
                     Next
                 End If
             Next
+            If firstMagResNdx <> -1 Then HQST.MainBoardParameters.MainEE.EESend()
 
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "btnSaveMagRes_Click")
