@@ -36,6 +36,8 @@ Public Class frmDiag
 			' field-sweep group is enabled from this in Load.
 			If TypeOf mvarCurHDW Is iSplitSweepIntrf Then
 				mvarFieldSweep = mvarCurHDW
+			Else
+				mvarFieldSweep = Nothing
 			End If
 		End Set
 	End Property
@@ -678,14 +680,15 @@ Public Class frmDiag
             btnSweep.Enabled = False
             Dim waveBuf(0, 0, 0) As Single
             Dim SweepCnt As Integer = CInt(txtSwSweepCnt.Text)
-            ' This runs the full sequence with a local context. Any exception is discarded without
-            ' a message, and Finally only restores the button.
+            ' This runs the full sequence with a local context. Any exception is reported through
+            ' ExceptionHandler, and Finally only restores the button.
             mvarFieldSweep.SweepPrepare(sweepContext, False, SweepCnt, 1, 1)
             mvarFieldSweep.DoSweep(sweepContext)
             mvarFieldSweep.SweepWrapup(sweepContext, waveBuf)
             TCSplitScaleWaveform(waveBuf, 0)
             waveBuf.GetUpperBound(0)
         Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "btnSweep_Click")
         Finally
             btnSweep.Text = capTxt
             btnSweep.Enabled = True
