@@ -143,22 +143,25 @@ Friend Class frmFieldCtrl
         End If
     End Sub
     Private Sub cmdSetOutput_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _cmdSetOutput_0.Click, _cmdSetOutput_1.Click, _cmdSetOutput_2.Click
-        ' CSng below throws on non-numeric text and this handler has no Try, so only calls routed
-        ' through cmdSetXYAngle_Click are caught.
+        ' CSng below throws on non-numeric text, which the Catch reports.
         Dim Index As Short = Array.IndexOf(cmdSetOutput, eventSender)
 
         If (Not curHDW Is Nothing) Then
-            ' Override takes a percent of full scale, 10 * FieldGain * percent / 100, so 50 % at
-            ' gain 2 gives 10. Static Field Mode takes the box value directly in Oe.
-            If (cmbOverrideOption(Index).SelectedIndex = ePSCont.OverRide) Then
-                curHDW.StaticField(Index) = 10 * curHDW.FieldGain(Index) * CSng(txtfieldPercent(Index).Text) / 100
-            ElseIf (cmbOverrideOption(Index).SelectedIndex = ePSCont.StaticField) Then
-                curHDW.StaticField(Index) = CSng(txtfieldPercent(Index).Text)
-            Else
-                curHDW.FieldPercent(Index) = CSng(txtfieldPercent(Index).Text)
-            End If
-            curHDW.ResetFieldAngle()
-            UpdateTextBoxes()
+            Try
+                ' Override takes a percent of full scale, 10 * FieldGain * percent / 100, so 50 % at
+                ' gain 2 gives 10. Static Field Mode takes the box value directly in Oe.
+                If (cmbOverrideOption(Index).SelectedIndex = ePSCont.OverRide) Then
+                    curHDW.StaticField(Index) = 10 * curHDW.FieldGain(Index) * CSng(txtfieldPercent(Index).Text) / 100
+                ElseIf (cmbOverrideOption(Index).SelectedIndex = ePSCont.StaticField) Then
+                    curHDW.StaticField(Index) = CSng(txtfieldPercent(Index).Text)
+                Else
+                    curHDW.FieldPercent(Index * chanPerAxis) = CSng(txtfieldPercent(Index).Text)
+                End If
+                curHDW.ResetFieldAngle()
+                UpdateTextBoxes()
+            Catch exc As Exception
+                ExceptionHandler(exc, ErrModID, "cmdSetOutput_Click")
+            End Try
         End If
 	End Sub
 	
@@ -641,6 +644,8 @@ Friend Class frmFieldCtrl
         Catch exc As Exception
             ExceptionHandler(exc, ErrModID, "FrXY_Paint")
         End Try
+        pn.Dispose()
+        pnMain.Dispose()
     End Sub
 	
     Private Sub frZ_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles frZ.Paint
@@ -664,6 +669,8 @@ Friend Class frmFieldCtrl
         Catch exc As Exception
             ExceptionHandler(exc, ErrModID, "Frz_Paint")
         End Try
+        pn.Dispose()
+        pnMain.Dispose()
     End Sub
 #End Region
 
