@@ -261,8 +261,13 @@ Public Class frmFieldCtrl2
 
     Private Sub txtCoolIntrv_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCoolIntrv.Leave
         If curHDW Is Nothing OrElse frmLoading Then Exit Sub
-        ' The text must convert to Single. Empty or non-numeric text throws here.
-        curHDW.AutoInterval_Min = CType(txtCoolIntrv.Text, Single)
+        ' Text that does not convert to Single is replaced by the stored interval.
+        Dim interval As Single
+        If Single.TryParse(txtCoolIntrv.Text, interval) Then
+            curHDW.AutoInterval_Min = interval
+        Else
+            txtCoolIntrv.Text = curHDW.AutoInterval_Min.ToString
+        End If
     End Sub
 
     Private Sub cmbMagConfig_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbMagConfig.SelectedIndexChanged
