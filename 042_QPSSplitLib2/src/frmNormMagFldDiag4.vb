@@ -165,6 +165,9 @@ Public Class frmNormMagFldDiag4
         Else
             btnOpenAndCalc.Enabled = False
             btnZCalc.Enabled = False
+            btnYCalc.Enabled = False
+            btnXCalc.Enabled = False
+            btnSpCalc.Enabled = False
         End If
 
     End Sub
@@ -224,28 +227,32 @@ Public Class frmNormMagFldDiag4
         If Not (NormMagCtrl Is Nothing) Then
             ' Only the Z-axis box is wired to this handler, so the axis is fixed to Axial.
             Dim t As iNormMagCtrl.eDataType = iNormMagCtrl.eDataType.Axial
-            NormMagCtrl.LinearFrom(t) = CDbl(txtZLinFrom.Text)
+            Dim v As Double
+            If Double.TryParse(txtZLinFrom.Text, v) Then NormMagCtrl.LinearFrom(t) = v
         End If
     End Sub
 
     Private Sub txtLinTo_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtZLinTo.Leave
         If Not (NormMagCtrl Is Nothing) Then
             Dim t As iNormMagCtrl.eDataType = iNormMagCtrl.eDataType.Axial
-            NormMagCtrl.LinearTo(t) = CDbl(txtZLinTo.Text)
+            Dim v As Double
+            If Double.TryParse(txtZLinTo.Text, v) Then NormMagCtrl.LinearTo(t) = v
         End If
     End Sub
 
     Private Sub txtExcFrom_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtZExcFrom.Leave
         If Not (NormMagCtrl Is Nothing) Then
             Dim t As iNormMagCtrl.eDataType = iNormMagCtrl.eDataType.Axial
-            NormMagCtrl.ExcludedFrom(t) = CDbl(txtZExcFrom.Text)
+            Dim v As Double
+            If Double.TryParse(txtZExcFrom.Text, v) Then NormMagCtrl.ExcludedFrom(t) = v
         End If
     End Sub
 
     Private Sub txtExcTo_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtZExcTo.Leave
         If Not (NormMagCtrl Is Nothing) Then
             Dim t As iNormMagCtrl.eDataType = iNormMagCtrl.eDataType.Axial
-            NormMagCtrl.ExcludedTo(t) = CDbl(txtZExcTo.Text)
+            Dim v As Double
+            If Double.TryParse(txtZExcTo.Text, v) Then NormMagCtrl.ExcludedTo(t) = v
         End If
     End Sub
     Private Sub chkIgnoreSetup_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkIgnoreSetup.CheckedChanged
@@ -258,7 +265,8 @@ Public Class frmNormMagFldDiag4
         If Not (NormMagCtrl Is Nothing) Then
             Dim t As iNormMagCtrl.eDataType = iNormMagCtrl.eDataType.Axial
             ' Entering 0 here makes the gain ratio in DoDispInfo divide by zero.
-            NormMagCtrl.FieldGainUsed(t) = CDbl(txtZFldGain.Text)
+            Dim v As Double
+            If Double.TryParse(txtZFldGain.Text, v) Then NormMagCtrl.FieldGainUsed(t) = v
         End If
     End Sub
 
