@@ -124,6 +124,7 @@ Public Class Application
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
+                RemoveMSGTransf()
                 MSGTransf = Nothing
                 'unregister test classes
                 If Not QST Is Nothing Then
