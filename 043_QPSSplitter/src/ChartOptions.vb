@@ -61,8 +61,10 @@ Public Class ChartOptions
             strSQL = "INSERT INTO ChartControl (TestID,TestSetup,XOn,YOn,XMin,YMin,XMax,YMax) VALUES (?," & _
                 SetupNum & "," & _
                 CByte(xon) & "," & CByte(yon) & "," & _
-                xmin.ToString & "," & ymin.ToString & "," & _
-                xmax.ToString & "," & ymax.ToString & ")"
+                xmin.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & _
+                ymin.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & _
+                xmax.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & _
+                ymax.ToString(System.Globalization.CultureInfo.InvariantCulture) & ")"
             cmd.CommandText = strSQL
             cmd.Parameters.AddWithValue("@TestID", If(TestID, ""))
             cmd.ExecuteNonQuery()
