@@ -206,6 +206,7 @@ Public Class clsTCAngleOffset
 
         Dim curfield As Single, curangle As Single
         curHDW.GetFieldAngle(curfield, curangle)
+        Dim offangle = curHDW.OffsetXYAngle
 
         Try
             ' Any other channel value leaves HeadNum at 0, the value of MR1.
@@ -217,7 +218,6 @@ Public Class clsTCAngleOffset
             End Select
             ' The hardware XY offset is zeroed for the sweep because GenerateRunSeq already put
             ' it, or the override, into each point's angle.
-            Dim offangle = curHDW.OffsetXYAngle
             curHDW.OffsetXYAngle = 0
 
             ' The zero-field DC level is measured once, on cycle 1 in volt units, and subtracted
@@ -252,11 +252,11 @@ Public Class clsTCAngleOffset
                 Dim row = rsltData.Rows(i)
                 row(chnl) = 1000000 * QST.QSTHardware.HReadAmp(HeadNum, mvarAverages) - AmpDCOffs(HeadNum)
             Next
-            curHDW.OffsetXYAngle = offangle
 
         Catch ex As Exception
             ExceptionHandler("DoRunTransfer", ex, TestIDandSetup)
         Finally
+            curHDW.OffsetXYAngle = offangle
             curHDW.SetFieldandAngle(0, curfield, curangle)
         End Try
     End Sub
