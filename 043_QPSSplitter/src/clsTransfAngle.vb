@@ -496,7 +496,7 @@ Public Class clsTransfAngle
                 angles.Add(Val)
                 CurAng += 1
                 Val = fromAngle + CurAng * mvarSweepInc
-            Loop Until Val > ToAngle
+            Loop Until (mvarSweepInc > 0 AndAlso Val > ToAngle) OrElse (mvarSweepInc < 0 AndAlso Val < ToAngle)
             If QST.OptionsParameters.AutoClearResults Then ClearResults()
 
             ' Cycles 2 and up get result columns "C2", "C3" and so on. None is added here for
@@ -637,11 +637,11 @@ Public Class clsTransfAngle
 
                     Dim RslData As DataTable = Rslt.Data
                     If Cycle = 1 Then
-                        For idx = 0 To NotCurChanData.Rows.Count
-                            RslData.Rows(idx).Item(0) = NotCurChanData.Rows(idx).Item(0)
+                        For idx = 0 To NotCurChanData.Rows.Count - 1
+                            RslData.Rows.Add(NotCurChanData.Rows(idx).Item(0))
                         Next
                     End If
-                    For idx = 0 To NotCurChanData.Rows.Count
+                    For idx = 0 To NotCurChanData.Rows.Count - 1
 
                         RslData.Rows(idx).Item(CycIDX) = NotCurChanData.Rows(idx).Item(CycIDX)
                         RslData.Rows(idx).Item(OtherChanIDX) = NotCurChanData.Rows(idx).Item(OtherChanIDX)
@@ -860,6 +860,10 @@ Public Class clsTransfAngle
                         OtherChan = 0
                 End Select
 
+                If QST.QuasiParameters.CaptureBothChannels AndAlso NotCurChanData.Columns.Count <> rsltData.Columns.Count Then
+                    NotCurChanData = rsltData.Clone()
+                End If
+
                 'forward sweep
                 colIDX = 1 + (cycle - 1) * 2
                 For idx = 0 To UBound(runSeq)
@@ -1036,6 +1040,8 @@ Public Class clsTransfAngle
                 If Angle(idx) < mvarMeasureTo Then Exit For
             Next
             AngleRng(1) = idx + 1
+            ' A sweep with a negative increment runs downward, so its range ends come out swapped.
+            If AngleRng(1) < AngleRng(0) Then AngleRng = {AngleRng(1), AngleRng(0)}
 
             Dim tmparr = gCW.Subset1D(DataArr, AngleRng(0), 1 + AngleRng(1) - AngleRng(0))
 
