@@ -61,12 +61,12 @@ Friend Class frmChartControl
 		Dim Index As Integer
 		
 		Index = Array.IndexOf(cmdMinus, eventSender)
-		' Val gives 0 for non-numeric text, so the step starts from 0. Setting Text raises
+		' StepBase gives 0 for non-numeric text, so the step starts from 0. Setting Text raises
 		' TextChanged, which stores the new limit.
 		If Index < 2 Then
-			txtManualMinMax(Index).Text = CStr(Val(txtManualMinMax(Index).Text) - TargetObject.GoodXIncrement)
+			txtManualMinMax(Index).Text = CStr(StepBase(txtManualMinMax(Index).Text) - TargetObject.GoodXIncrement)
 		Else
-			txtManualMinMax(Index).Text = CStr(Val(txtManualMinMax(Index).Text) - TargetObject.GoodYIncrement)
+			txtManualMinMax(Index).Text = CStr(StepBase(txtManualMinMax(Index).Text) - TargetObject.GoodYIncrement)
 		End If
 		
 		TargetObject.ScaleChart()
@@ -77,9 +77,9 @@ Friend Class frmChartControl
 		
 		Index = Array.IndexOf(cmdPlus, eventSender)
 		If Index < 2 Then
-			txtManualMinMax(Index).Text = CStr(Val(txtManualMinMax(Index).Text) + TargetObject.GoodXIncrement)
+			txtManualMinMax(Index).Text = CStr(StepBase(txtManualMinMax(Index).Text) + TargetObject.GoodXIncrement)
 		Else
-			txtManualMinMax(Index).Text = CStr(Val(txtManualMinMax(Index).Text) + TargetObject.GoodYIncrement)
+			txtManualMinMax(Index).Text = CStr(StepBase(txtManualMinMax(Index).Text) + TargetObject.GoodYIncrement)
 		End If
 		
 		TargetObject.ScaleChart()
@@ -161,4 +161,10 @@ Friend Class frmChartControl
 		End Try
 		
 	End Sub
+	
+	' Reads a limit box in the current culture, as CStr writes it; non-numeric text gives 0.
+	Private Function StepBase(ByVal Text As String) As Double
+		If IsNumeric(Text) Then Return CDbl(Text)
+		Return 0
+	End Function
 End Class
