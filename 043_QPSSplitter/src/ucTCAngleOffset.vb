@@ -13,15 +13,17 @@ Public Class ucTCAngleOffset
     End Sub
 
     Private Sub txtStaticField_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtStaticField.LostFocus
-        ' Single.Parse throws on empty or non-numeric text and nothing here catches it. The box is
+        ' Empty or non-numeric text is ignored and the stored value is kept. The box is
         ' rewritten from the stored value, so 12.345 displays as "12.3".
-        TCAngleOffsetObj.StaticField = Single.Parse(Me.txtStaticField.Text)
+        Dim parsed As Single
+        If Single.TryParse(Me.txtStaticField.Text, parsed) Then TCAngleOffsetObj.StaticField = parsed
         Me.txtStaticField.Text = Me.TCAngleOffsetObj.StaticField.ToString("F1")
     End Sub
 
 
     Private Sub txtAngleOffset_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtAngleOffset.LostFocus
-        TCAngleOffsetObj.FieldAngleOffset = Single.Parse(Me.txtAngleOffset.Text)
+        Dim parsed As Single
+        If Single.TryParse(Me.txtAngleOffset.Text, parsed) Then TCAngleOffsetObj.FieldAngleOffset = parsed
         Me.txtAngleOffset.Text = Me.TCAngleOffsetObj.FieldAngleOffset.ToString("F3")
     End Sub
 
