@@ -343,11 +343,12 @@ Public Class Application
     End Sub
 
     ''' <summary>
-    ''' formName must be a name that SpecialForm recognizes. For any other name, ss is Nothing and
-    ''' neither branch can use it.
+    ''' formName must be a name that SpecialForm recognizes. For any other name, SpecialForm returns
+    ''' Nothing and this does nothing.
     ''' </summary>
     Public Sub ShowSpecialForm(ByRef formName As String, Optional ByRef Doshow As Boolean = True)
         Dim ss As Object = SpecialForm(formName)
+        If ss Is Nothing Then Exit Sub
         If Doshow Then
             gModMain.AdoptForm(ss)
             Show(ss)
