@@ -101,11 +101,11 @@ exitSub:
         Dim sw = Stopwatch.StartNew()
         If ms > 15 Then
             If COMMessagePump Then
-                ' Join on the current thread times out after ms and keeps pumping COM messages
-                ' meanwhile.
-                Thread.CurrentThread.Join(TimeSpan.FromMilliseconds(ms))
+                ' Join on the current thread times out about one timer tick before the target and
+                ' keeps pumping COM messages meanwhile.
+                Thread.CurrentThread.Join(TimeSpan.FromMilliseconds(ms - 15))
             Else
-                Thread.Sleep(TimeSpan.FromMilliseconds(ms))
+                Thread.Sleep(TimeSpan.FromMilliseconds(ms - 15))
             End If
         End If
         ' Polls out any part of the target that the sleep fell short of.
