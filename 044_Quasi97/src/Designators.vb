@@ -34,7 +34,8 @@ Public Class Designators
         Dim retrow As DataRow
         If TConfig.Feat.SinglePartID Then Return HdSerNumber.Table.Rows(0)
         'Try finding a row
-        retrow = HdSerNumber.Table.Rows.Find(OptParams.hdSelect(CShort(hdnum), 2))
+        retrow = HdSerNumber.Table.Rows.Find(OptParams.hdSelect(CShort(hdnum), 2) & "-" & (hdnum + 1).ToString)
+        If retrow Is Nothing Then retrow = HdSerNumber.Table.Rows.Find(OptParams.hdSelect(CShort(hdnum), 2))
         If retrow Is Nothing Then
             Return HdSerNumber.Table.Rows(0)
         Else
@@ -130,7 +131,10 @@ Public Class Designators
     Public Function ValidateString(ByVal PartID As String, ByVal ValidateStr As String) As Boolean
         Dim i As Integer
         i = ValidateStr.IndexOf("?"c)
-        If i >= 0 And (Len(PartID) - 1) > i Then PartID = PartID.Substring(0, i)
+        If i >= 0 And Len(PartID) > i Then
+            PartID = PartID.Substring(0, i)
+            ValidateStr = ValidateStr.Substring(0, i)
+        End If
 
         If Len(PartID) <> Len(ValidateStr) Then
             ValidateString = False
