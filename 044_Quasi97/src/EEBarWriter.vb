@@ -60,12 +60,14 @@ Public Class EEBarWriter
 					WriteDataPacket(2, EECmd)
 
 					CtlBuff = 0
+					ReDim EEDataBit(79)
 					' Always opcode 2, so no address bit above the low byte is sent.
 					EESetByte(2, EEDataBit, CtlBuff)
 					EESetByte(MemLoc, EEDataBit, CtlBuff)
 					For i As Short = 1 To EEImg(Temp, 4) 'iReference
 						EESetByte(GetCharMy(Temp, i), EEDataBit, CtlBuff)
 					Next
+					ReDim Preserve EEDataBit(CtlBuff - 1)
 
 					WriteDataPacket(2, EEDataBit)
 
