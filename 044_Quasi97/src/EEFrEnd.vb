@@ -69,7 +69,7 @@ Public Class EEFrEnd
 		Dim i, j, Nchar, MemLoc, DutInterface_Saved, MuxID_Saved As Short
 		Dim EEDataBit(), EECmd(), Spaces(0) As Short
 		Dim CtlBuff As UShort
-		Dim sensorsEnabled As Boolean
+		Dim sensorsEnabled, hwUsed As Boolean
 
 		Try
 			CheckforDBNull()
@@ -81,6 +81,7 @@ Public Class EEFrEnd
 			'Code Ready to Write
 			If CurHdw.Present Then
 				sensorsEnabled = CurHdw.SensorsEnabled
+				hwUsed = True
 				' Sensors stay off during the transfer; the Finally block restores the saved
 				' state.
 				CurHdw.SensorsEnabled = False
@@ -158,7 +159,7 @@ Public Class EEFrEnd
 							Next
 						Case EEFieldTypes.HexString
 							For i = 1 To EEImg(j, 4)
-								EESetByte(Short.Parse(Mid(EEImg(j, 1).ToString, i, 2), Globalization.NumberStyles.HexNumber), EEDataBit, CtlBuff)
+								EESetByte(Short.Parse(Mid(EEImg(j, 1).ToString, 2 * i - 1, 2), Globalization.NumberStyles.HexNumber), EEDataBit, CtlBuff)
 							Next
 						Case EEFieldTypes.DblCent
 							' Scaled by 100 and rounded, so 1.23 is stored as 123. Values beyond
@@ -222,16 +223,18 @@ Public Class EEFrEnd
 			'Reset Progress Bar
 			gStatus.Clear()
 
-			If MuxID <> 0 Then
-				GMux6x.SelectBoard = MuxID_Saved
-			End If
+			If hwUsed Then
+				If MuxID <> 0 Then
+					GMux6x.SelectBoard = MuxID_Saved
+				End If
 
-			If DutInterface_Saved <> HW_INTERFACE.DH2000_EXTENTSION_FRAME_SERIAL Then
-				Dut.DutInterface = DutInterface_Saved
-			End If
+				If DutInterface_Saved <> HW_INTERFACE.DH2000_EXTENTSION_FRAME_SERIAL Then
+					Dut.DutInterface = DutInterface_Saved
+				End If
 
-			CStopWatchMM.ControlledSleep(50)
-			CurHdw.SensorsEnabled = sensorsEnabled
+				CStopWatchMM.ControlledSleep(50)
+				CurHdw.SensorsEnabled = sensorsEnabled
+			End If
 		End Try
 
 
@@ -289,7 +292,7 @@ Public Class EEFrEnd
 
 				'Note if we ever have EEImages of Word Width >8, or mixed, as can now be done with XML layouts - we will need to know size for each field...
 
-				ReDim EEDataBit(EESize * 8)
+				ReDim EEDataBit(EESize * 8 - 1)
 
 				' MemLoc is a Byte, so a start address above 255 overflows here; the read command
 				' carries only an 8-bit address.
@@ -342,13 +345,14 @@ Public Class EEFrEnd
 						' The second read takes only the extra bytes, continuing the stream of the
 						' first read without a new command.
 						ReDim EEDataBit(EEAdditionalsize * 8 - 1)
-						RowsToAdd = EEAdditionalsize >> 3
-						If EEAdditionalsize Mod 8 <> 0 Then
+						RowsToAdd = EEAdditionalsize >> 2
+						If EEAdditionalsize Mod 4 <> 0 Then
 							RowsToAdd += 1
 						End If
 
 						EEImg.xReDim(0, CShort(EEImg.Upperbound(1) + RowsToAdd), 0, EEImg.Upperbound(2))
 						startOffset = Nchar + 1
+						Nchar = EEImg.Upperbound(1)
 						For j = startOffset To EEImg.Upperbound(1)
 							EEImg(j, 0) = "[" & CStr(j) & "]"
 							EEImg(j, 3) = EEFieldTypes.Unknown
@@ -393,8 +397,9 @@ Public Class EEFrEnd
 								Case EEFieldTypes.DblMill
 									EEImg(j, 2) = CStr(Bitwise.GetInt16(EEDataBit, CShort(CtlBuff)) / 1000.0!)
 								Case EEFieldTypes.A5
-									EEImg(j, 2) = CStr(Bitwise.GetSingle(EEDataBit, CShort(CtlBuff)))
+									EEImg(j, 2) = CStr(Bitwise.GetInt16(EEDataBit, CShort(CtlBuff)))
 							End Select
+							CtlBuff = CUShort(8 * (EESize + CShort(EEImg(j, 4))))
 
 							'if a field is found that holds a value that relates to the byte size of the incoming data set
 							'then it initializes EESizeOffset which terminates the data set loop, 'EESize == EESizeOffset'
