@@ -153,7 +153,7 @@ Public Class EEI2C
 
     ''' <summary>
     ''' Reads up to five blocks of 32 records each. Each block starts with a random-read header:
-    ''' control byte, word address 0, repeated start, then the control byte with the read bit.
+    ''' control byte, the block's word address, repeated start, then the control byte with the read bit.
     ''' </summary>
     Public Overrides Sub EEReceive()
         Dim rowUsed As Short
@@ -223,7 +223,7 @@ Public Class EEI2C
                 End If
                 ReDim PreB(8)
                 chk = 0
-                Call EESetByte(CType(&H0, Short), PreB, chk)
+                Call EESetByte(CType((j And &HFF), Short), PreB, chk)
                 CurHdw.SerialWrite(PreB)
                 Call EEI2CSpecial(eI2C.estart)
                 chk = 0
