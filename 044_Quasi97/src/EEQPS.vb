@@ -110,7 +110,9 @@
                     Else
                         CurHdw.SetRegBits(Address, CSMask, 0)
                     End If
-                    CurHdw.SetRegBlock(Address, DataBuffer, 0.5F)
+                    Dim RowBuffer(ctrlIDX - 1) As Short
+                    Array.Copy(DataBuffer, RowBuffer, ctrlIDX)
+                    CurHdw.SetRegBlock(Address, RowBuffer, 0.5F)
 
                     CurHdw.SetRegBits(Address, &H1000, 0) 'CLK low
 
