@@ -152,7 +152,7 @@ Public Class Grading
             While row.Read
                 If CBool(row.Item("Enable")) Then
                     sTmp += CStr(row.Item("Test")) + " " + CStr(row.Item("Result")) + " " + CStr(row.Item("Stat")) + " "
-                    sTmp += OperArr(CInt(row.Item("Oper") - 1)) + " " + CStr(row.Item("Val"))
+                    sTmp += OperArr(CInt(row.Item("Oper"))) + " " + CStr(row.Item("Val"))
                     If sTmp <> "" Then sTmp += "; "
                 End If
             End While
@@ -368,6 +368,7 @@ Public Class Grading
                 ' The list is cleared only when the set has rows. A set with no grade names keeps
                 ' whatever grades were loaded before.
                 GradeList.Clear()
+                _GradeStringForLogging = ""
 
                 While rs.Read
                     Dim thisName As New clsGradeName
@@ -415,10 +416,11 @@ Public Class Grading
                     End If
                     rsGradeItem.Close()
 
-                    ' The item query is run a second time to build the logging string. Because
-                    ' this happens once per grade name, the string ends up holding the criteria of
-                    ' the last grade read.
-                    _GradeStringForLogging = CreateGradeStringForLogging(newitemCMD.ExecuteReader)
+                    ' The item query is run a second time to build the logging string. This
+                    ' happens once per grade name, and each grade's criteria are appended.
+                    Dim rsLog As OleDbDataReader = newitemCMD.ExecuteReader
+                    _GradeStringForLogging += CreateGradeStringForLogging(rsLog)
+                    rsLog.Close()
 
                 End While
             End If
@@ -470,6 +472,7 @@ Public Class Grading
             Dim idx As Short = 0
 
             While (rs.Read)
+                If idx > UBound(GradeIDList) Then ReDim Preserve GradeIDList(idx + 100)
                 GradeIDList(idx) = CShort(rs.Item("GradeID"))
                 idx += 1
             End While
@@ -881,6 +884,9 @@ Public Class Grading
             ' Empties the grade table while keeping its six columns (0 to 5).
             mRes.Grades.ReDim(0, -1, 0, 5)
 
+            'Clear out all Failcodes that might have existed.
+            mRes.FailCode = 0
+
             PrioritizeGrades()
 
 
@@ -1136,7 +1142,7 @@ Public Class Grading
 
                                 ' Matches the result rows whose Name column equals the expected
                                 ' result name.
-                                For Each rw As DataRow In mRes.Results.Select("Name='" + jcr + "'")
+                                For Each rw As DataRow In mRes.Results.Select("Name='" + jcr.Replace("'", "''") + "'")
                                     Dim status = 0
 
                                     If IsNumeric(rw(crit.Stat)) Then
@@ -1331,16 +1337,14 @@ Public Class Grading
 
                 Next
 
-                ' When no loaded criterion referenced the test, neither the store nor the
-                ' AltGradeItems update runs.
-                If Not gradeaffected Then
-                    Exit For
-                End If
-
+                ' When no loaded criterion referenced the test, the store is skipped but the
+                ' AltGradeItems update still runs.
                 ' The loaded set is stored first. The AltGradeItems statement below then covers
                 ' the alternate sets that are not loaded, matching rows by TestID and Setup rather
                 ' than by key.
-                StoreParameters()
+                If gradeaffected Then
+                    StoreParameters()
+                End If
 
                 testsetid = QuasiEvents.TestListLegacy(TestKeyRemoving).TestID
                 testsetip = QuasiEvents.TestListLegacy(TestKeyRemoving).Setup
