@@ -407,7 +407,7 @@ Public Class HSAPreampUtils
         Catch ex As Exception
             ExceptionHandler("SetPreampAutoDetectList ", ex, ErrModID)
         Finally
-            If DBPreamps.State <> 0 Then DBPreamps.Close()
+            If DBPreamps IsNot Nothing AndAlso DBPreamps.State <> 0 Then DBPreamps.Close()
         End Try
     End Sub
 
