@@ -237,6 +237,7 @@ Partial Public Class QST2001Plus
                 Next
                 Return 0
             End If
+            If Not HardwarePresent Then Return 0
             SkipIfHSACTLQue(Addr)
             usb.BurstFifoRead(Addr, buffer)
             ' The power register is checked at most once a second. CheckHealth runs when its low
