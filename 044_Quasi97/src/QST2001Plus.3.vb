@@ -116,6 +116,8 @@ Partial Public Class QST2001Plus
                         Beep()
                         ActionCode = gUserMsgBox("System Power is OFF or Interface Cable Not Connected.", MsgBoxStyle.AbortRetryIgnore, My.Application.Info.Title)
                         If ActionCode = MsgBoxResult.Abort Then
+                            HardwarePresent = False
+                            gModMain.RequestApplicationClose()
                             Exit Sub
                         ElseIf ActionCode = MsgBoxResult.Ignore Then
                             AutoDetectEdit = True
@@ -161,7 +163,7 @@ Partial Public Class QST2001Plus
                     End If
                 End If
 
-            Loop While RetryMainBoard
+            Loop While RetryMainBoard And Not AutoDetectEdit
 
             If Not AutoDetectEdit Then
                 HardwarePresent = True
@@ -277,7 +279,7 @@ Partial Public Class QST2001Plus
                 Next
             End If
 
-            If Not IO.File.Exists(AppDataPath + "\EEPROMS\AllQST.ini") Then
+            If IO.File.Exists(AppDataPath + "\EEPROMS\AllQST.ini") Then
                 'remove last vs select ... 
                 IO.File.Delete(AppDataPath + "\EEPROMS\AllQST.ini")
             End If
