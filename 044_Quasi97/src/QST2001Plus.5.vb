@@ -158,7 +158,7 @@ Partial Public Class QST2001Plus
             Try
                 'Select Scope Point for scope hooked up to DBBA
                 SetRegBits(&H6S, &H8000S, 0)
-                If Value >= 0 Or Value <= 15 Then
+                If Value >= 0 AndAlso Value <= 15 Then
                     MainBrd.SelectADCMux2(Value)
                     _ScopePoint(1) = Value
                 Else
@@ -167,7 +167,6 @@ Partial Public Class QST2001Plus
             Catch ex As Exception
                 ExceptionHandler("ScopePoint2 ", ex, ErrModID)
             End Try
-            _ScopePoint(1) = Value
 
         End Set
     End Property
@@ -180,7 +179,7 @@ Partial Public Class QST2001Plus
             Try
                 'Select Scope Point for scope hooked up to DBBA
                 SetRegBits(&H6S, &H8000S, 0)
-                If Value >= 0 Or Value <= 15 Then
+                If Value >= 0 AndAlso Value <= 15 Then
                     MainBrd.SelectADCMux1(Value)
                     _ScopePoint(0) = Value
                 Else
@@ -203,7 +202,7 @@ Partial Public Class QST2001Plus
                 SetRegBits(&H6S, &H8000S, &H8000S)
 
                 'Selects Bias to measure line
-                If Value >= 0 Or Value <= 7 Then
+                If Value >= 0 AndAlso Value <= 7 Then
                     ' Value fills bits 4–6 of register C0. For example, 5 writes 0x50, and bit
                     ' 0x80 is set after it.
                     SetRegBits(&HC0S, &H70S, CShort(Value << 4))
@@ -231,9 +230,9 @@ Partial Public Class QST2001Plus
                 SetRegBits(&HC0S, &H400S, 0)
 
                 'Selects latch to measure line
-                If Value >= 0 Or Value <= 7 Then
+                If Value >= 0 AndAlso Value <= 7 Then
                     SetRegBits(&HC0S, &H7S, Value)
-                    SetRegBits(&HC0S, &H4S, &H4S)
+                    SetRegBits(&HC0S, &H400S, &H400S)
 
                     _CurrentSenseMux = Value
                 Else
@@ -557,7 +556,7 @@ Implements iQST2001Plus.HReadADC
             MRChannel = TempLocChan - 1
             AdjustOffset()
             MRChannel = OriginalChan
-            If CurrentSenseMode Then UpdateIMGRes(MRChannel + 1)
+            If CurrentSenseMode Then UpdateIMGRes(TempLocChan)
         Else
             'update just the active channel channel control and then adjust offset
             If CurrentSenseMode Then UpdateIMGRes(TempLocChan)
