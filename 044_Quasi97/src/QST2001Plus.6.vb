@@ -319,8 +319,8 @@ Partial Public Class QST2001Plus
         If HardwarePresent Then
             Try
 
-                Dim SplitSamples As Short
-                Dim chan As Short
+                Dim SplitSamples As Short = TCSplitWastedSamples()
+                Dim chan As Short = MRChannel
 
                 ' The raw dump runs only if TCurveRaw.csv already exists, and then replaces its
                 ' contents, so the file acts as a switch.
@@ -334,7 +334,6 @@ Partial Public Class QST2001Plus
                     End Using
                 End If
 
-                SplitSamples = TCSplitWastedSamples()
                 ' The split samples widen every bin; this must match ReDimPDBuffer2, which adds
                 ' the same count when sizing the buffer.
                 Avg = Avg + SplitSamples
