@@ -644,10 +644,10 @@ Partial Public Class QST2001Plus
                 If AmbTempGain <> 0 Then
                     HReadAmbTemp = (HReadAmbTemp / AmbTempGain) + AmbTempOffset
                     HReadAmbTemp = Math.Round(HReadAmbTemp, 8)
-
-                    'put the relay back on output sensor
-                    SetRegBits(&HC0, &H80S, &H0)
                 End If
+
+                'put the relay back on output sensor
+                SetRegBits(&HC0, &H80S, &H0)
             End If
 
         Catch ex As Exception
