@@ -315,11 +315,11 @@ Partial Public Class QST2001Plus
 
                         ' Example: with 42 points, Points / 4 is 10.5 and Points * 3 / 4 is 31.5.
                         ' So j 0..10 take SweepTo, 11..31 take SweepFrom and 32..41 are 0. When
-                        ' Points is a multiple of 4, the sample at exactly Points / 4 falls
-                        ' through to 0.
+                        ' Points is a multiple of 4, the sample at exactly Points / 4 takes
+                        ' SweepFrom.
                         If j < Points / 4 Then
                             phase = fz
-                        ElseIf j > Points / 4 And j < Points * 3 / 4 Then
+                        ElseIf j >= Points / 4 And j < Points * 3 / 4 Then
                             phase = ga
                         Else
                             phase = 0
@@ -478,14 +478,14 @@ Partial Public Class QST2001Plus
             ReDim Preserve CHBuffer(1, (Cycles * Avglimit))
             Select Case MRChannel
                 Case 0
-                    For i = 0 To value.GetUpperBound(0) - 1
+                    For i = 0 To value.GetUpperBound(0)
                         CHBuffer(0, i) = twos.toVolt(value(i))
                     Next
                 Case 1
                     j = 0
                     ' Case 1 takes only the odd words, the second of each interleaved pair, into
                     ' row 1.
-                    For i = 1 To value.GetUpperBound(0) - 1 Step 2
+                    For i = 1 To value.GetUpperBound(0) Step 2
                         CHBuffer(1, j) = twos.toVolt(value(i))
                         j += 1
                     Next
