@@ -22,7 +22,7 @@ Public Class clsTimingCTRL
             ' An empty path drops the connection.
             If DbStr = "" Then
                 'Close connections
-                If dbPTR.State = System.Data.ConnectionState.Closed Then dbPTR.Close()
+                If Not dbPTR Is Nothing AndAlso dbPTR.State <> System.Data.ConnectionState.Closed Then dbPTR.Close()
                 dbPTR = Nothing
             Else
                 dbPTR = New System.Data.OleDb.OleDbConnection
