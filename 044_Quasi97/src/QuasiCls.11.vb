@@ -209,6 +209,7 @@ Partial Public Class QuasiCls
 
                 Dim UL1 As Point
                 Dim oRange As Excel.Range
+                Dim shpBefore As Integer = CInt(ExcelWB.Shapes.Count)
                 UL1.X = 15000
                 UL1.Y = 11250
                 With ExcelWB
@@ -229,13 +230,15 @@ Partial Public Class QuasiCls
                     ExcelWB.Paste()
                 End If
 
-                ' The last shape is taken as the picture just pasted and is stretched over the
-                ' 11-column by 27-row oRange.
+                ' When the shape count grew, the last shape is taken as the picture just pasted
+                ' and is stretched over the 11-column by 27-row oRange.
                 Dim shpCount As Short = CShort(ExcelWB.Shapes.Count)
-                Dim shp As Object = ExcelWB.Shapes.Item(shpCount)
-                shp.ScaleHeight(1, MsoTriState.msoTrue)
-                shp.Width = oRange.Width
-                shp.Height = oRange.Height
+                If shpCount > shpBefore Then
+                    Dim shp As Object = ExcelWB.Shapes.Item(shpCount)
+                    shp.ScaleHeight(1, MsoTriState.msoTrue)
+                    shp.Width = oRange.Width
+                    shp.Height = oRange.Height
+                End If
 
                 ' **************************
                 If LastRow + 30 < 65536 Then
