@@ -308,7 +308,7 @@ Partial Public Class QuasiCls
             '//////////////////////////////////// RAW DATA ////////////////////////////////////////
             '///////////////////////////////////////////////////////////////////////////////////////
 
-            If ((CustomLogVector And LogVector.NODAT) = 0) And OptParams.IsTestAvailbleForRawDataLogging(TestNet) And OptParams.LogRawData And Not (TypeOf (TestNet) Is TransferFunctionTest) Or (OptParams.LogTransferRawData And TypeOf (TestNet) Is TransferFunctionTest) Then
+            If ((CustomLogVector And LogVector.NODAT) = 0) And OptParams.IsTestAvailbleForRawDataLogging(TestNet) And ((OptParams.LogRawData And Not (TypeOf (TestNet) Is TransferFunctionTest)) Or (OptParams.LogTransferRawData And TypeOf (TestNet) Is TransferFunctionTest)) Then
                 r = TestNet.colResults(rsltidx)
                 ' Bit 1 of MiscOptions sends raw data to CSV files instead of a worksheet.
                 If (OptParams.MiscOptions And 1) <> 0 Then
@@ -434,7 +434,7 @@ Partial Public Class QuasiCls
 
                         ' Stops before pasting if the block would pass row 65536; the exception
                         ' goes to the Catch, so the row header pasted above stays without data.
-                        If (DatR1c + RowCnt) > 65536 Then
+                        If (DatR1c + RowCnt - 1) > 65536 Then
                             Throw New Exception("Log File Reached Excel Row Limit.  Pleaes create new log file.")
                         Else
                             Call Paste2DinExcel(s, DatR1c, DatCol, dat1)
