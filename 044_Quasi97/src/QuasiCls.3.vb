@@ -213,7 +213,7 @@ Partial Public Class QuasiCls
                 ' The rename is skipped when the final file already exists, so an existing log is
                 ' never replaced.
                 If File.Exists(TempString & "." & OptParams.LogFileExtension) = False Then
-                    If Save Then
+                    If Save AndAlso File.Exists(TempString & ".tmp") Then
                         Rename(TempString & ".tmp", TempString & "." & OptParams.LogFileExtension)
                     End If
                 End If
