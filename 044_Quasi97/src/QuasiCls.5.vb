@@ -283,6 +283,12 @@ Partial Public Class QuasiCls
                     Exit Property
                 End Try
                 TConfig.QuickCurrentHead = Value
+                ' The HSA buffer and 2xBar G3 toolings record the head themselves, and only when
+                ' their switch succeeds; for the other toolings it is recorded here.
+                If Not (TypeOf TConfig Is clsHSABuffBoard OrElse TypeOf TConfig Is cls2xBarG3) Then
+                    mvarCurrentHead = Value
+                    CurInfo.Head = OptParams.hdSelect(Value, 2).ToString
+                End If
 
                 RaiseEvent CurrentHeadTerminate(Value)
                 HOptManager.NotifyCurrentheadTerminate(Value)
