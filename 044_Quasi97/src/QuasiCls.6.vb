@@ -66,9 +66,9 @@ Partial Public Class QuasiCls
             'Test to see that it is constant.
 
             J = RegValue
-            If DataResults.Rows.Count > 0 Then 'A 5332 has a cal register but no output register.
+            If DataResults.Rows.Count > 1 Then 'A 5332 has a cal register but no output register.
                 ' Returns True as soon as any register differs from the first one. When all
-                ' readings match, including a one-row table, the result stays False.
+                ' readings match, the result stays False.
                 For K = 1 To DataResults.Rows.Count - 1
                     If Integer.Parse(DataResults.Rows(K).Item(1).ToString, System.Globalization.NumberStyles.HexNumber) <> J Then
                         VerifyPreampCommunication = True
