@@ -175,12 +175,14 @@ Partial Public Class QuasiCls
     End Function
 
     ''' <summary>
-    ''' Nothing is opened on disk here. Only the name and status are recorded before the headers are
-    ''' refreshed, and the initiate event is raised after that.
+    ''' Nothing is opened on disk here. The initiate event is raised first, and a listener may cancel.
+    ''' Otherwise only the name and status are recorded before the headers are refreshed.
     ''' </summary>
     Private Function OpenTextLogFile(ByRef FileName As String) As String
         Dim Cancel As Boolean
         Try
+            RaiseEvent OpenTextLogFileInitiate(FileName, Cancel)
+            If Cancel Then Return ""
             If OptParams.LogFileStatus = 1 Then CloseLogFile()
             OptParams.LogFileName = FileName
             Dim RsltFileName As String = FileName & "." & OptParams.LogFileExtension
@@ -189,7 +191,6 @@ Partial Public Class QuasiCls
             ForceHeaderRefresh()
             OpenTextLogFile = OptParams.LogFileName
             gModMain.UpdateFrmCaption()
-            RaiseEvent OpenTextLogFileInitiate(FileName, Cancel)
         Catch ex As Exception
             ExceptionHandler("OpenTextLogFile", ex, ErrModID)
             Return ""
@@ -248,7 +249,7 @@ Partial Public Class QuasiCls
             'Strip file extension to get starting point for test sequence
             intFrom = Math.Max(InStrRev(strOrigFileName, "\"), InStrRev(strOrigFileName, "/"))
             strTmp = Mid(Dlg.FileName, intFrom + 1, Len(Dlg.FileName) - intFrom)
-            LogFileName = Mid(Dlg.FileName, 1, intFrom) & ParseNext(strTmp, ".")
+            LogFileName = Mid(Dlg.FileName, 1, intFrom) & IO.Path.GetFileNameWithoutExtension(strTmp)
             WriteLogFileInitDir(IO.Path.GetDirectoryName(LogFileName))
             ' The name is passed without an extension, and the open functions append
             ' LogFileExtension themselves.
@@ -337,9 +338,17 @@ Partial Public Class QuasiCls
         ' The vector applies only for this call, and the previous value is restored afterwards.
         CustomLogVector = CustLogVector
 
-        ' test is late-bound, so RefreshLogHeader is set on whatever object is passed. An aborted
-        ' test gets its header rewritten unless SelectLoggedResults is on.
-        If AbortTest And Not OptParams.SelectLoggedResults Then test.RefreshLogHeader = True
+        ' test is late-bound, so RefreshLogHeader is set on whatever object is passed, and a test
+        ' name is first resolved to its test object. An aborted test gets its header rewritten
+        ' unless SelectLoggedResults is on.
+        If AbortTest And Not OptParams.SelectLoggedResults Then
+            If TypeOf test Is String Then
+                Dim TestObjPtr As TestShell = TestObj(CStr(test))
+                If TestObjPtr IsNot Nothing AndAlso TestObjPtr.TestPtr IsNot Nothing Then TestObjPtr.TestPtr.RefreshLogHeader = True
+            Else
+                test.RefreshLogHeader = True
+            End If
+        End If
 
         LogResults2(test, rsltidx, RowIdx, colidx, Save)
         CustomLogVector = CurLogVector
