@@ -162,7 +162,7 @@ Partial Public Class QuasiCls
             If Save = -1 AndAlso File.Exists(SetupFileName) AndAlso ((GetAttr(SetupFileName) And FileAttribute.ReadOnly) <> 0) Then
                 Dim msg As String = "File marked as read-only. If you want to save changes, please remove " & SetupFileName & " from that location and then press OK to continue."
                 UserMsgTitle = "Quasi 97"
-                Const style As MsgBoxStyle = MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question
+                Const style As MsgBoxStyle = MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical
                 If gUserMsgBox(msg, style, UserMsgTitle, 0) = MsgBoxResult.Cancel Then
                     Save = 0
                 End If
@@ -231,7 +231,7 @@ Partial Public Class QuasiCls
         Const SubName As String = "OpenSetupFile"
         Dim i As Integer
         Dim TempName As String
-        Dim PauseStatus As Boolean
+        Dim PauseStatus As Boolean = HOptManager.PausePollingFlag
 
         OpenSetupFile = ""
         ' An empty name returns "" without touching the open setup.
@@ -257,7 +257,7 @@ Partial Public Class QuasiCls
             Dim schemaTable As New DataTable
             OleDbConnectionStringBuilder1.Provider = "Microsoft.ACE.OLEDB.12.0"
             OleDbConnectionStringBuilder1.DataSource = FileName
-            Dim OleDbConnection1 As New OleDb.OleDbConnection(OleDbConnectionStringBuilder1.ConnectionString)
+            Using OleDbConnection1 As New OleDb.OleDbConnection(OleDbConnectionStringBuilder1.ConnectionString)
             OleDbConnection1.Open()
             Dim i1 As String = OleDbConnection1.ServerVersion
             Dim OleDbCommand1 As New OleDb.OleDbCommand("SELECT Version FROM Quasi", OleDbConnection1)
@@ -280,6 +280,7 @@ Partial Public Class QuasiCls
             'quick fix to support both versions of database version in Quasi.dbVersion
             If dbVersion < 10000 Then dbVersion = dbVersion \ 1000 * 10000 + dbVersion Mod 1000
             OleDbConnection1.Close()
+            End Using
 
             If dbVersion < 60000 Then
                 'The db is too old to convert internally or automatically.
@@ -289,10 +290,9 @@ Partial Public Class QuasiCls
                     gUserMsgBox("DisableAutoConvert flag is set in environmental variables. This setup will not be loaded", vbInformation, "Quasi 97", 0)
                     Return ""
                 Else
-                    ' Shell is called with Wait = False, so it returns as soon as the converter
-                    ' starts. The fixed 3-second sleep below is the only coordination before
-                    ' loading continues from the same FileName.
-                    Shell("convertmds_6.exe " & FileName, AppWinStyle.MinimizedFocus, False)
+                    ' Shell is called with Wait = True, so it returns only after the converter
+                    ' exits, before loading continues from the same FileName.
+                    Shell("convertmds_6.exe " & FileName, AppWinStyle.MinimizedFocus, True)
                     'Looks like it needs a time to start. I know it's an abomination, but how do you coordinate processes usually?
                     CStopWatchMM.ControlledSleep(3000.0F, False)
                 End If
@@ -345,8 +345,8 @@ Partial Public Class QuasiCls
             UTILS.SetProgressStatus(30)
             gStatus.Message = "Adding default records"
 
-            ' From here on the function returns the temporary path. The Catch does not clear it,
-            ' so an exception later in the load still returns this path.
+            ' From here on the function returns the temporary path. The Catch clears it,
+            ' so an exception later in the load returns "".
             OpenSetupFile = SetupTmpFileName
 
             SetupFileName = FileName
@@ -623,6 +623,7 @@ Partial Public Class QuasiCls
             '+ This causes a problem sometimes in a race condition at the VB level with end if. 
             '+ Should research it more. Not sure if this is appropriate error fix for it  
             ExceptionHandler(SubName, ex, ErrModID)
+            OpenSetupFile = ""
         Finally
             ' These steps run even on an early exit or an exception, so OpenSetupFileTerminate is
             ' always raised and polling is always restored.
