@@ -148,6 +148,9 @@ Partial Public Class QuasiCls
                                         End If
                                     Next
                                 End If
+                                If data.Count < hdr.Count Then
+                                    data.Add(UserFormat("", .eFormat, .Quotes))
+                                End If
                             End Try
                     End Select
                 End If
