@@ -526,7 +526,7 @@ Public Class QuasiStaticTests
 
                 If CaptureBothChan Then
                     CurHdw.ExtractPulseByChannel(BimNewUse, 1, outFieldBuf, NotCurChan)
-                    For msg = 0 To UBound(BimNewUse)
+                    For msg = 0 To TestSequence(ParamRow).Iterations - 1
                         colDualChanResults(msg, i) = Math.Round(BimNewUse(msg) - AmpBase(NotCurChan), 8)
                     Next msg
                 End If
@@ -868,7 +868,7 @@ Public Class QuasiStaticTests
             If Not CurHdw.DualChanMode Then ReDim colDualChanResults(numCurves - 1, 0)
             For j = 0 To TestSequence.Count - 1
 
-                If AbortTest Then Exit Sub
+                If AbortTest Then Exit Try
                 If TestSequence(j).Enable Then
                     ccCount += 1
                     CurStress = TestSequence(j).Precond
@@ -1053,7 +1053,7 @@ Public Class QuasiStaticTests
 
                                 'Measure and Log Temperature
                                 For cycle = 0 To TestSequence(j).Iterations - 1
-                                    If AbortTest Then Exit Sub
+                                    If AbortTest Then Exit Try
                                     If CaptureBothChan Then
                                         SampVal = CurHdw.HReadAmbTemp(_Average)
                                         ResultCol.Data.Rows(cycle)(lastcolumn) = SampVal
