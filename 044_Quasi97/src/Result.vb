@@ -267,8 +267,8 @@ Imports VB = Microsoft.VisualBasic
                                 ' When UseAllDataValues is False, cells equal to DataValueToIgnore
                                 ' are left out of MIN, MAX, the sums and the count.
                                 If (Value <> DataValueToIgnore) Or (UseAllDataValues = True) Then
-                                    Results.Value(row, ResultStats.MIN) = System.Math.Min(myCDbl(Results.Value(row, ResultStats.MIN)), Value)
-                                    Results.Value(row, ResultStats.MAX) = System.Math.Max(myCDbl(Results.Value(row, ResultStats.MAX)), Value)
+                                    Results.Value(row, ResultStats.MIN) = If(AvgCount = 0, Value, System.Math.Min(myCDbl(Results.Value(row, ResultStats.MIN)), Value))
+                                    Results.Value(row, ResultStats.MAX) = If(AvgCount = 0, Value, System.Math.Max(myCDbl(Results.Value(row, ResultStats.MAX)), Value))
                                     'do std
                                     Results.Value(row, ResultStats.STD) = myCDbl(Results.Value(row, ResultStats.STD)) + Value ^ 2
                                     sum = sum + Value
@@ -289,9 +289,9 @@ Imports VB = Microsoft.VisualBasic
 
                             ' COV and COD divide by AVG, so they are computed only when AVG is
                             ' non-zero; otherwise both are 0.
+                            If Results.Value(row, ResultStats.STD) <> 0 Then Results.Value(row, ResultStats.STD) = System.Math.Round(StdDev(Results.Value(row, ResultStats.STD), sum, AvgCount), 5)
+                            Results.Value(row, ResultStats.MIN) = System.Math.Round(Results.Value(row, ResultStats.MIN), 3)
                             If Results.Value(row, ResultStats.AVG) <> 0 And Results.Value(row, ResultStats.STD) <> 0 Then
-                                Results.Value(row, ResultStats.STD) = System.Math.Round(StdDev(Results.Value(row, ResultStats.STD), sum, AvgCount), 5)
-                                Results.Value(row, ResultStats.MIN) = System.Math.Round(Results.Value(row, ResultStats.MIN), 3)
                                 Results.Value(row, ResultStats.COV) = System.Math.Round(Results.Value(row, ResultStats.STD) / Results.Value(row, ResultStats.AVG), 3)
                                 Results.Value(row, ResultStats.COD) = System.Math.Round(Results.Value(row, ResultStats.RNG) / Results.Value(row, ResultStats.AVG), 3)
                             Else
@@ -350,7 +350,7 @@ Imports VB = Microsoft.VisualBasic
                         ' looked up by the result name in column 0.
                         NormParams.GetNormParams(Results.Value(col, 0), V5, V6)
                         For k = 0 To c
-                            If IsNothing(data.Value(k, col)) Then
+                            If IsNothing(data.Value(k, col + StrtCol)) Then
                                 Exit For
                             End If
                             Value = myCDbl(data.Value(k, col + StrtCol)) * V5 + V6
@@ -455,7 +455,7 @@ Imports VB = Microsoft.VisualBasic
             ' before it.
             i = DistFromEnd 'to hold frozen index added for post data
             If fmt Then
-                data.Value(cycle, data.UpperBound(2) - i) = Format(Value, "##0.0##")
+                data.Value(cycle - 1, data.UpperBound(2) - i) = Format(Value, "##0.0##")
             Else
                 data.Value(cycle - 1, data.UpperBound(2) - i) = Value
             End If
