@@ -51,9 +51,9 @@ Public Class ResultNet
 
     Public Sub DataVariant(ByRef DataArray As Array, ByRef DoSet As Boolean)
         If DoSet Then
-            Array.Copy(DataArray, _DataArray, UBound(DataArray, 1)) 'DataArray must already be dimmed 
+            _DataArray = CType(DataArray.Clone(), Array) 'DataArray must already be dimmed 
         Else
-            Array.Copy(_DataArray, DataArray, UBound(_DataArray, 1)) 'DataArray must already be dimmed 
+            Array.Copy(_DataArray, DataArray, _DataArray.Length) 'DataArray must already be dimmed 
         End If
 
     End Sub
@@ -269,6 +269,10 @@ Public Class ResultNet
                             curval = RawD * mulval + addval
                             If UseAllDataValues Or curval <> DataValueToIgnore Then
                                 cycleCount += 1
+                                If cycleCount = 1 Then
+                                    MinVal = curval
+                                    MaxVal = curval
+                                End If
                                 AvgVal = AvgVal + curval
                                 MinVal = Math.Min(MinVal, curval)
                                 MaxVal = Math.Max(MaxVal, curval)
@@ -302,7 +306,7 @@ Public Class ResultNet
                         Results.Rows(j).Item(CInt(StatColumns.maxCOL)) = FormatNumber(myCDbl(Data.Rows(NoOfDataSamp).Item(j + StrtCol)), 2, TriState.True, False, False)
 
                     End If
-                    If CSng(Results.Rows(j).Item(1)) <> 0 Then
+                    If cycleCount <> 0 AndAlso CSng(Results.Rows(j).Item(1)) <> 0 Then
                         Results.Rows(j).Item(CInt(StatColumns.CovCOL)) = FormatNumber(StdDev / AvgVal, 5, TriState.True, False, False) 'cycles start 1, stats are in data(0)
                         Results.Rows(j).Item(CInt(StatColumns.codCOL)) = FormatNumber((MaxVal - MinVal) / AvgVal, 3, TriState.True, False, False) 'fixed decimalplaces representation 
                     Else
@@ -332,15 +336,18 @@ Public Class ResultNet
     ''' </summary>
     ''' <remarks></remarks>
     Public Function AddResult2(name As String, Value As Object, cycle As Short, Optional NumericRes As Boolean = False) As Integer
-        ' Cycle n goes in column 7 + n, so cycle 1 lands in C1 (column 8). New adds only C1, so
-        ' later cycles need their columns added first.
+        ' Cycle n goes in column 7 + n, so cycle 1 lands in C1 (column 8). New adds only C1;
+        ' later cycle columns are added here when missing.
         Dim row As DataRow
         Try
             ' A name not yet in Results adds a row holding only the name.
             NormParams.NormalizeResult(name, Value)
             row = Results.Rows.Find(name)
             If row Is Nothing Then row = Results.Rows.Add(New Object() {name})
-            ' A failure writing the cell, such as a missing cycle column, is dropped by this inner
+            While Results.Columns.Count <= 7 + cycle
+                Results.Columns.Add("C" & (Results.Columns.Count - 7))
+            End While
+            ' A failure writing the cell is dropped by this inner
             ' catch and never reaches ExceptionHandler.
             Try
                 ' Column 1 always takes the latest value. Only cycle 1 with NumericRes is stored
@@ -382,11 +389,11 @@ Public Class ResultNet
         ' the one before.
         Dim lDistFromEnd As Short = DistFromEnd
         Try
-            ' With fmt, the row index is cycle itself; without it, the row index is cycle - 1.
+            ' The row index is cycle itself, with or without fmt.
             If Not IsNothing(fmt) Then
                 Data.Rows(cycle)(Data.Columns.Count - 1 - lDistFromEnd) = Format(Value, fmt)
             Else
-                Data.Rows(cycle - 1)(Data.Columns.Count - 1 - lDistFromEnd) = Value
+                Data.Rows(cycle)(Data.Columns.Count - 1 - lDistFromEnd) = Value
             End If
         Catch ex As Exception
             ExceptionHandler("AddData ", ex, ErrModID)
