@@ -440,7 +440,7 @@ Public Class StaticTests
             NormParams.GetAdaptParam2(TestID, Setup, "", 0)
             SaveSystemChanged = sys.SystemChanged
             SaveHDWFreq = sys.DefaultWriteFrequency
-            sys.DefaultWriteFrequency = Frequency.Value
+            If Frequency.HasValue Then sys.DefaultWriteFrequency = Frequency.Value
             ' Stress parameters are saved before the preconditioning stress runs, so
             ' strrestoreparams in the finally block can put them back.
             PreTest.RunStress2(clsStress.StressMode.strStoreParams)
@@ -470,7 +470,7 @@ Public Class StaticTests
 
                 DoStaticTests = CType(New StaticTestsCOM With {.Cycles = Cycles, .Average = Averages,
                                                                .SmallDriveVoiceCoil = SmallDriveVoiceCoil,
-                                                               .Frequency = CSng(Frequency)}, StaticTestsCOM)
+                                                               .Frequency = If(Frequency, CSng(sys.DefaultWriteFrequency))}, StaticTestsCOM)
 
                 StaticTestsResult = InitComResult()
                 ' Rows start empty (0 to -1), and columns run from 0 to 7 + Cycles. Cycles = 3
@@ -753,6 +753,7 @@ Public Class StaticTests
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         ' Clearing sys drops the WithEvents subscription to PreampChipChanged.
         sys = Nothing
+        RemoveHandler gModMain.evNotifyStaticAvailableTestsChanged, AddressOf RegisterResults
         MyBase.dispose(disposing)
     End Sub
 
