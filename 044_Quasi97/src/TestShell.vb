@@ -164,7 +164,7 @@ Option Explicit On
             ' or a failed cast, counts as allowed.
             If ByPassTestNAFlag = 0 AndAlso TestPtr.testnotavailable Then
                 If Not Quiet Then
-                    gUserMsgBox("The " & TestID & "." & UserName & " cannot run here because: " & CType(TestPtr, clsQSTTestNET).TestNAReason, MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal Or MsgBoxStyle.Question, "Quasi 97", 0)
+                    gUserMsgBox("The " & TestID & "." & UserName & " cannot run here because: " & CType(TestPtr, clsQSTTestNET).TestNAReason, MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal, "Quasi 97", 0)
                 End If
                 Return False
             Else
@@ -212,14 +212,16 @@ Option Explicit On
             ExceptionHandler("Pretest TestshellNET-" & TestPtr.TestID & "." & TestPtr.UserName & ":RunTest ", ex, ErrModID)
         End Try
 
+        Dim tmpChan As String = Nothing
         Try
             ' Switches to the test's channel and keeps the earlier one to switch back after the
             ' run.
-            Dim tmpChan = OptionalSwitchChannel(Quasi.TestObj(TestPtr).MyChannel)
+            tmpChan = OptionalSwitchChannel(Quasi.TestObj(TestPtr).MyChannel)
             TestPtr.RunTest()
-            OptionalSwitchChannel(tmpChan)
         Catch ex As Exception
             ExceptionHandler("TestshellNET-" & TestPtr.TestID & "." & TestPtr.UserName & ":RunTest ", ex, ErrModID)
+        Finally
+            If tmpChan IsNot Nothing Then OptionalSwitchChannel(tmpChan)
         End Try
 
         Try
@@ -278,12 +280,14 @@ Option Explicit On
             ExceptionHandler("Pretest Testshell-" & TestID & "." & UserName & ":RunTest ", ex, ErrModID)
         End Try
 
+        Dim tmpChan As String = Nothing
         Try
-            Dim tmpChan = OptionalSwitchChannel(Quasi.TestObj(TestPtr).MyChannel)
+            tmpChan = OptionalSwitchChannel(Quasi.TestObj(TestPtr).MyChannel)
             TestPtr.RunTest()
-            OptionalSwitchChannel(tmpChan)
         Catch ex As Exception
             ExceptionHandler("Testshell-" & TestID & "." & UserName & ":RunTest ", ex, ErrModID)
+        Finally
+            If tmpChan IsNot Nothing Then OptionalSwitchChannel(tmpChan)
         End Try
 
         Try
