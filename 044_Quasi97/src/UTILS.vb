@@ -92,7 +92,7 @@ Public Module UTILS
         Dim i As Short
         Dim ParenCnt As Short
 
-        OpenParenLoc = InStr(StartLoc, tempstr, OpenParenDelim)
+        OpenParenLoc = InStr(Math.Max(CInt(StartLoc), 1), tempstr, OpenParenDelim)
 
         For i = OpenParenLoc To Len(tempstr)
             If Mid(tempstr, i, 1) = OpenParenDelim Then ParenCnt = ParenCnt + 1
@@ -103,7 +103,7 @@ Public Module UTILS
                 Exit For
             End If
         Next i
-        InnerString = Mid(tempstr, StartLoc, CloseParenLoc - StartLoc + 1)
+        InnerString = Mid(tempstr, OpenParenLoc, CloseParenLoc - OpenParenLoc + 1)
     End Sub
     'This function computes the 32-bit mask value for the bit range(s) defined
     Public Function GetMaskVal(ByVal BitFrom As Short, ByVal BitTo As Short) As UInteger
@@ -120,7 +120,7 @@ Public Module UTILS
             RTo = BitFrom
         End If
 
-        NextVal = 1 << RFrom
+        NextVal = 1L << RFrom
         GetMaskVal = 0
 
         For BitCntr = RFrom To RTo
@@ -186,7 +186,7 @@ Public Module UTILS
         TDPos = InStr(sLine, sDelim)
         If TDPos Then
             sAns = Left(sLine, TDPos - 1)
-            sAdv = Right(sLine, Len(sLine) - (TDPos - 1))
+            sAdv = Right(sLine, Len(sLine) - (TDPos + DelimLen - 1))
         Else
             sAns = ""
             sAdv = sLine
