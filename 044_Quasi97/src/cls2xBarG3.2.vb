@@ -77,7 +77,7 @@ Partial Public Class cls2xBarG3
                     End If
             End Select
             If lBiasmode < 0 Then
-                lBiasmode = _AuxBiasMode(chan)
+                lBiasmode = _AuxBiasMode(chan And 3)
             End If
             ' Example: channel 1, CurnVolt 1, mode index 2 gives field 67 + 4 = 71. The matching
             ' offset (AuxBiasDACOffs) is field 70. Mode indexes above 3 wrap with Mod 4.
@@ -149,7 +149,7 @@ Partial Public Class cls2xBarG3
                     End If
             End Select
             If lBiasmode < 0 Then
-                lBiasmode = _AuxBiasMode(chan)
+                lBiasmode = _AuxBiasMode(chan And 3)
             End If
             Return CSng(G2EEprom.EEGetField(baseAddr + 2 * (DacEEFieldIDX(lBiasmode) Mod 4)))
         End Get
@@ -268,13 +268,13 @@ Partial Public Class cls2xBarG3
                             Case Else
                                 SetRegBits(Curnvolt, Value, &H20)
                         End Select
-                        blnRegisterChange = blnRegisterChange And RegisterChanged
+                        blnRegisterChange = blnRegisterChange Or RegisterChanged
 
                         If DacEEFieldIDX(lBiasmode) <= 1 Then
                             SetRegBits(Curnvolt, Value2, Value2)
                         End If
 
-                        blnRegisterChange = blnRegisterChange And RegisterChanged
+                        blnRegisterChange = blnRegisterChange Or RegisterChanged
                         If blnRegisterChange And Not mvarSettingsProgrammed Then    'Only for Reg2Dual8Shorts()
                             HPDelay(0.01)
                         End If
