@@ -27,6 +27,9 @@ Partial Public Class cls2xBarG3
 
 
     Public Overrides Sub Initialize()
+        For RegInd As Short = LBound(RegImage) To UBound(RegImage)
+            RegImage(RegInd) = 0
+        Next
         '*****    Set the voltages    *****
         CurHdw.SetVoltReg(HardwareIDs.BNMinusTwelve, 5)
 
@@ -55,9 +58,6 @@ Partial Public Class cls2xBarG3
 
 
         SetRegBits(14, 1, 1)
-        For RegInd As Short = LBound(RegImage) To UBound(RegImage)
-            RegImage(RegInd) = 0
-        Next
 
 
         G2EEprom.EEReceive()
