@@ -150,7 +150,7 @@ Partial Public Class cls2xBarG3
                 .AddItem("DAC3 V Offs 50", "0")
                 .AddItem("DAC3 V Gain 50", "1")
                 .AddItem("DAC3 V Offs 20", "0")
-                .AddItem("DAC2 V Gain 20", "1")
+                .AddItem("DAC3 V Gain 20", "1")
                 .AddItem("DAC3 V Offs 5", "0")
                 .AddItem("DAC3 V Gain 5", "1")
                 .AddItem("DAC3 V Offs 2", "0")
