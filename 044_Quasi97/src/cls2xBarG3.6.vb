@@ -400,8 +400,9 @@ Partial Public Class cls2xBarG3
                     PREEprom1.EEReceive()
                     If (PREEprom1.EEGetReadField(0) = "ProbePCB") And PREEprom1.Initialized = EEPROM.EEPROMINIT.SUCCESS Then
                         gStatus.Message = "2xBar G3 Probe Card #1 - FOUND"
+                        Dim SameCard As Boolean = (PREEprom1.EEGetField(2) = PREEprom1.EEGetReadField(2))
                         PREEprom1.EEImageCopyReadToWrite()
-                        If PREEprom1.EEGetField(2) = PREEprom1.EEGetReadField(2) Then
+                        If SameCard Then
                             PREEprom1.EESetField(PBCOMMENT, CStr(RelayPlacement)) 'this var is not written to the EEPROM, so it needs to set along as eeprom stuff
                         End If
 
