@@ -246,10 +246,6 @@ Partial Public Class cls2xBarG3
                 For jj = 0 To 2 * DacOffsNumPoints - 1
                     Call SetRegBits(ReadAddr, 64, 0)
                     modMain.HPDelay(AuxBiasSav)
-                    If ReferenceResistor <= 200 Then
-                        Call SetRegBits(ReadAddr, 64, 64)
-                        modMain.HPDelay(AuxBiasSav)
-                    End If
                     If jj < DacOffsNumPoints Then
                         AuxDAC(channel) = VDAC + (Fix(DacStart(oi)) + (jj Mod DacOffsNumPoints) * Fix(DacStep(oi))) * isign * 10.0# / 65536.0#
                     Else
@@ -272,7 +268,7 @@ Partial Public Class cls2xBarG3
                     ' Readings of 5000 or more in magnitude are dropped, so xn counts only
                     ' accepted points and the fit below uses just those.
                     If Math.Abs(iMeas) < 5000.0# Then
-                        If FileOption = True Then tf.WriteLine(gwatch.ElapsedTime.ToString & "." & iMeas.ToString & "." & iVotm.ToString & "." & AuxDAC(channel).ToString)
+                        If FileOption = True Then tf.WriteLine(gwatch.ElapsedTime.ToString & "," & iMeas.ToString & "," & iVotm.ToString & "," & AuxDAC(channel).ToString)
                         XData(xn) = AuxDAC(channel)
                         Res(xn) = iMeas
                         xn = CShort(xn + 1)
@@ -299,7 +295,7 @@ Partial Public Class cls2xBarG3
                 Else
                     AuxBiasDACOffs(channel, AuxBiasMode(channel), 1) = CSng(intercept)
                 End If
-                If FileOption = True Then tf.WriteLine(TAB().ToString & ",C" & channel.ToString & "M" & oi.ToString & "," & intercept.ToString)
+                If FileOption = True Then tf.WriteLine(vbTab & ",C" & channel.ToString & "M" & oi.ToString & "," & intercept.ToString)
             Next
 
             Exit Sub
@@ -463,7 +459,7 @@ Partial Public Class cls2xBarG3
             ' up. Otherwise (0,0) is assumed.
             If (checkatzero <> 0) Then
                 AuxBias(g0 + chan) = 0.0#
-                meas(0) = MeasureV(chan Mod 2, 10)
+                meas(0) = 1000 * MeasureV(chan Mod 2, 10)
                 i = 1
             Else
                 bias(0) = 0.0#
