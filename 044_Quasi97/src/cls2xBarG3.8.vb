@@ -162,6 +162,7 @@ Partial Public Class cls2xBarG3
             ChannelEnabled(0) = chEnabled(0) <> 0
             ChannelEnabled(1) = chEnabled(1) <> 0
             Quasi.ReadBias = False
+            DisableSenseRescompforCalibration = False
             PowerOff()
             CurHdw.RelaysSwitch = False
         End Try
