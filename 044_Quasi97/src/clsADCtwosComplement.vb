@@ -44,8 +44,8 @@ Friend Class clsADCtwosComplement 'Tools class for readability
         'return interger from two's complement value 
         If val And MinNegBit Then Tmp -= ADCSteps
 
-        ' Narrowed to Single precision before being returned as Double.
-        toVolt = CSng(Tmp / ADCRes)
+        ' Kept at full Double precision when returned.
+        toVolt = Tmp / ADCRes
     End Function
 
     Public Overrides Function ToString() As String
