@@ -99,9 +99,9 @@ Imports System.Runtime.InteropServices
                     Dim starttime As Date 'for testing
                     starttime = Now
                     ReDim CardStream(My.Computer.FileSystem.GetFileInfo(FileName).Length - 1)
-                    ' File.Open with only a mode asks for read-write access and no sharing, so the
-                    ' file must be writable and not held open elsewhere.
-                    Using BR As New System.IO.BinaryReader(System.IO.File.Open(FileName, System.IO.FileMode.Open))
+                    ' The file is opened for reading only and shared, so it may be read-only or
+                    ' held open elsewhere.
+                    Using BR As New System.IO.BinaryReader(System.IO.File.Open(FileName, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite))
                         CardStream = BR.ReadBytes(CardStream.Length)
                         BR.Close()
                     End Using
