@@ -20,7 +20,8 @@ Public Class clsAuxBias
        End Sub
 
 	Protected _BiasRange As Short
-	<UserAPI(isStrictLimit:=True, LimitsDisp:={"20mA", "50mA", "5mA", "2mA", "5000mV"}, LimitsVals:={0, 1, 2, 3, 4})> _
+	' The values are the EAuxMode numbers the setter passes on, so 5000mV is 1 and 50mA is 2.
+	<UserAPI(isStrictLimit:=True, LimitsDisp:={"20mA", "50mA", "5mA", "2mA", "5000mV"}, LimitsVals:={0, 2, 3, 4, 1})> _
 	Public Property BiasRange() As Short
 		Get
 			Return _BiasRange
