@@ -533,13 +533,17 @@ Public Class clsChannelManager
 
     ''' <summary>
     ''' Uses the enabled custom channel named by the test, otherwise the first custom channel's base
-    ''' object.
+    ''' object, otherwise the default channel when neither has a registered base.
     ''' </summary>
     Public Function myChannel(ByVal tKey As String) As MeasChannel
         Dim chName As String = Quasi.TestListLegacy(tKey).MyChannel
         Dim ctest As CustomChannel = CustomChannels.Find(Function(p) p.UserName = chName And p.Enable)
-        If ctest Is Nothing Then
-            myChannel = CustomChannels(0).Base.objPtr
+        If ctest Is Nothing OrElse ctest.BaseUnknown Then
+            If CustomChannels(0).BaseUnknown Then
+                myChannel = TConfig.SelectDefaultChannel
+            Else
+                myChannel = CustomChannels(0).Base.objPtr
+            End If
         Else
             myChannel = ctest.Base.objPtr
         End If
