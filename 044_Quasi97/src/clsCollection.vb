@@ -32,11 +32,11 @@ Public Class clsCollection
         End Get
         Set(ByVal Value)
             If Not IsNumeric(varIndex) Then
-                If genCol.Contains(CStr(Value)) Then
-                    genCol.Remove(CStr(Value))
+                If genCol.Contains(CStr(varIndex)) Then
+                    genCol.Remove(CStr(varIndex))
                 End If
             Else
-                If CInt(varIndex) < genCol.Count Then
+                If CInt(varIndex) <= genCol.Count Then
                     genCol.Remove(CInt(varIndex))
                 End If
             End If
