@@ -288,9 +288,9 @@ Public Class clsCustomStress
             'However it seems that this is the "End Of Walling and Gashing
             'Technology".
             If IsNumeric(StrParam) Then
-                ' CShort throws an OverflowException for numeric text outside the Short range, and
-                ' this function has no handler.
-                If CShort(StrParam) > 0 And CShort(StrParam) < 32767 Then
+                ' The range is checked as Double first, so CShort only sees numeric text inside
+                ' the Short range.
+                If CDbl(StrParam) > 0 AndAlso CDbl(StrParam) < 32767 AndAlso CShort(StrParam) > 0 AndAlso CShort(StrParam) < 32767 Then
                     EnableOption = True
                     ' The Short is converted back to text, so "007" comes back as "7".
                     EventShort = CShort(StrParam)
@@ -558,14 +558,14 @@ Public Class clsCustomStress
                 ' and the array still holds the externals unchanged.
                 Return
             End If
+            ' Truncates to the ten built-in items and keeps their clsStress objects. The
+            ' external items saved above are appended back after the database read.
+            ReDim Preserve Me.CustStressItems(9)
             Try
                 DBPtr.Open()
                 Dim Cmd As OleDbCommand = New OleDbCommand("SELECT * FROM CustomStress ORDER BY [Name]",
                        DBPtr)
                 Dim rows As Integer = CInt(New OleDbCommand("SELECT COUNT(*) FROM CustomStress", DBPtr).ExecuteScalar)
-                ' Truncates to the ten built-in items and keeps their clsStress objects. The
-                ' external items saved above are appended back after the database read.
-                ReDim Preserve Me.CustStressItems(9)
                 ' With fewer than two rows, defaults are used: "Stress 01" to "Stress 10" (index 0
                 ' gives "Stress 01"). The enabled flags are left as they were.
                 If rows < 2 Then
@@ -1004,6 +1004,7 @@ Public Class clsCustomStress
             Dim DisorderOrderLst(9) As Integer
 
             Dim Counter As Integer = 0
+            Using dataReader
             While dataReader.Read
                 ' Row k of CustomStress should carry ID 16 + k. Its saved ID is taken from the
                 ' last two digits of its name, for example "Stress 03" gives 18. Each row whose
@@ -1015,6 +1016,7 @@ Public Class clsCustomStress
                 StandardOrderLst(Counter) = 15 + Integer.Parse(Right(CStr(dataReader("Name")), 2))
                 Counter += 1
             End While
+            End Using
 
             Dim DatFound As Boolean = False
             Dim DatSet() As String = {"Stress", "PreConditioning"}
