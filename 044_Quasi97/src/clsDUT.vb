@@ -1583,6 +1583,8 @@ Option Explicit On
                     gUserMsgBox("VoiceCoilPolarity2 " & CStr(diff - base),
                                  MsgBoxStyle.Information, "Quasi 97", 0)
                 End If
+                SetPtPtDrvACWithDelayChoice(_ptptdriveacfreq, False)
+                spmode = False
             End If 'hardware present
 
         Catch e As Exception
