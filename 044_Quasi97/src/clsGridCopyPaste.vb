@@ -239,6 +239,7 @@ Public Class clsGridCopyPaste
             ' The previous grid loses the shared menu before another grid takes it.
             If DGV IsNot Nothing Then
                 DGV.ContextMenuStrip = Nothing
+                RemoveHandler DGV.KeyUp, AddressOf KeyUp
             End If
 
             DGV = dg
