@@ -860,6 +860,8 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
                     _PreampBoardPresent = False
                 End If
                 _DaughterPresent = False
+                ProdCountField = CShort(EEHSABUFFLDS.BRDPRODCOUNT)
+                _ProductCountSNField = 2
                 ProdCountEE = BuffEE
             Else
                 ProdCountField = CShort(EEHSABUFFLDS.BRDPRODCOUNT)
@@ -1352,6 +1354,7 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
             gUserMsgBox("Your HSA/HDA Daughter Card requires new HSA/HDA motherboard.", MsgBoxStyle.OkOnly, "Quasi 97", 0)
         End If
         If (SysParams.TesterConfigExt And 16) = 0 Then
+            RemoveHandler SysParams.PropertyChanged, AddressOf PropertyChangedhandler
             AddHandler SysParams.PropertyChanged, AddressOf PropertyChangedhandler
         End If
     End Sub
@@ -1476,7 +1479,7 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
         If DaughterPresent Then
             DaughterEE.EESendWithVerify()
         ElseIf PreampBoardPresent Then
-            BuffEE.EEReceive()
+            PreampBoardEE.EESendWithVerify()
         End If
     End Sub
 
