@@ -91,9 +91,12 @@ Imports System.Runtime.InteropServices
         If ObjHandle IsNot Nothing And (_LastStatus And HDWOptStat.Suspended) <> 0 Then
             ' DoEvents lets the splash paint before the blocking Recover call.
             Show(oFrmSplash) : System.Windows.Forms.Application.DoEvents() : oFrmSplash.BringToFront() : oFrmSplash.Focus()
-            Recover = ObjHandle.Recover(usrDescr)
-            CurrentStatus()
-            oFrmSplash.Hide()
+            Try
+                Recover = ObjHandle.Recover(usrDescr)
+            Finally
+                CurrentStatus()
+                oFrmSplash.Hide()
+            End Try
         Else
             Recover = 0
         End If
