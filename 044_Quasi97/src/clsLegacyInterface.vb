@@ -83,7 +83,7 @@ Public Class clsLegacyInterface
             Dim olegacyresult As Result = InitComResult()
 			
 			' set the non-list fields
-			If I = 0 Then
+			If I >= 0 Then
                 Dim newNetResult As ResultNet = TestObjNet.colResults(I)
 				' TestForm conversion
 				With lastInfo
@@ -112,7 +112,7 @@ Public Class clsLegacyInterface
                 Call CopyDataTable(newNetResult.Results, olegacyresult.Results)
 
                 ' allocate a list of parameters
-                olegacyresult.Parameters.ReDim(0, newNetResult.Parameters.Count - 1, 0, 1)
+                olegacyresult.Parameters.ReDim(0, -1, 0, 1)
                 For Each newPara In newNetResult.Parameters
                     olegacyresult.Parameters.AppendRows()
                     ' AppendRows adds the new row at the end, so UpperBound(1) is the index of
@@ -123,7 +123,7 @@ Public Class clsLegacyInterface
                 Next
 
                 ' allocate a list of grading limits
-                olegacyresult.Grades.ReDim(0, newNetResult.Grades.Count - 1, 0, 5)
+                olegacyresult.Grades.ReDim(0, -1, 0, 5)
                 For Each newGrade In newNetResult.Grades
                     olegacyresult.Grades.AppendRows()
                     Dim gradeIndex As Integer = olegacyresult.Grades.UpperBound(1)
