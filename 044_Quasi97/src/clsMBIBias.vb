@@ -87,7 +87,7 @@ Public Class clsMBIBias
             value = value * BGain(Chan) + BOffset(Chan)
             MainBrd.SetLowLevelBias(Chan, value) 'setBias in mA
             value = (value - BOffset(Chan)) / BGain(Chan)
-            imgLastMeasuredBias(Chan) = value * 0.001
+            imgLastMeasuredBias(Chan Mod 2) = value * 0.001
             If CurHdw.ReadBiasSettleTime_mS > 0 Then GTimer.Wait(CurHdw.ReadBiasSettleTime_mS)
         End Set
     End Property
