@@ -137,13 +137,13 @@ Imports Quasi97.UTILS
             Try
                 If Value >= 0 And Value <= 7 Then
                     CurHdw.SetRegBits(MBREGADDR.REGWRT2, MBREG2.ADRDIGSCP, Value)
+                    _ScopePoint3 = Value
                 Else
                     Throw New Exception("Invalid Scope Point Selection: " & CInt(Value))
                 End If
             Catch ex As Exception
                 ExceptionHandler("ScopePoint3", ex, ErrModid)
             End Try
-            _ScopePoint3 = Value
         End Set
     End Property
 
@@ -590,13 +590,13 @@ Imports Quasi97.UTILS
             ' rounds to 6144. Bias then returns as about 4.9988. Positive bias maps to lower
             ' codes. A value outside Short range throws, is logged, and no DAC is written.
             dacval = CShort(-Bias / maxbias * (BiasSteps / 2) + BiasSteps / 2 - 0.5)
-            Bias = -((dacval + 0.5 - BiasSteps / 2) / (BiasSteps / 2)) * maxbias
             If dacval >= BiasSteps Then
                 dacval = CShort(BiasSteps - 1)
             End If
             If dacval < 0 Then
                 dacval = 0
             End If
+            Bias = -((dacval + 0.5 - BiasSteps / 2) / (BiasSteps / 2)) * maxbias
             ' chan 0 writes DAC1, chan 1 writes DAC2, and chan 2 writes both.
             If ((chan + 1) And 1) <> 0 Then
                 MainBrd.SetBias1Dac(dacval)
@@ -703,8 +703,8 @@ Imports Quasi97.UTILS
             dacgain = OFFSDAC.DACMAX * CurHdw.GetOffsDacGain(chan) / (OFFSDAC.DACSTEPS \ 4)
             ' Midpoint 2048 of 4096 codes. No 1 is subtracted in this branch.
             scale = (offset / 0.5 - CurHdw.GetOffsDacOffs(CShort(chan))) / dacgain + OFFSDAC.DACSTEPS / 8
-            If scale > OFFSDAC.DACSTEPS \ 4 Then
-                i = OFFSDAC.DACSTEPS \ 4
+            If scale > OFFSDAC.DACSTEPS \ 4 - 1 Then
+                i = OFFSDAC.DACSTEPS \ 4 - 1
             Else
                 If scale < 0 Then
                     i = 0
