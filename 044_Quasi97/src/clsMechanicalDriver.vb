@@ -399,7 +399,11 @@ Public Class clsMechanicalDriver
                     End Try
                 End If
                 If (NameDLLPath <> "") Then
-                    Mods.EnableHDWDepTests(NameDLLPath)
+                    Try
+                        Mods.EnableHDWDepTests(NameDLLPath)
+                    Finally
+                        Mods.CurModuleID = "Quasi 97"
+                    End Try
                 End If
                 Mods.CurModuleID = "Quasi 97"
             End If
