@@ -66,15 +66,15 @@ Imports System.Runtime.InteropServices
                             SubModAC = AddAssembly.CreateInstance(lstAddIns(ni1).ClassName, True, Reflection.BindingFlags.Default, _
                                                                  Nothing, Nothing, Nothing, Nothing)
                             If AddAssembly Is Nothing OrElse Not Quasi.ValidateQuasiAddInNET(AddAssembly) Then
-                                ' This leaves the whole sub, so later list entries are not
-                                ' processed in this call, although the Finally block still runs.
-                                SubModAC = Nothing : Exit Sub
+                                ' This skips to the next list entry, so later list entries are
+                                ' still processed in this call.
+                                SubModAC = Nothing : Continue For
                             End If
                         Catch exc As IO.FileNotFoundException
                             Try 'Supports Addins implemented in VB6
                                 Dim AssName() As String = lstAddIns(ni1).ClassName.Split(Chr(46))
                                 'Addin's property QuasiAddIn should be true, and there should be CLSID information in the registry
-                                If Not Quasi.ValidateQuasiAddInCOM(AssName(0) & ".dll") Then Exit Sub
+                                If Not Quasi.ValidateQuasiAddInCOM(AssName(0) & ".dll") Then Continue For
                                 SubModAC = CreateObjectWithWarning(lstAddIns(ni1).ClassName)
                             Catch ex As Exception
                                 ExceptionHandler("Can not create " & lstAddIns(ni1).ClassName, ex, ErrModID)
@@ -99,7 +99,7 @@ Imports System.Runtime.InteropServices
                             Catch exc As MissingMethodException
                                 Try : SubModAC.Initialize()
                                 Catch ex As Exception
-                                    ExceptionHandler(lstAddIns(ni1).ClassName & " Inititalize or Initialize2", exc, ErrModID)
+                                    ExceptionHandler(lstAddIns(ni1).ClassName & " Inititalize or Initialize2", ex, ErrModID)
                                 End Try
                             End Try
                         End If
@@ -147,9 +147,9 @@ Imports System.Runtime.InteropServices
 
             'Remove modules not present in List from the Collection
             While lstAddIns.Count < colModules.Count
-                For ni1 = 1 To colModules.Count
+                For ni1 = colModules.Count To 1 Step -1
                     For ni2 = 0 To lstAddIns.Count - 1
-                        If colModules(ni1).ModuleID = colModules(lstAddIns(ni2).ClassName).ModuleID Then
+                        If colModules.Contains(lstAddIns(ni2).ClassName) AndAlso colModules(ni1).ModuleID = colModules(lstAddIns(ni2).ClassName).ModuleID Then
                             Exit For
                         End If
                     Next
@@ -339,7 +339,8 @@ Remark1:
         connstr.Provider = "Microsoft.ACE.OLEDB.12.0"
         Try
             If DbStr = "" Then
-                If dbPTR.State = Data.ConnectionState.Closed Then dbPTR.Close()
+                If dbPTR IsNot Nothing AndAlso dbPTR.State <> Data.ConnectionState.Closed Then dbPTR.Close()
+                If dbPTR IsNot Nothing Then dbPTR.Dispose()
                 dbPTR = Nothing
             Else
                 dbPTR = New System.Data.OleDb.OleDbConnection
