@@ -146,8 +146,10 @@ Public Class clsNormalization
         NewAdaptVar.rslt_name = RSLTName
         NewAdaptVar.stat_Num = Statnum
         NewAdaptVar.Var_Char = Chr(j)
-        ' The new letter gets a parser variable only on the next ResetAdaptivevars.
+        ' The new letter is defined at once in both dependency parsers.
         DependencyVars.Add(NewAdaptVar)
+        AWK(0).DefineVar(NewAdaptVar.Var_Char.ToLower, New ParserVariable(0.0))
+        AWK(1).DefineVar(NewAdaptVar.Var_Char.ToLower, New ParserVariable(0.0))
         Return NewAdaptVar.Var_Char
       Else
         'All Characters are taken
@@ -424,7 +426,7 @@ Public Class clsNormalization
             ' OLE DB parameters are positional, so the AddWithValue calls must follow the order of
             ' the "?" marks; their names are ignored.
             cmd.CommandText = "INSERT INTO " & DBTable & " (Test,TestSetup,Result,Channel,MVal,BVal,Enable, QSTSN) " &
-                              "VALUES (?, " & CStr(setup) & ", ?, " & NP.Channel & "," & CStr(NP.MVal) & ", " & CStr(NP.BVal) & "," &
+                              "VALUES (?, " & CStr(setup) & ", ?, " & NP.Channel & "," & NP.MVal.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & NP.BVal.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," &
                               CStr(NP.Enable) & "," & CStr(QuasiSN) & ")"
             cmd.Parameters.AddWithValue("@Test", If(TestID, ""))
             cmd.Parameters.AddWithValue("@Result", If(NP.Result, ""))
@@ -636,6 +638,7 @@ Public Class clsNormalization
   Private Sub ValidateTestParamNames(ByRef alist As List(Of AdaptParam))
     Try
       For Each ap As AdaptParam In alist
+        If Not Quasi.TestListLegacy.ContainsKey(ap.test_key) Then Continue For
         Dim T As TestShell = Quasi.TestListLegacy(ap.test_key)
         ' Only .NET tests are checked. A name matching a PropName is rewritten to that entry's
         ' Parameter; a name matching neither stays, and the user is told.
@@ -926,9 +929,10 @@ Public Class clsNormalization
     Dim stop3 As Boolean
     Dim Count3 As Short
     Dim TestKey$
-    ' Channel parity picks the value slot (0 or 1) and the parser. Evaluation here always uses
-    ' AWK(2) or AWK(3).
+    ' Channel parity picks the value slot (0 or 1) and the parser. Evaluation uses AWK(0) or
+    ' AWK(1) for dependency letters and AWK(2) or AWK(3) for adaptive letters.
     Dim AwkIDX As Short = CShort(CurHdw.MRChannel Mod 2)
+    Dim ParserIDX As Short = If(varlist Is DependencyVars, AwkIDX, CShort(2 + AwkIDX))
 
     MeasureAdaptParameter = 0.0
     ' In production mode, a calculate-only request evaluates with whatever values the variables
@@ -936,8 +940,8 @@ Public Class clsNormalization
     ' which is 0.0 after ResetAdaptivevars.
     If Quasi.ProductionMode And CalculateOnly Then
       Try
-        AWK(2 + AwkIDX).SetExpr(formula.ToLower)
-        MeasureAdaptParameter = AWK(2 + AwkIDX).Eval
+        AWK(ParserIDX).SetExpr(formula.ToLower)
+        MeasureAdaptParameter = AWK(ParserIDX).Eval
       Catch ex As Exception
         ExceptionHandler("MeasureAdaptParameters ", ex, ErrModID)
         MeasureAdaptParameter = 0.0
@@ -981,8 +985,8 @@ Public Class clsNormalization
       Loop Until CharPtrs.Count = 0 Or stop3
 
       Try
-        AWK(2 + AwkIDX).SetExpr(formula.ToLower)
-        MeasureAdaptParameter = AWK(2 + AwkIDX).Eval
+        AWK(ParserIDX).SetExpr(formula.ToLower)
+        MeasureAdaptParameter = AWK(ParserIDX).Eval
       Catch ex As Exception
         MeasureAdaptParameter = 0.0
         ExceptionHandler("MeasureAdaptParameters ", ex, ErrModID)
@@ -1136,6 +1140,7 @@ Public Class clsNormalization
                   ' stat_Num is 1-based, while GetResultStatistic takes a 0-based index.
                   tempstr = rslt.GetResultStatistic(AV.rslt_name, CType(AV.stat_Num - 1, Byte))
                 Catch ex As Exception
+                  tempstr = ""
                   ExceptionHandler("SetAdaptiveVars." & AV.Var_Char & " can not be extracted", ex, ErrModID)
                 End Try
               Else
