@@ -336,9 +336,13 @@ Public Class clsOptionManager
                 .GetHandle.Initialize3(.InstanceName, New Quasi97.Application)   '--public use
             Catch ex As MissingMemberException
                 Try
-                    .GetHandle.Initialize2(.InstanceName, Me) 'provide access only to interfaces
-                Catch ex2 As MissingMemberException
-                    .GetHandle.Initialize(.InstanceName)
+                    Try
+                        .GetHandle.Initialize2(.InstanceName, Me) 'provide access only to interfaces
+                    Catch ex2 As MissingMemberException
+                        .GetHandle.Initialize(.InstanceName)
+                    End Try
+                Catch ex3 As Exception
+                    gUserMsgBox("Error starting " & .ClassName & "|" & .InstanceName & "; " & vbCrLf & ex3.Message, vbOKOnly, "Quasi 97")
                 End Try
             Catch ex As Exception
                 gUserMsgBox("Error starting " & .ClassName & "|" & .InstanceName & "; " & vbCrLf & ex.Message, vbOKOnly, "Quasi 97")
@@ -353,7 +357,7 @@ Public Class clsOptionManager
             End Try
             Call .GetChannels(madpt)
             Try
-                .GetHandle.SetChannels(madpt)
+                If .GetHandle IsNot Nothing Then .GetHandle.SetChannels(madpt)
             Catch ex As MissingMemberException
 
             End Try
@@ -445,6 +449,7 @@ Public Class clsOptionManager
     End Function
     Friend Function ChangeProperty(ByVal StrName As String, ByRef strValue As String) As Boolean
         Dim tvar As String = ""
+        Dim newVal As String = strValue
         Dim lCp As List(Of CustomProperty)
         lCp = ColProperties.FindAll(Function(aa As CustomProperty) aa.StrName = StrName)
         For Each Cp As CustomProperty In lCp
@@ -452,10 +457,10 @@ Public Class clsOptionManager
                 ' The previous value is handed back through strValue, so the caller can restore it
                 ' later.
                 tvar = CStr(CallByName(Cp.obj, Cp.PropName, CallType.Get))
-                CallByName(Cp.obj, Cp.PropName, CallType.Let, strValue)
+                CallByName(Cp.obj, Cp.PropName, CallType.Let, newVal)
                 strValue = tvar
             Catch ex As Exception
-                gUserMsgBox("Error when trying to set " & Cp.ModName & "." & StrName & " to " & strValue & vbCr & ex.Message, _
+                gUserMsgBox("Error when trying to set " & Cp.ModName & "." & StrName & " to " & newVal & vbCr & ex.Message, _
                         MsgBoxStyle.Information, "Quasi 97")
             End Try
         Next
@@ -499,13 +504,14 @@ Public Class clsOptionManager
             Next
 
             If Started Then StoreParameters()
+
+        Catch ex As Exception
+            ExceptionHandler("deActivateModule ", ex, ErrModID)
+        Finally
             oFrmSplash.Hide()
             oFrmSplash.lblWarning.Visible = False
             oFrmSplash.lblMagnetWarning.Visible = False
             oFrmSplash.cmdHide.Visible = True
-
-        Catch ex As Exception
-            ExceptionHandler("deActivateModule ", ex, ErrModID)
         End Try
     End Sub
     Private Sub RemoveCustProperties(ByRef hOption As clsHardwareOption)
