@@ -104,7 +104,11 @@ Public Class clsPZTtest
         ' report -4 as its capacitance.
         If CMeterHDW.Present And Math.Abs(1 - (Cap / CMeterHDW.GetRefCapnF)) > 0.02 Then
             Dim msg As String = "Reference capacitor value changed signficantly [" & Math.Round(Cap, 3) & " vs " & Math.Round(CMeterHDW.GetRefCapnF, 3) & "]. The capacitance meter module may be broken. Please contact Northwind Instruments"
-            gUserMsgBox(msg, MsgBoxStyle.OkCancel)
+            If gUserMsgBox(msg, MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then
+                x12HGA.objx12.x6FE(0).PZTChannel = originalPZTChans(0)
+                x12HGA.objx12.x6FE(1).PZTChannel = originalPZTChans(1)
+                Exit Sub
+            End If
             CapRes = -4
         End If
 
@@ -129,15 +133,17 @@ Public Class clsPZTtest
                 If ChanRes < 0 Then ChanRes = 0
             End If
 
+            Dim loadFailed As Boolean = False
             For n2 = 2 To n
 
 
                 CMeterHDW.StartMeasure(s0, 0, s2) ' toggle one of the pulsematrix cells
-                If CMeterHDW.Present Then If Not CMeterHDW.LoadResultsNew Then Exit For
+                If CMeterHDW.Present Then If Not CMeterHDW.LoadResultsNew Then loadFailed = True : Exit For
                 Cap += CMeterHDW.GetCapacitance(PSTCount) / 1000
 
 
             Next
+            If loadFailed Then Exit For
 
             If CapRes <> 0 Then
                 Cap = CapRes
