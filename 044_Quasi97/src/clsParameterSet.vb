@@ -182,7 +182,11 @@ Public Class clsParameterSet
         ' the parsers are cleared.
         For Each aVI As VarItem In VarList.Where(Function(v) v.TestKey = tPtr.Key)
             GetVar(CurHdw.MRChannel, aVI.TestKey, aVI.ResultID, aVI.VarName.ToLower)
-            aVI.CurrentValue = lAWK(CurHdw.MRChannel).GetVar()(aVI.VarName.ToLower).Value
+            If lAWK(CurHdw.MRChannel).GetVar().ContainsKey(aVI.VarName.ToLower) Then
+                aVI.CurrentValue = lAWK(CurHdw.MRChannel).GetVar()(aVI.VarName.ToLower).Value
+            Else
+                aVI.CurrentValue = Nothing
+            End If
         Next
         For Each TF As paramItem In ParamList.Where(Function(p) p.TestKey = tPtr.Key)
             CollectOneValue(TF.ParamName, False)
@@ -209,7 +213,7 @@ Public Class clsParameterSet
             ' A formula is evaluated only when "x" could be bound to the linked result; otherwise
             ' the value is 0. The formula is lower-cased because every variable is defined in
             ' lower case.
-            If GetVar(chan, TF.TestKey, TF.ResultID, "x") = False Then
+            If GetVar(chan, TF.TestKey, TF.ResultID, "x") = False OrElse Not lAWK(chan).GetVar().ContainsKey("x") Then
                 valnew = 0
             Else
                 lAWK(chan).SetExpr(TF.FormulaOrValue.ToLower)
