@@ -44,17 +44,18 @@ Public Class clsPassword
         Password = ""
         Cancelled = False
         Caption = lCaption
-        If ofrmPassword Is Nothing OrElse ofrmPassword.IsDisposed Then
+        If ofrmPassword Is Nothing OrElse ofrmPassword.IsDisposed OrElse (Options <> 0 AndAlso Not ofrmPassword.btnCancel.Enabled) Then
+            If ofrmPassword IsNot Nothing Then ofrmPassword.Dispose()
             ofrmPassword = New frmPassword
         End If
         ' Options 0 is OK-only: narrowing the form to the cancel button's left edge hides that
-        ' button. Caption and the cleared text box are applied only on this path.
+        ' button. Caption and the cleared text box are applied on every call.
         If Options = 0 Then
             ofrmPassword.Width = ofrmPassword.btnCancel.Left
             ofrmPassword.btnCancel.Enabled = False
-            ofrmPassword.Text = Caption
-            ofrmPassword.txtPassword.Text = ""
         End If
+        ofrmPassword.Text = Caption
+        ofrmPassword.txtPassword.Text = ""
         myshowDialog(ofrmPassword)
         GetPassword = Cancelled
     End Function
