@@ -350,9 +350,11 @@ Public Class clsPopTest
         If Popcrn.Present Then
             'make sure rate threshold is just above resetable threshold
             ' Popcorn's threshold function has been scaled in +/- 5V corresponding to +/- 2V at Preamp output. ( align Preamp output at +/-2V)
+            Dim lRatePreampGain As Single = Popcrn.PreampRdxRdyGain
+            If lRatePreampGain = 0 Then lRatePreampGain = 1
             Dim uvolts_AmpEE As Single
             If ValidateItem(uVolts, "Popcorn Test: Rate Threshold", _
-                New Single() {8, Popcrn.RateThresholdMax / Popcrn.PreampRdxRdyGain * 1000000.0}) Then
+                New Single() {8, Popcrn.RateThresholdMax / lRatePreampGain * 1000000.0}) Then
                 'volts at TestPacket read back at Pream Rdx(Raw) divide by its gain. times 2V/5V. to be for Popcorn's threshold
                 If Popcrn.PreampRdxRdyGain = 0 Then
                 Else
