@@ -680,9 +680,9 @@ Public Class clsPopcorn
                 End If
 
                 If (-1 + PiperVal * RawOrigin) > 1 Then
-                    PiperVal = 1
+                    PiperVal = 1024
                 ElseIf (-1 + PiperVal * RawOrigin) < -1 Then
-                    PiperVal = -1
+                    PiperVal = 0
                 End If
 
 
