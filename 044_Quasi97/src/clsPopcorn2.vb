@@ -476,7 +476,7 @@ Imports ISIServdotNet
 
                 ' All six bytes go out in one transfer starting at HS_N1, filling registers 7 to
                 ' 12 in that order.
-                Call SetI2CWord(i2CRegs.HS_N1, i2c_data_str)
+                If Not SetI2CWord(i2CRegs.HS_N1, i2c_data_str) Then Throw New Exception("DCO divider registers were not acknowledged")
 
                 ' The DCO is unfrozen first, then NewFreq is written. The divider bytes must
                 ' already be in place when NewFreq is set.
@@ -1622,7 +1622,7 @@ Imports ISIServdotNet
         Dim sw As New CStopWatchMM
 
         Dim sampleStep As Single
-        Dim oldgain As Int16
+        Dim oldgain As Int16 = -1
         Dim firstv As Single
         Dim lastv As Single
         Dim intgot As Int32
@@ -1673,6 +1673,7 @@ Imports ISIServdotNet
                     GetI2CWord(0, vbuf)
 
                     If vbuf(0) = 0 Or vbuf(0) = 255 Then
+                        STState = False
 
                         ContFlag = gUserMsgBox("DCO Readback has failed. You will not be able to set different " & _
                                     "sampling rates. Do you wish to continue self-test", MsgBoxStyle.YesNo, "Quasi 97", 0) = MsgBoxResult.Yes
@@ -2227,7 +2228,7 @@ Imports ISIServdotNet
             Return False
         Finally
             ' The gain saved near the start is written back even when a step throws.
-            Popcrn.GainSelect = oldgain
+            If oldgain <> -1 Then Popcrn.GainSelect = oldgain
 
         End Try
 
