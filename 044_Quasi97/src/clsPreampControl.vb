@@ -449,9 +449,10 @@ Public MustInherit Class clsPreampControl
                     HSAUtils.Extratests = Nothing
                 End Try
             Else
-                ' This drops every runtime wrapper reference at once, so later calls through this
-                ' object fail.
+                ' This drops every runtime wrapper reference at once, so the reference is cleared
+                ' afterwards.
                 Marshal.FinalReleaseComObject(HSAUtils.Extratests)
+                HSAUtils.Extratests = Nothing
             End If
         End If
 
