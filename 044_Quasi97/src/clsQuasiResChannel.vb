@@ -250,6 +250,7 @@ Public Class clsQuasiResChannel
         Else
             stepDir = -1
         End If
+        mptr = SysParams.VIBias * stepDir
 
         'updated Vdut measurement
         Src.Level(c) = mptr
