@@ -575,7 +575,8 @@ Public Class ucIsolation
     End Sub
 
     Private Sub txtCycles_Leave(eventSender As System.Object, eventArgs As System.EventArgs) Handles txtCycles.LostFocus
-        OwnerTest.Cycles = Int16.Parse(txtCycles.Text)
+        Dim cyclesValue As Int16
+        If Int16.TryParse(txtCycles.Text, cyclesValue) Then OwnerTest.Cycles = cyclesValue
         txtCycles.Text = OwnerTest.Cycles
     End Sub
 
