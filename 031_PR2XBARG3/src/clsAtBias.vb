@@ -273,26 +273,26 @@ Public Class clsAtBias : Inherits clsQSTTestNET
         Catch ex As Exception
             MyMesgBox(ex.Message)
         End Try
-        ' There is no row yet for this setup, so an empty one is added. Update then inserts it
-        ' instead of updating.
-        If Tempadapter.Fill(Temptable) = 0 Then
-            Temptable.Rows.Add()
-        End If
-
-        Temptable.Rows(0).Item("Setup") = Setup
-        Temptable.Rows(0).Item("TestType") = mvarTestType
-        Temptable.Rows(0).Item("BiasRange") = mvarBiasRange
-        Temptable.Rows(0).Item("BiasUnit") = BiasUnits
-        Temptable.Rows(0).Item("Bias") = Bias
-        Temptable.Rows(0).Item("SeedBias") = mvarSeedBias
-        Temptable.Rows(0).Item("BiasSteps") = mvarBiasSteps
-        Temptable.Rows(0).Item("Averages") = Averages
-        Temptable.Rows(0).Item("MeasureGain") = MeasureGain
-        Temptable.Rows(0).Item("Use2Pt") = Use2PT
-        Temptable.Rows(0).Item("KeepBiasAfterTest") = KeepBiasAfterTest
-        Temptable.Rows(0).Item("StepDelay") = mvarStepDelayms
-        Temptable.Rows(0).Item("SoakTime") = mvarSoakTimems
         Try
+            ' There is no row yet for this setup, so an empty one is added. Update then inserts it
+            ' instead of updating.
+            If Tempadapter.Fill(Temptable) = 0 Then
+                Temptable.Rows.Add()
+            End If
+
+            Temptable.Rows(0).Item("Setup") = Setup
+            Temptable.Rows(0).Item("TestType") = mvarTestType
+            Temptable.Rows(0).Item("BiasRange") = mvarBiasRange
+            Temptable.Rows(0).Item("BiasUnit") = BiasUnits
+            Temptable.Rows(0).Item("Bias") = Bias
+            Temptable.Rows(0).Item("SeedBias") = mvarSeedBias
+            Temptable.Rows(0).Item("BiasSteps") = mvarBiasSteps
+            Temptable.Rows(0).Item("Averages") = Averages
+            Temptable.Rows(0).Item("MeasureGain") = MeasureGain
+            Temptable.Rows(0).Item("Use2Pt") = Use2PT
+            Temptable.Rows(0).Item("KeepBiasAfterTest") = KeepBiasAfterTest
+            Temptable.Rows(0).Item("StepDelay") = mvarStepDelayms
+            Temptable.Rows(0).Item("SoakTime") = mvarSoakTimems
             Tempadapter.Update(Temptable)
         Catch ex As Exception
             ExceptionHandler("StoreParameters", ex, ErrModID)
@@ -347,7 +347,11 @@ Public Class clsAtBias : Inherits clsQSTTestNET
                 KeepBiasAfterTest = CurRecord("KeepBiasAfterTest")
                 mvarStepDelayms = CurRecord("StepDelay")
                 mvarSoakTimems = CurRecord("SoakTime")
-                If ForceStore Then StoreParameters()
+                If ForceStore Then
+                    CurRecord.Close()
+                    Dbptr.Close()
+                    StoreParameters()
+                End If
             End If
         Catch ex As Exception
             ExceptionHandler("RestoreParameters", ex, ErrModID)
