@@ -205,7 +205,7 @@ Partial Public Class clsStaticCustom2Test
                 Dim rs As Short
                 Dim g As cls2xBarG3.eDACCHAN
                 Dim savegnd As Short, savegnd2 As Short, i As Short
-                Dim qs As Boolean
+                Dim qs As Boolean, saved As Boolean
                 Dim ch1elga As cls2xBarG3.eDACCHAN, ch1elgb As cls2xBarG3.eDACCHAN
                 Dim ch2elga As cls2xBarG3.eDACCHAN, ch2elgb As cls2xBarG3.eDACCHAN
 
@@ -237,6 +237,7 @@ Partial Public Class clsStaticCustom2Test
                     backprevsel(1) = .AuxBiasOnInReadMode(ch2elga)
                     qs = Main.QST.QuasiParameters.Start
                     restoreUnselected = Main.QST.SystemParameters.FloatUnselectedChannels
+                    saved = True
 
                     'ensure reader grounded and eliminate foreign signals
                     .ResistanceGainSelect = 3
@@ -303,29 +304,31 @@ Partial Public Class clsStaticCustom2Test
                     ExceptionHandler("Execute", x, ID)
                 Finally
 
-                    Main.QST.SystemParameters.FloatUnselectedChannels = restoreUnselected
-                    ' Start is written only if it differs from its value on entry.
-                    If qs <> Main.QST.QuasiParameters.Start Then Main.QST.QuasiParameters.Start = qs
+                    If saved Then
+                        Main.QST.SystemParameters.FloatUnselectedChannels = restoreUnselected
+                        ' Start is written only if it differs from its value on entry.
+                        If qs <> Main.QST.QuasiParameters.Start Then Main.QST.QuasiParameters.Start = qs
 
-                    'restore saved estring
-                    .DeviceType = savegnd2
-                    .ISOGroundReturns = gndmuxAddr
-                    .ISOGroundOutputs = i
-                    .ISOMuxAddr = savegnd
+                        'restore saved estring
+                        .DeviceType = savegnd2
+                        .ISOGroundReturns = gndmuxAddr
+                        .ISOGroundOutputs = i
+                        .ISOMuxAddr = savegnd
 
-                    'restore prev res gain
-                    .ResistanceGainSelect = rs
+                        'restore prev res gain
+                        .ResistanceGainSelect = rs
 
-                    .MuxAddr = savemux
+                        .MuxAddr = savemux
 
-                    ' The channel settings are restored before SafeSwitch reapplies the saved
-                    ' pins, mode and biases.
-                    .SafeSwitch(ch1elga, emode(0), chnlModes(0), diagBias(0, 0), diagBias(0, 1), muxa(0))
-                    .AuxBiasOnInReadMode(ch1elga) = backprevsel(0)
-                    ' If both channels resolve to the same DAC channel, it is restored only once.
-                    If ch1elga <> ch2elga Then
-                        .SafeSwitch(ch2elga, emode(1), chnlModes(1), diagBias(1, 0), diagBias(1, 1), muxa(1))
-                        .AuxBiasOnInReadMode(ch2elga) = backprevsel(1)
+                        ' The channel settings are restored before SafeSwitch reapplies the saved
+                        ' pins, mode and biases.
+                        .SafeSwitch(ch1elga, emode(0), chnlModes(0), diagBias(0, 0), diagBias(0, 1), muxa(0))
+                        .AuxBiasOnInReadMode(ch1elga) = backprevsel(0)
+                        ' If both channels resolve to the same DAC channel, it is restored only once.
+                        If ch1elga <> ch2elga Then
+                            .SafeSwitch(ch2elga, emode(1), chnlModes(1), diagBias(1, 0), diagBias(1, 1), muxa(1))
+                            .AuxBiasOnInReadMode(ch2elga) = backprevsel(1)
+                        End If
                     End If
                 End Try
 
