@@ -33,43 +33,46 @@ Public Class clsStaticContactFailure
         ' is dropped.
         Dim ExpectedHeadShort As Short = Math.Abs(CInt(QST.Barx2G3Parameters.Gen3B))
 
-        nCycles = test.Cycles
-        For I = 1 To nCycles
-            Status = "NONE"
+        Try
+            nCycles = test.Cycles
+            For I = 1 To nCycles
+                Status = "NONE"
 
-            ' Check the MR for a pin failure
-            ch = QST.SystemParameters.MRChannel
-            Dim vbBias As Single = QST.QSTHardware.GetBias(ch)
+                ' Check the MR for a pin failure
+                ch = QST.SystemParameters.MRChannel
+                Dim vbBias As Single = QST.QSTHardware.GetBias(ch)
 
-            nWhatSingle = QST.Hardware.HReadLoGain(ch, test.Average, 0)
-            ' Channel 0 is paired with Input1 and register mask &H100; any other channel uses
-            ' Input2 and &H80.
-            If ch = 0 Then
-                nWhatBits = QST.Barx2G3Parameters.GetRegBits(8, &H100)
-                nWhatShort = QST.Hardware.Input1
-            Else
-                nWhatBits = QST.Barx2G3Parameters.GetRegBits(8, &H80)
-                nWhatShort = QST.Hardware.Input2
-            End If
-
-            ' Pin 1 takes precedence: a matching fault line is reported even when the voltage is
-            ' near zero. Otherwise, a reading under 5 mV in magnitude gives Pin 2, else the status
-            ' stays NONE.
-            If nWhatShort = ExpectedHeadShort Then
-                Status = "Pin 1"
-            Else
-                If Math.Abs(nWhatSingle) < 0.005 Then
-                    Status = "Pin 2"
+                nWhatSingle = QST.Hardware.HReadLoGain(ch, test.Average, 0)
+                ' Channel 0 is paired with Input1 and register mask &H100; any other channel uses
+                ' Input2 and &H80.
+                If ch = 0 Then
+                    nWhatBits = QST.Barx2G3Parameters.GetRegBits(8, &H100)
+                    nWhatShort = QST.Hardware.Input1
+                Else
+                    nWhatBits = QST.Barx2G3Parameters.GetRegBits(8, &H80)
+                    nWhatShort = QST.Hardware.Input2
                 End If
-            End If
 
-            test.colResults.item(1).AddResult("Pin Failure", Status, I)
-            test.colResults.item(1).AddResult("Contact Fault Line", nWhatShort, I)
-            test.colResults.item(1).AddResult("Head Voltage (V)", nWhatSingle, I)
-            test.colResults.item(1).AddResult("CND 2", nWhatBits, I)
-        Next
-        ' Restores the clamp, including when Cycles is zero or negative and the loop never ran.
-        QST.Barx2G3Parameters.ClampVoltage = vbParam
+                ' Pin 1 takes precedence: a matching fault line is reported even when the voltage is
+                ' near zero. Otherwise, a reading under 5 mV in magnitude gives Pin 2, else the status
+                ' stays NONE.
+                If nWhatShort = ExpectedHeadShort Then
+                    Status = "Pin 1"
+                Else
+                    If Math.Abs(nWhatSingle) < 0.005 Then
+                        Status = "Pin 2"
+                    End If
+                End If
+
+                test.colResults.item(1).AddResult("Pin Failure", Status, I)
+                test.colResults.item(1).AddResult("Contact Fault Line", nWhatShort, I)
+                test.colResults.item(1).AddResult("Head Voltage (V)", nWhatSingle, I)
+                test.colResults.item(1).AddResult("CND 2", nWhatBits, I)
+            Next
+        Finally
+            ' Restores the clamp, including when Cycles is zero or negative and the loop never ran.
+            QST.Barx2G3Parameters.ClampVoltage = vbParam
+        End Try
     End Sub
 
     Public Sub Initialize(ByRef test As Object) Implements PreampBaseNET.iPreampTest.Initialize
