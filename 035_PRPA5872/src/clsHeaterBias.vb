@@ -138,6 +138,7 @@ Public Class clsHeaterBias
             ' 1.0 V / 0.00413 = 242.1 rounds to 242, giving 0.99946 V. Each Max equals 1023 steps
             ' (4.225 / 0.00413, 168.795 / 0.165), which is &H3FF.
             count = (value / RangeResolutions(_BiasUnit, 0))
+            If count > &H3FF Then count = &H3FF
             OutVal = count * RangeResolutions(_BiasUnit, 0)
         End If
         ' Read mode writes register 2; write mode writes register 1.
