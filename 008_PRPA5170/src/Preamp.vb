@@ -379,6 +379,7 @@ Public Class Preamp
             ' The list index is the 3-bit gain code in register 0, so Value must equal one of the
             ' table entries exactly.
             DataBit = CShort(RDxRDyGainARR.FindIndex(Function(o) o = Value))
+            If DataBit < 0 Then Exit Property
             pIO.SetRegBits(0, &H1C00S, DataBit)
             mvarPreampRdxRdyGain = Value
             mvarPreampRdxRdyGain = Value

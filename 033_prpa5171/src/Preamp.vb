@@ -303,6 +303,7 @@ Public Class Preamp
             PreampRdxRdyGain = mvarPreampRdxRdyGain
         End Get
         Set(ByVal Value As Single)
+            If Not RDxRDyGainARR.Contains(Value) Then Exit Property
             pIO.SetRegBits(Reg0.addr, Reg0.GAIN, CShort(RDxRDyGainARR.FindIndex(Function(o) o = Value)))
             mvarPreampRdxRdyGain = Value
         End Set

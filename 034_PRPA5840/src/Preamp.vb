@@ -96,6 +96,7 @@ Public Class Preamp
             Return mvarPreampRdxRdyGain
         End Get
         Set(ByVal Value As Single)
+            If Not RDxRDyGainARR.Contains(Value) Then Exit Property
             ' The position of the gain in the host's gain list is the code.
             pIO.SetRegBits(0, &H1C00, CShort(RDxRDyGainARR.IndexOf(Value)))
             mvarPreampRdxRdyGain = Value
