@@ -251,7 +251,7 @@ Public Class clsAtBias : Inherits clsQSTTestNET
         End Get
         Set(ByVal Value As Byte)
             Dim v As Short = Value
-            If ValidateItem(v, 0, 5) Then mvarMeasureGain = v
+            If ValidateItem(v, 0, 4) Then mvarMeasureGain = v
         End Set
     End Property
 
