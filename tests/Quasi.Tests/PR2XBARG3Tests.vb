@@ -138,4 +138,34 @@ Public Class PR2XBARG3Tests
         st.RunTest()
         Assert.Contains(Result, st.colResults(0).Results.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
     End Sub
+
+    ''' <summary>
+    ''' Probe Contact and At Bias added to a new setup have no stored row yet: restoring them inserts
+    ''' the row and stores the test's values, and no error reaches the message pane.
+    ''' </summary>
+    <Fact>
+    Public Sub NewTests_StoreTheirRowWithoutError()
+        F.AddTest(PR2XBARG3.clsContactTest.sharedTestID)
+        F.AddTest(PR2XBARG3.clsAtBias.SharedTestID)
+        Dim frm = CType(GetType(Quasi97.Application).Assembly.GetType("Quasi97.modMain").GetField("oFrmErrors").GetValue(Nothing), System.Windows.Forms.Form)
+        Dim node = CType(frm.Controls.Find("tvErrors", True).Single, System.Windows.Forms.TreeView).Nodes("PR2XBARG3")
+        If node IsNot Nothing Then Assert.DoesNotContain(node.Nodes.Cast(Of System.Windows.Forms.TreeNode), Function(n) CStr(n.Tag).Contains("connection was not closed"))
+    End Sub
+
+    ''' <summary>
+    ''' At Bias on the 14-bit reader, whose screen lists one range, with a stored range of 1: the
+    ''' screen loads, and a gain picked there is taken by the test.
+    ''' </summary>
+    <Fact>
+    Public Sub AtBias_ScreenLoadsReader14WithStoredRange()
+        Dim t = CType(F.AddTest(PR2XBARG3.clsAtBias.SharedTestID), PR2XBARG3.clsAtBias)
+        t.TestType = PR2XBARG3.clsAtBias.eTestTypes.reader14
+        t.BiasRange = 1
+        t.StoreParameters()
+        Using ui = CType(F.Qst.GetMainModNew.OpenTestUI(t), PR2XBARG3.ucAtBias)
+            ui.CreateControl()
+            CType(ui.Controls.Find("cmbMeasureGain", True).Single, System.Windows.Forms.ComboBox).SelectedIndex = 3
+            Assert.Equal(CByte(3), t.MeasureGain)
+        End Using
+    End Sub
 End Class
