@@ -105,4 +105,18 @@ Public Class PreampDriversIITests
             Qst.QSTHardware.TesterConfigExt = saved
         End Try
     End Sub
+
+    ''' <summary>
+    ''' PA5872's sensor (TA) and heater sources allow a level above Max (the limit is not strict):
+    ''' it programs Max, the most their register fields hold, and the source reports that.
+    ''' </summary>
+    <Fact>
+    Public Sub PRPA5872_LevelAboveMaxProgramsMax()
+        Choose("PA5872", "PRPA5872")
+        For Each c In {"Sensor", "FHD"}
+            Dim src As Object = CObj(Qst.ChannelManager.BaseChannels.Find(Function(b) b.CHName = c).objPtr).Src
+            src.Level(0) = 2 * src.Max
+            Assert.Equal(CDbl(src.Max), CDbl(src.Level(0)), 3)
+        Next
+    End Sub
 End Class
