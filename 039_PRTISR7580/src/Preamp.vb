@@ -763,17 +763,18 @@ Partial Public Class Preamp
 
         Select Case EventID
             Case ExternalEventNames(ExtEventNames.eenWFHDV).EventID
-                ' Zero is always accepted (off) as well as the min-max range. FHDEN and SensEN are
-                ' not checked, so isValidParam keeps the value it had on entry.
-                isValidParam = ((Val(StressParam) = 0) Or ((Val(StressParam) >= FHDVMin) And (Val(StressParam) <= FHDVMax)))
+                ' Zero is always accepted (off) as well as the min-max range; text that is not a
+                ' number is not. FHDEN and SensEN are not checked, so isValidParam keeps the value it
+                ' had on entry.
+                isValidParam = IsNumeric(StressParam) And ((Val(StressParam) = 0) Or ((Val(StressParam) >= FHDVMin) And (Val(StressParam) <= FHDVMax)))
             Case ExternalEventNames(ExtEventNames.eenRFHDV).EventID
-                isValidParam = ((Val(StressParam) = 0) Or ((Val(StressParam) >= FHDVMin) And (Val(StressParam) <= FHDVMax)))
+                isValidParam = IsNumeric(StressParam) And ((Val(StressParam) = 0) Or ((Val(StressParam) >= FHDVMin) And (Val(StressParam) <= FHDVMax)))
             Case ExternalEventNames(ExtEventNames.eenSensBias).EventID
-                isValidParam = ((Val(StressParam) = 0) Or ((Val(StressParam) >= SensBiasMin) And (Val(StressParam) <= SensBiasMax)))
+                isValidParam = IsNumeric(StressParam) And ((Val(StressParam) = 0) Or ((Val(StressParam) >= SensBiasMin) And (Val(StressParam) <= SensBiasMax)))
             Case ExternalEventNames(ExtEventNames.eenRFHDP).EventID
-                isValidParam = ((Val(StressParam) = 0) Or ((Val(StressParam) >= FHDPMin) And (Val(StressParam) <= FHDPMax)))
+                isValidParam = IsNumeric(StressParam) And ((Val(StressParam) = 0) Or ((Val(StressParam) >= FHDPMin) And (Val(StressParam) <= FHDPMax)))
             Case ExternalEventNames(ExtEventNames.eenWFHDP).EventID
-                isValidParam = ((Val(StressParam) = 0) Or ((Val(StressParam) >= FHDPMin) And (Val(StressParam) <= FHDPMax)))
+                isValidParam = IsNumeric(StressParam) And ((Val(StressParam) = 0) Or ((Val(StressParam) >= FHDPMin) And (Val(StressParam) <= FHDPMax)))
         End Select
     End Sub
 
