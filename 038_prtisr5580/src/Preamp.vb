@@ -275,6 +275,7 @@ Public Class Preamp
             ' The gain must be one of the entries of RDxRDyGainARR. Its position is the 3-bit code
             ' in the top bits of register 17, whose low nibble holds the head number.
             Dim ind As Integer = RDxRDyGainARR.FindIndex(Function(o) (o = value))
+            If ind < 0 Then Exit Property
             pIO.SetRegBits(17, &HE0S, ind)
             mvarPreampRdxRdyGain = value
         End Set

@@ -280,8 +280,9 @@ Partial Public Class Preamp
         Set(ByVal Value As Single)
             Dim bits As Short
             ' Value must equal one of the RDxRDyGainARR entries exactly. The matching index is the
-            ' register code, and FindIndex returns -1 when nothing matches.
+            ' register code; a value that matches none is not written.
             bits = RDxRDyGainARR.FindIndex(Function(gain As Single) gain = Value)
+            If bits < 0 Then Exit Property
             pIO.SetRegBits(CShort(17), CShort(224), CShort(bits)) 'write gain value to preamp
             mvarPreampRdxRdyGain = Value
         End Set
