@@ -38,11 +38,12 @@ Public Class FHDTest
 
         For tick = 1 To test.Cycles
 
-            ' Each cycle ends at 0.9 V. A zero saved setting restarts every cycle at 0.5 V. A
-            ' nonzero one is used only in the first cycle; later single-point readings are taken
-            ' at 0.9 V.
+            ' Each cycle ends at 0.9 V, so every cycle starts again at the saved setting, or at
+            ' 0.5 V when that is zero.
             If VrfhdSetting = 0 Then
                 Pr.RFHDV = CSng(0.5)
+            Else
+                Pr.RFHDV = VrfhdSetting
             End If
 
             t = CSng(Timer)
