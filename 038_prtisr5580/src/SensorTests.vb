@@ -10,7 +10,7 @@ Public Class SensorTests
     Sub Execute(ByRef test As Object) Implements PreampBaseNET.iPreampTest.Execute
         Dim intCycle As Integer
         Dim objPreamp As PreampBaseNET.iPreampIO
-        Dim sngStartTime As Single
+        Dim sngStartTime As Double
         Dim sngSensorVolts As Single
         Dim sngSensorBaseline As Single
         Dim sngSensorFactor As Single

@@ -67,7 +67,7 @@ Public Class TempHumTest
         Dim n As Integer 'Loop counter
         Dim cycles As Integer
         Dim buff(7) As Integer
-        Dim t1 As Single
+        Dim t1 As Double
         Dim lowest2 As Single = -6
         Dim highest2 As Single = 125
         Dim temp2 As Single

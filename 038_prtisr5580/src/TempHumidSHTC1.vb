@@ -110,7 +110,7 @@ Public Class TempHumidSHTC1 : Implements iPreampTest
         Dim Humid As Single
         Dim Temp As Single
         Dim IDGet(7) As Integer
-        Dim t1 As Single
+        Dim t1 As Double
 
         ' Set before the cycle loop and put back to 0 after it. An exception inside the loop skips
         ' the reset.

@@ -10,7 +10,7 @@ Public Class WriteRes
 
     Sub Execute(ByRef test As Object) Implements PreampBaseNET.iPreampTest.Execute
 
-        Dim Timer0 As Single
+        Dim Timer0 As Double
         Dim R_Write As Single
         Dim head As Integer
         Dim io = Pr.InterfaceObj
