@@ -143,6 +143,7 @@ Option Explicit On
                 qst.HSABuffBoardParams.SetRegBits(1, &H4000, 1)
                 'write address, command=0x297F, q param=0x1321_D657_3317, command=0x17A5, temp=0x7F7F (twice related to feram issue where first write is ignored
                 EEI2CSpecial(eI2C.ereset)
+                EEI2CSpecial(eI2C.estart)
                 Hdw.SerialWrite(reg)
 
                 EEI2CSpecial(eI2C.eAcknowledge)
