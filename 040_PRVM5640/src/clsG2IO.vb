@@ -67,6 +67,7 @@ Public Class clsG2IO
             Finally
                 CurHdw.SerialEnable(1S, 0)
             End Try
+            CurHdw.SetRegBits(&HA0S, &H4S, &H4S)
         Catch ex As Exception
             ExceptionHandler(ex, "GetRegister", "")
         End Try
