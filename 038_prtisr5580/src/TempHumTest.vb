@@ -10,6 +10,8 @@ Public Class TempHumTest
     End Property
 
     Private mvarID As String = "Temp-Humidity"
+    ' Cleared when any acknowledge in the cycle fails; the cycle then records no results.
+    Private bAcked As Boolean
     Private SENSORADDRWR(7) As Integer
     Private SENSORADDRRD(7) As Integer
     Private TEMPHOLD(7) As Integer
@@ -81,6 +83,7 @@ Public Class TempHumTest
         cycles = test.Cycles
 
         For n = 1 To cycles
+            bAcked = True
 
             ' This bit is set before any bus traffic and cleared only after both readings, so it
             ' stays held through both transactions.
@@ -165,8 +168,10 @@ Public Class TempHumTest
             temp2 = (lowest2) + ((highest2 * adclevelH) / 65536)
 
             ' The result names must match the strings registered in Initialize exactly.
-            test.colResults.Item(1).AddResult("HG Temperature (C)", temp, n)
-            test.colResults.Item(1).AddResult("Humidity (%RH)", temp2, n)
+            If bAcked Then
+                test.colResults.Item(1).AddResult("HG Temperature (C)", temp, n)
+                test.colResults.Item(1).AddResult("Humidity (%RH)", temp2, n)
+            End If
         Next n
 
     End Sub
@@ -190,6 +195,7 @@ Public Class TempHumTest
                 Call Hdw.SetRegBits(&HA0, &H84, &H0)
                 ' Returns True only when the register bit reads 0 during the clock pulse.
                 EEI2CSpecial = (Hdw.GetRegBits(&HB0, 16) = 0)
+                If Not EEI2CSpecial Then bAcked = False
                 Call Hdw.SetRegBits(&HA0, &H84, &H4)
             Case eI2C.estop
                 '*****I2C  to generate stop bit  *******************

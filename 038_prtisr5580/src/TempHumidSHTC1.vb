@@ -5,6 +5,8 @@ Imports PreampBaseNET
 ''' </summary>
 Public Class TempHumidSHTC1 : Implements iPreampTest
     Private mvarID As String = "Temp-Humid-SHTC1"
+    ' Cleared when any acknowledge in the cycle fails; the cycle then records no results.
+    Private bAcked As Boolean
 
     Private SENSORADDRWR(7) As Integer
     Private SENSORADDRRD(7) As Integer
@@ -117,6 +119,7 @@ Public Class TempHumidSHTC1 : Implements iPreampTest
         Call Hdw.MiscIO(2)
 
         For i = 1 To test.Cycles
+            bAcked = True
 
             ' Set before each cycle's bus traffic and cleared after its stop condition.
             qst.HSABuffBoardParams.SetRegBits(1, &H4000, 1)
@@ -204,9 +207,11 @@ Public Class TempHumidSHTC1 : Implements iPreampTest
 
 
             ' The cycle index i starts at 1.
-            test.colResults.Item(1).AddResult("HG Temperature (C)", Temp, i)
+            If bAcked Then
+                test.colResults.Item(1).AddResult("HG Temperature (C)", Temp, i)
 
-            test.colResults.Item(1).AddResult("Humidity (%RH)", Humid, i)
+                test.colResults.Item(1).AddResult("Humidity (%RH)", Humid, i)
+            End If
 
         Next i
         Call Hdw.MiscIO(0)
@@ -252,6 +257,7 @@ Public Class TempHumidSHTC1 : Implements iPreampTest
                 'has not been programmed yet.
 
                 EEI2CSpecial = ((Hdw.GetRegBits(&HB0, &H10) = 0))
+                If Not EEI2CSpecial Then bAcked = False
                 'keep clock low
                 Hdw.SetRegBits(&HA0, &H84, &H4)
             Case eI2C.estop
