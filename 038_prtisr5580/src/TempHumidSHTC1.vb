@@ -167,8 +167,9 @@ Public Class TempHumidSHTC1 : Implements iPreampTest
             Hdw.SerialWrite(SENSORADDRRD)
             EEI2CSpecial(eI2C.eAcknowledge)
 
-            ' Six reads follow, each acknowledged. Only the first, second, fourth and fifth bytes
-            ' are used, so changing the number of reads moves which bytes become the results.
+            ' Six reads follow, each but the last acknowledged. Only the first, second, fourth and
+            ' fifth bytes are used, so changing the number of reads moves which bytes become the
+            ' results.
             Hdw.SerialRead(IDGet)  'get bits back
             EEI2CSpecial(eI2C.eAckSensor)
 
@@ -191,7 +192,7 @@ Public Class TempHumidSHTC1 : Implements iPreampTest
             EEI2CSpecial(eI2C.eAckSensor)
             HumidLSBVal = EEXGetByte(IDGet, 0)
             Hdw.SerialRead(IDGet)  'get bits back
-            EEI2CSpecial(eI2C.eAckSensor)
+            EEI2CSpecial(eI2C.eNAckSensor)
             EEI2CSpecial(eI2C.estop)
 
             qst.HSABuffBoardParams.SetRegBits(1, &H4000, 0)
