@@ -116,4 +116,12 @@ Public Class PreampDriversTests
         Assert.Contains("Writer Resistance", Choose("PRTISR7580", "PRTISR7580"))
         Assert.Contains("FHD Read Voltage (V)", RunStatic("FHD Test"))
     End Sub
+
+    ''' <summary>With no tester the sensor reads 0 counts, 0.035 mV; the bias goes under its own name.</summary>
+    <Fact>
+    Public Sub PRTISR7580_SensorTestsRecordVoltageAsVoltage()
+        Choose("PRTISR7580", "PRTISR7580")
+        RunStatic("Sensor Tests")
+        Assert.Equal(0.035, CDbl(LastStaticResult("Sensor Voltage (mV)")), 3)
+    End Sub
 End Class
