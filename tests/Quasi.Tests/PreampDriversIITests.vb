@@ -119,4 +119,14 @@ Public Class PreampDriversIITests
             Assert.Equal(CDbl(src.Max), CDbl(src.Level(0)), 3)
         Next
     End Sub
+
+    ''' <summary>The voltage FHD Precision Test records goes under the name it registers.</summary>
+    <Fact>
+    Public Sub Prtisr5580_FHDPrecisionTestRegistersItsVoltage()
+        Choose("TISR5580A8", "prtisr5580")
+        Assert.Contains("FHD Precision Voltage (mV)", RunStatic("FHD Precision Test"))
+        Dim st = Qst.QuasiParameters.TestList.Values.OfType(Of Quasi97.StaticTests).OrderBy(Function(t) t.Setup).Last
+        st.RegisterResults()
+        Assert.Contains("FHD Precision Voltage (mV)", st.colResultNames.Select(Function(r) r.ResultID))
+    End Sub
 End Class
