@@ -475,18 +475,18 @@ Public Class Options
                     ' A database row is consumed only when its Ch equals the slot index; any other
                     ' slot gets defaults. Example: stored Ch 0, 1, 3 gives slot 2 the label "Hd
                     ' 2", and the Ch 3 row fills slot 3.
-                    DBRDPTR.Read()
+                    Dim hasRow As Boolean = DBRDPTR.Read()
 
                     For tI = 0 To CShort(tIR - 1)
-                        hdSelect.Item(tI, HDSelEnum.HDNum) = (DBRDPTR("Ch"))
+                        hdSelect.Item(tI, HDSelEnum.HDNum) = tI
 
-                        If DBRDPTR("Ch") = tI Then
+                        If hasRow AndAlso DBRDPTR("Ch") = tI Then
                             hdSelect.Item(tI, HDSelEnum.hdenablenew) = (DBRDPTR("Enable"))
 
                             hdSelect.Item(tI, HDSelEnum.HDLabelNew) = (DBRDPTR("Name"))
 
                             hdSelect.Item(tI, HDSelEnum.HDDispOrder) = (DBRDPTR("DisplayOrder"))
-                            DBRDPTR.Read()
+                            hasRow = DBRDPTR.Read()
                         Else
                             hdSelect.Item(tI, HDSelEnum.hdenablenew) = True
                             hdSelect.Item(tI, HDSelEnum.HDLabelNew) = "Hd " & CStr(tI)
@@ -772,6 +772,9 @@ Public Class Options
                                 R = Quasi.TestListLegacy(LGI.TestKey)
                                 Resultname = R.TestID
                                 TS = R.Setup
+                            Else
+                                Resultname = ""
+                                TS = -1
                             End If
                         Else
                             Resultname = LGI.TestKey
