@@ -216,7 +216,7 @@ Public Class Grading
         Try
 
             If DbStr = "" Then
-                If dbPtr.State = ConnectionState.Closed Then
+                If dbPtr IsNot Nothing AndAlso dbPtr.State <> ConnectionState.Closed Then
                     dbPtr.Close()
                 End If
                 dbPtr = Nothing
