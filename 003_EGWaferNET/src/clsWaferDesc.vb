@@ -732,7 +732,7 @@ Public Class clsWaferDesc
             Try
                 If dbName = "" Then
                     If dBasePTR IsNot Nothing Then
-                        If dBasePTR.State = System.Data.ConnectionState.Closed Then dBasePTR.Close()
+                        If dBasePTR.State <> System.Data.ConnectionState.Closed Then dBasePTR.Close()
                     End If
                     dBasePTR = Nothing
 
