@@ -303,11 +303,8 @@ Partial Public Class QuasiCls
                 Paste2DinExcel(ExcelWB, LastRow, nH, ResultData)
             End If
 
-            ' Because And binds tighter than Or, a TransferFunctionTest with LogTransferRawData
-            ' set logs raw data whatever CustomLogVector bit 32 or IsTestAvailbleForRawDataLogging
-            ' say.
-            If (CustomLogVector And 32) = 0 And OptParams.IsTestAvailbleForRawDataLogging(TShell) And (OptParams.LogRawData And Not TypeOf TShell.Test Is TransferFunctionTest) _
-                    Or OptParams.LogTransferRawData And TypeOf TShell.Test Is TransferFunctionTest Then
+            If (CustomLogVector And 32) = 0 And OptParams.IsTestAvailbleForRawDataLogging(TShell) And ((OptParams.LogRawData And Not TypeOf TShell.Test Is TransferFunctionTest) _
+                    Or (OptParams.LogTransferRawData And TypeOf TShell.Test Is TransferFunctionTest)) Then
                 '==== Laboratory Raw DATA =================
 
                 Dim locResultStrings(,) As String = Nothing
