@@ -413,7 +413,7 @@ Partial Public Class QuasiCls
                         End If
                         ' The header and info rows are already written when this throws. The
                         ' exception is caught below, so the save check still runs.
-                        If Not lastData + RowSize <= 65536 Then Throw New Exception("Log File Reached Excel Row Limit.  Pleaes create new log file.")
+                        If Not lastData + RowSize - 1 <= 65536 Then Throw New Exception("Log File Reached Excel Row Limit.  Pleaes create new log file.")
                         Paste2DinExcel(ExcelWB, lastData, LastCol, ldData)
                     End If
                 End If
