@@ -200,4 +200,35 @@ Public Class SystemScreensTests
         End Try
         Assert.False(CBool(m.GetField("gRandomTestResultsMode").GetValue(Nothing)))
     End Sub
+
+    ''' <summary>A head past the setup's stored head rows (here the last one) takes the default label on restore.</summary>
+    <Fact>
+    Public Sub HeadSelect_HeadPastTheStoredRowsRestoresWithDefaults()
+        Dim opt = F.Qst.OptionsParameters
+        Dim last = CShort(F.Qst.SystemParameters.NumberOfHeads - 1)
+        Quasi97TestsTests.Errors(F).Nodes.Clear()
+        Using c As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & F.Qst.QuasiParameters.SetupTmpFileName)
+            c.Open()
+            Using cmd As New System.Data.OleDb.OleDbCommand("DELETE * FROM Heads WHERE Ch=?", c)
+                cmd.Parameters.AddWithValue("@Ch", CInt(last))
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Try
+            opt.RestoreParameters()
+            Quasi97TestsTests.AssertNoErrors(F)
+            Assert.Equal("Hd " & last, CStr(opt.hdSelect(last, Quasi97.Options.HDSelEnum.HDLabelNew)))
+        Finally
+            opt.StoreParameters()
+        End Try
+    End Sub
+
+    ''' <summary>A part ID verify string with "?" takes any part ID that starts as the string does before it.</summary>
+    <Fact>
+    Public Sub PartIDVerify_QuestionMarkTakesAnyRest()
+        Dim d = F.Qst.DesignatorsParameters
+        Assert.True(d.ValidateString("AB1234", "AB?"))
+        Assert.True(d.ValidateString("AB1234", "#B?"))
+        Assert.False(d.ValidateString("XB1234", "AB?"))
+    End Sub
 End Class
