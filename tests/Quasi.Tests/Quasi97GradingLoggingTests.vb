@@ -131,4 +131,33 @@ Public Class Quasi97GradingLoggingTests
         File.Delete(name & ".xlsx")
         Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(text, ">" & t.TestID & "\." & t.UserName & "<").Count)
     End Sub
+
+    ''' <summary>A grade set is stored again while the other sets hold more than 101 grade names.</summary>
+    <Fact>
+    Public Sub Grades_SetStoredAmongManyGradeNames()
+        Dim grading = F.Qst.GradingParameters
+        Using c As New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & F.Qst.QuasiParameters.SetupTmpFileName)
+            c.Open()
+            For i = 0 To 102
+                Using cmd As New OleDbCommand("INSERT INTO AltGradeNames (SetName,DefaultSet,GradeID,GradeName,GradePriority,Enable,Color,Heads) VALUES (?,?,?,?,?,?,?,?)", c)
+                    For Each v In New Object() {If(i = 0, "Big", "Many"), False, 1000 + i, "G" & i, i, True, 2, ""}
+                        cmd.Parameters.AddWithValue("@p", v)
+                    Next
+                    cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+        Try
+            grading.RestoreSets()
+            grading.CurGradeSet = "Big"
+            grading.StoreParameters()
+            Quasi97TestsTests.AssertNoErrors(F)
+            grading.CurGradeSet = "Big"
+            Assert.Equal({"G0"}, Enumerable.Range(0, grading.GradeNames.Upperbound(1) + 1).Select(Function(i) CStr(grading.GradeNames(i, 0))))
+        Finally
+            grading.CurGradeSet = "_Primary"
+            grading.RemoveSet("Big")
+            grading.RemoveSet("Many")
+        End Try
+    End Sub
 End Class
