@@ -298,7 +298,7 @@ Partial Public Class QuasiCls
             'no external venders calls LogResults, excluding myself, increasing risk quasi's event handler 
             'no longer passes the correct Inhibit as ByRef value
             If Not Inhibit Then
-                TestObjPtr = TestObj(test)
+                TestObjPtr = If(TypeOf test Is String, TestObj(CStr(test)), TestObj(test))
                 ' Exit Sub here, like the early Return above, leaves without raising
                 ' LogResultsTerminate. Only the normal, inhibited and exception paths reach the
                 ' event at the end.
