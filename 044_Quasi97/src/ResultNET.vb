@@ -262,9 +262,9 @@ Public Class ResultNet
                     ' mulval 1000 and addval 0 counts as 2000.
                     NormParams.GetNormParams(CStr(Results.Rows(j).Item(0)), mulval, addval)
                     For k = 0 To NoOfDataSamp 'Loop through data 
-                        ' The scan stops at the first row whose column j (not j + StrtCol) is
+                        ' The scan stops at the first row whose column j + StrtCol is
                         ' non-numeric, and later rows are not counted.
-                        If IsNumeric(Data.Rows(k).Item(j)) Then
+                        If IsNumeric(Data.Rows(k).Item(j + StrtCol)) Then
                             RawD = myCDbl(Data.Rows(k).Item(j + StrtCol))
                             curval = RawD * mulval + addval
                             If UseAllDataValues Or curval <> DataValueToIgnore Then
@@ -299,7 +299,7 @@ Public Class ResultNet
                         ' With no counted rows, column 1, MIN and MAX show the last Data row to 2
                         ' places, and RANGE and STD are 0.
                         Results.Rows(j).Item(1) = FormatNumber(myCDbl(Data.Rows(NoOfDataSamp).Item(j + StrtCol)), 2, TriState.True, False, False)
-                        Results.Rows(j).Item(MaxStatColumn + 1) = FormatNumber(myCDbl(Data.Rows(NoOfDataSamp).Item(j)), 2, TriState.True, False, False)
+                        Results.Rows(j).Item(MaxStatColumn + 1) = FormatNumber(myCDbl(Data.Rows(NoOfDataSamp).Item(j + StrtCol)), 2, TriState.True, False, False)
                         Results.Rows(j).Item(CInt(StatColumns.RANGECOL)) = 0
                         Results.Rows(j).Item(CInt(StatColumns.stdCOL)) = 0
                         Results.Rows(j).Item(CInt(StatColumns.minCOL)) = FormatNumber(myCDbl(Data.Rows(NoOfDataSamp).Item(j + StrtCol)), 2, TriState.True, False, False)
