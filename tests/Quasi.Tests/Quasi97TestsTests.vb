@@ -290,4 +290,33 @@ Public Class Quasi97TestsTests
         AssertNoErrors()
         Assert.Single(CType(sh.TestPtr, Quasi97.clsProdMonTest).colResults)
     End Sub
+
+    ''' <summary>An empty Write Frequency, which the test allows, runs at the system's write frequency.</summary>
+    <Fact>
+    Public Sub StaticTests_RunWithAnEmptyWriteFrequency()
+        Dim t = CType(F.AddTest("Static Tests"), Quasi97.StaticTests)
+        t.Frequency = Nothing
+        Run(t)
+    End Sub
+
+    ''' <summary>
+    ''' A head chosen on the 12x HGA tester configuration, whose tooling leaves the head to be recorded,
+    ''' becomes the current head.
+    ''' </summary>
+    <Fact>
+    Public Sub CurrentHead_ChosenOn12xHGABecomesTheCurrentHead()
+        Dim heads = F.Qst.SystemParameters.NumberOfHeads
+        F.Qst.SystemParameters.TesterConfigExt = 9
+        Try
+            F.Qst.QuasiParameters.CurrentHead = 1
+            AssertNoErrors()
+            Assert.Equal(1S, F.Qst.QuasiParameters.CurrentHead)
+        Finally
+            F.Qst.QuasiParameters.CurrentHead = 0
+            F.Qst.RemoteMode = 1
+            F.Qst.SystemParameters.TesterConfigExt = 8
+            F.Qst.RemoteMode = 0
+            F.Qst.SystemParameters.NumberOfHeads = heads
+        End Try
+    End Sub
 End Class
