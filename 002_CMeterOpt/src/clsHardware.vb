@@ -669,7 +669,7 @@ Public Class clsHardware
                     ' Retry measures all channels again, Ignore keeps the large value, and Abort
                     ' zeroes that channel and returns False.
                     If Math.Abs(mvarCableOffsets(i)) > 500 Then
-                        Bt = MyMesgBox("Error: the cable offset is too big [" & mvarCableOffsets(i).ToString("F1") & " ]. Please ensure that device under test (HSA/HDA or HGA) is removed from the tooling.", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "NoiseApp")
+                        Bt = MyMesgBox("Error: the cable offset is too big [" & mvarCableOffsets(i).ToString("F1") & " ]. Please ensure that device under test (HSA/HDA or HGA) is removed from the tooling.", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.Critical, "NoiseApp")
                         If Bt = MsgBoxResult.Retry Then Exit For
                         If Bt = MsgBoxResult.Abort Then
                             mvarCableOffsets(i) = 0
