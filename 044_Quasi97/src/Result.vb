@@ -338,7 +338,8 @@ Imports VB = Microsoft.VisualBasic
                         c = data.UpperBound(1)
 
                         ' This first pass only seeds MIN and MAX from the first cell not excluded
-                        ' by DataValueToIgnore. That cell is read without normalization.
+                        ' by DataValueToIgnore, read without normalization; the first value counted
+                        ' below replaces them.
                         For k = 0 To c
                             If UseAllDataValues = True Or data.Value(k, col + StrtCol) <> DataValueToIgnore Then
                                 Results.Value(col, ResultStats.MIN) = myCDbl(data.Value(k, col + StrtCol))
@@ -359,8 +360,8 @@ Imports VB = Microsoft.VisualBasic
                             Else
                                 Results.Value(col, ResultStats.AVG) = myCDbl(Results.Value(col, ResultStats.AVG)) + Value
                                 'CHANGE MIN Max
-                                Results.Value(col, ResultStats.MIN) = System.Math.Min(myCDbl(Results.Value(col, ResultStats.MIN)), Value)
-                                Results.Value(col, ResultStats.MAX) = System.Math.Max(myCDbl(Results.Value(col, ResultStats.MAX)), Value)
+                                Results.Value(col, ResultStats.MIN) = If(AvgCount = 0, Value, System.Math.Min(myCDbl(Results.Value(col, ResultStats.MIN)), Value))
+                                Results.Value(col, ResultStats.MAX) = If(AvgCount = 0, Value, System.Math.Max(myCDbl(Results.Value(col, ResultStats.MAX)), Value))
                                 'CALCULATE STD
                                 Results.Value(col, ResultStats.STD) = myCDbl(Results.Value(col, ResultStats.STD)) + Value ^ 2
                                 sum = sum + Value
