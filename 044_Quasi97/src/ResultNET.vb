@@ -184,6 +184,10 @@ Public Class ResultNet
                         For k = 8 To Results.Columns.Count - 1 '7 = first measured cycle 8=first data 
                             curval = myCDbl(Results.Rows(j).Item(k))
                             If curval <> DataValueToIgnore Or UseAllDataValues Then
+                                If cycleCount = 0 Then
+                                    MinVal = curval
+                                    MaxVal = curval
+                                End If
                                 MinVal = Math.Min(MinVal, curval)
                                 MaxVal = Math.Max(MaxVal, curval)
                                 StdDev = StdDev + curval ^ 2
