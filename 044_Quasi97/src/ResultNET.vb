@@ -208,15 +208,15 @@ Public Class ResultNet
                         Results.Rows(j).Item(CInt(StatColumns.minCOL)) = FormatNumber(MinVal, 3, TriState.True, False, False) 'fixed dp rep  
                         Results.Rows(j).Item(CInt(StatColumns.maxCOL)) = FormatNumber(MaxVal, 3, TriState.True, False, False) 'fixed dp rep 
                         Results.Rows(j).Item(CInt(StatColumns.RANGECOL)) = FormatNumber(MaxVal - MinVal, 3, TriState.True, False, False) 'fixed dp rep 
-                        ' Rows whose mean or sum of squares is zero get 0 in STD, COV and COD
-                        ' instead of a division by zero.
+                        ' Rows whose mean or sum of squares is zero get 0 in COV and COD instead
+                        ' of a division by zero, and 0 in STD when the sum of squares is zero.
                         If CoV <> 0 And StdDev <> 0 Then
                             StdDev = UTILS.StdDev(StdDev, AvgVal, cycleCount)
                             Results.Rows(j).Item(CInt(StatColumns.stdCOL)) = FormatNumber(StdDev, 5, TriState.True, False, False) 'cycles start 1, stats are in data(0)
                             Results.Rows(j).Item(CInt(StatColumns.CovCOL)) = FormatNumber(StdDev / CoV, 3, TriState.True, False, False) 'fixed dp rep 
                             Results.Rows(j).Item(CInt(StatColumns.codCOL)) = FormatNumber((MaxVal - MinVal) / CoV, , TriState.False, False, TriState.UseDefault) 'general format ie unfixed dp rep 
                         Else
-                            Results.Rows(j).Item(CInt(StatColumns.stdCOL)) = 0
+                            Results.Rows(j).Item(CInt(StatColumns.stdCOL)) = If(StdDev <> 0, FormatNumber(UTILS.StdDev(StdDev, AvgVal, cycleCount), 5, TriState.True, False, False), CObj(0))
                             Results.Rows(j).Item(CInt(StatColumns.CovCOL)) = 0
                             Results.Rows(j).Item(CInt(StatColumns.codCOL)) = 0
                         End If
