@@ -231,4 +231,34 @@ Public Class SystemScreensTests
         Assert.True(d.ValidateString("AB1234", "#B?"))
         Assert.False(d.ValidateString("XB1234", "AB?"))
     End Sub
+
+    <Fact>
+    Public Sub CustomStress_BuiltInValueAboveShortRangeIsReplaced()
+        ' Stress 01 (ID 16) given 40000, above the 1 to 32766 a built-in item takes.
+        Dim p As String = "40000"
+        Assert.True(F.Qst.CustomStressParameters.ValidateStressParameter(16, p))
+        Assert.Equal("1", p)
+    End Sub
+
+    <Fact>
+    Public Sub Normalization_StoredWithCommaDecimalsAndRestored()
+        ' Tester > Normalization: a row with M 1.5 and B 0.25 saved where the decimal sign is a comma.
+        Dim n = F.Qst.Normalization
+        Dim t = F.AddTest("System_Set")
+        n.ResultGrid.Add(New Quasi97.clsNormalization.NormParam With {.test_key = t.Key, .Result = "Read Bias CH0", .MVal = 1.5!, .BVal = 0.25!, .Enable = True})
+        Dim keep = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE", False)
+            n.StoreParameters()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = keep
+        End Try
+        n.RestoreParameters()
+        Dim back = n.ResultGrid.Find(Function(r) r.test_key = t.Key)
+        Assert.NotNull(back)
+        Assert.Equal(1.5!, back.MVal)
+        Assert.Equal(0.25!, back.BVal)
+        n.ResultGrid.Remove(back)
+        n.StoreParameters()
+    End Sub
 End Class
