@@ -490,10 +490,10 @@ Public Overrides Sub SetDBase(ByRef NewDBase As String, Optional ByRef voidParam
 
   If NewDBase = "" Then
     If DbPtr IsNot Nothing Then
-      If DbPtr.State = ConnectionState.Closed Then
+      If DbPtr.State <> ConnectionState.Closed Then
         DbPtr.Close()
-        DbPtr = Nothing
       End If
+      DbPtr = Nothing
     End If
     Stress.SetDBase(NewDBase)
   Else

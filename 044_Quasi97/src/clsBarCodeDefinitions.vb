@@ -31,7 +31,7 @@ Public Class clsBarCodeDefinitions
             ' itself.
             If SetDefsStr = "" Then
                 If dbPTR(Idx) IsNot Nothing Then
-                    If dbPTR(Idx).State = ConnectionState.Closed Then
+                    If dbPTR(Idx).State <> ConnectionState.Closed Then
                         dbPTR(Idx).Close()
                     End If
                 End If

@@ -303,7 +303,7 @@ Public Class clsChannelManager
         Dim ConnBuilder = New OleDb.OleDbConnectionStringBuilder With {.Provider = "Microsoft.ACE.OLEDB.12.0"}
         Try
             If newdbase = "" Then
-                If dbPTR.State = ConnectionState.Closed Then
+                If dbPTR IsNot Nothing AndAlso dbPTR.State <> ConnectionState.Closed Then
                     dbPTR.Close()
                 End If
                 dbPTR = Nothing

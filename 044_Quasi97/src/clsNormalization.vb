@@ -1170,7 +1170,7 @@ Public Class clsNormalization
       ' An empty path drops the connection. Otherwise a new ACE connection is built and everything
       ' is reloaded from it.
       If DbStr = "" Then
-        If dbPtr.State = ConnectionState.Closed Then
+        If dbPtr IsNot Nothing AndAlso dbPtr.State <> ConnectionState.Closed Then
           dbPtr.Close()
         End If
         dbPtr = Nothing

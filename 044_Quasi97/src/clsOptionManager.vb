@@ -873,7 +873,7 @@ ByVal Inst As String) As Object
             ' StoreParameters do nothing. Otherwise DbStr is the Access file path; the connection
             ' is only configured here and is opened per operation.
             If DbStr = "" Then
-                If DBPtr IsNot Nothing AndAlso DBPtr.State = ConnectionState.Closed Then
+                If DBPtr IsNot Nothing AndAlso DBPtr.State <> ConnectionState.Closed Then
                     DBPtr.Close()
                 End If
                 DBPtr = Nothing

@@ -19,7 +19,7 @@ Imports System.Runtime.InteropServices
     ConStrBuilder.Provider = "Microsoft.ACE.OLEDB.12.0"
     Try
       If DbStr = "" Then
-        If dbPTr IsNot Nothing AndAlso dbPTr.State = ConnectionState.Closed Then
+        If dbPTr IsNot Nothing AndAlso dbPTr.State <> ConnectionState.Closed Then
           dbPTr.Close()
         End If
         dbPTr = Nothing
