@@ -216,9 +216,9 @@ Partial Friend Class frmSelectSetup
             If cmdPassword.Text = "Change Password" Then
                 Pass = "Change Password"
                 FmStyle = 1
-                ' A return of 2 from the first prompt ends the change without touching the stored
+                ' A cancel at the first prompt (-1) ends the change without touching the stored
                 ' password.
-                If PasswordFrmParams.GetPassword(Pass, FmStyle) = 2 Then Exit Sub
+                If PasswordFrmParams.GetPassword(Pass, FmStyle) <> 0 Then Exit Sub
                 Password1 = PasswordFrmParams.Password
                 Pass = "Verify Password"
                 FmStyle = 0
