@@ -235,7 +235,7 @@ Partial Public Class QuasiCls
                 sw.Close()
             End If
             If Not File.Exists(LogFileNameWithoutExtension & "." & OptParams.LogFileExtension) Then
-                If Save = True Then
+                If Save = True AndAlso File.Exists(LogFileNameWithoutExtension & ".tmp") Then
                     Call Rename(LogFileNameWithoutExtension & ".tmp", LogFileNameWithoutExtension & "." & OptParams.LogFileExtension)
                 End If
             End If
