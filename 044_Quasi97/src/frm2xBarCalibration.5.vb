@@ -382,7 +382,7 @@ Partial Friend Class frm2xBarCalibration
     Private Sub cmdResetEEPROM_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdResetEEPROM.Click
         'Reset the EEPROM, after asking user if they're sure
         Const Question As String = "This will erase all eeprom fields in 2xBar Gen3 board, intermediate and probe card. The calibration will be completely lost. Do you wish to continue?"
-        If gUserMsgBox(Question, MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "Quasi 97", 0) = MsgBoxResult.Yes Then
+        If gUserMsgBox(Question, MsgBoxStyle.YesNo Or MsgBoxStyle.Critical, "Quasi 97", 0) = MsgBoxResult.Yes Then
             BarG3.InitEEPROM()
             btnWrtEEPROM_Click()
             ofrmDiag.Close()
