@@ -94,4 +94,19 @@ Public Class QPSSplitLibTests
         hdw.FieldPercent(1) = -150
         Assert.Equal(100.0!, hdw.FieldPercent(1))
     End Sub
+
+    <Fact>
+    Public Sub DetectionListsTheSplitterOnTheUsbBus()
+        Dim opt = AddOption(F)
+        Dim found As Object = Nothing
+        ' The USB stand-in's plain board under the splitter's ids; its EEPROM gives the SN.
+        Environment.SetEnvironmentVariable("ISIUCOM_BOARD", "Ezusb-0,0547,100D")
+        Try
+            opt.DetectAll(found)
+        Finally
+            Environment.SetEnvironmentVariable("ISIUCOM_BOARD", Nothing)
+        End Try
+        Assert.Equal(1, CType(found, Collection).Count)
+        Assert.StartsWith("SN", CStr(CType(found, Collection)(1)))
+    End Sub
 End Class
