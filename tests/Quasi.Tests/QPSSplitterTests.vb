@@ -74,4 +74,40 @@ Public Class QPSSplitterTests
             Assert.Equal(401, t.colResults(0).Data.Rows.Count)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AngleTransferSweepsDownWithANegativeIncrement()
+        Dim t = CType(F.AddTest("Angle Transfer"), QPSSplitter.clsTransfAngle)
+        t.SweepFrom = 0
+        t.SweepTo = -20
+        t.SweepInc = -5
+        F.Qst.QuasiParameters.AbortTest = False
+        t.RunTest()
+        ' 0, -5, -10, -15 and -20, and the results of that range.
+        Assert.Equal(5, t.colResults(0).Data.Rows.Count)
+        Assert.NotNull(t.colResults(0).Results.Rows.Find("Forw Max At (deg)"))
+    End Sub
+
+    <Fact>
+    Public Sub AngleTransferKeepsTheOtherChannelForTheDualChannelRun()
+        Dim t = CType(F.AddTest("Angle Transfer"), QPSSplitter.clsTransfAngle)
+        t.SweepFrom = 0
+        t.SweepTo = 20
+        t.SweepInc = 5
+        F.Qst.QuasiParameters.CaptureBothChannels = True
+        Try
+            F.Qst.QuasiParameters.AbortTest = False
+            t.RunTest()
+            Assert.Equal(5, t.colResults(0).Data.Rows.Count)
+            Dim results = t.colResults(0).Results.Rows.Count
+            ' The dual channel run shows the rows captured for the other channel, and their results.
+            F.Qst.QSTHardware.DualChanMode = True
+            t.RunTest()
+            Assert.Equal(5, t.colResults(0).Data.Rows.Count)
+            Assert.Equal(results, t.colResults(0).Results.Rows.Count)
+        Finally
+            F.Qst.QSTHardware.DualChanMode = False
+            F.Qst.QuasiParameters.CaptureBothChannels = False
+        End Try
+    End Sub
 End Class
