@@ -97,6 +97,7 @@ Public Class EEPROM
     Protected STRING0 As String = Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0)
     Protected STRING255 As String = Chr(255) & Chr(255) & Chr(255) & Chr(255) & Chr(255) & Chr(255) & Chr(255) & Chr(255)
     Private noCRC As Boolean ' used to suppress CRC characters in EEERASE
+    Private xmlWriteFailed As Boolean
     Private Sub EESetByte(ByVal CharVal As Short, ByRef buffer() As UShort, ByRef idx As Short)
 
         Try
@@ -171,7 +172,7 @@ Public Class EEPROM
                 ' The .xml is created from the current Write values and the .DAT is deleted, so
                 ' later calls take the XML branch.
                 EEWrite_ToFile()
-                IO.File.Delete(filename & oldExt)
+                If Not xmlWriteFailed Then IO.File.Delete(filename & oldExt)
             Else
                 gUserMsgBox("File " & filename & " does not exist", MsgBoxStyle.OkOnly, "QPSSPlitLib2")
             End If
@@ -189,6 +190,7 @@ Public Class EEPROM
         If Not IO.Directory.Exists(AppDataPath & "\EEPROMS") Then IO.Directory.CreateDirectory(AppDataPath & "\EEPROMS")
 
         Dim filename As String
+        xmlWriteFailed = False
         Try
             filename = AppDataPath & "\EEPROMS\" & sectionName & newExt
 
@@ -202,6 +204,7 @@ Public Class EEPROM
             Next
             ds.WriteXml(filename)
         Catch ex As Exception
+            xmlWriteFailed = True
             ExceptionHandler(ex, "EEWrite_ToFile ", errModID)
             Exit Sub
         End Try
@@ -430,7 +433,7 @@ Public Class EEPROM
                     EEImg.Rows.Item(fieldnum).Item(1) = Left(EEImg.Rows.Item(fieldnum).Item(1), 8)
                 End If
                 If fieldnum <> CRCField Then
-                    CRCStr = CRCStr & EEImg.Rows.Item(fieldnum)(1).ToString()
+                    CRCStr = CRCStr & Left(EEImg.Rows.Item(fieldnum)(1).ToString(), EEFIELDWIDTH)
 
                 End If
             Next fieldnum
