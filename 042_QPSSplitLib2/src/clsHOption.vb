@@ -219,11 +219,11 @@ Public Class clsHOption
             tmphw.SaveOnExit = False
             tmphw.InitEEPROM()
             tmphw.ScanForDevice("?", arlist)
-            ' This gives Count+1 slots, so the last entry is always Nothing. An empty scan yields
-            ' a single Nothing element.
+            ' This gives Count+1 slots, filled from index 1; index 0 stays Nothing, as callers
+            ' expect. An empty scan yields a single Nothing element.
             ReDim DevAr(arlist.Count)
             For ind = 0 To CShort(arlist.Count - 1)
-                DevAr(ind) = arlist(ind)
+                DevAr(ind + 1) = arlist(ind)
             Next
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "DetectAll")
