@@ -359,7 +359,16 @@ Public Class clsHOption
         ElseIf HDWSuspended = HDWOptStat.DeadUnrec Then
             ' Reruns the full startup, including EEPROM checks and power supply polling, before
             ' listeners are told to resume.
+            If curHDW IsNot Nothing Then
+                curHDW.UnloadHardware()
+                curHDW.QST2001Events = Nothing
+                curHDW.CalEvents = Nothing
+            End If
             Initialize(mvarCurrentApp)
+            If curHDW.Present Then
+                curHDW.QST2001Events = HQST.QSTHardware
+                curHDW.CalEvents = HQST.CalibrationParams
+            End If
 
             HDWSuspended = 0
             Dim Ldummy As Object
