@@ -648,7 +648,8 @@ Public Class frmDiag
     Private Sub txtSwStart_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles _txtSwStart_2.Leave, _txtSwStart_1.Leave, _txtSwStart_0.Leave
         If curHDW Is Nothing Then Return
         Dim i As Integer = Array.IndexOf(txtSwStart, sender) * 2
-        mvarFieldSweep.StartPercent(CShort(i)) = CSng(CType(sender, TextBox).Text)
+        Dim v As Single
+        If Single.TryParse(CType(sender, TextBox).Text, v) Then mvarFieldSweep.StartPercent(CShort(i)) = v
     End Sub
 
     Private Sub txtSwStep_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles _txtSwStep_2.KeyDown, _txtSwStep_1.KeyDown, _txtSwStep_0.KeyDown
@@ -658,7 +659,8 @@ Public Class frmDiag
     Private Sub txtSwStep_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles _txtSwStep_2.Leave, _txtSwStep_1.Leave, _txtSwStep_0.Leave
         If curHDW Is Nothing Then Return
         Dim i As Integer = Array.IndexOf(txtSwStep, sender) * 2
-        mvarFieldSweep.StepPercent(CShort(i)) = CSng(CType(sender, TextBox).Text)
+        Dim v As Single
+        If Single.TryParse(CType(sender, TextBox).Text, v) Then mvarFieldSweep.StepPercent(CShort(i)) = v
     End Sub
 
     Private Sub txtSwStepCnt_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSwStepCnt.KeyDown
@@ -668,7 +670,8 @@ Public Class frmDiag
     Private Sub txtSwStepCnt_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSwStepCnt.Leave
         If curHDW Is Nothing Then Return
         ' The text is converted through Single, so "2.5" is accepted and rounds to even, giving 2.
-        mvarFieldSweep.StepCount = CUShort(CSng(CType(sender, TextBox).Text))
+        Dim v As Single
+        If Single.TryParse(CType(sender, TextBox).Text, v) Then mvarFieldSweep.StepCount = CUShort(v)
     End Sub
 
     Private Sub btnSweep_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSweep.Click
@@ -698,9 +701,13 @@ Public Class frmDiag
     End Sub
     Private Sub btnSwPrepare_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSwPrepare.Click
         If curHDW Is Nothing Then Return
-        Dim SweepCnt As Integer = CInt(txtSwSweepCnt.Text)
-        ' Prepare, Do Sweep and Wrapup share m_context2, so Prepare must run before the other two.
-        mvarFieldSweep.SweepPrepare(m_context2, False, SweepCnt, 1, 1)
+        Try
+            Dim SweepCnt As Integer = CInt(txtSwSweepCnt.Text)
+            ' Prepare, Do Sweep and Wrapup share m_context2, so Prepare must run before the other two.
+            mvarFieldSweep.SweepPrepare(m_context2, False, SweepCnt, 1, 1)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "btnSwPrepare_Click")
+        End Try
     End Sub
     Private Sub btnSwDoSweep_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSwDoSweep.Click
         If curHDW Is Nothing Then Return
