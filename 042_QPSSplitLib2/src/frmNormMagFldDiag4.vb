@@ -211,10 +211,11 @@ Public Class frmNormMagFldDiag4
     Private Sub btnCalc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnZCalc.Click, _
                                                                                                     btnYCalc.Click, _
                                                                                                     btnXCalc.Click
-        ' CDbl parses with the current culture. Empty or non-numeric text raises
-        ' InvalidCastException.
+        ' The value parses with the current culture. Empty or non-numeric text is ignored.
         Dim t As iNormMagCtrl.eDataType = CType(CType(sender, Button).Tag, iNormMagCtrl.eDataType)
-        Dim adjX As Double = NormMagCtrl.AdjX(t, CDbl(m_txtXValue(t).Text))
+        Dim v As Double
+        If Not Double.TryParse(m_txtXValue(t).Text, v) Then Exit Sub
+        Dim adjX As Double = NormMagCtrl.AdjX(t, v)
         m_txtAdjX(t).Text = adjX.ToString("F2")
     End Sub
 
@@ -273,7 +274,9 @@ Public Class frmNormMagFldDiag4
     Private Sub btnSpCalc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSpCalc.Click
         ' Three slots, indices 0 to 2, filled by AdjX and shown as the X, Y and Z percentages.
         Dim per(2) As Single
-        Dim x As Double = NormMagCtrl.AdjX(CDbl(txtSpXValue.Text), per)
+        Dim v As Double
+        If Not Double.TryParse(txtSpXValue.Text, v) Then Exit Sub
+        Dim x As Double = NormMagCtrl.AdjX(v, per)
         txtSpAdjX.Text = x.ToString("F2")
         txtSpXPerc.Text = per(0).ToString("F2")
         txtSpYPerc.Text = per(1).ToString("F2")
