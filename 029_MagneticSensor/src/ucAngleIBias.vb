@@ -21,12 +21,13 @@ Public Class ucAngleIBias
 
     Private Sub CheckField()
         Dim value As Single
-        ' Single.Parse throws on text that is not a number. When validation fails, the box shows
-        ' the value returned by the check.
-        Dim newVal As Single = Single.Parse(txtField.Text)
+        ' Text that is not a number is checked as 0. When validation fails, the box shows the
+        ' value returned by the check.
+        Dim newVal As Single
+        Single.TryParse(txtField.Text, newVal)
         If Not ValidateSweepPlaneField(CType(OwnerTest.SweepPlane, eGSweepPlane), newVal, value) Then txtField.Text = value.ToString
 
-        newVal = Single.Parse(txtOffsFld.Text)
+        Single.TryParse(txtOffsFld.Text, newVal)
         If Not ValidateOffsetField(OfsFldAxis(CInt(OwnerTest.SweepPlane)), newVal, value) Then txtOffsFld.Text = value.ToString
     End Sub
 
@@ -617,7 +618,7 @@ Public Class ucAngleIBias
     Private Sub txtField_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtField.Leave
         ' The text is corrected first, so the stored amplitude is the checked one.
         CheckField()
-        OwnerTest.FieldAmplitude = Single.Parse(txtField.Text)
+        Single.TryParse(txtField.Text, OwnerTest.FieldAmplitude)
         txtField.Text = OwnerTest.FieldAmplitude
     End Sub
 
@@ -630,7 +631,7 @@ Public Class ucAngleIBias
 
     '3/2012
     Private Sub txtFineInc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFineInc.Leave
-        OwnerTest.FineInc = Single.Parse(txtFineInc.Text)
+        Single.TryParse(txtFineInc.Text, OwnerTest.FineInc)
         txtFineInc.Text = OwnerTest.FineInc
     End Sub
 
@@ -654,13 +655,13 @@ Public Class ucAngleIBias
 
     '3/2012
     Private Sub txtSweepCenter_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtSweepCenter.Leave
-        OwnerTest.SweepCenter = Single.Parse(txtSweepCenter.Text)
+        Single.TryParse(txtSweepCenter.Text, OwnerTest.SweepCenter)
         txtSweepCenter.Text = OwnerTest.SweepCenter
     End Sub
 
     '3/2012
     Private Sub txtIBias_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtIBias.Leave
-        OwnerTest.IBias = Single.Parse(txtIBias.Text)
+        Single.TryParse(txtIBias.Text, OwnerTest.IBias)
         txtIBias.Text = OwnerTest.IBias
     End Sub
 
@@ -700,12 +701,12 @@ Public Class ucAngleIBias
     End Sub
 
     Private Sub txtVBias_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtVBias.Leave
-        OwnerTest.VBias = Single.Parse(txtVBias.Text)
+        Single.TryParse(txtVBias.Text, OwnerTest.VBias)
         txtVBias.Text = OwnerTest.VBias.ToString("F1")
     End Sub
 
     Private Sub txtFieldSettle_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtFieldSettle.Leave
-        OwnerTest.FieldSettleTime = CSng(txtFieldSettle.Text)
+        Single.TryParse(txtFieldSettle.Text, OwnerTest.FieldSettleTime)
         txtFieldSettle.Text = OwnerTest.FieldSettleTime
     End Sub
 
@@ -718,7 +719,7 @@ Public Class ucAngleIBias
 
     Private Sub txtOffsFld_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtOffsFld.Leave
         CheckField()
-        OwnerTest.OffsetField = Single.Parse(txtOffsFld.Text)
+        Single.TryParse(txtOffsFld.Text, OwnerTest.OffsetField)
         txtOffsFld.Text = OwnerTest.OffsetField
     End Sub
 
@@ -734,6 +735,6 @@ Public Class ucAngleIBias
     End Sub
 
     Private Sub txtOvrsAng_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtOvrsAng.Leave
-        OwnerTest.OvrsAngle_deg = CSng(txtOvrsAng.Text)
+        Single.TryParse(txtOvrsAng.Text, OwnerTest.OvrsAngle_deg)
     End Sub
 End Class

@@ -36,17 +36,18 @@ Public Class ucAngleVBias
     End Sub
     ''' <summary>
     ''' Clamps the field and the offset field to what the current sweep plane allows. Both text
-    ''' boxes must hold numbers, because Single.Parse raises on empty or non-numeric text.
+    ''' boxes are read as 0 when they are empty or hold no number.
     ''' </summary>
     Private Sub CheckField()
         Dim val As Single
-        Dim stupVal As Single = Single.Parse(txtField.Text)
+        Dim stupVal As Single
+        Single.TryParse(txtField.Text, stupVal)
         ' check that the test field is allowed given the Sweep Plane choosen
         If Not ValidateSweepPlaneField(OwnerTest.SweepPlane, stupVal, val) Then
             txtField.Text = val.ToString
         End If
         ' check that the OffsetField is allowed given the Sweep Plane choosen
-        stupVal = Single.Parse(txtOffsFld.Text)
+        Single.TryParse(txtOffsFld.Text, stupVal)
         If Not ValidateOffsetField(ofsfldAxis(OwnerTest.SweepPlane), stupVal, val) Then
             txtOffsFld.Text = val.ToString
         End If
@@ -673,7 +674,7 @@ Public Class ucAngleVBias
 
     Private Sub txtField_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtField.Leave
         CheckField()
-        OwnerTest.FieldAmplitude = Single.Parse(txtField.Text)
+        Single.TryParse(txtField.Text, OwnerTest.FieldAmplitude)
         txtField.Text = CStr(OwnerTest.FieldAmplitude)
     End Sub
 
@@ -684,7 +685,7 @@ Public Class ucAngleVBias
     End Sub
 
     Private Sub txtFineInc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFineInc.Leave
-        OwnerTest.FineInc = Single.Parse(txtFineInc.Text)
+        Single.TryParse(txtFineInc.Text, OwnerTest.FineInc)
         txtFineInc.Text = CStr(OwnerTest.FineInc)
     End Sub
 
@@ -703,12 +704,12 @@ Public Class ucAngleVBias
     End Sub
 
     Private Sub txtSweepCenter_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtSweepCenter.Leave
-        OwnerTest.SweepCenter = Single.Parse(txtSweepCenter.Text)
+        Single.TryParse(txtSweepCenter.Text, OwnerTest.SweepCenter)
         txtSweepCenter.Text = CStr(OwnerTest.SweepCenter)
     End Sub
 
     Private Sub txtVBias_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtVBias.Leave
-        OwnerTest.VBias = Single.Parse(txtVBias.Text)
+        Single.TryParse(txtVBias.Text, OwnerTest.VBias)
         txtVBias.Text = CStr(OwnerTest.VBias)
     End Sub
 
@@ -723,7 +724,7 @@ Public Class ucAngleVBias
     End Sub
 
     Private Sub txtFieldSettle_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFieldSettle.Leave
-        OwnerTest.FieldSettleTime = txtFieldSettle.Text
+        Single.TryParse(txtFieldSettle.Text, OwnerTest.FieldSettleTime)
         txtFieldSettle.Text = CStr(OwnerTest.FieldSettleTime)
     End Sub
 
@@ -749,7 +750,7 @@ Public Class ucAngleVBias
 
     Private Sub txtOffsFld_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtOffsFld.Leave
         CheckField()
-        OwnerTest.OffsetField = Single.Parse(txtOffsFld.Text)
+        Single.TryParse(txtOffsFld.Text, OwnerTest.OffsetField)
         txtOffsFld.Text = CStr(OwnerTest.OffsetField)
     End Sub
 
@@ -763,6 +764,6 @@ Public Class ucAngleVBias
     End Sub
 
     Private Sub txtOvrsAng_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtOvrsAng.Leave
-        OwnerTest.OvrsAngle_deg = CSng(txtOvrsAng.Text)
+        Single.TryParse(txtOvrsAng.Text, OwnerTest.OvrsAngle_deg)
     End Sub
 End Class

@@ -217,8 +217,8 @@ Public Class ucDCNoiseIB
     End Sub
 
     Private Sub txtDiscardSamples_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDiscardSamples.Leave
-        ' Short.Parse throws on text that is not a whole number or is outside -32768 to 32767.
-        OwnerTest.DiscardSamples = Short.Parse(txtDiscardSamples.Text)
+        ' Text that is not a whole number from -32768 to 32767 stores 0.
+        Short.TryParse(txtDiscardSamples.Text, OwnerTest.DiscardSamples)
         ' Reading the property back shows the value the test kept.
         txtDiscardSamples.Text = OwnerTest.DiscardSamples
     End Sub
@@ -229,22 +229,22 @@ Public Class ucDCNoiseIB
     End Sub
 
     Private Sub txtFirstPtDelay_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFirstPtDelay.Leave
-        OwnerTest.FirstPtDelay = Single.Parse(txtFirstPtDelay.Text)
+        Single.TryParse(txtFirstPtDelay.Text, OwnerTest.FirstPtDelay)
         txtFirstPtDelay.Text = OwnerTest.FirstPtDelay
     End Sub
 
     Private Sub txtSamples_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtSamples.Leave
-        OwnerTest.Samples = Short.Parse(txtSamples.Text)
+        Integer.TryParse(txtSamples.Text, OwnerTest.Samples)
         txtSamples.Text = OwnerTest.Samples
     End Sub
 
     Private Sub txtSampleTime_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtSampleTime.Leave
-        OwnerTest.SampleTime = Single.Parse(txtSampleTime.Text)
+        Single.TryParse(txtSampleTime.Text, OwnerTest.SampleTime)
         txtSampleTime.Text = OwnerTest.SampleTime
     End Sub
 
     Private Sub txtiBias_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtIBias.Leave
-        OwnerTest.iBias = Single.Parse(txtIBias.Text)
+        Single.TryParse(txtIBias.Text, OwnerTest.iBias)
         txtIBias.Text = OwnerTest.iBias
     End Sub
 
@@ -258,7 +258,7 @@ Public Class ucDCNoiseIB
     End Sub
 
     Private Sub txtVBias_Leave(sender As Object, e As System.EventArgs) Handles txtVBias.Leave
-        OwnerTest.VBias = Single.Parse(txtVBias.Text)
+        Single.TryParse(txtVBias.Text, OwnerTest.VBias)
         txtVBias.Text = OwnerTest.VBias.ToString("F1")
     End Sub
 

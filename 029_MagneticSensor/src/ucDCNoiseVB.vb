@@ -178,9 +178,8 @@ Public Class ucDCNoiseVB
         End If
     End Sub
     Private Sub txtDiscardSamples_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDiscardSamples.Leave
-        ' Short.Parse throws on empty, non-numeric or over-32767 text, and nothing here catches
-        ' it.
-        OwnerTest.DiscardSamples = Short.Parse(txtDiscardSamples.Text)
+        ' Empty, non-numeric or over-32767 text stores 0.
+        Short.TryParse(txtDiscardSamples.Text, OwnerTest.DiscardSamples)
         ' Showing the stored value back reflects whatever the property kept.
         txtDiscardSamples.Text = OwnerTest.DiscardSamples
     End Sub
@@ -189,15 +188,15 @@ Public Class ucDCNoiseVB
         txtField.Text = OwnerTest.Field
     End Sub
     Private Sub txtSamples_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtSamples.Leave
-        OwnerTest.Samples = Short.Parse(txtSamples.Text)
+        Integer.TryParse(txtSamples.Text, OwnerTest.Samples)
         txtSamples.Text = OwnerTest.Samples
     End Sub
     Private Sub txtSampleTime_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtSampleTime.Leave
-        OwnerTest.SampleTime = Single.Parse(txtSampleTime.Text)
+        Single.TryParse(txtSampleTime.Text, OwnerTest.SampleTime)
         txtSampleTime.Text = OwnerTest.SampleTime
     End Sub
     Private Sub txtVBias_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtVBias.Leave
-        OwnerTest.VBias = Single.Parse(txtVBias.Text)
+        Single.TryParse(txtVBias.Text, OwnerTest.VBias)
         txtVBias.Text = OwnerTest.VBias
     End Sub
 

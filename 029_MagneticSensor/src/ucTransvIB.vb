@@ -347,12 +347,12 @@ Public Class ucTransvIB
     End Sub
 
     Private Sub txtFineSweep_Leave(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles txtFineSweep.Leave
-        OwnerTest.FineSweep = Single.Parse(txtFineSweep.Text)
+        Single.TryParse(txtFineSweep.Text, OwnerTest.FineSweep)
         txtFineSweep.Text = CStr(OwnerTest.FineSweep)
     End Sub
 
     Private Sub txtFineInc_Leave(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles txtFineInc.Leave
-        OwnerTest.FineInc = Single.Parse(txtFineInc.Text)
+        Single.TryParse(txtFineInc.Text, OwnerTest.FineInc)
         txtFineInc.Text = CStr(OwnerTest.FineInc)
     End Sub
 
@@ -378,12 +378,12 @@ Public Class ucTransvIB
     End Sub
 
     Private Sub txtSweepCenter_Leave(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles txtSweepCenter.Leave
-        OwnerTest.SweepCenter = Single.Parse(txtSweepCenter.Text)
+        Single.TryParse(txtSweepCenter.Text, OwnerTest.SweepCenter)
         txtSweepCenter.Text = CStr(OwnerTest.SweepCenter)
     End Sub
 
     Private Sub txtiBias_Leave(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles txtIBias.Leave
-        OwnerTest.iBias = Single.Parse(txtIBias.Text)
+        Single.TryParse(txtIBias.Text, OwnerTest.iBias)
         txtIBias.Text = CStr(OwnerTest.iBias)
     End Sub
 
@@ -415,7 +415,7 @@ Public Class ucTransvIB
     End Sub
 
     Private Sub txtVBias_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtVBias.Leave
-        OwnerTest.VBias = Single.Parse(Me.txtVBias.Text)
+        Single.TryParse(Me.txtVBias.Text, OwnerTest.VBias)
         ' The value is shown with one decimal. Leaving the box again parses the shown text, so a
         ' stored 2.36 becomes 2.4.
         Me.txtVBias.Text = OwnerTest.VBias.ToString("F1")
@@ -431,7 +431,7 @@ Public Class ucTransvIB
 
     Private Sub txtOffsFld_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtOffsFld.Leave
         With OwnerTest
-            .OffsetField = Single.Parse(Me.txtOffsFld.Text)
+            Single.TryParse(Me.txtOffsFld.Text, .OffsetField)
             Me.txtOffsFld.Text = CStr(.OffsetField)
         End With
     End Sub
@@ -445,7 +445,7 @@ Public Class ucTransvIB
 
     Private Sub txtXYOffsFld_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtXYOffsFld.Leave
         With OwnerTest
-            .XYField = Single.Parse(Me.txtXYOffsFld.Text)
+            Single.TryParse(Me.txtXYOffsFld.Text, .XYField)
             Me.txtXYOffsFld.Text = CStr(.XYField)
         End With
     End Sub
@@ -456,7 +456,8 @@ Public Class ucTransvIB
     End Sub
 
     Private Sub txtXYAngle_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtXYAngle.Leave
-        Dim val As Single = Single.Parse(Me.txtXYAngle.Text)
+        Dim val As Single
+        Single.TryParse(Me.txtXYAngle.Text, val)
         ' The angle is clamped to 0 through 90 degrees before it is stored.
         If val < 0 Then
             val = 0
