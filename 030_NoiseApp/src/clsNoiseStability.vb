@@ -440,9 +440,11 @@ Public Class clsNoiseStability
             End If
 
             ' Index of the last field point, e.g. From -100, To 100, Inc 50 gives 4, so five
-            ' fields 0..4. With a fixed field, Field equals FromField and this is 0. CShort throws
-            ' OverflowException past 32767 steps, which ends in the Catch below.
-            jdx = CShort(Math.Abs((Field - FromField) / FieldSteps))
+            ' fields 0..4. With a fixed field, Field equals FromField and this is 0. It rounds down,
+            ' so no field goes past ToField; the 0.001 step margin keeps a whole number of steps
+            ' whole in Single. CShort throws OverflowException past 32767 steps, which ends in the
+            ' Catch below.
+            jdx = CShort(Math.Floor(Math.Abs((Field - FromField) / FieldSteps) + 0.001))
 
             ReDim dataResults(jdx)
 

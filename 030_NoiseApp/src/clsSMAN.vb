@@ -673,22 +673,22 @@ Public Class clsSMAN
             Popcrn.OperMode = 3
             QST.SynthBoardParameters.GenerateRunSeqNew(Me)
 
-            ' repVal was already taken from the earlier value, so this changes the property for
-            ' later runs and for StoreParameters, not the step of this sweep.
+            ' repVal was already taken from the earlier value, so it is set here as well.
             If IncField = 0 Then
                 IncField = 1
             End If
+            If repVal = 0 Then repVal = IncField
 
             ' Number of steps after the first. With From -100, To 100, Inc 20 this gives 10, so
             ' the loop below measures 11 fields. With EnableFixedField, maxPtsFld equals
-            ' FromField, so it is 0 and only FromField is measured. CShort rounds to the nearest
-            ' whole number rather than truncating.
-            rngpts = CShort(Math.Abs((maxPtsFld - mvarFromField) / repVal))
+            ' FromField, so it is 0 and only FromField is measured. It rounds down, so no field
+            ' goes past ToField; the 0.001 step margin keeps a whole number of steps whole in Single.
+            rngpts = CShort(Math.Floor(Math.Abs((maxPtsFld - mvarFromField) / repVal) + 0.001))
             Dim incFLD As Single
             ' rngpts uses the absolute step, so the sign of the step follows the sweep direction.
             ' A sweep from 100 down to -100 uses -20 per step.
             If mvarToField > mvarFromField Then
-                incFLD = repVal
+                incFLD = Math.Abs(repVal)
             Else
                 incFLD = -Math.Abs(repVal)
             End If

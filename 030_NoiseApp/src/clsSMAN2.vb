@@ -600,9 +600,10 @@ Public Class clsSMAN2
 
             ' This is the index of the last step, so there are tmpCntr2 + 1 points. For example,
             ' -500 to 500 Oe in 100 Oe steps gives 10, which is 11 points. With a fixed field it
-            ' is 0, a single point. More than 32767 steps overflows CShort and ends up in the
-            ' handler.
-            tmpCntr2 = CShort(Abs(((fldval - FromField) / fldstp)))
+            ' is 0, a single point. It rounds down, so no point goes past ToField; the 0.001 step
+            ' margin keeps a whole number of steps whole in Single. More than 32767 steps
+            ' overflows CShort and ends up in the handler.
+            tmpCntr2 = CShort(Floor(Abs((fldval - FromField) / fldstp) + 0.001))
             tmpNewRS.Data.Rows.Clear()
             colResults.Insert(0, tmpNewRS)
 
