@@ -154,7 +154,7 @@ Module NoiseAppFunctions
             ElseIf DataPattern = 5 Then
                 absYvals = gCWAnalysis.AbsArray(yvals)  'abs values of yvals
                 ReDim AbsChanYvals((UBound(yvals) \ 2))
-                For i = 0 To UBound(AbsChanYvals) - 1
+                For i = 0 To (UBound(yvals) - 1) \ 2
                     AbsChanYvals(i) = absYvals(i * 2 + 1)
                 Next
             End If

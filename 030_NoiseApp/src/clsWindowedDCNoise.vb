@@ -472,7 +472,7 @@ Public Class clsWindowedDCNoise
                 cmd2.ExecuteNonQuery()
                 stmt = "INSERT INTO WindowedDCNoise (Samples,SampRate,Field,Setup,WindowSize,PlotOption) VALUES (" & Samples & "," _
                 & CInt(1 + SampRate).ToString & "," _
-                & Field & "," _
+                & Field.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," _
                 & Setup & "," _
                 & Windowsize & "," _
                 & ShowOption & ")"
