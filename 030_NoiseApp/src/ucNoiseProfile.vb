@@ -30,7 +30,7 @@ Friend Partial Class ucNoiseProfile
         txtMaxErrorCnt.Text = CStr(OwnerTest.MaxErrorCnt)
     End Sub
     Private Sub txtNumPlots_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtNumPlots.LostFocus
-        OwnerTest.NumPlots = CInt(Val(txtNumPlots.Text))
+        OwnerTest.NumPlots = CInt(Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, Val(txtNumPlots.Text))))
         txtNumPlots.Text = CStr(OwnerTest.NumPlots)
     End Sub
     Private Sub txtThreshold_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtThreshold.LostFocus
@@ -226,7 +226,7 @@ Friend Partial Class ucNoiseProfile
         End Try
     End Sub
     Private Sub txtCycles_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCycles.LostFocus
-        OwnerTest.Cycles = CInt(Val(txtCycles.Text))
+        OwnerTest.Cycles = CInt(Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, Val(txtCycles.Text))))
         txtCycles.Text = CStr(OwnerTest.Cycles)
     End Sub
     Private Sub ucPopcorn_Disposed(sender As Object, e As System.EventArgs) Handles Me.Disposed

@@ -96,7 +96,7 @@ Partial Friend Class ucPopcorn
     ''' was kept.
     ''' </summary>
     Private Sub txtCycles_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCycles.LostFocus
-        OwnerTest.Cycles = CInt(Val(txtCycles.Text))
+        OwnerTest.Cycles = CInt(Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, Val(txtCycles.Text))))
         txtCycles.Text = CStr(OwnerTest.Cycles)
     End Sub
 

@@ -145,7 +145,7 @@ Partial Friend Class ucSMAN
 	
 	Private Sub txtCycles_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCycles.LostFocus
 		' CInt rounds half to even, so "2.5" becomes 2 and "3.5" becomes 4.
-		OwnerTest.Cycles = CInt(Val(txtCycles.Text))
+		OwnerTest.Cycles = CInt(Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, Val(txtCycles.Text))))
 		txtCycles.Text = CStr(OwnerTest.Cycles)
 	End Sub
 	
