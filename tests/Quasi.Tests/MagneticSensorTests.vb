@@ -350,4 +350,20 @@ Public Class MagneticSensorTests
         Next
         Assert.Equal(90.0, angles(9000), 1)
     End Sub
+    ''' <summary>
+    ''' A parameter box cleared and left, as a user clears Fine Sweep on the Transverse VBias
+    ''' screen: the screen keeps the stored value and shows it again.
+    ''' </summary>
+    <Fact>
+    Public Sub TransverseVBiasScreenKeepsFineSweepWhenItsBoxIsCleared()
+        Dim t = CType(F.AddTest("Transverse VBias"), clsTransverseVBias)
+        Dim kept = t.FineSweep
+        Using ui = CType(CType(F.Qst.GetMainMod(), Quasi97.clsSubModMain).OpenTestUI(t), ucTransvVB)
+            ui.CreateControl()
+            ui.txtFineSweep.Text = ""
+            GetType(ucTransvVB).GetMethod("txtFineSweep_Leave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ui, {ui.txtFineSweep, EventArgs.Empty})
+            Assert.Equal(kept, t.FineSweep)
+            Assert.Equal(CStr(kept), ui.txtFineSweep.Text)
+        End Using
+    End Sub
 End Class
