@@ -178,4 +178,32 @@ Public Class NoiseAppTests
         Assert.Equal(-2.0, NoiseApp.modMain.CalculateKurtosis(v, 0, 1), 12)
         Assert.Equal(0.841344746, NoiseApp.modMain.CalculateKSL(v, 0, 1), 8)
     End Sub
+    ''' <summary>
+    ''' Noise Profile from 0 to 100 Oe in 60 Oe steps measures 0 and 60 Oe; the next step would
+    ''' pass ToField.
+    ''' </summary>
+    <Fact>
+    Public Sub NoiseProfile_SweepStopsAtToField()
+        Dim t = CType(F.AddTest("Noise Profile Test"), NoiseApp.clsNoiseProfile)
+        t.Cycles = 1
+        t.FromField = 0
+        t.ToField = 100
+        t.IncField = 60
+        F.Qst.QuasiParameters.AbortTest = False
+        Quasi97.TestShell.RunTestNET(t)
+        Assert.Equal({"Field 0.0", "Field 60.0"}, t.colResults(0).Results.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).Where(Function(n) n.StartsWith("Field ")).ToArray)
+    End Sub
+
+    ''' <summary>Set through its test's parameter list, a parameter reaches its property.</summary>
+    <Fact>
+    Public Sub ParameterListsSetNoiseProfileAndMANParameters()
+        Dim np = CType(F.AddTest("Noise Profile Test"), NoiseApp.clsNoiseProfile)
+        np.colParameters.Single(Function(p) p.Parameter = "MaxErrorCount").Value = 500
+        np.colParameters.Single(Function(p) p.Parameter = "EnableEarlyAbort").Value = True
+        Assert.Equal(CShort(500), np.MaxErrorCnt)
+        Assert.True(np.EnaEarlyOut)
+        Dim man = CType(F.AddTest("M.A.N. Test"), NoiseApp.clsMAN)
+        man.colParameters.Single(Function(p) p.Parameter = "Bias On During Write").Value = True
+        Assert.True(man.BiasOnDuringWrite)
+    End Sub
 End Class
