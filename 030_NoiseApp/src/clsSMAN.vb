@@ -584,6 +584,7 @@ Public Class clsSMAN
         Dim afBias2Tmp As Short
 
         Dim biasOnWriteTmp As Boolean
+        Dim savedSet As Boolean
         Dim rsTmp As New ResultNet
 
         Dim noConn As Boolean
@@ -639,6 +640,8 @@ Public Class clsSMAN
             ' exception also returns the field.
             rsFldValue = QST.QSTHardware.GetField(QST.QSTHardware.FieldChannel)
             writeCurTmp = CSng(QST.CurPreampParameters.WriteCurrent)
+            biasOnWriteTmp = QST.Hardware.BiasOnDuringWrite
+            savedSet = True
             PreConditioning.RunStress(1)
             swBench.Reset()
             afBias1Tmp = CShort(QST.Hardware.AnalogSwitchMR1)
@@ -795,21 +798,24 @@ Public Class clsSMAN
         Catch ex As Exception
             ExceptionHandler("RunTest", ex, ErrModID)
         Finally
-            QST.Hardware.PreampABHV(True)
-            QST.QSTHardware.SetFieldNoDelay(0, rsFldValue)
+            ' The hardware is restored only once its values have been read.
+            If savedSet Then
+                QST.Hardware.PreampABHV(True)
+                QST.QSTHardware.SetFieldNoDelay(0, rsFldValue)
+                PreConditioning.RunStress(2)
+
+                QST.SynthBoardParameters.SetSynthBiasControl(False, mvarBiasOnDuringWrite, afBias1Tmp, afBias2Tmp)
+                QST.Hardware.BiasOnDuringWrite = biasOnWriteTmp
+                ' SetProperClampDelay changes this during the run, so AmpQualDelay reads 0 between
+                ' runs.
+                Popcrn.ClampDelay = 0
+
+                ' Restores the system default write frequency, not the synth frequency in use before
+                ' the run.
+                QST.SynthBoardParameters.Frequency = wSignalFrq
+                QST.Hardware.PrWriteCurrent = writeCurTmp
+            End If
             SetStatusMessage("")
-            PreConditioning.RunStress(2)
-
-            QST.SynthBoardParameters.SetSynthBiasControl(False, mvarBiasOnDuringWrite, afBias1Tmp, afBias2Tmp)
-            QST.Hardware.BiasOnDuringWrite = biasOnWriteTmp
-            ' SetProperClampDelay changes this during the run, so AmpQualDelay reads 0 between
-            ' runs.
-            Popcrn.ClampDelay = 0
-
-            ' Restores the system default write frequency, not the synth frequency in use before
-            ' the run.
-            QST.SynthBoardParameters.Frequency = wSignalFrq
-            QST.Hardware.PrWriteCurrent = writeCurTmp
             QST.Hardware.SensorsEnabled = True
 
         End Try
