@@ -584,6 +584,7 @@ Public Class clsSMAN
         Dim afBias2Tmp As Short
 
         Dim biasOnWriteTmp As Boolean
+        Dim savedSet As Boolean
         Dim rsTmp As New ResultNet
 
         Dim noConn As Boolean
@@ -639,6 +640,8 @@ Public Class clsSMAN
             ' exception also returns the field.
             rsFldValue = QST.QSTHardware.GetField(QST.QSTHardware.FieldChannel)
             writeCurTmp = CSng(QST.CurPreampParameters.WriteCurrent)
+            biasOnWriteTmp = QST.Hardware.BiasOnDuringWrite
+            savedSet = True
             PreConditioning.RunStress(1)
             swBench.Reset()
             afBias1Tmp = CShort(QST.Hardware.AnalogSwitchMR1)
@@ -673,22 +676,22 @@ Public Class clsSMAN
             Popcrn.OperMode = 3
             QST.SynthBoardParameters.GenerateRunSeqNew(Me)
 
-            ' repVal was already taken from the earlier value, so this changes the property for
-            ' later runs and for StoreParameters, not the step of this sweep.
+            ' repVal was already taken from the earlier value, so it is set here as well.
             If IncField = 0 Then
                 IncField = 1
             End If
+            If repVal = 0 Then repVal = IncField
 
             ' Number of steps after the first. With From -100, To 100, Inc 20 this gives 10, so
             ' the loop below measures 11 fields. With EnableFixedField, maxPtsFld equals
-            ' FromField, so it is 0 and only FromField is measured. CShort rounds to the nearest
-            ' whole number rather than truncating.
-            rngpts = CShort(Math.Abs((maxPtsFld - mvarFromField) / repVal))
+            ' FromField, so it is 0 and only FromField is measured. It rounds down, so no field
+            ' goes past ToField; the 0.001 step margin keeps a whole number of steps whole in Single.
+            rngpts = CShort(Math.Floor(Math.Abs((maxPtsFld - mvarFromField) / repVal) + 0.001))
             Dim incFLD As Single
             ' rngpts uses the absolute step, so the sign of the step follows the sweep direction.
             ' A sweep from 100 down to -100 uses -20 per step.
             If mvarToField > mvarFromField Then
-                incFLD = repVal
+                incFLD = Math.Abs(repVal)
             Else
                 incFLD = -Math.Abs(repVal)
             End If
@@ -795,21 +798,24 @@ Public Class clsSMAN
         Catch ex As Exception
             ExceptionHandler("RunTest", ex, ErrModID)
         Finally
-            QST.Hardware.PreampABHV(True)
-            QST.QSTHardware.SetFieldNoDelay(0, rsFldValue)
+            ' The hardware is restored only once its values have been read.
+            If savedSet Then
+                QST.Hardware.PreampABHV(True)
+                QST.QSTHardware.SetFieldNoDelay(0, rsFldValue)
+                PreConditioning.RunStress(2)
+
+                QST.SynthBoardParameters.SetSynthBiasControl(False, mvarBiasOnDuringWrite, afBias1Tmp, afBias2Tmp)
+                QST.Hardware.BiasOnDuringWrite = biasOnWriteTmp
+                ' SetProperClampDelay changes this during the run, so AmpQualDelay reads 0 between
+                ' runs.
+                Popcrn.ClampDelay = 0
+
+                ' Restores the system default write frequency, not the synth frequency in use before
+                ' the run.
+                QST.SynthBoardParameters.Frequency = wSignalFrq
+                QST.Hardware.PrWriteCurrent = writeCurTmp
+            End If
             SetStatusMessage("")
-            PreConditioning.RunStress(2)
-
-            QST.SynthBoardParameters.SetSynthBiasControl(False, mvarBiasOnDuringWrite, afBias1Tmp, afBias2Tmp)
-            QST.Hardware.BiasOnDuringWrite = biasOnWriteTmp
-            ' SetProperClampDelay changes this during the run, so AmpQualDelay reads 0 between
-            ' runs.
-            Popcrn.ClampDelay = 0
-
-            ' Restores the system default write frequency, not the synth frequency in use before
-            ' the run.
-            QST.SynthBoardParameters.Frequency = wSignalFrq
-            QST.Hardware.PrWriteCurrent = writeCurTmp
             QST.Hardware.SensorsEnabled = True
 
         End Try

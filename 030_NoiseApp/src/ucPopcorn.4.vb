@@ -96,7 +96,7 @@ Partial Friend Class ucPopcorn
     ''' was kept.
     ''' </summary>
     Private Sub txtCycles_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCycles.LostFocus
-        OwnerTest.Cycles = CInt(Val(txtCycles.Text))
+        OwnerTest.Cycles = CInt(Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, Val(txtCycles.Text))))
         txtCycles.Text = CStr(OwnerTest.Cycles)
     End Sub
 
@@ -344,7 +344,8 @@ Partial Friend Class ucPopcorn
                 mstream = grfdata3d.PeFunction.Image.EmfToStream(100 * SizeXmm, 100 * SizeYmm, Gigasoft.ProEssentials.Enums.EmfType.EmfPlusDual, Gigasoft.ProEssentials.Enums.EmfDC.AutoInches, True)
             End If
 
-            Dim bmp As Image = Image.FromStream(mstream)
+            ' The image reads from its own copy of the data, which must stay open while the image is used.
+            Dim bmp As Image = Image.FromStream(New System.IO.MemoryStream(mstream.ToArray()))
             mstream.Close()
             Return bmp
 

@@ -10,7 +10,7 @@ Public Class SensorTests
     Sub Execute(ByRef test As Object) Implements PreampBaseNET.iPreampTest.Execute
         Dim intCycle As Integer
         Dim objPreamp As PreampBaseNET.iPreampIO
-        Dim sngStartTime As Single
+        Dim sngStartTime As Double
         Dim sngSensorVolts As Single
         Dim sngSensorBaseline As Single
         Dim sngSensorFactor As Single
@@ -57,7 +57,7 @@ Public Class SensorTests
             Do While Timer - sngStartTime < 0.01
                 ' Timer returns to zero at midnight, so moving the start back one day keeps the
                 ' elapsed time right across the rollover.
-                If Timer < sngStartTime Then sngStartTime = Timer - 24 * 60 * 60
+                If Timer < sngStartTime Then sngStartTime = sngStartTime - 24 * 60 * 60
             Loop
 
             'get results

@@ -5,6 +5,8 @@ Imports PreampBaseNET
 ''' </summary>
 Public Class TempHumidSHTC1 : Implements iPreampTest
     Private mvarID As String = "Temp-Humid-SHTC1"
+    ' Cleared when any acknowledge in the cycle fails; the cycle then records no results.
+    Private bAcked As Boolean
 
     Private SENSORADDRWR(7) As Integer
     Private SENSORADDRRD(7) As Integer
@@ -103,20 +105,21 @@ Public Class TempHumidSHTC1 : Implements iPreampTest
         Dim highTempLimit As Single = 175
         Dim lowHumidLimit As Single = 0
         Dim highHumidLimit As Single = 100
-        Dim TempMSBVal As Byte
+        Dim TempMSBVal As Integer
         Dim TempLSB As Byte
-        Dim HumidMSB As Byte
+        Dim HumidMSB As Integer
         Dim HumidLSBVal As Byte
         Dim Humid As Single
         Dim Temp As Single
         Dim IDGet(7) As Integer
-        Dim t1 As Single
+        Dim t1 As Double
 
         ' Set before the cycle loop and put back to 0 after it. An exception inside the loop skips
         ' the reset.
         Call Hdw.MiscIO(2)
 
         For i = 1 To test.Cycles
+            bAcked = True
 
             ' Set before each cycle's bus traffic and cleared after its stop condition.
             qst.HSABuffBoardParams.SetRegBits(1, &H4000, 1)
@@ -164,8 +167,9 @@ Public Class TempHumidSHTC1 : Implements iPreampTest
             Hdw.SerialWrite(SENSORADDRRD)
             EEI2CSpecial(eI2C.eAcknowledge)
 
-            ' Six reads follow, each acknowledged. Only the first, second, fourth and fifth bytes
-            ' are used, so changing the number of reads moves which bytes become the results.
+            ' Six reads follow, each but the last acknowledged. Only the first, second, fourth and
+            ' fifth bytes are used, so changing the number of reads moves which bytes become the
+            ' results.
             Hdw.SerialRead(IDGet)  'get bits back
             EEI2CSpecial(eI2C.eAckSensor)
 
@@ -188,7 +192,7 @@ Public Class TempHumidSHTC1 : Implements iPreampTest
             EEI2CSpecial(eI2C.eAckSensor)
             HumidLSBVal = EEXGetByte(IDGet, 0)
             Hdw.SerialRead(IDGet)  'get bits back
-            EEI2CSpecial(eI2C.eAckSensor)
+            EEI2CSpecial(eI2C.eNAckSensor)
             EEI2CSpecial(eI2C.estop)
 
             qst.HSABuffBoardParams.SetRegBits(1, &H4000, 0)
@@ -204,9 +208,11 @@ Public Class TempHumidSHTC1 : Implements iPreampTest
 
 
             ' The cycle index i starts at 1.
-            test.colResults.Item(1).AddResult("HG Temperature (C)", Temp, i)
+            If bAcked Then
+                test.colResults.Item(1).AddResult("HG Temperature (C)", Temp, i)
 
-            test.colResults.Item(1).AddResult("Humidity (%RH)", Humid, i)
+                test.colResults.Item(1).AddResult("Humidity (%RH)", Humid, i)
+            End If
 
         Next i
         Call Hdw.MiscIO(0)
@@ -252,6 +258,7 @@ Public Class TempHumidSHTC1 : Implements iPreampTest
                 'has not been programmed yet.
 
                 EEI2CSpecial = ((Hdw.GetRegBits(&HB0, &H10) = 0))
+                If Not EEI2CSpecial Then bAcked = False
                 'keep clock low
                 Hdw.SetRegBits(&HA0, &H84, &H4)
             Case eI2C.estop

@@ -63,6 +63,9 @@ Partial Public Class Preamp
     Public daughterCardCheckFlag As Boolean = True
     Public Overrides Sub PowerUp()
         If PowerUpValidateDTCard() = True Then
+            If daughterCardCheckFlag = False Then
+                RemoveHandler CType(qst, Quasi97.Application).QuasiParameters.StartStopDeviceTerminate, AddressOf StartStopDeviceTerminateCleanup
+            End If
             daughterCardCheckFlag = True
             Hdw.PrWrRdMode = CShort(1)
             Hdw.BiasEnable = 0
@@ -130,6 +133,7 @@ Partial Public Class Preamp
         Else
             ' A failed card check keeps the chip powered off and hooks the start/stop event so
             ' tests cannot start. PowerDown removes the hook only while the flag is False.
+            RemoveHandler CType(qst, Quasi97.Application).QuasiParameters.StartStopDeviceTerminate, AddressOf StartStopDeviceTerminateCleanup
             AddHandler CType(qst, Quasi97.Application).QuasiParameters.StartStopDeviceTerminate, AddressOf StartStopDeviceTerminateCleanup
             pIO.SetRegBits(23, 1, 0)
             daughterCardCheckFlag = False
@@ -276,8 +280,9 @@ Partial Public Class Preamp
         Set(ByVal Value As Single)
             Dim bits As Short
             ' Value must equal one of the RDxRDyGainARR entries exactly. The matching index is the
-            ' register code, and FindIndex returns -1 when nothing matches.
+            ' register code; a value that matches none is not written.
             bits = RDxRDyGainARR.FindIndex(Function(gain As Single) gain = Value)
+            If bits < 0 Then Exit Property
             pIO.SetRegBits(CShort(17), CShort(224), CShort(bits)) 'write gain value to preamp
             mvarPreampRdxRdyGain = Value
         End Set
@@ -327,7 +332,7 @@ Partial Public Class Preamp
             SensBiasBits = CShort((Value - SensBiasMin) / SensBiasInc)
             mvarSensBias = SensBiasBits * SensBiasInc + SensBiasMin
             pIO.SetRegBits(CShort(36), CShort(64), CShort(0))
-            pIO.SetRegBits(CShort(39), CShort(128), CShort(SensBiasBits And 64))
+            pIO.SetRegBits(CShort(39), CShort(128), CShort((SensBiasBits And 64) \ 64))
             pIO.SetRegBits(CShort(34), CShort(63), CShort(SensBiasBits And 63))
         End Set
     End Property
@@ -759,17 +764,18 @@ Partial Public Class Preamp
 
         Select Case EventID
             Case ExternalEventNames(ExtEventNames.eenWFHDV).EventID
-                ' Zero is always accepted (off) as well as the min-max range. FHDEN and SensEN are
-                ' not checked, so isValidParam keeps the value it had on entry.
-                isValidParam = ((Val(StressParam) = 0) Or ((Val(StressParam) >= FHDVMin) And (Val(StressParam) <= FHDVMax)))
+                ' Zero is always accepted (off) as well as the min-max range; text that is not a
+                ' number is not. FHDEN and SensEN are not checked, so isValidParam keeps the value it
+                ' had on entry.
+                isValidParam = IsNumeric(StressParam) And ((Val(StressParam) = 0) Or ((Val(StressParam) >= FHDVMin) And (Val(StressParam) <= FHDVMax)))
             Case ExternalEventNames(ExtEventNames.eenRFHDV).EventID
-                isValidParam = ((Val(StressParam) = 0) Or ((Val(StressParam) >= FHDVMin) And (Val(StressParam) <= FHDVMax)))
+                isValidParam = IsNumeric(StressParam) And ((Val(StressParam) = 0) Or ((Val(StressParam) >= FHDVMin) And (Val(StressParam) <= FHDVMax)))
             Case ExternalEventNames(ExtEventNames.eenSensBias).EventID
-                isValidParam = ((Val(StressParam) = 0) Or ((Val(StressParam) >= SensBiasMin) And (Val(StressParam) <= SensBiasMax)))
+                isValidParam = IsNumeric(StressParam) And ((Val(StressParam) = 0) Or ((Val(StressParam) >= SensBiasMin) And (Val(StressParam) <= SensBiasMax)))
             Case ExternalEventNames(ExtEventNames.eenRFHDP).EventID
-                isValidParam = ((Val(StressParam) = 0) Or ((Val(StressParam) >= FHDPMin) And (Val(StressParam) <= FHDPMax)))
+                isValidParam = IsNumeric(StressParam) And ((Val(StressParam) = 0) Or ((Val(StressParam) >= FHDPMin) And (Val(StressParam) <= FHDPMax)))
             Case ExternalEventNames(ExtEventNames.eenWFHDP).EventID
-                isValidParam = ((Val(StressParam) = 0) Or ((Val(StressParam) >= FHDPMin) And (Val(StressParam) <= FHDPMax)))
+                isValidParam = IsNumeric(StressParam) And ((Val(StressParam) = 0) Or ((Val(StressParam) >= FHDPMin) And (Val(StressParam) <= FHDPMax)))
         End Select
     End Sub
 

@@ -267,7 +267,7 @@ Public Class clsHOption
 
             ReDim DevAr(0 + DevCol.Count)
             For r As Short = 0 To DevCol.Count - 1
-                DevAr(r) = DevCol(r)
+                DevAr(r + 1) = DevCol(r)
             Next
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "DetectAll")
@@ -331,6 +331,7 @@ Public Class clsHOption
             Dim dbgRes As Integer = 4
 
             Do
+                ret = False
                 'Recheck the power supplies
                 Dim r As Short
                 For r = 0 To curHDW.PSCol.Count - 1
@@ -349,7 +350,7 @@ Public Class clsHOption
                     HDWSuspended = 0
 
                 End If
-            Loop While (dbgRes = 4 And Err.Number <> 0)
+            Loop While (dbgRes = 4 And ret)
 
             If dbgRes = 2 Then HQST.QuasiParameters.Start = False
 
@@ -358,7 +359,16 @@ Public Class clsHOption
         ElseIf HDWSuspended = HDWOptStat.DeadUnrec Then
             ' Reruns the full startup, including EEPROM checks and power supply polling, before
             ' listeners are told to resume.
+            If curHDW IsNot Nothing Then
+                curHDW.UnloadHardware()
+                curHDW.QST2001Events = Nothing
+                curHDW.CalEvents = Nothing
+            End If
             Initialize(mvarCurrentApp)
+            If curHDW.Present Then
+                curHDW.QST2001Events = HQST.QSTHardware
+                curHDW.CalEvents = HQST.CalibrationParams
+            End If
 
             HDWSuspended = 0
             Dim Ldummy As Object
@@ -440,8 +450,10 @@ Public Class clsHOption
             If HQST.PSBoardParameters IsNot Nothing Then
                 HQST.PSBoardParameters.Present = PSPresent
             End If
-            HQST.QSTHardware.FieldGain = oldFieldGain
-            HQST.QSTHardware._MaxFieldExt = 1000000
+            If HQST.QSTHardware IsNot Nothing Then
+                HQST.QSTHardware.FieldGain = oldFieldGain
+                HQST.QSTHardware._MaxFieldExt = 1000000
+            End If
 
             curHDW.QST2001Events = Nothing
             curHDW.CalEvents = Nothing

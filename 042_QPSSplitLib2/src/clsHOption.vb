@@ -219,11 +219,11 @@ Public Class clsHOption
             tmphw.SaveOnExit = False
             tmphw.InitEEPROM()
             tmphw.ScanForDevice("?", arlist)
-            ' This gives Count+1 slots, so the last entry is always Nothing. An empty scan yields
-            ' a single Nothing element.
+            ' This gives Count+1 slots, filled from index 1; index 0 stays Nothing, as callers
+            ' expect. An empty scan yields a single Nothing element.
             ReDim DevAr(arlist.Count)
             For ind = 0 To CShort(arlist.Count - 1)
-                DevAr(ind) = arlist(ind)
+                DevAr(ind + 1) = arlist(ind)
             Next
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "DetectAll")
@@ -314,7 +314,15 @@ Public Class clsHOption
         ElseIf HDWSuspended = HDWOptStat.DeadUnrec Then
             ' Initialize creates a new Quasi97 object with CreateObject and replaces curHDW and
             ' NormMagCtrl.
+            If curHDW IsNot Nothing Then
+                curHDW.UnloadHardware()
+                curHDW.QST2001Events = Nothing
+                curHDW.CalEvents = Nothing
+            End If
             Initialize(mvarCurrentApp)
+            curHDW.QST2001Events = HQST.QSTHardware
+            curHDW.CalEvents = HQST.CalibrationParams
+            If Not HQST.Hardware Is Nothing Then HQST.Hardware.FieldNormCtrl = CType(NormMagCtrl, iNormMagCtrl)
             HDWSuspended = 0
             For Each obj As Object In Notifier
                 obj.DoEvent("SuspendFlag", False)
@@ -381,8 +389,10 @@ Public Class clsHOption
                 If Not HQST.PSBoardParameters Is Nothing Then
                     HQST.PSBoardParameters.Present = PSPresent
                 End If
-                HQST.QSTHardware.FieldGain = oldFieldGain
-                HQST.QSTHardware._MaxFieldExt = 1000000
+                If Not HQST.QSTHardware Is Nothing Then
+                    HQST.QSTHardware.FieldGain = oldFieldGain
+                    HQST.QSTHardware._MaxFieldExt = 1000000
+                End If
             End If
             curHDW.QST2001Events = Nothing
             curHDW.CalEvents = Nothing

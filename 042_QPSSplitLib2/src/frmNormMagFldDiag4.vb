@@ -165,6 +165,9 @@ Public Class frmNormMagFldDiag4
         Else
             btnOpenAndCalc.Enabled = False
             btnZCalc.Enabled = False
+            btnYCalc.Enabled = False
+            btnXCalc.Enabled = False
+            btnSpCalc.Enabled = False
         End If
 
     End Sub
@@ -208,10 +211,11 @@ Public Class frmNormMagFldDiag4
     Private Sub btnCalc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnZCalc.Click, _
                                                                                                     btnYCalc.Click, _
                                                                                                     btnXCalc.Click
-        ' CDbl parses with the current culture. Empty or non-numeric text raises
-        ' InvalidCastException.
+        ' The value parses with the current culture. Empty or non-numeric text is ignored.
         Dim t As iNormMagCtrl.eDataType = CType(CType(sender, Button).Tag, iNormMagCtrl.eDataType)
-        Dim adjX As Double = NormMagCtrl.AdjX(t, CDbl(m_txtXValue(t).Text))
+        Dim v As Double
+        If Not Double.TryParse(m_txtXValue(t).Text, v) Then Exit Sub
+        Dim adjX As Double = NormMagCtrl.AdjX(t, v)
         m_txtAdjX(t).Text = adjX.ToString("F2")
     End Sub
 
@@ -224,28 +228,32 @@ Public Class frmNormMagFldDiag4
         If Not (NormMagCtrl Is Nothing) Then
             ' Only the Z-axis box is wired to this handler, so the axis is fixed to Axial.
             Dim t As iNormMagCtrl.eDataType = iNormMagCtrl.eDataType.Axial
-            NormMagCtrl.LinearFrom(t) = CDbl(txtZLinFrom.Text)
+            Dim v As Double
+            If Double.TryParse(txtZLinFrom.Text, v) Then NormMagCtrl.LinearFrom(t) = v
         End If
     End Sub
 
     Private Sub txtLinTo_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtZLinTo.Leave
         If Not (NormMagCtrl Is Nothing) Then
             Dim t As iNormMagCtrl.eDataType = iNormMagCtrl.eDataType.Axial
-            NormMagCtrl.LinearTo(t) = CDbl(txtZLinTo.Text)
+            Dim v As Double
+            If Double.TryParse(txtZLinTo.Text, v) Then NormMagCtrl.LinearTo(t) = v
         End If
     End Sub
 
     Private Sub txtExcFrom_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtZExcFrom.Leave
         If Not (NormMagCtrl Is Nothing) Then
             Dim t As iNormMagCtrl.eDataType = iNormMagCtrl.eDataType.Axial
-            NormMagCtrl.ExcludedFrom(t) = CDbl(txtZExcFrom.Text)
+            Dim v As Double
+            If Double.TryParse(txtZExcFrom.Text, v) Then NormMagCtrl.ExcludedFrom(t) = v
         End If
     End Sub
 
     Private Sub txtExcTo_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtZExcTo.Leave
         If Not (NormMagCtrl Is Nothing) Then
             Dim t As iNormMagCtrl.eDataType = iNormMagCtrl.eDataType.Axial
-            NormMagCtrl.ExcludedTo(t) = CDbl(txtZExcTo.Text)
+            Dim v As Double
+            If Double.TryParse(txtZExcTo.Text, v) Then NormMagCtrl.ExcludedTo(t) = v
         End If
     End Sub
     Private Sub chkIgnoreSetup_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkIgnoreSetup.CheckedChanged
@@ -258,14 +266,17 @@ Public Class frmNormMagFldDiag4
         If Not (NormMagCtrl Is Nothing) Then
             Dim t As iNormMagCtrl.eDataType = iNormMagCtrl.eDataType.Axial
             ' Entering 0 here makes the gain ratio in DoDispInfo divide by zero.
-            NormMagCtrl.FieldGainUsed(t) = CDbl(txtZFldGain.Text)
+            Dim v As Double
+            If Double.TryParse(txtZFldGain.Text, v) Then NormMagCtrl.FieldGainUsed(t) = v
         End If
     End Sub
 
     Private Sub btnSpCalc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSpCalc.Click
         ' Three slots, indices 0 to 2, filled by AdjX and shown as the X, Y and Z percentages.
         Dim per(2) As Single
-        Dim x As Double = NormMagCtrl.AdjX(CDbl(txtSpXValue.Text), per)
+        Dim v As Double
+        If Not Double.TryParse(txtSpXValue.Text, v) Then Exit Sub
+        Dim x As Double = NormMagCtrl.AdjX(v, per)
         txtSpAdjX.Text = x.ToString("F2")
         txtSpXPerc.Text = per(0).ToString("F2")
         txtSpYPerc.Text = per(1).ToString("F2")

@@ -209,6 +209,7 @@ Partial Public Class QuasiCls
 
                 Dim UL1 As Point
                 Dim oRange As Excel.Range
+                Dim shpBefore As Integer = CInt(ExcelWB.Shapes.Count)
                 UL1.X = 15000
                 UL1.Y = 11250
                 With ExcelWB
@@ -229,13 +230,15 @@ Partial Public Class QuasiCls
                     ExcelWB.Paste()
                 End If
 
-                ' The last shape is taken as the picture just pasted and is stretched over the
-                ' 11-column by 27-row oRange.
+                ' When the shape count grew, the last shape is taken as the picture just pasted
+                ' and is stretched over the 11-column by 27-row oRange.
                 Dim shpCount As Short = CShort(ExcelWB.Shapes.Count)
-                Dim shp As Object = ExcelWB.Shapes.Item(shpCount)
-                shp.ScaleHeight(1, MsoTriState.msoTrue)
-                shp.Width = oRange.Width
-                shp.Height = oRange.Height
+                If shpCount > shpBefore Then
+                    Dim shp As Object = ExcelWB.Shapes.Item(shpCount)
+                    shp.ScaleHeight(1, MsoTriState.msoTrue)
+                    shp.Width = oRange.Width
+                    shp.Height = oRange.Height
+                End If
 
                 ' **************************
                 If LastRow + 30 < 65536 Then
@@ -300,11 +303,8 @@ Partial Public Class QuasiCls
                 Paste2DinExcel(ExcelWB, LastRow, nH, ResultData)
             End If
 
-            ' Because And binds tighter than Or, a TransferFunctionTest with LogTransferRawData
-            ' set logs raw data whatever CustomLogVector bit 32 or IsTestAvailbleForRawDataLogging
-            ' say.
-            If (CustomLogVector And 32) = 0 And OptParams.IsTestAvailbleForRawDataLogging(TShell) And (OptParams.LogRawData And Not TypeOf TShell.Test Is TransferFunctionTest) _
-                    Or OptParams.LogTransferRawData And TypeOf TShell.Test Is TransferFunctionTest Then
+            If (CustomLogVector And 32) = 0 And OptParams.IsTestAvailbleForRawDataLogging(TShell) And ((OptParams.LogRawData And Not TypeOf TShell.Test Is TransferFunctionTest) _
+                    Or (OptParams.LogTransferRawData And TypeOf TShell.Test Is TransferFunctionTest)) Then
                 '==== Laboratory Raw DATA =================
 
                 Dim locResultStrings(,) As String = Nothing
@@ -413,7 +413,7 @@ Partial Public Class QuasiCls
                         End If
                         ' The header and info rows are already written when this throws. The
                         ' exception is caught below, so the save check still runs.
-                        If Not lastData + RowSize <= 65536 Then Throw New Exception("Log File Reached Excel Row Limit.  Pleaes create new log file.")
+                        If Not lastData + RowSize - 1 <= 65536 Then Throw New Exception("Log File Reached Excel Row Limit.  Pleaes create new log file.")
                         Paste2DinExcel(ExcelWB, lastData, LastCol, ldData)
                     End If
                 End If

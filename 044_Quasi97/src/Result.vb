@@ -267,8 +267,8 @@ Imports VB = Microsoft.VisualBasic
                                 ' When UseAllDataValues is False, cells equal to DataValueToIgnore
                                 ' are left out of MIN, MAX, the sums and the count.
                                 If (Value <> DataValueToIgnore) Or (UseAllDataValues = True) Then
-                                    Results.Value(row, ResultStats.MIN) = System.Math.Min(myCDbl(Results.Value(row, ResultStats.MIN)), Value)
-                                    Results.Value(row, ResultStats.MAX) = System.Math.Max(myCDbl(Results.Value(row, ResultStats.MAX)), Value)
+                                    Results.Value(row, ResultStats.MIN) = If(AvgCount = 0, Value, System.Math.Min(myCDbl(Results.Value(row, ResultStats.MIN)), Value))
+                                    Results.Value(row, ResultStats.MAX) = If(AvgCount = 0, Value, System.Math.Max(myCDbl(Results.Value(row, ResultStats.MAX)), Value))
                                     'do std
                                     Results.Value(row, ResultStats.STD) = myCDbl(Results.Value(row, ResultStats.STD)) + Value ^ 2
                                     sum = sum + Value
@@ -289,9 +289,9 @@ Imports VB = Microsoft.VisualBasic
 
                             ' COV and COD divide by AVG, so they are computed only when AVG is
                             ' non-zero; otherwise both are 0.
+                            If Results.Value(row, ResultStats.STD) <> 0 Then Results.Value(row, ResultStats.STD) = System.Math.Round(StdDev(Results.Value(row, ResultStats.STD), sum, AvgCount), 5)
+                            Results.Value(row, ResultStats.MIN) = System.Math.Round(Results.Value(row, ResultStats.MIN), 3)
                             If Results.Value(row, ResultStats.AVG) <> 0 And Results.Value(row, ResultStats.STD) <> 0 Then
-                                Results.Value(row, ResultStats.STD) = System.Math.Round(StdDev(Results.Value(row, ResultStats.STD), sum, AvgCount), 5)
-                                Results.Value(row, ResultStats.MIN) = System.Math.Round(Results.Value(row, ResultStats.MIN), 3)
                                 Results.Value(row, ResultStats.COV) = System.Math.Round(Results.Value(row, ResultStats.STD) / Results.Value(row, ResultStats.AVG), 3)
                                 Results.Value(row, ResultStats.COD) = System.Math.Round(Results.Value(row, ResultStats.RNG) / Results.Value(row, ResultStats.AVG), 3)
                             Else
@@ -338,7 +338,8 @@ Imports VB = Microsoft.VisualBasic
                         c = data.UpperBound(1)
 
                         ' This first pass only seeds MIN and MAX from the first cell not excluded
-                        ' by DataValueToIgnore. That cell is read without normalization.
+                        ' by DataValueToIgnore, read without normalization; the first value counted
+                        ' below replaces them.
                         For k = 0 To c
                             If UseAllDataValues = True Or data.Value(k, col + StrtCol) <> DataValueToIgnore Then
                                 Results.Value(col, ResultStats.MIN) = myCDbl(data.Value(k, col + StrtCol))
@@ -350,7 +351,7 @@ Imports VB = Microsoft.VisualBasic
                         ' looked up by the result name in column 0.
                         NormParams.GetNormParams(Results.Value(col, 0), V5, V6)
                         For k = 0 To c
-                            If IsNothing(data.Value(k, col)) Then
+                            If IsNothing(data.Value(k, col + StrtCol)) Then
                                 Exit For
                             End If
                             Value = myCDbl(data.Value(k, col + StrtCol)) * V5 + V6
@@ -359,8 +360,8 @@ Imports VB = Microsoft.VisualBasic
                             Else
                                 Results.Value(col, ResultStats.AVG) = myCDbl(Results.Value(col, ResultStats.AVG)) + Value
                                 'CHANGE MIN Max
-                                Results.Value(col, ResultStats.MIN) = System.Math.Min(myCDbl(Results.Value(col, ResultStats.MIN)), Value)
-                                Results.Value(col, ResultStats.MAX) = System.Math.Max(myCDbl(Results.Value(col, ResultStats.MAX)), Value)
+                                Results.Value(col, ResultStats.MIN) = If(AvgCount = 0, Value, System.Math.Min(myCDbl(Results.Value(col, ResultStats.MIN)), Value))
+                                Results.Value(col, ResultStats.MAX) = If(AvgCount = 0, Value, System.Math.Max(myCDbl(Results.Value(col, ResultStats.MAX)), Value))
                                 'CALCULATE STD
                                 Results.Value(col, ResultStats.STD) = myCDbl(Results.Value(col, ResultStats.STD)) + Value ^ 2
                                 sum = sum + Value
@@ -455,7 +456,7 @@ Imports VB = Microsoft.VisualBasic
             ' before it.
             i = DistFromEnd 'to hold frozen index added for post data
             If fmt Then
-                data.Value(cycle, data.UpperBound(2) - i) = Format(Value, "##0.0##")
+                data.Value(cycle - 1, data.UpperBound(2) - i) = Format(Value, "##0.0##")
             Else
                 data.Value(cycle - 1, data.UpperBound(2) - i) = Value
             End If

@@ -105,4 +105,28 @@ Public Class PreampDriversIITests
             Qst.QSTHardware.TesterConfigExt = saved
         End Try
     End Sub
+
+    ''' <summary>
+    ''' PA5872's sensor (TA) and heater sources allow a level above Max (the limit is not strict):
+    ''' it programs Max, the most their register fields hold, and the source reports that.
+    ''' </summary>
+    <Fact>
+    Public Sub PRPA5872_LevelAboveMaxProgramsMax()
+        Choose("PA5872", "PRPA5872")
+        For Each c In {"Sensor", "FHD"}
+            Dim src As Object = CObj(Qst.ChannelManager.BaseChannels.Find(Function(b) b.CHName = c).objPtr).Src
+            src.Level(0) = 2 * src.Max
+            Assert.Equal(CDbl(src.Max), CDbl(src.Level(0)), 3)
+        Next
+    End Sub
+
+    ''' <summary>The voltage FHD Precision Test records goes under the name it registers.</summary>
+    <Fact>
+    Public Sub Prtisr5580_FHDPrecisionTestRegistersItsVoltage()
+        Choose("TISR5580A8", "prtisr5580")
+        Assert.Contains("FHD Precision Voltage (mV)", RunStatic("FHD Precision Test"))
+        Dim st = Qst.QuasiParameters.TestList.Values.OfType(Of Quasi97.StaticTests).OrderBy(Function(t) t.Setup).Last
+        st.RegisterResults()
+        Assert.Contains("FHD Precision Voltage (mV)", st.colResultNames.Select(Function(r) r.ResultID))
+    End Sub
 End Class

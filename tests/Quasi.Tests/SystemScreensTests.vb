@@ -200,4 +200,65 @@ Public Class SystemScreensTests
         End Try
         Assert.False(CBool(m.GetField("gRandomTestResultsMode").GetValue(Nothing)))
     End Sub
+
+    ''' <summary>A head past the setup's stored head rows (here the last one) takes the default label on restore.</summary>
+    <Fact>
+    Public Sub HeadSelect_HeadPastTheStoredRowsRestoresWithDefaults()
+        Dim opt = F.Qst.OptionsParameters
+        Dim last = CShort(F.Qst.SystemParameters.NumberOfHeads - 1)
+        Quasi97TestsTests.Errors(F).Nodes.Clear()
+        Using c As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & F.Qst.QuasiParameters.SetupTmpFileName)
+            c.Open()
+            Using cmd As New System.Data.OleDb.OleDbCommand("DELETE * FROM Heads WHERE Ch=?", c)
+                cmd.Parameters.AddWithValue("@Ch", CInt(last))
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Try
+            opt.RestoreParameters()
+            Quasi97TestsTests.AssertNoErrors(F)
+            Assert.Equal("Hd " & last, CStr(opt.hdSelect(last, Quasi97.Options.HDSelEnum.HDLabelNew)))
+        Finally
+            opt.StoreParameters()
+        End Try
+    End Sub
+
+    ''' <summary>A part ID verify string with "?" takes any part ID that starts as the string does before it.</summary>
+    <Fact>
+    Public Sub PartIDVerify_QuestionMarkTakesAnyRest()
+        Dim d = F.Qst.DesignatorsParameters
+        Assert.True(d.ValidateString("AB1234", "AB?"))
+        Assert.True(d.ValidateString("AB1234", "#B?"))
+        Assert.False(d.ValidateString("XB1234", "AB?"))
+    End Sub
+
+    <Fact>
+    Public Sub CustomStress_BuiltInValueAboveShortRangeIsReplaced()
+        ' Stress 01 (ID 16) given 40000, above the 1 to 32766 a built-in item takes.
+        Dim p As String = "40000"
+        Assert.True(F.Qst.CustomStressParameters.ValidateStressParameter(16, p))
+        Assert.Equal("1", p)
+    End Sub
+
+    <Fact>
+    Public Sub Normalization_StoredWithCommaDecimalsAndRestored()
+        ' Tester > Normalization: a row with M 1.5 and B 0.25 saved where the decimal sign is a comma.
+        Dim n = F.Qst.Normalization
+        Dim t = F.AddTest("System_Set")
+        n.ResultGrid.Add(New Quasi97.clsNormalization.NormParam With {.test_key = t.Key, .Result = "Read Bias CH0", .MVal = 1.5!, .BVal = 0.25!, .Enable = True})
+        Dim keep = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE", False)
+            n.StoreParameters()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = keep
+        End Try
+        n.RestoreParameters()
+        Dim back = n.ResultGrid.Find(Function(r) r.test_key = t.Key)
+        Assert.NotNull(back)
+        Assert.Equal(1.5!, back.MVal)
+        Assert.Equal(0.25!, back.BVal)
+        n.ResultGrid.Remove(back)
+        n.StoreParameters()
+    End Sub
 End Class
