@@ -371,6 +371,10 @@ Public Class clsResultsDefinition
             End If
         Catch ex As Exception
             ExceptionHandler("StoreParameters", ex, ErrModID)
+        Finally
+            If DBPtr IsNot Nothing AndAlso DBPtr.State <> ConnectionState.Closed Then
+                DBPtr.Close()
+            End If
         End Try
 
     End Sub
@@ -378,7 +382,7 @@ Public Class clsResultsDefinition
 
     Public Function ValidateResultParameter(ByRef rsltType As String, ByRef ParamValue As String) As Boolean
         Dim ValidParam As Boolean
-        Dim ValueStrings() As String = ParamValue.Split(";")
+        Dim ValueStrings() As String = If(ParamValue.EndsWith(";"), ParamValue.Substring(0, ParamValue.Length - 1), ParamValue).Split(";")
         Dim sb As New Text.StringBuilder
         ' Starts as valid, so the parameter passes when no handler is attached. Handlers may
         ' change both the values and the flag.
