@@ -170,11 +170,11 @@ Imports System.Runtime.InteropServices
         For i = 1 To SetupsCollection.Count
           SetupNode = SetupsCollection.Item(i)
           If SetupNode.isSetup Then
-            f = SetupNode.SetupFile
+            f = If(SetupNode.SetupFile, "")
             ' Apostrophes are stored as "*" and turned back on load, so a literal "*" in a file
             ' name comes back as an apostrophe.
             f = f.Replace("'", "*")
-            s = SetupNode.SetupDescription
+            s = If(SetupNode.SetupDescription, "")
             s = s.Replace("'", "*")
 
             dbCmd10.CommandText = "INSERT INTO SetupList2 (SetupName,[Description],TesterConfig,[Password],Parentkey,SortIndex) VALUES (?, ?, ?, ?, ?, ?)"
@@ -227,7 +227,7 @@ Imports System.Runtime.InteropServices
       End While
       DbReader11.Close()
 
-      dbCmd9.CommandText = "SELECT * FROM SetupList2"
+      dbCmd9.CommandText = "SELECT * FROM SetupList2 ORDER BY SortIndex"
       Dim DbReader12 As OleDbDataReader = dbCmd9.ExecuteReader()
       ' With no setup rows, Password keeps whatever value it had before.
       If DbReader12.Read Then
