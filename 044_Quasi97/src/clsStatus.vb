@@ -99,7 +99,7 @@ Public Class clsStatus
 
     Property Progress() As Single
         Get
-            Return Me.ProgressDual(Nothing)
+            Return Me.ProgressDual(Nothing) * 100
         End Get
         Set(ByVal Value As Single)
             ' The setter takes percent. 150 becomes 1.5, is clamped to 1 and stored as 100.
