@@ -755,7 +755,7 @@ Public Class clsStress
                 ' The loop stops 4 ms early, e.g. "100" waits about 96 ms by the stopwatch.
                 ' Setting AbortTest ends it at once.
                 While stopwatch.ElapsedMilliseconds < myCDbl(StressParam) - 4 And Not Quasi.AbortTest
-                    If (1000 * myCDbl(StressParam) - stopwatch.ElapsedMilliseconds) > 25 Then
+                    If (myCDbl(StressParam) - stopwatch.ElapsedMilliseconds) > 25 Then
                         System.Windows.Forms.Application.DoEvents()
                     End If
 
