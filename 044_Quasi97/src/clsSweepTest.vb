@@ -105,6 +105,7 @@ Partial Public Class clsSweepTest
         End Get
         Set(ByVal value As String)
             Try
+                Dim oldTest As String = _Test
                 If Quasi.TestListLegacy.ContainsKey(value) Then
                     Dim tn As TestShell = Quasi.TestListLegacy(value)
                     If tn.TestPtr IsNot Nothing Then
@@ -116,7 +117,7 @@ Partial Public Class clsSweepTest
                         RequiredChannelInterface = New String() {""}
                     End If
                 End If
-                If _Test <> value Then
+                If oldTest <> value Then
                     SetSweepValArray()
                     SetSelectedResultsArray()
                 End If
@@ -218,10 +219,10 @@ Partial Public Class clsSweepTest
             CurTest = Quasi.TestListLegacy(_Test)
             For i = 0 To SweepVals(SwpIdx).Count - 1
                 If Quasi.AbortTest Then Exit For
-                ' The inner or single pass is capped at NumPointsPerSeries and the outer pass
+                ' A pass over slot 0 is capped at NumPointsPerSeries and a pass over slot 1
                 ' at NumSeries. This keeps the writes inside the NumPointsPerSeries *
                 ' NumSeries rows that RunTest preallocated.
-                If (MultiSweep = True And i >= NumSeries) Or (MultiSweep = False And i >= NumPointsPerSeries) Then Exit For
+                If (SwpIdx = 1 And i >= NumSeries) Or (SwpIdx = 0 And i >= NumPointsPerSeries) Then Exit For
                 sv = SweepVals(SwpIdx)(i)
                 Select Case SweepArray(SwpIdx).GenParameter
                     Case BiasString
@@ -350,7 +351,7 @@ Partial Public Class clsSweepTest
 
                     RaiseNewDataAvailable(colResults.Count, CInt(rsUbound), NumPointsPerSeries, -1S)
                 Else
-                    MultiSweepRegVal = Short.Parse(prVal, System.Globalization.NumberStyles.HexNumber)
+                    If SweepArray(SwpIdx).GenParameter = PreampRegString Then MultiSweepRegVal = Short.Parse(prVal, System.Globalization.NumberStyles.HexNumber)
                     ' Runs the inner pass over sweep 1 for the sweep-2 value just applied. sv
                     ' is passed as sw2 so the inner rows can record the outer value.
                     DoRunSweep(rslt, 0S, False, sv)
@@ -463,10 +464,10 @@ Partial Public Class clsSweepTest
                     ' typed is ignored.
                     If (first > last) Then
                         inc = -Math.Abs(SweepArray(Cidx).GenInc)
-                        mypts = CShort(Math.Abs((first - last) / inc))
+                        mypts = CSng(Math.Abs((first - last) / inc))
                     Else
                         inc = Math.Abs(SweepArray(Cidx).GenInc)
-                        mypts = CShort(Math.Abs((last - first) / inc))
+                        mypts = CSng(Math.Abs((last - first) / inc))
                     End If
                     state = 2
                     'This generates a list that might be a slight bit short of the last point
@@ -973,6 +974,7 @@ Partial Public Class clsSweepTest
         Dim rv As Single
         Dim CurTest As TestShell
         Dim origDual As Short
+        Dim runStarted As Boolean = False
 
         Try
             If Quasi.CurrentHead = -1 Or Test = "" Then Exit Sub
@@ -992,6 +994,7 @@ Partial Public Class clsSweepTest
             NormParams.GetAdaptParam2(TestID, Setup, "", 0)
             ' Dual channel mode is forced off for the sweep and put back in Finally.
             origDual = CShort(CurHdw.DualChanMode)
+            runStarted = True
             CurHdw.DualChanMode = False
             ' Everything the sweep changes is saved before any sweep value is applied. The
             ' Finally block restores in the reverse order.
@@ -1101,12 +1104,14 @@ Partial Public Class clsSweepTest
         Catch ex As System.Exception
             ExceptionHandler("RunTest", ex, ErrModId)
         Finally
-            CurHdw.DualChanMode = CBool(origDual)
-            ' Restores run in the reverse order of the saves at the start of the run.
-            Stress.RunStress2(clsStress.StressMode.strrestoreparams)
-            CustomStress.RestoreCustomStressParameters(lStressParamsSaved)
-            PreConditioning.RunStress2(clsStress.StressMode.strrestoreparams)
-            SaveRestoreTestParameters(False)
+            If runStarted Then
+                CurHdw.DualChanMode = CBool(origDual)
+                ' Restores run in the reverse order of the saves at the start of the run.
+                Stress.RunStress2(clsStress.StressMode.strrestoreparams)
+                CustomStress.RestoreCustomStressParameters(lStressParamsSaved)
+                PreConditioning.RunStress2(clsStress.StressMode.strrestoreparams)
+                SaveRestoreTestParameters(False)
+            End If
         End Try
     End Sub
 
