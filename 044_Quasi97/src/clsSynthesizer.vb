@@ -265,7 +265,7 @@ Public Class clsSynthesizer
             Else
                 CurHdw.SetRegBits(SYNTHREGADDR.WRITEDATACONTRL, SYNTHWRITEDATACONTRL.WRTCLKENAB, 0)
             End If
-            SwitchFreqRange(_Frequency, Value)
+            If SynthEE IsNot Nothing Then SwitchFreqRange(_Frequency, Value)
             _EnabWriteClock = Value
         End Set
     End Property
@@ -998,6 +998,7 @@ Public Class clsSynthesizer
             If SynthEE.EEGetReadField(0) = "SYNTH" Then ' synth board EEPROM ID
                 Present = True
                 gStatus.Message = "Synthesizer Board - Detected"
+                SynthEE.EEImageCopyReadToWrite()
                 Reset()
             Else
                 Present = False
@@ -1157,7 +1158,7 @@ Public Class clsSynthesizer
             End If
             If PrevClocks > 0 Then
                 For j As Integer = i To UBound(RunSeqNew)
-                    RunSeqNew(j).RealTime = RunSeqNew(j).RealTime - (rptIdx * SYNTHTIMERFIFOSIZE)
+                    RunSeqNew(j).RealTime = RunSeqNew(j).RealTime - (rptCnt * SYNTHTIMERFIFOSIZE)
                 Next
             End If
 
