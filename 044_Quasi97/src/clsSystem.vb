@@ -733,7 +733,7 @@ Public Class clsSystem
             ' field directly, so neither a DefaultField notification nor a hardware SetField
             ' follows.
             If Math.Abs(_DefaultField) > Math.Abs(_MaximumField) Then
-                _DefaultField = _MaximumField
+                _DefaultField = Math.Sign(_DefaultField) * Math.Abs(_MaximumField)
             End If
         End Set
     End Property
@@ -1315,6 +1315,7 @@ Public Class clsSystem
             ' restore, not against the value just read.
             _PreampChip = strLastPreamp       ' don't load preamp until end
             _FloatUnselectedChannels = rowSys("FloatUnselectedChannels")
+            _Use2xBarG3ADC = rowSys("Use2xBarG3ADC")
             ELGDBias = CDbl(rowSys("ELGDBiasCH0"))
             ELGDBiasMode = rowSys("ELGDBiasMode")
             ELGDRWMode = rowSys("ELGDRWMode")
@@ -1615,10 +1616,12 @@ Public Class clsSystem
             If DbStr = Nothing Then
                 'close existing system db connection if opened
                 If dbPTR Is Nothing = False AndAlso
-                        dbPTR.State <> ConnectionState.Closed Then dbPTR.Close() : dbPTR = Nothing
+                        dbPTR.State <> ConnectionState.Closed Then dbPTR.Close()
+                dbPTR = Nothing
                 'close existing preamp db connection if opened
                 If DBPreamps Is Nothing = False AndAlso
-                        DBPreamps.State <> ConnectionState.Closed Then DBPreamps.Close() : DBPreamps = Nothing
+                        DBPreamps.State <> ConnectionState.Closed Then DBPreamps.Close()
+                DBPreamps = Nothing
             Else
                 dbPTR = New OleDbConnection
                 'open system.mds database
