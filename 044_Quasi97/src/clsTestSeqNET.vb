@@ -276,7 +276,7 @@ Partial Public Class clsTestSeqNET
             Dim displayIDX As Short = -1
             ' The display index is the gauge's position in ProductionDisplayControlArr. The item
             ' is already in the list, and as a class instance it still sees this assignment.
-            displayIDX = CShort(ProductionDisplayControlArr.FindIndex(Function(o As ProdDisplayCTRL) o.DisplayName = GaugeName))
+            displayIDX = CShort(ProductionDisplayControlArr.FindIndex(Function(o As ProdDisplayCTRL) o.CallName = GaugeName))
             If displayIDX >= 0 Then
                 itemA.eProdDisplayIDX = displayIDX
             Else
@@ -620,6 +620,7 @@ Partial Public Class clsTestSeqNET
                     For currun As Short = 0 To testptr.colResults.Count - 1
                         If EarlyPartFailureNET(testptr.colResults(currun), ReRunEnable) Then
                             RaiseEvent RetestNeeded(HeadNumber, TestKey, doCancel)
+                            If doCancel Then Exit Sub
 
                             ' Dual-channel mode is off during the rerun so only the current head
                             ' is tested, and it is switched back on afterwards.
@@ -643,6 +644,7 @@ Partial Public Class clsTestSeqNET
                     For currun As Short = 1 To item.TestPtr.NumberOfSetupsRun
                         If EarlyPartFailure(item.TestPtr.colResults(currun), ReRunEnable) Then
                             RaiseEvent RetestNeeded(HeadNumber, TestKey, doCancel)
+                            If doCancel Then Exit Sub
 
                             If CurHdw.DualChanMode Then
                                 CurHdw.DualChanMode = False
@@ -1073,7 +1075,7 @@ Partial Public Class clsTestSeqNET
         If (OptParams.UseDefaultInfoParamLogging = False) Or ((OptParams.MiscOptions And 4) <> 0) Then
 
             For i = 0 To CustomVariables.Count - 1
-                If CustomVariables(i).TestKey <> "" Then
+                If CustomVariables(i).TestKey <> "" AndAlso CustomVariables(i).TestKey <> "Constant" Then
                     tw = Quasi.TestListLegacy(CustomVariables(i).TestKey)
                     r.AddParameter("Custom Var-" & CustomVariables(i).varname, tw.TestID & "." & tw.UserName & "; " & CustomVariables(i).ResultName & "; " & ResultNet.GetStatColumnNameByIDX(CustomVariables(i).StatIDX))
 
@@ -2470,10 +2472,10 @@ Partial Public Class clsTestSeqNET
         ' Opens its own connection to the given file and returns the Setup values in ascending
         ' order. A blank name returns an empty list, and an error returns whatever was read before
         ' it.
-        Dim DBPTR As OleDbConnection
+        Dim DBPTR As OleDbConnection = Nothing
         Dim DBSet As New OleDbConnectionStringBuilder
         Dim DBCmd As New OleDbCommand
-        Dim DBReader As OleDbDataReader
+        Dim DBReader As OleDbDataReader = Nothing
         Dim SetList As New List(Of Short)
 
 
@@ -2497,12 +2499,15 @@ Partial Public Class clsTestSeqNET
                     SetList.Add(CShort(CInt(DBReader("Setup"))))
 
                 End While
-                If (DBPTR.State) Then
-                    DBPTR.Close()
-                End If
-
             Catch ex As Exception
                 ExceptionHandler("CheckRecords ", ex, ErrModID)
+            Finally
+                If DBReader IsNot Nothing Then
+                    DBReader.Close()
+                End If
+                If (DBPTR IsNot Nothing) AndAlso (DBPTR.State) Then
+                    DBPTR.Close()
+                End If
             End Try
         End If
         Return SetList
@@ -2870,7 +2875,10 @@ Partial Public Class clsTestSeqNET
                                 tw = Quasi.TestListLegacy(CustomVariables(idx).TestKey)
                                 nmetest = tw.TestID
                                 nmesetup = tw.Setup
-                            Catch
+                            Catch ex As Exception
+                                ExceptionHandler("StoreParameters2 ", ex, ErrModID)
+                                nmetest = ""
+                                nmesetup = -1S
                             End Try
 
                         End If
