@@ -555,11 +555,12 @@ Friend Class clsUSBUcom
                 Present = True
                 If Not GetDevDescr(hDriver, VendorID, ProductID) Then
                     ' A descriptor failure aborts the whole scan.
+                    CloseUSBHandle(hDriver)
                     Dim ex As Exception = New Exception("Could not get USB Device Descriptor")
                     Throw ex
                 End If
-                ' Devices with another vendor or product ID are closed; matching ones stay open
-                ' and are listed. Product &H100B is the one Initialize treats as QST2.
+                ' Devices with another vendor or product ID are closed; matching ones are listed
+                ' and then closed. Product &H100B is the one Initialize treats as QST2.
                 If VendorID <> 1351 Or Not (ProductID = &H1007 Or ProductID = &H100B) Then
                     CloseUSBHandle(hDriver)
                 Else
@@ -567,6 +568,7 @@ Friend Class clsUSBUcom
                     ' Entries start at index 1 and index 0 stays empty. The final ReDim makes
                     ' UBound equal the number found, so finding none leaves one empty slot.
                     strAr(numInd) = strT
+                    CloseUSBHandle(hDriver)
                 End If
             End If
         Next
@@ -600,6 +602,7 @@ Friend Class clsUSBUcom
                 Present = False
             Else
                 Dim bSuccess As Boolean = GetDevDescr(hDriver, VendorID, ProductID)
+                If Not bSuccess Then Present = False
                 GetPipeInfo(hDriver)
                 ' Product &H100B selects QST2 mode, where the power bit lives in the fault
                 ' register at &H8000. Other products use bit 1 of the power register at &H400.
@@ -617,6 +620,7 @@ Friend Class clsUSBUcom
             End If
         Catch ex As Exception
             ' Exceptions are caught here and handed to ExceptionHandler.
+            Present = False
             ExceptionHandler("Initialize", ex, ErrModID)
         End Try
     End Sub
