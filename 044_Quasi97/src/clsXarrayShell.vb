@@ -122,7 +122,7 @@ Public Class clsXarrayShell
 
         For r As Integer = 0 To Table.Rows.Count - 1
             For c As Integer = 0 To Table.Columns.Count - 1
-                xdb.Value(r, c) = CStr(Table.Rows(r)(c))
+                xdb.Value(r, c) = If(Table.Rows(r).IsNull(c), "", CStr(Table.Rows(r)(c)))
             Next
         Next
     End Sub
@@ -166,7 +166,7 @@ Public Class clsXarrayShell
     Function Find(ByVal StartingRow As Integer, ByVal ColtoSearch As Integer, ByVal ValToSearch As String) As Integer
         ' The search includes StartingRow. A StartingRow at or past the row count skips the loop.
         For i As Integer = StartingRow To Me.Table.Rows.Count - 1
-            If CStr(Table.Rows(i)(ColtoSearch)) = ValToSearch Then Return i
+            If Not Table.Rows(i).IsNull(ColtoSearch) AndAlso CStr(Table.Rows(i)(ColtoSearch)) = ValToSearch Then Return i
         Next
         Return 0
     End Function
@@ -208,11 +208,11 @@ Public Class clsXarrayShell
             dobj.RemoveAt(dobj.Count - 1)
         End While
 
-        If dobj.Count <> sobj.Count(1) Then Throw New Exception("number of items in the list must match")
-
         While dobj.Count < sobj.Count(1)
-            dobj.Add(Activator.CreateInstance(AssyName, TypeName, True, System.Reflection.BindingFlags.Default, Nothing, Nothing, Nothing, Nothing))
+            dobj.Add(Activator.CreateInstance(AssyName, TypeName, True, System.Reflection.BindingFlags.Default, Nothing, Nothing, Nothing, Nothing).Unwrap())
         End While
+
+        If dobj.Count <> sobj.Count(1) Then Throw New Exception("number of items in the list must match")
 
         For i As Integer = 0 To sobj.Upperbound(1)
             ' Row i is assigned to item i through late binding, so each item needs a settable
