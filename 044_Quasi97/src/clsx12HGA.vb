@@ -826,6 +826,8 @@ Partial Public Class clsx12HGA
 		Me.RC_CH.ChannelEnable = inten
 		Me.X_ch.ChannelEnable = inten
 		Me.EA_ch.ChannelEnable = inten
+		Me.EB_ch.ChannelEnable = inten
+		Me.EC_ch.ChannelEnable = inten
 		Me.ED_ch.ChannelEnable = inten
 		Me.WR_CH.ChannelEnable = inten
 
