@@ -170,8 +170,11 @@ Partial Friend Class frm2xBarCalibration
             Next
             ' Preset channel 29 plus the board number is switched on only around the write.
             BarG3.SerialComPreset(29 + board, True)
-            CurHdw.SerialWrite(gains)
-            BarG3.SerialComPreset(29 + board, False)
+            Try
+                CurHdw.SerialWrite(gains)
+            Finally
+                BarG3.SerialComPreset(29 + board, False)
+            End Try
 
         Catch ex As Exception
             ExceptionHandler("setACGain", ex, ErrModID)
