@@ -113,6 +113,9 @@ Partial Friend Class frm2xBarCalibration
             ADCCalibration.ResetBindings()
         Catch ex As Exception
             ExceptionHandler("cmdDeviceSelection ", ex, ErrModID)
+        Finally
+            BarG3.LowGainExcludeCurOffsetComp = False
+            BarG3.DisableSenseRescompforCalibration = False
         End Try
 
     End Sub
@@ -161,15 +164,16 @@ Partial Friend Class frm2xBarCalibration
         Dim SaveMuxAddr As Short
         Dim SaveSkipAutoLoGainCal As Boolean
         Try
+            SaveSkipAutoLoGainCal = CurHdw.SkipAutoLoGainCal
+            SavedPrevChannel = CurHdw.MRChannel
+            SaveMuxAddr = BarG3.MuxAddr
             If Quasi.Start = False Then
                 gUserMsgBox("Bias has to be turned on.", MsgBoxStyle.OkOnly, "Quasi 97", 0)
                 Exit Sub
             End If
             ' SkipAutoLoGainCal, MRChannel and MuxAddr are changed during the loop and restored in
             ' Finally, including after an early Exit Sub.
-            SaveSkipAutoLoGainCal = CurHdw.SkipAutoLoGainCal
             CurHdw.SkipAutoLoGainCal = True
-            SavedPrevChannel = CurHdw.MRChannel
             Dim CurrentRow As Short = CShort(grdADCCalibration.CurrentCell.RowIndex)
             If CurrentRow < 0 Then Exit Sub
             If chkUseFile.Checked Then
@@ -177,7 +181,6 @@ Partial Friend Class frm2xBarCalibration
                 sw = New System.IO.StreamWriter(AppDataUserPath & "\BarG3Cal.csv", True)
                 sw.WriteLine("")
             End If
-            SaveMuxAddr = BarG3.MuxAddr
             cmdCalFineOffsADCOne.Enabled = False
             cmdCalFineOffsADCAll.Enabled = False
             If eventSender Is cmdCalFineOffsADCAll Then
@@ -244,23 +247,25 @@ Partial Friend Class frm2xBarCalibration
         Dim BkMark As Short
         Dim SaveMuxAddr As Short
         Try
+            SaveMuxAddr = BarG3.MuxAddr
             If Quasi.Start = False Then
                 gUserMsgBox("Bias has to be turned on.", MsgBoxStyle.OkOnly, "Quasi 97", 0)
                 Exit Sub
             End If
 
-            SaveMuxAddr = BarG3.MuxAddr
             BkMark = CShort(grdADCCalibration.CurrentRow.Index)
             If BkMark < 0 Then Exit Sub
 
             CalibrateSingleRow(BkMark, CShort(cmbDeviceSelection.SelectedIndex))
-            ' CalibrateSingleRow moves MuxAddr to 240 and 241. It is put back here only when that
-            ' call returns normally.
+            ' CalibrateSingleRow moves MuxAddr to 240 and 241. It is put back here, and again in
+            ' Finally when that call throws.
             BarG3.MuxAddr = SaveMuxAddr
             DGVRebind(grdADCCalibration)
 
         Catch ex As Exception
             ExceptionHandler("cmdCalibrateADC_Click", ex, ErrModID)
+        Finally
+            BarG3.MuxAddr = SaveMuxAddr
         End Try
 
     End Sub
@@ -269,12 +274,12 @@ Partial Friend Class frm2xBarCalibration
         Dim DeviceNum As Short
         Dim SaveMuxAddr As Short
         Try
+            SaveMuxAddr = BarG3.MuxAddr
             If Quasi.Start = False Then
                 gUserMsgBox("Bias has to be turned on.", MsgBoxStyle.OkOnly, "Quasi 97", 0)
                 Exit Sub
             End If
 
-            SaveMuxAddr = BarG3.MuxAddr
             DeviceNum = CShort(cmbDeviceSelection.SelectedIndex)
             For BkMark = 0 To 9
                 CalibrateSingleRow(BkMark, DeviceNum)
@@ -289,6 +294,8 @@ Partial Friend Class frm2xBarCalibration
 
         Catch ex As Exception
             ExceptionHandler("cmdCalibrateAllADC_Click", ex, ErrModID)
+        Finally
+            BarG3.MuxAddr = SaveMuxAddr
         End Try
         ' Cleared again outside the Try so the bar is reset after an exception too.
         gStatus.Progress = 0
@@ -299,60 +306,63 @@ Partial Friend Class frm2xBarCalibration
     ''' offset for that row are refreshed from the hardware.
     ''' </summary>
     Private Sub CalibrateSingleRow(ByVal BkMark As Short, ByVal devicenum As Short)
-        BarG3.DisableSenseRescompforCalibration = True
-
-        Dim Feedback As String
-        Dim reading As Single
-        Dim bit1k As Short = 28672
-
-        ' A refvoltage other than 0, 1 or 2 leaves register 60 unchanged.
-        Select Case ADCCalibration(BkMark).refvoltage
-            Case CShort(0)
-                BarG3.SetRegBits(60, bit1k, 4096)
-            Case CShort(1)
-                BarG3.SetRegBits(60, bit1k, 8192)
-            Case CShort(2)
-                BarG3.SetRegBits(60, bit1k, 16384)
-        End Select
-        ' Gives the reference change time to take effect before the gain calibration reads it.
-        HPDelay(1)
-
-        BarG3.ResistanceGainSelect = CShort(BkMark Mod 5)
-        ' Reset to 1 so any earlier gain for this slot is discarded before ADCGainCalibration
-        ' supplies the new one.
-        BarG3.DCGain(CShort(BkMark \ 5), devicenum, CShort(BkMark Mod 5)) = 1
-
-        BarG3.DCGain(CShort(BkMark \ 5), devicenum, CShort(BkMark Mod 5)) = _
-        BarG3.ADCGainCalibration(CShort(BkMark \ 5), devicenum, ADCCalibration(BkMark).refvoltage)
-        ADCCalibration(BkMark).Gain = CSng(FormatEENum(BarG3.DCGain(CShort(BkMark \ 5), devicenum, CShort(BkMark Mod 5)), 8))
-
         Dim saveQSTADC As Boolean = BarG3.UseQSTADC
-        If devicenum = 0 Then
-            BarG3.UseQSTADC = True
-        Else
-            BarG3.UseQSTADC = False
-        End If
-        'First measurement
-        BarG3.MuxAddr = 240
-        HPDelay(0.1)
-        reading = CurHdw.HReadLoGain(CShort(BkMark \ 5), VCLAMPDACSTEPS, 0)
-        Feedback = FormatEENum(1000 * reading, 8)
-        UTILS.AddToLstStatus(lstFeedBack, CType(refVoltage(ADCCalibration(BkMark).refvoltage, False), String) & " : " + Feedback)
-        'Second measurement
-        BarG3.MuxAddr = 241
-        HPDelay(0.1)
-        reading = CurHdw.HReadLoGain(CShort(BkMark \ 5), VCLAMPDACSTEPS, 0)
-        Feedback = FormatEENum(1000 * reading, 8)
-        UTILS.AddToLstStatus(lstFeedBack, CType(refVoltage(ADCCalibration(BkMark).refvoltage, True), String) & " : " + Feedback)
+        BarG3.DisableSenseRescompforCalibration = True
+        Try
 
-        ' Only the second reading is kept. It is parsed back from Feedback, which is 1000 *
-        ' reading at eight digits.
-        ADCCalibration(BkMark).currentvoltage = CSng(Feedback)
+            Dim Feedback As String
+            Dim reading As Single
+            Dim bit1k As Short = 28672
 
-        ADCCalibration(BkMark).Offs = CSng(FormatEENum(BarG3.LowGainOffs(CShort(BkMark \ 5), devicenum, CShort(BkMark Mod 5)), 8))
+            ' A refvoltage other than 0, 1 or 2 leaves register 60 unchanged.
+            Select Case ADCCalibration(BkMark).refvoltage
+                Case CShort(0)
+                    BarG3.SetRegBits(60, bit1k, 4096)
+                Case CShort(1)
+                    BarG3.SetRegBits(60, bit1k, 8192)
+                Case CShort(2)
+                    BarG3.SetRegBits(60, bit1k, 16384)
+            End Select
+            ' Gives the reference change time to take effect before the gain calibration reads it.
+            HPDelay(1)
 
-        BarG3.DisableSenseRescompforCalibration = False
-        BarG3.UseQSTADC = saveQSTADC
+            BarG3.ResistanceGainSelect = CShort(BkMark Mod 5)
+            ' Reset to 1 so any earlier gain for this slot is discarded before ADCGainCalibration
+            ' supplies the new one.
+            BarG3.DCGain(CShort(BkMark \ 5), devicenum, CShort(BkMark Mod 5)) = 1
+
+            BarG3.DCGain(CShort(BkMark \ 5), devicenum, CShort(BkMark Mod 5)) = _
+            BarG3.ADCGainCalibration(CShort(BkMark \ 5), devicenum, ADCCalibration(BkMark).refvoltage)
+            ADCCalibration(BkMark).Gain = CSng(FormatEENum(BarG3.DCGain(CShort(BkMark \ 5), devicenum, CShort(BkMark Mod 5)), 8))
+
+            If devicenum = 0 Then
+                BarG3.UseQSTADC = True
+            Else
+                BarG3.UseQSTADC = False
+            End If
+            'First measurement
+            BarG3.MuxAddr = 240
+            HPDelay(0.1)
+            reading = CurHdw.HReadLoGain(CShort(BkMark \ 5), VCLAMPDACSTEPS, 0)
+            Feedback = FormatEENum(1000 * reading, 8)
+            UTILS.AddToLstStatus(lstFeedBack, CType(refVoltage(ADCCalibration(BkMark).refvoltage, False), String) & " : " + Feedback)
+            'Second measurement
+            BarG3.MuxAddr = 241
+            HPDelay(0.1)
+            reading = CurHdw.HReadLoGain(CShort(BkMark \ 5), VCLAMPDACSTEPS, 0)
+            Feedback = FormatEENum(1000 * reading, 8)
+            UTILS.AddToLstStatus(lstFeedBack, CType(refVoltage(ADCCalibration(BkMark).refvoltage, True), String) & " : " + Feedback)
+
+            ' Only the second reading is kept. It is parsed back from Feedback, which is 1000 *
+            ' reading at eight digits.
+            ADCCalibration(BkMark).currentvoltage = CSng(Feedback)
+
+            ADCCalibration(BkMark).Offs = CSng(FormatEENum(BarG3.LowGainOffs(CShort(BkMark \ 5), devicenum, CShort(BkMark Mod 5)), 8))
+
+        Finally
+            BarG3.DisableSenseRescompforCalibration = False
+            BarG3.UseQSTADC = saveQSTADC
+        End Try
     End Sub
 
     Private Sub cmdCalibrateDAC_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCalibrateDAC.Click
