@@ -37,15 +37,18 @@ Partial Friend Class frm2xBarCalibration
             ' leave the board on DN.
             restoreSliderType = BarG3.SliderType
             WrCal.Clear()
-            BarG3.SliderType = SliderTypes.UP
-            ' The rows are channel 0/1 UP followed by channel 0/1 DOWN. This order matches subset
-            ' labels 0–3 on the chart.
-            WrCal.Add(New eWrCal(0, "UP", BarG3.WriteCalibrationFactor(0, RefType.RESPOS), BarG3.WriteCalibrationFactor(0, RefType.RESNEG), BarG3.WriteCalibrationFactor(0, RefType.RESREF)))
-            WrCal.Add(New eWrCal(1, "UP", BarG3.WriteCalibrationFactor(1, RefType.RESPOS), BarG3.WriteCalibrationFactor(1, RefType.RESNEG), BarG3.WriteCalibrationFactor(1, RefType.RESREF)))
-            BarG3.SliderType = SliderTypes.DN
-            WrCal.Add(New eWrCal(0, "DOWN", BarG3.WriteCalibrationFactor(0, RefType.RESPOS), BarG3.WriteCalibrationFactor(0, RefType.RESNEG), BarG3.WriteCalibrationFactor(0, RefType.RESREF)))
-            WrCal.Add(New eWrCal(1, "DOWN", BarG3.WriteCalibrationFactor(1, RefType.RESPOS), BarG3.WriteCalibrationFactor(1, RefType.RESNEG), BarG3.WriteCalibrationFactor(1, RefType.RESREF)))
-            BarG3.SliderType = restoreSliderType
+            Try
+                BarG3.SliderType = SliderTypes.UP
+                ' The rows are channel 0/1 UP followed by channel 0/1 DOWN. This order matches subset
+                ' labels 0–3 on the chart.
+                WrCal.Add(New eWrCal(0, "UP", BarG3.WriteCalibrationFactor(0, RefType.RESPOS), BarG3.WriteCalibrationFactor(0, RefType.RESNEG), BarG3.WriteCalibrationFactor(0, RefType.RESREF)))
+                WrCal.Add(New eWrCal(1, "UP", BarG3.WriteCalibrationFactor(1, RefType.RESPOS), BarG3.WriteCalibrationFactor(1, RefType.RESNEG), BarG3.WriteCalibrationFactor(1, RefType.RESREF)))
+                BarG3.SliderType = SliderTypes.DN
+                WrCal.Add(New eWrCal(0, "DOWN", BarG3.WriteCalibrationFactor(0, RefType.RESPOS), BarG3.WriteCalibrationFactor(0, RefType.RESNEG), BarG3.WriteCalibrationFactor(0, RefType.RESREF)))
+                WrCal.Add(New eWrCal(1, "DOWN", BarG3.WriteCalibrationFactor(1, RefType.RESPOS), BarG3.WriteCalibrationFactor(1, RefType.RESNEG), BarG3.WriteCalibrationFactor(1, RefType.RESREF)))
+            Finally
+                BarG3.SliderType = restoreSliderType
+            End Try
 
             grdWRCal.DataSource = WrCal
 
@@ -285,13 +288,16 @@ Partial Friend Class frm2xBarCalibration
 			' Sense resistance compensation is disabled only around the reads of the default gain
 			' and offset.
 			BarG3.DisableSenseRescompforCalibration = True
+			Try
 
-			If chkUseDefADCCalib.Checked <> 0 Then
-				txtVMeasGain.Text = CStr(BarG3.DCGain(CShort(cmbChan.SelectedIndex), 1, -1))
-				txtVMeasOffs.Text = CStr(BarG3.LowGainOffs(CShort(cmbChan.SelectedIndex), 1, -1))
-			End If
+				If chkUseDefADCCalib.Checked <> 0 Then
+					txtVMeasGain.Text = CStr(BarG3.DCGain(CShort(cmbChan.SelectedIndex), 1, -1))
+					txtVMeasOffs.Text = CStr(BarG3.LowGainOffs(CShort(cmbChan.SelectedIndex), 1, -1))
+				End If
 
-			BarG3.DisableSenseRescompforCalibration = False
+			Finally
+				BarG3.DisableSenseRescompforCalibration = False
+			End Try
 
 		Catch ex As Exception
             ExceptionHandler("chkUseDefADCCalib", ex, ErrModID)
