@@ -206,8 +206,8 @@ Partial Friend Class frm2xBarCalibration
                     FECtlReg.Add(New ERegs("+16384"))
                     FECtlReg.Add(New ERegs("+32768"))
                 Case &H4D
+                    FECtlReg.Add(New ERegs("D0"))
                     FECtlReg.Add(New ERegs("D1"))
-                    FECtlReg.Add(New ERegs("D2"))
                     FECtlReg.Add(New ERegs("D2"))
                     FECtlReg.Add(New ERegs("D3"))
                     FECtlReg.Add(New ERegs("D4"))
