@@ -49,6 +49,7 @@ Partial Friend Class frm2xBarCalibration
 
             ExceptionHandler("cmdMeasureV_Click", ex, ErrModID)
         Finally
+            BarG3.DisableSenseRescompforCalibration = False
             cmdMEasureV.Enabled = True
         End Try
 
@@ -86,6 +87,8 @@ Partial Friend Class frm2xBarCalibration
 
 
             ExceptionHandler("cmdReapoly_Click", ex, ErrModID)
+        Finally
+            cmdReapply.Enabled = True
         End Try
 
     End Sub
@@ -135,6 +138,8 @@ Partial Friend Class frm2xBarCalibration
 
 
             ExceptionHandler("cmdRegisterRefresh", ex, ErrModID)
+        Finally
+            cmdRegisterRefresh.Enabled = True
         End Try
 
     End Sub
@@ -167,8 +172,11 @@ Partial Friend Class frm2xBarCalibration
                 ' value afterwards.
                 tempReadbackMode = BarG3.ReprogramRegisters
                 BarG3.ReprogramRegisters = True
-                BarG3.SetRegBits(RegAddr, RegMask, RegData)
-                BarG3.ReprogramRegisters = tempReadbackMode
+                Try
+                    BarG3.SetRegBits(RegAddr, RegMask, RegData)
+                Finally
+                    BarG3.ReprogramRegisters = tempReadbackMode
+                End Try
             Else 'This is an internal register
                 GMux6x.SetRegBits(RegAddr, RegMask, RegData)
             End If
@@ -181,6 +189,8 @@ Partial Friend Class frm2xBarCalibration
 
 
             ExceptionHandler("cmdRegisterSet", ex, ErrModID)
+        Finally
+            cmdRegisterSet.Enabled = True
         End Try
 
     End Sub
@@ -345,60 +355,64 @@ Partial Friend Class frm2xBarCalibration
         BarG3.AuxBiasEnable(dacchan) = True
         BarG3.AuxBiasOnInReadMode(dacchan) = True
 
-        If chkUseFile.Checked Then
-            SW = New System.IO.StreamWriter(AppDataUserPath & "\BarG3Cal.csv", True)
-            SW.WriteLine("")
-        End If
-
-        ' Channels 0 and 1 use register &H39 and mux &HFC; the others use &H3A and &HFD and also
-        ' route their output to ELGA.
-        If dacchan < 2 Then
-            BarG3.SetRegBits(&H39S, &H40S, 0)
-            BarG3.MuxAddr = &HFC
-        Else
-            BarG3.ELGPins(dacchan) = cls2xBarG3.eELGPins.ELGA
-            BarG3.SetRegBits(&H3AS, &H40S, 0)
-            BarG3.MuxAddr = &HFDS
-        End If
-        ' Gain is forced to 1 before the sweep so the meter readings are regressed against the raw
-        ' commanded value rather than an already corrected one.
-        BarG3.AuxBiasDACGain(dacchan, ConvDacBKtoAuxMode(biasmode Mod 4)) = 1
-        DualRes = 1 'step resistance set
-        For mpower = 0 To UBound(DACVolts)
-            BarG3.ResistanceGainSelect = resgainselect(mpower)
-            BarG3.AuxBias(dacchan) = DACVolts(mpower)
-            value = GetInputValue("Enter the value on the ampmeter in mA")
-            ' An empty reading, which InputBox returns on Cancel, ends the procedure and closes
-            ' the log file without computing a gain.
-            If value = "" Then
-                If SW IsNot Nothing Then SW.Close()
-                If Not lstFeedBack Is Nothing Then UTILS.AddToLstStatus(lstFeedBack, "User terminated procedure")
-                Exit Sub
+        Try
+            If chkUseFile.Checked Then
+                SW = New System.IO.StreamWriter(AppDataUserPath & "\BarG3Cal.csv", True)
+                SW.WriteLine("")
             End If
-            ' Once one reading's sign disagrees with the sign of the commanded output, that
-            ' reading and every later one are negated before being stored.
-            If CDbl(value) < 0 <> (DACVolts(mpower) < 0) Then DualRes = -1
-            If Not lstFeedBack Is Nothing Then UTILS.AddToLstStatus(lstFeedBack, "Value accepted: " & FormatEENum(Single.Parse(value), 8))
-            ADCValues(mpower) = DualRes * CDbl(value)
-            ' Progress goes 0 then 50 for the two points and is cleared at the end.
-            gStatus.Progress = 100 * mpower / N
-            If chkUseFile.Checked = True Then
-                SW.WriteLine(ADCValues(mpower).ToString & "," & DACVolts(mpower).ToString)
+
+            ' Channels 0 and 1 use register &H39 and mux &HFC; the others use &H3A and &HFD and also
+            ' route their output to ELGA.
+            If dacchan < 2 Then
+                BarG3.SetRegBits(&H39S, &H40S, 0)
+                BarG3.MuxAddr = &HFC
+            Else
+                BarG3.ELGPins(dacchan) = cls2xBarG3.eELGPins.ELGA
+                BarG3.SetRegBits(&H3AS, &H40S, 0)
+                BarG3.MuxAddr = &HFDS
             End If
-        Next mpower
-        regress.RegressionLin2(ADCValues, DACVolts, N - 1, offs, Gain, 0)
+            ' Gain is forced to 1 before the sweep so the meter readings are regressed against the raw
+            ' commanded value rather than an already corrected one.
+            BarG3.AuxBiasDACGain(dacchan, ConvDacBKtoAuxMode(biasmode Mod 4)) = 1
+            DualRes = 1 'step resistance set
+            For mpower = 0 To UBound(DACVolts)
+                BarG3.ResistanceGainSelect = resgainselect(mpower)
+                BarG3.AuxBias(dacchan) = DACVolts(mpower)
+                value = GetInputValue("Enter the value on the ampmeter in mA")
+                ' An empty reading, which InputBox returns on Cancel, ends the procedure and closes
+                ' the log file without computing a gain.
+                If value = "" Then
+                    If SW IsNot Nothing Then SW.Close()
+                    If Not lstFeedBack Is Nothing Then UTILS.AddToLstStatus(lstFeedBack, "User terminated procedure")
+                    Exit Sub
+                End If
+                ' Once one reading's sign disagrees with the sign of the commanded output, that
+                ' reading and every later one are negated before being stored.
+                If CDbl(value) < 0 <> (DACVolts(mpower) < 0) Then DualRes = -1
+                If Not lstFeedBack Is Nothing Then UTILS.AddToLstStatus(lstFeedBack, "Value accepted: " & FormatEENum(Single.Parse(value), 8))
+                ADCValues(mpower) = DualRes * CDbl(value)
+                ' Progress goes 0 then 50 for the two points and is cleared at the end.
+                gStatus.Progress = 100 * mpower / N
+                If chkUseFile.Checked = True Then
+                    SW.WriteLine(ADCValues(mpower).ToString & "," & DACVolts(mpower).ToString)
+                End If
+            Next mpower
+            regress.RegressionLin2(ADCValues, DACVolts, N - 1, offs, Gain, 0)
 
-        ' A gain outside 0 to 25 is reported but not written, so the channel keeps the unit gain
-        ' set before the sweep.
-        If Gain < 0 Or Gain > 25 Then
-            UTILS.AddToLstStatus(lstFeedBack, "Gain (" & modMain.FormatEENum(Gain, 8) & ") is OUT OF SPEC")
-        Else
-            UTILS.AddToLstStatus(lstFeedBack, "Gain (" & modMain.FormatEENum(Gain, 8) & ") is SET")
-            BarG3.AuxBiasDACGain(dacchan, ConvDacBKtoAuxMode(biasmode Mod 4)) = CSng(Gain)
-        End If
+            ' A gain outside 0 to 25 is reported but not written, so the channel keeps the unit gain
+            ' set before the sweep.
+            If Gain < 0 Or Gain > 25 Then
+                UTILS.AddToLstStatus(lstFeedBack, "Gain (" & modMain.FormatEENum(Gain, 8) & ") is OUT OF SPEC")
+            Else
+                UTILS.AddToLstStatus(lstFeedBack, "Gain (" & modMain.FormatEENum(Gain, 8) & ") is SET")
+                BarG3.AuxBiasDACGain(dacchan, ConvDacBKtoAuxMode(biasmode Mod 4)) = CSng(Gain)
+            End If
 
-        If chkUseFile.Checked Then SW.Close()
-        gStatus.Progress = 0
+            If chkUseFile.Checked Then SW.Close()
+            gStatus.Progress = 0
+        Finally
+            If SW IsNot Nothing Then SW.Close()
+        End Try
     End Sub
 
     ''' <summary>
