@@ -103,9 +103,8 @@ Public Class frm6xMux
 
             Dim IFPres As Integer = GMux6x.GetRegBits(90, -1, True)
             Dim SelfPres As Integer = GMux6x.GetRegBits(89, -1, False)
-            ' Mod 6 folds selection 6 (MUX) onto 0, so MUX shows as interface #1 and
-            ' optInterface_6 is never checked from here.
-            Dim NowSelected As Short = GMux6x.SelectBoard Mod 6
+            ' Selection 6 (MUX) lights no board's ON and checks optInterface_6.
+            Dim NowSelected As Short = GMux6x.SelectBoard
 
             ' Bits 6 and 7 of register 89 are the two magnets; bits 0 to 5 are per-board power.
             shpMagnet(0).ForeColor = IIf((SelfPres And 64) <> 0, System.Drawing.Color.Green, System.Drawing.Color.Yellow)
