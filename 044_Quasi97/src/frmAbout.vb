@@ -29,18 +29,23 @@ Partial Friend Class frmAbout
 
         'Try To Get System Info Program Path\Name From Registry...
         Try
-            ' OpenSubKey returns Nothing for a missing key, so GetValue throws and the Catch tries
-            ' the second key. If the key exists without a PATH value, SysInfoPath becomes Nothing
-            ' and there is no fallback.
-            SysInfoPath = My.Computer.Registry.LocalMachine.OpenSubKey(gREGKEYSYSINFO).GetValue(gREGVALSYSINFO)
-            'Try To Get System Info Program Path Only From Registry...
+            ' OpenSubKey returns Nothing for a missing key, so GetValue throws and the second key
+            ' is tried. If the key exists without a PATH value, the second key is tried as well.
+            Using SysInfoKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(gREGKEYSYSINFO)
+                SysInfoPath = SysInfoKey.GetValue(gREGVALSYSINFO)
+            End Using
         Catch
+        End Try
+        'Try To Get System Info Program Path Only From Registry...
+        If String.IsNullOrEmpty(SysInfoPath) Then
             Try
                 ' A failure here is ignored and SysInfoPath stays empty.
-                SysInfoPath = My.Computer.Registry.LocalMachine.OpenSubKey(gREGKEYSYSINFOLOC).GetValue(gREGVALSYSINFOLOC)
+                Using SysInfoLocKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(gREGKEYSYSINFOLOC)
+                    SysInfoPath = Path.Combine(CStr(SysInfoLocKey.GetValue(gREGVALSYSINFOLOC)), "MSINFO32.EXE")
+                End Using
             Catch
             End Try
-        End Try
+        End If
         'Validate Existance Of Known 32 Bit File Version
         If (File.Exists(SysInfoPath)) Then
             Shell(SysInfoPath, AppWinStyle.NormalFocus)
