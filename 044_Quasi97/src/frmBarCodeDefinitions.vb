@@ -78,7 +78,7 @@ Partial Public Class frmBarCodeDefinitions
         Dim HeadStr As String = ""
         Dim hdStr As String = AllHeads
         GetBarCodeHeadArrFromStr(hdStr)
-        GetBarCodeHeadStrFromArr()
+        HeadStr = GetBarCodeHeadStrFromArr()
         CType(grdBarCodes.CurrentRow.DataBoundItem, BarCodeItem).Heads = HeadStr
         DGVRebind(grdBarCodes)
         DGVRebind(grdHdSelect)
