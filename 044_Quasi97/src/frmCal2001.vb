@@ -342,26 +342,31 @@ Partial Public Class frmCal2001
             cmdCalBiasAllCh.Enabled = False
             cmdCalBiasSel.Enabled = False
 
-            ' The serial port is open only for this single-channel run with Automatic Input
-            ' checked, and is closed right after. CheckState converts to True for both Checked and
-            ' Indeterminate.
-            If chkAutoCalibration.CheckState Then
-                com232.Open()
-            End If
+            Try
+                ' The serial port is open only for this single-channel run with Automatic Input
+                ' checked, and is closed right after. CheckState converts to True for both Checked and
+                ' Indeterminate.
+                If chkAutoCalibration.CheckState Then
+                    com232.Open()
+                End If
 
-            ' Throws if no grid row is current.
-            CalParams.CalibrateBias(grdCalBias.CurrentRow.Index, chkAutoCalibration.Checked)
+                ' Throws if no grid row is current.
+                CalParams.CalibrateBias(grdCalBias.CurrentRow.Index, chkAutoCalibration.Checked)
 
-            If chkAutoCalibration.CheckState Then
-                com232.Close()
-            End If
+            Catch ex As Exception
+                ExceptionHandler("cmdCalBiasSel", ex, ErrModID)
+            Finally
+                If com232.IsOpen Then
+                    com232.Close()
+                End If
 
-            Cursor.Current = Cursors.Default
-            btnCalResCurHd.Enabled = True
-            btnCalReslAll.Enabled = True
-            btnWrtEEPROM.Enabled = True
-            cmdCalBiasAllCh.Enabled = True
-            cmdCalBiasSel.Enabled = True
+                Cursor.Current = Cursors.Default
+                btnCalResCurHd.Enabled = True
+                btnCalReslAll.Enabled = True
+                btnWrtEEPROM.Enabled = True
+                cmdCalBiasAllCh.Enabled = True
+                cmdCalBiasSel.Enabled = True
+            End Try
         End If
     End Sub
 
@@ -388,7 +393,7 @@ Partial Public Class frmCal2001
         Dim injiVals(2) As Double
         Dim measVals(2) As Double
         Dim SlopeBiasSource As Double
-        Dim Ch As Short
+        Dim Ch As Short = -1
         Dim meas As Short
         Dim biasOffset As Double
         Dim sw As CStopWatchMM
@@ -444,7 +449,9 @@ Partial Public Class frmCal2001
             ExceptionHandler("SelfCalibrateIOffsets", ex, ErrModID)
         Finally
             Quasi.ReadBias = True
-            MainBrd.BiasSource.setOffset(CurHdw.MRChannel, AOffsetSource)
+            If Ch >= 0 Then
+                MainBrd.BiasSource.setOffset(Ch, AOffsetSource)
+            End If
             DGVRebind(grdCalBias)
             CurHdw.MRChannel = savechan
             cmdNewBiasCal.Enabled = True
