@@ -30,6 +30,9 @@ Public Class frmChannels
                 ' The grid is refreshed so expert locking and highlighting apply to the newly
                 ' bound rows.
                 chkExpert_CheckedChanged(Nothing, New EventArgs)
+            Else
+                ExploreActions()
+                ExploreInterfaces(Nothing)
             End If
         End If
     End Sub
