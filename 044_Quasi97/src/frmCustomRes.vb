@@ -129,6 +129,7 @@ Friend Class frmCustomRes
                 Next
             Else
                 Try
+                    cmb.Items.Clear()
                     Dim rsl As New ArrayList
                     Dim row As clsTestSeqNET.CustVarItem = CType(grdVariable.CurrentRow.DataBoundItem, clsTestSeqNET.CustVarItem)
                     With row
