@@ -646,6 +646,7 @@ Partial Class frmDiag2001
         Dim savestate As Boolean = CurHdw.SensorsEnabled
         Dim dt As CStopWatchMM
         Dim fielddac, mdead, resistance, targetresistance, m, temp As Single, DriveV As Single
+        If Not cmdDriveMagnet.Checked Then Exit Sub
         Try
             dt = New CStopWatchMM
 
@@ -715,6 +716,7 @@ Partial Class frmDiag2001
                 PatGen.EnablePGOut = False
             End If
             cmdDriveMagnet.Enabled = True
+            cmdDriveMagnet.Checked = False
             cmdDriveMagnet.Text = savecapt
             ' The saved SensorsEnabled state is restored here. Reinit, by contrast, always forces
             ' sensors back on.
@@ -789,8 +791,10 @@ Partial Class frmDiag2001
     Private formOpen As Boolean = False
     Private contRDADCflag As Boolean = False
     Private Sub chkReadADC_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chkReadADC.CheckedChanged
-        ' The thread starts on the first toggle only. As a background thread, it does not keep the
-        ' process alive.
+        ' The thread starts on the first toggle, and again after it has stopped. As a background
+        ' thread, it does not keep the process alive.
+        formOpen = True
+        If (th.ThreadState And ThreadState.Stopped) = ThreadState.Stopped Then th = New Thread(AddressOf contreadadc)
         If th.ThreadState = ThreadState.Unstarted Then
             th.Name = "contReadADC"
             th.IsBackground = True
@@ -817,7 +821,11 @@ Partial Class frmDiag2001
             v = CurHdw.HReadADC(CShort(ADCCHan), 100, 100)
             ' BeginInvoke posts the result to the UI thread without waiting, because labels may
             ' only be touched there.
-            Me.BeginInvoke(New Action(Of Single)(AddressOf updateadc), v)
+            Try
+                Me.BeginInvoke(New Action(Of Single)(AddressOf updateadc), v)
+            Catch ex As InvalidOperationException
+                Exit While
+            End Try
         End While
     End Sub
 
@@ -826,8 +834,8 @@ Partial Class frmDiag2001
     End Sub
 
     Private Sub frmDiag2001_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        ' Clearing formOpen ends the contreadadc loop after its current pass. The thread cannot be
-        ' started again, because it is only started while Unstarted.
+        ' Clearing formOpen ends the contreadadc loop after its current pass. Toggling chkReadADC
+        ' sets it again and starts a new thread if the old one has stopped.
         formOpen = False
     End Sub
 
