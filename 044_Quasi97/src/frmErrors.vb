@@ -26,6 +26,12 @@ Friend Class frmErrors
             Invoke(AddMSGDel, New Object() {title, prompt})
             Exit Sub
         End If
+        ' Before this form has a handle, its check reports False on any thread; the main window's
+        ' check then tells.
+        If gRootForm IsNot Nothing AndAlso gRootForm.InvokeRequired() = True Then
+            gRootForm.Invoke(AddMSGDel, New Object() {title, prompt})
+            Exit Sub
+        End If
 
         Try
             ' Parent nodes are found by key, which stays the bare title, because their Text gets a
