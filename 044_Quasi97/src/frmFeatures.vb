@@ -81,17 +81,18 @@ Friend Class frmFeatures
             Using readFile As StreamReader = New StreamReader(AppDataUserPath & "\randomsman.csv")
                 Try
                     ' Holds at most 30001 values. A longer file, or a line that CInt cannot
-                    ' convert, ends the read at the catch below and the array is never trimmed. An
-                    ' empty file leaves a zero-length array.
+                    ' convert, ends the read at the catch below and the array is trimmed to the
+                    ' values read so far. An empty file leaves a zero-length array.
                     ReDim gRandomSMANArray(30000)
                     Do Until readFile.EndOfStream()
                         str = readFile.ReadLine
                         gRandomSMANArray(count) = CInt(str)
                         count += 1
                     Loop
-                    ReDim Preserve gRandomSMANArray(count - 1)
                 Catch ex As Exception
                     ExceptionHandler("chkrandomtestresults0", ex, "frmFeatures")
+                Finally
+                    ReDim Preserve gRandomSMANArray(count - 1)
                 End Try
                 readFile.Close()
             End Using
