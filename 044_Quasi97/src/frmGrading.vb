@@ -358,7 +358,7 @@ Public Class frmGrading
             ' GradeSets is read from 1 to Count, so set i is combo index i - 1.
             For i = 1 To .Count
                 cmbGradeSet.Items.Add(.Item(i))
-                If GradeParams.CurGradeSet = .Item(i) Then
+                If setname = .Item(i) Then
                     curindex = i - 1
                 End If
             Next
@@ -388,10 +388,11 @@ Public Class frmGrading
                     Dim testname As clsGradeCriterion = grdGrading.CurrentRow.DataBoundItem
                     ' The new-row placeholder has no bound item.
                     If testname Is Nothing Then Exit Sub
-                    ' With an empty TestKey the list is not refilled, and SCResults is added as it
-                    ' stands.
+                    ' With an empty TestKey the list is emptied rather than refilled.
                     If testname.TestKey <> "" Then
                         FillResultValueItems(SCResults, testname.TestKey, True, True)
+                    Else
+                        SCResults.Clear()
                     End If
                     ComboBox.Items.AddRange(SCResults.ToArray)
                 Catch myex As Exception
