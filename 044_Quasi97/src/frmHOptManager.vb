@@ -259,6 +259,7 @@ Partial Public Class frmHOptManager
         ' Changing the module clears its old choices: instance and function are set to the first
         ' catalog entry, or "*" and "" when there is none.
         If dgv.Columns(dgv.CurrentCell.ColumnIndex) Is EClassNameDataGridViewTextBoxColumn Then
+            If dgv.IsCurrentCellDirty Then dgv.CommitEdit(DataGridViewDataErrorContexts.Commit)
             Dim row As clsOptionManager.ModTableItem = CType(dgv.CurrentRow.DataBoundItem, clsOptionManager.ModTableItem)
             Dim instances As New ArrayList
             GetInstancelist(instances)
