@@ -44,15 +44,22 @@ Friend Class frmHSADiag
         HSABuffBrd.Use4wireProtocol = chkUse4WireProtocol.CheckState
     End Sub
     Private Sub cmdReadPreamp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdReadPreamp.Click
-        LastOp = 1
-        LastOpAddr = Short.Parse(txtPreampWrAddr.Text, Globalization.NumberStyles.HexNumber)
-        ' Relays are switched on for the access only when no test is started, so a running test's
-        ' relay state is left alone.
-        Dim StartState As Boolean = Quasi.Start
-        If StartState = False Then CurHdw.RelaysSwitch = True
-        LastOpVal = HSABuffBrd.PreampIC.GetRegister(LastOpAddr)
-        If StartState = False Then CurHdw.RelaysSwitch = False
-        lblPreampRdVal.Text = LastOpVal.ToString("X")
+        Try
+            LastOp = 1
+            LastOpAddr = Short.Parse(txtPreampWrAddr.Text, Globalization.NumberStyles.HexNumber)
+            ' Relays are switched on for the access only when no test is started, so a running test's
+            ' relay state is left alone.
+            Dim StartState As Boolean = Quasi.Start
+            If StartState = False Then CurHdw.RelaysSwitch = True
+            Try
+                LastOpVal = HSABuffBrd.PreampIC.GetRegister(LastOpAddr)
+            Finally
+                If StartState = False Then CurHdw.RelaysSwitch = False
+            End Try
+            lblPreampRdVal.Text = LastOpVal.ToString("X")
+        Catch ex As Exception
+            modMain.ExceptionHandler("cmdReadPreamp_Click", ex, ErrModID)
+        End Try
     End Sub
 
     Private Sub cmdReadReg_Click()
@@ -97,13 +104,20 @@ Friend Class frmHSADiag
     End Sub
 
     Private Sub cmdWritePreamp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdWritePreamp.Click
-        Dim wasStarted As Boolean = Quasi.Start
-        LastOp = 0
-        LastOpAddr = Short.Parse(txtPreampWrAddr.Text, Globalization.NumberStyles.HexNumber)
-        LastOpVal = Short.Parse(txtPreampWriteVal.Text, Globalization.NumberStyles.HexNumber)
-        If (wasStarted = False) Then CurHdw.RelaysSwitch = True
-        HSABuffBrd.PreampIC.SetRegister(LastOpAddr, LastOpVal)
-        If (wasStarted = False) Then CurHdw.RelaysSwitch = False
+        Try
+            Dim wasStarted As Boolean = Quasi.Start
+            LastOp = 0
+            LastOpAddr = Short.Parse(txtPreampWrAddr.Text, Globalization.NumberStyles.HexNumber)
+            LastOpVal = Short.Parse(txtPreampWriteVal.Text, Globalization.NumberStyles.HexNumber)
+            If (wasStarted = False) Then CurHdw.RelaysSwitch = True
+            Try
+                HSABuffBrd.PreampIC.SetRegister(LastOpAddr, LastOpVal)
+            Finally
+                If (wasStarted = False) Then CurHdw.RelaysSwitch = False
+            End Try
+        Catch ex As Exception
+            modMain.ExceptionHandler("cmdWritePreamp_Click", ex, ErrModID)
+        End Try
     End Sub
 
     Private Sub frmHSADiag_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
