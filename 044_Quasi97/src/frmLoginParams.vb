@@ -38,8 +38,10 @@ Public Class frmLoginParams
 
             myshowDialog(cdlg)
             dlg = CType(cdlg, FolderBrowserDialog)
-            WriteLogFileInitDir(fdlg.SelectedPath)
-            pnlLogPath.Text = fdlg.SelectedPath
+            If Not String.IsNullOrEmpty(fdlg.SelectedPath) Then
+                WriteLogFileInitDir(fdlg.SelectedPath)
+                pnlLogPath.Text = fdlg.SelectedPath
+            End If
             fdlg = Nothing
 
         Catch ex As Exception
@@ -82,6 +84,7 @@ Public Class frmLoginParams
                 ' in key order 0 to 5, keeping index equal to key.
                 .SelectedIndex = OptParams.AutoLogFileName(ist)
                 .Tag = ist
+                RemoveHandler .SelectedValueChanged, AddressOf cmbAutoLogFileName
                 AddHandler .SelectedValueChanged, AddressOf cmbAutoLogFileName
             End With
         Next
