@@ -87,14 +87,14 @@ Friend Class frmModules
         Dim removed As Boolean
         Try
             'sort the list first before looking for duplicates
-            Mods.lstAddIns.Sort(Function(a, b) StrComp(a.ClassName, b.ClassName, CompareMethod.Binary))
-            n = 1 'start from second element 
+            Mods.lstAddIns.Sort(Function(a, b) StrComp(a.ClassName, b.ClassName, CompareMethod.Text))
+            n = 0 'start from first element 
             ' Count is read on every pass because the list shrinks as entries are removed.
             While n < Mods.lstAddIns.Count
                 ' Only adjacent entries are compared, so this relies on the sort above. Blank
                 ' names are dropped too. RemoveAt shifts the next entry into n, so it is checked
                 ' against the same predecessor.
-                If Mods.lstAddIns(n).ClassName = "" Or Mods.lstAddIns(n).ClassName.ToUpper = Mods.lstAddIns(n - 1).ClassName.ToUpper Then 'we found a dup or null module
+                If Mods.lstAddIns(n).ClassName = "" OrElse (n > 0 AndAlso Mods.lstAddIns(n).ClassName.ToUpper = Mods.lstAddIns(n - 1).ClassName.ToUpper) Then 'we found a dup or null module
                     removed = True
                     Mods.lstAddIns.RemoveAt(n)
                     'do not increment n
