@@ -120,6 +120,7 @@ Public Class frmNormalization
             DGVEdit1.Items.Clear()
             Try
                 Dim testitem As clsNormalization.NormParam = grdNorm.CurrentRow.DataBoundItem
+                SCResults.Clear()
                 If testitem.test_key <> "" Then FillResultValueItems(SCResults, testitem.test_key, True, True)
                 DGVEdit1.Items.AddRange(SCResults.ToArray)
             Catch ex As Exception
