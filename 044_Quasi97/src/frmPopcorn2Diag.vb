@@ -386,7 +386,8 @@ Public Class frmPopcorn2Diag
     End Sub
     Private Sub cmdSetDAC_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSetDAC.Click
         ' Hex, the same format cmbDACNum_SelectedIndexChanged uses to display the value.
-        Popcrn2.DAC(cmbDACNum.SelectedIndex) = Short.Parse(txtSetDAC.Text, Globalization.NumberStyles.HexNumber)
+        Dim dacVal As Short
+        If Short.TryParse(txtSetDAC.Text, Globalization.NumberStyles.HexNumber, Nothing, dacVal) Then Popcrn2.DAC(cmbDACNum.SelectedIndex) = dacVal
     End Sub
     Private Sub cmdSetFreq_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSetFreq.Click
         Popcrn2.DCOFreq = myCDbl(txtSetF.Text)
@@ -469,7 +470,8 @@ Public Class frmPopcorn2Diag
         End If
     End Sub
     Private Sub txtSlaveAddr_lostFocus(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtSlaveAddr.LostFocus
-        Popcrn2.I2CDevAddr = Short.Parse(txtSlaveAddr.Text, Globalization.NumberStyles.HexNumber)
+        Dim addrVal As Short
+        If Short.TryParse(txtSlaveAddr.Text, Globalization.NumberStyles.HexNumber, Nothing, addrVal) Then Popcrn2.I2CDevAddr = addrVal
     End Sub
 
 
@@ -505,7 +507,7 @@ Public Class frmPopcorn2Diag
             finalstring.Append(lstComMonitor.Items(i).ToString() & vbNewLine)
         Next
         Clipboard.Clear()
-        Clipboard.SetText(finalstring.ToString())
+        If finalstring.Length > 0 Then Clipboard.SetText(finalstring.ToString())
     End Sub
 
     Private Sub ToolStripMenuItem2_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem2.Click
