@@ -83,16 +83,15 @@ Public Class frmPreampAutoDetect
             ' With nothing selected, the new chip goes to the top of the list.
             If J < 0 Then J = 0
 
-            HSAUtils.AutoDetectList.Insert(J, CStr(cmbNextAutoDetectPreamp.SelectedItem))
             HSAUtils.AutoDetectLogic.Add(CStr(cmbNextAutoDetectPreamp.SelectedItem), New List(Of HSAPreampUtils.LogicItem))
+            HSAUtils.AutoDetectList.Insert(J, CStr(cmbNextAutoDetectPreamp.SelectedItem))
 
             ' Assigning the same list instance again would not refresh the ListBox. Clearing the
             ' DataSource first forces it to read the list again.
             lstPreampAutoDetect.DataSource = Nothing
             lstPreampAutoDetect.DataSource = HSAUtils.AutoDetectList
 
-        Catch ex As Exception
-
+        Catch ex As Exception : ExceptionHandler("btnInsertPreampItem", ex, ErrModID)
         End Try
     End Sub
 
@@ -114,8 +113,8 @@ Public Class frmPreampAutoDetect
     Private Sub btnAppendPreampItem_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnAppendPreampItem.Click
 
         Try
-            HSAUtils.AutoDetectList.Add(CStr(cmbNextAutoDetectPreamp.SelectedItem))
             HSAUtils.AutoDetectLogic.Add(CStr(cmbNextAutoDetectPreamp.SelectedItem), New List(Of HSAPreampUtils.LogicItem))
+            HSAUtils.AutoDetectList.Add(CStr(cmbNextAutoDetectPreamp.SelectedItem))
 
             lstPreampAutoDetect.DataSource = Nothing
             lstPreampAutoDetect.DataSource = HSAUtils.AutoDetectList
