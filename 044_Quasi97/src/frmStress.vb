@@ -70,6 +70,12 @@ Public Class frmStress
             ' so the encoded table holds the last typed value.
             lblStressDescription.Focus()
             grdStress.EndEdit()
+            ' A value that fails validation keeps the form open.
+            If eventArgs.Cancel OrElse Not Me.Validate() Then
+                eventArgs.Cancel = True
+                Exit Sub
+            End If
+            If StressCls Is Nothing Then Exit Sub
 
             ' convert our human readable list format to the database native format
             CustomStress.EncodeStress(HumanReadableStressList, StressCls.StressList.Table)
@@ -117,7 +123,7 @@ Public Class frmStress
     Private Sub grdStress_Validating(sender As Object, e As CancelEventArgs) Handles grdStress.Validating
         Try
             ' Only the Value column is checked.
-            If (grdStress.CurrentCell IsNot Nothing) AndAlso (grdStress.CurrentCell.ColumnIndex = 1) Then
+            If (grdStress.CurrentCell IsNot Nothing) AndAlso (grdStress.CurrentCell.ColumnIndex = 1) AndAlso (grdStress.CurrentRow.DataBoundItem IsNot Nothing) Then
                 Dim sdr As DataRow = grdStress.CurrentRow.DataBoundItem.row
                 ' DBNull is tested before the casts below, which would throw on it.
                 If IsDBNull(sdr(0)) Or IsDBNull(sdr(1)) Then
