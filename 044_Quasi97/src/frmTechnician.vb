@@ -19,13 +19,17 @@ Public Class frmTechnician
            If Not OptParams.hdSelect(cmbHeadNumber.SelectedIndex, 1) Then
                gUserMsgBox("Can not select hd " _
                  & cmbHeadNumber.Text, vbOKOnly, "Quasi 97", 0)
+               Quasi.ReadBias = OldBias
                Exit Sub
            End If
 
            Quasi.CurrentHead = CShort(cmbHeadNumber.SelectedIndex)
 
            tim.Reset()
-           If cmbRunTest.SelectedItem Is Nothing Then Exit Sub
+           If cmbRunTest.SelectedItem Is Nothing Then
+               Quasi.ReadBias = OldBias
+               Exit Sub
+           End If
            ' Each item is a KeyValuePair whose Key is the TestListLegacy key; Value is only
            ' display text.
            TestShl = Quasi.TestListLegacy(DirectCast(cmbRunTest.SelectedItem, KeyValuePair(Of String, String)).Key)
