@@ -204,14 +204,20 @@ Public Class frmTiming
 
             g = e.Graphics
             g.DrawPath(penYellowCyan, path)
-            g.DrawString("WRITE", New Font("Microsoft Sans Serif", 7), Brushes.Red, New System.Drawing.Point(10, 20))
+            Using lblFont As New Font("Microsoft Sans Serif", 7)
+                g.DrawString("WRITE", lblFont, Brushes.Red, New System.Drawing.Point(10, 20))
+            End Using
 
 
             g.DrawPath(penCyanYellow, path2)
-            g.DrawString("BIAS", New Font("Microsoft Sans Serif", 7), Brushes.Green, New System.Drawing.Point(10, 55))
+            Using lblFont As New Font("Microsoft Sans Serif", 7)
+                g.DrawString("BIAS", lblFont, Brushes.Green, New System.Drawing.Point(10, 55))
+            End Using
 
             penYellowCyan.Dispose()
             penCyanYellow.Dispose()
+            path.Dispose()
+            path2.Dispose()
 
         Catch excp As Exception
             ExceptionHandler("grpTiming", excp, ErrModId)
