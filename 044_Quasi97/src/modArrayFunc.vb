@@ -41,6 +41,7 @@ Module modArrayFunc
             samplesPeriod = rad2deg * (phase + Freq * i)
             sx(i) = Amp * Math.Sin(samplesPeriod)
         Next
+        phase = phase + Freq * nsamples
         Return sx
     End Function
     ''' <summary>
