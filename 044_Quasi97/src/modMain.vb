@@ -860,7 +860,7 @@ Friend Module modMain
             End If
             TransferFunctionTest.LegacyRawDataFormat = ADOUtils.GetXMLItem(Of Boolean)(ds, "Quasi", "LegacyTCRawDataFormat", False, True)
             SelectiveLoggingUseNumberforInfinity = ADOUtils.GetXMLItem(Of Boolean)(ds, "Quasi", "SelectiveLoggingUseNumberforInfinity", False, True)
-            SelectiveLoggingInfinityNumber = ADOUtils.GetXMLItem(Of Integer)(ds, "Quasi", "SelectiveLoggingInfinityNumber", -1, True)
+            SelectiveLoggingInfinityNumber = ADOUtils.GetXMLItem(Of Double)(ds, "Quasi", "SelectiveLoggingInfinityNumber", -1, True)
             gInfinityResults = ADOUtils.GetXMLItem(Of Boolean)(ds, "Quasi", "AllowInfinityResults", True, True)
 
             Dim pctext As String
@@ -1018,7 +1018,7 @@ Friend Module modMain
             Dim maxField As Single = Math.Min(SysParams.MaximumField, CurHdw.MaxField)
 
             If Math.Abs(NewField) > maxField Then
-                gUserMsgBox("Field out of range: " & (-SysParams.MaximumField) & " <= " & NewField & " >= " & maxField.ToString("F0"), MsgBoxStyle.Information)
+                gUserMsgBox("Field out of range: " & (-maxField).ToString("F0") & " <= " & NewField & " >= " & maxField.ToString("F0"), MsgBoxStyle.Information)
                 Return (False)
             End If
         Catch ex As Exception
@@ -2100,8 +2100,9 @@ Friend Module modMain
         ''' </summary>
         Public Shared Function RGBtoHLS(ByVal lRGBColor As UInteger) As UInteger
             Dim R, G, B As UShort
-            Dim cMax, cMin As Byte
-            Dim H, L, S As UShort
+            Dim cMax, cMin As Integer
+            Dim H As Integer
+            Dim L, S As UShort
             Dim Rdelta, Gdelta, Bdelta As UShort 'intermediate value: % of spread from max
 
             R = CUShort(lRGBColor And &HFF) 'get R, G, and B out of the long
@@ -2121,7 +2122,7 @@ Friend Module modMain
                 If L <= HLSMAX / 2 Then
                     S = CUShort((((cMax - cMin) * HLSMAX) + ((cMax + cMin) / 2)) / (cMax + cMin))
                 Else
-                    S = CUShort(((cMax - cMin) * HLSMAX) + ((2 * RGBMAX - cMax - cMin) / 2))
+                    S = CUShort((((cMax - cMin) * HLSMAX) + ((2 * RGBMAX - cMax - cMin) / 2)) / (2 * RGBMAX - cMax - cMin))
                 End If
 
                 '' hue
@@ -2130,11 +2131,11 @@ Friend Module modMain
                 Bdelta = CUShort((((cMax - B) * (HLSMAX / 6)) + ((cMax - cMin) / 2)) / (cMax - cMin))
 
                 If (R = cMax) Then
-                    H = CUShort(Bdelta - Gdelta)
+                    H = CInt(Bdelta) - CInt(Gdelta)
                 ElseIf (G = cMax) Then
-                    H = CUShort((HLSMAX / 3) + Rdelta - Bdelta)
+                    H = CInt((HLSMAX / 3) + Rdelta - Bdelta)
                 Else            'B == cMax
-                    H = CUShort((2 * (HLSMAX / 3)) + Gdelta - Rdelta)
+                    H = CInt((2 * (HLSMAX / 3)) + Gdelta - Rdelta)
                 End If
 
                 If (H < 0) Then H += HLSMAX
