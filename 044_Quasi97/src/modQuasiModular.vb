@@ -154,9 +154,9 @@ Public MustInherit Class clsQSTTestNET
 
     Protected Function GenericCheckRecords(ByVal NewDBase As String, ByVal tableName As String) As List(Of Int16)
         Dim objBuilder As OleDbConnectionStringBuilder = New OleDbConnectionStringBuilder()
-        Dim DbObj As OleDbConnection
+        Dim DbObj As OleDbConnection = Nothing
         Dim dbcmd As OleDbCommand = New OleDbCommand
-        Dim reader As OleDbDataReader
+        Dim reader As OleDbDataReader = Nothing
         Dim colSetups As New List(Of Int16)
         Dim typeShare As String = ""
         If NewDBase = "" Then
@@ -193,6 +193,9 @@ Public MustInherit Class clsQSTTestNET
 
         Catch
             Call ExceptionHandler("CheckRecords ", Err.GetException, errmodid)
+        Finally
+            If reader IsNot Nothing Then reader.Close()
+            If DbObj IsNot Nothing Then DbObj.Close()
         End Try
         Return (colSetups)
     End Function
