@@ -715,7 +715,7 @@ Public Class regress
 		Call x12core.Utils.Matsol(Wmat, wwc, NumParameters)
 		
 		For i = 1 To NumParameters
-			A(i - 1) = wwc(NumParameters - i)
+			A(i - 1) = wwc(i)
 		Next 
 		
 	End Sub
