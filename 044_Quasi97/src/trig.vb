@@ -50,7 +50,7 @@ Module trig
 	''Arcsecant-- --------
 	Public Function Asech(ByRef x As Double) As Double
 		
-		If x > 1 Or x < 0 Then
+		If x > 1 Or x <= 0 Then
 			modMain.gUserMsgBox("Error: X>1 Or  X=<0  In Asech(X)", MsgBoxStyle.Information, "Quasi 97", 0)
 			Asech = 0
 		Else
@@ -98,7 +98,11 @@ Module trig
 	
 	Public Function Asinh(ByRef x As Double) As Double
 		' Defined for every x. Asinh(1) ≈ 0.8814.
-		Asinh = System.Math.Log(x + System.Math.Sqrt((x * x) + 1))
+		If x < 0 Then
+			Asinh = - System.Math.Log(- x + System.Math.Sqrt((x * x) + 1))
+		Else
+			Asinh = System.Math.Log(x + System.Math.Sqrt((x * x) + 1))
+		End If
 	End Function
 	
 	Public Function Atanh(ByRef x As Double) As Double
@@ -114,7 +118,7 @@ Module trig
 	
 	Public Function Acoth(ByRef x As Double) As Double
 		
-		If System.Math.Abs(x) < 1 Then
+		If System.Math.Abs(x) <= 1 Then
 			modMain.gUserMsgBox("Error: Abs(X) Must Be >1 In Acoth(X)", MsgBoxStyle.Information, "Quasi 97", 0)
 			Acoth = 0
 		Else
@@ -134,16 +138,21 @@ Module trig
 	Public Function Tanh(ByRef x As Double) As Double
 		Dim t As Double
 		
-		' Built from exp(-2x): Tanh(0) = (1 - 1) / (1 + 1) = 0.
-		t = System.Math.Exp(- 2 * x)
-		Tanh = (1 - t) / (1 + t)
+		' Built from exp(-2|x|): Tanh(0) = 0 * (1 - 1) / (1 + 1) = 0.
+		t = System.Math.Exp(- 2 * System.Math.Abs(x))
+		Tanh = System.Math.Sign(x) * (1 - t) / (1 + t)
 	End Function
 	
 	Public Function Coth(ByRef x As Double) As Double
 		Dim t As Double
 		
-		t = System.Math.Exp(- 2 * x)
-		Coth = (1 + t) / (1 - t)
+		If x = 0 Then
+			modMain.gUserMsgBox("Error: X=0 In Coth(X)", MsgBoxStyle.Information, "Quasi 97", 0)
+			Coth = 0
+		Else
+			t = System.Math.Exp(- 2 * x)
+			Coth = (1 + t) / (1 - t)
+		End If
 	End Function
 	
 	Public Function Sech(ByRef x As Double) As Double
