@@ -13,7 +13,12 @@ Public Class ucCustomSystem
         flpanel.Controls.Add(grp)
     End Sub
     Public Sub ClearControls()
+        Dim old(flpanel.Controls.Count - 1) As Control
+        flpanel.Controls.CopyTo(old, 0)
         flpanel.Controls.Clear()
+        For Each c As Control In old
+            c.Dispose()
+        Next
     End Sub
 
     Private Sub chkCustom_CheckedChanged(sender As Object, e As EventArgs) Handles chkCustom.CheckedChanged
