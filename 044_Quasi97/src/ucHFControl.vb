@@ -65,7 +65,7 @@ Public Class ucHFControl : Inherits SysContainer
         cmbDefSamplingRate.SelectedIndex = CInt(IIf(_sys.DefaultSamplingRate = 160, 0, 1))
         cmbDefWADCLFCutOFF.SelectedIndex = _sys.DefWADCLFCutoff
         PopulateBackendGain()
-        cmbBackEndGain.SelectedIndex = _sys.ACGain - 1
+        If _sys.ACGain - 1 < cmbBackEndGain.Items.Count Then cmbBackEndGain.SelectedIndex = _sys.ACGain - 1
         ' Both lists are editable only with Popcrn2 or with no hardware at all.
         cmbDefWADCLFCutOFF.Enabled = Popcrn2.Present Or Not HardwarePresent
         cmbDefSamplingRate.Enabled = cmbDefWADCLFCutOFF.Enabled
