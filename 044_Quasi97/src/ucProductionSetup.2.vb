@@ -34,6 +34,7 @@ Partial Public Class ucProductionSetup
                     TParamBSource = New BindingList(Of KeyValuePair(Of String, Object))(.Parameters)
                     grdResultParams.DataSource = TParamBSource
                     GradesBindSource.DataSource = .Grades
+                    GradeSummaryBindSource.DataSource = lOwnerTest.GradeSummary
                     GradeSummaryBindSource.ResetBindings(False)
                 End With
             Else
