@@ -36,7 +36,7 @@ Public Class ucResultDefinition
 
             ' Runs after EndEdit, so a cell still being edited is committed before the parameters
             ' are stored.
-            ownerObj.StoreParameters()
+            If ownerObj IsNot Nothing Then ownerObj.StoreParameters()
         Catch ex As Exception
             ExceptionHandler("Disposed", ex, ErrModID)
         End Try
@@ -151,9 +151,10 @@ Public Class ucResultDefinition
                 Dim rt As String = rslt.rsType
                 Dim rp As String = rslt.rsParameter
                 ' Cancel keeps focus in the grid until the owner accepts this type and parameter
-                ' pair; the parameter is then written back to the grid text.
+                ' pair; the parameter is then written back to the bound result.
                 e.Cancel = Not ownerObj.ValidateResultParameter(rt, rp)
-                grdUserResults.Text = rp
+                rslt.rsParameter = rp
+                grdUserResults.InvalidateRow(grdUserResults.CurrentRow.Index)
             End If
             rslt = Nothing
         Catch ex As Exception
