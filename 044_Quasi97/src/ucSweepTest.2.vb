@@ -143,7 +143,7 @@ Partial Public Class ucSweepTest
                 .PeData.Points = 1
 
                 .PeData.Y(0, -1) = 0
-                grfdata2d.PeData.X(0, -1) = 0
+                .PeData.X(0, -1) = 0
 
                 If DoRefreshMenu Then
                     Api.PEreconstruct3dpolygons(.PeSpecial.HObject)
@@ -455,6 +455,7 @@ Partial Public Class ucSweepTest
                 End If
             End If
         Catch ex As Exception
+            ExceptionHandler("grdInfo_DragDrop", ex, ErrModID)
         End Try
     End Sub
 
