@@ -29,6 +29,7 @@ Public Class ucSysACSetBar
         ' or the combo throws.
         cmbAdjustACGain.SelectedIndex = SysParams.AdjustGainforMRResOption
         txtHGAPreampGainFormula.Text = SysParams.HGAPreampGainFormula
+        txtGainCorrectionFCTR.Text = SysParams.AdjustGainCorrfactor
         localUpdate = True
         chkAdjustGainForMRRes.Enabled = True
         localUpdate = False
