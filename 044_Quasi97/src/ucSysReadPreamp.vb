@@ -12,7 +12,7 @@ Public Class ucSysReadPreamp
         If SysParams.BiasMode <> cmbBiasMode.SelectedIndex Then
             ' Reverting SelectedIndex raises this event again, but BiasMode then equals the
             ' selection, so the outer check stops a second pass.
-            If cmbBiasMode.SelectedIndex = 2 And TConfig Is HSABuffBrd Then
+            If cmbBiasMode.SelectedIndex = 2 And TConfig IsNot HSABuffBrd Then
                 gUserMsgBox("VBias Step only available in HSA/HDA configuration.", MsgBoxStyle.Information, "Quasi 97", 0)
                 cmbBiasMode.SelectedIndex = SysParams.BiasMode
             Else
