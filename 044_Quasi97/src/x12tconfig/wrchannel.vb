@@ -18,15 +18,14 @@ Namespace x12tconfig
                 Return bsource
             End Get
         End Property
-        Private _channelEnabled As Boolean
+        Private _channelMask As Integer
         Public Sub New()
             MyBase.New(2)
         End Sub
         Public Property ChannelEnable() As Integer
             Get
-                ' CInt(True) is -1, so any nonzero mask reads back as -1, not as the bits that
-                ' were set.
-                Return CInt(_channelEnabled)
+                ' The mask is returned as it was last set, so each subchannel bit reads back.
+                Return _channelMask
             End Get
             Set(ByVal value As Integer)
 
@@ -34,7 +33,7 @@ Namespace x12tconfig
                 ' subchannel 1.
                 bsource.Disable(0) = CBool((value And 1) = 0)
                 bsource.Disable(1) = CBool((value And 2) = 0)
-                _channelEnabled = CBool(value)
+                _channelMask = value
             End Set
         End Property
 
@@ -77,16 +76,18 @@ Namespace x12tconfig
                 ' Write stop polarity is zeroed and the calibrated write current is applied for
                 ' the reading. The previous level and polarity are put back afterwards.
                 Dim sgn As Integer = Synth.WriteStopPolarity
-                Synth.WriteStopPolarity = 0
-                Src.Level(chan) = bsource.wrDTC.CalibratedWC
+                Try
+                    Synth.WriteStopPolarity = 0
+                    Src.Level(chan) = bsource.wrDTC.CalibratedWC
 
-                ' The magnitude is used, so the sign of the measured voltage does not change R.
-                Dim v As Double = Math.Abs(TConfig.MeasureV(chan, Avg))
+                    ' The magnitude is used, so the sign of the measured voltage does not change R.
+                    Dim v As Double = Math.Abs(TConfig.MeasureV(chan, Avg))
 
-                R = bsource.wrDTC.CalculateR(CInt(chan), v)
-
-                Src.Level(chan) = ob
-                Synth.WriteStopPolarity = CShort(sgn)
+                    R = bsource.wrDTC.CalculateR(CInt(chan), v)
+                Finally
+                    Src.Level(chan) = ob
+                    Synth.WriteStopPolarity = CShort(sgn)
+                End Try
             Catch ex As Exception
                 ExceptionHandler(ex)
             End Try
