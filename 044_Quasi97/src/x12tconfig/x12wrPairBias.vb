@@ -34,7 +34,7 @@ Namespace x12tconfig
                 _output(subchan Mod 2) = value
                 ' A preamp is active only while its output is on and it is not disabled. Output
                 ' and Disable both recompute this.
-                Pr(subchan).Active = Output(subchan) And Not Disable(subchan)
+                Pr(subchan Mod 2).Active = Output(subchan) And Not Disable(subchan)
             End Set
         End Property
         Public Property Disable(ByVal subchan As Short) As Boolean
@@ -43,7 +43,7 @@ Namespace x12tconfig
             End Get
             Set(ByVal value As Boolean)
                 _disable(subchan Mod 2) = value
-                Pr(subchan).Active = Output(subchan) And Not Disable(subchan)
+                Pr(subchan Mod 2).Active = Output(subchan) And Not Disable(subchan)
             End Set
         End Property
 
