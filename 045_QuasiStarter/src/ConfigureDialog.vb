@@ -122,6 +122,9 @@ Public Class ConfigureDialog
             ' Every control-state choice reaches this save, so the enable, intent and remote flags
             ' and the startup state are stored even when the fields above are not.
             rcr = Brabeto.SECS.SecsPort.StartupSave(esd)
+            If (rcr.rc < 0) Then
+                Throw New Exception(rcr.result)
+            End If
             Me.Dispose()
         Catch exc As Exception
             MessageBox.Show("An invalid value was entered or there was an unexpected error:" & vbCrLf & exc.Message, "Startup Configuration", MessageBoxButtons.OK, MessageBoxIcon.Error)
