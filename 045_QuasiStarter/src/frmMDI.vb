@@ -607,7 +607,7 @@ Partial Public Class frmMDI
             gMain = Nothing
             'save tester settings
             If Me.WindowState <> FormWindowState.Minimized Then
-                f = Screen.GetBounds(Me)
+                f = Me.Bounds
                 str1 = My.Application.Info.Title & "\Settings"
                 mySaveSetting(str1, "MainLeft", CStr(f.Left))
                 mySaveSetting(str1, "MainTop", CStr(f.Top))
@@ -665,6 +665,7 @@ Partial Public Class frmMDI
                 .Filter = "Quasi97 Setup File  (*.mds)|*.mds|All Files (*.*)|*.*"
                 .FileName = ""
                 .ShowReadOnly = False
+                .CheckFileExists = False
                 .FilterIndex = 1
                 .InitialDirectory = gMain.GetSetupFileInitDir()
                 .ShowDialog(Me)
@@ -1281,16 +1282,20 @@ Partial Public Class frmMDI
             request.Method = WebRequestMethods.Ftp.UploadFile
             request.Credentials = New NetworkCredential(usr, pwd)
 
-            Dim sR As New StreamReader(filePath & file)
-            Dim Btye() As Byte = System.Text.Encoding.UTF8.GetBytes(sR.ReadToEnd())
-            sR.Close()
+            Dim Btye() As Byte
+            Using sR As New StreamReader(filePath & file)
+                Btye = System.Text.Encoding.UTF8.GetBytes(sR.ReadToEnd())
+                sR.Close()
+            End Using
             request.ContentLength = Btye.Length
-            Dim sTream As IO.Stream = request.GetRequestStream()
-            sTream.Write(Btye, 0, Btye.Length)
-            sTream.Close()
-            Dim Response As FtpWebResponse = DirectCast(request.GetResponse(), FtpWebResponse)
-            Console.WriteLine("Upload File Complete, status {0}", Response.StatusDescription)
-            Response.Close()
+            Using sTream As IO.Stream = request.GetRequestStream()
+                sTream.Write(Btye, 0, Btye.Length)
+                sTream.Close()
+            End Using
+            Using Response As FtpWebResponse = DirectCast(request.GetResponse(), FtpWebResponse)
+                Console.WriteLine("Upload File Complete, status {0}", Response.StatusDescription)
+                Response.Close()
+            End Using
             Return True
         Catch ex As Exception
             ExceptionHandler(NameOf(UploadFile), ex, ErrModID)
