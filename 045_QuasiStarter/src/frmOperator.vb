@@ -69,10 +69,12 @@ Public Class frmOperator
             ' Names are compared case-insensitively with the loaded setup file, so picking the
             ' recipe already loaded does not reopen it.
             If cmbSpec.SelectedItem.toupper <> New FileInfo(qst.QuasiParameters.SetupFileName).Name.ToUpper Then
+                Dim typedLotID As String = txtID.Text
                 qst.QuasiParameters.OpenSetupFile(RecipeFolder & "\" & cmbSpec.SelectedItem)
-                ' Written after opening, so the lot ID in the text box replaces the one the opened
-                ' recipe leaves in SystemParameters.
-                qst.SystemParameters.LotID = txtID.Text
+                ' Written after opening, so the lot ID typed in the text box replaces the one the
+                ' opened recipe leaves in SystemParameters and in the text box.
+                qst.SystemParameters.LotID = typedLotID
+                txtID.Text = typedLotID
                 txtDataFile.Text = qst.OptionsParameters.LogFileName
             End If
 
@@ -126,11 +128,10 @@ Public Class frmOperator
                 QSTEvents.CurrentHead = QSTEvents.CurrentHead 'This turns on the emission when you check start
             End If
 
-            qst.HOptionManager.PausePolling(wasPaused)
-
         Catch ex As Exception
             Call ExceptionHandler("btnReadBias ", ex, ErrModID)
         Finally
+            qst.HOptionManager.PausePolling(wasPaused)
             btnReadBias.Tag = ""
         End Try
 
