@@ -171,7 +171,9 @@ Public Class ucMultiTab
                     End If
                 Catch ex As Exception
                     bmg.DrawImage(My.Resources.Glasses, 0, 0, bm.Width + 1, bm.Height + 1)
+                    mytab.Image = bm
                 End Try
+                bmg.Dispose()
 
                 ' Newest tab goes leftmost, which the reorder count in SelectedIndexChanged relies
                 ' on.
@@ -188,7 +190,7 @@ Public Class ucMultiTab
             ' disabled.
             Try
                 modMain.SetParent(CInt(frmPtr.handle), CInt(mytab.Handle))
-                EnableMenuItem(GetSystemMenu(CInt(frmPtr.hwnd), False), 61536, 2)
+                EnableMenuItem(GetSystemMenu(CInt(frmPtr.handle), False), 61536, 2)
             Catch ex As Exception
                 modMain.SetParent(CInt(frmPtr.hwnd), CInt(mytab.Handle))
                 EnableMenuItem(GetSystemMenu(CInt(frmPtr.hwnd), False), 61536, 2)
