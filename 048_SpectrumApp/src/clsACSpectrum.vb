@@ -229,7 +229,7 @@ Public Class clsACSpectrum
                 ' become empty.
                 ReDim Preserve xvals(ValidIDX - 1) : ReDim Preserve yvals(ValidIDX - 1)
             End With
-            CW.MaxMin1D(Noise, PeakAmp, PeakAmpIDX, PeakF, PeakIDX, 0, -1)
+            CW.MaxMin1D(DoubleArray(yvals), PeakAmp, PeakAmpIDX, PeakF, PeakIDX, 0, -1)
 
             RaiseNewDataAvailable(colResults.Count, 1, -1, 0)
             rslt.CalcStats("Data", 1)
