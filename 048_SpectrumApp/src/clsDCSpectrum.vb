@@ -247,6 +247,7 @@ Public Class clsDCSpectrum
 
         Dim currentMRChannel As Short
         Dim fieldValue As Single
+        Dim restoreHardware As Boolean
 
 
         Try
@@ -311,6 +312,7 @@ Public Class clsDCSpectrum
             ' Saves the field in use so it can be restored after overflow and in Finally. The
             ' field is then zeroed to read the DC base current.
             fieldValue = qst.Hardware.GetField(0)
+            restoreHardware = True
 
             qst.Hardware.SetField(0, 0)
 
@@ -488,16 +490,16 @@ Public Class clsDCSpectrum
         Catch ex As Exception
             ExceptionHandler("RunTest", ex, ErrModId)
         Finally
-            ' Cleanup runs on success, abort and exception alike: stress stage 2, field, MR
-            ' channel, progress and status.
+            ' Cleanup runs on success, abort and exception alike: stress stage 2, field and MR
+            ' channel once the field has been read, progress and status.
             If FN Then FileClose(FN)
             If PreConditioning.HasEnabledStressItems Then _
                 PreConditioning.RunStress(2)
 
-            ' If an exception occurs before fieldValue is read, it is still 0, so the field is set
-            ' to 0.
-            qst.Hardware.SetField(0, fieldValue)
-            qst.Hardware.MRChannel = currentMRChannel
+            If restoreHardware Then
+                qst.Hardware.SetField(0, fieldValue)
+                qst.Hardware.MRChannel = currentMRChannel
+            End If
             qst.QstStatus.Progress = 0
             SetStatusMessage("")
         End Try
