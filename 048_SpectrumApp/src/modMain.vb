@@ -165,7 +165,7 @@ Module modMain
     ''' Quotes are stripped only when both ends hold one, so "abc" in quotes becomes abc.
     ''' </summary>
     Function RemoveOutsideQuotes(ByVal locstr As String) As String
-        If Left(locstr, 1) = """" And Right(locstr, 1) = """" Then
+        If Len(locstr) >= 2 AndAlso Left(locstr, 1) = """" And Right(locstr, 1) = """" Then
             RemoveOutsideQuotes = Mid(locstr, 2, Len(locstr) - 2)
         Else
             RemoveOutsideQuotes = locstr
