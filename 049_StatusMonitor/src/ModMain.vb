@@ -192,6 +192,8 @@ Module ModMain
         FT_STATUS = Dev.Write(OutputBuffer, dwNumBytesToSend, dwNumBytesSent)
         dwNumBytesToSend = 0   ' Clear output buffer
         FT_STATUS = Dev.GetRxBytesAvailable(dwNumInputBuffer)
+        ' When nothing is pending yet, waits (up to the read timeout) for the status byte.
+        If dwNumInputBuffer = 0 Then dwNumInputBuffer = 1
         FT_STATUS = Dev.Read(InputBuffer, dwNumInputBuffer, dwNumBytesRead)
         Return FT_STATUS
     End Function
@@ -237,7 +239,7 @@ Module ModMain
         Do
             FT_STATUS = Dev.GetRxBytesAvailable(dwNumInputBuffer)
             tries += 1
-        Loop While (dwNumInputBuffer = 0 And FT_STATUS <> FTDI.FT_STATUS.FT_OK And tries < 500)
+        Loop While (dwNumInputBuffer = 0 And FT_STATUS = FTDI.FT_STATUS.FT_OK And tries < 500)
 
         bSuccess = False
         FT_STATUS = Dev.Read(InputBuffer, dwNumInputBuffer, dwNumBytesRead)
@@ -265,7 +267,7 @@ Module ModMain
         Do
             FT_STATUS = Dev.GetRxBytesAvailable(dwNumInputBuffer)
             tries += 1
-        Loop While (dwNumInputBuffer = 0 And FT_STATUS <> FTDI.FT_STATUS.FT_OK And tries < 500)
+        Loop While (dwNumInputBuffer = 0 And FT_STATUS = FTDI.FT_STATUS.FT_OK And tries < 500)
         bSuccess = False
         FT_STATUS = Dev.Read(InputBuffer, dwNumInputBuffer, dwNumBytesRead)
         For dwCount As UInt32 = 0 To dwNumBytesRead - 1
@@ -371,7 +373,7 @@ Module ModMain
 
         FT_STATUS = Dev.Write(OutputBuffer, dwNumBytesToSend, dwNumBytesSent)
         dwNumBytesToSend = 0   ' Clear output buffer
-        If FT_STATUS <> FTDI.FT_STATUS.FT_OK Then
+        If FT_STATUS = FTDI.FT_STATUS.FT_OK Then
             Return True
         Else
             Return False
@@ -419,15 +421,15 @@ Module ModMain
         FT_STATUS = DevMain.GetRxBytesAvailable(dwNumInputBuffer)
         FT_STATUS = Dev.Read(InputBuffer, dwNumInputBuffer, dwNumBytesRead)
 
-        If FT_STATUS <> FTDI.FT_STATUS.FT_OK Then
+        If FT_STATUS = FTDI.FT_STATUS.FT_OK Then
             Return True
         Else
             Return False
         End If
     End Function
     ''' <summary>
-    ''' Busy-waits until Delayms × 70000 timestamp ticks have passed; for example, DelaymS(50) spins
-    ''' for 3,500,000 ticks. No window messages are pumped while it spins.
+    ''' Busy-waits until Delayms milliseconds of timestamp ticks (per Stopwatch.Frequency) have passed;
+    ''' for example, DelaymS(50) spins for 50 ms. No window messages are pumped while it spins.
     ''' </summary>
     Public Sub DelaymS(ByVal Delayms As Double)
         Dim time As Double
@@ -436,7 +438,7 @@ Module ModMain
         Dim setup As Double
 
         srwStart = Stopwatch.StartNew()
-        conv = 70000  '70000 ticks every millisecond
+        conv = Stopwatch.Frequency / 1000  'ticks every millisecond
 
         setup = System.Diagnostics.Stopwatch.GetTimestamp
         Do
@@ -630,8 +632,8 @@ Module ModMain
             gfrmNotify.LblWattDisplay2.Text = "Door Open"
             gfrmNotify.LblWattDisplay2.ForeColor = Color.Red
             gfrmNotify.BtnDoor.Text = "Close The Door to Continue"
-            If (m_Status_Cnt Mod 1 = 0) Then gfrmNotify.BtnDoor.ForeColor = Color.Black
-            If (m_Status_Cnt Mod 1 = 2) Then gfrmNotify.BtnDoor.ForeColor = Color.Red
+            If (m_Status_Cnt Mod 2 = 0) Then gfrmNotify.BtnDoor.ForeColor = Color.Black
+            If (m_Status_Cnt Mod 2 = 1) Then gfrmNotify.BtnDoor.ForeColor = Color.Red
 
         ElseIf (S_Stat2LActive = True Or S_Stat2LActived = True) Then
             gFrmDiag.ListBxRslt.Items.Insert(0, m_Status_Cnt & ": " & tmpString.ToString & "_ Interlock Cleared")
