@@ -171,6 +171,8 @@ Public Class clsHOption
             If disposing Then
                 If Not gFrmDiag Is Nothing Then gFrmDiag.Close()
                 If Not gfrmUSer Is Nothing Then gfrmUSer.Close()
+                If Not gfrmNotify Is Nothing Then gfrmNotify.Close()
+                If Not DevMain Is Nothing Then DevMain.Close()
 
                 QST = Nothing
             End If
