@@ -152,6 +152,7 @@ Public Class BiasAngleTest
             Transfer.MaxSlopeFieldRange = 10
 
             i = 0
+            Dim ri As Integer = 0
 
             dt = mvarSweepFrom
 
@@ -174,12 +175,12 @@ Public Class BiasAngleTest
                 Transfer.RunTest()
 
                 Dim rw As DataRow
-                ' The first cycle adds rows. Later cycles reuse row i and overwrite column 0 with
+                ' The first cycle adds rows. Later cycles reuse row ri and overwrite column 0 with
                 ' their own bias reading.
-                If i >= rslt.Data.Rows.Count Then
+                If ri >= rslt.Data.Rows.Count Then
                     rw = rslt.Data.Rows.Add()
                 Else
-                    rw = rslt.Data.Rows(i)
+                    rw = rslt.Data.Rows(ri)
                 End If
                 rw(0) = tmpval
 
@@ -191,6 +192,7 @@ Public Class BiasAngleTest
                     opt = tmpval
                 End If
                 rw(cycle) = sng
+                ri += 1
 nextloop:
 
                 qst.QstStatus.ProgressDual(Me) = i / maxidx
@@ -387,7 +389,7 @@ nextloop:
                     If AbortTest Then Exit For
 
 
-                    If MRIter > 1 Then rsltA.Results.Columns.Add("C" & MRIter.ToString, GetType(Single))
+                    If MRIter > 1 Then rsltA.Data.Columns.Add("C" & MRIter.ToString, GetType(Single))
                     DoRunTest(rsltA, MRIter)
                 Next
                 rsltA.CalcStats2(False, 1)
