@@ -1520,8 +1520,9 @@ Public Class BreakDownVoltageTest
         SavedState.bias(1) = curhdw.Getbias(1S)
       Else
         Dim elg As Short
-        ' Aux saves from index 0; every other device saves from index 2.
-        If devType = SupportedDevStr(1) Then elg = 0 Else elg = 2
+        ' Aux saves from index 0 and every other device from index 2, plus the MR channel, as
+        ' in RestoreState.
+        If devType = SupportedDevStr(1) Then elg = 0 + qst.QSTHardware.MRChannel Else elg = 2 + qst.QSTHardware.MRChannel
 
         With qst.Barx2G3Parameters
           SavedState.Pin = .ELGPins(elg)
