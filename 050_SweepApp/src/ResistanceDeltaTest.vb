@@ -343,6 +343,7 @@ Public Class ResistanceDeltaTest
                 nPtz = CInt((mvarSweepTo - mvarSweepFrom) / mvarSweepInc + 1)
 
                 PointCount = 0 ' incriment in run pointcount loop
+                Dim RowIdx As Int16 = 0
                 calrbias = (CType(Math.Round(mvarSweepFrom, 5), Single))
 
                 Do While Not AbortTest AndAlso _
@@ -373,14 +374,15 @@ Public Class ResistanceDeltaTest
                     End If
                     If Not DontMeasure Then
                         Dim locRow As DataRow
-                        ' On the first cycle, a row is appended once PointCount reaches the
-                        ' row count. On later cycles the existing row at PointCount is reused,
-                        ' so resistance and temperature add up across cycles.
-                        If PointCount >= rslt.Data.Rows.Count Then
+                        ' On the first cycle, a row is appended once the measured-point index
+                        ' reaches the row count. On later cycles the existing row at that index
+                        ' is reused, so resistance and temperature add up across cycles.
+                        If RowIdx >= rslt.Data.Rows.Count Then
                             locRow = rslt.Data.Rows.Add(New Object() {0, 0, 0, 0})
                         Else
-                            locRow = rslt.Data.Rows.Item(PointCount)
+                            locRow = rslt.Data.Rows.Item(RowIdx)
                         End If
+                        RowIdx += 1S
 
                         ' Do Events so the live plot will update
                         System.Windows.Forms.Application.DoEvents()
@@ -640,7 +642,6 @@ Public Class ResistanceDeltaTest
         PreviousIsoMuxAddr = qst.Barx2G3Parameters.ISOMuxAddr
         If qst.SystemParameters.TesterConfig = config2xBarG3 Then
             PreviousMuxAddr = qst.Barx2G3Parameters.MuxAddr
-            PreviousELGPins = qst.Barx2G3Parameters.ELGPins(CType(2 + curhdw.MRChannel, cls2xBarG3.eDACCHAN))
             PreviousGainSelect = qst.Barx2G3Parameters.ResistanceGainSelect
             ' When CheckMuxMode reports RawBiasTCNeeded, the device type is forced to Aux and
             ' the custom channel is switched for the run. Finally puts both back.
@@ -659,9 +660,10 @@ Public Class ResistanceDeltaTest
             Dim otherbias As cls2xBarG3.eDACCHAN
             ' This picks the base of the DAC pair whose biases are saved. For example,
             ' SelectAuxCh 3 gives 3 >> 1 = 1 and 1 << 1 = 2, so channels 2 and 3 are saved.
-            otherbias = CType(1 << (SelectAuxCh >> 1), cls2xBarG3.eDACCHAN)
+            otherbias = CType((SelectAuxCh >> 1) << 1, cls2xBarG3.eDACCHAN)
             PreviousSweepBias(0) = qst.Barx2G3Parameters.AuxBias(otherbias)
             PreviousSweepBias(1) = qst.Barx2G3Parameters.AuxBias(CType(otherbias + 1, cls2xBarG3.eDACCHAN))
+            PreviousELGPins = qst.Barx2G3Parameters.ELGPins(SelectAuxCh)
             PreviousAuxBiasMode = qst.Barx2G3Parameters.AuxBiasMode(SelectAuxCh)
             PrevAuxBiasEnable = qst.Barx2G3Parameters.AuxBiasEnable(SelectAuxCh)
             PrevAuxBiasOnInReadMode = qst.Barx2G3Parameters.AuxBiasOnInReadMode(SelectAuxCh)
@@ -712,7 +714,7 @@ Public Class ResistanceDeltaTest
             If RawBiasTCNeeded Then mvarDevicetype = clsChannelManager.eChannelTypes.Aux
             If qst.SystemParameters.TesterConfig = config2xBarG3 Then
                 PreviousMuxAddr = qst.Barx2G3Parameters.MuxAddr
-                PreviousELGPins = qst.Barx2G3Parameters.ELGPins(CType(2 + curhdw.MRChannel, cls2xBarG3.eDACCHAN))
+                PreviousELGPins = qst.Barx2G3Parameters.ELGPins(SelectAuxCh)
                 PreviousGainSelect = qst.Barx2G3Parameters.ResistanceGainSelect
                 ' MeasureGain 1 selects gain 4, and n > 1 selects n - 2 (for example, 3 gives
                 ' 1). MeasureGain 0 leaves the current gain.
