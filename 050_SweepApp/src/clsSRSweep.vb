@@ -536,7 +536,7 @@ Public Class clsSRSweep
                     Next
                     lti.TestResults.Add(lri)
                 Loop
-                dr3 = Nothing
+                dr3.Close()
                 ' If the test is not loaded, its key stays empty. TestActionPending and
                 ' QuasiTestsUpdated resolve it later from TestID and setup.
                 Dim foundTest = qst.QuasiParameters.TestObj(lti.TestID, lti.testsetup)
@@ -566,9 +566,9 @@ Public Class clsSRSweep
         ' Bias on both channels is saved before the sweep and written back in Finally.
         Dim ReadBias As Single() = {qst.QSTHardware.GetReadBias(0), _
                                     qst.QSTHardware.GetReadBias(1)}
-        qst.QuasiParameters.HeadByChannel(MRIDX) = qst.QuasiParameters.CurrentHead
         WasProduction = qst.QuasiParameters.ProductionMode
         MRIDX = qst.QSTHardware.MRChannel Mod 2
+        qst.QuasiParameters.HeadByChannel(MRIDX) = qst.QuasiParameters.CurrentHead
         Dim ThisHead(1) As Short, ThisRowIdx(1) As Integer, nextColIdx(1) As Integer
         ' MRIDX is 0 or 1. ThisHead(0) is the head on that channel and ThisHead(1) the head on the
         ' other.
@@ -576,7 +576,7 @@ Public Class clsSRSweep
         ThisHead(1) = qst.QuasiParameters.HeadByChannel(1 - MRIDX)
         Dim ClearAtStart = qst.OptionsParameters.AutoClearResults
         Dim UniformResults(0, 9 - 1) As Object
-        Dim NumRd As Short = 0
+        Dim NumRd As Short = 0, StressSaved As Boolean = False
         Try
             UniformResults(0, 0) = "-"
 
@@ -637,6 +637,7 @@ Public Class clsSRSweep
                 ' The current custom stress settings are snapshotted so that Finally can restore
                 ' them after the sweep.
                 qst.CustomStressParameters.StoreCustomStressParameters(lStressParamsSaved)
+                StressSaved = True
 
                 Dim s As String
                 For sw = 0 To UBound(SwVals)
@@ -775,7 +776,7 @@ Public Class clsSRSweep
                 qst.QuasiParameters.CurrentHead = qst.QuasiParameters.HeadByChannel(MRIDX)
             End If
             ' Elapsed time comes from the MR channel's stopwatch and is converted to seconds.
-            colResults(0).AddInfo2(Me, TestTimeWatch(MRIDX).ElapsedTimems / 1000, qst.QuasiParameters.CurInfo)
+            colResults(0).AddInfo2(Me, TestTimeWatch(If(NumRd = 1, MRIDX, 0)).ElapsedTimems / 1000, qst.QuasiParameters.CurInfo)
             RaiseNewResultsAvailable(New Integer(0) {})
             RaiseNewInfoAvailable()
 
@@ -790,7 +791,7 @@ Public Class clsSRSweep
                 For c = MRIDX To (MRIDX + 1)
                     qst.QSTHardware.SetBias(c Mod 2, ReadBias(c Mod 2))
                 Next
-            Else
+            ElseIf StressSaved Then
                 qst.CustomStressParameters.RestoreCustomStressParameters(lStressParamsSaved)
             End If
             If NumRd = 1 Then qst.QuasiParameters.CurrentHead = ThisHead(0)
@@ -938,6 +939,10 @@ Public Class clsSRSweep
                                 dr(colidx) = rdr(ist)
                                 colidx += 1
                             End If
+                        Next
+                    Else
+                        For ist = 1 To 7
+                            If templateDB(res).StatEnabled(ist) Then colidx += 1
                         Next
                     End If
                 End If
