@@ -58,7 +58,7 @@ Module modMain
     Public Function RemoveOutsideQuotes(ByVal locstr As String) As String
         ' Both ends must be quotes; a string quoted on one side only, or an empty string, is
         ' returned as given.
-        If Left$(locstr, 1) = Chr(34) And Right$(locstr, 1) = Chr(34) Then
+        If Len(locstr) >= 2 AndAlso Left$(locstr, 1) = Chr(34) And Right$(locstr, 1) = Chr(34) Then
             RemoveOutsideQuotes = Mid$(locstr, 2, Len(locstr) - 2)
         Else
             RemoveOutsideQuotes = locstr
@@ -130,9 +130,9 @@ Module modMain
                                  Optional ByRef label As String = "") As Boolean
         Dim tmp As Double = item
         ValidateItem = ValidateItem(tmp, Min, max, label)
-        ' The result is narrowed through CShort, so a value or clamped limit outside -32768..32767
-        ' throws OverflowException.
-        item = CShort(tmp)
+        ' The result is narrowed through CInt, so any value or clamped limit in the Integer range
+        ' fits.
+        item = CInt(tmp)
     End Function
 
     Public Function ValidateItem(ByRef item As Short, ByVal Min As Integer, ByVal max As Integer,
