@@ -469,38 +469,46 @@ Friend Class ucResDelta
         End Try
     End Sub
     Private Sub txtAvg_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAvg.Leave
-        ' Short.Parse throws on empty, non-numeric or out-of-range text, for example 40000. The
+        ' Short.TryParse rejects empty, non-numeric or out-of-range text, for example 40000. The
         ' box is then rewritten from the property so any adjustment made by the test is shown.
-        OwnerTest.Average = Short.Parse(txtAvg.Text)
+        Dim v As Short
+        If Short.TryParse(txtAvg.Text, v) Then OwnerTest.Average = v
         txtAvg.Text = CStr(OwnerTest.Average)
     End Sub
     Private Sub txtBiasDelay_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtBiasDelay.Leave
-        OwnerTest.BiasDelay = Single.Parse(txtBiasDelay.Text)
+        Dim v As Single
+        If Single.TryParse(txtBiasDelay.Text, v) Then OwnerTest.BiasDelay = v
         txtBiasDelay.Text = CStr(OwnerTest.BiasDelay)
     End Sub
     Private Sub txtBiasOmit_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtBiasOmit.Leave
-        OwnerTest.SkipBias = Single.Parse(txtBiasOmit.Text)
+        Dim v As Single
+        If Single.TryParse(txtBiasOmit.Text, v) Then OwnerTest.SkipBias = v
         txtBiasOmit.Text = CStr(OwnerTest.SkipBias)
     End Sub
 
     Private Sub txtCycles_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCycles.Leave
-        OwnerTest.Cycles = Short.Parse(txtCycles.Text)
+        Dim v As Short
+        If Short.TryParse(txtCycles.Text, v) Then OwnerTest.Cycles = v
         txtCycles.Text = CStr(OwnerTest.Cycles)
     End Sub
     Private Sub txtField_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtField.Leave
-        OwnerTest.Field = Single.Parse(txtField.Text)
+        Dim v As Single
+        If Single.TryParse(txtField.Text, v) Then OwnerTest.Field = v
         txtField.Text = CStr(OwnerTest.Field)
     End Sub
     Private Sub txtFrom_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFrom.Leave
-        OwnerTest.SweepFrom = Single.Parse(txtFrom.Text)
+        Dim v As Single
+        If Single.TryParse(txtFrom.Text, v) Then OwnerTest.SweepFrom = v
         txtFrom.Text = CStr(OwnerTest.SweepFrom)
     End Sub
     Private Sub txtInc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtInc.Leave
-        OwnerTest.SweepInc = Single.Parse(txtInc.Text)
+        Dim v As Single
+        If Single.TryParse(txtInc.Text, v) Then OwnerTest.SweepInc = v
         txtInc.Text = CStr(OwnerTest.SweepInc)
     End Sub
     Private Sub txtTo_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtTo.Leave
-        OwnerTest.SweepTo = Single.Parse(txtTo.Text)
+        Dim v As Single
+        If Single.TryParse(txtTo.Text, v) Then OwnerTest.SweepTo = v
         txtTo.Text = CStr(OwnerTest.SweepTo)
     End Sub
 End Class
