@@ -76,6 +76,7 @@ Friend Class FrmProbeCard
             ColCount = .Columns.Count
             For Each col In .Columns
                 col.Width = CellWidth
+                col.DataPropertyName = "C" & (col.Index + 1).ToString
                 If col.Index <= TxtNumCols.Text Then
                     col.Visible = True
                 Else
@@ -99,6 +100,7 @@ Friend Class FrmProbeCard
                 CurrRequestedRowTestKey = CurrRequestedRowTestKey + 1
             Next
         Next
+        grdProbeLayout.AutoGenerateColumns = False
         grdProbeLayout.DataSource = ProbeLayoutXAR
 
     End Sub
