@@ -367,7 +367,7 @@ Module ModMain
         PathName = AppDataPath & "/ErrorLog.txt"
         Try
             Using sw As New StreamWriter(PathName, True)
-                If (IsNothing(LogMultiLines)) Then
+                If Not LogMultiLines Then
                     sw.WriteLine(logstr)
                 Else
                     ' The split path is used only when EndLineText is non-empty.
@@ -382,7 +382,7 @@ Module ModMain
                                 sw.WriteLine(strArray(i))
                             Next
                         Else
-                            sw.Write(logstr)
+                            sw.WriteLine(logstr)
                         End If
                     End If
                 End If
@@ -394,56 +394,34 @@ Module ModMain
     Public Sub GetProbeCardAllignInfo(ByRef BitString As String, ByRef Pcard As clsTELProber.ProbeCardAlignResult)
         'Read up ProbeCardAllign-relate parameters 
 
-        MsgBox("1")
         ' Reads a fixed-width record whose 1-based positions and widths match ProbeAlignBits. A
         ' string shorter than 98 characters yields short or empty fields, and converting those to
         ' numbers throws.
         Pcard.DeviceName = Mid$(BitString,1,16)
-        MsgBox("2:" & Pcard.DeviceName)
         ' Implicit string-to-number conversion (Option Strict Off) with one implied decimal, e.g.
         ' "00012345" / 10 = 1234.5. A non-numeric field throws InvalidCastException.
         Pcard.IndexSizeX = Mid$(BitString,17,8)/10
-        MsgBox("3:")
         Pcard.IndexSizeY = Mid$(BitString,25,8)/10
-        MsgBox("4:")
         Pcard.FlatOrientationAngle = Mid$(BitString,33,3)
-        MsgBox("5:")
         Pcard.ProbeTipOffsetLimitFromPadEdge = Mid$(BitString,36,2)
-        MsgBox("6:")
         Pcard.ProbeTipOffsetLimitFromPadCenter = Mid$(BitString,38,2)
-        MsgBox("7:")
         Pcard.ProbeTipHeightVariation = Mid$(BitString,40,2)
-        MsgBox("8:")
 
         Pcard.CardCenterX = Mid$(BitString,42,8)/10
-        MsgBox("9:")
         Pcard.CardCenterY = Mid$(BitString,50,8)/10
-        MsgBox("10:")
         Pcard.ProbeTipContactHeight = Mid$(BitString,58,5)
-        MsgBox("11:")
         Pcard.WaferThickness = Mid$(BitString,63,5)
-        MsgBox("12:")
         ' Five implied decimals: "00150000" / 100000 = 1.5.
         Pcard.CardAngle = Mid$(BitString,68,8)/100000
-        MsgBox("13:")
         Pcard.MeasuredItems = Mid$(BitString,76,4)
-        MsgBox("14:")
         Pcard.MaxSiteNum = Mid$(BitString,80,3)
-        MsgBox("15:")
         Pcard.MaxPadNum = Mid$(BitString,83,4)
-        MsgBox("16:")
         Pcard.ProbeTipMeasuredYear = Mid$(BitString,87,2)
-        MsgBox("17:")
         Pcard.ProbeTipMeasuredMonth = Mid$(BitString,89,2)
-        MsgBox("18:")
         Pcard.ProbeTipMeasuredDay = Mid$(BitString,91,2)
-        MsgBox("19:")
         Pcard.ProbeTipMeasuredHour = Mid$(BitString,93,2)
-        MsgBox("20:")
         Pcard.ProbeTipMeasuredMinute = Mid$(BitString,95,2)
-        MsgBox("21:")
         Pcard.ProbeTipMeasuredSecond = Mid$(BitString,97,2)
-        MsgBox("22:")
 
     End Sub
     Public Function LookupNodeRec(ByVal tn As TreeNodeCollection, ByVal nodeName As String) As TreeNode
