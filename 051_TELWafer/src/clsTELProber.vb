@@ -609,9 +609,10 @@ Public Class clsTELProber
                 Next i
             End If
 
+            StartWaferTesting = True
             If CheckForProberError(cmd) Then
                 Lastcmd = False
-                StartWaferTesting = True
+                StartWaferTesting = False
                 ErrorStringList = cmd
             End If
 
@@ -993,7 +994,7 @@ Public Class clsTELProber
                                 If sbar IsNot Nothing Then sbar.Text = waferLoadStatus
                             End If
 
-                            If ProberSoftwareVersion = 1 And Hex(rByte) = "41" Or Hex(rByte) = "42" Or Hex(rByte) = "43" Or Hex(rByte) = "44" Then
+                            If ProberSoftwareVersion = 1 And (Hex(rByte) = "41" Or Hex(rByte) = "42" Or Hex(rByte) = "43" Or Hex(rByte) = "44") Then
                                 ResmsgDone = ResmsgDone & "Hex1DuringLoadNextWafer:= " & Hex(rByte) & vbCrLf
 
                             ElseIf rByte - 40 > 24 Then
@@ -1342,6 +1343,7 @@ ExitLoadWafer1:
                 GoToAbsolutePosition(New Point(startXY.X, startXY.Y), 1)
             End If
         Else
+            success = False
             MsgBox("Could not move to Reference Die Position", MsgBoxStyle.Critical)
         End If
         MoveToReferenceDie = success
@@ -1558,7 +1560,7 @@ ExitLoadWafer1:
             GetWaferID = False
             GetCassetteStatus(cstStat, False, gfrmMain._sbar_Panel1)
             If cstStat <> "FF" Then
-                If cstStat = "00000" Then
+                If cstStat = "000000" Then
                     wafid = "TableTray"
                 Else
                     wafid = "Slot#" & Mid(Trim(cstStat), 1, 2) 'A Slot position is coming in as the reply to request of WAFER ID
@@ -1580,6 +1582,7 @@ ExitLoadWafer1:
                 IBWrite("s" & EOString)
                 reply = IBRead()
                 reply = ProcessStringStripLeftnRight(reply, "", EOString)
+                cmd = reply
             End If
 
             ErrorStringList = cmd
@@ -2274,6 +2277,7 @@ ExitLoadWafer1:
                 objProber.Probe(False)
 
             Next
+            objProber.Probe(tmpProbPosStatus)
         End If
 
         ' The final move is skipped only when pre-probe is on with zero offsets, because the chuck
@@ -3015,7 +3019,7 @@ ExitLoadWafer1:
         Dim ResFlag As Boolean
         Dim rByte As Short
         Dim tmpstr As String = ""
-        IBWrite("L101z" & Space(19 - Len(LotName)) & EOString)
+        IBWrite("L101" & LotName & Space(20 - Len(LotName)) & EOString)
         GpibDevice.Wait(GpibStatusFlags.Timeout Or GpibStatusFlags.DeviceServiceRequest)
         rByte = GpibDevice.SerialPoll()
 
@@ -3338,6 +3342,8 @@ ExitLoadWafer1:
             End If
             If BlnLogErrors Then GlobeErrorLogString = GlobeErrorLogString + "MoveByXYIndexAmount: XMove= " & Hex(rByte) & ": Sucess= " & MoveRes & vbCrLf
             IBWrite("Y" & Y.ToString("+00;-00") & EOString)
+            GpibDevice.Wait(GpibStatusFlags.Timeout Or GpibStatusFlags.DeviceServiceRequest)
+            rByte = GpibDevice.SerialPoll()
             If Hex(rByte) = "42" Then 'B
                 MoveRes = True
             ElseIf Hex(rByte) = "4F" Then 'O
