@@ -216,8 +216,8 @@ Public Class clsTester
             objProber.BrokenBarNumSliders = GetXMLItem(Of Short)(xmlinput, "Broken Bar", "NumSliders", 50, True)
             objProber.BarSetPt1X = GetXMLItem(Of Integer)(xmlinput, "Broken Bar", "BarSetPt1X", 0, True)
             objProber.BarSetPt1Y = GetXMLItem(Of Integer)(xmlinput, "Broken Bar", "BarSetPt1Y", 0, True)
-            objProber.BrokenBarXPitch = GetXMLItem(Of Integer)(xmlinput, "Broken Bar", "XSliderPitch", 1000, True)
-            objProber.BrokenBarYPitch = GetXMLItem(Of Integer)(xmlinput, "Broken Bar", "YSliderPitch", 0, True)
+            objProber.BrokenBarXPitch = GetXMLItem(Of Single)(xmlinput, "Broken Bar", "XSliderPitch", 1000, True)
+            objProber.BrokenBarYPitch = GetXMLItem(Of Single)(xmlinput, "Broken Bar", "YSliderPitch", 0, True)
 
             WaferMapNumber = GetXMLItem(Of Short)(xmlinput, "LastSettings", "WaferMapNumber", 1, True)
             frmMainTop = GetXMLItem(Of Integer)(xmlinput, "LastSettings", "frmMainTop", 0, True)
@@ -235,9 +235,9 @@ Public Class clsTester
 
             WaferSetupFile = GetXMLItem(Of String)(xmlinput, "Options", "WaferSetupFile", "", True)
             PreProbe = GetXMLItem(Of Boolean)(xmlinput, "Options", "PreProbe", False, True)
-            preprobeXOffset = GetXMLItem(Of Integer)(xmlinput, "Options", "PreProbeXOffset", 100, True)
-            preprobeYOffset = GetXMLItem(Of Integer)(xmlinput, "Options", "PreProbeYOffset", 100, True)
-            preprobedelay = GetXMLItem(Of Integer)(xmlinput, "Options", "PreProbeDelay", 0, True)
+            preprobeXOffset = GetXMLItem(Of Single)(xmlinput, "Options", "PreProbeXOffset", 100, True)
+            preprobeYOffset = GetXMLItem(Of Single)(xmlinput, "Options", "PreProbeYOffset", 100, True)
+            preprobedelay = GetXMLItem(Of Single)(xmlinput, "Options", "PreProbeDelay", 0, True)
             MapHeadsToCH0 = GetXMLItem(Of Boolean)(xmlinput, "Options", "UseCH0", True, True)
             MapHeadsToCH1 = GetXMLItem(Of Boolean)(xmlinput, "Options", "UseCH1", False, True)
             ' With both channels set, PrbBothChannels is True and ChToProbe is not touched. With
