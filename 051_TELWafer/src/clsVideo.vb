@@ -32,6 +32,7 @@ Public Class clsVideo
                 lVideoApp = StrConv(AppName, vbUpperCase)
                 RaiseEvent DriverChangedEvent()
             Catch ex As Exception
+                ObjVideoDriver = Nothing
                 gUserMSGBox("Could Not Initialize Video Application. Please Make Sure that Imaging Driver is installed and the driver name is spelled correctly", MsgBoxStyle.OkOnly, "TELWafer")
                 ' The name is recorded even on failure, which stops a repeated call with the same
                 ' name from retrying or showing the message again. ObjVideoDriver stays Nothing.
