@@ -429,12 +429,12 @@ Partial Friend Class frmMain
         Dim iCountR As Int16
         Dim newSelection As Int16
         With objWaferDesc
-            ReDim CrossRefAr(.Blocks.Length - 1)
             If cmbMoveToBlock.SelectedIndex >= 0 Then
                 If UBound(CrossRefAr) >= cmbMoveToBlock.SelectedIndex Then
                     newSelection = CrossRefAr(cmbMoveToBlock.SelectedIndex)
                 End If
             End If
+            ReDim CrossRefAr(.Blocks.Length - 1)
             Dim newIndex As Int16 = 0
             Dim tmps As String
             cmbMoveToBlock.Items.Clear()
@@ -767,7 +767,11 @@ Partial Friend Class frmMain
     Private Sub txtArcRadius_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtArcRadius.Leave
         ' Committed only on Leave; this box has no Enter key handler. Single.Parse uses the
         ' current culture.
-        objProber.BrokenBarRadius = Single.Parse(txtArcRadius.Text)
+        Try
+            objProber.BrokenBarRadius = Single.Parse(txtArcRadius.Text)
+        Catch ex As Exception
+            ExceptionHandler("txtArcRadius_LostFocus", ex, ErrModId)
+        End Try
     End Sub
     Private Sub txtSetPtX1_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles txtSetPtX1.KeyUp
         ' Enter commits the value the same way as leaving the box.
