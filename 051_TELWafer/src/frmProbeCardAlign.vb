@@ -267,14 +267,17 @@ Friend Class frmProbeCardAlign
             End If
 
             ' FastReadHeadGround(False) comes before the two reads, and it is set back to True
-            ' once both reads are done.
+            ' once both reads are done, even if a read fails.
             QST.Barx2G3Parameters.FastReadHeadGround(False)
 
             ' The default bias is scaled by 1/1000 before the call. Example: a setting of 100 is
             ' passed as 0.1. Channel 0 uses the Ch1 bias and channel 1 uses the Ch2 bias.
-            tmpX = CSng(QST.Barx2G3Parameters.ReadPinPinRes(0, 10, CSng(QST.SystemParameters.DefaultReadBiasCh1 / 1000), 1, 3))
-            tmpY = CSng(QST.Barx2G3Parameters.ReadPinPinRes(1, 10, CSng(QST.SystemParameters.DefaultReadBiasCh2 / 1000), 1, 3))
-            QST.Barx2G3Parameters.FastReadHeadGround(True)
+            Try
+                tmpX = CSng(QST.Barx2G3Parameters.ReadPinPinRes(0, 10, CSng(QST.SystemParameters.DefaultReadBiasCh1 / 1000), 1, 3))
+                tmpY = CSng(QST.Barx2G3Parameters.ReadPinPinRes(1, 10, CSng(QST.SystemParameters.DefaultReadBiasCh2 / 1000), 1, 3))
+            Finally
+                QST.Barx2G3Parameters.FastReadHeadGround(True)
+            End Try
             _lblRes_0.Text = tmpX.ToString("F2")
             _lblRes_1.Text = tmpY.ToString("F2")
 
@@ -335,7 +338,9 @@ Friend Class frmProbeCardAlign
     Private Sub txtZStep_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtZStep.Leave
 
         ' The Z step is clamped to 5 to 95. Example: 120 becomes 95, and 2 becomes 5.
-        If CDbl(txtZStep.Text) < 5 Then
+        If Not IsNumeric(txtZStep.Text) Then
+            Exit Sub
+        ElseIf CDbl(txtZStep.Text) < 5 Then
             txtZStep.Text = CStr(5)
         ElseIf CDbl(txtZStep.Text) > 95 Then
             txtZStep.Text = CStr(95)
@@ -346,7 +351,9 @@ Friend Class frmProbeCardAlign
     Private Sub txtZStep_Validating(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles txtZStep.Validating
         Dim Cancel As Boolean = eventArgs.Cancel
 
-        If CDbl(txtZStep.Text) < 5 Then
+        If Not IsNumeric(txtZStep.Text) Then
+            Cancel = True
+        ElseIf CDbl(txtZStep.Text) < 5 Then
             txtZStep.Text = CStr(5)
         ElseIf CDbl(txtZStep.Text) > 95 Then
             txtZStep.Text = CStr(95)
