@@ -40,8 +40,8 @@ Friend Class FrmProberInterface
 		Try
 			objProber.HandleUnproccessedSRQs()
 
-			' The Info background and wait cursor mark a refresh; both are reset only after the
-			' last label is set.
+			' The Info background and wait cursor mark a refresh; both are reset when the
+			' refresh ends, whether or not it succeeds.
 			Me.BackColor = System.Drawing.SystemColors.Info
 			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
@@ -105,11 +105,11 @@ Friend Class FrmProberInterface
 
 			Me.LblZpos.Text = "Z-Position:  " & 0
 
-			Me.BackColor = System.Drawing.SystemColors.Control
-			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-
 		Catch ex As Exception
 			ModMain.ExceptionHandler("UpdateOperatorStatus", ex, ErrModId)
+		Finally
+			Me.BackColor = System.Drawing.SystemColors.Control
+			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 		End Try
 	End Sub
 
