@@ -117,6 +117,7 @@ Friend Class frmTesterOptions
             chkPreProbe.Checked = objTester.PreProbe
             txtPreprobeYOffset.Text = CStr(objTester.preprobeYOffset)
             txtPreprobeXOffset.Text = CStr(objTester.preprobeXOffset)
+            txtDelaymS.Text = CStr(objTester.preprobedelay)
             txtWaferSetupFile.Text = objTester.WaferSetupFile
             txtVideoDriver.Text = objTester.VideoDriver
             ' StepNSliders 1 or 2 maps to index 0 or 1. Any other value throws, and every field
