@@ -318,6 +318,8 @@ Partial Friend Class frmWaferDescription
         cancel = eventArgs.CancelEdit
         If RenameBlock(eventArgs.Label) = True Then
             txtBlockName.Text = CurWS.StrName
+        Else
+            eventArgs.CancelEdit = True
         End If
     End Sub
 
@@ -409,7 +411,11 @@ Partial Friend Class frmWaferDescription
     Private Sub txtColor_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtColor.Leave
         ' The "&h" prefix makes CInt read the text as hex, matching the Hex() display in ShowNode.
         ' Example: "FF00" becomes 65280.
-        CurWS.StrColor = CInt("&h" & txtColor.Text)
+        Try
+            CurWS.StrColor = CInt("&h" & txtColor.Text)
+        Catch ex As Exception
+            ExceptionHandler("txtColor_Leave", ex, ErrModId)
+        End Try
     End Sub
 
     Private Sub txtComment_KeyUp(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtComment.KeyUp
@@ -484,8 +490,12 @@ Partial Friend Class frmWaferDescription
     End Sub
 
     Private Sub txtRefXPos_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtRefXPos.Leave
-        CurWS.ColRefOffset = Single.Parse(txtRefXPos.Text)
-        ShowWafPos()
+        Try
+            CurWS.ColRefOffset = Single.Parse(txtRefXPos.Text)
+            ShowWafPos()
+        Catch ex As Exception
+            ExceptionHandler("txtRefXPos_Leave", ex, ErrModId)
+        End Try
     End Sub
 
     Private Sub txtRefY_KeyUp(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtRefY.KeyUp
@@ -676,7 +686,7 @@ Partial Friend Class frmWaferDescription
     ''' reported.
     ''' </summary>
     Private Sub initWaferInfo()
-        Dim streamReader As StreamReader
+        Dim streamReader As StreamReader = Nothing
         Dim curLine As String = ""
         Try
 
@@ -722,9 +732,9 @@ Partial Friend Class frmWaferDescription
                     curLine = streamReader.ReadLine
                     Dim parts() As String = Split(curLine, ",")
                     ' Lines containing "Enumerator" or "(Optional)" are skipped as header lines.
-                    ' Every other line must have at least 12 comma fields because field 11 is its
-                    ' test group.
-                    If Not (curLine.Contains("Enumerator") Or curLine.Contains("(Optional)")) Then
+                    ' Lines with fewer than 12 comma fields are skipped too, because field 11 is
+                    ' the test group.
+                    If parts.Length >= 12 AndAlso Not (curLine.Contains("Enumerator") Or curLine.Contains("(Optional)")) Then
                         objTester.waferInfo.Add(curLine)
                         If Not objTester.waferTestGroup.Contains(parts(11)) Then
                             objTester.waferTestGroup.Add(parts(11))
@@ -735,6 +745,10 @@ Partial Friend Class frmWaferDescription
             End If
         Catch ex As Exception
             ExceptionHandler("initWaferInfo", ex, ErrModId)
+        Finally
+            If streamReader IsNot Nothing Then
+                streamReader.Close()
+            End If
         End Try
     End Sub
 
