@@ -215,20 +215,20 @@ Friend Class frmWaferSetup
                 cmbXPos.Items.Clear()
                 cmbYPos.Items.Clear()
 
-                For i = 0 To .Blocks(.BlockRef).About.Rows - 1
-                    Call objWaferDesc.GetUserFromRealSTR(StrX, 0, New Point(i, 0), .Blocks(.BlockRef).BlockName)
-                    cmbXRef.Items.Add(StrX)
-                    cmbXPos.Items.Add(StrX)
+                For i = 0 To .Blocks(.BlockRef).About.Columns - 1
+                    Call objWaferDesc.GetUserFromRealSTR(0, StrY, New Point(0, i), .Blocks(.BlockRef).BlockName)
+                    cmbXRef.Items.Add(StrY)
+                    cmbXPos.Items.Add(StrY)
                 Next
                 ' An XRef or YRef at or beyond the item count throws here. The rest of Load is
                 ' then skipped, including the grid binding.
                 cmbXRef.SelectedIndex = .XRef
                 cmbXPos.SelectedIndex = 0
 
-                For i = 0 To .Blocks(.BlockRef).About.Columns - 1
-                    Call objWaferDesc.GetUserFromRealSTR(0, StrY, New Point(0, i), .Blocks(.BlockRef).BlockName)
-                    cmbYRef.Items.Add(StrY)
-                    cmbYPos.Items.Add(StrY)
+                For i = 0 To .Blocks(.BlockRef).About.Rows - 1
+                    Call objWaferDesc.GetUserFromRealSTR(StrX, 0, New Point(i, 0), .Blocks(.BlockRef).BlockName)
+                    cmbYRef.Items.Add(StrX)
+                    cmbYPos.Items.Add(StrX)
                 Next
 
                 cmbYRef.SelectedIndex = .YRef
@@ -249,11 +249,15 @@ Friend Class frmWaferSetup
 		Try
 			Dim i As Short
 			Dim refBlk As Short
+			Dim refX As Short
+			Dim refY As Short
 			
 			
 			' Taken before the lists are cleared, so the reference block can be reselected. If
 			' that block no longer exists, the selection falls back to the first block.
 			refBlk = objWaferDesc.BlockRef
+			refX = objWaferDesc.XRef
+			refY = objWaferDesc.YRef
             
             'When new blocks are added to the grid to not mess with initializations
             cmbRefBlock.Items.Clear()
@@ -269,6 +273,8 @@ Friend Class frmWaferSetup
 				
 				If refBlk < cmbRefBlock.Items.Count Then
 					cmbRefBlock.SelectedIndex = refBlk
+					If refX < cmbXRef.Items.Count Then cmbXRef.SelectedIndex = refX
+					If refY < cmbYRef.Items.Count Then cmbYRef.SelectedIndex = refY
 				Else
 					cmbRefBlock.SelectedIndex = 0
                 End If
