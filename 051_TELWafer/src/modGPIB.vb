@@ -54,6 +54,9 @@ Friend Module modGPIB
 
         End If
 
+        Dim oldTimeout As TimeoutValue = GpibDevice.IOTimeout
+        If TimeOutms > 0 Then GpibDevice.IOTimeout = MsToTimeout(TimeOutms)
+
         Try
 
             strIn = GpibDevice.ReadString
@@ -91,6 +94,7 @@ Friend Module modGPIB
 
             End If
         Finally
+            GpibDevice.IOTimeout = oldTimeout
             Dim b = GpibDevice.LastStatus
 
             GpibDevice.GetCurrentStatus()
@@ -100,6 +104,15 @@ Friend Module modGPIB
 
         Return strIn
 
+    End Function
+
+    Private Function MsToTimeout(ByVal ms As Integer) As TimeoutValue
+        Dim vals() As TimeoutValue = {T1ms, T3ms, T10ms, T30ms, T100ms, T300ms, T1s, T3s, T10s, T30s, T100s, T300s}
+        Dim lims() As Integer = {1, 3, 10, 30, 100, 300, 1000, 3000, 10000, 30000, 100000, 300000}
+        For i As Integer = 0 To vals.Length - 1
+            If ms <= lims(i) Then Return vals(i)
+        Next
+        Return T1000s
     End Function
 
     Public Sub IBWrite(ByVal str As String)
@@ -148,9 +161,8 @@ Friend Module modGPIB
             Return 0
         End If
 
-        ' Returns the board's status flags after the poll, not the polled status byte.
-        GPIBIF.SerialPoll(New Address(PrimaryAddress))
-        Return GPIBIF.LastStatus
+        ' Returns the polled status byte.
+        Return GPIBIF.SerialPoll(New Address(PrimaryAddress))
 
 
     End Function
@@ -170,6 +182,7 @@ Friend Module modGPIB
 
     Public Sub SRQNotify(ByVal sender As Object, ByVal nData As NotifyData)
         LastGPIBError = nData.Error        ' Set the error
+        nData.SetReenableMask(GpibStatusFlags.DeviceServiceRequest)
 
     End Sub
 
