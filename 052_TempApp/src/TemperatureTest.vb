@@ -42,7 +42,7 @@ Public Class TemperatureTest
             End If
         Next
         r = 0
-        Do While r < Me.FailOnParams.Count - 1 'substitute out keys
+        Do While r < Me.FailOnParams.Count 'substitute out keys
             ' When Substitute is empty, items that use the changed test are removed. Otherwise
             ' they are re-pointed to the new key.
             If TestUniqueKey <> "" And FailOnParams(r).TestKey = TestUniqueKey Then
@@ -585,11 +585,12 @@ Public Class TemperatureTest
                 DeltaPct = Math.Abs(1 - itm.MeasVals(HdIdx) / itm.InitVals(HdIdx)) * 100
             End If
             If FailOnParams(r).eEnable Then
-                For H = 0 To UBound(itm.MeasVals)
+                For H = HdIdx To HdIdx
                     Select Case FailOnParams(r).DeltaDir
                         Case FailOnItem.eDeltaDir.plusminus
                             DeltaLimit = Math.Abs(FailOnParams(r).eDelta)
                         Case FailOnItem.eDeltaDir.plus
+                            DeltaLimit = FailOnParams(r).eDelta
                         Case FailOnItem.eDeltaDir.minus
                             DeltaLimit = FailOnParams(r).eDelta
                             ' In minus-only mode a positive eDelta is clamped to 0, and the limit
@@ -831,9 +832,6 @@ Public Class TemperatureTest
     Public Overrides Sub StoreParameters()
         If DBPtr Is Nothing Then Exit Sub
         Try
-            Me.GenericRemoveRecord(DBPtr, mymaintable)
-            Me.GenericRemoveRecord(DBPtr, FailOnsTable)
-
             DBPtr.Open()
 
             Dim CMD As New System.Data.OleDb.OleDbCommand("SELECT [DBTYPE] FROM TempCont WHERE Setup=" & Me.Setup.ToString, DBPtr)
@@ -857,6 +855,11 @@ Public Class TemperatureTest
                     UTILS.ExceptionHandler(ex, "StoreParameters Drop", ErrModID)
                 End Try
             End If
+            RS.Close()
+            DBPtr.Close()
+            Me.GenericRemoveRecord(DBPtr, mymaintable)
+            Me.GenericRemoveRecord(DBPtr, FailOnsTable)
+            DBPtr.Open()
             Dim AD As New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM TempCont WHERE Setup=" & Me.Setup.ToString, DBPtr)
             ' Brackets quote column names that clash with SQL keywords, such as Max and Min.
             Dim DBcmd As System.Data.OleDb.OleDbCommandBuilder = New System.Data.OleDb.OleDbCommandBuilder(AD) With {.QuotePrefix = "[", .QuoteSuffix = "]"}
@@ -1069,8 +1072,8 @@ Public Class TemperatureTest
                         ' Time, temperature and bias are attached to every cycle of the sub-test
                         ' so that its own results carry the stress conditions.
                         For Q As Short = 1 To NumCyc
-                            .AddResult(1, myNV.Time, DRow(0), Q)
-                            .AddResult(1, myNV.Temp, DRow(1), Q)
+                            .AddResult(1, myNV.Time, DRow(myNV.Time), Q)
+                            .AddResult(1, myNV.Temp, DRow(myNV.Temp), Q)
                             .AddResult(1, myNV.Bias, DRow(2), Q)
                         Next
 
@@ -1128,7 +1131,7 @@ Public Class TemperatureTest
         Else
             ' In ramping mode this steps From..To by Inc. For example, From 1, To 3, Inc 0.5 gives
             ' 1, 1.5, 2, 2.5 and 3, which is five passes and matches NumofBiases.
-            NumofBiasPasses = New Single() {_RampingBiasFrom, _RampingBiasto, _RampingBiasInc}
+            NumofBiasPasses = New Single() {_RampingBiasFrom, _RampingBiasto, If(_RampingBiasto < _RampingBiasFrom, -_RampingBiasInc, _RampingBiasInc)}
         End If
 
         Try
@@ -1146,7 +1149,7 @@ Public Class TemperatureTest
                     Dim sn As Short = 0
                     ' Each bias is recomputed from the start value and pass count instead of being
                     ' accumulated.
-                    Do While NumofBiasPasses(0) + sn * NumofBiasPasses(2) <= NumofBiasPasses(1)
+                    Do While (NumofBiasPasses(0) + sn * NumofBiasPasses(2) - NumofBiasPasses(1)) * Math.Sign(NumofBiasPasses(2)) <= 0
                         Dim cb As Single = NumofBiasPasses(0) + sn * NumofBiasPasses(2)
                         QST.Hardware.SetBias(QST.SystemParameters.MRChannel, cb)
 
@@ -1200,7 +1203,7 @@ Public Class TemperatureTest
 
                         ' The log header is forced only for the very first row of the first
                         ' result. All other rows append without a header.
-                        If resIdx = 0 And dataRowIDX = 0 Then
+                        If resIdx = colResults.Count - 1 And dataRowIDX = 0 Then
                             QST.QuasiParameters.LogResultsCustom(Me, resIdx, dataRowIDX, 1, True, CustomLogEnum.LastRawDataOnly Or CustomLogEnum.SkipRawResults Or CustomLogEnum.SkipPlots Or CustomLogEnum.ForceHeader Or CustomLogEnum.SkipRawData)
                         Else
                             QST.QuasiParameters.LogResultsCustom(Me, resIdx, dataRowIDX, 1, True, CustomLogEnum.LastRawDataOnly Or CustomLogEnum.SkipRawResults Or CustomLogEnum.SkipPlots Or CustomLogEnum.SkipRawData)
@@ -1517,6 +1520,7 @@ Public Class TemperatureTest
 
             RaiseEvent StartingTest(NumResultsToDisplay)
 
+            StartInterval = Now
             cptr = 0
             xval = _RampingSweepFrom
             Do Until xval > _RampingSweepTo
@@ -1524,7 +1528,6 @@ Public Class TemperatureTest
                 If KeepBiasOn = False Then QST.QSTHardware.BiasSwitch = False
                 SetTempWait(xval)
                 WaitSoakTime()
-                StartInterval = Now
                 ' Ramping mode always reads the temperature from spTempCont, with no Present
                 ' check.
                 Dim t1 As Single = spTempCont.GetTemperature() ' get ACTUAL TEMP
@@ -1708,10 +1711,10 @@ Public Class TemperatureTest
                 End If
                 If AbortTest Then Exit Sub
             Next
-            QST.Hardware.SensorsEnabled = True
         Catch ex As Exception
             UTILS.ExceptionHandler(ex, "PollResistance", ErrModID)
         Finally
+            QST.Hardware.SensorsEnabled = True
             If KeepBiasOn = False Then QST.Hardware.BiasSwitch = False ' fold
         End Try
     End Sub
