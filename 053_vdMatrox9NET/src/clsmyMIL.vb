@@ -394,10 +394,12 @@ Class clsmyMIL
             ' call.
             gch = Runtime.InteropServices.GCHandle.Alloc(UsrData)
 
-            MdigFocus(Dig, ImgBufLive, M_DEFAULT, AddressOf MoveLensHookFunction, CType(gch, IntPtr), 0, _
-               Amplitude \ 2, Amplitude, 1, M_DEFAULT, nBestPosition)
-
-            gch.Free()
+            Try
+                MdigFocus(Dig, ImgBufLive, M_DEFAULT, AddressOf MoveLensHookFunction, CType(gch, IntPtr), 0, _
+                   Amplitude \ 2, Amplitude, 1, M_DEFAULT, nBestPosition)
+            Finally
+                gch.Free()
+            End Try
             FindFocus = nBestPosition
 
         Catch ex As Exception
@@ -523,6 +525,7 @@ Class clsmyMIL
             MbufChild2d(ImgBufStill, roi(0), roi(1), roi(2), roi(3), imchild)
             MbufGet(imchild, imExtr)
             MbufFree(imchild)
+            imchild = M_NULL
 
             If hornotVert Then 'find an horizontal line
 
@@ -625,7 +628,7 @@ Class clsmyMIL
         Catch ex As Exception
             Call ExceptionHandler("GEdgeDetect2", ex, ErrModID)
         Finally
-            MbufFree(imchild)
+            If imchild <> M_NULL Then MbufFree(imchild)
         End Try
 
         Return cEdge
@@ -691,7 +694,8 @@ Class clsmyMIL
                     'if file doesn't already contain character add it
                     If Not strbuff.ToString.Contains(CharData) Then
                         MocrSetConstraint(OCR, i, 285212672, strbuff.ToString & CharData)
-
+                    Else
+                        MocrSetConstraint(OCR, i, 285212672, strbuff.ToString)
                     End If
 
                 Next
@@ -1618,6 +1622,7 @@ Class clsmyMIL
             Call ExceptionHandler("GlobalFindBlobLine3", ex, ErrModID)
         Finally
             MimFree(ProjResultBuf)
+            MimFree(StatResult)
             MbufFree(imgSubtract)
             MbufFree(imgThresh)
             MbufFree(ImgChild)
@@ -1708,9 +1713,10 @@ Class clsmyMIL
         Set(ByVal NewChannel As Short)
             ' Captured before grabbing is stopped, so the previous state can be restored after the
             ' switch.
-            Dim AlreadyGrabbing = Grabbing
+            Dim AlreadyGrabbing = False
             Try
                 If curVideoChannel = NewChannel Then Exit Property
+                AlreadyGrabbing = Grabbing
                 ' Grabbing is stopped before the digitizer is reconfigured. Mirroring comes from
                 ' the new channel's settings and is applied before the channel is selected.
                 If Grabbing Then gMIL.Grab(False)
@@ -1743,7 +1749,10 @@ Class clsmyMIL
                 End If
 
 
-                If AlreadyGrabbing Then gMIL.Grab(True)
+                If AlreadyGrabbing Then
+                    gMIL.Grab(True)
+                    AlreadyGrabbing = False
+                End If
 
                 curVideoChannel = NewChannel
                 RaiseEvent MilChanged(curVideoChannel, Grabbing)
@@ -1818,6 +1827,7 @@ Class clsmyMIL
                         If SearchVector < 0 Then
                             If ScoreArray(i) > SavedPMScore Then
                                 bestshift = i
+                                SavedPMScore = ScoreArray(i)
                             End If
 
                         Else
@@ -1827,23 +1837,27 @@ Class clsmyMIL
                             Select Case SearchVector
                                 Case Gimager.MIL_DIRECTIVE.M_BR_NEW
                                     If ((((srchRoi.X2 - XArray(i)) ^ 2) + ((srchRoi.Y2 - YArray(i)) ^ 2)) < CloseDistance) Or (SavedPMScore < 0) Then
-                                        CloseDistance = ((srchRoi.X2 - Xpxl) ^ 2) + ((srchRoi.Y2 - yPxl) ^ 2)
+                                        CloseDistance = ((srchRoi.X2 - XArray(i)) ^ 2) + ((srchRoi.Y2 - YArray(i)) ^ 2)
+                                        SavedPMScore = ScoreArray(i)
                                         bestshift = i
                                     End If
                                 Case Gimager.MIL_DIRECTIVE.M_BL_NEW
                                     If ((((srchRoi.X - XArray(i)) ^ 2) + ((srchRoi.Y2 - YArray(i)) ^ 2)) < CloseDistance) Or (SavedPMScore < 0) Then
-                                        CloseDistance = ((srchRoi.X - Xpxl) ^ 2) + ((srchRoi.Y2 - yPxl) ^ 2)
+                                        CloseDistance = ((srchRoi.X - XArray(i)) ^ 2) + ((srchRoi.Y2 - YArray(i)) ^ 2)
+                                        SavedPMScore = ScoreArray(i)
                                         bestshift = i
                                     End If
                                 Case Gimager.MIL_DIRECTIVE.M_TR_NEW
                                     If ((((srchRoi.X2 - XArray(i)) ^ 2) + ((srchRoi.Y - YArray(i)) ^ 2)) < CloseDistance) Or (SavedPMScore < 0) Then
-                                        CloseDistance = ((srchRoi.X2 - Xpxl) ^ 2) + ((srchRoi.Y - yPxl) ^ 2)
+                                        CloseDistance = ((srchRoi.X2 - XArray(i)) ^ 2) + ((srchRoi.Y - YArray(i)) ^ 2)
+                                        SavedPMScore = ScoreArray(i)
                                         bestshift = i
                                     End If
                                 Case Gimager.MIL_DIRECTIVE.M_TL_NEW
                                     If ((((srchRoi.X - XArray(i)) ^ 2) + ((srchRoi.Y - YArray(i)) ^ 2)) < CloseDistance) Or (SavedPMScore < 0) Then
                                         bestshift = i
-                                        CloseDistance = ((srchRoi.X - Xpxl) ^ 2) + ((srchRoi.Y - yPxl) ^ 2)
+                                        CloseDistance = ((srchRoi.X - XArray(i)) ^ 2) + ((srchRoi.Y - YArray(i)) ^ 2)
+                                        SavedPMScore = ScoreArray(i)
                                     End If
                             End Select
 
@@ -1948,6 +1962,7 @@ Class clsmyMIL
                     For i = 0 To UBound(ScoreArray)
                         If ScoreArray(i) > SavedPMScore Then
                             bestFind = i
+                            SavedPMScore = ScoreArray(i)
                         End If
                     Next
                 End If
