@@ -60,9 +60,8 @@ Module ModMain
 
         Try
             Dim FName As String = AppDataPath & MyDBFileN
-            ' Throws if the file does not exist, so saving fails through the handler until an INI
-            ' is present.
-            If (IO.File.GetAttributes(FName) And IO.FileAttributes.ReadOnly) <> 0 Then
+            ' A missing file is not checked here; the write below creates it.
+            If IO.File.Exists(FName) AndAlso (IO.File.GetAttributes(FName) And IO.FileAttributes.ReadOnly) <> 0 Then
                 MsgBox("The \WaferAutoSet.ini is read-only. settings were not saved.")
             End If
             ' Boolean times 1 gives -1 for True and 0 for False, so the key holds "-1" or "0".
