@@ -150,7 +150,7 @@ Public Class clsHOption
                 Next i
             End If
 
-            If FieldLinkOpt IsNot Nothing Then
+            If FieldLinkOpt IsNot Nothing AndAlso FieldLinkOpt.GetHandle IsNot Nothing Then
                 QpsSplitLink = CType(FieldLinkOpt.GetHandle().hardware, QPSSplitLib.clsHardware)
             End If
 
