@@ -256,6 +256,33 @@ Public Class Quasi97TestsTests
     End Sub
 
     ''' <summary>
+    ''' Sweep 2 alone (sweep 1 Off) measures each of its points; a sweep of bias over sweep 1's points
+    ''' (sweep 2 on Read Bias) measures every pair.
+    ''' </summary>
+    <Fact>
+    Public Sub SweepTest_SweepTwoAloneAndOverBiasMeasureEveryPoint()
+        Dim tr = F.AddTest("Transverse")
+        Dim t = CType(F.AddTest("Sweep Test"), Quasi97.clsSweepTest)
+        t.Test = tr.Key
+        t.ResultsArray.Add(New Quasi97.clsSweepTest.ResArrayItem With {.ResName = tr.colResultNames(0).ResultID, .Enable = True})
+        With t.SweepArray(1)
+            .GenParameter = "Sweep To"
+            .GenSweepOption = Quasi97.clsSweepTest.swArrayItem.SwOption.FixedStep
+            .GenFrom = 100
+            .GenTo = 200
+            .GenInc = 50
+        End With
+        Run(t)
+        Assert.Equal({"100", "150", "200"}, t.colResults(0).Data.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Sweep To"))))
+
+        t.SweepArray(0) = t.SweepArray(1)
+        t.SweepArray(1) = New Quasi97.clsSweepTest.swArrayItem With {.GenParameter = Quasi97.clsSweepTest.BiasString,
+            .GenSweepOption = Quasi97.clsSweepTest.swArrayItem.SwOption.Discrete, .GenDiscrete = "30;40"}
+        Run(t)
+        Assert.Equal(6, t.colResults(0).Data.Rows.Cast(Of DataRow).Count(Function(r) Not IsDBNull(r("Sweep To"))))
+    End Sub
+
+    ''' <summary>
     ''' The production sequence of two tests, stored and restored, run as the operator's Start runs
     ''' it (RunAllTestsOnDevice on each head): the first head's result holds both tests' results.
     ''' </summary>
