@@ -92,6 +92,22 @@ Public Class Quasi97TestsTests
         Assert.Equal("Quasi97.ucTransverse", Screen(t))
     End Sub
 
+    ''' <summary>
+    ''' A Slope user result's parameter "-50;50" passes when its grid row is validated again (it is
+    ''' stored as "-50;50;").
+    ''' </summary>
+    <Fact>
+    Public Sub Transverse_SlopeParameterPassesWhenValidatedAgain()
+        Dim t = CType(F.AddTest("Transverse"), Quasi97.TransferFunctionTest)
+        t.SweepFrom = -100
+        t.SweepTo = 100
+        Dim p = "-50;50"
+        Assert.True(t.ResDef.ValidateResultParameter("Slope", p))
+        Assert.True(t.ResDef.ValidateResultParameter("Slope", p))
+        Assert.Equal("-50;50;", p)
+        AssertNoErrors()
+    End Sub
+
     <Fact>
     Public Sub QuasiStatic_StoresRestoresAndRuns()
         Dim t = CType(F.AddTest("Quasi-Static Tests"), Quasi97.QuasiStaticTests)
