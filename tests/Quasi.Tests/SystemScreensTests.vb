@@ -261,4 +261,38 @@ Public Class SystemScreensTests
         n.ResultGrid.Remove(back)
         n.StoreParameters()
     End Sub
+
+    <Fact>
+    Public Sub ChannelsScreen_ChannelWithoutBaseShowsNoOtherChannelsInterfaces()
+        ' System > Channels: the Probe channel, then a channel whose base is not registered.
+        Dim cm = F.Qst.ChannelManager
+        Dim ch As New ProbeChannel With {.ChannelTag = "Probe"}
+        cm.RegisterBaseChannel(ch)
+        cm.CreateDefaultChannelList()
+        cm.CustomChannels.Add(New Quasi97.clsChannelManager.CustomChannel With {.UserName = "Unplugged", .BaseChanStr = "Unplugged"})
+        Dim frm As New Quasi97.frmChannels
+        Try
+            frm.Show()
+            Dim grd = CType(frm.Controls.Find("grdChannels", True).Single, Windows.Forms.DataGridView)
+            Dim lst = CType(frm.Controls.Find("lstInterfaces", True).Single, Windows.Forms.ListBox)
+            grd.CurrentCell = grd.Rows(cm.CustomChannels.FindIndex(Function(c) c.BaseChanStr = "Probe")).Cells(0)
+            Assert.NotEmpty(lst.Items)
+            grd.CurrentCell = grd.Rows(cm.CustomChannels.Count - 1).Cells(0)
+            Assert.Empty(lst.Items)
+        Finally
+            frm.Close()
+            cm.UnregisterBaseChannel(ch)
+            cm.CustomChannels.RemoveAll(Function(c) c.BaseChanStr = "Probe" OrElse c.BaseChanStr = "Unplugged")
+            cm.StoreParameters()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DiagnosticsDriveMagnet_ToggleComesBackUpWhenTheDriveStops()
+        ' With the bias off the drive stops at once; a toggle left down would start it on the next click.
+        Dim frm = CType(F.Qst.SpecialForm("DIAGNOSTICS"), Windows.Forms.Form)
+        Dim drive = CType(frm.Controls.Find("cmdDriveMagnet", True).Single, Windows.Forms.CheckBox)
+        drive.Checked = True
+        Assert.False(drive.Checked)
+    End Sub
 End Class
