@@ -1497,7 +1497,7 @@ Module modTransvCalc
     End Function
 
     ''' <summary>
-    ''' Unlike TriangleWave, phase is read here but never advanced.
+    ''' On return phase holds the phase of the next sample, so consecutive blocks join up.
     ''' </summary>
     Public Function SineWave(ByVal nsamples As Integer, ByVal Amp As Double, ByVal Freq As Double, ByRef phase As Double) As Double()
         Dim rmpr As Double()
@@ -1510,6 +1510,7 @@ Module modTransvCalc
             rd = dg2Rd * (phase + Freq * i)
             rmpr(i) = Amp * Math.Sin(rd)
         Next
+        phase += Freq * nsamples
         Return rmpr
     End Function
 
