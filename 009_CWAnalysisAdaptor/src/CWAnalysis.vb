@@ -132,8 +132,8 @@ Public Class CWAnalysis
                     ByRef phase As Double) As Double()
 
         ' Freq is in cycles per sample and phase is the start angle in degrees. Freq 0.25 gives 90
-        ' degrees per sample, so from phase 0 the samples are about 0, Amp, 0, -Amp. Unlike
-        ' TriangleWave, phase is read but never written back.
+        ' degrees per sample, so from phase 0 the samples are about 0, Amp, 0, -Amp. On return
+        ' phase holds the phase of the next sample.
         Dim VBuf() As Double
         Dim angle As Double
         Dim deg2rad As Double
@@ -148,6 +148,7 @@ Public Class CWAnalysis
             angle = deg2rad * (phase + Freq * i)
             VBuf(i) = Amp * Sin(angle)
         Next i
+        phase = phase + Freq * nsamples
 
 
         Return VBuf
