@@ -27,4 +27,26 @@ Public Class AddInCatalogueTests
         F.LoadModule("ShellTestSuite.Application")
         Assert.Contains(F.Qst.QuasiParameters.RegisteredTestControls.Values, Function(g) g.AssyName = "ShellTestSuite")
     End Sub
+
+    ''' <summary>Add-Ins > Selected Modules on closing: a blank row and a row naming an add-in again in other letter case are dropped.</summary>
+    <Fact>
+    Public Sub SelectedModules_BlankAndCaseDuplicateRowsDropped()
+        Dim t = GetType(Quasi97.Application).Assembly.GetType("Quasi97.frmModules")
+        Dim mods = CType(t.Assembly.GetType("Quasi97.modMain").GetField("Mods").GetValue(Nothing), Quasi97.clsModules)
+        Dim keep = mods.lstAddIns.ToList
+        Try
+            mods.lstAddIns.Clear()
+            For Each n In {"shelltestsuite.application", "", "TempApp.Application", "ShellTestSuite.Application"}
+                mods.lstAddIns.Add(New Quasi97.clsModules.lAddIn With {.ClassName = n})
+            Next
+            Using frm = CType(Activator.CreateInstance(t), Windows.Forms.Form)
+                t.GetMethod("RemoveDuplicates", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, Nothing)
+            End Using
+            Assert.Equal({"SHELLTESTSUITE.APPLICATION", "TEMPAPP.APPLICATION"}, mods.lstAddIns.Select(Function(a) a.ClassName.ToUpper).ToArray)
+        Finally
+            mods.lstAddIns.Clear()
+            mods.lstAddIns.AddRange(keep)
+            Quasi97TestsTests.Errors(F).Nodes.Clear()
+        End Try
+    End Sub
 End Class
