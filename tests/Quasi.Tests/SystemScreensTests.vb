@@ -201,6 +201,26 @@ Public Class SystemScreensTests
         Assert.False(CBool(m.GetField("gRandomTestResultsMode").GetValue(Nothing)))
     End Sub
 
+    <Fact>
+    Public Sub Features_RandomSMANFileWithABadLineKeepsTheValuesReadBeforeIt()
+        Dim asm = GetType(Quasi97.Application).Assembly
+        Dim m = asm.GetType("Quasi97.modMain")
+        IO.File.WriteAllLines(IO.Path.Combine(CStr(m.GetField("AppDataUserPath").GetValue(Nothing)), "randomsman.csv"), {"7", "x", "12"})
+        Dim diag = CType(F.Qst.SpecialForm("FRMDIAG"), Windows.Forms.Form)
+        Dim frm = CType(Activator.CreateInstance(asm.GetType("Quasi97.frmFeatures"), True), Windows.Forms.Form)
+        Dim chk = CType(CallByName(frm, "chkRandomTestResults", CallType.Get), Windows.Forms.CheckBox)
+        frm.Show()
+        Try
+            chk.Checked = True
+            Assert.Equal(New Short() {7}, CType(m.GetField("gRandomSMANArray").GetValue(Nothing), Short()))
+        Finally
+            chk.Checked = False
+            frm.Close()
+            diag.Close()
+            Quasi97TestsTests.Errors(F).Nodes.Clear()
+        End Try
+    End Sub
+
     ''' <summary>A head past the setup's stored head rows (here the last one) takes the default label on restore.</summary>
     <Fact>
     Public Sub HeadSelect_HeadPastTheStoredRowsRestoresWithDefaults()
