@@ -221,6 +221,34 @@ Public Class SystemScreensTests
         End Try
     End Sub
 
+    ''' <summary>A test's Stress form closed with a Delay of 1 ms (it takes 5 to 10000) stays open and stores nothing.</summary>
+    <Fact>
+    Public Sub Stress_ClosedWithAFailingValueStaysOpenAndStoresNothing()
+        Dim t = CType(F.AddTest("System_Set"), Quasi97.clsAlterSystem)
+        Dim mm = CType(GetType(Quasi97.Application).Assembly.GetType("Quasi97.modMain").GetField("gModMain").GetValue(Nothing), Quasi97.clsSubModMain)
+        Dim cur = mm.CurTestNet
+        mm.CurTestNet = t
+        Dim frm As New Quasi97.frmStress With {.StressCls = t.Stress}
+        frm.Show()
+        Dim grd = CType(frm.Controls.Find("grdStress", True)(0), Windows.Forms.DataGridView)
+        Dim stored = t.Stress.StressList.Table.Rows.Count
+        Try
+            CType(grd.DataSource, DataTable).Rows.Add(CShort(5), "1", True)
+            grd.Focus()
+            grd.CurrentCell = grd.Rows(0).Cells(1)
+            frm.Close()
+            Assert.False(frm.IsDisposed)
+            Assert.Equal(stored, t.Stress.StressList.Table.Rows.Count)
+            CType(grd.DataSource, DataTable).Rows.Clear()
+            frm.Close()
+            Assert.True(frm.IsDisposed)
+        Finally
+            If Not frm.IsDisposed Then frm.Dispose()
+            mm.CurTestNet = cur
+            Quasi97TestsTests.Errors(F).Nodes.Clear()
+        End Try
+    End Sub
+
     ''' <summary>A head past the setup's stored head rows (here the last one) takes the default label on restore.</summary>
     <Fact>
     Public Sub HeadSelect_HeadPastTheStoredRowsRestoresWithDefaults()
