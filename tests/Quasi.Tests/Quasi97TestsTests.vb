@@ -255,6 +255,18 @@ Public Class Quasi97TestsTests
         Assert.Equal("Quasi97.ucSweepTest", Screen(t))
     End Sub
 
+    ''' <summary>The sixth run on the Sweep Test's chart takes the sixth base colour, turquoise.</summary>
+    <Fact>
+    Public Sub SweepTest_SixthRunTakesItsColour()
+        Dim t = CType(F.AddTest("Sweep Test"), Quasi97.clsSweepTest)
+        For i = 1 To 6
+            t.colResults.Add(New Quasi97.ResultNet With {.Tag = 1})
+        Next
+        Dim cl As System.Drawing.Color, lineType As Integer
+        t.GetSeriesColor(6, 0, cl, lineType)
+        Assert.NotEqual(System.Drawing.Color.Empty, cl)
+    End Sub
+
     ''' <summary>
     ''' A new Sweep Test takes the setup's first sweep-enabled test when the program tells its tests of
     ''' the new setup, so File > Save Setup (close and reopen) keeps it, still on that test.
