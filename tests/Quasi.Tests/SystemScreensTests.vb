@@ -173,6 +173,23 @@ Public Class SystemScreensTests
         opt.StoreParameters()
     End Sub
 
+    ''' <summary>The AC Channel panel shows the saved gain correction factor, which it stores again on leaving the box.</summary>
+    <Fact>
+    Public Sub ACChannel_ShowsTheSavedGainCorrectionFactor()
+        Dim sys = F.Qst.SystemParameters
+        Dim old = sys.AdjustGainCorrfactor
+        sys.AdjustGainCorrfactor = "0.8"
+        Dim frm As New Windows.Forms.Form
+        frm.Controls.Add(New Quasi97.ucSysACSetBar With {.paramSource = sys})
+        frm.Show()
+        Try
+            Assert.Equal("0.8", frm.Controls.Find("txtGainCorrectionFCTR", True)(0).Text)
+        Finally
+            frm.Close()
+            sys.AdjustGainCorrfactor = old
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Features_RandomTestResultsModeReadsRandomSMANFileIntoBlockReads()
         ' frmFeatures and modMain are Friend: reached as frmDiag reaches them.
