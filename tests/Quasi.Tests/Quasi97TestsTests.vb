@@ -338,6 +338,24 @@ Public Class Quasi97TestsTests
         Assert.Equal("Quasi97.ucProductionRun", Screen(seq, "Production+Operator"))
     End Sub
 
+    ''' <summary>The production screen's grade summary is bound again when a result is shown after none was.</summary>
+    <Fact>
+    Public Sub Production_GradeSummaryBoundAgainAfterNoResult()
+        Dim seq = CType(Shell("Production").TestPtr, Quasi97.clsTestSeqNET)
+        Dim ui = CType(F.Qst.GetMainModNew.OpenTestUI(seq), Quasi97.ucProductionSetup)
+        Dim r As New Quasi97.ResultNet
+        seq.colResults.Add(r)
+        Try
+            ui.DisplayResults({seq.colResults.Count})
+            ui.DisplayResults({seq.colResults.Count - 1})
+        Finally
+            seq.colResults.Remove(r)
+        End Try
+        Dim grd = CType(ui.Controls.Find("grdGradeSummary", True)(0), DataGridView)
+        Assert.Same(seq.GradeSummary, CType(grd.DataSource, BindingSource).DataSource)
+        AssertNoErrors()
+    End Sub
+
     <Fact>
     Public Sub ProductionMonitor_Runs()
         Dim sh = Shell("Production Display")
