@@ -172,6 +172,38 @@ Public Class QuasiStarterTests
     End Sub
 
     ''' <summary>
+    ''' The operator view: a lot ID typed before a recipe is picked from the list stays the lot ID
+    ''' once the recipe (whose own lot differs) is open.
+    ''' </summary>
+    <Fact>
+    Public Sub Operator_PickedRecipeKeepsTheTypedLotID()
+        GetType(QuasiStarter.ucGem).Assembly.GetType("QuasiStarter.modMain").GetField("qst").SetValue(Nothing, F.Qst)
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "qrecipes-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        F.Qst.SystemParameters.LotID = "recipe lot"
+        F.SaveAndReopen()
+        IO.File.Copy(F.SetupFile, IO.Path.Combine(dir, "r1.mds"))
+        Dim saved = QuasiStarter.frmOperator.RecipeFolder
+        QuasiStarter.frmOperator.RecipeFolder = dir
+        Dim op As New QuasiStarter.frmOperator With {.QSTEvents = F.Qst.QuasiParameters}
+        Dim txtID = op.Controls.Find("txtID", True)(0), cmbSpec = CType(op.Controls.Find("cmbSpec", True)(0), ComboBox)
+        Try
+            txtID.Text = "typed"
+            cmbSpec.Items.Add("r1.mds")
+            cmbSpec.SelectedIndex = 0
+            Assert.Equal(IO.Path.Combine(dir, "r1.mds"), F.Qst.QuasiParameters.SetupFileName.Replace("\", "/"))
+            Assert.Equal("typed", F.Qst.SystemParameters.LotID)
+            Assert.Equal("typed", txtID.Text)
+        Finally
+            op.QSTEvents = Nothing
+            op.Dispose()
+            QuasiStarter.frmOperator.RecipeFolder = saved
+            F.SaveAndReopen()
+            IO.Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Runs an action that shows a save dialog and answers it with a file, from inside the dialog's own
     ''' message loop.
     ''' </summary>
