@@ -38,6 +38,17 @@ Public Class StatusMonitorTests
         Next
     End Sub
 
+    ''' <summary>Diagnostics' Write with text that is not a hex byte says so in the list.</summary>
+    <Fact>
+    Public Sub DiagnosticsWriteOfANonHexValueIsReported()
+        AddOption().ShowDiagnostics()
+        Dim diag = StatusMonitor.ModMain.gFrmDiag
+        diag.TxtBxWrite.Text = "1G"
+        diag.BtnWrite.PerformClick()
+        diag.Hide()
+        Assert.Equal("Write &H1G Invalid", CStr(diag.ListBxRslt.Items(diag.ListBxRslt.Items.Count - 1)))
+    End Sub
+
     <Fact>
     Public Sub HealthCheckReadsTheInterlockAsClosed()
         Dim opt = AddOption()
