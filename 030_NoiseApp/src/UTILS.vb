@@ -142,9 +142,8 @@ Module UTILS
 
     '---------------------------------------------------------------------------------------------------
     Public Function RemoveOutsideQuotes(ByVal locstr As String) As String
-        ' Only one outer pair of quotes is removed. A lone quote character passes both tests and
-        ' gives Mid a length of -1.
-        If Left(locstr, 1) = """" And Right(locstr, 1) = """" Then
+        ' Only one outer pair of quotes is removed. A lone quote character is returned as it is.
+        If Len(locstr) >= 2 AndAlso Left(locstr, 1) = """" And Right(locstr, 1) = """" Then
             Return Mid(locstr, 2, Len(locstr) - 2) ' rmv outer quotes
         Else
             Return locstr
