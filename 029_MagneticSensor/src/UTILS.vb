@@ -686,9 +686,8 @@ Module UTILS
 
     Public Function RemoveOutsideQuotes(ByVal locstr As String) As String
 
-        ' A string that is a single quote character throws, because the substring length would be
-        ' -1.
-        If locstr.StartsWith(Chr(34)) And locstr.EndsWith(Chr(34)) Then
+        ' A string that is a single quote character is returned as it is.
+        If locstr.Length >= 2 AndAlso locstr.StartsWith(Chr(34)) And locstr.EndsWith(Chr(34)) Then
             RemoveOutsideQuotes = locstr.Substring(1, locstr.Length - 2)
         Else
             RemoveOutsideQuotes = locstr
