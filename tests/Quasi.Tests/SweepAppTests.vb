@@ -229,4 +229,35 @@ Public Class SweepAppTests
         Run(t)
         Assert.Empty(t.colResults)
     End Sub
+
+    <Fact>
+    Public Sub ResistanceDelta_CyclesOverSkippedBiasesKeepOneRowPerMeasuredBias()
+        Dim t = CType(F.AddTest("Resistance Delta"), SweepApp.ResistanceDeltaTest)
+        t.SweepFrom = 2
+        t.SweepTo = 5
+        t.SweepInc = 1
+        t.SkipBias = 3.5!
+        t.Cycles = 2
+        Run(t)
+        ' 2 and 3 are skipped; each cycle measures 4 and 5 into the same two rows.
+        Assert.Equal(2, t.colResults(0).Data.Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub ResistanceDelta_AnAveragesBoxLeftEmptyKeepsTheValue()
+        Dim t = CType(F.AddTest("Resistance Delta"), SweepApp.ResistanceDeltaTest)
+        t.Average = 4
+        t.StoreParameters()
+        Dim host As New Form, ui = F.Qst.GetMainModNew.OpenTestUI(t)
+        ui.Parent = host
+        host.Show()
+        Dim avg = ui.Controls.Find("txtAvg", True)(0)
+        avg.Focus()
+        avg.Text = ""
+        ui.Controls.Find("txtCycles", True)(0).Focus()
+        ui.Parent = Nothing
+        host.Dispose()
+        Assert.Equal(4S, t.Average)
+        Assert.Equal("4", avg.Text)
+    End Sub
 End Class
