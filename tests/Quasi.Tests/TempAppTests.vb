@@ -67,4 +67,26 @@ Public Class TempAppTests
         Assert.Equal("Completed", t.TestMyResultsNew(0))
         Assert.Equal("", t.TestMyResultsNew(0))
     End Sub
+
+    <Fact>
+    Public Sub EachHeadFailsOnItsOwnChecksAndAPlusDeltaWithinItsLimitPasses()
+        Dim t As New TempApp.TemperatureTest
+        Dim itm As New TempApp.TemperatureTest.FailOnItem With {.eEnable = True, .eMin = 0, .eMax = 10, .eDelta = 50, .eRetry = 2, .DeltaDir = TempApp.TemperatureTest.FailOnItem.eDeltaDir.plus}
+        itm.InitResultLists(3)
+        t.FailOnParams.Add(itm)
+        itm.InitVals(0) = 5
+        itm.MeasVals(0) = 6
+        Assert.Equal("Completed", t.TestMyResultsNew(0))
+        ' Out of its limits once: one check of the two allowed, however many heads there are.
+        itm.MeasVals(0) = 12
+        Assert.Equal("Completed", t.TestMyResultsNew(0))
+    End Sub
+
+    <Fact>
+    Public Sub ARemovedTestLeavesNoFailOnItem()
+        Dim t As New TempApp.TemperatureTest
+        t.FailOnParams.Add(New TempApp.TemperatureTest.FailOnItem With {.TestKey = "K1"})
+        t.QuasiTestsUpdated("K1", "")
+        Assert.Empty(t.FailOnParams)
+    End Sub
 End Class
