@@ -87,41 +87,46 @@ Public Class ucBiasAngle
 
 
 	Private Sub txtAvg_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAvg.Leave
-        ' Empty or non-numeric text makes Short.Parse throw, as does a value outside -32768 to
-        ' 32767.
-        OwnerTest.Average = Short.Parse(txtAvg.Text)
+        ' Short.TryParse rejects empty or non-numeric text, or a value outside -32768 to 32767.
+        Dim v As Short
+        If Short.TryParse(txtAvg.Text, v) Then OwnerTest.Average = v
         ' The box is rewritten from the test so it shows the value the test holds.
         txtAvg.Text = CStr(OwnerTest.Average)
 	End Sub
 
 
 	Private Sub txtCycles_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCycles.Leave
-        OwnerTest.Cycles = Short.Parse(txtCycles.Text)
+        Dim v As Short
+        If Short.TryParse(txtCycles.Text, v) Then OwnerTest.Cycles = v
         txtCycles.Text = CStr(OwnerTest.Cycles)
 	End Sub
 
 
 	Private Sub txtField_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtField.Leave
-        ' Single.Parse throws on empty or non-numeric text.
-        OwnerTest.Field = Single.Parse(txtField.Text)
+        ' Single.TryParse rejects empty or non-numeric text.
+        Dim v As Single
+        If Single.TryParse(txtField.Text, v) Then OwnerTest.Field = v
         txtField.Text = CStr(OwnerTest.Field)
 	End Sub
 
 
 	Private Sub txtFrom_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFrom.Leave
-        OwnerTest.SweepFrom = Single.Parse(txtFrom.Text)
+        Dim v As Single
+        If Single.TryParse(txtFrom.Text, v) Then OwnerTest.SweepFrom = v
         txtFrom.Text = CStr(OwnerTest.SweepFrom)
 	End Sub
 
 
 	Private Sub txtInc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtInc.Leave
-        OwnerTest.SweepInc = Single.Parse(txtInc.Text)
+        Dim v As Single
+        If Single.TryParse(txtInc.Text, v) Then OwnerTest.SweepInc = v
         txtInc.Text = CStr(OwnerTest.SweepInc)
 	End Sub
 
 
 	Private Sub txtTo_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtTo.Leave
-        OwnerTest.SweepTo = Single.Parse(txtTo.Text)
+        Dim v As Single
+        If Single.TryParse(txtTo.Text, v) Then OwnerTest.SweepTo = v
         txtTo.Text = CStr(OwnerTest.SweepTo)
 	End Sub
 End Class
