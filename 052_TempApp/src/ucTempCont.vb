@@ -255,34 +255,39 @@ Public Class ucTempCont
 
     Private Sub txtAvg_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAvg.Leave
 
-        ' Empty, non-numeric or out-of-range text (Short holds -32768 to 32767) makes Parse throw.
+        ' Empty, non-numeric or out-of-range text (Short holds -32768 to 32767) fails TryParse.
         ' The box is then rewritten from the stored value, so it shows what OwnerTest accepted.
-        OwnerTest.Average = Short.Parse(txtAvg.Text)
+        Dim v As Short
+        If Short.TryParse(txtAvg.Text, v) Then OwnerTest.Average = v
         txtAvg.Text = CStr(OwnerTest.Average)
 
 
     End Sub
 
     Private Sub txtBias_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtBias.Leave
-        ' Single.Parse throws on empty or non-numeric text, and then OwnerTest is left unchanged.
-        OwnerTest.RampingBiasFrom = Single.Parse(txtBias.Text)
+        ' Empty or non-numeric text fails Single.TryParse, and then OwnerTest is left unchanged.
+        Dim v As Single
+        If Single.TryParse(txtBias.Text, v) Then OwnerTest.RampingBiasFrom = v
         txtBias.Text = OwnerTest.RampingBiasFrom.ToString()
 
     End Sub
 
     Private Sub txtBiasDelay_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtBiasDelay.Leave
-        OwnerTest.BiasDelay = Single.Parse(txtBiasDelay.Text)
+        Dim v As Single
+        If Single.TryParse(txtBiasDelay.Text, v) Then OwnerTest.BiasDelay = v
         txtBiasDelay.Text = CStr(OwnerTest.BiasDelay)
     End Sub
 
     Private Sub txtBiasInc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtBiasInc.Leave
-        OwnerTest.RampingBiasInc = Single.Parse(txtBiasInc.Text)
+        Dim v As Single
+        If Single.TryParse(txtBiasInc.Text, v) Then OwnerTest.RampingBiasInc = v
         txtBiasInc.Text = CStr(OwnerTest.RampingBiasInc)
 
     End Sub
 
     Private Sub txtBiasTo_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtBiasTo.Leave
-        OwnerTest.RampingBiasTo = Single.Parse(txtBiasTo.Text)
+        Dim v As Single
+        If Single.TryParse(txtBiasTo.Text, v) Then OwnerTest.RampingBiasTo = v
         txtBiasTo.Text = CStr(OwnerTest.RampingBiasTo)
     End Sub
     Private txtFrom, txtTo As TextBox(), txtInc As TextBox(), txtSampTimeA, txtSampTimeB As TextBox()
@@ -292,16 +297,20 @@ Public Class ucTempCont
         Dim idx As Integer = Array.IndexOf(txtFrom, DirectCast(eventSender, TextBox))
         Select Case idx
             Case 0
-                OwnerTest.SweepSweepFrom = Single.Parse(txtFrom(idx).Text)
+                Dim v As Single
+                If Single.TryParse(txtFrom(idx).Text, v) Then OwnerTest.SweepSweepFrom = v
                 txtFrom(idx).Text = CStr(OwnerTest.SweepSweepFrom)
             Case 1 
-                OwnerTest.PulsedSweepFrom = Single.Parse(txtFrom(idx).Text)
+                Dim v As Single
+                If Single.TryParse(txtFrom(idx).Text, v) Then OwnerTest.PulsedSweepFrom = v
                 txtFrom(idx).Text = CStr(OwnerTest.PulsedSweepFrom)
             Case 2 
-                OwnerTest.ConstantSweepFrom = Single.Parse(txtFrom(idx).Text)
+                Dim v As Single
+                If Single.TryParse(txtFrom(idx).Text, v) Then OwnerTest.ConstantSweepFrom = v
                 txtFrom(idx).Text = CStr(OwnerTest.ConstantSweepFrom)
             Case 3 
-                OwnerTest.RampingSweepFrom = Single.Parse(txtFrom(idx).Text)
+                Dim v As Single
+                If Single.TryParse(txtFrom(idx).Text, v) Then OwnerTest.RampingSweepFrom = v
                 txtFrom(idx).Text = CStr(OwnerTest.RampingSweepFrom)
 
         End Select
@@ -313,15 +322,18 @@ Public Class ucTempCont
         Dim idx As Integer = Array.IndexOf(txtInc, eventSender)
         Select Case idx
             Case 0
-                OwnerTest.SweepSweepInc = Single.Parse(txtInc(idx).Text)
+                Dim v As Single
+                If Single.TryParse(txtInc(idx).Text, v) Then OwnerTest.SweepSweepInc = v
                 txtInc(idx).Text = CStr(OwnerTest.SweepSweepInc)
             Case 1 
-                OwnerTest.PulsedSweepInc = Single.Parse(txtInc(idx).Text)
+                Dim v As Single
+                If Single.TryParse(txtInc(idx).Text, v) Then OwnerTest.PulsedSweepInc = v
                 txtInc(idx).Text = CStr(OwnerTest.PulsedSweepInc)
             Case 2
 
             Case 3 
-                OwnerTest.RampingSweepInc = Single.Parse(txtInc(idx).Text)
+                Dim v As Single
+                If Single.TryParse(txtInc(idx).Text, v) Then OwnerTest.RampingSweepInc = v
                 txtInc(idx).Text = CStr(OwnerTest.RampingSweepInc)
         End Select
 
@@ -332,10 +344,12 @@ Public Class ucTempCont
         Dim idx As Integer = Array.IndexOf(Me.txtSampTimeA, eventSender)
         Select Case idx
             Case 1 
-                OwnerTest.PulsedSampleInterval = Single.Parse(txtSampTimeA(idx).Text)
+                Dim v As Single
+                If Single.TryParse(txtSampTimeA(idx).Text, v) Then OwnerTest.PulsedSampleInterval = v
                 txtSampTimeA(idx).Text = CStr(OwnerTest.PulsedSampleInterval)
             Case 2 
-                OwnerTest.ConstantSampleIntervalA = Single.Parse(txtSampTimeA(idx).Text)
+                Dim v As Single
+                If Single.TryParse(txtSampTimeA(idx).Text, v) Then OwnerTest.ConstantSampleIntervalA = v
                 txtSampTimeA(idx).Text = CStr(OwnerTest.ConstantSampleIntervalA)
         End Select
 
@@ -346,17 +360,20 @@ Public Class ucTempCont
         Dim idx As Integer = Array.IndexOf(txtSampTimeB, eventSender)
         Select Case idx
             Case 1
-                OwnerTest.PulsedBaseDuration = Single.Parse(txtSampTimeB(idx).Text)
+                Dim v As Single
+                If Single.TryParse(txtSampTimeB(idx).Text, v) Then OwnerTest.PulsedBaseDuration = v
                 txtSampTimeB(idx).Text = CStr(OwnerTest.PulsedBaseDuration)
             Case 2 
-                OwnerTest.ConstantSampleIntervalB = Single.Parse(txtSampTimeB(idx).Text)
+                Dim v As Single
+                If Single.TryParse(txtSampTimeB(idx).Text, v) Then OwnerTest.ConstantSampleIntervalB = v
                 txtSampTimeB(idx).Text = CStr(OwnerTest.ConstantSampleIntervalB)
         End Select
 
     End Sub
 
     Private Sub txtSoakTime_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtSoakTime.Leave
-        OwnerTest.SoakTime = Single.Parse(txtSoakTime.Text)
+        Dim v As Single
+        If Single.TryParse(txtSoakTime.Text, v) Then OwnerTest.SoakTime = v
         txtSoakTime.Text = CStr(OwnerTest.SoakTime)
     End Sub
 
@@ -364,16 +381,20 @@ Public Class ucTempCont
         Dim idx As Integer = Array.IndexOf(txtTo, eventSender)
         Select Case idx
             Case 0
-                OwnerTest.SweepSweepTo = Single.Parse(txtTo(idx).Text)
+                Dim v As Single
+                If Single.TryParse(txtTo(idx).Text, v) Then OwnerTest.SweepSweepTo = v
                 txtTo(idx).Text = CStr(OwnerTest.SweepSweepTo)
             Case 1
-                OwnerTest.PulsedSweepTo = Single.Parse(txtTo(idx).Text)
+                Dim v As Single
+                If Single.TryParse(txtTo(idx).Text, v) Then OwnerTest.PulsedSweepTo = v
                 txtTo(idx).Text = CStr(OwnerTest.PulsedSweepTo)
             Case 2
-                OwnerTest.ConstantSweepTo = Single.Parse(txtTo(idx).Text)
+                Dim v As Single
+                If Single.TryParse(txtTo(idx).Text, v) Then OwnerTest.ConstantSweepTo = v
                 txtTo(idx).Text = CStr(OwnerTest.ConstantSweepTo)
             Case 3
-                OwnerTest.RampingSweepTo = Single.Parse(txtTo(idx).Text)
+                Dim v As Single
+                If Single.TryParse(txtTo(idx).Text, v) Then OwnerTest.RampingSweepTo = v
                 txtTo(idx).Text = CStr(OwnerTest.RampingSweepTo)
         End Select
 
@@ -382,12 +403,14 @@ Public Class ucTempCont
 
 
     Private Sub txtTotTime_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtConstTotalTestTimeA.Leave
-        OwnerTest.ConstantTotalTestTimeA = Single.Parse(txtConstTotalTestTimeA.Text)
+        Dim v As Single
+        If Single.TryParse(txtConstTotalTestTimeA.Text, v) Then OwnerTest.ConstantTotalTestTimeA = v
         txtConstTotalTestTimeA.Text = CStr(OwnerTest.ConstantTotalTestTimeA)
     End Sub
 
     Private Sub txtTotTimeB_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtConstTotTimeB.Leave
-        OwnerTest.ConstantTotalTestTimeB = Single.Parse(txtConstTotTimeB.Text)
+        Dim v As Single
+        If Single.TryParse(txtConstTotTimeB.Text, v) Then OwnerTest.ConstantTotalTestTimeB = v
         txtConstTotTimeB.Text = CStr(OwnerTest.ConstantTotalTestTimeB)
 
     End Sub
