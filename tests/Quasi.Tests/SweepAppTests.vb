@@ -260,4 +260,26 @@ Public Class SweepAppTests
         Assert.Equal(4S, t.Average)
         Assert.Equal("4", avg.Text)
     End Sub
+
+    <Fact>
+    Public Sub SRSweep_ADisabledTestKeepsItsColumnsInTheSummary()
+        Dim t = CType(F.AddTest("SR Sweep"), SweepApp.clsSRSweep)
+        For Each p In {"A_", "B_"}
+            Dim k = F.AddTest("Stability")
+            Dim ti As New SweepApp.clsSRSweep.TestItem With {.TestKey = k.Key, .TestID = k.TestID, .testsetup = k.Setup, .Prefix = p, .Enab = (p = "B_")}
+            t.ComplementResults(ti.TestResults, k.Key)
+            ti.TestResults.First(Function(r) r.RsltName = "Res (Ohm)").AvgEn = True
+            t.TestOrder.Add(ti)
+        Next
+        t.SweepFrom = 2
+        t.SweepTo = 3
+        t.SweepInc = 1
+        t.myRegisterResults()
+        Run(t)
+        ' The disabled A_ test leaves its column empty; B_'s value lands under B_'s name.
+        Dim row = t.colResults.Single.Data.Rows(0)
+        Assert.Equal("B_Res (Ohm) (AVG)", row.Table.Columns(2).ColumnName)
+        Assert.True(IsDBNull(row(1)))
+        Assert.False(IsDBNull(row(2)))
+    End Sub
 End Class
