@@ -38,6 +38,7 @@ namespace NationalInstruments.NI4882
     public class NotifyData
     {
         public GpibError Error { get; set; }
+        public void SetReenableMask(GpibStatusFlags mask) { }
     }
 
     public delegate void NotifyCallback(object sender, NotifyData notifyData);
