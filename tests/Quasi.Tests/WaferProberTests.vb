@@ -180,6 +180,46 @@ Public Class TELWaferTests
             If kept Is Nothing Then File.Delete(xml) Else File.WriteAllBytes(xml, kept)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub FractionalPreProbeOffsetIsRestored()
+        JoinDriver("TELWafer.Driver")
+        Dim xml = (TELWafer.ModMain.AppDataPath & "\TELSetup.xml").Replace("\", Path.DirectorySeparatorChar)
+        Dim kept = If(File.Exists(xml), File.ReadAllBytes(xml), Nothing)
+        With TELWafer.ModMain.objTester
+            Try
+                .preprobeXOffset = 12.5
+                .StoreParameters()
+                .preprobeXOffset = 0
+                Assert.True(.RestoreParameters())
+                Assert.Equal(12.5F, .preprobeXOffset)
+            Finally
+                .preprobeXOffset = 100
+                If kept Is Nothing Then File.Delete(xml) Else File.WriteAllBytes(xml, kept)
+            End Try
+        End With
+    End Sub
+
+    <Fact>
+    Public Sub WaferSetupScreenListsReferenceColumnsForAWideBlock()
+        Dim opt = JoinDriver("TELWafer.Driver")
+        opt.GetHandle()
+        With TELWafer.ModMain.objWaferDesc
+            .GetWaferStructure(0).Rows = 2
+            .GetWaferStructure(0).Columns = 5
+            .BuildWaferMap()
+            .BlockRef = 0
+            .XRef = 4
+            .YRef = 1
+        End With
+        TELWafer.ModMain.gfrmMain.mnuSetup.PerformClick()
+        Windows.Forms.Application.DoEvents()
+        Dim frm = TELWafer.ModMain.gFrmWaferSetup
+        Assert.Equal({5, 2}, {frm.cmbXRef.Items.Count, frm.cmbYRef.Items.Count})
+        Assert.Equal(4, frm.cmbXRef.SelectedIndex)
+        Assert.NotNull(frm.tdbWaferSetup.DataSource)
+        CloseForms()
+    End Sub
 End Class
 
 <Collection("Quasi")>
