@@ -189,8 +189,8 @@ Friend Class frmWaferSetup
                 cmbBlock.SelectedIndex = 0
                 cmbXPos.Items.Clear()
                 cmbYPos.Items.Clear()
-                For Y = 0 To CShort(.Blocks(.BlockRef).About.Rows - 1)
-                    objWaferDesc.GetUserFromRealSTR(X_Y_Label, 0, New Drawing.Point(Y, 0), .Blocks(.BlockRef).BlockName)
+                For Y = 0 To CShort(.Blocks(.BlockRef).About.Columns - 1)
+                    objWaferDesc.GetUserFromRealSTR(0, X_Y_Label, New Drawing.Point(0, Y), .Blocks(.BlockRef).BlockName)
                     cmbXRef.Items.Add(X_Y_Label)
                     cmbXPos.Items.Add(X_Y_Label)
                 Next
@@ -200,8 +200,8 @@ Friend Class frmWaferSetup
                 cmbXPos.SelectedIndex = 0
 
 
-                For Y = 0 To CShort(.Blocks(.BlockRef).About.Columns - 1)
-                    objWaferDesc.GetUserFromRealSTR(0, YLabel, New Drawing.Point(0, Y), .Blocks(.BlockRef).BlockName)
+                For Y = 0 To CShort(.Blocks(.BlockRef).About.Rows - 1)
+                    objWaferDesc.GetUserFromRealSTR(YLabel, 0, New Drawing.Point(Y, 0), .Blocks(.BlockRef).BlockName)
                     cmbYRef.Items.Add(YLabel)
                     cmbYPos.Items.Add(YLabel)
                 Next
