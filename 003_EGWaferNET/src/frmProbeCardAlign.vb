@@ -452,13 +452,15 @@ Friend Class frmProbeCardAlign
 
         'read both channels at the same time
         'use default read bias levels
-        fRes0 = QST.Barx2ParametersNEW.ReadPinPinRes(0, 10, QST.SystemParameters.DefaultReadBiasCh1 / 1000, 1, 3)
-        ' Channel index 1 uses DefaultReadBiasCh2, and index 0 uses DefaultReadBiasCh1. Each
-        ' default is divided by 1000 before it is passed.
-        fRes1 = QST.Barx2ParametersNEW.ReadPinPinRes(1, 10, QST.SystemParameters.DefaultReadBiasCh2 / 1000, 1, 3)
-
-        'Enable the head ground cap
-        QST.Barx2ParametersNEW.FastReadHeadGround(True)
+        Try
+          fRes0 = QST.Barx2ParametersNEW.ReadPinPinRes(0, 10, QST.SystemParameters.DefaultReadBiasCh1 / 1000, 1, 3)
+          ' Channel index 1 uses DefaultReadBiasCh2, and index 0 uses DefaultReadBiasCh1. Each
+          ' default is divided by 1000 before it is passed.
+          fRes1 = QST.Barx2ParametersNEW.ReadPinPinRes(1, 10, QST.SystemParameters.DefaultReadBiasCh2 / 1000, 1, 3)
+        Finally
+          'Enable the head ground cap
+          QST.Barx2ParametersNEW.FastReadHeadGround(True)
+        End Try
 
         'display resistances
         lblRes(0).Text = fRes0.ToString("F2")
