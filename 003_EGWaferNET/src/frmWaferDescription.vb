@@ -416,8 +416,12 @@ Friend Class frmWaferDescription
 
     Private Sub txtColor_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtColor.Leave
         ' Parsed as hex to match Hex() in ShowNode. Example: "FF0000" gives 16711680. Text that is
-        ' not hex throws FormatException.
-        CurWS.StrColor = Integer.Parse(txtColor.Text, Globalization.NumberStyles.HexNumber)
+        ' not hex is reported and leaves the colour as it was.
+        Try
+            CurWS.StrColor = Integer.Parse(txtColor.Text, Globalization.NumberStyles.HexNumber)
+        Catch ex As Exception
+            ExceptionHandler("txtColor_Leave", ex, ErrModId)
+        End Try
     End Sub
 
     Private Sub txtComment_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles txtComment.KeyUp
@@ -496,9 +500,13 @@ Friend Class frmWaferDescription
     End Sub
 
     Private Sub txtRefXPos_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtRefXPos.Leave
-        CurWS.ColRefOffset = Single.Parse(txtRefXPos.Text)
+        Try
+            CurWS.ColRefOffset = Single.Parse(txtRefXPos.Text)
 
-        ShowWafPos()
+            ShowWafPos()
+        Catch ex As Exception
+            ExceptionHandler("txtRefXPos_Leave", ex, ErrModId)
+        End Try
     End Sub
 
 
