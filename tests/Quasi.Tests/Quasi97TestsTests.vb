@@ -92,6 +92,22 @@ Public Class Quasi97TestsTests
         Assert.Equal("Quasi97.ucTransverse", Screen(t))
     End Sub
 
+    ''' <summary>
+    ''' A Slope user result's parameter "-50;50" passes when its grid row is validated again (it is
+    ''' stored as "-50;50;").
+    ''' </summary>
+    <Fact>
+    Public Sub Transverse_SlopeParameterPassesWhenValidatedAgain()
+        Dim t = CType(F.AddTest("Transverse"), Quasi97.TransferFunctionTest)
+        t.SweepFrom = -100
+        t.SweepTo = 100
+        Dim p = "-50;50"
+        Assert.True(t.ResDef.ValidateResultParameter("Slope", p))
+        Assert.True(t.ResDef.ValidateResultParameter("Slope", p))
+        Assert.Equal("-50;50;", p)
+        AssertNoErrors()
+    End Sub
+
     <Fact>
     Public Sub QuasiStatic_StoresRestoresAndRuns()
         Dim t = CType(F.AddTest("Quasi-Static Tests"), Quasi97.QuasiStaticTests)
@@ -239,6 +255,18 @@ Public Class Quasi97TestsTests
         Assert.Equal("Quasi97.ucSweepTest", Screen(t))
     End Sub
 
+    ''' <summary>The sixth run on the Sweep Test's chart takes the sixth base colour, turquoise.</summary>
+    <Fact>
+    Public Sub SweepTest_SixthRunTakesItsColour()
+        Dim t = CType(F.AddTest("Sweep Test"), Quasi97.clsSweepTest)
+        For i = 1 To 6
+            t.colResults.Add(New Quasi97.ResultNet With {.Tag = 1})
+        Next
+        Dim cl As System.Drawing.Color, lineType As Integer
+        t.GetSeriesColor(6, 0, cl, lineType)
+        Assert.NotEqual(System.Drawing.Color.Empty, cl)
+    End Sub
+
     ''' <summary>
     ''' A new Sweep Test takes the setup's first sweep-enabled test when the program tells its tests of
     ''' the new setup, so File > Save Setup (close and reopen) keeps it, still on that test.
@@ -253,6 +281,33 @@ Public Class Quasi97TestsTests
         Dim back = CType(F.Qst.QuasiParameters.Test("Sweep Test", t.Setup), Quasi97.clsSweepTest)
         Assert.NotNull(back)
         Assert.Equal(F.Qst.QuasiParameters.TestObj(first.TestID, first.Setup).Key, back.Test)
+    End Sub
+
+    ''' <summary>
+    ''' Sweep 2 alone (sweep 1 Off) measures each of its points; a sweep of bias over sweep 1's points
+    ''' (sweep 2 on Read Bias) measures every pair.
+    ''' </summary>
+    <Fact>
+    Public Sub SweepTest_SweepTwoAloneAndOverBiasMeasureEveryPoint()
+        Dim tr = F.AddTest("Transverse")
+        Dim t = CType(F.AddTest("Sweep Test"), Quasi97.clsSweepTest)
+        t.Test = tr.Key
+        t.ResultsArray.Add(New Quasi97.clsSweepTest.ResArrayItem With {.ResName = tr.colResultNames(0).ResultID, .Enable = True})
+        With t.SweepArray(1)
+            .GenParameter = "Sweep To"
+            .GenSweepOption = Quasi97.clsSweepTest.swArrayItem.SwOption.FixedStep
+            .GenFrom = 100
+            .GenTo = 200
+            .GenInc = 50
+        End With
+        Run(t)
+        Assert.Equal({"100", "150", "200"}, t.colResults(0).Data.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Sweep To"))))
+
+        t.SweepArray(0) = t.SweepArray(1)
+        t.SweepArray(1) = New Quasi97.clsSweepTest.swArrayItem With {.GenParameter = Quasi97.clsSweepTest.BiasString,
+            .GenSweepOption = Quasi97.clsSweepTest.swArrayItem.SwOption.Discrete, .GenDiscrete = "30;40"}
+        Run(t)
+        Assert.Equal(6, t.colResults(0).Data.Rows.Cast(Of DataRow).Count(Function(r) Not IsDBNull(r("Sweep To"))))
     End Sub
 
     ''' <summary>
@@ -281,6 +336,24 @@ Public Class Quasi97TestsTests
         Assert.Contains(head.Results.Rows.Cast(Of DataRow), Function(r) CStr(r(0)).EndsWith("- Quasi-Static Tests"))
         Assert.Equal("Quasi97.ucProductionSetup", Screen(seq))
         Assert.Equal("Quasi97.ucProductionRun", Screen(seq, "Production+Operator"))
+    End Sub
+
+    ''' <summary>The production screen's grade summary is bound again when a result is shown after none was.</summary>
+    <Fact>
+    Public Sub Production_GradeSummaryBoundAgainAfterNoResult()
+        Dim seq = CType(Shell("Production").TestPtr, Quasi97.clsTestSeqNET)
+        Dim ui = CType(F.Qst.GetMainModNew.OpenTestUI(seq), Quasi97.ucProductionSetup)
+        Dim r As New Quasi97.ResultNet
+        seq.colResults.Add(r)
+        Try
+            ui.DisplayResults({seq.colResults.Count})
+            ui.DisplayResults({seq.colResults.Count - 1})
+        Finally
+            seq.colResults.Remove(r)
+        End Try
+        Dim grd = CType(ui.Controls.Find("grdGradeSummary", True)(0), DataGridView)
+        Assert.Same(seq.GradeSummary, CType(grd.DataSource, BindingSource).DataSource)
+        AssertNoErrors()
     End Sub
 
     <Fact>

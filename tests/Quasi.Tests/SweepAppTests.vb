@@ -229,4 +229,57 @@ Public Class SweepAppTests
         Run(t)
         Assert.Empty(t.colResults)
     End Sub
+
+    <Fact>
+    Public Sub ResistanceDelta_CyclesOverSkippedBiasesKeepOneRowPerMeasuredBias()
+        Dim t = CType(F.AddTest("Resistance Delta"), SweepApp.ResistanceDeltaTest)
+        t.SweepFrom = 2
+        t.SweepTo = 5
+        t.SweepInc = 1
+        t.SkipBias = 3.5!
+        t.Cycles = 2
+        Run(t)
+        ' 2 and 3 are skipped; each cycle measures 4 and 5 into the same two rows.
+        Assert.Equal(2, t.colResults(0).Data.Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub ResistanceDelta_AnAveragesBoxLeftEmptyKeepsTheValue()
+        Dim t = CType(F.AddTest("Resistance Delta"), SweepApp.ResistanceDeltaTest)
+        t.Average = 4
+        t.StoreParameters()
+        Dim host As New Form, ui = F.Qst.GetMainModNew.OpenTestUI(t)
+        ui.Parent = host
+        host.Show()
+        Dim avg = ui.Controls.Find("txtAvg", True)(0)
+        avg.Focus()
+        avg.Text = ""
+        ui.Controls.Find("txtCycles", True)(0).Focus()
+        ui.Parent = Nothing
+        host.Dispose()
+        Assert.Equal(4S, t.Average)
+        Assert.Equal("4", avg.Text)
+    End Sub
+
+    <Fact>
+    Public Sub SRSweep_ADisabledTestKeepsItsColumnsInTheSummary()
+        Dim t = CType(F.AddTest("SR Sweep"), SweepApp.clsSRSweep)
+        For Each p In {"A_", "B_"}
+            Dim k = F.AddTest("Stability")
+            Dim ti As New SweepApp.clsSRSweep.TestItem With {.TestKey = k.Key, .TestID = k.TestID, .testsetup = k.Setup, .Prefix = p, .Enab = (p = "B_")}
+            t.ComplementResults(ti.TestResults, k.Key)
+            ti.TestResults.First(Function(r) r.RsltName = "Res (Ohm)").AvgEn = True
+            t.TestOrder.Add(ti)
+        Next
+        t.SweepFrom = 2
+        t.SweepTo = 3
+        t.SweepInc = 1
+        t.myRegisterResults()
+        Run(t)
+        ' The disabled A_ test leaves its column empty; B_'s value lands under B_'s name.
+        Dim row = t.colResults.Single.Data.Rows(0)
+        Assert.Equal("B_Res (Ohm) (AVG)", row.Table.Columns(2).ColumnName)
+        Assert.True(IsDBNull(row(1)))
+        Assert.False(IsDBNull(row(2)))
+    End Sub
 End Class

@@ -173,6 +173,23 @@ Public Class SystemScreensTests
         opt.StoreParameters()
     End Sub
 
+    ''' <summary>The AC Channel panel shows the saved gain correction factor, which it stores again on leaving the box.</summary>
+    <Fact>
+    Public Sub ACChannel_ShowsTheSavedGainCorrectionFactor()
+        Dim sys = F.Qst.SystemParameters
+        Dim old = sys.AdjustGainCorrfactor
+        sys.AdjustGainCorrfactor = "0.8"
+        Dim frm As New Windows.Forms.Form
+        frm.Controls.Add(New Quasi97.ucSysACSetBar With {.paramSource = sys})
+        frm.Show()
+        Try
+            Assert.Equal("0.8", frm.Controls.Find("txtGainCorrectionFCTR", True)(0).Text)
+        Finally
+            frm.Close()
+            sys.AdjustGainCorrfactor = old
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Features_RandomTestResultsModeReadsRandomSMANFileIntoBlockReads()
         ' frmFeatures and modMain are Friend: reached as frmDiag reaches them.
@@ -199,6 +216,54 @@ Public Class SystemScreensTests
             diag.Close()
         End Try
         Assert.False(CBool(m.GetField("gRandomTestResultsMode").GetValue(Nothing)))
+    End Sub
+
+    <Fact>
+    Public Sub Features_RandomSMANFileWithABadLineKeepsTheValuesReadBeforeIt()
+        Dim asm = GetType(Quasi97.Application).Assembly
+        Dim m = asm.GetType("Quasi97.modMain")
+        IO.File.WriteAllLines(IO.Path.Combine(CStr(m.GetField("AppDataUserPath").GetValue(Nothing)), "randomsman.csv"), {"7", "x", "12"})
+        Dim diag = CType(F.Qst.SpecialForm("FRMDIAG"), Windows.Forms.Form)
+        Dim frm = CType(Activator.CreateInstance(asm.GetType("Quasi97.frmFeatures"), True), Windows.Forms.Form)
+        Dim chk = CType(CallByName(frm, "chkRandomTestResults", CallType.Get), Windows.Forms.CheckBox)
+        frm.Show()
+        Try
+            chk.Checked = True
+            Assert.Equal(New Short() {7}, CType(m.GetField("gRandomSMANArray").GetValue(Nothing), Short()))
+        Finally
+            chk.Checked = False
+            frm.Close()
+            diag.Close()
+            Quasi97TestsTests.Errors(F).Nodes.Clear()
+        End Try
+    End Sub
+
+    ''' <summary>A test's Stress form closed with a Delay of 1 ms (it takes 5 to 10000) stays open and stores nothing.</summary>
+    <Fact>
+    Public Sub Stress_ClosedWithAFailingValueStaysOpenAndStoresNothing()
+        Dim t = CType(F.AddTest("System_Set"), Quasi97.clsAlterSystem)
+        Dim mm = CType(GetType(Quasi97.Application).Assembly.GetType("Quasi97.modMain").GetField("gModMain").GetValue(Nothing), Quasi97.clsSubModMain)
+        Dim cur = mm.CurTestNet
+        mm.CurTestNet = t
+        Dim frm As New Quasi97.frmStress With {.StressCls = t.Stress}
+        frm.Show()
+        Dim grd = CType(frm.Controls.Find("grdStress", True)(0), Windows.Forms.DataGridView)
+        Dim stored = t.Stress.StressList.Table.Rows.Count
+        Try
+            CType(grd.DataSource, DataTable).Rows.Add(CShort(5), "1", True)
+            grd.Focus()
+            grd.CurrentCell = grd.Rows(0).Cells(1)
+            frm.Close()
+            Assert.False(frm.IsDisposed)
+            Assert.Equal(stored, t.Stress.StressList.Table.Rows.Count)
+            CType(grd.DataSource, DataTable).Rows.Clear()
+            frm.Close()
+            Assert.True(frm.IsDisposed)
+        Finally
+            If Not frm.IsDisposed Then frm.Dispose()
+            mm.CurTestNet = cur
+            Quasi97TestsTests.Errors(F).Nodes.Clear()
+        End Try
     End Sub
 
     ''' <summary>A head past the setup's stored head rows (here the last one) takes the default label on restore.</summary>
@@ -260,5 +325,39 @@ Public Class SystemScreensTests
         Assert.Equal(0.25!, back.BVal)
         n.ResultGrid.Remove(back)
         n.StoreParameters()
+    End Sub
+
+    <Fact>
+    Public Sub ChannelsScreen_ChannelWithoutBaseShowsNoOtherChannelsInterfaces()
+        ' System > Channels: the Probe channel, then a channel whose base is not registered.
+        Dim cm = F.Qst.ChannelManager
+        Dim ch As New ProbeChannel With {.ChannelTag = "Probe"}
+        cm.RegisterBaseChannel(ch)
+        cm.CreateDefaultChannelList()
+        cm.CustomChannels.Add(New Quasi97.clsChannelManager.CustomChannel With {.UserName = "Unplugged", .BaseChanStr = "Unplugged"})
+        Dim frm As New Quasi97.frmChannels
+        Try
+            frm.Show()
+            Dim grd = CType(frm.Controls.Find("grdChannels", True).Single, Windows.Forms.DataGridView)
+            Dim lst = CType(frm.Controls.Find("lstInterfaces", True).Single, Windows.Forms.ListBox)
+            grd.CurrentCell = grd.Rows(cm.CustomChannels.FindIndex(Function(c) c.BaseChanStr = "Probe")).Cells(0)
+            Assert.NotEmpty(lst.Items)
+            grd.CurrentCell = grd.Rows(cm.CustomChannels.Count - 1).Cells(0)
+            Assert.Empty(lst.Items)
+        Finally
+            frm.Close()
+            cm.UnregisterBaseChannel(ch)
+            cm.CustomChannels.RemoveAll(Function(c) c.BaseChanStr = "Probe" OrElse c.BaseChanStr = "Unplugged")
+            cm.StoreParameters()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DiagnosticsDriveMagnet_ToggleComesBackUpWhenTheDriveStops()
+        ' With the bias off the drive stops at once; a toggle left down would start it on the next click.
+        Dim frm = CType(F.Qst.SpecialForm("DIAGNOSTICS"), Windows.Forms.Form)
+        Dim drive = CType(frm.Controls.Find("cmdDriveMagnet", True).Single, Windows.Forms.CheckBox)
+        drive.Checked = True
+        Assert.False(drive.Checked)
     End Sub
 End Class
