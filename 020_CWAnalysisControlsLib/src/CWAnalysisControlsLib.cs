@@ -17,7 +17,7 @@ namespace CWAnalysisControlsLib
     /// changing a DispId routes the call to a different method.
     /// </summary>
     [Guid("BA05B101-5279-11D0-8B74-0020AF31CEF9")]
-    [TypeLibType((short) 0x1010)]
+    [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDispatchable)]
     [ComImport]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface _DCWStat
@@ -157,7 +157,7 @@ namespace CWAnalysisControlsLib
     /// Outgoing event interface. The component calls into it, so a sink must implement exactly
     /// these DispIds.
     /// </summary>
-    [TypeLibType((short) 0x1000), Guid("BA05B102-5279-11D0-8B74-0020AF31CEF9"), ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable), Guid("BA05B102-5279-11D0-8B74-0020AF31CEF9"), ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface _DCWStatEvents
     {
         /// <summary>

@@ -10,7 +10,7 @@ namespace CWAnalysisControlsLib {
     /// </summary>
     [ComImport()]
     [Guid("4EE5F083-54CF-11D0-8B74-0020AF31CEF9")]
-    [TypeLibType(((short)(38)))]
+    [TypeLibType(TypeLibTypeFlags.FCanCreate | TypeLibTypeFlags.FLicensed | TypeLibTypeFlags.FControl)]
     [ComSourceInterfaces("CWAnalysisControlsLib._DCWDSPEvents\0\0")]
     [ClassInterface(ClassInterfaceType.None)]
     public class CWDSPClass : _DCWDSP, CWDSP, _DCWDSPEvents_Event {

@@ -11,8 +11,8 @@ namespace CWAnalysisControlsLib
     /// </summary>
     [ComImport]
     [ComSourceInterfaces("CWAnalysisControlsLib._DCWStatEvents\0\0")]
-    [ClassInterface((short) 0)]
-    [TypeLibType((short) 0x26)]
+    [ClassInterface(ClassInterfaceType.None)]
+    [TypeLibType(TypeLibTypeFlags.FCanCreate | TypeLibTypeFlags.FLicensed | TypeLibTypeFlags.FControl)]
     [Guid("ba05b103-5279-11d0-8b74-0020af31cef9")]
     public class CWStatClass : _DCWStat, CWStat, _DCWStatEvents_Event
     {

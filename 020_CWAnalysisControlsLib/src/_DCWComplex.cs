@@ -4,16 +4,15 @@ namespace CWAnalysisControlsLib
 {
     /// <summary>
     /// Binds to the component's interface by this GUID, so it must match the component's interface
-    /// ID exactly; a changed GUID compiles but fails at run time. InterfaceType 2 is
-    /// InterfaceIsIDispatch, so every call goes through IDispatch::Invoke by DispId rather than by
-    /// vtable slot. The order of members in this file therefore has no effect, but each DispId and
-    /// each parameter position must match the component. TypeLibType 4112 is 4096 + 16, the
-    /// FDispatchable and FHidden flags.
+    /// ID exactly; a changed GUID compiles but fails at run time. InterfaceIsIDispatch makes every
+    /// call go through IDispatch::Invoke by DispId rather than by vtable slot. The order of members
+    /// in this file therefore has no effect, but each DispId and each parameter position must match
+    /// the component.
     /// </summary>
     [System.Runtime.InteropServices.ComImport]
     [System.Runtime.InteropServices.Guid("BC58D7C1-51D4-11D0-8B74-0020AF31CEF9")]
-    [System.Runtime.InteropServices.InterfaceType((short)2)]
-    [System.Runtime.InteropServices.TypeLibType((short)4112)]
+    [System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)]
+    [System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FHidden | System.Runtime.InteropServices.TypeLibTypeFlags.FDispatchable)]
     public interface _DCWComplex
     {
         /// <summary>

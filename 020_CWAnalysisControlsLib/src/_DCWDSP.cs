@@ -10,7 +10,7 @@ namespace CWAnalysisControlsLib
     [ComImport]
     [Guid("4EE5F081-54CF-11D0-8B74-0020AF31CEF9")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    [TypeLibType((short) 0x1010)]
+    [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDispatchable)]
     public interface _DCWDSP
     {
         [DispId(88)] CWLicenseLevel LicenseLevel { get; set; }
