@@ -177,8 +177,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("ThresholdPeakDetector", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.ThresholdPeakDetector(inputArray, threshold, width);
-			return result;
+			return this.ocx.ThresholdPeakDetector(inputArray, threshold, width);
 		}
 
 		/// <summary>
@@ -217,8 +216,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("Impulse", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.Impulse(n, amp, index);
-			return result;
+			return this.ocx.Impulse(n, amp, index);
 		}
 
 		public virtual object Pulse(object n, object amp, object delay, object width)
@@ -227,8 +225,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("Pulse", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.Pulse(n, amp, delay, width);
-			return result;
+			return this.ocx.Pulse(n, amp, delay, width);
 		}
 
 		public virtual object Ramp(object n, object first, object last)
@@ -237,8 +234,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("Ramp", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.Ramp(n, first, last);
-			return result;
+			return this.ocx.Ramp(n, first, last);
 		}
 
 		public virtual object Triangle(object n, object amp)
@@ -247,8 +243,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("Triangle", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.Triangle(n, amp);
-			return result;
+			return this.ocx.Triangle(n, amp);
 		}
 
 		public virtual object SinePattern(object n, object amp, object phase, object cycles)
@@ -257,8 +252,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("SinePattern", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.SinePattern(n, amp, phase, cycles);
-			return result;
+			return this.ocx.SinePattern(n, amp, phase, cycles);
 		}
 
 		public virtual object Uniform(object n, object seed)
@@ -267,8 +261,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("Uniform", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.Uniform(n, seed);
-			return result;
+			return this.ocx.Uniform(n, seed);
 		}
 
 		public virtual object WhiteNoise(object n, object amp, object seed)
@@ -277,8 +270,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("WhiteNoise", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.WhiteNoise(n, amp, seed);
-			return result;
+			return this.ocx.WhiteNoise(n, amp, seed);
 		}
 
 		public virtual object GaussNoise(object n, object sDev, object seed)
@@ -287,8 +279,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("GaussNoise", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.GaussNoise(n, sDev, seed);
-			return result;
+			return this.ocx.GaussNoise(n, sDev, seed);
 		}
 
 		public virtual object Chirp(object n, object amp, object f1, object f2)
@@ -297,8 +288,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("Chirp", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.Chirp(n, amp, f1, f2);
-			return result;
+			return this.ocx.Chirp(n, amp, f1, f2);
 		}
 
 		/// <summary>
@@ -311,8 +301,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("ArbitraryWave", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.ArbitraryWave(n, amp, f, waveTable, interp, ref phase);
-			return result;
+			return this.ocx.ArbitraryWave(n, amp, f, waveTable, interp, ref phase);
 		}
 
 		/// <summary>
@@ -324,8 +313,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("SawtoothWave", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.SawtoothWave(n, amp, f, ref phase);
-			return result;
+			return this.ocx.SawtoothWave(n, amp, f, ref phase);
 		}
 
 		public virtual object Sinc(object n, object amp, object delay, object dt)
@@ -334,8 +322,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("Sinc", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.Sinc(n, amp, delay, dt);
-			return result;
+			return this.ocx.Sinc(n, amp, delay, dt);
 		}
 
 		/// <summary>
@@ -347,8 +334,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("SineWave", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.SineWave(n, amp, f, ref phase);
-			return result;
+			return this.ocx.SineWave(n, amp, f, ref phase);
 		}
 
 		/// <summary>
@@ -361,8 +347,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("SquareWave", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.SquareWave(n, amp, f, dutyCycle, ref phase);
-			return result;
+			return this.ocx.SquareWave(n, amp, f, dutyCycle, ref phase);
 		}
 
 		/// <summary>
@@ -374,8 +359,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("TriangleWave", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.TriangleWave(n, amp, f, ref phase);
-			return result;
+			return this.ocx.TriangleWave(n, amp, f, ref phase);
 		}
 
 		/// <summary>
@@ -432,8 +416,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("Spectrum", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.Spectrum(x);
-			return result;
+			return this.ocx.Spectrum(x);
 		}
 
 		public virtual object FHT(object x)
@@ -442,8 +425,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("FHT", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.FHT(x);
-			return result;
+			return this.ocx.FHT(x);
 		}
 
 		public virtual object InvFHT(object x)
@@ -452,8 +434,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("InvFHT", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.InvFHT(x);
-			return result;
+			return this.ocx.InvFHT(x);
 		}
 
 		public virtual object Convolve(object x, object y)
@@ -462,8 +443,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("Convolve", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.Convolve(x, y);
-			return result;
+			return this.ocx.Convolve(x, y);
 		}
 
 		public virtual object Correlate(object x, object y)
@@ -472,8 +452,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("Correlate", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.Correlate(x, y);
-			return result;
+			return this.ocx.Correlate(x, y);
 		}
 
 		public virtual object Integrate(object x, object dt, object xInit, object xFinal)
@@ -482,8 +461,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("Integrate", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.Integrate(x, dt, xInit, xFinal);
-			return result;
+			return this.ocx.Integrate(x, dt, xInit, xFinal);
 		}
 
 		public virtual object Difference(object x, object dt, object xInit, object xFinal)
@@ -492,8 +470,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("Difference", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.Difference(x, dt, xInit, xFinal);
-			return result;
+			return this.ocx.Difference(x, dt, xInit, xFinal);
 		}
 
 		public virtual void PulseParam(object pulsePattern, ref object amp, ref object amp90, ref object amp50, ref object amp10, ref object top, ref object @base, ref object topOvershoot, ref object baseOvershoot, ref object delay, ref object width, ref object riseTime, ref object fallTime, ref object slewRate)
@@ -511,8 +488,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("Decimate", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.Decimate(x, dFact, ave);
-			return result;
+			return this.ocx.Decimate(x, dFact, ave);
 		}
 
 		public virtual object Deconvolve(object y, object x)
@@ -521,8 +497,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("Deconvolve", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.Deconvolve(y, x);
-			return result;
+			return this.ocx.Deconvolve(y, x);
 		}
 
 		public virtual object UnWrap1D(object phase)
@@ -531,8 +506,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("UnWrap1D", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.UnWrap1D(phase);
-			return result;
+			return this.ocx.UnWrap1D(phase);
 		}
 
 		public virtual object BwLPF(object x, object fs, object fc, object order)
@@ -541,8 +515,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("BwLPF", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.BwLPF(x, fs, fc, order);
-			return result;
+			return this.ocx.BwLPF(x, fs, fc, order);
 		}
 
 		public virtual object BwHPF(object x, object fs, object fc, object order)
@@ -551,8 +524,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("BwHPF", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.BwHPF(x, fs, fc, order);
-			return result;
+			return this.ocx.BwHPF(x, fs, fc, order);
 		}
 
 		public virtual object BwBPF(object x, object fs, object fl, object fh, object order)
@@ -561,8 +533,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("BwBPF", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.BwBPF(x, fs, fl, fh, order);
-			return result;
+			return this.ocx.BwBPF(x, fs, fl, fh, order);
 		}
 
 		public virtual object BwBSF(object x, object fs, object fl, object fh, object order)
@@ -571,8 +542,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("BwBSF", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.BwBSF(x, fs, fl, fh, order);
-			return result;
+			return this.ocx.BwBSF(x, fs, fl, fh, order);
 		}
 
 		public virtual object ChLPF(object x, object fs, object fc, object ripple, object order)
@@ -581,8 +551,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("ChLPF", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.ChLPF(x, fs, fc, ripple, order);
-			return result;
+			return this.ocx.ChLPF(x, fs, fc, ripple, order);
 		}
 
 		public virtual object ChHPF(object x, object fs, object fc, object ripple, object order)
@@ -591,8 +560,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("ChHPF", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.ChHPF(x, fs, fc, ripple, order);
-			return result;
+			return this.ocx.ChHPF(x, fs, fc, ripple, order);
 		}
 
 		public virtual object ChBSF(object x, object fs, object fl, object fh, object ripple, object order)
@@ -601,8 +569,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("ChBSF", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.ChBSF(x, fs, fl, fh, ripple, order);
-			return result;
+			return this.ocx.ChBSF(x, fs, fl, fh, ripple, order);
 		}
 
 		public virtual object ChBPF(object x, object fs, object fl, object fh, object ripple, object order)
@@ -611,8 +578,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("ChBPF", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.ChBPF(x, fs, fl, fh, ripple, order);
-			return result;
+			return this.ocx.ChBPF(x, fs, fl, fh, ripple, order);
 		}
 
 		public virtual object InvChLPF(object x, object fs, object fc, object atten, object order)
@@ -621,8 +587,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("InvChLPF", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.InvChLPF(x, fs, fc, atten, order);
-			return result;
+			return this.ocx.InvChLPF(x, fs, fc, atten, order);
 		}
 
 		public virtual object InvChHPF(object x, object fs, object fc, object atten, object order)
@@ -631,8 +596,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("InvChHPF", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.InvChHPF(x, fs, fc, atten, order);
-			return result;
+			return this.ocx.InvChHPF(x, fs, fc, atten, order);
 		}
 
 		public virtual object InvChBPF(object x, object fs, object fl, object fh, object atten, object order)
@@ -641,8 +605,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("InvChBPF", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.InvChBPF(x, fs, fl, fh, atten, order);
-			return result;
+			return this.ocx.InvChBPF(x, fs, fl, fh, atten, order);
 		}
 
 		public virtual object InvChBSF(object x, object fs, object fl, object fh, object atten, object order)
@@ -651,8 +614,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("InvChBSF", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.InvChBSF(x, fs, fl, fh, atten, order);
-			return result;
+			return this.ocx.InvChBSF(x, fs, fl, fh, atten, order);
 		}
 
 		public virtual object ElpLPF(object x, object fs, object fc, object ripple, object atten, object order)
@@ -661,8 +623,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("ElpLPF", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.ElpLPF(x, fs, fc, ripple, atten, order);
-			return result;
+			return this.ocx.ElpLPF(x, fs, fc, ripple, atten, order);
 		}
 
 		public virtual object ElpHPF(object x, object fs, object fc, object ripple, object atten, object order)
@@ -671,8 +632,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("ElpHPF", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.ElpHPF(x, fs, fc, ripple, atten, order);
-			return result;
+			return this.ocx.ElpHPF(x, fs, fc, ripple, atten, order);
 		}
 
 		public virtual object ElpBPF(object x, object fs, object fl, object fh, object ripple, object atten, object order)
@@ -681,8 +641,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("ElpBPF", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.ElpBPF(x, fs, fl, fh, ripple, atten, order);
-			return result;
+			return this.ocx.ElpBPF(x, fs, fl, fh, ripple, atten, order);
 		}
 
 		public virtual object ElpBSF(object x, object fs, object fl, object fh, object ripple, object atten, object order)
@@ -691,8 +650,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("ElpBSF", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.ElpBSF(x, fs, fl, fh, ripple, atten, order);
-			return result;
+			return this.ocx.ElpBSF(x, fs, fl, fh, ripple, atten, order);
 		}
 
 		public virtual object WindLPCoef(object fs, object fc, object n, object windType)
@@ -701,8 +659,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("WindLPCoef", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.WindLPCoef(fs, fc, n, windType);
-			return result;
+			return this.ocx.WindLPCoef(fs, fc, n, windType);
 		}
 
 		public virtual object WindHPCoef(object fs, object fc, object n, object windType)
@@ -711,8 +668,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("WindHPCoef", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.WindHPCoef(fs, fc, n, windType);
-			return result;
+			return this.ocx.WindHPCoef(fs, fc, n, windType);
 		}
 
 		public virtual object WindBPCoef(object fs, object fl, object fh, object n, object windType)
@@ -721,8 +677,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("WindBPCoef", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.WindBPCoef(fs, fl, fh, n, windType);
-			return result;
+			return this.ocx.WindBPCoef(fs, fl, fh, n, windType);
 		}
 
 		public virtual object WindBSCoef(object fs, object fl, object fh, object n, object windType)
@@ -731,8 +686,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("WindBSCoef", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.WindBSCoef(fs, fl, fh, n, windType);
-			return result;
+			return this.ocx.WindBSCoef(fs, fl, fh, n, windType);
 		}
 
 		public virtual object KsrLPCoef(object fs, object fc, object n, object beta)
@@ -741,8 +695,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("KsrLPCoef", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.KsrLPCoef(fs, fc, n, beta);
-			return result;
+			return this.ocx.KsrLPCoef(fs, fc, n, beta);
 		}
 
 		public virtual object KsrHPCoef(object fs, object fc, object n, object beta)
@@ -751,8 +704,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("KsrHPCoef", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.KsrHPCoef(fs, fc, n, beta);
-			return result;
+			return this.ocx.KsrHPCoef(fs, fc, n, beta);
 		}
 
 		public virtual object KsrBPCoef(object fs, object fl, object fh, object n, object beta)
@@ -761,8 +713,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("KsrBPCoef", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.KsrBPCoef(fs, fl, fh, n, beta);
-			return result;
+			return this.ocx.KsrBPCoef(fs, fl, fh, n, beta);
 		}
 
 		public virtual object KsrBSCoef(object fs, object fl, object fh, object n, object beta)
@@ -771,8 +722,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("KsrBSCoef", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.KsrBSCoef(fs, fl, fh, n, beta);
-			return result;
+			return this.ocx.KsrBSCoef(fs, fl, fh, n, beta);
 		}
 
 		/// <summary>
@@ -784,8 +734,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("EquiRipple", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.EquiRipple(bands, a, wts, fs, cutoffs, ftype, n, ref delta);
-			return result;
+			return this.ocx.EquiRipple(bands, a, wts, fs, cutoffs, ftype, n, ref delta);
 		}
 
 		/// <summary>
@@ -797,8 +746,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("EquiRplLPCoef", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.EquiRplLPCoef(fs, f1, f2, n, ref delta);
-			return result;
+			return this.ocx.EquiRplLPCoef(fs, f1, f2, n, ref delta);
 		}
 
 		public virtual object EquiRplHPCoef(object fs, object f1, object f2, object n, ref object delta)
@@ -807,8 +755,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("EquiRplHPCoef", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.EquiRplHPCoef(fs, f1, f2, n, ref delta);
-			return result;
+			return this.ocx.EquiRplHPCoef(fs, f1, f2, n, ref delta);
 		}
 
 		public virtual object EquiRplBPCoef(object fs, object f1, object f2, object f3, object f4, object n, ref object delta)
@@ -817,8 +764,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("EquiRplBPCoef", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.EquiRplBPCoef(fs, f1, f2, f3, f4, n, ref delta);
-			return result;
+			return this.ocx.EquiRplBPCoef(fs, f1, f2, f3, f4, n, ref delta);
 		}
 
 		public virtual object EquiRplBSCoef(object fs, object f1, object f2, object f3, object f4, object n, ref object delta)
@@ -827,8 +773,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("EquiRplBSCoef", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.EquiRplBSCoef(fs, f1, f2, f3, f4, n, ref delta);
-			return result;
+			return this.ocx.EquiRplBSCoef(fs, f1, f2, f3, f4, n, ref delta);
 		}
 
 		public virtual object TriWin(object x)
@@ -837,8 +782,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("TriWin", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.TriWin(x);
-			return result;
+			return this.ocx.TriWin(x);
 		}
 
 		public virtual object HanWin(object x)
@@ -847,8 +791,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("HanWin", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.HanWin(x);
-			return result;
+			return this.ocx.HanWin(x);
 		}
 
 		public virtual object HamWin(object x)
@@ -857,8 +800,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("HamWin", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.HamWin(x);
-			return result;
+			return this.ocx.HamWin(x);
 		}
 
 		public virtual object BkmanWin(object x)
@@ -867,8 +809,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("BkmanWin", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.BkmanWin(x);
-			return result;
+			return this.ocx.BkmanWin(x);
 		}
 
 		public virtual object KsrWin(object x, object beta)
@@ -877,8 +818,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("KsrWin", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.KsrWin(x, beta);
-			return result;
+			return this.ocx.KsrWin(x, beta);
 		}
 
 		public virtual object BlkHarrisWin(object x)
@@ -887,8 +827,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("BlkHarrisWin", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.BlkHarrisWin(x);
-			return result;
+			return this.ocx.BlkHarrisWin(x);
 		}
 
 		public virtual object CosTaperedWin(object x)
@@ -897,8 +836,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("CosTaperedWin", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.CosTaperedWin(x);
-			return result;
+			return this.ocx.CosTaperedWin(x);
 		}
 
 		public virtual object ExBkmanWin(object x)
@@ -907,8 +845,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("ExBkmanWin", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.ExBkmanWin(x);
-			return result;
+			return this.ocx.ExBkmanWin(x);
 		}
 
 		public virtual object ExpWin(object x, object final)
@@ -917,8 +854,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("ExpWin", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.ExpWin(x, final);
-			return result;
+			return this.ocx.ExpWin(x, final);
 		}
 
 		public virtual object FlatTopWin(object x)
@@ -927,8 +863,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("FlatTopWin", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.FlatTopWin(x);
-			return result;
+			return this.ocx.FlatTopWin(x);
 		}
 
 		public virtual object ForceWin(object x, object duty)
@@ -937,8 +872,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("ForceWin", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.ForceWin(x, duty);
-			return result;
+			return this.ocx.ForceWin(x, duty);
 		}
 
 		public virtual object GenCosWin(object x, object a)
@@ -947,8 +881,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("GenCosWin", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.GenCosWin(x, a);
-			return result;
+			return this.ocx.GenCosWin(x, a);
 		}
 
 		/// <summary>
@@ -990,8 +923,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("ImpulseResponse", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.ImpulseResponse(stimulus, response);
-			return result;
+			return this.ocx.ImpulseResponse(stimulus, response);
 		}
 
 		/// <summary>

@@ -37,8 +37,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("RMS", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.RMS(x);
-			return result;
+			return this.ocx.RMS(x);
 		}
 
 		/// <summary>
@@ -59,8 +58,7 @@ namespace AxCWAnalysisControlsLib
 			{
 				throw new AxHost.InvalidActiveXStateException("NDist", AxHost.ActiveXInvokeKind.MethodInvoke);
 			}
-			object result = this.ocx.NDist(x);
-			return result;
+			return this.ocx.NDist(x);
 		}
 	}
 }
