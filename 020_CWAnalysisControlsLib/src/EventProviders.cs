@@ -9,12 +9,12 @@ namespace CWAnalysisControlsLib
         private void Init()
         {
             System.Runtime.InteropServices.ComTypes.IConnectionPoint pCP = null;
-    System.Guid tmp = new System.Guid(new byte[] { 
+    System.Guid interfaceId = new System.Guid(new byte[] { 
                 0x22, 0x39, 0xbc, 0xe7, 0xd4, 0x33, 0xd0, 0x11, 0x8b, 
                 0x73, 0x00, 0x20, 0xaf, 0x31, 0xce, 0xf9});
             // The byte array is the interface ID of this event interface, in Guid byte-array
             // order. FindConnectionPoint fails if the object does not source that interface.
-            this.m_ConnectionPointContainer.FindConnectionPoint(ref tmp, out pCP);
+            this.m_ConnectionPointContainer.FindConnectionPoint(ref interfaceId, out pCP);
             this.m_ConnectionPoint = pCP;
             this.m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
@@ -46,10 +46,10 @@ namespace CWAnalysisControlsLib
         private void Init()
         {
             System.Runtime.InteropServices.ComTypes.IConnectionPoint pCP = null;
-    System.Guid tmp = new System.Guid(new byte[] { 
+    System.Guid interfaceId = new System.Guid(new byte[] { 
                 0x82, 0xf0, 0xe5, 0x4e, 0xcf, 0x54, 0xd0, 0x11, 0x8b, 
                 0x74, 0x00, 0x20, 0xaf, 0x31, 0xce, 0xf9});
-            m_ConnectionPointContainer.FindConnectionPoint(ref tmp, out pCP);
+            m_ConnectionPointContainer.FindConnectionPoint(ref interfaceId, out pCP);
             m_ConnectionPoint = pCP;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
@@ -79,10 +79,10 @@ namespace CWAnalysisControlsLib
         private void Init()
         {
             System.Runtime.InteropServices.ComTypes.IConnectionPoint pCP = null;
-    System.Guid tmp = new System.Guid(new byte[] { 
+    System.Guid interfaceId = new System.Guid(new byte[] { 
                 0xca, 0xd7, 0x58, 0xbc, 0xd4, 0x51, 0xd0, 0x11, 0x8b, 
                 0x74, 0x00, 0x20, 0xaf, 0x31, 0xce, 0xf9});
-            this.m_ConnectionPointContainer.FindConnectionPoint(ref tmp, out pCP);
+            this.m_ConnectionPointContainer.FindConnectionPoint(ref interfaceId, out pCP);
             this.m_ConnectionPoint = pCP;
             this.m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
@@ -111,10 +111,10 @@ namespace CWAnalysisControlsLib
         private void Init()
         {
             System.Runtime.InteropServices.ComTypes.IConnectionPoint pCP = null;
-    System.Guid tmp = new System.Guid(new byte[] { 
+    System.Guid interfaceId = new System.Guid(new byte[] { 
                 0x02, 0xb1, 0x05, 0xba, 0x79, 0x52, 0xd0, 0x11, 0x8b, 
                 0x74, 0x00, 0x20, 0xaf, 0x31, 0xce, 0xf9});
-            this.m_ConnectionPointContainer.FindConnectionPoint(ref tmp, out pCP);
+            this.m_ConnectionPointContainer.FindConnectionPoint(ref interfaceId, out pCP);
             this.m_ConnectionPoint = pCP;
             this.m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
@@ -207,10 +207,10 @@ namespace CWAnalysisControlsLib
         private void Init()
         {
             System.Runtime.InteropServices.ComTypes.IConnectionPoint pCP = null;
-    System.Guid tmp = new System.Guid(new byte[] { 
+    System.Guid interfaceId = new System.Guid(new byte[] { 
                 0xc2, 0xd7, 0x58, 0xbc, 0xd4, 0x51, 0xd0, 0x11, 0x8b, 
                 0x74, 0x00, 0x20, 0xaf, 0x31, 0xce, 0xf9});
-            m_ConnectionPointContainer.FindConnectionPoint(ref tmp, out pCP);
+            m_ConnectionPointContainer.FindConnectionPoint(ref interfaceId, out pCP);
             m_ConnectionPoint = pCP;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
