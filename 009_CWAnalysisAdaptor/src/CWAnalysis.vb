@@ -321,14 +321,11 @@ Public Class CWAnalysis
     Function RMS(ByVal Y() As Single) As Single
         ' The statistics control is given a Double copy. Single values are widened element by
         ' element, and the caller's array itself is never passed to it.
-        Dim y1(UBound(Y)) As Double, ReturnVar As Single
+        Dim y1(UBound(Y)) As Double
         Array.Copy(Y, y1, Y.Length)
 
-        Dim retObj As Object
-        retObj = gfr.CWStat1.RMS(y1)
-        ' The control returns an Object, and this assignment converts it to Single.
-        ReturnVar = retObj
-        Return ReturnVar
+        ' The control returns an Object, and Return converts it to Single.
+        Return gfr.CWStat1.RMS(y1)
     End Function
     ''' <summary>
     ''' Computes the RMS of a data set
@@ -337,13 +334,10 @@ Public Class CWAnalysis
     ''' <returns>The true RMS value of array y</returns>
     Function RMS(ByVal Y() As Double) As Double
         ' A copy is passed here too, so Y itself is not handed to the control.
-        Dim y1(UBound(Y)) As Double, ReturnVar As Double
+        Dim y1(UBound(Y)) As Double
         Array.Copy(Y, y1, Y.Length)
 
-        Dim retObj As Object
-        retObj = gfr.CWStat1.RMS(y1)
-        ReturnVar = retObj
-        Return ReturnVar
+        Return gfr.CWStat1.RMS(y1)
     End Function
     ''' <summary>
     ''' Set all elements of the array to the same value
