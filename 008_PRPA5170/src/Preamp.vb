@@ -756,7 +756,7 @@ vdPRBiasTestsSetTestPoints_Default_1_Handler:
         mvarWriteCurrentRes = 3.85
         mvarReadBiasMin = 0.45
         mvarReadBiasMax = 4.945
-        mvarReadBiasRes = 0.145      '**3/11/2005 per JIRA QSTD-1860 
+        mvarReadBiasRes = 0.145
         mvarNumberOfHeads = 8
         pIO = New clsPreampIO()
         Main.Pr = Me                   'Make it global
