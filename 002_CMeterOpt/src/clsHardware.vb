@@ -719,7 +719,7 @@ Public Class clsHardware
             'store on disk
             Try
                 wr = XmlWriter.Create(dbFileName, New XmlWriterSettings With {.OmitXmlDeclaration = True, .Indent = True})
-                CType(xmlDOC, XmlDocument).WriteTo(wr)
+                xmlDOC.WriteTo(wr)
                 wr.Close()
             Catch ex As Exception
                 ExceptionHandler("Storeparameters", ex, errModID)
@@ -802,7 +802,7 @@ Public Class clsHardware
             If Not xmlCfg Is Nothing Then xmlCfg.RemoveAll()
             Try
                 wr = XmlWriter.Create(dbFileName, New XmlWriterSettings With {.OmitXmlDeclaration = True, .Indent = True})
-                CType(xmlDOC, XmlDocument).WriteTo(wr)
+                xmlDOC.WriteTo(wr)
                 wr.Close()
             Catch ex As Exception
                 ExceptionHandler("FlushCableOffsets Write", ex, errModID)
