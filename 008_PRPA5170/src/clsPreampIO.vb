@@ -155,7 +155,7 @@ Public Class clsPreampIO
     ''' </summary>
     Public Sub SetRegBits(ByVal addr As Integer, ByVal mask As Integer, ByVal val As Short)
         'SetRegister set register data
-        SetRegister(CShort(addr), CShort(IntrfExt.SetRegBits(CShort(addr), CShort(mask), CShort(val))))
+        SetRegister(CShort(addr), CShort(IntrfExt.SetRegBits(CShort(addr), CShort(mask), val)))
 
     End Sub
 
