@@ -76,7 +76,7 @@ Public Class IOCheck
 
 
             For i = 0 To 7
-                .MiscIO(CShort(i))
+                .MiscIO(i)
                 For j = 1 To 2
                     ' The SDATA entry (bit 1) drives RW (bit 0) to the test level, then pulses bit
                     ' 1 low-high-low before reading back.
