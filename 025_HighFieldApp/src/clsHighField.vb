@@ -418,7 +418,7 @@ Public Class clsHighField
 
                 Dim cmd As OleDb.OleDbCommand
 
-                cmd = New OleDb.OleDbCommand("INSERT INTO " & tableName & " (Setup, SortIndex) VALUES (" & CStr(Setup.ToString) & ",0)", Dbptr)
+                cmd = New OleDb.OleDbCommand("INSERT INTO " & tableName & " (Setup, SortIndex) VALUES (" & Setup.ToString & ",0)", Dbptr)
 
                 cmd.ExecuteNonQuery()
 
@@ -488,14 +488,14 @@ Public Class clsHighField
             ' Rows are replaced, not updated: all rows of the setup are deleted, then one row per
             ' range is inserted with its list index as SortIndex. With an empty FieldSweepArr no
             ' row is written, so Averages and Cycles are not stored either.
-            Dscmd = New OleDb.OleDbCommand("DELETE * FROM " & tableName & " WHERE Setup=" & CStr(Setup.ToString), Dbptr)
+            Dscmd = New OleDb.OleDbCommand("DELETE * FROM " & tableName & " WHERE Setup=" & Setup.ToString, Dbptr)
             Dscmd.ExecuteNonQuery()
 
             DsCommand = New OleDb.OleDbCommand("", Dbptr)
 
             For i = 0 To FieldSweepArr.Count - 1
 
-                DsCommand.CommandText = "INSERT INTO " & tableName & "(SortIndex,ToOe,IncOe,Averages,[Setup],Cycles,[Dir]) VALUES (" & CStr(i.ToString) & ", " & FieldSweepArr(i).swTo.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & FieldSweepArr(i).swInc.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & CType(Averages, String) & ", " & CStr(Setup) & ", " & Cycles & ", " & FieldSweepArr(i).swdir.ToString & ")"
+                DsCommand.CommandText = "INSERT INTO " & tableName & "(SortIndex,ToOe,IncOe,Averages,[Setup],Cycles,[Dir]) VALUES (" & i.ToString & ", " & FieldSweepArr(i).swTo.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & FieldSweepArr(i).swInc.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & CType(Averages, String) & ", " & CStr(Setup) & ", " & Cycles & ", " & FieldSweepArr(i).swdir.ToString & ")"
 
                 DsCommand.ExecuteNonQuery()
 
@@ -1115,7 +1115,7 @@ Public Class clsHighField
                 ' set, Bias / RES replaces Bias. A zero RES or Bias gives 0.
                 drr = dr / 1000
                 If (RES <> 0 And Bias <> 0) Then
-                    If (CType(qst.CurPreampParameters.FeatureVectorL, Long) And 1) > 0 Then
+                    If (qst.CurPreampParameters.FeatureVectorL And 1) > 0 Then
                         drr = 100 * (drr / (Bias / RES)) / RES
                     Else
                         drr = 100 * (drr / Bias) / RES
