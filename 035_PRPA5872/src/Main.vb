@@ -809,11 +809,11 @@ Module Main
             bs.Level = cm1
             ' Level is read back rather than using cm1 directly, so y follows the level the source
             ' reports, not the level requested.
-            y1 = CDbl(bs.Level) * BiasToSiCoef
+            y1 = bs.Level * BiasToSiCoef
             x1 = CDbl(qst.QSTHardware.HReadLoGain(0, 10))
 
             bs.Level = cm2
-            y2 = CDbl(bs.Level) * BiasToSiCoef
+            y2 = bs.Level * BiasToSiCoef
             x2 = CDbl(qst.QSTHardware.HReadLoGain(0, 10))
 
             mFlag = False
