@@ -37,7 +37,7 @@ Imports PreampBaseNET
             ' Masks are passed as Short, so values above 32767 are reinterpreted through their
             ' bytes rather than converted, which would overflow. For example, 65535 becomes -1
             ' (all bits set) and 57340 becomes -8196 with the same bit pattern.
-            pio.SetRegBits(3, BitConverter.ToInt16(BitConverter.GetBytes(CInt(65535)), 0), BitConverter.ToInt16(BitConverter.GetBytes(CInt(57340)), 0)) 'enable all faults, set WEP BHV mode, WFHD high, forceWcurr, and enable oc fault
+            pio.SetRegBits(3, BitConverter.ToInt16(BitConverter.GetBytes(65535), 0), BitConverter.ToInt16(BitConverter.GetBytes(57340), 0)) 'enable all faults, set WEP BHV mode, WFHD high, forceWcurr, and enable oc fault
 
             cyc = test.Cycles
             For idx = 1 To cyc
@@ -74,7 +74,7 @@ Imports PreampBaseNET
                 pio.SetRegBits(3, 1, 0) 'disable fhd counter
                 Hdw.PrWrRdMode = 1
 
-                pio.SetRegBits(32, BitConverter.ToInt16(BitConverter.GetBytes(CInt(32768)), 0), 1) 'enable sr for rv and sv
+                pio.SetRegBits(32, BitConverter.ToInt16(BitConverter.GetBytes(32768), 0), 1) 'enable sr for rv and sv
                 pio.SetRegBits(35, 1 << 14, 1) 'store v to regs 32,33
                 pio.SetRegBits(35, 1 << 13, 1)
                 ' These are logged as raw GetRegBits values and are not scaled to 0 or 1 like the
@@ -83,7 +83,7 @@ Imports PreampBaseNET
                 sv = pio.GetRegBits(32, 1 << 12) 'grab sv value
                 pio.SetRegBits(35, 1 << 14, 0) 'disable shift register fault loading
                 pio.SetRegBits(35, 1 << 13, 0) 'disable laser shorted fault disconnect
-                pio.SetRegBits(32, BitConverter.ToInt16(BitConverter.GetBytes(CInt(32768)), 0), 0) 'disable sr for rv and sv
+                pio.SetRegBits(32, BitConverter.ToInt16(BitConverter.GetBytes(32768), 0), 0) 'disable sr for rv and sv
 
                 dMask = 1 << 7
 
