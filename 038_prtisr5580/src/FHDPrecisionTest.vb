@@ -44,18 +44,18 @@ Public Class FHDPrecisionTest
         For tick = 1 To test.Cycles
             ' Busy-waits at least 1 ms. VB Timer restarts from zero at midnight, so t is reset if
             ' Timer falls below it; otherwise the loop would never end.
-            t = CDbl(Timer)
+            t = Timer
             Do Until (Timer - t) >= 0.001
-                If t > Timer Then t = CDbl(Timer)
+                If t > Timer Then t = Timer
             Loop
 
             loc.SetRegBits(31, 31, 5)
             loc.SetRegBits(23, 8, 1)
 
             ' settling time
-            t = CDbl(Timer)
+            t = Timer
             Do Until (Timer - t) >= 0.001
-                If t > Timer Then t = CDbl(Timer)
+                If t > Timer Then t = Timer
             Loop
 
             ' Scaled as 8.5 mV per count plus 10 mV. A reading of 100 gives 860 mV.

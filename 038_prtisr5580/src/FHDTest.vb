@@ -46,9 +46,9 @@ Public Class FHDTest
                 Pr.RFHDV = VrfhdSetting
             End If
 
-            t = CDbl(Timer)
+            t = Timer
             Do Until (Timer - t) >= 0.001
-                If t > Timer Then t = CDbl(Timer)
+                If t > Timer Then t = Timer
             Loop
 
             ' Order per point: set voltage, settle, write registers, settle, read register 27.
@@ -56,9 +56,9 @@ Public Class FHDTest
             loc.SetRegBits(23, 8, 1)
 
             ' settling time
-            t = CDbl(Timer)
+            t = Timer
             Do Until (Timer - t) >= 0.001
-                If t > Timer Then t = CDbl(Timer)
+                If t > Timer Then t = Timer
             Loop
 
             LowV = Pr.RFHDV
@@ -75,18 +75,18 @@ Public Class FHDTest
             Pr.RFHDV = CSng(0.5)
 
             ' settling time
-            t = CDbl(Timer)
+            t = Timer
             Do Until (Timer - t) >= 0.001
-                If t > Timer Then t = CDbl(Timer)
+                If t > Timer Then t = Timer
             Loop
 
             loc.SetRegBits(31, 31, 4)
             loc.SetRegBits(23, 8, 1)
 
             ' settling time
-            t = CDbl(Timer)
+            t = Timer
             Do Until (Timer - t) >= 0.001
-                If t > Timer Then t = CDbl(Timer)
+                If t > Timer Then t = Timer
             Loop
             ' LowV and k now hold the 0.5 V point and replace the single-point values.
             LowV = Pr.RFHDV
@@ -96,18 +96,18 @@ Public Class FHDTest
             Pr.RFHDV = CSng(0.9)
 
             ' settling time
-            t = CDbl(Timer)
+            t = Timer
             Do Until (Timer - t) >= 0.001
-                If t > Timer Then t = CDbl(Timer)
+                If t > Timer Then t = Timer
             Loop
 
             loc.SetRegBits(31, 31, 4)
             loc.SetRegBits(23, 8, 1)
 
             ' settling time
-            t = CDbl(Timer)
+            t = Timer
             Do Until (Timer - t) >= 0.001
-                If t > Timer Then t = CDbl(Timer)
+                If t > Timer Then t = Timer
             Loop
             HighV = Pr.RFHDV
             HighI = CSng(0.000245 * loc.GetRegBits(27, 255))
