@@ -283,7 +283,7 @@ Partial Public Class Preamp
             ' register code; a value that matches none is not written.
             bits = RDxRDyGainARR.FindIndex(Function(gain As Single) gain = Value)
             If bits < 0 Then Exit Property
-            pIO.SetRegBits(CShort(17), CShort(224), CShort(bits)) 'write gain value to preamp
+            pIO.SetRegBits(CShort(17), CShort(224), bits) 'write gain value to preamp
             mvarPreampRdxRdyGain = Value
         End Set
     End Property
