@@ -30,7 +30,7 @@ Private mvarID As String = "Fault Tests"
             Hdw.PrWrRdMode = 1
             Pr.ClearFaultRegister()
             'Re-enable. Now, fault pin should be high indicating bad value
-            If Hdw.TesterConfig <> 8 Then
+            If Hdw.TesterConfig <> activeDut.DUTG3 Then
                 Fval = Hdw.PrFault
             Else
                 Fval = Pr.PrG3IO.PreampFault
@@ -53,7 +53,7 @@ Private mvarID As String = "Fault Tests"
 
             Hdw.PrWrRdMode = 0
 
-            If Hdw.TesterConfig <> 8 Then
+            If Hdw.TesterConfig <> activeDut.DUTG3 Then
                 Fval = Hdw.PrFault
             Else
                 Fval = Pr.PrG3IO.PreampFault
