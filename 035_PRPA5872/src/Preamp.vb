@@ -73,9 +73,7 @@ Public Class Preamp
     ' Class Variables: -----------------------------------------------------------
     Public ReadOnly Property ChipRev() As Short
         Get
-            Dim rv As Short = 0
-
-            Return rv
+            Return 0
         End Get
     End Property
 
