@@ -9,11 +9,7 @@ Public Class clsPreampIO
    ''' bits. Reading several fields of one register therefore costs one read per field.
    ''' </summary>
    Public Function GetRegBits(ByVal addr As Short, ByVal mask As Short) As Short Implements PreampBaseNET.iPreampIO.GetRegBits
-      Dim ret As Short
-
-      ret = Main.IntrfExt.GetRegBits(mask, GetRegister(addr))
-
-      Return ret
+      Return Main.IntrfExt.GetRegBits(mask, GetRegister(addr))
    End Function
 
    Public Sub SetRegister(ByVal addr As Short, ByVal data As Short) Implements PreampBaseNET.iPreampIO.SetRegister
