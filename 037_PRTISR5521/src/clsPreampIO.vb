@@ -7,9 +7,7 @@ Imports PreampBaseNET
 Public Class clsPreampIO
     Implements iPreampIO
     Public Function GetRegBits(ByVal addr As Short, ByVal mask As Short) As Short Implements iPreampIO.GetRegBits
-        Dim value As Short
-        value = IntrfExt.GetRegBits(mask, GetRegister(addr))
-        Return value
+        Return IntrfExt.GetRegBits(mask, GetRegister(addr))
     End Function
 
     ''' <summary>
