@@ -160,8 +160,7 @@ Public Class clsHOption
 
 	Public ReadOnly Property ID() As String Implements Quasi97.iHOption.iD
 		Get
-			Dim ret As String = "HighFieldOpt.clsHOption"
-			ID = ret
+			ID = "HighFieldOpt.clsHOption"
 		End Get
 	End Property
 
