@@ -290,12 +290,12 @@ Public Class clsHOption
 
 	Public Sub Terminate() Implements Quasi97.iHOption.Terminate
 		Dim ulReg As Integer
-		Dim div As Integer = 0
-		Dim divby As Integer = 1
+		Dim addr As Integer = 0
+		Dim mask As Integer = 1
 		' Field gain and offset are written back to the QST hardware before curHDW is released.
 		RegisterPeripherals(False)
 		If Not curHDW Is Nothing Then
-			curHDW.Interf.SetRegBits(div, divby, ulReg)
+			curHDW.Interf.SetRegBits(addr, mask, ulReg)
 			curHDW.CalEvents = Nothing
 			curHDW.SetFieldClosedLoop = False
 			qst.QSTHardware.FieldGain = curHDW.FieldGain
