@@ -231,7 +231,7 @@ Public Class Preamp
         ' This drives the head-select output to 0 directly, without changing the stored
         ' HeadSelect value.
         CurHdw.MiscIO(0)
-        CurHdw.SerialEnable(1, 0)
+        CurHdw.SerialEnable(SERDEVICEHSA, 0)
         CurHdw.PrWrRdMode = PRRD
         CurHdw.BiasEnable = 0
     End Sub
