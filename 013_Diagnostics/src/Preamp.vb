@@ -295,10 +295,7 @@ Public Class Preamp
     Public Function GetRegBits(ByRef addr As Short, ByRef mask As Short) As Short
         'VB6 SOURCE
 
-        Dim temp As Short
-
-        temp = GetRegister(addr)
-        GetRegBits = CShort(temp And mask)
+        GetRegBits = GetRegister(addr) And mask
     End Function
     ''' <summary>
     ''' Shifts out 8 bits, most significant first: address bits 2 to 0, then data bits 4 to 0.
