@@ -331,7 +331,7 @@ Public Class clsCTest
         Finally
             ' Closes the connection only if it is open, so a failure before Open does not throw
             ' here.
-            If dbPTR IsNot Nothing AndAlso dbPTR.State <> 0 Then dbPTR.Close()
+            If dbPTR IsNot Nothing AndAlso dbPTR.State <> ConnectionState.Closed Then dbPTR.Close()
         End Try
     End Sub
 
@@ -637,7 +637,7 @@ Public Class clsCTest
             ExceptionHandler("StoreParameters2", ex, ErrModID)
         Finally
             ' The connection opened in the first Try is closed here, even when the update fails.
-            If dbPTR.State <> 0 Then dbPTR.Close()
+            If dbPTR.State <> ConnectionState.Closed Then dbPTR.Close()
         End Try
     End Sub
     Public Overrides Sub GetSeriesColor(Ridx As Integer, dataColIDX As Integer, ByRef cl As Color, ByRef LineType As Integer)
