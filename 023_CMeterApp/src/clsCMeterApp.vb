@@ -592,31 +592,31 @@ Public Class clsCTest
     Public Overrides Sub StoreParameters()
         If dbPTR Is Nothing Then Exit Sub
 
-        Dim dt As Integer
+        Dim chanBit As Integer
 
         Dim dbDt As New DataTable
         Dim stAdapt As New OleDb.OleDbDataAdapter("SELECT * FROM " & myTableName & " WHERE Setup=" & Setup, dbPTR)
-        Dim DocuBuilder As New OleDbCommandBuilder(stAdapt) With {.QuotePrefix = "[", .QuoteSuffix = "]"}
+        Dim cmdBuilder As New OleDbCommandBuilder(stAdapt) With {.QuotePrefix = "[", .QuoteSuffix = "]"}
 
         Dim CMask As Integer
         Dim RMask As Integer
 
         Try
             dbPTR.Open()
-            stAdapt.UpdateCommand = DocuBuilder.GetUpdateCommand
+            stAdapt.UpdateCommand = cmdBuilder.GetUpdateCommand
 
             ' A new setup gets a blank row, and the command builder turns it into an INSERT on
             ' Update.
             If stAdapt.Fill(dbDt) = 0 Then dbDt.Rows.Add()
-            dt = 1
+            chanBit = 1
             For Ch As Integer = 0 To MeasMask.Count - 1
                 If MeasMask(Ch).Enable Then
                     ' Both masks are written from the same Enable flag, so they always hold equal
                     ' values.
-                    CMask = CMask Or dt
-                    RMask = RMask Or dt
+                    CMask = CMask Or chanBit
+                    RMask = RMask Or chanBit
                 End If
-                dt = dt << 1
+                chanBit = chanBit << 1
             Next
 
             dbDt.Rows(0)("Setup") = Setup
