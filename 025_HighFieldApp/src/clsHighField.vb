@@ -534,7 +534,7 @@ Public Class clsHighField
         Dim FwdRes, preswitch_Volt As Single
         Dim RevRes, ampReading As Single
         Dim Idx As Integer
-        Dim s4, s5 As Boolean
+        Dim saturated, nearFull As Boolean
         Dim saveMRChannel As Short
         Dim saveSensiEnabled As Boolean
         Dim newResult As ResultNet
@@ -659,7 +659,7 @@ Public Class clsHighField
 
                 PrepareForHreadAmp(saveMRChannel)
 
-                RevRes = HReadAmp(saveMRChannel, Averages, s4, s5)
+                RevRes = HReadAmp(saveMRChannel, Averages, saturated, nearFull)
 
                 ' One row per distinct field; in the example, 11 - 4 gives 7 rows. Rows are only
                 ' added in the first cycle, and later cycles write new columns into the same rows.
@@ -704,12 +704,12 @@ Public Class clsHighField
 
                     rrow(0) = AvVoltage
 
-                    ampReading = HReadAmp(saveMRChannel, Averages, s4, s5)
+                    ampReading = HReadAmp(saveMRChannel, Averages, saturated, nearFull)
 
                     ' The offset is re-nulled, RevRes becomes the new reference, and the previous
                     ' stored point is carried in preswitch_hreadamp before the current field is
                     ' read again. The first point is never re-read.
-                    If (s4 = True And listIdx > 0) Then
+                    If (saturated = True And listIdx > 0) Then
 
                         qst.QSTHardware.SetField(0, preswitch_Volt)
 
@@ -717,7 +717,7 @@ Public Class clsHighField
 
                         PrepareForHreadAmp(saveMRChannel)
 
-                        RevRes = HReadAmp(saveMRChannel, Averages, s4, s5)
+                        RevRes = HReadAmp(saveMRChannel, Averages, saturated, nearFull)
 
                         If FieldArrLen > 0 Then
                             preswitch_hreadamp = cell
@@ -725,7 +725,7 @@ Public Class clsHighField
 
                         qst.QSTHardware.SetField(0, AvVoltage)
 
-                        ampReading = HReadAmp(saveMRChannel, Averages, s4, s5)
+                        ampReading = HReadAmp(saveMRChannel, Averages, saturated, nearFull)
 
                     End If
 
@@ -737,11 +737,11 @@ Public Class clsHighField
                     ' Here the re-null happens after the current value is stored, so this point's
                     ' value becomes the carry for the points that follow. This is not done on the
                     ' last point.
-                    If (s5 = True And listIdx < UBound(FieldArr)) Then
+                    If (nearFull = True And listIdx < UBound(FieldArr)) Then
 
                         AdjustOffset(saveMRChannel)
                         PrepareForHreadAmp(saveMRChannel)
-                        RevRes = HReadAmp(saveMRChannel, Averages, s4, s5)
+                        RevRes = HReadAmp(saveMRChannel, Averages, saturated, nearFull)
 
                         preswitch_hreadamp = CType(rrow(dataIndex), Single)
 
