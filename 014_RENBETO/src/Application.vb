@@ -261,8 +261,7 @@ Public Class clsWriteProfile
             Dim i As Integer
             For i = 0 To WriteCurrentControl.Count - 1
                 Dim curRecord As WCC = WriteCurrentControl(i)
-                Dim qry As String = "INSERT INTO RENBETO_WRITE (ArrayIndex,WriteCurrentFrom,WriteCurrentTo,ScalablePowerWDataRate,OSCAmplitude,OSCRange,OSCWidth) VALUES (?, ?, ?, ?, ?, ?, ?)"
-                InsertCommand.CommandText = qry
+                InsertCommand.CommandText = "INSERT INTO RENBETO_WRITE (ArrayIndex,WriteCurrentFrom,WriteCurrentTo,ScalablePowerWDataRate,OSCAmplitude,OSCRange,OSCWidth) VALUES (?, ?, ?, ?, ?, ?, ?)"
                 ' OLE DB parameters are positional, so the names are ignored and the order of
                 ' these calls must match the column list.
                 InsertCommand.Parameters.Clear()
