@@ -52,7 +52,7 @@ Public Class clsShieldRes
 
                 ' Packs the two head-enable bits into 0 to 3 (EnableHead0 gives 1, EnableHead1
                 ' gives 2, both give 3); Finally hands this value back to SetRegBits.
-                RegValue0 = CShort(RegValue0 And 256) / 256 + 2 * (CShort(RegValue0 And 512) / 512)
+                RegValue0 = CShort(RegValue0 And New2xBarReg0.EnableHead0) / New2xBarReg0.EnableHead0 + 2 * (CShort(RegValue0 And New2xBarReg0.EnableHead1) / New2xBarReg0.EnableHead1)
                 .SetRegBits(clsShieldRes.New2xBarReg0.addr, clsShieldRes.New2xBarReg0.EnableHead0 Or clsShieldRes.New2xBarReg0.EnableHead1, 0)
 
                 ' Ground is changed only for the measurement; Finally puts back the value saved
