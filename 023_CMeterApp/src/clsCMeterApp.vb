@@ -295,8 +295,7 @@ Public Class clsCTest
             If Not dbReader.Read Then
                 dbReader.Close()
 
-                Dim cmdStr = "INSERT INTO " + myTableName + " (Setup) VALUES (" & Setup & ")"
-                Dim iCmdQ As New OleDbCommand(cmdStr, dbPTR)
+                Dim iCmdQ As New OleDbCommand("INSERT INTO " + myTableName + " (Setup) VALUES (" & Setup & ")", dbPTR)
                 iCmdQ.ExecuteNonQuery()
 
                 cmdQ.ExecuteNonQuery()
