@@ -123,8 +123,7 @@ Public Class Preamp
     ''' <remarks>5275 does not have a silicon rev register</remarks>
     Public ReadOnly Property ChipRev() As Short
         Get
-            Dim chiprevValue As Short = 0
-            ChipRev = chiprevValue
+            ChipRev = 0
         End Get
     End Property
 
