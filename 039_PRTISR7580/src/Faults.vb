@@ -42,7 +42,7 @@ Public Class HeadDetection
 
         Try
 #If Not siminterface Then
-            Dim ad5250 As Object = Main.Hdw
+            Dim qstHdw As Object = Main.Hdw
             headsel = Main.Pr.HeadSelect
             RFHDV = Main.Pr.RFHDV
             WFHDV = Main.Pr.WFHDV
@@ -77,9 +77,9 @@ Public Class HeadDetection
                     Pr.Headselect = head
                     Pr.ClearFaultRegister()
                     io.SetRegBits(&H1A, 4, 0)
-                    ad5250.PrWrRdMode = 1S
+                    qstHdw.PrWrRdMode = 1S
 
-                    If ad5250.PrFault <> 0S Then
+                    If qstHdw.PrFault <> 0S Then
                         ' Each flagged head sets its own bit. With heads 0 and 2 flagged, bhdv
                         ' = 1 + 4 = 5 and ihdc = 2.
                         bhdv = bhdv + 2 ^ head
@@ -94,13 +94,13 @@ Public Class HeadDetection
                         ' write/read mode. A fault value other than 1 counts the head as
                         ' flagged.
                         Pr.FHDEN = 1
-                        ad5250.OscSwitch = True
-                        ad5250.PrWrRdMode = 0S
-                        ad5250.PrWrRdMode = 1S
+                        qstHdw.OscSwitch = True
+                        qstHdw.PrWrRdMode = 0S
+                        qstHdw.PrWrRdMode = 1S
 
-                        ad5250.PrWrRdMode = 0S
+                        qstHdw.PrWrRdMode = 0S
 
-                        If ad5250.PrFault <> 1S Then
+                        If qstHdw.PrFault <> 1S Then
                             bhdv = bhdv + 2 ^ head
                             ihdc = ihdc + 1
                             If CBool(Pr.HdList.Rows.Item(head).Item(0)) Then
@@ -114,12 +114,12 @@ Public Class HeadDetection
                             io.SetRegBits(&H1A, 4, 1)
                             io.SetRegBits(&H1A, 8, 0)
                             Pr.ClearFaultRegister()
-                            ad5250.PrWrRdMode = 1S
+                            qstHdw.PrWrRdMode = 1S
                             ' Final check for this head, with RFHDV raised to 0.7. Only here
                             ' does an expected head that shows no fault give "FAIL".
                             Pr.RFHDV = 0.7
                             Pr.FHDEN = 1
-                            If ad5250.PrFault <> 0S Then
+                            If qstHdw.PrFault <> 0S Then
                                 bhdv = bhdv + 2 ^ head
                                 ihdc = ihdc + 1
                                 If CBool(Pr.HdList.Rows.Item(head).Item(0)) Then
@@ -135,7 +135,7 @@ Public Class HeadDetection
                             If RFHDV = 0 Then Pr.RFHDV = 0.5 Else Pr.RFHDV = RFHDV
                         End If
 
-                        ad5250.PrWrRdMode = 1S
+                        qstHdw.PrWrRdMode = 1S
                     End If
 
                 Next
@@ -144,7 +144,7 @@ Public Class HeadDetection
                 test.colResults.Item(1).AddResult("Binary Head Value", bhdv, CYCLE)
                 test.colResults.Item(1).AddResult("Head Map Comp", opt, CYCLE)
             Next
-            ad5250 = Nothing
+            qstHdw = Nothing
 #End If
         Catch ex As Exception
             Main.ExceptionHandler("Execute", ex, ID)
