@@ -11,13 +11,13 @@ Public Class FHDTest
 
         Dim FHDCollected As Single
 
-        Dim slot As iPreampIO
+        Dim io As iPreampIO
         Dim FHDTC As Single
         Dim FHDTCI As Single
         Dim temp_res As Single
         Dim fhden_temp As Integer
 
-        slot = Pr.InterfaceObj
+        io = Pr.InterfaceObj
 
         FHDTC = 0.01104
         FHDTCI = 0.0
@@ -29,10 +29,10 @@ Public Class FHDTest
         Pr.FHDEN = 1
         Pr.RFHDV = 0.9936
         For cntr = 1 To test.Cycles
-            slot.SetRegBits(9, &H3F, 8)
+            io.SetRegBits(9, &H3F, 8)
             ' For a register value of 100: 0.01104 * 72 * 100 + 0 = 79.488 Ohm; at 255 it is about
             ' 202.69 Ohm.
-            FHDCollected = FHDTC * 72 * slot.GetRegBits(6, 255) + FHDTCI
+            FHDCollected = FHDTC * 72 * io.GetRegBits(6, 255) + FHDTCI
             test.colResults.Item(1).AddResult("FHD Resistance (Ohm)", FHDCollected, cntr)
         Next cntr
 

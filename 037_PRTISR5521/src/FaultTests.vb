@@ -17,31 +17,31 @@ Public Class FaultTests
 
         Dim BitField As Integer
 
-        Dim slot As iPreampIO
+        Dim io As iPreampIO
 
-        slot = Pr.InterfaceObj
+        io = Pr.InterfaceObj
 
         'Turn on Osc to enable data readback
         Pr.Fault_BHV_Mode(1)
 
         ' &H8000 is the Integer 32768, too big for Int16; its two low bytes give the Short -32768,
         ' which carries only bit 15.
-        slot.SetRegBits(2, BitConverter.ToInt16(BitConverter.GetBytes(&H8000), 0), 1)    'Dummy Load (Prior to OscSwitch)
+        io.SetRegBits(2, BitConverter.ToInt16(BitConverter.GetBytes(&H8000), 0), 1)    'Dummy Load (Prior to OscSwitch)
         ' These register 2 bits match the fault flags reported below, plus &H4; &H2000 stays clear
         ' until the loop sets it.
-        slot.SetRegBits(2, &H4000, 1)
-        slot.SetRegBits(2, &H2000, 0)
-        slot.SetRegBits(2, &H1000, 1)
-        slot.SetRegBits(2, &H800, 1)
-        slot.SetRegBits(2, &H400, 1)
-        slot.SetRegBits(2, &H200, 1)
-        slot.SetRegBits(2, &H100, 1)
-        slot.SetRegBits(2, &H80, 1)
-        slot.SetRegBits(2, &H40, 1)
-        slot.SetRegBits(2, &H20, 1)
-        slot.SetRegBits(2, &H4, 1)
-        slot.SetRegBits(2, &H8, 1)
-        slot.SetRegBits(2, &H10, 1)
+        io.SetRegBits(2, &H4000, 1)
+        io.SetRegBits(2, &H2000, 0)
+        io.SetRegBits(2, &H1000, 1)
+        io.SetRegBits(2, &H800, 1)
+        io.SetRegBits(2, &H400, 1)
+        io.SetRegBits(2, &H200, 1)
+        io.SetRegBits(2, &H100, 1)
+        io.SetRegBits(2, &H80, 1)
+        io.SetRegBits(2, &H40, 1)
+        io.SetRegBits(2, &H20, 1)
+        io.SetRegBits(2, &H4, 1)
+        io.SetRegBits(2, &H8, 1)
+        io.SetRegBits(2, &H10, 1)
 
 
 
@@ -74,13 +74,13 @@ Public Class FaultTests
 
         For cntr = 1 To test.Cycles
             gTimer.Wait(1000)
-            BitsRead = slot.GetRegister(7)
+            BitsRead = io.GetRegister(7)
             Hdw.OscSwitch = True
             Hdw.PrWrRdMode = 0
             ' After the first cycle this bit stays set until the mask bits are cleared at the end.
-            slot.SetRegBits(2, &H2000, 1) 'Clear Read Error
+            io.SetRegBits(2, &H2000, 1) 'Clear Read Error
             ' ORing both reads keeps a flag seen in either read/write mode.
-            BitsRead = BitsRead Or slot.GetRegister(7)
+            BitsRead = BitsRead Or io.GetRegister(7)
             Hdw.PrWrRdMode = 1
 
             ' Each flag comes out 0 or 1: with BitsRead = &H1080, (&H1080 And &H80) / &H80 = 1
@@ -135,21 +135,21 @@ Public Class FaultTests
         Pr.Fault_BHV_Mode(0)
 
         'Remove dummy load
-        slot.SetRegBits(2, BitConverter.ToInt16(BitConverter.GetBytes(&H8000), 0), 0)
+        io.SetRegBits(2, BitConverter.ToInt16(BitConverter.GetBytes(&H8000), 0), 0)
         ' Clears every mask bit set before the loop, including &H2000 set inside it.
-        slot.SetRegBits(2, &H4000, 0)
-        slot.SetRegBits(2, &H2000, 0)
-        slot.SetRegBits(2, &H1000, 0)
-        slot.SetRegBits(2, &H800, 0)
-        slot.SetRegBits(2, &H400, 0)
-        slot.SetRegBits(2, &H200, 0)
-        slot.SetRegBits(2, &H100, 0)
-        slot.SetRegBits(2, &H80, 0)
-        slot.SetRegBits(2, &H40, 0)
-        slot.SetRegBits(2, &H20, 0)
-        slot.SetRegBits(2, &H4, 0)
-        slot.SetRegBits(2, &H10, 0)
-        slot.SetRegBits(2, &H8, 0)
+        io.SetRegBits(2, &H4000, 0)
+        io.SetRegBits(2, &H2000, 0)
+        io.SetRegBits(2, &H1000, 0)
+        io.SetRegBits(2, &H800, 0)
+        io.SetRegBits(2, &H400, 0)
+        io.SetRegBits(2, &H200, 0)
+        io.SetRegBits(2, &H100, 0)
+        io.SetRegBits(2, &H80, 0)
+        io.SetRegBits(2, &H40, 0)
+        io.SetRegBits(2, &H20, 0)
+        io.SetRegBits(2, &H4, 0)
+        io.SetRegBits(2, &H10, 0)
+        io.SetRegBits(2, &H8, 0)
 
     End Sub
 
