@@ -593,10 +593,10 @@ Public Class Preamp
             qst = Nothing
             qst = qstPtr
 
-            Dim DummyArray_tests As Object = qst.StaticTests
+            Dim staticTests As Object = qst.StaticTests
 
 
-            DummyArray_tests.colResultNames = Nothing
+            staticTests.colResultNames = Nothing
             Dim ex As Exception
             Try
 
@@ -634,34 +634,34 @@ Public Class Preamp
             ColSystemTestsNET.Clear()
 
 
-            clsPrTemplate.AddTest(ColSystemTestsNET, DummyArray_tests, New IdentificationTests())
+            clsPrTemplate.AddTest(ColSystemTestsNET, staticTests, New IdentificationTests())
 
-            clsPrTemplate.AddTest(colHdTestsNET, DummyArray_tests, New FaultTests())
-            clsPrTemplate.AddTest(colHdTestsNET, DummyArray_tests, New DBHVTest())
-            clsPrTemplate.AddTest(ColSystemTestsNET, DummyArray_tests, New VCCTests())
+            clsPrTemplate.AddTest(colHdTestsNET, staticTests, New FaultTests())
+            clsPrTemplate.AddTest(colHdTestsNET, staticTests, New DBHVTest())
+            clsPrTemplate.AddTest(ColSystemTestsNET, staticTests, New VCCTests())
 
-            clsPrTemplate.AddTest(ColSystemTestsNET, DummyArray_tests, New RDXRDYTests())
+            clsPrTemplate.AddTest(ColSystemTestsNET, staticTests, New RDXRDYTests())
 
-            clsPrTemplate.AddTest(colHdTestsNET, DummyArray_tests, New VCCHeadTests())
-            clsPrTemplate.AddTest(ColSystemTestsNET, DummyArray_tests, New TempTest())
+            clsPrTemplate.AddTest(colHdTestsNET, staticTests, New VCCHeadTests())
+            clsPrTemplate.AddTest(ColSystemTestsNET, staticTests, New TempTest())
             ' The test set depends on the ID read at this point: MDeviceTest is skipped on
             ' revision 3, and HMATest is added only there.
             If Pr.Revision <> 3 Then
-                clsPrTemplate.AddTest(ColSystemTestsNET, DummyArray_tests, New MDeviceTest())
+                clsPrTemplate.AddTest(ColSystemTestsNET, staticTests, New MDeviceTest())
             End If
 
-            clsPrTemplate.AddTest(colHdTestsNET, DummyArray_tests, New WriteRes())
-            clsPrTemplate.AddTest(colHdTestsNET, DummyArray_tests, New FHDTest())
+            clsPrTemplate.AddTest(colHdTestsNET, staticTests, New WriteRes())
+            clsPrTemplate.AddTest(colHdTestsNET, staticTests, New FHDTest())
 
             If Pr.Revision = 3 Then
-                clsPrTemplate.AddTest(ColSystemTestsNET, DummyArray_tests, New HMATest())
+                clsPrTemplate.AddTest(ColSystemTestsNET, staticTests, New HMATest())
             End If
 
-            clsPrTemplate.AddTest(colHdTestsNET, DummyArray_tests, New SensorTest())
+            clsPrTemplate.AddTest(colHdTestsNET, staticTests, New SensorTest())
 
             ' PassiveCompTests is added only on the "2001Plus" hardware model.
             If Hdw.HardwareModel = "2001Plus" Then
-                clsPrTemplate.AddTest(ColSystemTestsNET, DummyArray_tests, New PassiveCompTests())
+                clsPrTemplate.AddTest(ColSystemTestsNET, staticTests, New PassiveCompTests())
             End If
 
             PRExt.Initialize3(qst, PinArray, ExceptPinArray, ColSystemTestsNET, colHdTestsNET)
