@@ -447,11 +447,11 @@ Public Class Preamp
         Exit Sub
 
 vdPRBiasTestsSetTestPoints_Default_Handler:
-        Dim OldTestPointArr As Integer = RegValArr.LowerBound(1)
+        Dim TestPointArrMin As Integer = RegValArr.LowerBound(1)
         Dim TestPointArrMax As Integer = RegValArr.UpperBound(1)
         ' Each row holds register, mask and value in columns 0, 1 and 2, and rows are applied in
         ' order. Unknown event names return without effect.
-        For rowCnt = OldTestPointArr To TestPointArrMax
+        For rowCnt = TestPointArrMin To TestPointArrMax
             pIO.SetRegBits(CShort(RegValArr(rowCnt, 0)), CShort(RegValArr(rowCnt, 1)), CShort(RegValArr(rowCnt, 2)))
         Next
 
