@@ -17,10 +17,10 @@ Public Class RFHDTest
 
     Public Sub Execute(ByRef test As Object) Implements iPreampTest.Execute
         Dim io As iPreampIO = Pr.InterfaceObj
-        Dim k As Short = Pr.FHDEN, p As Single = Pr.RFHDP
+        Dim saveFHDEN As Short = Pr.FHDEN, saveRFHDP As Single = Pr.RFHDP
         Try
             Hdw.PrWrRdMode = PRRD
-            If p = 0 Then Pr.RFHDP = 15
+            If saveRFHDP = 0 Then Pr.RFHDP = 15
             Pr.FHDEN = 1
             For i As Integer = 1 To test.Cycles
                 io.SetRegBits(9, &H3FS, 8)
@@ -29,8 +29,8 @@ Public Class RFHDTest
         Catch ex As Exception
             ExceptionHandler("Execute", ex, ID)
         Finally
-            Pr.RFHDP = p
-            Pr.FHDEN = k
+            Pr.RFHDP = saveRFHDP
+            Pr.FHDEN = saveFHDEN
             Pr.Fault_BHV_Mode(0)
         End Try
     End Sub

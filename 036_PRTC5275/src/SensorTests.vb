@@ -16,7 +16,7 @@ Public Class SensorTests
 
     Public Sub Execute(ByRef test As Object) Implements iPreampTest.Execute
         Dim io As iPreampIO = Pr.InterfaceObj
-        Dim b As Single = Pr.SensBias, e As Short = Pr.SensEN, reading As Single
+        Dim saveSensBias As Single = Pr.SensBias, saveSensEN As Short = Pr.SensEN, reading As Single
         Try
             Hdw.PrWrRdMode = PRRD
             Pr.SensEN = 1
@@ -29,8 +29,8 @@ Public Class SensorTests
         Catch ex As Exception
             ExceptionHandler("Execute", ex, ID)
         Finally
-            Pr.SensBias = b
-            Pr.SensEN = e
+            Pr.SensBias = saveSensBias
+            Pr.SensEN = saveSensEN
             Pr.Fault_BHV_Mode(0)
         End Try
     End Sub
