@@ -37,7 +37,7 @@ Public Class FIFOCheck
                     ' is never compared.
                     Volts = CSng((VoltBuf(i - 1)) * 2 * 3.3696682464454977)
                     Field = CSng(Fieldbuf(i) / .FieldGain / .FieldDacGain)
-                    ' Only magnitudes are compared, so a sign flip from focus or Polarity does not
+                    ' Only magnitudes are compared, so a sign flip from polaritySign or Polarity does not
                     ' fail the check. The window is plus or minus IscTolerance.
                     If (Math.Abs(Field) > (Math.Abs(Volts) + IscTolerance)) Or (Math.Abs(Field) < (Math.Abs(Volts) - IscTolerance)) Then Pass = False
                 Next
@@ -53,18 +53,18 @@ Public Class FIFOCheck
             Dim i As Int16
             Const dacperquartet As Double = 0.0012207031250000000
 
-            Dim focus As Int16
+            Dim polaritySign As Int16
             With CurHdw
                 ' A FieldPolarity of 1 inverts the sign of every word.
                 If .FieldPolarity = 1 Then
-                    focus = -1
+                    polaritySign = -1
                 Else
-                    focus = 1
+                    polaritySign = 1
                 End If
 
                 ReDim fieldWord(UBound(buff))
                 For i = 0 To UBound(buff)
-                    fieldv = buff(i) / .FieldGain / .FieldDacGain * focus
+                    fieldv = buff(i) / .FieldGain / .FieldDacGain * polaritySign
                     ' For example, fieldv = 1.0 gives 1.0 / 0.001220703125 = 819.2, stored as 819.
                     ' CShort throws OverflowException beyond plus or minus 32767, before the clamp
                     ' below runs. The Catch reports it and nothing is written.
