@@ -78,7 +78,7 @@ Public Class FIFOCheck
                 .SetRegBits(&H30S, &H10S, &H10S)   ' disable WrData
                 .SetRegBits(&H30S, &H10S, 0)        ' enable writes to field register
                 ' Only the last word has bit 15 set.
-                fieldWord(UBound(fieldWord)) = CShort(fieldWord(UBound(fieldWord)) Or &H8000S)
+                fieldWord(UBound(fieldWord)) = fieldWord(UBound(fieldWord)) Or &H8000S
                 .SetRegBlock(&H20S, fieldWord, 5)      'transfer data to reg. 4
             End With
         Catch ex As Exception
@@ -115,7 +115,7 @@ Public Class FIFOCheck
                 ' amount, so the requested number of samples is still averaged. With Avg = 10 and
                 ' AdcpulseRead = 3, Avg becomes 13 and samples 3 to 12 of each block are averaged.
                 AdcpulseRead = CShort(.MagnetResp / 1000 / (((.MeasADCConvertTime) / 1000000) + ((.GetADCSettleTime) / 10000000)) + 0.5)
-                Avg = CShort(Avg + AdcpulseRead)
+                Avg = Avg + AdcpulseRead
 
                 ' Holds one block of Avg raw samples for each of the UBound + 1 field points.
                 ReDim VoltBufR(((UBound(Fieldbuf)) * Avg) + Avg)
@@ -141,11 +141,11 @@ Public Class FIFOCheck
                 TempV = 0
 
                 For i = AdcPulseWrite To UBound(AdcRaw) - 1 Step FifoReadI
-                    AdcRaw(i) = CShort(CInt((AdcRaw(i)) And (MaxAdcCode - 1)))
+                    AdcRaw(i) = CShort((AdcRaw(i)) And (MaxAdcCode - 1))
                     ' Sign-extends a code with the half-scale bit set. For example, with
                     ' MaxAdcCode = 4096, code 4095 becomes -1.
                     If CBool(AdcRaw(i) And CShort(MaxAdcCode \ 2)) Then AdcRaw(i) = CShort(AdcRaw(i) - MaxAdcCode)
-                    VoltBufR(j) = CDbl(AdcRaw(i) / ADCLSB)
+                    VoltBufR(j) = AdcRaw(i) / ADCLSB
                     If Math.Abs(VoltBufR(j)) > TempV Then
                         TempV = VoltBufR(j)
                     End If
@@ -163,7 +163,7 @@ Public Class FIFOCheck
                     For j = AdcpulseRead To Avg - 1
                         VoltBuf(j2) = VoltBuf(j2) + CSng(VoltBufR(i + j))
                     Next
-                    VoltBuf(j2) = VoltBuf(j2) / CShort(Avg - AdcpulseRead)
+                    VoltBuf(j2) = VoltBuf(j2) / (Avg - AdcpulseRead)
                     VoltBuf(j2) = VoltBuf(j2) * Polarity
                     j2 += 1
                 Next
