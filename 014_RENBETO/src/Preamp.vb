@@ -242,8 +242,8 @@ Public Class Preamp
                 Next
                 ' Register 19 holds the width in the high nibble and the amplitude below it.
                 ' Register 18 holds the range, the rate flag in bit 7, and the current step.
-                Me.pIO.SetRegBits(19, 255, CShort(OSCWidth Or OSCAmp))
-                Me.pIO.SetRegBits(18, 255, CShort(OSCRange Or rate Or RegVal))
+                Me.pIO.SetRegBits(19, 255, OSCWidth Or OSCAmp)
+                Me.pIO.SetRegBits(18, 255, OSCRange Or rate Or RegVal)
             End If
 
         End Set
