@@ -499,9 +499,9 @@ Module Main
                                 ByVal ex As Exception, _
                                 ByVal ErrSource As String)
         ' MsgBox is modal and blocks the calling thread until the operator closes it. The title
-        ' comes from ex.Source, and ex must not be Nothing. Chr(13) breaks the message and stack
+        ' comes from ex.Source, and ex must not be Nothing. vbCr breaks the message and stack
         ' trace onto separate lines.
-        MsgBox("[" & FuncName & "] " & ex.Message & Chr(13) & ex.StackTrace & Chr(13), , ex.Source)
+        MsgBox("[" & FuncName & "] " & ex.Message & vbCr & ex.StackTrace & vbCr, , ex.Source)
 
     End Sub
 End Module
