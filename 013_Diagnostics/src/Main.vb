@@ -442,7 +442,7 @@ Module Main
     Public Sub ExceptionHandler(ByVal ex As System.Exception, ByVal FuncName As String)
 
         If Not (qst Is Nothing) Then
-            qst.UserMsgBox(ex.Message & vbCr & ex.StackTrace & vbCr, 0, AssyTitle, 0)
+            qst.UserMsgBox(ex.Message & vbCr & ex.StackTrace & vbCr, MsgBoxStyle.OkOnly, AssyTitle, 0)
         Else
             MsgBox("[" & FuncName & "] " & ex.Message & vbCr & ex.StackTrace & vbCr, , AssyTitle)
         End If
