@@ -22,7 +22,7 @@ Public Class DBHVTest
 
         Try
             deltaV = 0.94
-            Hdw.PrWrRdMode = 1S
+            Hdw.PrWrRdMode = PRRD
             Pr.PreampABHV(False)
 
 

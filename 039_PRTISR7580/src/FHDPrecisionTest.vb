@@ -35,7 +35,7 @@ Public Class FHDPrecisionTest
 
             Pr.Fault_BHV_Mode(1)
 
-            Hdw.PrWrRdMode = 1S
+            Hdw.PrWrRdMode = PRRD
 
             ' A zero setting is replaced by 0.5 for the run. The saved zero is written back in
             ' Finally.

@@ -30,7 +30,7 @@ Public Class FHDTest
 
             Pr.Fault_BHV_Mode(1)
 
-            Hdw.PrWrRdMode = 1S
+            Hdw.PrWrRdMode = PRRD
 
             For i = 1 To test.Cycles
 

@@ -42,8 +42,8 @@ Imports System.Runtime.InteropServices
                 ' Mode 0 then mode 1 with the oscillator on leaves the chip in the mode checked as
                 ' "Read Fault".
                 Hdw.OscSwitch = True
-                Hdw.PrWrRdMode = 0
-                Hdw.PrWrRdMode = 1
+                Hdw.PrWrRdMode = PRWR
+                Hdw.PrWrRdMode = PRRD
                 Hdw.OscSwitch = False
                 i = Hdw.PrFault
                 l = p.GetRegister(24)
@@ -57,7 +57,7 @@ Imports System.Runtime.InteropServices
                 test.colResults(1).AddResult("Read Fault Reg", m, k)
                 Pr.ClearFaultRegister()
                 Hdw.OscSwitch = True
-                Hdw.PrWrRdMode = 0
+                Hdw.PrWrRdMode = PRWR
                 j = Hdw.PrFault
                 l = p.GetRegister(24)
                 ' "Fault Register" records every bit seen in either mode, e.g. read 4 Or write 1
@@ -74,7 +74,7 @@ Imports System.Runtime.InteropServices
                 Pr.FHDEN = 0
                 Pr.SensEN = 0
                 Hdw.OscSwitch = False
-                Hdw.PrWrRdMode = 1 ' currently does not matter open  or not.
+                Hdw.PrWrRdMode = PRRD ' currently does not matter open  or not.
             Next
             p.SetRegBits(26, 255, 255)
         Catch ex As Exception
@@ -84,7 +84,7 @@ Imports System.Runtime.InteropServices
             ' threw.
             With Hdw
                 .OscSwitch = False
-                .PrWrRdMode = 1 ' currently does not matter open  or not.
+                .PrWrRdMode = PRRD ' currently does not matter open  or not.
             End With
             Pr.ClearFaultRegister()
             ' Powers up before the saved values are written back.

@@ -77,7 +77,7 @@ Public Class HeadDetection
                     Pr.Headselect = head
                     Pr.ClearFaultRegister()
                     io.SetRegBits(&H1A, 4, 0)
-                    qstHdw.PrWrRdMode = 1S
+                    qstHdw.PrWrRdMode = PRRD
 
                     If qstHdw.PrFault <> 0S Then
                         ' Each flagged head sets its own bit. With heads 0 and 2 flagged, bhdv
@@ -95,10 +95,10 @@ Public Class HeadDetection
                         ' flagged.
                         Pr.FHDEN = 1
                         qstHdw.OscSwitch = True
-                        qstHdw.PrWrRdMode = 0S
-                        qstHdw.PrWrRdMode = 1S
+                        qstHdw.PrWrRdMode = PRWR
+                        qstHdw.PrWrRdMode = PRRD
 
-                        qstHdw.PrWrRdMode = 0S
+                        qstHdw.PrWrRdMode = PRWR
 
                         If qstHdw.PrFault <> 1S Then
                             bhdv = bhdv + 2 ^ head
@@ -114,7 +114,7 @@ Public Class HeadDetection
                             io.SetRegBits(&H1A, 4, 1)
                             io.SetRegBits(&H1A, 8, 0)
                             Pr.ClearFaultRegister()
-                            qstHdw.PrWrRdMode = 1S
+                            qstHdw.PrWrRdMode = PRRD
                             ' Final check for this head, with RFHDV raised to 0.7. Only here
                             ' does an expected head that shows no fault give "FAIL".
                             Pr.RFHDV = 0.7
@@ -135,7 +135,7 @@ Public Class HeadDetection
                             If RFHDV = 0 Then Pr.RFHDV = 0.5 Else Pr.RFHDV = RFHDV
                         End If
 
-                        qstHdw.PrWrRdMode = 1S
+                        qstHdw.PrWrRdMode = PRRD
                     End If
 
                 Next

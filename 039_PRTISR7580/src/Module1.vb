@@ -84,7 +84,7 @@ Public Class SensorTests
             sensorYLevel = 0.035
 
             'turn sensor on
-            Hdw.PrWrRdMode = 1
+            Hdw.PrWrRdMode = PRRD
             ' Captures the original bias and enable before the loop changes them, so the Finally
             ' block can restore them.
             SensBias0 = Pr.SensBias
