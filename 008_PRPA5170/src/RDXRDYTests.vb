@@ -24,9 +24,9 @@ Public Class RDXRDYTests
             System.Windows.Forms.Application.DoEvents()
             ' The mux must be set before each ADC read: channel 6 feeds RDx and channel 7 feeds
             ' RDy.
-            Hdw.VoltSenseMux = 6
+            Hdw.VoltSenseMux = SRCRDX
             RDx = Hdw.HReadADC(True, 10, 100)
-            Hdw.VoltSenseMux = 7
+            Hdw.VoltSenseMux = SRCRDY
             RDy = Hdw.HReadADC(True, 10, 100)
             test.colResults(1).AddResult("RDx (V)", RDx, i)
             test.colResults(1).AddResult("RDy (V)", RDy, i)
