@@ -23,9 +23,9 @@ Public Class RDXRDYTests
         For i = 1 To test.Cycles
 
             'for test 230 Read RDX
-            Hdw.VoltSenseMux = 6
+            Hdw.VoltSenseMux = SRCRDX
             val1 = Hdw.HReadADC(True, 10, 100) ' read RDX
-            Hdw.VoltSenseMux = 7
+            Hdw.VoltSenseMux = SRCRDY
             val2 = Hdw.HReadADC(True, 10, 100) ' read RDY
 
             Call test.colResults.Item(1).AddResult("RDx (V)", val1, i)
