@@ -69,10 +69,10 @@ Public Class IOCheck
         IOTestPass = True
 
         With CurHdw
-            .SetRegBits(&HA0, 1S << DataBits(1), 1S << (DataBits(1) * TriStateData(j)))
-            .SetRegBits(&HA0, 1S << DataBits(3), 1S << (DataBits(3) * TriStateData(0)))
-            .SetRegBits(&HA0, 1S << DataBits(3), 1S << (DataBits(3) * TriStateData(1)))
-            .SetRegBits(&HA0, 1S << DataBits(3), 1S << (DataBits(3) * TriStateData(0)))
+            .SetRegBits(HSACNTRLREGWRT, 1S << DataBits(1), 1S << (DataBits(1) * TriStateData(j)))
+            .SetRegBits(HSACNTRLREGWRT, 1S << DataBits(3), 1S << (DataBits(3) * TriStateData(0)))
+            .SetRegBits(HSACNTRLREGWRT, 1S << DataBits(3), 1S << (DataBits(3) * TriStateData(1)))
+            .SetRegBits(HSACNTRLREGWRT, 1S << DataBits(3), 1S << (DataBits(3) * TriStateData(0)))
 
 
             For i = 0 To 7
@@ -81,16 +81,16 @@ Public Class IOCheck
                     ' The SDATA entry (bit 1) drives RW (bit 0) to the test level, then pulses bit
                     ' 1 low-high-low before reading back.
                     If i = 3 Then
-                        .SetRegBits(&HA0, 1S << DataBits(0), (1S << DataBits(0)) * TriStateData(j))
-                        .SetRegBits(&HA0, 1S << DataBits(i), (1S << DataBits(i)) * TriStateData(0))
-                        .SetRegBits(&HA0, 1S << DataBits(i), (1S << DataBits(i)) * TriStateData(1))
-                        .SetRegBits(&HA0, 1S << DataBits(i), (1S << DataBits(i)) * TriStateData(0))
+                        .SetRegBits(HSACNTRLREGWRT, 1S << DataBits(0), (1S << DataBits(0)) * TriStateData(j))
+                        .SetRegBits(HSACNTRLREGWRT, 1S << DataBits(i), (1S << DataBits(i)) * TriStateData(0))
+                        .SetRegBits(HSACNTRLREGWRT, 1S << DataBits(i), (1S << DataBits(i)) * TriStateData(1))
+                        .SetRegBits(HSACNTRLREGWRT, 1S << DataBits(i), (1S << DataBits(i)) * TriStateData(0))
                     ElseIf i = 5 Then
-                        .SetRegBits(&HA0, 1024, 1024 * TriStateData(j))
+                        .SetRegBits(HSACNTRLREGWRT, 1024, 1024 * TriStateData(j))
                     ElseIf i = 6 Then
-                        .SetRegBits(&HA0, 4096, 4096 * TriStateData(j))
+                        .SetRegBits(HSACNTRLREGWRT, 4096, 4096 * TriStateData(j))
                     Else
-                        .SetRegBits(&HA0, 1S << DataBits(i), (1S << DataBits(i)) * TriStateData(j))
+                        .SetRegBits(HSACNTRLREGWRT, 1S << DataBits(i), (1S << DataBits(i)) * TriStateData(j))
                     End If
 
                     ' Negating turns a -1 readback into 1, so it can be compared with the level
@@ -112,10 +112,10 @@ Public Class IOCheck
 
                 ' After the SDATA entry, RW is returned low and the same pulse is repeated.
                 If i = 3 Then
-                    .SetRegBits(&HA0, 1S << DataBits(0), (1S << DataBits(0)) * TriStateData(0))
-                    .SetRegBits(&HA0, 1S << DataBits(i), (1S << DataBits(i)) * TriStateData(0))
-                    .SetRegBits(&HA0, 1S << DataBits(i), (1S << DataBits(i)) * TriStateData(1))
-                    .SetRegBits(&HA0, 1S << DataBits(i), (1S << DataBits(i)) * TriStateData(0))
+                    .SetRegBits(HSACNTRLREGWRT, 1S << DataBits(0), (1S << DataBits(0)) * TriStateData(0))
+                    .SetRegBits(HSACNTRLREGWRT, 1S << DataBits(i), (1S << DataBits(i)) * TriStateData(0))
+                    .SetRegBits(HSACNTRLREGWRT, 1S << DataBits(i), (1S << DataBits(i)) * TriStateData(1))
+                    .SetRegBits(HSACNTRLREGWRT, 1S << DataBits(i), (1S << DataBits(i)) * TriStateData(0))
                 End If
 
 

@@ -51,7 +51,7 @@ Public Class IOCheckPlus
                     For i = 0 To IOArray.Count - 1 'set all tristate bits on diagnostic reg
                         pass = False
                         'set bit hi
-                        CurHdw.SetRegBits(&HA0, 1S << (IOArray(i).Pin And &HF), 1S << (IOArray(i).Pin And &HF))
+                        CurHdw.SetRegBits(HSACNTRLREGWRT, 1S << (IOArray(i).Pin And &HF), 1S << (IOArray(i).Pin And &HF))
                         'release tristate bit
                         CurHdw.SetRegBits(&H0, &H8000S, 0)
                         'force data bits
@@ -62,7 +62,7 @@ Public Class IOCheckPlus
                         ' least 4 and the low read is at most 1, so both checks must succeed.
                         If v >= 4 Then pass = True
                         'set bit lo
-                        CurHdw.SetRegBits(&HA0, 1S << (IOArray(i).Pin And &HF), 0)
+                        CurHdw.SetRegBits(HSACNTRLREGWRT, 1S << (IOArray(i).Pin And &HF), 0)
                         'read input pin on card
                         v = CurHdw.HReadADC(0, 1, 100) / 4S
                         If v > 1 Then pass = False
