@@ -42,14 +42,13 @@ Public Class clsG2IO
             CurHdw.SerialEnable(1S, -1)
             Try
                 CurHdw.SerialWrite(preamblebuf)
-                ' Uses the same values as HSACNTRLREGWRT and HSASERCLK. The bit is cleared between
-                ' preamble and payload and set again after the transfer.
-                CurHdw.SetRegBits(&HA0S, &H4S, 0)
+                ' The clock bit is cleared between preamble and payload and set again after the transfer.
+                CurHdw.SetRegBits(HSACNTRLREGWRT, HSASERCLK, 0)
                 CurHdw.SerialWrite(buf)
             Finally
                 CurHdw.SerialEnable(1S, 0)
             End Try
-            CurHdw.SetRegBits(&HA0S, &H4S, &H4S)
+            CurHdw.SetRegBits(HSACNTRLREGWRT, HSASERCLK, HSASERCLK)
         Catch ex As Exception
             ExceptionHandler(ex, "SetRegister", "")
         End Try
@@ -61,13 +60,13 @@ Public Class clsG2IO
             CurHdw.SerialEnable(1S, -1)
             Try
                 CurHdw.SerialWrite(preamblebuf)
-                CurHdw.SetRegBits(&HA0S, &H4S, 0)
+                CurHdw.SetRegBits(HSACNTRLREGWRT, HSASERCLK, 0)
                 CurHdw.SerialWrite(addrbuf)
                 CurHdw.SerialRead(rdbuf)
             Finally
                 CurHdw.SerialEnable(1S, 0)
             End Try
-            CurHdw.SetRegBits(&HA0S, &H4S, &H4S)
+            CurHdw.SetRegBits(HSACNTRLREGWRT, HSASERCLK, HSASERCLK)
         Catch ex As Exception
             ExceptionHandler(ex, "GetRegister", "")
         End Try
