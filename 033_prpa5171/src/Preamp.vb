@@ -244,7 +244,7 @@ Public Class Preamp
             pIO.SetRegBits(cnt, &HFFFFS, If(cnt = 11, 128, 0))
         Next
         pIO.SetRegBits(Reg9.addr, Reg9.ModePol, 1)
-        pIO.SetRegBits(Reg0.addr, &HE000S, 2)
+        pIO.SetRegBits(Reg0.addr, Reg0.RDZIN, 2)
         pIO.SetRegBits(RegD.addr, &HF8S, 31)
         pIO.SetRegBits(Reg4.addr, Reg4.xSLP, 1)
         IdleMode(0)
