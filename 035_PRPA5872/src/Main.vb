@@ -768,8 +768,8 @@ Module Main
     ''' True means the check failed, so the caller passes the failing condition, not the passing
     ''' one.
     ''' </summary>
-    Public Function iftrueFailStr(ByVal p1 As Boolean) As String
-        If p1 Then
+    Public Function iftrueFailStr(ByVal failed As Boolean) As String
+        If failed Then
             Return (FailString)
         Else
             Return (OKString)
