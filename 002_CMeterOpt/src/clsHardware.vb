@@ -225,7 +225,7 @@ Public Class clsHardware
         Dim bGainComplete As Boolean
         Dim bPrevRead As Boolean
         Dim fGainPrev As Single
-        Dim sngAttVal As Single
+        Dim fOffset0Prev As Single
         Dim coffset As Single
         Dim MeasVal(1) As Double, RealVal(1) As Double
         Dim Offs As Double
@@ -239,7 +239,7 @@ Public Class clsHardware
             ' used for calibration.
             ReDim mvarCableOffsets(UBound(mvarCableOffsets))
             fGainPrev = CapGain
-            sngAttVal = CapOffset(0)
+            fOffset0Prev = CapOffset(0)
             coffset = CapOffset(4)
             bPrevRead = True
             ' A neutral gain and zero offsets make GetCapacitance return raw counts for the
@@ -294,7 +294,7 @@ Public Class clsHardware
         Finally
             ' On failure the gain, the channel 0 parasitic and the reference offset are put back. These setters
             ' change only the EEPROM image.
-            If bGainComplete = False AndAlso bPrevRead Then CapGain = fGainPrev : CapOffset(0) = sngAttVal : CapOffset(4) = coffset
+            If bGainComplete = False AndAlso bPrevRead Then CapGain = fGainPrev : CapOffset(0) = fOffset0Prev : CapOffset(4) = coffset
         End Try
     End Sub
 
