@@ -357,13 +357,13 @@ Public Class clsHardware
                 ' NaN marks a channel as not measured in this run.
                 LastRawCapValues(i) = Single.NaN
                 LastRawResValues(i) = Single.NaN
-                offset = 8 'REGs.ResultSize
+                offset = REGs.ResultSize
                 If (LastMask(i) <> 0) Then
                     ReDim CRResp(3)
                     ' Each channel's result block is 8 bytes starting at register 72. Bytes 0-1
                     ' are the cap mantissa, 2-3 the divisor and 4-7 the resistance, so channel 4
                     ' starts at 104.
-                    SerialRead(72S + i * offset, CRResp)
+                    SerialRead(REGs.Result0 + i * offset, CRResp)
                     Dim DivFactor As Integer = CRResp(3) * 256 + CRResp(2)
                     Dim Cap As Integer = CRResp(1) * 256 + CRResp(0)
                     ' Unless feature bit 1 is set, bit 15 of the mantissa is forced on; for
@@ -383,7 +383,7 @@ Public Class clsHardware
                 End If
                 If (LastMask(i) And REGBits.MaskMeas_r) <> 0 Then
                     ReDim CRResp(3)
-                    SerialRead(72S + i * offset + 4, CRResp)
+                    SerialRead(REGs.Result0 + i * offset + REGBits.Result_ROffs, CRResp)
                     ' Bit 7 of the top byte flags a resistance overflow. Bit 0 supplies count bit
                     ' 24, giving a 25-bit count.
                     If CRResp(3) And &H80S Then
