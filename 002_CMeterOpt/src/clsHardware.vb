@@ -307,8 +307,8 @@ Public Class clsHardware
             ' A resistance request sets bit 128 and also bit 1, because resistance is divided by
             ' that channel's capacitance.
             If (RMask And BitMask) <> 0 Then REGs(i) = REGs(i) Or &H81S
-            If (SmallCMask And BitMask) <> 0 Then REGs(i) = REGs(i) Or &H10S
-            If (CMask And BitMask) <> 0 Then REGs(i) = REGs(i) Or &H1S
+            If (SmallCMask And BitMask) <> 0 Then REGs(i) = REGs(i) Or REGBits.MaskMeas_CCRef
+            If (CMask And BitMask) <> 0 Then REGs(i) = REGs(i) Or REGBits.MaskMeas_c
             ' LastMask records which result blocks LoadResultsNew must read and whether the
             ' reference was included.
             LastMask(i) = REGs(i)
@@ -317,7 +317,7 @@ Public Class clsHardware
         ' The mask bytes fill registers 64..68, the timeout step goes to 69, and the final 1 lands
         ' in CMDReg (70) as MStart. That one write therefore also starts the measurement.
         REGs(5) = mvarResTimeout
-        REGs(6) = &H1S
+        REGs(6) = REGBits.CMDReg_MStart
         SerialWrite(clsHardware.REGs.MASKMeas, REGs)
         MeasState = MeasStates.Started
     End Sub
