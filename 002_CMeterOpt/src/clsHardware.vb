@@ -473,7 +473,7 @@ Public Class clsHardware
                 .AddItem("Features", "0")
             End With
             ' Field 3 is the CRC field (BRDCRC).
-            EEMain.CRCField = 3
+            EEMain.CRCField = eeFields.BRDCRC
             If Not qst.QSTHardware Is Nothing Then
                 Dim eeold As EEPROM
                 Try
