@@ -467,7 +467,7 @@ Public Class clsCTest
                 MyMesgBox("Reference capacitor value changed signficantly [" & Math.Round(RefC_NF, 3) & " vs " & _
                           Math.Round(CMeterHDW.GetRefCapnF, 3) & "]. The capacitance meter module may be broken. Please contact VELVOVO", _
                           MsgBoxStyle.OkCancel, "CMeterApp", Not VerifiedCalOnce)
-                errC = -4
+                errC = ErrCodeInfo.eTestInfo.ettTestGradingError
             End If
 
             If MeasMask.Count < 4 Then CaptMask = CaptMask And (Not 16)
