@@ -118,12 +118,12 @@ Public Class TempCheck
     Private Sub open_temp_relay(ByVal relay_state As Short)
         With CurHdw
             .MiscIO(0)
-            .SetRegBits(160, 1, 1 * relay_state)
+            .SetRegBits(HSACNTRLREGWRT, 1, 1 * relay_state)
             ' The 0, 2, 0 writes pulse the bit of value 2 once, after the bit of value 1 is
             ' already set.
-            .SetRegBits(160, 2, 0)
-            .SetRegBits(160, 2, 2)
-            .SetRegBits(160, 2, 0)
+            .SetRegBits(HSACNTRLREGWRT, 2, 0)
+            .SetRegBits(HSACNTRLREGWRT, 2, 2)
+            .SetRegBits(HSACNTRLREGWRT, 2, 0)
             .MiscIO(4 * relay_state)
         End With
     End Sub
