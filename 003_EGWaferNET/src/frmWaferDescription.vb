@@ -15,7 +15,7 @@ Friend Class frmWaferDescription
     End Sub
 
 
-    'SCR #324 Change Combo box to return productionOrder as 1 (Row->Col) or 0 (Col>Row)
+    'The combo box returns productionOrder as 1 (Row->Col) or 0 (Col>Row)
     'Emulates Question 6 in Standard Probe Setup
     Private Sub cmbProdOrder_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbProdOrder.SelectedIndexChanged
 
