@@ -974,7 +974,7 @@ Public Class clsProber
         If Len(strResponse) Then
             ' Returns 0 when the reply is empty or the text after its first character is not a
             ' number.
-            If Single.TryParse(CStr(Right(strResponse, Len(strResponse) - 1)), ZPos) Then ReadZPos = ZPos
+            If Single.TryParse(Right(strResponse, Len(strResponse) - 1), ZPos) Then ReadZPos = ZPos
         End If
 
         If BlnLogErrors Then LogErrors("ReadZPos (" & strResponse & ") <<<<<", False, "")
