@@ -61,7 +61,7 @@ Public Class clsInterface
     ''' </summary>
     Public Function GetRegBits(ByVal addr As UShort, ByVal mask As UShort) As UShort
         Dim Ltmp As UShort
-        Ltmp = CType(GetRegister(addr) And mask, UShort)
+        Ltmp = GetRegister(addr) And mask
         While (mask And 1) = 0
             mask >>= 1
             Ltmp >>= 1
@@ -76,13 +76,13 @@ Public Class clsInterface
     ''' </summary>
     Public Sub SetRegister(ByVal addr As UShort, ByVal data As UShort)
         If addr <= 255 Then RegImage(addr) = data
-        USB.SingleWrite(CType(AddrShifter + addr, UShort), data)
+        USB.SingleWrite(AddrShifter + addr, data)
     End Sub
 
     Public Function GetImageBits(ByVal addr As UShort, ByVal mask As UShort) As UShort
         Dim LTmp As UShort
 
-        LTmp = CType(getImage(addr) And mask, UShort)
+        LTmp = getImage(addr) And mask
         While ((mask And 1) = 0)
             mask >>= 1
             LTmp >>= 1
@@ -93,13 +93,13 @@ Public Class clsInterface
     ''' No range check: addresses above 255 throw.
     ''' </summary>
     Public Function GetImage(ByVal addr As UShort) As UShort
-        GetImage = CType(RegImage(addr), UShort)
+        GetImage = RegImage(addr)
     End Function
 
 
     Public Function GetRegister(ByVal addr As UShort) As UShort
         GetRegister = CType(0, UShort)
-        USB.SingleRead(CType(AddrShifter + addr, UShort), GetRegister)
+        USB.SingleRead(AddrShifter + addr, GetRegister)
     End Function
 
     ''' <summary>
@@ -113,14 +113,14 @@ Public Class clsInterface
         Dim DatShift As UShort
 
         If addr <= 255 Then
-            RegImage(addr) = CType((RegImage(addr) And Not mask), UShort)
+            RegImage(addr) = RegImage(addr) And Not mask
             maskshift = mask
             DatShift = V
             While ((maskshift And 1) = 0)
                 maskshift >>= 1
                 DatShift <<= 1
             End While
-            RegImage(addr) = CType(RegImage(addr) Or DatShift, UShort)
+            RegImage(addr) = RegImage(addr) Or DatShift
             SetRegister(addr, RegImage(addr))
         End If
     End Sub
@@ -129,7 +129,7 @@ Public Class clsInterface
     ''' </summary>
     Public Sub GetRegBlock(ByVal addr As UShort, ByRef buffer() As UShort)
         Try
-            USB.BurstFifoRead(CType(AddrShifter + addr, UShort), buffer, 1)
+            USB.BurstFifoRead(AddrShifter + addr, buffer, 1)
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "GetRegBlock")
         End Try
@@ -141,7 +141,7 @@ Public Class clsInterface
     ''' </summary>
     Public Sub SetRegBlock(ByVal addr As UShort, ByRef buffer() As UShort)
         Try
-            USB.BurstFifoWrite(CType(addr + AddrShifter, UShort), buffer, 1)
+            USB.BurstFifoWrite(addr + AddrShifter, buffer, 1)
             If addr <= 255 Then
                 'Only mirror FPGA registers
                 RegImage(addr) = buffer(UBound(buffer))

@@ -133,7 +133,7 @@ Public Class clsPowerSupply
         GetPSStatus = 0S
         For i = 0 To UBound(Larr)
             If Larr(i) > 0 Then
-                GetPSStatus = CType(GetPSStatus Or &H1US << (i And &HFS), UShort)
+                GetPSStatus = GetPSStatus Or &H1US << (i And &HFS)
             End If
         Next
         mvarReg.QSTMaster = mvarReg.QSTMaster   'Restart read registers
