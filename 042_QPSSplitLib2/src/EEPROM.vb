@@ -633,7 +633,7 @@ Public Class EEPROM
                 EEImg.Rows.Item(fieldnum)(2) = ""
                 stopeeprom = 0
                 Do While stopeeprom <= 7
-                    EEImg.Rows.Item(fieldnum)(2) = CType(EEImg.Rows.Item(fieldnum)(2).ToString() & Chr(EEGetByte(byteBuffer, byteloop)), String)
+                    EEImg.Rows.Item(fieldnum)(2) = EEImg.Rows.Item(fieldnum)(2).ToString() & Chr(EEGetByte(byteBuffer, byteloop))
 
                     stopeeprom += 1S
                 Loop
@@ -671,7 +671,7 @@ Public Class EEPROM
                         ' Unnamed data past the table is kept as a placeholder row named "[n]"
                         ' with width 8. Code elsewhere stops at the first name that starts with
                         ' "[".
-                        EEImg.Rows.Add("[" & fieldnum & "]", "", "")(4) = CType(8S, Short)
+                        EEImg.Rows.Add("[" & fieldnum & "]", "", "")(4) = 8S
                     End If
                     EEImg.Rows(fieldnum)(2) = Strg
                 End If
@@ -719,7 +719,7 @@ Public Class EEPROM
             ' An all-&HFF or all-zero CRC field counts as unprogrammed. It passes only if field 0
             ' starts with a printable character (33..126). An empty field 0 makes Asc throw, and
             ' the method returns FAILED without updating Initialized.
-            If CType(EEImg.Rows(CRCField)(2).ToString(), String) = STRING255 Or CType(EEImg.Rows(CRCField)(2).ToString(), String) = STRING0 Then 'No Data - Uninitialized EEPROM
+            If EEImg.Rows(CRCField)(2).ToString() = STRING255 Or EEImg.Rows(CRCField)(2).ToString() = STRING0 Then 'No Data - Uninitialized EEPROM
                 'Assume good if the first character is not weird... something was read...
                 If Asc(Left((EEImg.Rows.Item(0)(2).ToString), 1)) > 32 And Asc(Left((EEImg.Rows.Item(0)(2).ToString), 1)) < 127 Then
                     Result = True
@@ -1073,20 +1073,20 @@ Public Class EEPROM
                         ' chip goes on to the next byte.
                         objIF.SetRegBlockRaw(Address, TXB, 0S)
 
-                        fieldrow(2) = CType(fieldrow(2).ToString() & Chr(EEGetByte(RXB, 0S)), String)
+                        fieldrow(2) = fieldrow(2).ToString() & Chr(EEGetByte(RXB, 0S))
 
                     Next
 
 
                     ' firstblank stays True only while every field read so far was eight zero
                     ' bytes.
-                    If CType(fieldrow(2).ToString(), String) <> STRING0 Then
+                    If fieldrow(2).ToString() <> STRING0 Then
                         firstblank = False
                     End If
                     ' Reading stops on three conditions. An &HFF field past the named rows is
                     ' dropped and ends the read. An &HFF field at the last named row ends it. An
                     ' all-zero read up to the last named row also ends it.
-                    If CType(fieldrow(2).ToString(), String) = STRING255 Then
+                    If fieldrow(2).ToString() = STRING255 Then
 
                         If 32 * loopcount + msgsize > lastFieldIdx Then
                             checkforfinish = True
@@ -1099,7 +1099,7 @@ Public Class EEPROM
                     ElseIf 32 * loopcount + msgsize = lastFieldIdx And firstblank Then
                         checkforfinish = True
                     End If
-                    bytecount += CShort(8S)
+                    bytecount += 8S
                     If checkforfinish Then Exit For
                 Next
                 ' The closing read is followed by a 1 (no acknowledge) and a stop. The bus is

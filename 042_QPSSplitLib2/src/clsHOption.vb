@@ -115,7 +115,7 @@ Public Class clsHOption
                 Dim tvar As Single
                 tvar = Me.curHDW.GetMagnetTimeConstant(0)
                 If tvar < 1 Then tvar = 1
-                HQST.MainBoardParameters.MainEE.EESetField(16, CStr(tvar.ToString("F2")))
+                HQST.MainBoardParameters.MainEE.EESetField(16, tvar.ToString("F2"))
             End If
             If Math.Abs(HQST.QSTHardware.FieldOffset) > 50 Then
                 strerror = "The field offset is too high: the longitudinal axis gain may have been mistakenly used for field offset. Please check the value in the QST-2002 mainboard eeprom."

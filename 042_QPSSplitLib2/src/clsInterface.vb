@@ -76,7 +76,7 @@ Public Class clsInterface
         If addr <= &HFF Then RegImage(addr) = data
         ' Hardware address is AddrShifter plus addr, so &H12 becomes &HF112.
         USB.SingleWrite(AddrShifter + addr, data)
-        RaiseEvent RegWordEvent("Set " & CUShort(AddrShifter + addr).ToString("X4") & "=" & Hex$(data))
+        RaiseEvent RegWordEvent("Set " & (AddrShifter + addr).ToString("X4") & "=" & Hex$(data))
     End Sub
 
     Public Function GetImageBits(ByVal addr As UShort, ByVal mask As UShort) As UShort
@@ -101,7 +101,7 @@ Public Class clsInterface
         Dim V As UShort
         USB.SingleRead(AddrShifter + addr, V)
         GetRegister = V
-        RaiseEvent RegWordEvent("Get " & CUShort(AddrShifter + addr).ToString("X4") & "=" & V.ToString("X4"))
+        RaiseEvent RegWordEvent("Get " & (AddrShifter + addr).ToString("X4") & "=" & V.ToString("X4"))
     End Function
 
     ''' <summary>
@@ -125,8 +125,8 @@ Public Class clsInterface
 #Region " QST FIFO Access Functions "
     Public Sub GetRegBlock(ByVal addr As UShort, ByRef buffer() As UShort)
         Try
-            USB.BurstFifoRead((AddrShifter + CUShort(addr)), buffer, 1)
-            RaiseEvent RegBlockEvent("GetRegBlock " & CUShort(AddrShifter + addr).ToString("X4"), buffer)
+            USB.BurstFifoRead((AddrShifter + addr), buffer, 1)
+            RaiseEvent RegBlockEvent("GetRegBlock " & (AddrShifter + addr).ToString("X4"), buffer)
         Catch e As Exception
             ExceptionHandler(e, ErrModID, "GetRegBlock")
         End Try
@@ -134,11 +134,11 @@ Public Class clsInterface
 
     Public Sub SetRegBlock(ByVal addr As UShort, ByRef buffer() As UShort)
         Try
-            USB.BurstFifoWrite(CUShort(addr) + AddrShifter, buffer, 1)
+            USB.BurstFifoWrite(addr + AddrShifter, buffer, 1)
             ' The image keeps the last word of the block. An empty buffer throws here and goes to
             ' ExceptionHandler.
             If addr <= &HFFS Then RegImage(addr) = buffer(UBound(buffer))
-            RaiseEvent RegBlockEvent("SetRegBlock " & CUShort(AddrShifter + addr).ToString("X4"), buffer)
+            RaiseEvent RegBlockEvent("SetRegBlock " & (AddrShifter + addr).ToString("X4"), buffer)
         Catch e As Exception
             ExceptionHandler(e, ErrModID, "SetRegBlock")
         End Try

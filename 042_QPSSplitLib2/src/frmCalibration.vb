@@ -294,7 +294,7 @@ Public Class frmCalibration
         ' MasterChan2SubChan.
         Dim GunIndex As Short = Array.IndexOf(btnMeasMag, sender)
         Dim magres As Single = curHDW.MagnetResistanceQST(GunIndex)
-        txtRes(GunIndex).Text = CStr(magres.ToString("F2"))
+        txtRes(GunIndex).Text = magres.ToString("F2")
         btnCalibEventState = True
     End Sub
 
