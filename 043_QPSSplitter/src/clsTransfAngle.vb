@@ -630,7 +630,7 @@ Public Class clsTransfAngle
                     ' The field is set to the configured magnitude at the first sweep angle before
                     ' the sweep starts.
                     curHDW.GetFieldAngle(0, cycSt)
-                    curHDW.SetFieldandAngle(CSng(mvarfieldMagnitude), angles(0), cycSt)
+                    curHDW.SetFieldandAngle(mvarfieldMagnitude, angles(0), cycSt)
 
                     DoRunTransfer(Rslt.Data, angles.ToArray, Cycle, DCBefore)
                 Else

@@ -47,7 +47,7 @@ Friend Class ucTransfAngle
             .PeData.Y(0, -1) = 0
             .PeData.NullDataValueX = CDbl(0)
             ' Y values equal to 1000000 are treated as missing and are not plotted.
-            .PeData.NullDataValue = CDbl(1000000.0)
+            .PeData.NullDataValue = 1000000.0
 
             .PeGrid.Configure.ManualScaleControlX = ManualScaleControl.None
             .PeGrid.Configure.ManualScaleControlY = ManualScaleControl.None 'Y scale is auto
