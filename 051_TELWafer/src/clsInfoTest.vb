@@ -28,7 +28,7 @@ Public Class clsInfoTest
             For s = 1 To Test.cycles
                 Test.colResults.item(1).AddResult("Wafer ID", TempStr, s)
                 ' Block 7 is logged as "0007".
-                Test.colResults.item(1).AddResult("Real Block", CStr(objProber.CurrentBlock.ToString("0000")), s)
+                Test.colResults.item(1).AddResult("Real Block", objProber.CurrentBlock.ToString("0000"), s)
                 Test.colResults.item(1).AddResult("Real Row", objProber.CurDieVector.X, s)
                 Test.colResults.item(1).AddResult("Real Col", objProber.CurDieVector.Y, s)
                 objWaferDesc.GetUserFromRealSTR(UsrRow, UsrCol, objProber.CurDieVector, objWaferDesc.Blocks(objProber.CurrentBlock).BlockName)
@@ -39,14 +39,14 @@ Public Class clsInfoTest
                 ' The current head is paired with the die's row or column depending on production
                 ' order.
                 If objWaferDesc.ProductionOrder = iOrientation.LeftBottom Then
-                    objProber.GetXYPositionInBlock(coord, CType(New Point(QST.QuasiParameters.CurrentHead, objProber.CurDieVector.X), Point), objProber.CurrentBlock)
+                    objProber.GetXYPositionInBlock(coord, New Point(QST.QuasiParameters.CurrentHead, objProber.CurDieVector.X), objProber.CurrentBlock)
                 Else
-                    objProber.GetXYPositionInBlock(coord, CType(New Point(objProber.CurDieVector.Y, QST.QuasiParameters.CurrentHead), Point), objProber.CurrentBlock)
+                    objProber.GetXYPositionInBlock(coord, New Point(objProber.CurDieVector.Y, QST.QuasiParameters.CurrentHead), objProber.CurrentBlock)
                 End If
 
                 ' Math.Round rounds halves to even, so 2.5 gives 2 and 3.5 gives 4.
-                Test.colResults.item(1).AddResult("Wafer X Pos", CDbl(Math.Round(coord.X)), s)
-                Test.colResults.item(1).AddResult("Wafer Y Pos", CDbl(Math.Round(coord.Y)), s)
+                Test.colResults.item(1).AddResult("Wafer X Pos", Math.Round(coord.X), s)
+                Test.colResults.item(1).AddResult("Wafer Y Pos", Math.Round(coord.Y), s)
                 TempStr = CStr(objProber.GetWaferTemp)
                 Test.colResults.item(1).AddResult("Wafer Temp", TempStr, s)
             Next

@@ -3110,7 +3110,7 @@ ExitLoadWafer1:
         Dim tmpSectionx As Short
         Dim tmpSectiony As Short
 
-        RequestRefDieCoords(REForxloc, REForyloc, CInt(0))
+        RequestRefDieCoords(REForxloc, REForyloc, 0)
         ' There are three cases per axis, with S the index size and d the distance from the
         ' current position. For S/2 < d <= S the index steps one from the current index; for d > S
         ' it is counted from the reference die index; for d <= S/2 the current index is kept. With

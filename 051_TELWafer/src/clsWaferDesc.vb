@@ -319,7 +319,7 @@ Public Class clsWaferDesc
             ' Default SN is block name, "R", row, "C", column: row 2, column 5 of "Block1" gives
             ' "Block1R2C5".
             If SNUtility Is Nothing Then
-                rstr = CStr(Blocks(BlockNum).BlockName & "R" & CStr(DieXY.X) & "C" & CStr(DieXY.Y))
+                rstr = Blocks(BlockNum).BlockName & "R" & CStr(DieXY.X) & "C" & CStr(DieXY.Y)
             Else
                 rstr = SNUtility.GetHeadSNstr(DieXY.X, DieXY.Y, Blocks(BlockNum).BlockName)
             End If
