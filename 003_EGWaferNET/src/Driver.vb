@@ -874,7 +874,7 @@ Public Class Driver
         Dim HeadCount As Integer
         Dim tHead As Short ' testhead
         Dim tBlnumber As Short ' test slider(mesa)
-        Dim tXboz As Short
+        Dim tDie As Short
         Dim dx As PointF
         Dim PartID As String = ""
 
@@ -986,7 +986,7 @@ Public Class Driver
                             'progress through the blocks in sequence
                             tBlnumber = 0
                             tHead = 0
-                            tXboz = 0
+                            tDie = 0
                             If objProber.TestAllBlocks = 2 Then
                                 'Auto Load
                                 If Not objProber.LoadWafer(False, gfrmMain.SBar.Panels(0)) Then
@@ -1007,16 +1007,16 @@ Public Class Driver
                             ' The dynamic map is applied only when this is not a continuation
                             ' of a multi-sequence run.
                             If DynamicEnabled And Not multipleSequences Then doDynamicSelect(PartID, True)
-                            If objWaferDesc.FindNextEnabledSlider(tBlnumber, tHead, tXboz) = True Then
+                            If objWaferDesc.FindNextEnabledSlider(tBlnumber, tHead, tDie) = True Then
                                 'realign the starting actual blocknumber if the startbno has been changed
                                 If tBlnumber <> objProber.CurrentBlock Then
                                     objWaferDesc.StoreParameters((objProber.CurrentBlock))
                                 End If
 
                                 objProber.CurrentBlock = tBlnumber
-                                objProber.CurDieVector = New Point(tHead, tXboz)
+                                objProber.CurDieVector = New Point(tHead, tDie)
 
-                                objProber.EnableHeads(tBlnumber, tHead, tXboz)
+                                objProber.EnableHeads(tBlnumber, tHead, tDie)
 
                                 If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Then
                                     HeadCount = objWaferDesc.Blocks(tBlnumber).About.Rows
@@ -1041,18 +1041,18 @@ Public Class Driver
                             'testing slider by slider
                             tBlnumber = objProber.CurrentBlock
                             tHead = 0
-                            tXboz = 0
+                            tDie = 0
 
-                            Dim found As Boolean = objWaferDesc.FindNextEnabledSlider(tBlnumber, tHead, tXboz)
+                            Dim found As Boolean = objWaferDesc.FindNextEnabledSlider(tBlnumber, tHead, tDie)
                             'realign the starting actual blocknumber if the startbno has been changed
                             If tBlnumber <> objProber.CurrentBlock Then
                                 objWaferDesc.StoreParameters((objProber.CurrentBlock))
                             End If
 
                             If found And tBlnumber = objProber.CurrentBlock Then
-                                objProber.CurDieVector = New Point(tHead, tXboz)
+                                objProber.CurDieVector = New Point(tHead, tDie)
 
-                                objProber.EnableHeads(tBlnumber, tHead, tXboz)
+                                objProber.EnableHeads(tBlnumber, tHead, tDie)
 
                                 If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Then
                                     HeadCount = objWaferDesc.Blocks(tBlnumber).About.Rows
@@ -1091,9 +1091,9 @@ Public Class Driver
                             'enabled, unactivated head in the row/column
 
                             If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Then
-                                If Not objProber.EnableHeads(-1, -1, tXboz) Then
-                                    Dim xentr = "There are no selected sliders in the current row!"
-                                    gUserMSGBox(xentr)
+                                If Not objProber.EnableHeads(-1, -1, tDie) Then
+                                    Dim noRowSliderMsg = "There are no selected sliders in the current row!"
+                                    gUserMSGBox(noRowSliderMsg)
                                     state = False
                                     Exit Sub
                                 Else
@@ -1101,7 +1101,7 @@ Public Class Driver
 
                                     With objProber
                                         If objWaferDesc.Blocks(.CurrentBlock).Item(.CurDieVector) Then _
-                                        tXboz = .CurDieVector.Y
+                                        tDie = .CurDieVector.Y
                                     End With
 
                                 End If
@@ -1109,8 +1109,8 @@ Public Class Driver
                             Else
                                 If Not objProber.EnableHeads(-1, tHead, -1) Then
 
-                                    Dim cole = "There are no selected sliders in the current column!"
-                                    gUserMSGBox(cole)
+                                    Dim noColSliderMsg = "There are no selected sliders in the current column!"
+                                    gUserMSGBox(noColSliderMsg)
                                     state = False
                                     Exit Sub
                                 Else
@@ -1162,7 +1162,7 @@ Public Class Driver
                     'with a true for geometry
                     NeedToMove = True
                     If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Or objProber.BrokenBar Then
-                        QST.QuasiParameters.CurrentHead = tXboz
+                        QST.QuasiParameters.CurrentHead = tDie
                     Else
                         QST.QuasiParameters.CurrentHead = tHead
                     End If

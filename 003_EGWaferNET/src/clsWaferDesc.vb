@@ -980,7 +980,7 @@ Public Class clsWaferDesc
             If BlnLogErrors Then LogErrors("Driver:StoreDieMap (" & MapNum.ToString & ", " & BlockNum.ToString & ") >>>>>")
 
             Dim SQL As New Text.StringBuilder
-            Dim blses As New Text.StringBuilder
+            Dim outcomeStr As New Text.StringBuilder
 
             Dim tempcmd As New OleDb.OleDbCommand("DELETE * FROM " & DieMap & " WHERE MapNumber=" & _
                                                   MapNum.ToString & " AND DieBlock=" & BlockNum, dBasePTR)
@@ -1002,7 +1002,7 @@ Public Class clsWaferDesc
                         ' ToString("X1"). This keeps the string the same length as the skip string
                         ' only for outcomes 0 to 15, because RestoreDieMap reads exactly one
                         ' character per die.
-                        blses.Append(.TestOutcome(New Point(i, j)).ToString("X1"))
+                        outcomeStr.Append(.TestOutcome(New Point(i, j)).ToString("X1"))
                     Next
                 Next
 
@@ -1010,7 +1010,7 @@ Public Class clsWaferDesc
 
             tempcmd = New OleDb.OleDbCommand("INSERT INTO " & DieMap & " (MapNumber,DieBlock,DieSkip,TestOutcome) " & _
                                "VALUES (" & MapNum.ToString & "," & BlockNum.ToString & ",'" & SQL.ToString & "','" & _
-                               blses.ToString & "')", dBasePTR)
+                               outcomeStr.ToString & "')", dBasePTR)
             tempcmd.ExecuteNonQuery()
 
         Catch E As Exception

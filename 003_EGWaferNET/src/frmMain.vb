@@ -493,7 +493,7 @@ Friend Class frmMain
 
     Sub mnuOpenSetup_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _mnuOpenSetup_0.Click, _mnuOpenSetup_1.Click
         Dim d As Short
-        Dim strTempDbFja As String
+        Dim strTempDbFile As String
 
         d = Array.IndexOf(mnuOpenSetup, eventSender)
         Try
@@ -510,15 +510,15 @@ Friend Class frmMain
                     If Len(CDGLoad.FileName) = 0 Or CDGLoad.FileName = objWaferDesc.SetupName Then
                         Exit Sub
                     End If
-                    strTempDbFja = CDGLoad.FileName
+                    strTempDbFile = CDGLoad.FileName
                     CDGLoad = Nothing
                     objWaferDesc = Nothing
                     objWaferDesc = New clsWaferDesc
                     ' The new setup starts as a copy of the wfsetups.mdt template. The copy must
                     ' exist before SetDBase opens it.
-                    FileCopy(AppDataPath & "\WFSetups.mdt", strTempDbFja)
-                    objWaferDesc.SetDBase(strTempDbFja)
-                    objTester.WaferSetupFile = strTempDbFja
+                    FileCopy(AppDataPath & "\WFSetups.mdt", strTempDbFile)
+                    objWaferDesc.SetDBase(strTempDbFile)
+                    objTester.WaferSetupFile = strTempDbFile
                     ' Tester parameters are saved so the new file is reopened next session.
                     ' RestoreParameters then loads the template values.
                     Call objTester.StoreParameters()
