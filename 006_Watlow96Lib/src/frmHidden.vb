@@ -72,18 +72,18 @@ Friend Class frmHidden
         ' Ticks before DeviceObj is assigned do nothing.
         If DeviceObj Is Nothing Then Exit Sub
 
-        Dim cdta As Single
+        Dim curTemp As Single
 
-        cdta = DeviceObj.LastPoll.Temp
+        curTemp = DeviceObj.LastPoll.Temp
 
-        Dim pdta As Single = DeviceObj.LastPoll.Pwr
+        Dim curPower As Single = DeviceObj.LastPoll.Pwr
 
         Dim outrange As Integer
         ' Exactly 10 and 40 still count as in range.
-        If cdta < 10 Or cdta > 40 Then outrange = 1
+        If curTemp < 10 Or curTemp > 40 Then outrange = 1
 
-        Dim LabelTemp As String = Math.Round(cdta, 1).ToString & "C"
-        Dim LabelPower As String = Math.Round(pdta, 0).ToString
+        Dim LabelTemp As String = Math.Round(curTemp, 1).ToString & "C"
+        Dim LabelPower As String = Math.Round(curPower, 0).ToString
 
         ' Adds 1 when out of range and 2 when power is on, so 45 °C with power on gives 3 and
         ' selects the Case Else icon.
