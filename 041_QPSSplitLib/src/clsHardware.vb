@@ -698,7 +698,7 @@ Imports Quasi97
     ''' </summary>
     Public Sub SetFieldAngleAsynch(Optional ByVal XY_Degree As Single = 0, Optional ByVal XZ_Degree As Single = 0)
         Dim rmagfields(2) As Single
-        Dim puyz, xypart As Single
+        Dim cosXZ, xypart As Single
         Dim currents(2) As Single
         Dim cpole As Short
         Dim SaturationPoint As Single
@@ -717,7 +717,7 @@ Imports Quasi97
         rmagfields(1) = Math.Round((Math.Sin((XY_Degree - OffsetAngleY) / 180 * Math.PI)), 10)
         rmagfields(2) = Math.Round(Math.Sin((XZ_Degree * Math.PI / 180)), 10)
 
-        puyz = Math.Round(Math.Cos((XZ_Degree * Math.PI / 180)), 10)
+        cosXZ = Math.Round(Math.Cos((XZ_Degree * Math.PI / 180)), 10)
 
         'compute the percentage for the max field 
         ' by examining the max field for the current x-y angle
@@ -726,8 +726,8 @@ Imports Quasi97
         ' xypart is the gain of the axis that limits this angle. Example with all gains 100: XY 0
         ' gives xypart 100 and X at 100%. XY 45 gives xypart 100 because the X term is capped at
         ' its gain, and X and Y each get 100*100/100*0.7071 = 70.71%.
-        rmagfields(0) *= puyz
-        rmagfields(1) *= puyz
+        rmagfields(0) *= cosXZ
+        rmagfields(1) *= cosXZ
         rmagfields(0) = 100 * xypart / FieldGain(XQPS) * rmagfields(0)
         rmagfields(1) = 100 * xypart / FieldGain(YQPS) * rmagfields(1)
         rmagfields(2) = 100 * xypart / FieldGain(ZQPS) * rmagfields(2)
