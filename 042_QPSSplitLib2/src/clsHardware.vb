@@ -248,11 +248,11 @@ Partial Public Class clsHardware
         Dim maxquasi As Short = MaxQPSNumber - 1
         Dim ChanPerAx As Short = ChannelsPerAxis
         Dim mvarField(maxquasi) As Single, qstout(maxquasi) As Short, i As Short, axchan As Short
-        Dim qfG As Single
+        Dim qstFieldPerGain As Single
         If HQST Is Nothing Then
-            qfG = 0.0#
+            qstFieldPerGain = 0.0#
         Else
-            qfG = HQST.QSTHardware.GetField(0) / HQST.QSTHardware.FieldGain
+            qstFieldPerGain = HQST.QSTHardware.GetField(0) / HQST.QSTHardware.FieldGain
         End If
 
         For i = 0 To maxquasi
@@ -265,7 +265,7 @@ Partial Public Class clsHardware
             qstout(i) = FieldOutputType(axchan)
             mvarField(i) = mvarField(i) * FieldGain(i) * 0.01
             If qstout(i) = OutputTypes.OutputQST Then
-                mvarField(i) = qfG * mvarField(i)
+                mvarField(i) = qstFieldPerGain * mvarField(i)
             Else
                 mvarField(i) = 10.0# * mvarField(i)
             End If
@@ -1538,16 +1538,16 @@ Partial Public Class clsHardware
             Return StaticField(XQPS_Axis)
         End Get
         Set(ByVal Value As Single)
-            Dim efo As Short = XQPS_Axis
+            Dim axisIdx As Short = XQPS_Axis
             ' The static field is limited to gain × saturation; example: gain 1000 and saturation
             ' 5 allow ±5000. The axis letter in the message is "X" plus the axis index.
-            If Math.Abs(Value) > (FieldGain(efo) * GetMagnetSaturationValue(efo)) Then
+            If Math.Abs(Value) > (FieldGain(axisIdx) * GetMagnetSaturationValue(axisIdx)) Then
                 Err.Raise(1001, ErrModID, "StaticField: saturation " & _
-                "field on axis " & Chr(AscW("X") + efo) & " is " & _
-                (FieldGain(efo) * GetMagnetSaturationValue(efo)))
+                "field on axis " & Chr(AscW("X") + axisIdx) & " is " & _
+                (FieldGain(axisIdx) * GetMagnetSaturationValue(axisIdx)))
             End If
             If (ValidateOption And 1) = 0 Then
-                StaticField(efo) = Value
+                StaticField(axisIdx) = Value
             End If
         End Set
     End Property
@@ -1557,14 +1557,14 @@ Partial Public Class clsHardware
             Return StaticField(YQPS_Axis)
         End Get
         Set(ByVal Value As Single)
-            Dim efo As Short = YQPS_Axis
-            If Math.Abs(Value) > (FieldGain(efo) * GetMagnetSaturationValue(efo)) Then
+            Dim axisIdx As Short = YQPS_Axis
+            If Math.Abs(Value) > (FieldGain(axisIdx) * GetMagnetSaturationValue(axisIdx)) Then
                 Err.Raise(1001, ErrModID, "StaticField: saturation " & _
-                "field on axis " & Chr(AscW("X") + efo) & " is " & _
-                (FieldGain(efo) * GetMagnetSaturationValue(efo)))
+                "field on axis " & Chr(AscW("X") + axisIdx) & " is " & _
+                (FieldGain(axisIdx) * GetMagnetSaturationValue(axisIdx)))
             End If
             If (ValidateOption And 1) = 0 Then
-                StaticField(efo) = Value
+                StaticField(axisIdx) = Value
             End If
         End Set
     End Property
@@ -1574,14 +1574,14 @@ Partial Public Class clsHardware
             Return StaticField(ZQPS_Axis)
         End Get
         Set(ByVal Value As Single)
-            Dim efo As Short = ZQPS_Axis
-            If Math.Abs(Value) > (FieldGain(efo) * GetMagnetSaturationValue(efo)) Then
+            Dim axisIdx As Short = ZQPS_Axis
+            If Math.Abs(Value) > (FieldGain(axisIdx) * GetMagnetSaturationValue(axisIdx)) Then
                 Err.Raise(1001, ErrModID, "StaticField: saturation " & _
-                "field on axis " & Chr(AscW("X") + efo) & " is " & _
-                (FieldGain(efo) * GetMagnetSaturationValue(efo)))
+                "field on axis " & Chr(AscW("X") + axisIdx) & " is " & _
+                (FieldGain(axisIdx) * GetMagnetSaturationValue(axisIdx)))
             End If
             If (ValidateOption And 1) = 0 Then
-                StaticField(efo) = Value
+                StaticField(axisIdx) = Value
             End If
         End Set
     End Property
@@ -2004,15 +2004,15 @@ Partial Public Class clsHardware
         End If
 
         If Not HQST Is Nothing Then
-            Dim gg As Single = MinFieldGainValue()
-            If gg <= 1.0! AndAlso Not silent Then
+            Dim minGain As Single = MinFieldGainValue()
+            If minGain <= 1.0! AndAlso Not silent Then
                 gUserMsgBox("Field Gains for " & _
                     IIf(OnOff, "Closed", "Open") & _
                     " loop mode are invalid. Possibly they are not calibrated." & _
                     "  Please calibrate the field gains before switching to this mode.")
             End If
 
-            HQST.QSTHardware.FieldGain = gg
+            HQST.QSTHardware.FieldGain = minGain
             HQST.QSTHardware._MaxFieldExt = Math.Max(CSng(Math.Round(MagnetSaturationField(), 3)), MagnetMaxField())
 
 

@@ -431,10 +431,10 @@ Public Class clsNormMagCtrl4
         compCoeff.Clear()
         compCoeff = New Dictionary(Of iNormMagCtrl.eDataType, Single)
 
-        Dim mxU As Single, mxL As Single
+        Dim xyAngle As Single, xzAngle As Single
         Dim Angle As Single, Phi As Single, THETA As Single
-        m_CurHdw.GetFieldAngle(mxU, mxL)
-        m_CurHdw.UserToHrdwAngle(mxU, mxL, Phi, THETA, Angle)
+        m_CurHdw.GetFieldAngle(xyAngle, xzAngle)
+        m_CurHdw.UserToHrdwAngle(xyAngle, xzAngle, Phi, THETA, Angle)
 
         ' Rounding to 10 places turns residues such as sin(180°) ≈ 1.2e-16 into an exact 0. That
         ' zero is what lets the fallback below pick up an axis with no share of the field.
