@@ -333,7 +333,7 @@ errexit:
     ''' </summary>
     Public Sub CurrentHeadInitiate(ByRef hd As Short)
         Dim fromPLoc As Drawing.PointF
-        Dim neweDbg As New CStopWatchMM
+        Dim dbgWatch As New CStopWatchMM
         Dim hdx As Short
         Dim reason As String = ""
         Dim allowRealign As Boolean
@@ -357,17 +357,17 @@ errexit:
             ' hd = 6 gives ddelta 2, so no realign; with Y = 5, hd = 4 gives ddelta -1 on an even
             ' hd, so realign.
             If objTester.PrbBothChannels Then
-                Dim das As Short
+                Dim deltaSign As Short
                 Dim ddelta As Short
                 If objWaferDesc.ProductionOrder = 0 Then
                     ddelta = hd - objProber.CurDieVector.Y
-                    das = Math.Sign(ddelta)
+                    deltaSign = Math.Sign(ddelta)
                 Else
                     ddelta = hd - objProber.CurDieVector.X
-                    das = Math.Sign(ddelta)
+                    deltaSign = Math.Sign(ddelta)
                 End If
                 If objTester.StepNSliders <> 1 Then 'really just want to make sure N=1 not selected
-                    If (hd Mod 2 <> 0 And das = 1) Or (hd Mod 2 = 0 And das = -1) Then
+                    If (hd Mod 2 <> 0 And deltaSign = 1) Or (hd Mod 2 = 0 And deltaSign = -1) Then
                         If Math.Abs(ddelta) <= 1 Then
                             allowRealign = True
                         End If

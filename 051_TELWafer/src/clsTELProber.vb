@@ -2131,15 +2131,15 @@ ExitLoadWafer1:
                 ' A Retry/Cancel box appears when chunking did not finish. Cancel leaves the outer
                 ' loop at once; Retry runs the next correction pass.
                 If YMoveDevMax = True Or j >= 6 Or XMoveDevMax = True Or l >= 6 Then
-                    Dim cntrwcsh As String = ""
-                    If XMoveDevMax = True Then cntrwcsh = "Did not Move enough times in X to get to location" & vbCrLf
-                    If j >= 6 Then cntrwcsh = cntrwcsh & "Looped too many times in X to get to location" & vbCrLf
-                    If YMoveDevMax = True Then cntrwcsh = cntrwcsh & "Did not Move enough times in Y to get to location" & vbCrLf
-                    If l >= 6 Then cntrwcsh = cntrwcsh & "Looped too many times in Y to get to location" & vbCrLf
+                    Dim moveErrMsg As String = ""
+                    If XMoveDevMax = True Then moveErrMsg = "Did not Move enough times in X to get to location" & vbCrLf
+                    If j >= 6 Then moveErrMsg = moveErrMsg & "Looped too many times in X to get to location" & vbCrLf
+                    If YMoveDevMax = True Then moveErrMsg = moveErrMsg & "Did not Move enough times in Y to get to location" & vbCrLf
+                    If l >= 6 Then moveErrMsg = moveErrMsg & "Looped too many times in Y to get to location" & vbCrLf
 
-                    If BlnLogErrors Then GlobeErrorLogString = GlobeErrorLogString & cntrwcsh
+                    If BlnLogErrors Then GlobeErrorLogString = GlobeErrorLogString & moveErrMsg
 
-                    If MsgBox(cntrwcsh, MsgBoxStyle.RetryCancel, "Error In Moving to Required Location") = MsgBoxResult.Cancel Then Exit Do
+                    If MsgBox(moveErrMsg, MsgBoxStyle.RetryCancel, "Error In Moving to Required Location") = MsgBoxResult.Cancel Then Exit Do
                 End If
                 ' k counts passes 0, 1 and 2, so at most three correction rounds run.
                 k = k + 1
@@ -3229,8 +3229,8 @@ ExitLoadWafer1:
             YSlope = Dy / 1000
         Else
             'Use index moves instead of absolute moves
-            Dim dgofx As Decimal
-            Dim dgofy As Decimal
+            Dim xSlopeDec As Decimal
+            Dim ySlopeDec As Decimal
 
             GetXYIndexCoordinates(XYIndexinit)
             GetXYCoordinates(XYinit)
@@ -3251,10 +3251,10 @@ ExitLoadWafer1:
             ' converting it to Decimal below throws.
             XSlope = Dx / (XYinit.X - XYAftXMin.X)
             YSlope = Dy / (XYinit.Y - XYAftYMin.Y)
-            dgofx = Dx / (XYinit.X - XYAftXMin.X)
-            dgofy = Dy / (XYinit.Y - XYAftYMin.Y)
-            XSlope = CDbl(dgofx)
-            YSlope = CDbl(dgofy)
+            xSlopeDec = Dx / (XYinit.X - XYAftXMin.X)
+            ySlopeDec = Dy / (XYinit.Y - XYAftYMin.Y)
+            XSlope = CDbl(xSlopeDec)
+            YSlope = CDbl(ySlopeDec)
 
 
         End If

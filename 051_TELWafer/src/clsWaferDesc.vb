@@ -995,8 +995,8 @@ Public Class clsWaferDesc
             End With
             Dim dmap As New clsDieMap
             defaultMapBackup(CurBlockNum) = dmap
-            Dim dadyn As New clsDieMap
-            dynamicMapBackup(CurBlockNum) = dadyn
+            Dim dynMap As New clsDieMap
+            dynamicMapBackup(CurBlockNum) = dynMap
             CurBlockNum += 1S
             ' For each child structure, one child block per die of this block, row then column,
             ' with BlockPt set to that die's position.
