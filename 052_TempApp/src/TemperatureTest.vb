@@ -1245,7 +1245,7 @@ Public Class TemperatureTest
     End Sub
 
     Private Sub WaitSoakTime()
-        Dim tscr As Double
+        Dim elapsedSecs As Double
         Dim OldBiasSwitch As Boolean = QST.QSTHardware.BiasSwitch
 
 
@@ -1254,17 +1254,17 @@ Public Class TemperatureTest
             ' 30 s into a 2-minute soak shows 0.5 / 2 * 100 = 25 percent.
             If _SoakTime > 0 Then
                 Dim ST As DateTime = Now
-                tscr = DateDiff(DateInterval.Second, ST, Now)
+                elapsedSecs = DateDiff(DateInterval.Second, ST, Now)
                 Do
                     If AbortTest Then Exit Sub
                     ' DoEvents keeps the UI responsive and lets AbortTest be set while waiting.
                     System.Windows.Forms.Application.DoEvents()
                     ' Status is updated only when the elapsed whole second changes, not on every
                     ' DoEvents pass.
-                    If tscr <> DateDiff(DateInterval.Second, ST, Now) Then
+                    If elapsedSecs <> DateDiff(DateInterval.Second, ST, Now) Then
                         QST.QstStatus.Progress = DateDiff(DateInterval.Second, ST, Now) / 60 / _SoakTime * 100
                         SetStatusMessage("Soaking For " & _SoakTime.ToString & " Minutes")
-                        tscr = DateDiff(DateInterval.Second, ST, Now)
+                        elapsedSecs = DateDiff(DateInterval.Second, ST, Now)
                     End If
                 Loop While DateDiff(DateInterval.Second, ST, Now) / 60 < _SoakTime
             End If
@@ -1288,19 +1288,19 @@ Public Class TemperatureTest
 
     End Sub
     Private Sub WaitBiasDelay()
-        Dim tscr As Double
+        Dim elapsedSecs As Double
         Try
             ' The bias delay is in minutes, like the soak time.
             If _BiasDelay > 0 Then
                 Dim ST As DateTime = Now
-                tscr = DateDiff(DateInterval.Second, ST, Now)
+                elapsedSecs = DateDiff(DateInterval.Second, ST, Now)
                 Do
                     If AbortTest Then Throw New Exception("Test Aborted")
                     System.Windows.Forms.Application.DoEvents()
-                    If tscr <> DateDiff(DateInterval.Second, ST, Now) Then
+                    If elapsedSecs <> DateDiff(DateInterval.Second, ST, Now) Then
                         QST.QstStatus.Progress = DateDiff(DateInterval.Second, ST, Now) / 60 / _BiasDelay * 100
                         SetStatusMessage("Bias Settling Delay For " & _BiasDelay.ToString & " Minutes")
-                        tscr = DateDiff(DateInterval.Second, ST, Now)
+                        elapsedSecs = DateDiff(DateInterval.Second, ST, Now)
                     End If
                 Loop While DateDiff(DateInterval.Second, ST, Now) / 60 < _BiasDelay
             End If
@@ -1406,7 +1406,7 @@ Public Class TemperatureTest
         Dim pulseperiod() As Single
         Dim currentsweepVal() As Single
         Dim currentTemp As Single
-        Dim cq As Single, HPToffset As Single
+        Dim runXVal As Single, HPToffset As Single
 
         Try
             NumofBiases = 1
@@ -1454,11 +1454,11 @@ Public Class TemperatureTest
                         If PulsedMeasureAtPeak = True Then
                             ' When measuring at the peak, column 0 holds the pass number (1, 2,
                             ' ...). Otherwise it holds the set temperature of the step.
-                            cq = cptr + 1
+                            runXVal = cptr + 1
                         Else
-                            cq = xval
+                            runXVal = xval
                         End If
-                        DoRunAllHeads(cptr, cq, HPToffset, HPToffset) ' hardware manager - runall results
+                        DoRunAllHeads(cptr, runXVal, HPToffset, HPToffset) ' hardware manager - runall results
                         If TestFailOn() Then Throw New Exception("Test Fail Occured")
                         If KeepBiasOn = False Then QST.Hardware.BiasSwitch = False 'bias turned on for first pass and off for subsequent pass
                         cptr += 1
