@@ -970,7 +970,7 @@ Public Class Driver
 
                     End If
                 Else
-                    If objWaferDesc.ProductionOrder = 0 Then
+                    If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Then
                         QST.SystemParameters.NumberOfHeads = objWaferDesc.MaxNumberofHeadsperRow
 
                     Else

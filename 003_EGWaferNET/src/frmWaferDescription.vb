@@ -122,7 +122,7 @@ Friend Class frmWaferDescription
             CurWS.RowRefOffset = PosNow.Y - RefRowPos
             ' Applies the theta compensation only when the tester is not already compensating for
             ' angle and the prober reports a non-zero theta.
-            If objTester.CompForAngle = 0 AndAlso objProber.ReadTheta <> 0 Then
+            If objTester.CompForAngle = clsTester.tCompAngle.AngleComp AndAlso objProber.ReadTheta <> 0 Then
                 objProber.CompensatePosition(CurWS.ColRefOffset, CurWS.RowRefOffset, True)
             End If
 
