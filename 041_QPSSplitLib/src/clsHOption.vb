@@ -308,7 +308,7 @@ Public Class clsHOption
                 Try
                     curHDW.PSCol(r).PSStatus()
                 Catch ex As Exception
-                    HDWSuspended = 1
+                    HDWSuspended = HDWOptStat.Missing
                     usrDescr = ex.Message
                     gUserMsgBox(usrDescr, MsgBoxStyle.OkOnly, "QPSSPlitLib")
                     Return &H3E9S
@@ -327,8 +327,8 @@ Public Class clsHOption
         Dim ret As Boolean = False
         Recover = 0
 
-        If HDWSuspended = 1 Then
-            Dim dbgRes As Integer = 4
+        If HDWSuspended = HDWOptStat.Missing Then
+            Dim dbgRes As Integer = MsgBoxResult.Retry
 
             Do
                 ret = False
@@ -350,9 +350,9 @@ Public Class clsHOption
                     HDWSuspended = 0
 
                 End If
-            Loop While (dbgRes = 4 And ret)
+            Loop While (dbgRes = MsgBoxResult.Retry And ret)
 
-            If dbgRes = 2 Then HQST.QuasiParameters.Start = False
+            If dbgRes = MsgBoxResult.Cancel Then HQST.QuasiParameters.Start = False
 
             ' The suspended state is cleared whether or not the supplies recovered.
             HDWSuspended = 0
