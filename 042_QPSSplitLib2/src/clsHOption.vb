@@ -255,13 +255,13 @@ Public Class clsHOption
             For Each obj As Object In Notifier
                 obj.DoEvent("SuspendFlag", True)
             Next
-            HDWSuspended = 2
+            HDWSuspended = HDWOptStat.DeadUnrec
         ElseIf PartLoadedState Then
             Dim gcs As Boolean = curHDW.CheckStatus
             ' A failed status check sets state 1 (Missing) and stops the tester. Recover then
             ' polls each supply again.
             If Not gcs Then
-                HDWSuspended = 1
+                HDWSuspended = HDWOptStat.Missing
                 Result = 1001
                 HQST.QuasiParameters.Start = False
             End If
