@@ -189,7 +189,7 @@ Public Class Driver
                         'trigger row-col move
                         NeedToMove = True
                         ''NB: In dual-channel mode, REMEMBER that NumOfHds consideration is nulled if dual die prox is enabled
-                        If objWaferDesc.ProductionOrder = 0 Then 'row column order
+                        If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Then 'row column order
                             ' NeedToMove is True only around this assignment. CurrentHeadInitiate
                             ' moves whenever it is True, even when the head index equals the
                             ' current die index.
@@ -231,7 +231,7 @@ Public Class Driver
                         'trigger row-col move 
                         NeedToMove = True
                         ''NB: In dual-channel mode, REMEMBER that NumOfHds consideration is nulled if dual die prox is enabled
-                        If objWaferDesc.ProductionOrder = 0 Then 'row column order
+                        If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Then 'row column order
                             QST.QuasiParameters.CurrentHead = chd
                         Else
                             QST.QuasiParameters.CurrentHead = smp
@@ -359,7 +359,7 @@ errexit:
             If objTester.PrbBothChannels Then
                 Dim deltaSign As Short
                 Dim ddelta As Short
-                If objWaferDesc.ProductionOrder = 0 Then
+                If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Then
                     ddelta = hd - objProber.CurDieVector.Y
                     deltaSign = Math.Sign(ddelta)
                 Else
@@ -382,7 +382,7 @@ errexit:
             Else
                 ' Row-column order keeps X and changes only Y; column order does the reverse
                 ' below.
-                If objWaferDesc.ProductionOrder = 0 Then 'need to move in y only
+                If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Then 'need to move in y only
                     If objProber.CurDieVector.Y <> hd Or NeedToMove Then
                         QST.QuasiParameters.ConnectDevice(0)
                         If objProber.Probing And objProber.RefDieAcquired Then
@@ -555,7 +555,7 @@ erxit:
                         ' map.
                         QST.SystemParameters.NumberOfHeads = objProber.BrokenBarNumSliders
                     Else ''does not make a difference, and can create problems
-                        If objWaferDesc.ProductionOrder = 0 Then 'row column order
+                        If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Then 'row column order
                             QST.SystemParameters.NumberOfHeads = objWaferDesc.MaxNumberofHeadsperRow()
                         Else
                             QST.SystemParameters.NumberOfHeads = objWaferDesc.MaxNumberofHeadsperCol()
@@ -616,7 +616,7 @@ erxit:
                                 objProber.CurrentBlock = blk
                                 objProber.CurDieVector = New Point(sldr, hd)
                                 objProber.EnableHeads(blk, sldr, hd)
-                                If objWaferDesc.ProductionOrder = 0 Then 'row column order
+                                If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Then 'row column order
                                     SliderSetting = objWaferDesc.Blocks(blk).About.Rows
                                 Else
                                     SliderSetting = objWaferDesc.Blocks(blk).About.Columns
@@ -641,7 +641,7 @@ erxit:
                             If hasThisSlider And blk = objProber.CurrentBlock Then
                                 objProber.CurDieVector = New Point(sldr, hd)
                                 objProber.EnableHeads(blk, sldr, hd)
-                                If objWaferDesc.ProductionOrder = 0 Then 'row column order
+                                If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Then 'row column order
                                     QST.TestSequencer.Cycles = objWaferDesc.Blocks(blk).About.Rows
                                 Else
                                     QST.TestSequencer.Cycles = objWaferDesc.Blocks(blk).About.Columns
@@ -676,7 +676,7 @@ erxit:
                             objProber.EnableHeads()
                             hd = 0
                         ElseIf gOneSliderMode = False Then
-                            If objWaferDesc.ProductionOrder = 0 Then 'row column order
+                            If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Then 'row column order
                                 ' The head index is taken from CurDieVector only when the block
                                 ' map entry at that die is True. Otherwise hd keeps what
                                 ' EnableHeads left.
@@ -737,7 +737,7 @@ erxit:
                     ' vector.
                     NeedToMove = True 'force move at beginning of test
                     ' Broken-bar mode always starts from hd 0.
-                    If objWaferDesc.ProductionOrder = 0 Or objProber.BrokenBar Then 'row column order
+                    If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Or objProber.BrokenBar Then 'row column order
                         QST.QuasiParameters.CurrentHead = hd
                     Else
                         QST.QuasiParameters.CurrentHead = sldr
@@ -854,7 +854,7 @@ errexit:
     ''' </summary>
     Public Sub GradeHeadTerminate(ByRef GradeHead As String)
         If IgnoreQSTEvents Then Exit Sub
-        If objWaferDesc.ProductionOrder = 0 Then 'row column order
+        If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Then 'row column order
             objWaferDesc.Blocks(objProber.CurrentBlock).TestOutcome(New Point(objProber.CurDieVector.X, QST.QuasiParameters.CurrentHead)) = GetGradePurposeNumber(GradeHead)
         Else
             objWaferDesc.Blocks(objProber.CurrentBlock).TestOutcome(New Point(QST.QuasiParameters.CurrentHead, objProber.CurDieVector.Y)) = GetGradePurposeNumber(GradeHead)

@@ -49,7 +49,7 @@ Partial Friend Class frmMain
                 Else
                     ' ProductionOrder 0 means the heads span a row; any other value means they
                     ' span a column.
-                    If objWaferDesc.ProductionOrder = 0 Then
+                    If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Then
                         QST.SystemParameters.NumberOfHeads = objWaferDesc.MaxNumberofHeadsperRow
                     Else
                         QST.SystemParameters.NumberOfHeads = objWaferDesc.MaxNumberofHeadsperCol
@@ -906,7 +906,7 @@ Partial Friend Class frmMain
                     NeedToMove = True
                     With objProber
 
-                        If objWaferDesc.ProductionOrder = 0 Then
+                        If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Then
                             ' Exiting here when no sliders are selected also skips
                             ' RefreshCurBlockRowCol. The Finally block still runs.
                             If Not .EnableHeads(Block, Row, Cols) Then
@@ -938,7 +938,7 @@ Partial Friend Class frmMain
                     Dim StepAcrossCol As Boolean, d As Boolean
                     If objTester.PrbBothChannels Then
 
-                        If objWaferDesc.ProductionOrder = 0 Then
+                        If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Then
                             TmpRowCol = DieVect.Y
                             StepAmount = Math.Sign(TmpRowCol - objProber.CurDieVector.Y)
                             ' Requires StepNSliders to be nonzero, since Mod by zero throws.
@@ -1004,7 +1004,7 @@ Partial Friend Class frmMain
                 Dim TmpRowCol As Int16, StepAmount As Int16, HeadToProbe As Int16
                 If objTester.PrbBothChannels Then
 
-                    If objWaferDesc.ProductionOrder = 0 Then
+                    If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Then
                         TmpRowCol = DieVect.Y
                         StepAmount = Math.Sign(TmpRowCol - objProber.CurDieVector.Y)
                         If objWaferDesc.Blocks(Block).About.ColPitch > 0 Then
