@@ -894,8 +894,7 @@ Public Class Driver
 
             ' At least one channel must be mapped, or the start is refused.
             If Not (objTester.MapHeadsToCH0 Or objTester.MapHeadsToCH1) Then
-                Dim EnbLabel = "Both channels are disabled. Please enabled at least one channel and restart the test."
-                gUserMSGBox(EnbLabel, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal)
+                gUserMSGBox("Both channels are disabled. Please enabled at least one channel and restart the test.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal)
                 ' do not let the test start
                 state = False
                 Exit Sub
@@ -1092,8 +1091,7 @@ Public Class Driver
 
                             If objWaferDesc.ProductionOrder = clsWaferDesc.ProdOrder.ColThenRow Then
                                 If Not objProber.EnableHeads(-1, -1, tDie) Then
-                                    Dim noRowSliderMsg = "There are no selected sliders in the current row!"
-                                    gUserMSGBox(noRowSliderMsg)
+                                    gUserMSGBox("There are no selected sliders in the current row!")
                                     state = False
                                     Exit Sub
                                 Else
@@ -1109,8 +1107,7 @@ Public Class Driver
                             Else
                                 If Not objProber.EnableHeads(-1, tHead, -1) Then
 
-                                    Dim noColSliderMsg = "There are no selected sliders in the current column!"
-                                    gUserMSGBox(noColSliderMsg)
+                                    gUserMSGBox("There are no selected sliders in the current column!")
                                     state = False
                                     Exit Sub
                                 Else

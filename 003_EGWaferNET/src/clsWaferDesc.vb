@@ -752,8 +752,7 @@ Public Class clsWaferDesc
 
         Catch E As Exception
             ExceptionHandler("SetDBase", E, ErrModId)
-            Dim msg = "Failed to open " & dbName
-            gUserMSGBox(msg, MsgBoxStyle.OkOnly, "EGWafer")
+            gUserMSGBox("Failed to open " & dbName, MsgBoxStyle.OkOnly, "EGWafer")
         End Try
     End Sub
 
