@@ -257,10 +257,9 @@ Public Class clsHOption
             Next
             HDWSuspended = HDWOptStat.DeadUnrec
         ElseIf PartLoadedState Then
-            Dim gcs As Boolean = curHDW.CheckStatus
             ' A failed status check sets state 1 (Missing) and stops the tester. Recover then
             ' polls each supply again.
-            If Not gcs Then
+            If Not curHDW.CheckStatus Then
                 HDWSuspended = HDWOptStat.Missing
                 Result = 1001
                 HQST.QuasiParameters.Start = False
