@@ -56,8 +56,7 @@ Module modMain
     ''' The path has no trailing separator. It must be built before AppDataPath is read.
     ''' </summary>
     Public Sub GetAppDataPath()
-        Dim pth As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\"
-        AppDataPath = pth & Manufacturer & "\" & "Quasi97"
+        AppDataPath = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\" & Manufacturer & "\" & "Quasi97"
     End Sub
 
     ''' <summary>
