@@ -33,8 +33,7 @@ Friend Module modGPIB
         If Len(inpstr) > 0 Then
             ' Keeps only the text before the first line feed, then drops one trailing carriage
             ' return. For example, "MC" & vbCr & vbLf & "X" becomes "MC".
-            Dim EndStringParary = Split(inpstr, vbLf)
-            inpstr = EndStringParary(0)
+            inpstr = Split(inpstr, vbLf)(0)
             If Right(inpstr, 1) = vbLf Or Right(inpstr, 1) = vbCr Then
                 inpstr = Mid(inpstr, 1, Len(inpstr) - 1)
             End If
