@@ -34,8 +34,7 @@ Public Class Application
             CheckConfig()
             ' AppDataPath is only valid after GetAppDataPath above. The add-in's database is
             ' merged into the host's temporary setup file.
-            Dim src As String = AppDataPath & "\TempApp.mda"
-            Quasi97.ADOUtils.SynchronizeDatabases(src, QST.QuasiParameters.SetupTmpFileName)
+            Quasi97.ADOUtils.SynchronizeDatabases(AppDataPath & "\TempApp.mda", QST.QuasiParameters.SetupTmpFileName)
             QST.QuasiParameters.RegisterTestClassNET(TemperatureTest.SharedTestID, AssyName, AssyName & ".TemperatureTest", My.Resources.Temp, AssyName & ".ucTempCont")
         Catch ex As Exception
             UTILS.ExceptionHandler(ex, "Initialize", ModuleID)

@@ -848,8 +848,7 @@ Public Class TemperatureTest
                     DropCMD.ExecuteNonQuery()
                     'ADO doesn't recognize dropping tables so do it manually
                     DBPtr.Close()
-                    Dim S As String = AppDataPath & "\TempApp.mda"
-                    Quasi97.ADOUtils.SynchronizeDatabases(S, _dbaseName)
+                    Quasi97.ADOUtils.SynchronizeDatabases(AppDataPath & "\TempApp.mda", _dbaseName)
                     DBPtr.Open()
                 Catch ex As Exception
                     UTILS.ExceptionHandler(ex, "StoreParameters Drop", ErrModID)

@@ -92,8 +92,7 @@ Module UTILS
 
         ' The result is "<common application data>\<Manufacturer>\Quasi97", with no trailing
         ' separator.
-        Dim CAppDataPath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData) & "\"
-        AppDataPath = CAppDataPath & Manufacturer & "\" & "Quasi97"
+        AppDataPath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData) & "\" & Manufacturer & "\" & "Quasi97"
 
     End Sub
 
