@@ -151,8 +151,8 @@ Friend Class frmTesterOptions
             ' StepNSliders 1 or 2 maps to index 0 or 1. Any other value throws here, and the catch
             ' then skips every setting after this line.
             CmbStep.SelectedIndex = (objTester.StepNSliders - 1)
-            _chkCH1_0.Checked = CBool(objTester.MapHeadsToCH0)
-            _chkCH1_1.Checked = CBool(objTester.MapHeadsToCH1)
+            _chkCH1_0.Checked = objTester.MapHeadsToCH0
+            _chkCH1_1.Checked = objTester.MapHeadsToCH1
             ChkEnableStepN.Checked = objTester.EnableStepByN
 
             txtGPIBAddress.Text = CType(objTester.GPIBaddress, String)
