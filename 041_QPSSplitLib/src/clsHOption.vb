@@ -50,7 +50,7 @@ Public Class clsHOption
     ''' </summary>
     Public ReadOnly Property Present() As Boolean
         Get
-            Return CBool(curHDW.Present)
+            Return curHDW.Present
         End Get
     End Property
 
