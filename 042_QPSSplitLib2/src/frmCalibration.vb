@@ -87,7 +87,7 @@ Public Class frmCalibration
                         fldAngX = 0
                         fldAngY = 90
                 End Select
-                sNo &= ChrW(13) & ChrW(10) & ChrW(13) & ChrW(10) & "Click OK when it is ready."
+                sNo &= vbCrLf & vbCrLf & "Click OK when it is ready."
                 If MessageBox.Show(sNo, "Field Gain Calibration", MessageBoxButtons.OKCancel, MessageBoxIcon.Information) <> Windows.Forms.DialogResult.OK Then Exit Sub
             Else
                 useGaussMeter = True
