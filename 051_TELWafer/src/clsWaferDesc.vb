@@ -288,7 +288,6 @@ Public Class clsWaferDesc
 
     Public Function MaxNumberofHeadsperRow() As Short
         Dim curBlk As Short
-        Dim c As Short
         Dim maxcol As Short
         ' Largest Columns over all blocks; 0 if no block has columns.
         For curBlk = 0 To Blocks.Length - 1
@@ -296,21 +295,18 @@ Public Class clsWaferDesc
                 maxcol = Blocks(curBlk).About.Columns
             End If
         Next
-        c = maxcol
-        Return c
+        Return maxcol
     End Function
 
     Public Function MaxNumberofHeadsperCol() As Short
         Dim curBlk As Short
         Dim maxRow As Short
-        Dim c As Short
         For curBlk = 0 To Blocks.Length - 1
             If Blocks(curBlk).About.Rows > maxRow Then
                 maxRow = Blocks(curBlk).About.Rows
             End If
         Next
-        c = maxRow
-        Return c
+        Return maxRow
     End Function
 
     Public Function GetHeadSN(ByRef DieXY As Point, ByRef BlockNum As Short) As String
