@@ -524,9 +524,9 @@ Imports Quasi97
             ' tie to the nearest even number.
             iVal = CInt(0.01 * Value * (65535 / Me.FieldZoom))
             Select Case chan
-                Case 0 : Call Me.mvarReg.SetRegBits(&H5S, maxDACV, CUShort(iVal And maxDACV))
-                Case 1 : Call Me.mvarReg.SetRegBits(&H6S, maxDACV, CUShort(iVal And maxDACV))
-                Case 2 : Call Me.mvarReg.SetRegBits(&H7S, maxDACV, CUShort(iVal And maxDACV))
+                Case 0 : Call Me.mvarReg.SetRegBits(RegOutput1.Addr, maxDACV, CUShort(iVal And maxDACV))
+                Case 1 : Call Me.mvarReg.SetRegBits(RegOutput2.Addr, maxDACV, CUShort(iVal And maxDACV))
+                Case 2 : Call Me.mvarReg.SetRegBits(RegOutput3.Addr, maxDACV, CUShort(iVal And maxDACV))
             End Select
         End Set
     End Property
@@ -539,7 +539,7 @@ Imports Quasi97
             mvarUSBVMONChannel = Value
             ' Sets ADC_SEL in the config register, which picks the ADC channel that HReadADC
             ' reads.
-            Call mvarReg.SetRegBits(&H10S, &H300S, CUShort(Value))
+            Call mvarReg.SetRegBits(RegQPSConfig.Addr, RegQPSConfig.ADC_SEL, CUShort(Value))
         End Set
     End Property
 
@@ -1229,7 +1229,7 @@ Imports Quasi97
     ''' </summary>
     Public Function CheckPowerLoss() As Boolean
         If mvarPresent Then
-            CheckPowerLoss = mvarReg.GetRegBits(2, &HFS) <> &H5S
+            CheckPowerLoss = mvarReg.GetRegBits(RegTestRegister.Addr, &HFS) <> &H5S
         Else
             CheckPowerLoss = False
         End If

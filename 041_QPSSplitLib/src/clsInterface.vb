@@ -26,7 +26,7 @@ Public Class clsInterface
         End Get
         Set(ByVal Value As Short)
             mvarQSTMaster = Value
-            SetRegBits(16, 3, CType(Value, UShort))
+            SetRegBits(clsHardware.RegQPSConfig.Addr, clsHardware.RegQPSConfig.QSTMaster, CType(Value, UShort))
         End Set
     End Property
     Private mvarQSTMaster As Short
@@ -42,10 +42,10 @@ Public Class clsInterface
         End Get
         Set(ByVal Value As Short)
             mvarUSBQPSChannel = Value
-            SetRegBits(16, &HC0US, CType(Value, UShort))
+            SetRegBits(clsHardware.RegQPSConfig.Addr, clsHardware.RegQPSConfig.USB_QPS_SEL, CType(Value, UShort))
 
             If Value = QSTMaster Then
-                SetRegBits(16S, 3, DUMMYMASTER)
+                SetRegBits(clsHardware.RegQPSConfig.Addr, clsHardware.RegQPSConfig.QSTMaster, DUMMYMASTER)
             Else
                 ' Assigning the property to itself reruns its setter, which rewrites bits 0-1 and
                 ' replaces any earlier dummy master.

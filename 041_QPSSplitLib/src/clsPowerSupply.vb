@@ -126,8 +126,8 @@ Public Class clsPowerSupply
         Dim i As Short
         Dim Larr(7) As UShort
         mvarReg.USBQPSChannel = Channel
-        mvarReg.SetRegBits(16, &H10US, 0)
-        mvarReg.SetRegBits(16, &H20US, 1)
+        mvarReg.SetRegBits(clsHardware.RegQPSConfig.Addr, clsHardware.RegQPSConfig.QPSEEPROM, 0)
+        mvarReg.SetRegBits(clsHardware.RegQPSConfig.Addr, clsHardware.RegQPSConfig.QPSStatus, 1)
         mvarReg.GetRegBlock(&H11US, Larr)
 
         GetPSStatus = 0S
