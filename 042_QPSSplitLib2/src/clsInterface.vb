@@ -41,7 +41,7 @@ Public Class clsInterface
         End Get
         Set(ByVal Value As Short)
             mvarQSTMaster = Value
-            SetRegBits(&H12, 15, CUShort(Value))
+            SetRegBits(clsHardware.RegQPSConfig.Addr, clsHardware.RegQPSConfig.QSTMaster, CUShort(Value))
             ' The setter blocks the caller for 100 ms after the write.
             System.Threading.Thread.Sleep(100)
         End Set

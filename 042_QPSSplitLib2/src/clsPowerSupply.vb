@@ -292,7 +292,7 @@ Public Class clsPowerSupply
 
             ' Register 18 bit &H200 is raised for the status read and lowered in Finally, so it
             ' drops even when the read fails.
-            mvarReg.SetRegBits(18, &H200, &H1)
+            mvarReg.SetRegBits(clsHardware.RegQPSConfig.Addr, clsHardware.RegQPSConfig.InternalPolling, &H1)
 
             Thread.Sleep(100)
 
@@ -301,7 +301,7 @@ Public Class clsPowerSupply
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "GetPSStatus")
         Finally
-            mvarReg.SetRegBits(18, &H200, &H0)
+            mvarReg.SetRegBits(clsHardware.RegQPSConfig.Addr, clsHardware.RegQPSConfig.InternalPolling, &H0)
         End Try
 
         Return lStatus

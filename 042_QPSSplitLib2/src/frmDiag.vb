@@ -552,8 +552,8 @@ Public Class frmDiag
 	Private Sub btnResetHE_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnResetHE.Click
 		If curHDW Is Nothing Then Return
 		' The same bit is set and then cleared, giving a pulse rather than leaving it held.
-		curHDW.Registry().SetRegBits(&H10I, &H4I, &H1I)
-		curHDW.Registry().SetRegBits(&H10I, &H4I, &H0I)
+		curHDW.Registry().SetRegBits(clsHardware.RegHELoop.Addr, clsHardware.RegHELoop.HEErrClear, &H1I)
+		curHDW.Registry().SetRegBits(clsHardware.RegHELoop.Addr, clsHardware.RegHELoop.HEErrClear, &H0I)
 	End Sub
 
     Private vSwitch() As clsHardware.VMon = {clsHardware.VMon.VMon1, clsHardware.VMon.VMon2, clsHardware.VMon.VMon3, _
