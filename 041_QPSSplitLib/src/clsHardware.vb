@@ -26,7 +26,7 @@ Imports Quasi97
     Enum EEMAINFLDS As Short
         ''' <summary>
         ''' Each value is the index of the matching item added in InitEEPROM, so inserting or moving
-        ''' a field means changing both lists. Initialize also reads the pole map by the literal 23.
+        ''' a field means changing both lists.
         ''' </summary>
         BOARDID = 0                'required if we have a software product we need IDs in the eeprom.  Then you want to make sure
         'this is the ID you are looking for ie. "QPSSplitter", "FLDCTRL", "MAGNETBOARD"  You dont have to really
@@ -1160,9 +1160,9 @@ Imports Quasi97
                 ' Field 23 is poleassignmap. Its three digits, each 1..3, give the physical
                 ' channel for X, Y and Z and are stored 0-based. Example: 231 maps X to 1, Y to 2
                 ' and Z to 0. A parse error keeps whatever entries were already set.
-                mvarPoleAssign(0) = Short.Parse(Mid(MAINEE.EEGetField(23), 1, 1)) - 1
-                mvarPoleAssign(1) = Short.Parse(Mid(MAINEE.EEGetField(23), 2, 1)) - 1
-                mvarPoleAssign(2) = Short.Parse(Mid(MAINEE.EEGetField(23), 3, 1)) - 1
+                mvarPoleAssign(0) = Short.Parse(Mid(MAINEE.EEGetField(EEMAINFLDS.poleassignmap), 1, 1)) - 1
+                mvarPoleAssign(1) = Short.Parse(Mid(MAINEE.EEGetField(EEMAINFLDS.poleassignmap), 2, 1)) - 1
+                mvarPoleAssign(2) = Short.Parse(Mid(MAINEE.EEGetField(EEMAINFLDS.poleassignmap), 3, 1)) - 1
             Catch
             End Try
 
