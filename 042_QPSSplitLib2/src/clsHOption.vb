@@ -355,7 +355,7 @@ Public Class clsHOption
                     ' restores the value captured in Initialize3.
                     HQST.PSBoardParameters.Present = False
                 End If
-                PeriphName = "QPS Splitter Option <" & curHDW.MAINEE.EEGetField(21) & ">"
+                PeriphName = "QPS Splitter Option <" & curHDW.MAINEE.EEGetField(clsHardware.EEMAINFLDS.SYSSN) & ">"
                 If Not HQST.Hardware Is Nothing Then HQST.Hardware.FieldNormCtrl = CType(NormMagCtrl, iNormMagCtrl)
                 ' The host calls ShowUserMenu by name. UnregisterPeripheral uses the same
                 ' PeriphName, so the name must not change between open and close.
