@@ -494,9 +494,9 @@ Imports Quasi97
             Dim regAddr As UInt16
             Dim lpercent As Single
             Select Case chan
-                Case 0 : regAddr = 5
-                Case 1 : regAddr = 6
-                Case 2 : regAddr = 7
+                Case 0 : regAddr = RegOutput1.Addr
+                Case 1 : regAddr = RegOutput2.Addr
+                Case 2 : regAddr = RegOutput3.Addr
                 Case Else : FieldPercent = 0 : Exit Property
             End Select
             lrbval = Me.mvarReg.GetImageBits(regAddr, maxDACV)
