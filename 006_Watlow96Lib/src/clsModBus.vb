@@ -204,7 +204,7 @@ Public Class clsModBus
         TempValue = ReadRegisterUInt(register)
         If TempValue >= &H8000US Then
             ' Rebuilds the two's complement value: &HFFFE gives -32768 + &H7FFE = -2.
-            Return CShort(&H8000S + CShort(TempValue And Not &H8000S))
+            Return &H8000S + CShort(TempValue And Not &H8000S)
         Else
             Return CShort(TempValue)
         End If
