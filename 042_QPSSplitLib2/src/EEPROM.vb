@@ -1003,7 +1003,7 @@ Public Class EEPROM
         Dim i As Integer
         For i = 0 To UBound(buf)
             objIF.SetRegBRaw(Address Or ManualModeOverride, MMBits.manmodesel Or MMBits.I2C_DIR Or MMBits.i2c_CLK Or MMBits.i2c_dat, MMBits.manmodesel Or MMBits.I2C_DIR Or MMBits.i2c_CLK)
-            buf(i) = CType(CUShort(objIF.GetRegBRaw(Address, EEBITS.EEPROMSO)), Short)
+            buf(i) = CType(objIF.GetRegBRaw(Address, EEBITS.EEPROMSO), Short)
             objIF.SetRegBRaw(Address Or ManualModeOverride, MMBits.manmodesel Or MMBits.I2C_DIR Or MMBits.i2c_CLK Or MMBits.i2c_dat, MMBits.manmodesel Or MMBits.I2C_DIR)
 
         Next
