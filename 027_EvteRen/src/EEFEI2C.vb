@@ -123,7 +123,7 @@ Public Class EEFEI2C
 
                 ' Only the low byte of the address is sent as the word offset, for example &H310
                 ' sends &H10.
-                EESetByte(CShort(address And &HFFS), sdata, j)
+                EESetByte(address And &HFFS, sdata, j)
                 j = j + 1 ' offset
 
 
@@ -314,20 +314,20 @@ Public Class EEFEI2C
         With Me.qstIF.objIF
             Select Case State
                 Case eI2C.estart
-                    .SetRegB(Me.SerCTRLReg, CUShort(CLKBit Or WrDataBit Or WREnableBit), CUShort(WrDataBit Or WREnableBit))
+                    .SetRegB(Me.SerCTRLReg, CLKBit Or WrDataBit Or WREnableBit, WrDataBit Or WREnableBit)
                     .SetRegB(Me.SerCTRLReg, Me.CLKBit, Me.CLKBit)
                     .SetRegB(Me.SerCTRLReg, Me.CLKBit, 0)
-                    .SetRegB(Me.SerCTRLReg, CUShort(WrDataBit Or WREnableBit), CUShort(WrDataBit Or WREnableBit))
-                    .SetRegB(Me.SerCTRLReg, CUShort(WrDataBit Or WREnableBit), CUShort(0 Or WREnableBit))
+                    .SetRegB(Me.SerCTRLReg, WrDataBit Or WREnableBit, WrDataBit Or WREnableBit)
+                    .SetRegB(Me.SerCTRLReg, WrDataBit Or WREnableBit, CUShort(0 Or WREnableBit))
                     .SetRegB(Me.SerCTRLReg, Me.CLKBit, Me.CLKBit)
                 Case eI2C.eAcknowledge
-                    .SetRegB(Me.SerCTRLReg, CUShort(CLKBit Or WREnableBit), 0)
+                    .SetRegB(Me.SerCTRLReg, CLKBit Or WREnableBit, 0)
                     ack = Not CBool(.GetRegB(Me.SerCTRLReg, Me.RDDataBit))
-                    .SetRegB(Me.SerCTRLReg, CUShort(CLKBit Or WREnableBit), Me.CLKBit)
+                    .SetRegB(Me.SerCTRLReg, CLKBit Or WREnableBit, Me.CLKBit)
                 Case eI2C.estop
-                    .SetRegB(Me.SerCTRLReg, CUShort(Me.CLKBit Or WrDataBit Or WREnableBit), CUShort(Me.CLKBit Or WREnableBit))
+                    .SetRegB(Me.SerCTRLReg, Me.CLKBit Or WrDataBit Or WREnableBit, Me.CLKBit Or WREnableBit)
                     .SetRegB(Me.SerCTRLReg, Me.CLKBit, 0)
-                    .SetRegB(Me.SerCTRLReg, CUShort(WrDataBit Or WREnableBit), CUShort(WrDataBit Or WREnableBit))
+                    .SetRegB(Me.SerCTRLReg, WrDataBit Or WREnableBit, WrDataBit Or WREnableBit)
                     .SetRegB(Me.SerCTRLReg, CLKBit, CLKBit)
 
                 ' The clock is pulsed at most nine times (cnt 0 to 8), stopping early once the
@@ -336,16 +336,16 @@ Public Class EEFEI2C
                     Dim cnt As Short = 0
 
                     Do
-                        .SetRegB(Me.SerCTRLReg, CUShort(CLKBit Or WREnableBit), 0)
+                        .SetRegB(Me.SerCTRLReg, CLKBit Or WREnableBit, 0)
                         If .GetRegB(Me.SerCTRLReg, Me.RDDataBit) Then
                             Exit Do
                         End If
-                        .SetRegB(Me.SerCTRLReg, CUShort(CLKBit Or WREnableBit), Me.CLKBit)
+                        .SetRegB(Me.SerCTRLReg, CLKBit Or WREnableBit, Me.CLKBit)
 
                         cnt = cnt + 1
                     Loop Until cnt > 8
 
-                    .SetRegB(Me.SerCTRLReg, CUShort(CLKBit Or WREnableBit), Me.CLKBit)
+                    .SetRegB(Me.SerCTRLReg, CLKBit Or WREnableBit, Me.CLKBit)
 
             End Select
         End With

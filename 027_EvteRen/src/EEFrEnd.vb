@@ -427,7 +427,7 @@ Public Class BitWise 'to be shared with the frontend system classes (viz clsQSTG
                 oidx = oidx - 1
                 bitmask = &H80
             Else
-                bitmask = CByte(bitmask >> 1)
+                bitmask = bitmask >> 1
             End If
             If bitar(i) Then
                 retval(oidx) = retval(oidx) Or bitmask

@@ -711,7 +711,7 @@ Public Class EEPROM
             ' with printable non-space ASCII (33 to 126). An empty field 0 makes Asc throw, and
             ' the result is FAILED.
             If (EEImg.Rows.Item(CRCField).Item(2).ToString = STRING255) Or (EEImg.Rows.Item(CRCField).Item(2).ToString = STRING0) Then
-                If Asc(Left(EEImg.Rows.Item(0).Item(2).ToString, 1)) > CInt(32) And Asc(Left(EEImg.Rows.Item(0).Item(2).ToString, 1)) < CInt(127) Then CRCValid = True
+                If Asc(Left(EEImg.Rows.Item(0).Item(2).ToString, 1)) > 32 And Asc(Left(EEImg.Rows.Item(0).Item(2).ToString, 1)) < 127 Then CRCValid = True
             Else
 
 
@@ -795,7 +795,7 @@ Public Class EEPROM
         Try
             For i = 0 To 7
                 If (Buff(idx) And EEBITS.EEPROMSO) Then
-                    retval += CByte(mask)
+                    retval += mask
                 End If
                 idx = idx + 1
                 mask = mask >> 1

@@ -149,13 +149,13 @@ Partial Public Class cls2xBarG3
     Public Sub SetRegB(ByVal RegAddr As UShort, ByVal Mask As UShort, ByVal data As UShort) Implements iSerialCom.SetRegB
         Dim NewVal As UShort = (RegImg(RegAddr) And Not Mask) Or (data And Mask)
         If objIF Is Nothing Then RegImg(RegAddr) = NewVal : Exit Sub
-        objIF.SetRegWord(CUShort(mvarBaseAddr + RegAddr), NewVal)
+        objIF.SetRegWord(mvarBaseAddr + RegAddr, NewVal)
         RegImg(RegAddr) = NewVal
     End Sub
 
     Public Function GetRegB(ByVal RegAddr As UShort, ByVal Mask As UShort) As UShort Implements iSerialCom.GetRegB
         If objIF Is Nothing Then Return RegImg(RegAddr) And Mask
-        Return objIF.GetRegWord(CUShort(mvarBaseAddr + RegAddr)) And Mask
+        Return objIF.GetRegWord(mvarBaseAddr + RegAddr) And Mask
     End Function
 
     Public Function GetRegister(ByVal RegAddr As UShort) As UShort

@@ -188,7 +188,7 @@ Public Class clsBackPlane
         ' constructor.
         ReDim tmp(ADCData.Count - 1)
         Try
-            objIF.GetRegBlock(CUShort(&HF2F0US), tmp, 1S)
+            objIF.GetRegBlock(&HF2F0US, tmp, 1S)
             For iVal As Integer = 0 To UBound(tmp)
                 With ADCData(iVal)
                     .HexVal = "0x" & tmp(iVal).ToString("X4")

@@ -369,7 +369,7 @@ Partial Public Class clsDigitizer2010
                 LoadedStats(CUShort(DigitizerStats.Maximum), i) = ExtractData(dat, ((i - 1) * StatPacket.WordSize * 16) + StatPacket.ADCMaxStart, CShort(StatPacket.ADCMaxLength))
                 ' The clock count is multiplied by 8, which keeps SamplesQuant a multiple of 8.
                 ' LoadRawData relies on this to unpack whole five-word groups.
-                LoadedStats(CUShort(DigitizerStats.SamplesQuant), i) = CDec(ExtractData(dat, ((i - 1) * StatPacket.WordSize * 16) + StatPacket.PPClocksStart, CShort(StatPacket.PPClocksLength))) * 8
+                LoadedStats(CUShort(DigitizerStats.SamplesQuant), i) = ExtractData(dat, ((i - 1) * StatPacket.WordSize * 16) + StatPacket.PPClocksStart, CShort(StatPacket.PPClocksLength)) * 8
             Next i
             Return True
         Catch ex As Exception
@@ -455,14 +455,14 @@ Partial Public Class clsDigitizer2010
                     ' words (80 bits). Sample 0 is the top 10 bits of word 0, and sample 1 takes
                     ' the low 6 bits of word 0 plus the top 4 of word 1. The masks and shifts must
                     ' stay paired, and counter advances by 5 per group.
-                    LoadedRawData(i, 8 * tmpCounter + 0) = CType((dat(counter + 0) And &HFFC0US) >> &H6S, UInt16)
-                    LoadedRawData(i, 8 * tmpCounter + 1) = CType(((dat(counter + 0) And &H3FUS) << &H4S) Or ((dat(counter + 1) And &HF000US) >> &HCS), UInt16)
-                    LoadedRawData(i, 8 * tmpCounter + 2) = CType((dat(counter + 1) And &HFFCUS) >> &H2S, UInt16)
-                    LoadedRawData(i, 8 * tmpCounter + 3) = CType(((dat(counter + 1) And &H3US) << &H8S) Or (dat(counter + 2) >> &H8S), UInt16)
-                    LoadedRawData(i, 8 * tmpCounter + 4) = CType(((dat(counter + 2) And &HFFUS) << &H2S) Or (dat(counter + 3) >> &HES), UInt16)
-                    LoadedRawData(i, 8 * tmpCounter + 5) = CType((dat(counter + 3) And &H3FF0US) >> &H4S, UInt16)
-                    LoadedRawData(i, 8 * tmpCounter + 6) = CType(((dat(counter + 3) And &HFUS) << &H6S) Or (dat(counter + 4) >> &HAS), UInt16)
-                    LoadedRawData(i, 8 * tmpCounter + 7) = CType((dat(counter + 4) And &H3FFUS), UInt16)
+                    LoadedRawData(i, 8 * tmpCounter + 0) = (dat(counter + 0) And &HFFC0US) >> &H6S
+                    LoadedRawData(i, 8 * tmpCounter + 1) = ((dat(counter + 0) And &H3FUS) << &H4S) Or ((dat(counter + 1) And &HF000US) >> &HCS)
+                    LoadedRawData(i, 8 * tmpCounter + 2) = (dat(counter + 1) And &HFFCUS) >> &H2S
+                    LoadedRawData(i, 8 * tmpCounter + 3) = ((dat(counter + 1) And &H3US) << &H8S) Or (dat(counter + 2) >> &H8S)
+                    LoadedRawData(i, 8 * tmpCounter + 4) = ((dat(counter + 2) And &HFFUS) << &H2S) Or (dat(counter + 3) >> &HES)
+                    LoadedRawData(i, 8 * tmpCounter + 5) = (dat(counter + 3) And &H3FF0US) >> &H4S
+                    LoadedRawData(i, 8 * tmpCounter + 6) = ((dat(counter + 3) And &HFUS) << &H6S) Or (dat(counter + 4) >> &HAS)
+                    LoadedRawData(i, 8 * tmpCounter + 7) = (dat(counter + 4) And &H3FFUS)
                     counter = counter + 5
                 Next tmpCounter
                 ' The UInt16.MaxValue padding is outside the 10-bit sample range, so it cannot be
@@ -502,7 +502,7 @@ Partial Public Class clsDigitizer2010
                 End If
                 ' With skipCal, Y is returned in raw ADC counts.
                 If Not skipCal Then
-                    adcgain = CSng(ADCCalibration(1S) * FrontEndGain / 1000)
+                    adcgain = ADCCalibration(1S) * FrontEndGain / 1000
                     offset = ADCCalibration()
                 Else
                     adcgain = 1.0
@@ -510,7 +510,7 @@ Partial Public Class clsDigitizer2010
                 End If
                 Dim i As Integer
                 For i = 0 To ndatapts - 1
-                    XVals(i) = CSng(i * srate)
+                    XVals(i) = i * srate
                     YVals(i) = (LoadedRawData(acqnum, i) - offset) / adcgain
                 Next i
                 GetRawData = ndatapts
@@ -545,7 +545,7 @@ Partial Public Class clsDigitizer2010
             Else
                 srate = 0.002
             End If
-            adcgain = CSng(ADCCalibration(1S) * FrontEndGain / 1000)
+            adcgain = ADCCalibration(1S) * FrontEndGain / 1000
             offset = ADCCalibration()
             For globalCounter = 1 To NumberOfAcquiredGates()
                 ndatapts = GetLoadedSampleQuant(globalCounter)
@@ -553,11 +553,11 @@ Partial Public Class clsDigitizer2010
                 events(0, globalCounter - 1) = GetLoadedThresholdCross(globalCounter)
 
                 For tmpCounter = 0 To ndatapts - 1
-                    XVals(anum * (globalCounter - 1) + tmpCounter) = CSng(tmpCounter * srate)
+                    XVals(anum * (globalCounter - 1) + tmpCounter) = tmpCounter * srate
                     YVals(anum * (globalCounter - 1) + tmpCounter) = (LoadedRawData(globalCounter, tmpCounter) - offset) / adcgain
                 Next
                 For tmpCounter = ndatapts To anum - 1
-                    XVals(anum * (globalCounter - 1) + tmpCounter) = CSng(tmpCounter * srate)
+                    XVals(anum * (globalCounter - 1) + tmpCounter) = tmpCounter * srate
                 Next
             Next
             Return anum

@@ -181,7 +181,7 @@ Partial Public Class clsHSD500
             SetRegB(57, 65472, ((Subsets(1) And 511) * 64US) Or vdata)
             ' Sample 2 is split: bits 9..4 go to 0x39 bits 5..0 here, then bits 2..0 go to 0x3A
             ' bits 14..12 and bit 3 to bit 15 below.
-            SetRegB(57, 63, (CUShort(Subsets(2) And &H3F0US) \ 16US))
+            SetRegB(57, 63, ((Subsets(2) And &H3F0US) \ 16US))
             If (Subsets(2) And 8) > 0 Then
                 vdata = &H8000US
             Else
@@ -708,7 +708,7 @@ Partial Public Class clsHSD500
     ''' </summary>
     Public Sub SetPage(ByVal Addr As UInt16)
         Dim newpage As UInt16
-        newpage = CUShort(Addr And &HF0US) >> 4
+        newpage = (Addr And &HF0US) >> 4
         If (Pop2RegImg(PageAddr) And PageMask) <> newpage Then
             Me.SetRegB(PageAddr, PageMask, newpage)
             Pop2RegImg(PageAddr) = (Pop2RegImg(PageAddr) And Not (PageMask)) Or (newpage And PageMask)
@@ -734,7 +734,7 @@ Partial Public Class clsHSD500
             Me.SetPage(RegAddr)
         End If
         ' Only the low nibble reaches the bus; the page register already holds the high nibble.
-        Me.objIF.SetRegWord(CUShort(Me.mvarBaseAddr + (RegAddr And PageMask)), wordtoWrite)
+        Me.objIF.SetRegWord(Me.mvarBaseAddr + (RegAddr And PageMask), wordtoWrite)
         If Not (Me.NotifyCOMM Is Nothing) Then
             Me.NotifyCOMM.Invoke("SetRegister", RegAddr, wordtoWrite)
         End If
@@ -756,7 +756,7 @@ Partial Public Class clsHSD500
         If RegAddr <> PageAddr Then 'Special case
             Me.SetPage(RegAddr)
         End If
-        wordRead = Me.objIF.GetRegWord(CUShort(Me.mvarBaseAddr + (RegAddr And PageMask)))
+        wordRead = Me.objIF.GetRegWord(Me.mvarBaseAddr + (RegAddr And PageMask))
         If Not (Me.NotifyCOMM Is Nothing) Then
             Me.NotifyCOMM.Invoke("GetRegister", RegAddr, wordRead)
         End If
@@ -921,8 +921,8 @@ Partial Public Class clsHSD500
                 Else
                     Exit Property
                 End If
-                ReDim w(System.Math.Abs(CShort(Value - Me.mvarCLKDelay)))
-                For i = 1 To System.Math.Abs(CShort(Value - Me.mvarCLKDelay))
+                ReDim w(System.Math.Abs(Value - Me.mvarCLKDelay))
+                For i = 1 To System.Math.Abs(Value - Me.mvarCLKDelay)
                     Me.SetRegB(DataCtrl_Prt.Addr, DataCtrl_Prt.DLY_INCR_EN, DataCtrl_Prt.DLY_INCR_EN)
                 Next
                 Me.SetRegB(DataCtrl_Prt.Addr, DataCtrl_Prt.DLY_INCR_EN, 0)
@@ -1098,7 +1098,7 @@ Partial Public Class clsHSD500
                 adcBase = -1
             End If
             Me.SetPage(Stat_RB.Addr)
-            Me.objIF.GetRegBlockSpecial(CUShort(Me.mvarBaseAddr + Stat_RB.Addr), buf, readSize, 30, extTrig)
+            Me.objIF.GetRegBlockSpecial(Me.mvarBaseAddr + Stat_RB.Addr, buf, readSize, 30, extTrig)
             Me.ResetPage()
             ' Walks back to the last pair of words that both have bit 15 clear and drops
             ' everything after it. With no such pair, or fewer than two words, ndx ends at 0 and
@@ -1548,7 +1548,7 @@ Partial Public Class clsHSD500
                 ' Reorders the 12-bit code into the register layout: bits 11..4 go to bits 7..0,
                 ' bits 2..0 to bits 14..12, and bit 3 (next line) to bit 15. Example: 0xFFF
                 ' becomes 0xF0FF and 0x800 becomes 0x0080.
-                datatowrite = CUShort((datatowrite And &HFF0US) >> 4) Or CUShort((datatowrite And 7US) * &H1000S)
+                datatowrite = ((datatowrite And &HFF0US) >> 4) Or CUShort((datatowrite And 7US) * &H1000S)
                 If (Value And &H8S) <> 0 Then datatowrite = datatowrite Or &H8000US
                 ' DacNUM lands in bits 9..8 (SPI_Sel), and the mask spares bits 11..10. The offset
                 ' DAC (2) set to 0x800 writes 0x0280.
@@ -1662,7 +1662,7 @@ Partial Public Class clsHSD500
             ExtTriggerRead = False
             icount = 0
 
-            Me.objIF.GetRegBlockSpecial(CUShort(Me.mvarBaseAddr + POPREGADDR.FIFODATA), buf, Me.BuffSize, 30, ExtTriggerRead)
+            Me.objIF.GetRegBlockSpecial(Me.mvarBaseAddr + POPREGADDR.FIFODATA, buf, Me.BuffSize, 30, ExtTriggerRead)
             ReDim Preserve yvals(CInt(UBound(yvals) + UBound(buf) * 1.5))
             ReDim Preserve xvals(CInt(UBound(yvals) + UBound(buf) * 1.5))
             For counter = 0 To UBound(buf) - 4 Step 4
@@ -1752,7 +1752,7 @@ Partial Public Class clsHSD500
 
             itest = False
             icount = 0
-            Me.objIF.GetRegBlockSpecial(CUShort(Me.mvarBaseAddr + POPREGADDR.FIFODRCT), buf, Me.BuffSize, 30, itest)
+            Me.objIF.GetRegBlockSpecial(Me.mvarBaseAddr + POPREGADDR.FIFODRCT, buf, Me.BuffSize, 30, itest)
             ReDim Preserve yvals(CInt(UBound(yvals) + UBound(buf) * 1.5))
             ReDim Preserve xvals(CInt(UBound(yvals) + UBound(buf) * 1.5))
             For counter = 0 To UBound(buf) - 1
@@ -1923,7 +1923,7 @@ Partial Public Class clsHSD500
             ' giving 3180.
             ExactSize = CInt(Int(delaydur / pause) * Math.Abs(CShort(digitizePulse)) + Int(readdelay / pause) - 1.5 * testStartSpace)
             ExactSize = 6 * (ExactSize \ 6)
-            Me.objIF.GetRegBlockSpecial(CUShort(Me.mvarBaseAddr + POPREGADDR.FIFODATA), vData, Me.BuffSize, 30, ExtTriggerRead)
+            Me.objIF.GetRegBlockSpecial(Me.mvarBaseAddr + POPREGADDR.FIFODATA, vData, Me.BuffSize, 30, ExtTriggerRead)
 
             i = 0
             ' newvec shrinks to the shortest record seen, in samples. 67500 only stands until a
@@ -2161,7 +2161,7 @@ Buffer_Full2:
             ' Rounds up to the next multiple of 6, even when the value already is one: 3182 gives
             ' 3186, and 3180 also gives 3186.
             numpoints = 6 * (numpoints \ 6 + 1)
-            Me.objIF.GetRegBlockSpecial(CUShort(Me.mvarBaseAddr + POPREGADDR.FIFODATA), vData, Me.BuffSize, 30, ExtTriggerRead)
+            Me.objIF.GetRegBlockSpecial(Me.mvarBaseAddr + POPREGADDR.FIFODATA, vData, Me.BuffSize, 30, ExtTriggerRead)
         Catch ex As Exception
             ExceptionHandler(ex, ErrModId, "CapturePopcorn ")
         End Try
@@ -2358,7 +2358,7 @@ Buffer_Full2:
             ' Example at 160 MHz with usec 10 and 12 skip words: 1600 - 18 = 1582, giving 1578.
             ExactSize = CInt(Int(usec / pause) - 1.5 * skipwords)
             ExactSize = Int(ExactSize \ 6) * 6
-            Me.objIF.GetRegBlockSpecial(CUShort(Me.mvarBaseAddr + POPREGADDR.FIFODATA), buf, Me.BuffSize, 30, ExtTriggerRead)
+            Me.objIF.GetRegBlockSpecial(Me.mvarBaseAddr + POPREGADDR.FIFODATA, buf, Me.BuffSize, 30, ExtTriggerRead)
 
             ReDim yvals(CInt(UBound(yvals) + UBound(buf) * 1.5))
             ReDim xvals(CInt(UBound(yvals) + UBound(buf) * 1.5))
@@ -2373,8 +2373,8 @@ Buffer_Full2:
                     'Event header: time stamp and channel information
                     sdlEvents = True
                     IndexDir = 0
-                    val0 = CUShort(buf(counter) And &H7FFFUS)
-                    val1 = CUShort(buf(counter + 1) And &H1FUS)
+                    val0 = buf(counter) And &H7FFFUS
+                    val1 = buf(counter + 1) And &H1FUS
                     valuu = (val0 >> 4) Or (val1 << 11)
                     start = start + 1
                     ReDim Preserve events(1, start)
@@ -2484,7 +2484,7 @@ Buffer_Full:
             ExactSize = CInt(Int(tst.DelayDuration / pause) + Int(tst.ReadDuration / pause) - skipwords - aSkipWords)
             ExactSize = Int(ExactSize \ 2) * 2
 
-            Me.objIF.GetRegBlockSpecial(CUShort(Me.mvarBaseAddr + POPREGADDR.FIFODRCT), buf, Me.BuffSize, 30, ExtTriggerRead)
+            Me.objIF.GetRegBlockSpecial(Me.mvarBaseAddr + POPREGADDR.FIFODRCT, buf, Me.BuffSize, 30, ExtTriggerRead)
 
             ReDim yvals(CInt(UBound(yvals) + UBound(buf) * 1.5))
             ReDim xvals(CInt(UBound(yvals) + UBound(buf) * 1.5))
@@ -2495,7 +2495,7 @@ Buffer_Full:
                 If (buf(counter) And &H8000US) <> 0 And Not sdlEvents Then
                     sdlEvents = True
                     IndexDir = 0
-                    valu = CUShort(buf(counter) And &H7FFFUS)
+                    valu = buf(counter) And &H7FFFUS
                     ' events(0, n) is only the header's bits 14..4 (11 bits), unlike the FIFODATA
                     ' decoders.
                     val0 = valu >> 4

@@ -857,7 +857,7 @@ Partial Public Class clsQSTG5
                     _dacVals(I) = Value
                 Next
             Else
-                objIF.SetRegWord(CType(mvarBaseAddr + Regs.BiasDACA + CType(chan, UShort), UShort), CType(wrd, UShort))
+                objIF.SetRegWord(mvarBaseAddr + Regs.BiasDACA + CType(chan, UShort), CType(wrd, UShort))
                 _dacVals(chan) = Value
             End If
         End Set
@@ -924,7 +924,7 @@ Partial Public Class clsQSTG5
             ' Disabled banks still get the next start in StartingAddr but have 0 written to
             ' their register. For example, enabMap 5 with 100 points gives register starts 0
             ' and 13, and StartingAddr 0, 104, 104, 208.
-            StartingAddr(bankIDX) = CType((myaddress) << 3, UShort)
+            StartingAddr(bankIDX) = (myaddress) << 3
             If (enabMap And mask) <> 0 Then
                 objIF.SetRegWord(mvarBaseAddr + BankRegs(bankIDX), myaddress)
                 myaddress += CType((ExpectedPointsPerChan >> 3) + 1, UShort)
@@ -935,10 +935,10 @@ Partial Public Class clsQSTG5
             mask = mask << 1
         Loop
         'D0(Chan0), D1(chan1) => D1(chan0), D0(Chan1)
-        enabMap = (((enabMap And CType(3 << 2, UShort)) Or CType((enabMap And CType(1, UShort)) << 1, UShort)) Or CType((enabMap And CType(2, UShort)) >> 1, UShort))
+        enabMap = (((enabMap And CType(3 << 2, UShort)) Or ((enabMap And CType(1, UShort)) << 1)) Or ((enabMap And CType(2, UShort)) >> 1))
         ' Bits 4-7 are the Bank0..Bank3 address enables. After the swap, enabMap 1 sets
         ' Bank1AddrEnab.
-        objIF.SetRegB(mvarBaseAddr + Regs.MemCtrlReg, CType(&HF << 4, UShort), CType(enabMap << 4, UShort))
+        objIF.SetRegB(mvarBaseAddr + Regs.MemCtrlReg, CType(&HF << 4, UShort), enabMap << 4)
 
     End Sub
 
@@ -1100,7 +1100,7 @@ Partial Public Class clsQSTG5
         Get
             Select Case purpose
                 Case 0
-                    Return "[" & CType(SlotNumber, Short) & "] " & BRDIDs(0, 1)
+                    Return "[" & SlotNumber & "] " & BRDIDs(0, 1)
                 Case 1
                     Return "EvteRen.clsQSTG5"
                 Case Else
@@ -1201,7 +1201,7 @@ Partial Public Class clsQSTG5
 
 
             mvarBaseAddr = CType(&HF600 + 256 * SlotNumber + 1, UShort)
-            lID = "[" & CType(SlotNumber, Short) & "] "
+            lID = "[" & SlotNumber & "] "
 
             Call objIF.VerifyBus(mvarBaseAddr + Regs.BusTest0, mvarBaseAddr + Regs.BusTest1, lID)
             StatMem = New clsStatMem(objIF, CType(Regs.StatMem + CType(SlotNumber, UShort) * 256, UShort))

@@ -227,7 +227,7 @@ Partial Public Class clsRIA
             Next i
             ' After the loop, i equals the sample count, so this averages over every sample. For
             ' example, 3 samples summing 6144 give 1.0 before gain and offset.
-            Inductance = CDbl(dataSum / i) * (1 / 2 ^ 11) * Gain + Bias
+            Inductance = (dataSum / i) * (1 / 2 ^ 11) * Gain + Bias
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "Inductance") 'log, send mail if configured
         End Try
@@ -344,7 +344,7 @@ Partial Public Class clsRIA
     Public Function MeasVCO(ByRef Samples As Short) As Double
         ' Gives 2 or 4, matching ADCSrc.VCO_0 and VCO_1.
         MotherBoard.ADCSource = 2 + 2 * (SlotNumber \ 4)
-        MeasVCO = CDbl(MotherBoard.MeasVolt(Samples))
+        MeasVCO = MotherBoard.MeasVolt(Samples)
     End Function
 
     Friend Function CalibrateInductance() As String

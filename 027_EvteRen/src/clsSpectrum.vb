@@ -147,7 +147,7 @@ Partial Public Class clsSpectrum
         RegImg(reg) = value
         If MotherBoard IsNot Nothing AndAlso MotherBoard.objIF IsNot Nothing AndAlso mvarBaseAddr <> 0 Then
             MotherBoard.SelectDtCard(SlotNumber)
-            MotherBoard.objIF.SetRegWord(CUShort(mvarBaseAddr + reg), value)
+            MotherBoard.objIF.SetRegWord(mvarBaseAddr + reg, value)
         End If
     End Sub
     ''' <summary>DAC idx (0 YIG, 1 clamp, 2 AC gain, 3 DC shift, 4 noise source), 12 bits.</summary>
@@ -274,7 +274,7 @@ Partial Public Class clsSpectrum
     End Property
     Public ReadOnly Property DCGain(ByVal idx As Short) As Single
         Get
-            Return CSng(Val(EEI2C.EEGetField(CShort(EEFields.DCGain0 + idx))))
+            Return CSng(Val(EEI2C.EEGetField(EEFields.DCGain0 + idx)))
         End Get
     End Property
     ''' <summary>Whether sweeps program the YIG through the frequency calibration.</summary>

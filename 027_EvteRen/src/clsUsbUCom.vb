@@ -159,7 +159,7 @@ Private Shared Sub SetA3Instr(ByVal uHandle As UInt32, ByVal ValToSet As Boolean
         If Not mvarPresent Then
             Return False
         End If
-        Return CBool(SingleUSBWrite(hDriver, Addr, data))
+        Return SingleUSBWrite(hDriver, Addr, data)
     End Function
 
     Public Function BurstFifoWrite(ByVal Addr As UInt16, ByRef buffer As UInt16(), Optional ByVal ResetCS As Short = 1) As Integer

@@ -192,7 +192,7 @@ Friend Class frm2xMB16
             ' ADC readings are the first series and meter readings the second. After a completed
             ' loop KKK is UBound + 1, so KKK - 1 equals AvgTime.
             regress.RegressionLin2(SetValues, avg, CShort(KKK - 1), offset, gain, 0)
-            RaiseEvent UpdateStatus("Gain (" & CStr(FormatEENum(gain, 8)) & ") is SET")
+            RaiseEvent UpdateStatus("Gain (" & FormatEENum(gain, 8) & ") is SET")
             DeviceObj.ADCGain = CSng(gain)
             DeviceObj.ADCOffset = CSng(offset)
             ADCCleared = False
@@ -314,9 +314,9 @@ Friend Class frm2xMB16
             ' A gain outside 0..250 is reported but not stored, so the device gets its previous
             ' gain and offset back.
             If gain < 0 Or gain > 250 Then
-                RaiseEvent UpdateStatus("Gain (" & CStr(FormatEENum(gain, 8)) & ") is OUT OF SPEC")
+                RaiseEvent UpdateStatus("Gain (" & FormatEENum(gain, 8) & ") is OUT OF SPEC")
             Else
-                RaiseEvent UpdateStatus("Gain (" & CStr(FormatEENum(gain, 8)) & ") is SET")
+                RaiseEvent UpdateStatus("Gain (" & FormatEENum(gain, 8) & ") is SET")
                 DeviceObj.BiasGain(-1) = CSng(gain)
                 DeviceObj.BiasOffset(-1) = CSng(offset)
                 BiasCleared = False
@@ -436,8 +436,8 @@ Friend Class frm2xMB16
                 ' Only the offset result is kept; nothing holds the gain output.
                 regress.RegressionLin2(avg, LogValues, CShort(KKK - 1), offset, 0, 0)
             End If
-            RaiseEvent UpdateStatus("Offset (" & CStr(FormatEENum(offset, 8)) & ") is SET")
-            DeviceObj.BiasGain(-1) = CSng(oldgain)
+            RaiseEvent UpdateStatus("Offset (" & FormatEENum(offset, 8) & ") is SET")
+            DeviceObj.BiasGain(-1) = oldgain
             DeviceObj.BiasOffset(-1) = CSng(offset)
 
             cmdCalibrateBiasOffset.Enabled = True

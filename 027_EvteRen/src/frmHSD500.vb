@@ -148,7 +148,7 @@ Friend Class frmHSD500
             grfdata.PeData.Points = 300
             ' Sweep thresholds are in device units divided by v2. For example, a PreampRdxRdyGain
             ' of 2,000,000 gives v2 = 2, so a device threshold of 100 appears as 50.
-            Dim v2 = CSng(DeviceObj.PreampRdxRdyGain / 1000000)
+            Dim v2 = DeviceObj.PreampRdxRdyGain / 1000000
 
             QST.SynthBoardParameters.GenerateRunSeqNew(popt)
             grfdata.PeData.X(0, 0) = 0
@@ -223,7 +223,7 @@ Friend Class frmHSD500
 
         ThrSweep = 0
         Dim PcMatchPercent As Single = (Val(txtMatchCountPercent.Text) * 0.01)
-        v2 = CSng(DeviceObj.PreampRdxRdyGain / 1000000)
+        v2 = DeviceObj.PreampRdxRdyGain / 1000000
         ' The array gets (To-From)/Inc + 1 points. For example, 0 to 50 in steps of 1 gives 51
         ' points.
         ReDim yvals(CInt((ThrTo - ThrFrom) / ThrInc))

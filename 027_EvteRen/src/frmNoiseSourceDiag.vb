@@ -85,7 +85,7 @@ Friend Class frmNoiseSourceDiag
             Me.DeviceObj.NSource.DAC(1) = fromValue
             lblBE.Text = CStr(Me.DeviceObj.NSource.DAC(1))
         Else
-            Me.DeviceObj.NoiseDAC(1) = CShort(fromValue)
+            Me.DeviceObj.NoiseDAC(1) = fromValue
             lblBE.Text = CStr(Me.DeviceObj.NoiseDAC(1))
         End If
     End Sub
@@ -100,7 +100,7 @@ Friend Class frmNoiseSourceDiag
             Me.DeviceObj.NSource.DAC(0) = fromValue
             lblnotBE.Text = CStr(Me.DeviceObj.NSource.DAC(0))
         Else
-            Me.DeviceObj.NoiseDAC(0) = CShort(fromValue)
+            Me.DeviceObj.NoiseDAC(0) = fromValue
             lblnotBE.Text = CStr(Me.DeviceObj.NoiseDAC(0))
         End If
     End Sub
