@@ -194,7 +194,7 @@ namespace x12core
 		public void SelectMuxVBias()
 		{
 			// Each pair of DT numbers shares one mux root, counted from EDLeft.
-			Parent.MuxRoot = (x12FrontEnd.eMuxRoot)((int)x12FrontEnd.eMuxRoot.EDLeft + (int)(myDTNum / 2));
+			Parent.MuxRoot = (x12FrontEnd.eMuxRoot)((int)x12FrontEnd.eMuxRoot.EDLeft + myDTNum / 2);
 			Parent.MuxSelect = VsenseLUT[mybsrcNum % 3];
 		}
 
@@ -650,7 +650,7 @@ namespace x12core
 		/// </summary>
 		public double MeasureI(int samples)
 		{
-            Parent.MuxRoot = (x12FrontEnd.eMuxRoot)((int)x12FrontEnd.eMuxRoot.EDLeft + (int)(myDTNum / 2));
+            Parent.MuxRoot = (x12FrontEnd.eMuxRoot)((int)x12FrontEnd.eMuxRoot.EDLeft + myDTNum / 2);
             Parent.MuxSelect = IsenseLUT[this.mybsrcNum % 3];
             double raw = 1e3 * this.Parent.ReadADCSamples(mybsrcNum / 3, samples);
             double setsense = HPversion == 0 ? lprefRI : hprefRI;
@@ -697,7 +697,7 @@ namespace x12core
             // set to calibration settings, make it zero and readback as the new offset
             Parent.ReaderVoltageMode = true;
             Parent.DCGainSel = x12FrontEnd.eDCGain.gx100;
-            Parent.MuxRoot = (x12FrontEnd.eMuxRoot)((int)x12FrontEnd.eMuxRoot.EDLeft + (int)(myDTNum / 2));
+            Parent.MuxRoot = (x12FrontEnd.eMuxRoot)((int)x12FrontEnd.eMuxRoot.EDLeft + myDTNum / 2);
             if (specialmux == null)
             {
 				specialmux = VsenseLUT[this.mybsrcNum % 3];
@@ -755,7 +755,7 @@ namespace x12core
             else
                 Parent.DCGainSel = x12FrontEnd.eDCGain.gx1;
 
-            Parent.MuxRoot = (x12FrontEnd.eMuxRoot)((int)x12FrontEnd.eMuxRoot.EDLeft + (int)(myDTNum / 2));
+            Parent.MuxRoot = (x12FrontEnd.eMuxRoot)((int)x12FrontEnd.eMuxRoot.EDLeft + myDTNum / 2);
             if (specialmux == null)
             {
 				specialmux = VsenseLUT[this.mybsrcNum % 3];
