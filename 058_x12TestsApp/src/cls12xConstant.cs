@@ -1741,7 +1741,7 @@ namespace x12TestsApp
 						Vdum = FindBias(
 							Device.Aux, ref Bias,
 							Convert.ToInt16(BiasModeAux), (short)ihc.ch,
-							(short)idx);
+							idx);
 						modMain.qst.x12HGA.X_ch.Src.set_Output(
 							(short)ihc.ch, false);
 

@@ -131,14 +131,14 @@ namespace x12TestsApp
         {
             get { return _soakTime; }
             set
-            { _soakTime = (float)Math.Abs(value); }
+            { _soakTime = Math.Abs(value); }
         }
 
         public float StepDelay
         {
             get { return _stepDelayms; }
             set
-            { _stepDelayms = (float)Math.Abs(value); }
+            { _stepDelayms = Math.Abs(value); }
         }
         public string BiasSteps
         {

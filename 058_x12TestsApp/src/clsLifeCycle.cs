@@ -1899,7 +1899,7 @@ namespace x12TestsApp
 
                             RowRslt = colResults[ColRSLTCrossRef[Idx + TmpInt3]];
                             RowRslt.Results.Rows.Clear();
-                            ((List<KeyValuePair<string, object>>)RowRslt.Parameters).Clear();   // Start new set of parameters
+                            RowRslt.Parameters.Clear();   // Start new set of parameters
 
                             // Column setup happens only on the first cycle. Later cycles keep the
                             // columns and the values in row 0 from the previous cycle.
@@ -1991,7 +1991,7 @@ namespace x12TestsApp
                                     if (RunTestObj.colResults.Count > 0)
                                     {
                                         CopyStatistics(TmpStr2, TmpStr3, RunTestObj.colResults[0].Results, RowRslt.Results);
-                                        CopyParameters(TmpStr2, TmpStr3, (List<KeyValuePair<string, object>>)RunTestObj.colResults[0].Parameters, (List<KeyValuePair<string, object>>)RowRslt.Parameters);
+                                        CopyParameters(TmpStr2, TmpStr3, RunTestObj.colResults[0].Parameters, RowRslt.Parameters);
 
                                         DataRow dataRow = RowRslt.Data.Rows[0];
                                         for (xx = 0; xx <= Convert.ToInt16(TestsAr.Count - 1); xx++)

@@ -193,7 +193,7 @@ public class clsPreTest : clsQSTTestNET, iStressModule
                                 tTestID = Convert.ToString(tptr.TestID);
                                 tUserName = Convert.ToString(tptr.UserName);
                                 tptr.RunTest();
-                                tstTest = (clsQSTTestNET)(object)tptr.TestPtr;
+                                tstTest = (clsQSTTestNET)tptr.TestPtr;
                                 if (modMain.qst.OptionsParameters.LogIndividualInProduction)
                                 {
                                     modMain.qst.QuasiParameters.LogResults2(tstTest, 0, 1, 1);
@@ -785,7 +785,7 @@ public class clsPreTest : clsQSTTestNET, iStressModule
         {
             // Records whether this step was already the current test, so the caller's test can be
             // restored afterwards.
-            currentTest = (object)modMain.qst.CurTestParameters == this;
+            currentTest = modMain.qst.CurTestParameters == this;
             this.SavedCurTestKey = Convert.ToString(modMain.qst.QuasiParameters.TestObj(modMain.qst.CurTestParameters).Key);
 
             // Display the test menu subfroms.

@@ -162,7 +162,7 @@ namespace x12TestsApp
                 grdStats.DataSource = rs.Results.DefaultView;
                 // This cast throws InvalidCastException unless Parameters is exactly a
                 // List<KeyValuePair<string, object>>.
-                grdResultParams.DataSource = new BindingList<KeyValuePair<string, object>>((List<KeyValuePair<string, object>>)rs.Parameters);
+                grdResultParams.DataSource = new BindingList<KeyValuePair<string, object>>(rs.Parameters);
                 TestGradeTypeBindingSource.DataSource = rs.Grades;
                 TestGradeTypeBindingSource.ResetBindings(false);
                 ShowSubsets(rsList);
