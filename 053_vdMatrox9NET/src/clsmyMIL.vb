@@ -1259,7 +1259,7 @@ Class clsmyMIL
 
                 RaiseEvent ImgProcResult("Blobs found: " & nBlobs.ToString)
                 ' Only the row is passed, with X sent as -1.
-                RaiseEvent ImgProcAtSimple(CInt(-1), CInt(loc.Y), True, M_COLOR_MAGENTA)
+                RaiseEvent ImgProcAtSimple(-1, loc.Y, True, M_COLOR_MAGENTA)
 
                 'Draw Results 
                 MgraColor(Gra, M_COLOR_MAGENTA)
@@ -1270,7 +1270,7 @@ Class clsmyMIL
 
                 Dim tmploc As New Point(0, 0)
                 RaiseEvent ImgProcResult("Blob Detect Failed")
-                RaiseEvent ImgProcAtSimple(CInt(tmploc.X), CInt(tmploc.Y), False, M_COLOR_MAGENTA)
+                RaiseEvent ImgProcAtSimple(tmploc.X, tmploc.Y, False, M_COLOR_MAGENTA)
                 GlobalFindBlobLine = False
             End If
         Catch ex As Exception
@@ -1446,7 +1446,7 @@ Class clsmyMIL
                 Dim loc As New Point(xPos, YPos)
 
                 RaiseEvent ImgProcResult("Blobs found: " & nBlobs.ToString)
-                RaiseEvent ImgProcAtSimple(CInt(-1), CInt(loc.Y), True, M_COLOR_MAGENTA)
+                RaiseEvent ImgProcAtSimple(-1, loc.Y, True, M_COLOR_MAGENTA)
 
 
                 'Draw Results 
@@ -1462,7 +1462,7 @@ Class clsmyMIL
 
                 Dim tmploc As New Point(0, 0)
                 RaiseEvent ImgProcResult("Blob Detect Failed")
-                RaiseEvent ImgProcAtSimple(CInt(tmploc.X), CInt(tmploc.Y), False, M_COLOR_MAGENTA)
+                RaiseEvent ImgProcAtSimple(tmploc.X, tmploc.Y, False, M_COLOR_MAGENTA)
             End If
         Catch ex As Exception
             Call ExceptionHandler("GlobalFindBlobLine2", ex, ErrModID)
