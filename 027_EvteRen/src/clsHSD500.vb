@@ -1858,7 +1858,7 @@ Partial Public Class clsHSD500
         Dim digitizePulse As Boolean
         Dim Swr As System.IO.StreamWriter = Nothing
         Dim pause As Single
-        Dim tmp2 As Int32
+        Dim schRevCode As Int32
         Dim k As Short
         Dim fixedSize As Boolean
         Dim fValues(5) As Single
@@ -1888,10 +1888,10 @@ Partial Public Class clsHSD500
                 cnvScale = 1
             Else
                 gainnum = 1000000
-                tmp2 = Asc(GetSchRev(Me.EE.EEGetField(eeFields.BoardRev)))
+                schRevCode = Asc(GetSchRev(Me.EE.EEGetField(eeFields.BoardRev)))
                 ' Boards whose schematic-revision character code is 76 to 80 get a negated scale,
                 ' which inverts the waveform.
-                If tmp2 >= 76 And tmp2 < 81 Then
+                If schRevCode >= 76 And schRevCode < 81 Then
                     gainnum = -1 * gainnum
                 End If
                 ' Output = (volts + offset) / DigampFactor, that is volts × 1e6 / total gain.
@@ -2102,7 +2102,7 @@ Buffer_Full2:
         Dim gainnum As Single
         Dim digitizepulse As Boolean
         Dim Swr As System.IO.StreamWriter = Nothing
-        Dim tmp2 As Int32
+        Dim schRevCode As Int32
         Dim k As Short
         Dim fValues(5) As Single
         Dim datasampellimit As Single
@@ -2127,8 +2127,8 @@ Buffer_Full2:
                 cnvScale = 1
             Else
                 gainnum = 1000000
-                tmp2 = Asc(GetSchRev(Me.EE.EEGetField(eeFields.BoardRev)))
-                If tmp2 >= 76 And tmp2 < 81 Then
+                schRevCode = Asc(GetSchRev(Me.EE.EEGetField(eeFields.BoardRev)))
+                If schRevCode >= 76 And schRevCode < 81 Then
                     gainnum = -1 * gainnum
                 End If
                 DigampFactor = CSng(Me.GetChannelGain() * Math.Abs(Me.GetDigAmpFactor()) * Me.PreampRdxRdyGain / gainnum)
@@ -2336,8 +2336,8 @@ Buffer_Full2:
 
             gainnum = 1 * 10 ^ 6
 
-            Dim tmp2 As Int32 = Asc(GetSchRev(Me.EE.EEGetField(eeFields.BoardRev)))
-            If tmp2 >= 76 And tmp2 <= 81 Then
+            Dim schRevCode As Int32 = Asc(GetSchRev(Me.EE.EEGetField(eeFields.BoardRev)))
+            If schRevCode >= 76 And schRevCode <= 81 Then
                 gainnum = -1 * gainnum
             End If
 

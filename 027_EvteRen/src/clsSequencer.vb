@@ -325,11 +325,11 @@ Partial Public Class clsSequencer
                         ' The first supported type that claims the ID wins, so the order in
                         ' InitSupportedDeviceList matters. A matching type that is not a clsSeqDT
                         ' makes CType throw, and that ends discovery.
-                        Dim tmp2 As clsSeqDT = CType(Activator.CreateInstance(AvailDevs(j).GetType()), clsSeqDT)
-                        tmp2.ParentDev = Me
-                        tmp2.Initialize(objIF, CShort(i))
-                        devCol.Add(tmp2)
-                        tmp2.DiscoverDevices(devCol)
+                        Dim seqCard As clsSeqDT = CType(Activator.CreateInstance(AvailDevs(j).GetType()), clsSeqDT)
+                        seqCard.ParentDev = Me
+                        seqCard.Initialize(objIF, CShort(i))
+                        devCol.Add(seqCard)
+                        seqCard.DiscoverDevices(devCol)
                         Exit For
                     End If
                 Next
