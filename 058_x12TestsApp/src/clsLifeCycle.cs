@@ -666,8 +666,8 @@ namespace x12TestsApp
                         // stress time.
                         if (NodeAr[IDX].lTestID == "")
                         {
-                            bool d = true;
-                            modMain.qst.QuasiParameters.AppendDataReference(ref dataRef, ref d);
+                            bool createNew = true;
+                            modMain.qst.QuasiParameters.AppendDataReference(ref dataRef, ref createNew);
 
                             DoRunSingleIteration(OriStartingTime);
                         }

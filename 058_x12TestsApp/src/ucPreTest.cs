@@ -643,8 +643,8 @@ namespace x12TestsApp
                     HeadEnabBindingSource.ResetBindings(false);
                     grdBar.CurrentCell = grdBar.Rows[HD].Cells[1];
                     {
-                        short a = Convert.ToInt16(e.PointIndex);
-                        PlotHeadState(ref a, !nstate);
+                        short headNum = Convert.ToInt16(e.PointIndex);
+                        PlotHeadState(ref headNum, !nstate);
                     }
                 }
                 else
