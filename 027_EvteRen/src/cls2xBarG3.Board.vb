@@ -121,7 +121,7 @@ Partial Public Class cls2xBarG3
         Next
         g2.AddRange(New String() {"ISO Offset 0", "1000", "ISO Gain 0", "20000", "ISO Offset 1", "1000", "ISO Gain 1", "20000", _
                                   "ISO Amp Offset 0", "0", "ISO Amp Offset 1", "0"})
-        G2EEprom = NewEEPROM(EEPROM.EETYPE.EEI2C, 1, g2.ToArray())
+        G2EEprom = NewEEPROM(EEPROM.EETYPE.EEI2C, EEBRDFLDS.BRDCRC, g2.ToArray())
         G2EEprom.ID = "2xBar G3 EEPROM 0"
         Dim wr As New List(Of String) From {"Board ID", "2xBar_WR", "CRC", "0", "Board SN.", "001", "Board Rev.", "A-A", "Res 4", "0", "Res 5", "0", "Res 6", "0"}
         For Each sl As String In New String() {"UP", "DOWN"}
@@ -133,9 +133,9 @@ Partial Public Class cls2xBarG3
             Next
         Next
         wr.AddRange(New String() {"Res 21", "0", "WR Aux Factor", "1"})
-        Bar2xWriterEE = NewEEPROM(EEPROM.EETYPE.EEI2C, 1, wr.ToArray())
+        Bar2xWriterEE = NewEEPROM(EEPROM.EETYPE.EEI2C, EEBRDFLDS.BRDCRC, wr.ToArray())
         Bar2xWriterEE.ID = "2xBar G3 WR Intermediate"
-        PREEprom1 = NewEEPROM(EEPROM.EETYPE.EEI2C, 1, "Board ID", "2xBar_PR", "CRC", "0", "Board SN.", "001", "Board Rev.", "A-A", _
+        PREEprom1 = NewEEPROM(EEPROM.EETYPE.EEI2C, EEBRDFLDS.BRDCRC, "Board ID", "2xBar_PR", "CRC", "0", "Board SN.", "001", "Board Rev.", "A-A", _
             "Res 4", "0", "Res 5", "0", "Res 6", "0", "Res 7", "0", "Res 8", "0", "Res 9", "0", "Sense Resistor", "10", "Features", "0")
         PREEprom1.ID = "2xBar G3 Preamp"
         EEPROMS.Clear()

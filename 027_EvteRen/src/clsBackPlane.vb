@@ -162,7 +162,7 @@ Public Class clsBackPlane
         End Try
     End Sub
     Public Function SerialNumber() As String
-        SerialNumber = EEI2C.EEGetField(2)
+        SerialNumber = EEI2C.EEGetField(EEBRDFLDS.BRDSN)
     End Function
     Public Overrides Sub ShutDownDevice()
         Try
@@ -175,7 +175,7 @@ Public Class clsBackPlane
 
     Public Overrides ReadOnly Property FABNum As String
         Get
-            FABNum = EEI2C.EEGetField(0)
+            FABNum = EEI2C.EEGetField(EEBRDFLDS.BRDID)
         End Get
     End Property
 

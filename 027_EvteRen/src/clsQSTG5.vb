@@ -1228,7 +1228,7 @@ Partial Public Class clsQSTG5
 
             EEPROMS.Add(EEI2C)
 
-            Dim lrev = EEI2C.EEGetField(2)
+            Dim lrev = EEI2C.EEGetField(I2CFLDS.brdRev)
             lFabRev = ParseNext(lrev, "-")
 
             EESPI.objIF = objIF

@@ -34,8 +34,7 @@ Partial Public Class clsRFAmplifier
     Public Overrides ReadOnly Property FABNum() As String
         Get
             Dim FB As String
-            ' Field 0 is EEFields.BRDID.
-            FB = EEI2C.EEGetField(0)
+            FB = EEI2C.EEGetField(EEFields.BRDID)
             Return FB
 
         End Get

@@ -261,7 +261,7 @@ Partial Public Class clsSequencer
 
     Public Overrides ReadOnly Property FABNum() As String
         Get
-            Return EEI2C.EEGetField(0)
+            Return EEI2C.EEGetField(EEBRDFLDS.BRDID)
         End Get
     End Property
     Public Overrides ReadOnly Property FABRev() As String

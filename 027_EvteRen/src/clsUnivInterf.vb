@@ -170,7 +170,7 @@ Public Class clsUnivInterf
                     ' Chan 0 uses the universal EEPROM's fields 6 and 7 (Filt0LFC/Filt0UFC). It is
                     ' True unless both are "0". Chan 1-3 need their filter EEPROM received first;
                     ' any other chan fails on the EEFILTER index.
-                    FilterPresent = Not (UNIVEE.EEGetField(6) = "0" And UNIVEE.EEGetField(7) = "0")
+                    FilterPresent = Not (UNIVEE.EEGetField(EEUNIVFLDS.Filt0LFC) = "0" And UNIVEE.EEGetField(EEUNIVFLDS.Filt0UFC) = "0")
                 Case Else  'otherwise we've checked the individual pages, so this is easy
                     If FilterEE(chan).EEGetReadField(0) = "FILTER" Then FilterPresent = True Else FilterPresent = False
             End Select
@@ -191,7 +191,7 @@ Public Class clsUnivInterf
         Set(ByVal value As Short)
             ' "And" does not short-circuit, so the revision field is read for every value, not
             ' only 3. UNIVEE must already exist before this setter runs.
-            If Asc(GetSchRev(UNIVEE.EEGetField(1))) < Asc("M") And value = 3 Then
+            If Asc(GetSchRev(UNIVEE.EEGetField(EEUNIVFLDS.brdRev))) < Asc("M") And value = 3 Then
                 gUserMsgBox("Filter #3 can be selected only on universal boards rev M and greater. " & _
                 "Please contact VELVOVO to upgrade your board. Defaulting to filter 1.", MsgBoxStyle.OkOnly, "EvteRen")
                 value = 1
@@ -395,7 +395,7 @@ Public Class clsUnivInterf
 
     Public Sub Checkconfiglinesupport()
         ' Compares character codes, so a first character of "S" gives True and "Q" gives False.
-        QSTBrd.ConfigLineFeature = Asc(GetSchRev(UNIVEE.EEGetField(1))) >= Asc("R")
+        QSTBrd.ConfigLineFeature = Asc(GetSchRev(UNIVEE.EEGetField(EEUNIVFLDS.brdRev))) >= Asc("R")
     End Sub
 
     Sub New()

@@ -122,7 +122,7 @@ Friend Class frmHSD500
 
             ' Field 16 is set to 1 before any sweep. It receives the measured rate/amp ratio later
             ' on.
-            DeviceObj.EE.EESetField(16, "1")
+            DeviceObj.EE.EESetField(clsHSD500.eeFields.RateThrAmpThrGainFctr, "1")
             ' Index 1 is the "HIGH" entry of cmbGain.
             DeviceObj.GainSelect = 1
 
@@ -180,7 +180,7 @@ Friend Class frmHSD500
                 DeviceObj.GetRateThresholdResolution, False, "Rate Fine Sweep", mc)
             If rateth = 0 Then Exit Sub
             ' Stores the ratio with 8 decimals. For example, rateth 12 and ampth 10 store 1.2.
-            DeviceObj.EE.EESetField(16, FormatEENum((rateth / ampth), 8))
+            DeviceObj.EE.EESetField(clsHSD500.eeFields.RateThrAmpThrGainFctr, FormatEENum((rateth / ampth), 8))
             DeviceObj.EE.EESend()
             ' Cleared so the verify rate sweep computes its own target. The verify amp sweep then
             ' reuses that target through mc.
@@ -198,7 +198,7 @@ Friend Class frmHSD500
                 DeviceObj.GetAmpThresholdResolution, True, "Verify Amp Fine Sweep", mc)
 
             lstComMonitor.Items.Insert(0, "")
-            lstComMonitor.Items.Insert(0, "Rate/Amp gain factor = " & DeviceObj.EE.EEGetField(16))
+            lstComMonitor.Items.Insert(0, "Rate/Amp gain factor = " & DeviceObj.EE.EEGetField(clsHSD500.eeFields.RateThrAmpThrGainFctr))
             ' For example, rt = 98 and ver = 100 give a Delta of 2%.
             lstComMonitor.Items.Insert(0, "Delta (%) = " & Math.Round(100 * (1 - rt / ver), 2))
 

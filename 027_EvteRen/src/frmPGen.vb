@@ -100,9 +100,9 @@ Friend Class frmPGen
             ' Convert each raw word to a level: (raw - 32768) * 20/65536 * scale + offset. Fields
             ' 4-6 hold the scales and fields 1-3 the offsets for PG1-PG3. Example: raw 0xC000 =
             ' 49152 gives 16384 * 20/65536 = 5.0, which is then scaled and offset.
-            txtVal1.Text = ((vals(0) - 32768) * LSB * CSng(eeobj.EEGetField(4)) + CSng(eeobj.EEGetField(1))).ToString("F2")
-            txtVal2.Text = ((vals(1) - 32768) * LSB * CSng(eeobj.EEGetField(5)) + CSng(eeobj.EEGetField(2))).ToString("F2")
-            txtVal3.Text = ((vals(2) - 32768) * LSB * CSng(eeobj.EEGetField(6)) + CSng(eeobj.EEGetField(3))).ToString("F2")
+            txtVal1.Text = ((vals(0) - 32768) * LSB * CSng(eeobj.EEGetField(clsSequencer.EESPIFields.Fgain1)) + CSng(eeobj.EEGetField(clsSequencer.EESPIFields.FOffs1))).ToString("F2")
+            txtVal2.Text = ((vals(1) - 32768) * LSB * CSng(eeobj.EEGetField(clsSequencer.EESPIFields.Fgain2)) + CSng(eeobj.EEGetField(clsSequencer.EESPIFields.FOffs2))).ToString("F2")
+            txtVal3.Text = ((vals(2) - 32768) * LSB * CSng(eeobj.EEGetField(clsSequencer.EESPIFields.Fgain3)) + CSng(eeobj.EEGetField(clsSequencer.EESPIFields.FOffs3))).ToString("F2")
             eeobj = Nothing
 
             'read PG read count
