@@ -169,7 +169,7 @@ Partial Public Class clsHSD500
     Public Sub SetTestModeSamples(ByVal ParamArray Subsets() As UInt16)
         If UBound(Subsets) < 4 Then
             ' Sample 0 goes to bits 9..0, leaving the test-control bits untouched.
-            SetRegB(54, 1023, CUShort(Subsets(0) And 1023))
+            SetRegB(TST_GEN_CTRL_PRT.Addr, TST_GEN_CTRL_PRT.SMPL0_TST_LEV, CUShort(Subsets(0) And 1023))
             Dim vdata As UShort
             If (Subsets(1) And 512) > 0 Then
                 vdata = &H8000US
@@ -178,18 +178,18 @@ Partial Public Class clsHSD500
             End If
             ' Sample 1 bits 8..0 go to bits 14..6 and bit 9 goes to bit 15. Example: 682 (0x2AA)
             ' writes 0xAA80.
-            SetRegB(57, 65472, ((Subsets(1) And 511) * 64US) Or vdata)
+            SetRegB(TST_LEV12_PRT.Addr, TST_LEV12_PRT.SMPL1_TST_LEV, ((Subsets(1) And 511) * 64US) Or vdata)
             ' Sample 2 is split: bits 9..4 go to 0x39 bits 5..0 here, then bits 2..0 go to 0x3A
             ' bits 14..12 and bit 3 to bit 15 below.
-            SetRegB(57, 63, ((Subsets(2) And &H3F0US) \ 16US))
+            SetRegB(TST_LEV12_PRT.Addr, TST_LEV12_PRT.SMPL2_TST_LEV, ((Subsets(2) And &H3F0US) \ 16US))
             If (Subsets(2) And 8) > 0 Then
                 vdata = &H8000US
             Else
                 vdata = 0
             End If
-            SetRegB(58, 61440, ((Subsets(2) And 7) * 4096US) Or vdata)
+            SetRegB(TST_LEV23_PRT.Addr, TST_LEV23_PRT.SMPL2_TST_LEV2, ((Subsets(2) And 7) * 4096US) Or vdata)
             ' Sample 3 goes to bits 11..2, leaving the hold-write bits 1..0 untouched.
-            SetRegB(58, 4092, CUShort((Subsets(3) And 1023US) * 4UI))
+            SetRegB(TST_LEV23_PRT.Addr, TST_LEV23_PRT.SMPL3_TST_LEV, CUShort((Subsets(3) And 1023US) * 4UI))
         End If
     End Sub
 
@@ -537,7 +537,7 @@ Partial Public Class clsHSD500
                 Me.OperMode = POPOPERMODE.SINGLELONGBURST
                 ' Sets the TST_GEN_CTRL field to 1 for the ramp step. The DC level step uses 3,
                 ' and both steps clear the field to 0 afterwards.
-                Me.SetRegB(54, 61440, &H1000S)
+                Me.SetRegB(TST_GEN_CTRL_PRT.Addr, TST_GEN_CTRL_PRT.TST_GEN_CTRL, &H1000S)
                 modMain.QST.SynthBoardParameters.GenerateRunSeqNewTSafe(PopK)
                 modMain.QST.SynthBoardParameters.RunSequence(1)
                 HDelayus(modMain.QST.SynthBoardParameters.SequenceTime_uS + 1000)
@@ -562,7 +562,7 @@ Partial Public Class clsHSD500
                         End If
                     Next Index
                 End If
-                Me.SetRegB(54, 61440, 0)
+                Me.SetRegB(TST_GEN_CTRL_PRT.Addr, TST_GEN_CTRL_PRT.TST_GEN_CTRL, 0)
             End If
             objIF.UpdateUserProgress(80)
             'DC level test
@@ -573,7 +573,7 @@ Partial Public Class clsHSD500
                 ' alternate -171 and 170 in every group of four.
                 Me.SetTestModeSamples(341US, 682US, 341US, 682US)
                 Me.OperMode = POPOPERMODE.SINGLELONGBURST
-                Me.SetRegB(54, 61440, &H3000S)
+                Me.SetRegB(TST_GEN_CTRL_PRT.Addr, TST_GEN_CTRL_PRT.TST_GEN_CTRL, &H3000S)
                 modMain.QST.SynthBoardParameters.GenerateRunSeqNewTSafe(PopK)
                 modMain.QST.SynthBoardParameters.RunSequence(1)
                 HDelayus(modMain.QST.SynthBoardParameters.SequenceTime_uS + 1000)
@@ -606,7 +606,7 @@ Partial Public Class clsHSD500
                         Next
                     End If
                 End If
-                Me.SetRegB(54, 61440, 0)
+                Me.SetRegB(TST_GEN_CTRL_PRT.Addr, TST_GEN_CTRL_PRT.TST_GEN_CTRL, 0)
             End If
             objIF.UpdateUserProgress(90)
             '*****************************************************************************
@@ -626,7 +626,7 @@ Partial Public Class clsHSD500
                 ' Mask 0xF800 covers TST_GEN_CTRL and TST_AMP_QUAL_BIT. 14336 (0x3800) sets field
                 ' 3 plus the amp-qual override. It is written after the sequence is built and
                 ' before it runs.
-                Me.SetRegB(54, 63488, 14336)
+                Me.SetRegB(TST_GEN_CTRL_PRT.Addr, 63488, 14336)
                 modMain.QST.SynthBoardParameters.RunSequence(1)
                 HDelayus(modMain.QST.SynthBoardParameters.SequenceTime_uS + 1000)
                 If Not Me.CaptureStats(qualsarray, True) Then
@@ -655,7 +655,7 @@ Partial Public Class clsHSD500
                         DoProceed = False
                     End If
                 End If
-                Me.SetRegB(54, 63488, 0US)
+                Me.SetRegB(TST_GEN_CTRL_PRT.Addr, 63488, 0US)
                 Me.UpdateStatOffsReg()
             End If
 
@@ -1327,21 +1327,21 @@ Partial Public Class clsHSD500
             If Not ((Short.Parse(Me.EE.EEGetField(eeFields.PopcornMode)) And 16) <> 0) Then
                 Select Case Value
                     Case POPOPERMODE.COUNTMODE
-                        Me.SetRegB(13, 4, 0)
-                        Me.SetRegB(13, 1, 0)
-                        Me.SetRegB(13, 2, 0)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.MULTLSHORTBURSTQUAL, 0)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.SINGLONGBURST, 0)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.SINGLONGBURSTQUAL, 0)
                     Case POPOPERMODE.MULTIPLESHORTBURSTQUAL
-                        Me.SetRegB(13, 4, 4)
-                        Me.SetRegB(13, 1, 0)
-                        Me.SetRegB(13, 2, 0)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.MULTLSHORTBURSTQUAL, ALTERACONTROL.MULTLSHORTBURSTQUAL)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.SINGLONGBURST, 0)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.SINGLONGBURSTQUAL, 0)
                     Case POPOPERMODE.SINGLELONGBURST
-                        Me.SetRegB(13, 4, 0)
-                        Me.SetRegB(13, 1, 1)
-                        Me.SetRegB(13, 2, 0)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.MULTLSHORTBURSTQUAL, 0)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.SINGLONGBURST, ALTERACONTROL.SINGLONGBURST)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.SINGLONGBURSTQUAL, 0)
                     Case POPOPERMODE.SINGLELONGBURSTQUAL
-                        Me.SetRegB(13, 4, 0)
-                        Me.SetRegB(13, 1, 0)
-                        Me.SetRegB(13, 2, 2)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.MULTLSHORTBURSTQUAL, 0)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.SINGLONGBURST, 0)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.SINGLONGBURSTQUAL, ALTERACONTROL.SINGLONGBURSTQUAL)
                 End Select
                 Me.mvarOperMode = Value
             End If
