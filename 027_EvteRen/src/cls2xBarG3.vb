@@ -261,9 +261,7 @@ Imports EvteRen.clsR16XCS
             End Property
             Public Overrides ReadOnly Property BiasRanges As String()
                 Get
-                    Dim VSelect As String() = New String(3) {"50", "20", "5", "2"}
-
-                    Return VSelect
+                    Return New String(3) {"50", "20", "5", "2"}
                 End Get
             End Property
             Public Overrides Function ReadResistance(ByVal numAvg As UShort, ByVal subChan As Byte) As Double

@@ -1158,7 +1158,6 @@ Partial Public Class clsQSTG5
     Public Function DiscoverUI() As String
         Dim forz As New EEFrEnd
         Dim i As Integer
-        Dim ret As String
 
 
         With forz
@@ -1178,8 +1177,7 @@ Partial Public Class clsQSTG5
         End With
         forz.EEReceive()
 
-        ret = forz.EEGetReadField(0)
-        Return ret
+        Return forz.EEGetReadField(0)
 
     End Function
 

@@ -33,17 +33,13 @@ Partial Public Class clsRFAmplifier
     End Function
     Public Overrides ReadOnly Property FABNum() As String
         Get
-            Dim FB As String
-            FB = EEI2C.EEGetField(EEFields.BRDID)
-            Return FB
+            Return EEI2C.EEGetField(EEFields.BRDID)
 
         End Get
     End Property
     Public Overrides ReadOnly Property FABRev() As String
         Get
-            Dim FB As String
-            FB = "A"
-            Return FB
+            Return "A"
         End Get
     End Property
     Public Property ACGain() As Single

@@ -380,11 +380,8 @@ Module modMain
     Public Function GetDLLVersion(ByVal fName As String) As String
         'given dll filename.tail (must be in global search path) return the dll version (file version)
         '101208 From an example in .NET doc, return the dll version
-        Dim dllversion As String
         Try
-            dllversion = FileVersionInfo.GetVersionInfo(New Uri(System.Reflection.Assembly.LoadFrom(fName).CodeBase).LocalPath).ProductVersion
-
-            Return dllversion
+            Return FileVersionInfo.GetVersionInfo(New Uri(System.Reflection.Assembly.LoadFrom(fName).CodeBase).LocalPath).ProductVersion
         Catch ex As Exception
             'OBSARIA userhelper has no DLL so return ""
         End Try
