@@ -207,8 +207,7 @@ namespace x12core
             // The Win32 device namespace prefix makes "Ezusb-0" into "\\.\Ezusb-0".
             string Path = "\\\\.\\" + sDriverName;
             logger.Trace("OpenDriver {0}", sDriverName);
-            uint h = OpenUSBHandle(Path);
-            return h;
+            return OpenUSBHandle(Path);
         }
 
 
