@@ -63,7 +63,6 @@ namespace x12TestsApp
 		//===================================================================
 		public float RunStress(short doPartial)
 		{
-			float function = 0;
 			CStopWatchMM SWI;
 			SWI = new CStopWatchMM();
 			try
@@ -81,14 +80,12 @@ namespace x12TestsApp
 					System.Windows.Forms.Application.DoEvents();
 				}
 
-				function = SoakTime;
-				return function;
+				return SoakTime;
 			}
 			catch (Exception excep)
 			{
 				modMain.ExceptionHandler("RunStress", excep, ErrModID);
-				function = 0f;
-				return function;
+				return 0f;
 			}
 		}
 		//===================================================================
