@@ -562,10 +562,10 @@ Partial Public Class cls2xBarHighLev
                             ' The "a,b" form is what the single-value branch returns. It sets both
                             ' channels exactly, which restores the earlier values.
                             If StressParam.Contains(",") Then
-                                Dim junk() As String
-                                junk = StressParam.Split(","c)
-                                AuxBias(0) = Single.Parse(junk(0))
-                                AuxBias(1) = Single.Parse(junk(1))
+                                Dim biasValues() As String
+                                biasValues = StressParam.Split(","c)
+                                AuxBias(0) = Single.Parse(biasValues(0))
+                                AuxBias(1) = Single.Parse(biasValues(1))
 
                             Else
                                 ' A single value keeps each channel's current sign, and zero
@@ -586,10 +586,10 @@ Partial Public Class cls2xBarHighLev
                             End If
                         Case ELGBiasBoth_SID
                             If StressParam.Contains(",") Then
-                                Dim junk() As String
-                                junk = StressParam.Split(","c)
-                                ELGBias(0) = Single.Parse(junk(0))
-                                ELGBias(1) = Single.Parse(junk(1))
+                                Dim biasValues() As String
+                                biasValues = StressParam.Split(","c)
+                                ELGBias(0) = Single.Parse(biasValues(0))
+                                ELGBias(1) = Single.Parse(biasValues(1))
 
                             Else
                                 Dim temp As String = ELGBias(0).ToString & ","c & ELGBias(1).ToString
