@@ -587,7 +587,7 @@ namespace x12TestsApp
             float OriStartingTime = 0.0f;
             Int32 x = 0;
             CStopWatchMM SimulTimer = new CStopWatchMM();
-            bool Notfinished = false;
+            bool finished = false;
             int IDX = 0;
             Int16 j = 0;
             int i = 0;
@@ -621,7 +621,7 @@ namespace x12TestsApp
                 }
 
                 ValuesBeforeUpdate.Clear();
-                Notfinished = false;
+                finished = false;
 
                 // get rootnode: the first enabled root node
                 for (IDX = 0; IDX <= (Convert.ToInt16((NodeAr.Count - 1))); IDX++)
@@ -631,7 +631,7 @@ namespace x12TestsApp
 
                     if (NodeAr[IDX].ParentUID != "")
                     {
-                        Notfinished = true;
+                        finished = true;
                     }
                 }
 
@@ -640,7 +640,7 @@ namespace x12TestsApp
 
                 // The loop reads AbortTest from this class, while CalculateETA reads
                 // modMain.qst.QuasiParameters.AbortTest.
-                while (!Notfinished && !AbortTest)
+                while (!finished && !AbortTest)
                 {
                     if (NodeAr[IDX].LoopOption == LoopOptions.lUpdate)
                     {
@@ -652,7 +652,7 @@ namespace x12TestsApp
                         {
                             i = Convert.ToInt16((NodeArE.XdbParent(NodeAr, IDX)));
                             if (i < 0)
-                                Notfinished = true;
+                                finished = true;
                         }
                     }
                     // is a node
@@ -684,7 +684,7 @@ namespace x12TestsApp
                         {
                             i = Convert.ToInt16((NodeArE.XdbParent(NodeAr, IDX)));
                             if (i < 0)
-                                Notfinished = true;
+                                finished = true;
                         }
                     }
                     else if (NodeAr[IDX].LoopOption == LoopOptions.lRepeat)
@@ -716,7 +716,7 @@ namespace x12TestsApp
                             {
                                 i = Convert.ToInt16((NodeArE.XdbParent(NodeAr, IDX)));
                                 if (i < 0)
-                                    Notfinished = true;
+                                    finished = true;
                             }
                         }
                     }
@@ -768,7 +768,7 @@ namespace x12TestsApp
                             {
                                 i = Convert.ToInt16((NodeArE.XdbParent(NodeAr, IDX)));
                                 if (i < 0)
-                                    Notfinished = true;
+                                    finished = true;
                             }
                         }
                     }
@@ -807,7 +807,7 @@ namespace x12TestsApp
                             {
                                 i = Convert.ToInt16((NodeArE.XdbParent(NodeAr, IDX)));
                                 if (i < 0)
-                                    Notfinished = true;
+                                    finished = true;
                             }
                         }
                     }
@@ -980,7 +980,7 @@ namespace x12TestsApp
         {
             CStopWatchMM HiResTimer = new CStopWatchMM();
             CStopWatchMM SimulTimer = new CStopWatchMM();
-            bool Notfinished = false;
+            bool finished = false;
             int idx = 0;
             Int16 j = 0;
             int i = 0;
@@ -1002,7 +1002,7 @@ namespace x12TestsApp
                 }
 
                 ValuesBeforeUpdate.Clear();
-                Notfinished = false;
+                finished = false;
 
                 // Initialize variables
                 idx = 0;
@@ -1016,7 +1016,7 @@ namespace x12TestsApp
 
                     if (NodeAr[idx].ParentUID != "")
                     {
-                        Notfinished = true;
+                        finished = true;
                     }
                 }
 
@@ -1025,7 +1025,7 @@ namespace x12TestsApp
                 // Sweep and Discrete loops do not multiply it, so their children are counted once
                 // per value visited.
                 VirtVal = 1;
-                while (!Notfinished & !modMain.qst.QuasiParameters.AbortTest)
+                while (!finished & !modMain.qst.QuasiParameters.AbortTest)
                 {
                     if (NodeAr[idx].LoopOption == LoopOptions.lUpdate)
                     {
@@ -1035,7 +1035,7 @@ namespace x12TestsApp
                         {
                             i = Convert.ToInt16((NodeArE.XdbParent(NodeAr, idx)));
                             if (i < 0)
-                                Notfinished = true;
+                                finished = true;
                         }
                     }
                     // is a node
@@ -1059,7 +1059,7 @@ namespace x12TestsApp
                         {
                             i = Convert.ToInt16((NodeArE.XdbParent(NodeAr, idx)));
                             if (i < 0)
-                                Notfinished = true;
+                                finished = true;
                         }
                     }
                     else if (NodeAr[idx].LoopOption == LoopOptions.lRepeat)
@@ -1093,7 +1093,7 @@ namespace x12TestsApp
                             {
                                 i = Convert.ToInt16((NodeArE.XdbParent(NodeAr, idx)));
                                 if (i < 0)
-                                    Notfinished = true;
+                                    finished = true;
                             }
                         }
                     }
@@ -1137,7 +1137,7 @@ namespace x12TestsApp
                             {
                                 i = Convert.ToInt16((NodeArE.XdbParent(NodeAr, idx)));
                                 if (i < 0)
-                                    Notfinished = true;
+                                    finished = true;
                             }
                         }
                     }
@@ -1174,7 +1174,7 @@ namespace x12TestsApp
                             {
                                 i = Convert.ToInt16((NodeArE.XdbParent(NodeAr, idx)));
                                 if (i < 0)
-                                    Notfinished = true;
+                                    finished = true;
                             }
                         }
                     }
