@@ -281,7 +281,7 @@ namespace x12TestsApp
 						if (modMain.ValidateItem(
 							ref value, "RA Bias",
 							System.Convert.ToSingle(1),
-							System.Convert.ToSingle(MaxVolt * 1000)))
+							MaxVolt * 1000))
 						{
 							_biasRA = value;
 						}
@@ -333,7 +333,7 @@ namespace x12TestsApp
 						if (modMain.ValidateItem(
 							ref value, "RB Bias",
 							System.Convert.ToSingle(1),
-							System.Convert.ToSingle(MaxVolt * 1000)))
+							MaxVolt * 1000))
 						{
 							_biasRB = value;
 						}
@@ -385,7 +385,7 @@ namespace x12TestsApp
 						if (modMain.ValidateItem(
 							ref value, "RC Bias",
 							System.Convert.ToSingle(1),
-							System.Convert.ToSingle(MaxVolt * 1000)))
+							MaxVolt * 1000))
 						{
 							_biasRC = value;
 						}
@@ -452,7 +452,7 @@ namespace x12TestsApp
 						if (modMain.ValidateItem(
 							ref value, "Aux Bias",
 							System.Convert.ToSingle(1),
-							System.Convert.ToSingle(MaxVolt * 1000)))
+							MaxVolt * 1000))
 						{
 							_biasAux = value;
 						}
@@ -496,7 +496,7 @@ namespace x12TestsApp
 						if (modMain.ValidateItem(
 							ref value, "ELG Bias",
 							System.Convert.ToSingle(1),
-							System.Convert.ToSingle(MaxVolt * 1000)))
+							MaxVolt * 1000))
 						{
 							_biasELG = value;
 						}
@@ -539,7 +539,7 @@ namespace x12TestsApp
 						if (modMain.ValidateItem(
 							ref value, "ELGD Bias",
 							System.Convert.ToSingle(1),
-							System.Convert.ToSingle(MaxVolt * 1000)))
+							MaxVolt * 1000))
 						{
 							_biasELGD = value;
 						}
@@ -708,8 +708,7 @@ namespace x12TestsApp
 				{
 					modMain.qst.QuasiParameters.AbortTest = false;
 					AbortTest = false;
-					Period = System.Convert.ToSingle(
-						modMain.qst.SynthBoardParameters.Frequency);
+					Period = modMain.qst.SynthBoardParameters.Frequency;
 					_stressPeriod = Period;
 					_stressWatch = lWatch;
 					_stressStartTimes = Time;
@@ -805,7 +804,7 @@ namespace x12TestsApp
 					{
 
 						modMain.qst.x12HGA.AssignHeadPairToChannels(
-							System.Convert.ToInt32(hdindex));
+							hdindex);
 
 						modMain.qst.x12HGA.RA_CH.Src.set_Level(0, 0);
 						modMain.qst.x12HGA.RA_CH.Src.set_Level(1, 0);
@@ -831,7 +830,7 @@ namespace x12TestsApp
 					for (int hdindex = 0; hdindex <= 11; hdindex += 2)
 					{
 						modMain.qst.x12HGA.AssignHeadPairToChannels(
-							System.Convert.ToInt32(hdindex));
+							hdindex);
 
 						clsx12HGA.clsHeadCtrlIDX ihc =
 							new clsx12HGA.clsHeadCtrlIDX
@@ -1258,8 +1257,7 @@ namespace x12TestsApp
 					for (int itemp1 = 0; itemp1 <= 11; itemp1 += 2)
 					{
 						modMain.qst.x12HGA.AssignHeadPairToChannels(
-							System.Convert.ToInt32(
-								itemp1));
+							itemp1);
 
 						EnableBias(true);
 					}
@@ -1279,7 +1277,7 @@ namespace x12TestsApp
 						Time[itemp3 / 2] = lWatch.ElapsedTimems();
 
 						modMain.qst.x12HGA.AssignHeadPairToChannels(
-							System.Convert.ToInt32(itemp3));
+							itemp3);
 					}
 
 					modMain.qst.x12HGA.objx12.x6FE[0].byPassRdEnable = 0;
@@ -1299,8 +1297,7 @@ namespace x12TestsApp
 
 					// The field is read back after setting, so the reported value is what was
 					// measured, not what was requested.
-					measuredField = System.Convert.ToSingle(
-						modMain.qst.QSTHardware.GetField(modMain.qst.QSTHardware.FieldChannel));
+					measuredField = modMain.qst.QSTHardware.GetField(modMain.qst.QSTHardware.FieldChannel);
 
 					for (int hdindex = 0; hdindex <= 11; hdindex += 2)
 					{
@@ -1363,7 +1360,7 @@ namespace x12TestsApp
 					for (int hdindex = 0; hdindex <= 11; hdindex += 2)
 					{
 						modMain.qst.x12HGA.AssignHeadPairToChannels(
-							System.Convert.ToInt32(hdindex));
+							hdindex);
 
 						clsx12HGA.clsHeadCtrlIDX ihc =
 							new clsx12HGA.clsHeadCtrlIDX
@@ -1509,8 +1506,7 @@ namespace x12TestsApp
 
 						// The duration reported per head is the time actually elapsed since that
 						// pair's start, which may be longer than StressTime.
-						time3 = System.Convert.ToSingle(
-							lWatch.ElapsedTimems() - Time[hdindex / 2]);
+						time3 = lWatch.ElapsedTimems() - Time[hdindex / 2];
 
 						// Bias is removed right after this pair's duration is taken, so its stress
 						// stops before the next pair is handled.
@@ -1559,7 +1555,7 @@ namespace x12TestsApp
 					for (int hdindex = 0; hdindex < 12; hdindex += 2)
 					{
 						modMain.qst.x12HGA.AssignHeadPairToChannels(
-							System.Convert.ToInt32(hdindex));
+							hdindex);
 
 						EnableBias(false);
 
@@ -2775,7 +2771,7 @@ namespace x12TestsApp
 				modMain.qst.OptionsParameters.hdSelect[
 					Convert.ToInt16((hdindex << 1) + 1), (short)1]);
 			modMain.qst.x12HGA.AssignHeadPairToChannels(
-				System.Convert.ToInt32(hdindex << 1));
+				hdindex << 1);
 
 			clsx12HGA.clsHeadCtrlIDX ihc =
 				new clsx12HGA.clsHeadCtrlIDX

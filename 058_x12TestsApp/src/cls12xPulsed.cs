@@ -633,7 +633,7 @@ namespace x12TestsApp
                 if (doPartial >= 0)
                 {
                     modMain.qst.QuasiParameters.AbortTest = false;
-                    double testFrequency = Convert.ToSingle(modMain.qst.SynthBoardParameters.Frequency);
+                    double testFrequency = modMain.qst.SynthBoardParameters.Frequency;
                     modMain.qst.QSTHardware.BiasOnDuringWrite = true;
 
                     #region Initialize _stressBias to minimum
@@ -834,7 +834,7 @@ namespace x12TestsApp
                     {
                         modMain.qst.QSTHardware.SetField(modMain.qst.QSTHardware.FieldChannel, MagneticField);
                     }
-                    curField = Convert.ToSingle(modMain.qst.QSTHardware.GetField(modMain.qst.QSTHardware.FieldChannel));
+                    curField = modMain.qst.QSTHardware.GetField(modMain.qst.QSTHardware.FieldChannel);
                     for (i = 0; i <= 11; i += 2)
                     {
                         AllResults[i].AddResult2(mynV.MagField, curField.ToString("F4"), 1, false);

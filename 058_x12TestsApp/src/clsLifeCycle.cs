@@ -145,7 +145,7 @@ namespace x12TestsApp
             public static int xdbFirstChild(List<NodeArE> nodeAr, int ofidx)
             {
                 string Parentkey = "";
-                Parentkey = Convert.ToString((nodeAr[ofidx].UniqueID));
+                Parentkey = nodeAr[ofidx].UniqueID;
                 int first = nodeAr.FindIndex((NodeArE a) => a.ParentUID == Parentkey);
                 if (first >= 0 && !nodeAr[first].Enabled)
                     first = xdbNext(nodeAr, ref first);
@@ -161,11 +161,11 @@ namespace x12TestsApp
                 string Parentkey = "";
                 Int16 idx = -1;
                 Int16 ak = 0;
-                Parentkey = Convert.ToString((nodeAr[ofidx].UniqueID));
+                Parentkey = nodeAr[ofidx].UniqueID;
                 idx = Convert.ToInt16((nodeAr.FindIndex((NodeArE a) => a.ParentUID == Parentkey)));
                 while (idx >= 0)
                 {
-                    if (Convert.ToBoolean((nodeAr[idx].Enabled)))
+                    if (nodeAr[idx].Enabled)
                     {
                         ak += 1;
                     }
@@ -196,7 +196,7 @@ namespace x12TestsApp
             {
                 int ak = 0;
                 string Parentkey = "";
-                Parentkey = Convert.ToString((nodeAr[ofidx].ParentUID));
+                Parentkey = nodeAr[ofidx].ParentUID;
                 ak = 0;
                 do
                 {
@@ -208,7 +208,7 @@ namespace x12TestsApp
                     {
                         ak = -1;
                     }
-                    else if (!Convert.ToBoolean((nodeAr[ofidx + 1].Enabled)))
+                    else if (!(nodeAr[ofidx + 1].Enabled))
                     {
                         ofidx += 1;
                     }
@@ -229,7 +229,7 @@ namespace x12TestsApp
             {
                 int aj = 0;
                 string Parentkey = "";
-                Parentkey = Convert.ToString((nodeAr[ofidx].ParentUID));
+                Parentkey = nodeAr[ofidx].ParentUID;
                 if (string.IsNullOrEmpty(Parentkey))
                 {
                     aj = -1;
@@ -339,7 +339,7 @@ namespace x12TestsApp
             int max = 0;
             if (NodeAr.Exists(n => n.UniqueID != ""))
             {
-                max = NodeAr.Cast<NodeArE>().Where(nd => nd.UniqueID != "").Max(nd => int.Parse(Convert.ToString(nd.UniqueID.Substring(1, nd.UniqueID.Length - 1))));
+                max = NodeAr.Cast<NodeArE>().Where(nd => nd.UniqueID != "").Max(nd => int.Parse(nd.UniqueID.Substring(1, nd.UniqueID.Length - 1)));
             }
             else
             {
@@ -385,8 +385,8 @@ namespace x12TestsApp
                 }
             }
 
-            tstmp = Convert.ToString(modMain.qst.QuasiParameters.TestListLegacy[TestUniqueKey].TestID);
-            tstmp1 = Convert.ToInt16((modMain.qst.QuasiParameters.TestListLegacy[TestUniqueKey].Setup));
+            tstmp = modMain.qst.QuasiParameters.TestListLegacy[TestUniqueKey].TestID;
+            tstmp1 = modMain.qst.QuasiParameters.TestListLegacy[TestUniqueKey].Setup;
             for (i = 0; i <= Convert.ToInt16((NodeAr.Count - 1)); i++)
             {
                 // the test is used in the loop tree
@@ -436,8 +436,8 @@ namespace x12TestsApp
                 // that NotifyTestUpdate passes names no test, so it leaves the nodes as they are
                 if (TestUniqueKey != "")
                 {
-                    tmp = Convert.ToString(modMain.qst.QuasiParameters.TestListLegacy[TestUniqueKey].TestID);
-                    tmp1 = Convert.ToInt16((modMain.qst.QuasiParameters.TestListLegacy[TestUniqueKey].Setup));
+                    tmp = modMain.qst.QuasiParameters.TestListLegacy[TestUniqueKey].TestID;
+                    tmp1 = modMain.qst.QuasiParameters.TestListLegacy[TestUniqueKey].Setup;
                 }
                 i = 0;
                 while ((TestUniqueKey != "") && (i <= (NodeAr.Count - 1)))
@@ -476,7 +476,7 @@ namespace x12TestsApp
 
             try
             {
-                csr = Convert.ToInt32((colResults.Count()));
+                csr = colResults.Count();
                 if (modMain.qst.QuasiParameters.AbortTest)
                     return;
 
@@ -644,7 +644,7 @@ namespace x12TestsApp
                 {
                     if (NodeAr[IDX].LoopOption == LoopOptions.lUpdate)
                     {
-                        NodeAr[IDX].CurrentVal = UpdateNodeParameter(ref IDX, Convert.ToString(NodeAr[IDX].LoopValue));
+                        NodeAr[IDX].CurrentVal = UpdateNodeParameter(ref IDX, NodeAr[IDX].LoopValue);
                         NodeUpdated?.Invoke(this, new NodeUpdatedEventParams(NodeAr[IDX].UniqueID, GenerateLabel(NodeAr[IDX], true), false));
 
                         i = Convert.ToInt16((NodeArE.xdbNext(NodeAr, ref IDX)));
@@ -658,7 +658,7 @@ namespace x12TestsApp
                     // is a node
                     else if (NodeAr[IDX].LoopOption == LoopOptions.lRun)
                     {
-                        NodeAr[IDX].CurrentVal = UpdateNodeParameter(ref IDX, Convert.ToString(NodeAr[IDX].LoopValue));
+                        NodeAr[IDX].CurrentVal = UpdateNodeParameter(ref IDX, NodeAr[IDX].LoopValue);
                         NodeUpdated?.Invoke(this, new NodeUpdatedEventParams(NodeAr[IDX].UniqueID, GenerateLabel(NodeAr[IDX], true), true));
 
                         // A Run node without a test ID takes a measurement cycle. A Run node with
@@ -727,7 +727,7 @@ namespace x12TestsApp
                         // Example: "0;1;0.25" gives 0, 0.25, 0.5, 0.75, 1. A step of 0 or below
                         // never ends the loop.
                         discretevalues = new float[10001];
-                        string[] teststr = Convert.ToString(NodeAr[IDX].LoopValue).Split(new char[] { ';' });
+                        string[] teststr = NodeAr[IDX].LoopValue.Split(new char[] { ';' });
                         dMin = float.Parse(teststr[0]);
                         dMax = float.Parse(teststr[1]);
                         dStep = float.Parse(teststr[2]);
@@ -775,7 +775,7 @@ namespace x12TestsApp
                     else if (NodeAr[IDX].LoopOption == LoopOptions.lDiscrete)
                     {
                         initval = 0;
-                        string[] teststr2 = Convert.ToString(NodeAr[IDX].LoopValue).Split(new char[] { ';' });
+                        string[] teststr2 = NodeAr[IDX].LoopValue.Split(new char[] { ';' });
                         discretevalues = new float[teststr2.Length];
                         foreach (var s in teststr2)
                         {
@@ -864,7 +864,7 @@ namespace x12TestsApp
                         var WTestPtr = modMain.qst.QuasiParameters.TestObj(ref wID, ref wSetup);
                         if (WTestPtr != null && ActParameterSelected != WTestPtr.Key)
                         {
-                            ActParameterSelected = Convert.ToString(WTestPtr.Key);
+                            ActParameterSelected = WTestPtr.Key;
                             ((iStressModule)WTestPtr.TestPtr).FinalCleanup();
                         }
                     }
@@ -911,7 +911,7 @@ namespace x12TestsApp
                 if (NodeAr[idx].lTestID == "")
                 {
                     ActPtr = this;
-                    IDX = FirstNodeRun("", Convert.ToInt16((NodeAr[idx].TestSetup)), Convert.ToString((NodeAr[idx].Loopparameter)));
+                    IDX = FirstNodeRun("", NodeAr[idx].TestSetup, NodeAr[idx].Loopparameter);
                     // TestSetup is forced to 1 only after FirstNodeRun has searched with the
                     // stored setup, so on later passes the search uses 1.
                     NodeAr[idx].TestSetup = 1; // force Setup to 1
@@ -921,10 +921,10 @@ namespace x12TestsApp
                     string w1 = NodeAr[idx].lTestID;
                     short w2 = NodeAr[idx].TestSetup;
                     ActPtr = (clsQSTTestNET)modMain.qst.QuasiParameters.TestObj(ref w1, ref w2).TestPtr;
-                    IDX = FirstNodeRun((NodeAr[idx].lTestID), Convert.ToInt16((NodeAr[idx].TestSetup)), Convert.ToString((NodeAr[idx].Loopparameter)));
+                    IDX = FirstNodeRun((NodeAr[idx].lTestID), NodeAr[idx].TestSetup, NodeAr[idx].Loopparameter);
                 }
 
-                ActParameterSelected = Convert.ToString(NodeAr[idx].Loopparameter);
+                ActParameterSelected = NodeAr[idx].Loopparameter;
                 ActLp = ActPtr.colParameters.Find(delegate (clsTestParam o) { return o.Parameter == ActParameterSelected; });
                 if (ActLp is null)
                     ActLp = ActPtr.colParameters.Find(delegate (clsTestParam o) { return o.PropName == ActParameterSelected; });
@@ -934,7 +934,7 @@ namespace x12TestsApp
                 {
                     var actTest = new VaprioryE();
                     actTest.vTestID = NodeAr[idx].lTestID;
-                    actTest.vTestSetup = Convert.ToInt16(NodeAr[idx].TestSetup);
+                    actTest.vTestSetup = NodeAr[idx].TestSetup;
                     actTest.vParameter = NodeAr[idx].Loopparameter;
                     if (actTest.vParameter != "")
                     {
@@ -1029,7 +1029,7 @@ namespace x12TestsApp
                 {
                     if (NodeAr[idx].LoopOption == LoopOptions.lUpdate)
                     {
-                        UpdateNodeParameter(ref idx, Convert.ToString(NodeAr[idx].LoopValue));
+                        UpdateNodeParameter(ref idx, NodeAr[idx].LoopValue);
                         i = Convert.ToInt16((NodeArE.xdbNext(NodeAr, ref idx)));
                         if (i < 0)
                         {
@@ -1041,7 +1041,7 @@ namespace x12TestsApp
                     // is a node
                     else if (NodeAr[idx].LoopOption == LoopOptions.lRun)
                     {
-                        UpdateNodeParameter(ref idx, Convert.ToString(NodeAr[idx].LoopValue));
+                        UpdateNodeParameter(ref idx, NodeAr[idx].LoopValue);
                         if (NodeAr[idx].lTestID == "")
                         {
                             NumberofTests = NumberofTests + Convert.ToInt32(VirtVal);
@@ -1101,7 +1101,7 @@ namespace x12TestsApp
                     {
                         // Sized for up to 10001 values, as in RunLifeStressProc.
                         discretevalues = new float[10001];
-                        string[] teststr = Convert.ToString(NodeAr[idx].LoopValue).Split(new char[] { ';' });
+                        string[] teststr = NodeAr[idx].LoopValue.Split(new char[] { ';' });
                         dMin = float.Parse(teststr[0]);
                         dMax = float.Parse(teststr[1]);
                         dStep = float.Parse(teststr[2]);
@@ -1144,7 +1144,7 @@ namespace x12TestsApp
                     else if (NodeAr[idx].LoopOption == LoopOptions.lDiscrete)
                     {
                         initval = 0;
-                        string[] teststr2 = Convert.ToString(NodeAr[idx].LoopValue).Split(new char[] { ';' });
+                        string[] teststr2 = NodeAr[idx].LoopValue.Split(new char[] { ';' });
                         discretevalues = new float[teststr2.Length];
                         foreach (var s in teststr2)
                         {
@@ -1247,7 +1247,7 @@ namespace x12TestsApp
                     TestPtr.StartDate = this.StartDate;
 
                     TimerSynch?.Invoke(this, new TimerSynchParams(-1.0f, TestPtr.ExpectedExecutionTime, DateTime.MinValue));
-                    ElapsedEstimatedStress += Convert.ToSingle(TestPtr.ExpectedExecutionTime);
+                    ElapsedEstimatedStress += TestPtr.ExpectedExecutionTime;
                     functot = TestPtr.RunStress(0);
                     TimerSynch?.Invoke(this, new TimerSynchParams(-1.0f, 0.0f, DateTime.MinValue));
                 }
@@ -1344,7 +1344,7 @@ namespace x12TestsApp
                                     if (modMain.TestFail((Convert.ToDouble(MeasVals.Rows[0][chInfo + 1]) - Convert.ToDouble(MeasVals.Rows[1][chInfo + 1])) / Convert.ToDouble(MeasVals.Rows[1][chInfo + 1]), RulesAr[chInfo].Delta / 100.0f))
                                     {
                                         tmpgrd[0] = ">";
-                                        tmpgrd[1] = Convert.ToString(RulesAr[chInfo].Delta.ToString());
+                                        tmpgrd[1] = RulesAr[chInfo].Delta.ToString();
                                         tmpgrd[2] = "Delta";
                                     }
                                 }
@@ -1355,14 +1355,14 @@ namespace x12TestsApp
                             if (modMain.TestFail(RulesAr[chInfo].Min, Convert.ToDouble(MeasVals.Rows[0][chInfo + 1])))
                             {
                                 tmpgrd[0] = "<";
-                                tmpgrd[1] = Convert.ToString(RulesAr[chInfo].Min.ToString());
+                                tmpgrd[1] = RulesAr[chInfo].Min.ToString();
                                 tmpgrd[2] = "Min";
                             }
                             else if (modMain.TestFail(Convert.ToDouble(MeasVals.Rows[0][chInfo + 1]), RulesAr[chInfo].max))
                             {
 
                                 tmpgrd[0] = ">";
-                                tmpgrd[1] = Convert.ToString(RulesAr[chInfo].max.ToString());
+                                tmpgrd[1] = RulesAr[chInfo].max.ToString();
                                 tmpgrd[2] = "Max";
                             }
                         }
@@ -1478,7 +1478,7 @@ namespace x12TestsApp
 
                         modMain.ShowNodeEnabled(thisNode, SortedNodeArray[IDX].Enabled);
                         thisNode.EnsureVisible();
-                        BuildTree(ref Nodescol, ref SortedNodeArray, Convert.ToString(SortedNodeArray[IDX].UniqueID));
+                        BuildTree(ref Nodescol, ref SortedNodeArray, SortedNodeArray[IDX].UniqueID);
                     }
                 }
             }
@@ -1662,13 +1662,13 @@ namespace x12TestsApp
             {
                 TestsUpdated?.Invoke(this, new EventArgs());
                 TimerSynch?.Invoke(this, new TimerSynchParams(0.0f, 0.0f, DateTime.Now));
-                SavedSelectLogged = Convert.ToBoolean(modMain.qst.OptionsParameters.SelectLoggedResults);
-                SavedStats[0] = Convert.ToBoolean(modMain.qst.OptionsParameters.StatAvg);
-                SavedStats[1] = Convert.ToBoolean(modMain.qst.OptionsParameters.StatMax);
-                SavedStats[2] = Convert.ToBoolean(modMain.qst.OptionsParameters.StatMin);
-                SavedStats[3] = Convert.ToBoolean(modMain.qst.OptionsParameters.StatRange);
-                SavedStats[4] = Convert.ToBoolean(modMain.qst.OptionsParameters.StatCod);
-                SavedStats[5] = Convert.ToBoolean(modMain.qst.OptionsParameters.StatCov);
+                SavedSelectLogged = modMain.qst.OptionsParameters.SelectLoggedResults;
+                SavedStats[0] = modMain.qst.OptionsParameters.StatAvg;
+                SavedStats[1] = modMain.qst.OptionsParameters.StatMax;
+                SavedStats[2] = modMain.qst.OptionsParameters.StatMin;
+                SavedStats[3] = modMain.qst.OptionsParameters.StatRange;
+                SavedStats[4] = modMain.qst.OptionsParameters.StatCod;
+                SavedStats[5] = modMain.qst.OptionsParameters.StatCov;
 
                 // Distinct runs on the TestsArE objects before the keys are selected, so a
                 // repeated key can still appear twice.
@@ -1679,7 +1679,7 @@ namespace x12TestsApp
                 StartDate = DateTime.Now;
                 VirtualCycle = 0;
                 RunningOrder = modMain.GenerateHeadOrder(modMain.qst.OptionsParameters.hdSelect.Table);
-                SavedAutoClearResults = Convert.ToBoolean(modMain.qst.OptionsParameters.AutoClearResults);
+                SavedAutoClearResults = modMain.qst.OptionsParameters.AutoClearResults;
                 modMain.qst.OptionsParameters.AutoClearResults = true;
                 this.ClearResults(false);
 
@@ -1962,7 +1962,7 @@ namespace x12TestsApp
                                     }
 
                                     RowRslt = colResults[ColRSLTCrossRef[Idx + TmpInt3]];
-                                    TmpBool2 = Convert.ToBoolean(modMain.qst.Normalization.HasAdaptiveParameter(TestPtr.Key));
+                                    TmpBool2 = modMain.qst.Normalization.HasAdaptiveParameter(TestPtr.Key);
                                     // The first head of a pair, or any test with an adaptive
                                     // parameter, runs normally, capturing both channels when a
                                     // pair is active. Otherwise the second head runs in
@@ -1985,8 +1985,8 @@ namespace x12TestsApp
                                         modMain.qst.QuasiParameters.LogResults2(TestPtr.TestPtr, 0, 1, 1, true);
                                     }
 
-                                    TmpStr2 = Convert.ToString(TestPtr.TestID);
-                                    TmpStr3 = Convert.ToString(TestPtr.UserName);
+                                    TmpStr2 = TestPtr.TestID;
+                                    TmpStr3 = TestPtr.UserName;
                                     clsQSTTestNET RunTestObj = (clsQSTTestNET)TestPtr.TestPtr;
                                     if (RunTestObj.colResults.Count > 0)
                                     {
@@ -1998,7 +1998,7 @@ namespace x12TestsApp
                                         {
                                             if (TestsAr[xx].TestKey == TestPtr.Key)
                                             {
-                                                ResTmp = Convert.ToString(TestsAr[xx].Result);
+                                                ResTmp = TestsAr[xx].Result;
                                                 string rowKey = TmpStr3 + "." + ResTmp + " - " + TmpStr2;
                                                 if (RowRslt.Results.Rows.Contains(rowKey))
                                                 {
@@ -2204,7 +2204,7 @@ namespace x12TestsApp
                 csBuilder.DataSource = modMain.AppDataPath + @"\lifecycle_data.accdb";
                 DataPTR.ConnectionString = csBuilder.ConnectionString;
 
-                string UserA = StripIllegalChars(Convert.ToString(UserName));
+                string UserA = StripIllegalChars(UserName);
 
                 string TableNamePrefix = "";
 

@@ -130,7 +130,7 @@ public class clsPreTest : clsQSTTestNET, iStressModule
 
         // Production mode is forced on while the sub-tests run and the caller's value is put back
         // in the finally block, even when a test throws.
-        tPrduction= Convert.ToBoolean(modMain.qst.QuasiParameters.ProductionMode);
+        tPrduction= modMain.qst.QuasiParameters.ProductionMode;
         try
         {
             modMain.qst.QuasiParameters.ProductionMode= true;
@@ -190,8 +190,8 @@ public class clsPreTest : clsQSTTestNET, iStressModule
                                 // catch, so one bad entry skips that test and the rest of the list
                                 // still runs.
                                 tptr = modMain.qst.QuasiParameters.TestListLegacy[TestsAr[ihd].pTestkey];
-                                tTestID = Convert.ToString(tptr.TestID);
-                                tUserName = Convert.ToString(tptr.UserName);
+                                tTestID = tptr.TestID;
+                                tUserName = tptr.UserName;
                                 tptr.RunTest();
                                 tstTest = (clsQSTTestNET)tptr.TestPtr;
                                 if (modMain.qst.OptionsParameters.LogIndividualInProduction)
@@ -391,8 +391,8 @@ public class clsPreTest : clsQSTTestNET, iStressModule
 
                     if (tptr is object)
                     {
-                        tuName = Convert.ToString(tptr.TestID);
-                        tstName = Convert.ToString(tptr.UserName);
+                        tuName = tptr.TestID;
+                        tstName = tptr.UserName;
                         // The lookup name has to match the row names written by CopyStatistics, or
                         // Rows.Find returns nothing and the rule is silently skipped.
                         if (!string.IsNullOrEmpty(tstName))
@@ -786,7 +786,7 @@ public class clsPreTest : clsQSTTestNET, iStressModule
             // Records whether this step was already the current test, so the caller's test can be
             // restored afterwards.
             currentTest = modMain.qst.CurTestParameters == this;
-            this.SavedCurTestKey = Convert.ToString(modMain.qst.QuasiParameters.TestObj(modMain.qst.CurTestParameters).Key);
+            this.SavedCurTestKey = modMain.qst.QuasiParameters.TestObj(modMain.qst.CurTestParameters).Key;
 
             // Display the test menu subfroms.
             string[]  strArr = (from f in TestsAr.Distinct().Select(f => f)
@@ -804,7 +804,7 @@ public class clsPreTest : clsQSTTestNET, iStressModule
 
             
             // Run Test
-            nh = Convert.ToInt16(modMain.qst.SystemParameters.NumberOfHeads);
+            nh = modMain.qst.SystemParameters.NumberOfHeads;
 
             ui = 0;
 
@@ -912,16 +912,16 @@ public class clsPreTest : clsQSTTestNET, iStressModule
                     if (tTest is object)
                     {
                         ta.pTestID = tTest.TestID;
-                        ta.pSetup = Convert.ToInt16(tTest.Setup);
+                        ta.pSetup = tTest.Setup;
                     }
 
                     Dc1.CommandText = tQuery;
                     Dc1.Parameters.Clear();
                     Dc1.Parameters.AddWithValue("@Setup", Setup);
                     Dc1.Parameters.AddWithValue("@SortIndex", i);
-                    Dc1.Parameters.AddWithValue("@Test", Convert.ToString(ta.pTestID) ?? "");
+                    Dc1.Parameters.AddWithValue("@Test", ta.pTestID ?? "");
                     Dc1.Parameters.AddWithValue("@TestSetup", ta.pSetup);
-                    Dc1.Parameters.AddWithValue("@Result", Convert.ToString(ta.pResult) ?? "");
+                    Dc1.Parameters.AddWithValue("@Result", ta.pResult ?? "");
                     // pStat is one-based in memory and stored zero-based, the reverse of the
                     // conversion in RestoreParameters.
                     Dc1.Parameters.AddWithValue("@Stat", Convert.ToByte(ta.pStat) - 1);
@@ -941,14 +941,14 @@ public class clsPreTest : clsQSTTestNET, iStressModule
                     if (tTest is object)
                     {
                         ta.pTestID = tTest.TestID;
-                        ta.pSetup = Convert.ToInt16(tTest.Setup);
+                        ta.pSetup = tTest.Setup;
                     }
 
                     Dc1.CommandText = tQuery;
                     Dc1.Parameters.Clear();
                     Dc1.Parameters.AddWithValue("@Setup", Setup);
                     Dc1.Parameters.AddWithValue("@SortIndex", i);
-                    Dc1.Parameters.AddWithValue("@Test", Convert.ToString(ta.pTestID) ?? "");
+                    Dc1.Parameters.AddWithValue("@Test", ta.pTestID ?? "");
                     Dc1.Parameters.AddWithValue("@TestSetup", ta.pSetup);
                     Dc1.Parameters.AddWithValue("@Enable", ta.pEnable);
                     Dc1.Parameters.AddWithValue("@PauseOption", PauseOption);

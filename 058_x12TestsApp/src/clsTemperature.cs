@@ -169,7 +169,7 @@ namespace x12TestsApp
 
 					// Initial settled state, so a stage already at target can leave the loop on
 					// the first pass.
-					TemperatureSettled = Convert.ToBoolean(modMain.ExTemperature.IsSettled());
+					TemperatureSettled = modMain.ExTemperature.IsSettled();
 				}
 
 				var startedT = DateTime.Now;

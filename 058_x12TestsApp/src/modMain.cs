@@ -63,7 +63,7 @@ namespace x12TestsApp
         public static void ExceptionHandler(object FuncName, Exception ex, object ErrSource)
         {
             // ErrSource is not used. The dialog title comes from ex.Source.
-            MyMesgBox("[" + Convert.ToString(FuncName) + "] " + ex.Message + "\n" + ex.StackTrace + "\n", MessageBoxButtons.OK, Convert.ToString(ex.Source));
+            MyMesgBox("[" + Convert.ToString(FuncName) + "] " + ex.Message + "\n" + ex.StackTrace + "\n", MessageBoxButtons.OK, ex.Source);
         }
 
 
@@ -142,7 +142,7 @@ namespace x12TestsApp
             }
             catch (Exception ex)
             {
-                MessageBox.Show(Convert.ToString(ex.Message));
+                MessageBox.Show(ex.Message);
             }
         }
 

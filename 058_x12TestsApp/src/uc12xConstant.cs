@@ -468,7 +468,7 @@ public MethodInvoker Activate
 	/// </summary>
 	public void RunTimeInit(ref Quasi97.clsQSTTestNET lOwnerTest)
 	{
-      OwnerTestKey = Convert.ToString(lOwnerTest.Key);
+      OwnerTestKey = lOwnerTest.Key;
       OwnerTest = (cls12xConstant)lOwnerTest;
 	OwnerTest.NewInfoAvailable +=Ownertest_NewInfoAvailable ; 
 	OwnerTest.UpdateElapsedTimeEvent += OwnerTest_UpdateElapsedTime;

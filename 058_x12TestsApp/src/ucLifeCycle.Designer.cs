@@ -87,7 +87,7 @@ namespace x12TestsApp
 			try {
 				RefreshNodeInprogress = true;
 				if ((Content == "") && (!(tv.SelectedNode == null))) {
-					Content = Convert.ToString(tv.SelectedNode.Name);
+					Content = tv.SelectedNode.Name;
 				}
 				if (!(Content == "")) {
 					clsLifeCycle.NodeArE tmpNode = OwnerTest.NodeAr.Find(a => a.UniqueID == Content);
@@ -217,7 +217,7 @@ namespace x12TestsApp
                 // move this node DOWN, while moving the node after this one up
                 if (tv.SelectedNode.NextNode is not null)
                 {
-                    lpNextKey = Convert.ToString(newNode.UniqueID);
+                    lpNextKey = newNode.UniqueID;
                     string NextName = tv.SelectedNode.NextNode.Name;
                     clsLifeCycle.NodeArE NextNode = OwnerTest.NodeAr.Find(a => a.UniqueID == NextName);
                     lpIDX = Convert.ToInt16(NextNode.SortIndex);
@@ -239,11 +239,11 @@ namespace x12TestsApp
                     TNNextPtr = tn.Insert(modMain.Lookup(tv, NextNode.UniqueID).Index + 1, "_" + TNptr.Name, TNptr.Text, TNptr.ImageIndex, TNptr.SelectedImageIndex);
                     modMain.ShowNodeEnabled(TNNextPtr, newNode.Enabled);
                     System.Windows.Forms.TreeView argtvC = tv;
-                    CopyAllChildNodes(ref argtvC, lpNextKey, Convert.ToString(TNNextPtr.Name));
+                    CopyAllChildNodes(ref argtvC, lpNextKey, TNNextPtr.Name);
                     modMain.RemoveNode(tv, lpNextKey);
                     modMain.Lookup(tv, "_" + lpNextKey).Name = lpNextKey;
                     tv.SelectedNode = TNNextPtr;
-                    RefreshNodeControls(Convert.ToString(TNNextPtr.Name));
+                    RefreshNodeControls(TNNextPtr.Name);
                 }
             }
             catch (Exception ex)
@@ -265,7 +265,7 @@ namespace x12TestsApp
             {
                 string selName = tv.SelectedNode.Name;
                 LP = OwnerTest.NodeAr.Find(a => a.UniqueID == selName);
-                thisNodeKey = Convert.ToString(LP.UniqueID);
+                thisNodeKey = LP.UniqueID;
 
                 if (tv.SelectedNode.Parent is not null)
                 {
@@ -287,12 +287,12 @@ namespace x12TestsApp
                     newNodePtr = tn.Insert(modMain.Lookup(tv, parentNode.UniqueID).Index + 1, "_" + thisNode.Name, thisNode.Text, thisNode.ImageIndex, thisNode.SelectedImageIndex);
                     modMain.ShowNodeEnabled(newNodePtr, LP.Enabled);
                     System.Windows.Forms.TreeView argtvC = tv;
-                    CopyAllChildNodes(ref argtvC, Convert.ToString(thisNode.Name), Convert.ToString(newNodePtr.Name));
+                    CopyAllChildNodes(ref argtvC, thisNode.Name, newNodePtr.Name);
                     modMain.RemoveNode(tv, thisNodeKey);
                     newNodePtr.Name = thisNodeKey;
                     newNodePtr.EnsureVisible();
                     tv.SelectedNode = newNodePtr;
-                    RefreshNodeControls(Convert.ToString(newNodePtr.Name));
+                    RefreshNodeControls(newNodePtr.Name);
 
                     if (LP.ParentUID != "")
                     {
@@ -350,7 +350,7 @@ namespace x12TestsApp
 
             try
             {
-                lpkey = Convert.ToString(tv.SelectedNode.Name);
+                lpkey = tv.SelectedNode.Name;
                 tmpNode = OwnerTest.NodeAr.Find(a => a.UniqueID == lpkey);
 
                 lpprev = tv.SelectedNode.PrevNode;
@@ -390,12 +390,12 @@ namespace x12TestsApp
 
                         modMain.ShowNodeEnabled(newNodePtr, tmpNode.Enabled);
                         System.Windows.Forms.TreeView argtvC = tv;
-                        CopyAllChildNodes(ref argtvC, lpkey, Convert.ToString(newNodePtr.Name));
+                        CopyAllChildNodes(ref argtvC, lpkey, newNodePtr.Name);
                         modMain.RemoveNode(tv, lpkey);
                         newNodePtr.Name = lpkey;
                         newNodePtr.EnsureVisible();
                         tv.SelectedNode = newNodePtr;
-                        RefreshNodeControls(Convert.ToString(newNodePtr.Name));
+                        RefreshNodeControls(newNodePtr.Name);
 
                         UpdateSortIndex(tv.Nodes);
                         lpprev = null;
@@ -449,11 +449,11 @@ namespace x12TestsApp
                     TNptr = tn.Insert(modMain.Lookup(tv, prevNode.UniqueID).Index, "_" + TNptr.Name, TNptr.Text, TNptr.ImageIndex, TNptr.SelectedImageIndex);
                     modMain.ShowNodeEnabled(TNptr, newNode.Enabled);
                     System.Windows.Forms.TreeView argtvC1 = tv;
-                    CopyAllChildNodes(ref argtvC1, lpkey, Convert.ToString(TNptr.Name));
+                    CopyAllChildNodes(ref argtvC1, lpkey, TNptr.Name);
                     modMain.RemoveNode(tv, lpkey);
                     modMain.Lookup(tv, "_" + lpkey).Name = lpkey;
                     tv.SelectedNode = TNptr;
-                    RefreshNodeControls(Convert.ToString(TNptr.Name));
+                    RefreshNodeControls(TNptr.Name);
                 }
             }
             catch (Exception ex)
@@ -473,7 +473,7 @@ namespace x12TestsApp
                 if (tv.SelectedNode is null || RefreshNodeInprogress)
                     return;
 
-                lpkey = Convert.ToString(tv.SelectedNode.Name);
+                lpkey = tv.SelectedNode.Name;
                 tmpNode = OwnerTest.NodeAr.Find(a => a.UniqueID == lpkey);
 
                 tmpNode.LoopComment = txtComment.Text;
@@ -482,7 +482,7 @@ namespace x12TestsApp
                 tmpNode.LoopValue = txtValue.Text;
                 tmpNode.lTestID = StressRef[cmbModule.SelectedIndex].TestID;
                 tmpNode.TestSetup = StressRef[cmbModule.SelectedIndex].testSetup;
-                tmpNode.Enabled = Convert.ToBoolean(chkEnabled.Checked);
+                tmpNode.Enabled = chkEnabled.Checked;
 
                 TNptr = modMain.Lookup(tv, lpkey);
                 var tn = TNptr.Parent is null ? tv.Nodes : TNptr.Parent.Nodes;
@@ -500,7 +500,7 @@ namespace x12TestsApp
 
                 modMain.ShowNodeEnabled(TNNextPtr, tmpNode.Enabled);
                 System.Windows.Forms.TreeView argtvC = tv;
-                CopyAllChildNodes(ref argtvC, Convert.ToString(TNptr.Name), Convert.ToString(TNNextPtr.Name));
+                CopyAllChildNodes(ref argtvC, TNptr.Name, TNNextPtr.Name);
 
                 modMain.RemoveNode(tv, lpkey);
                 TNNextPtr.Name = lpkey;
@@ -515,7 +515,7 @@ namespace x12TestsApp
         private void tv_NodeClick(System.Object eventSender, System.Windows.Forms.TreeNodeMouseClickEventArgs eventArgs)
         {
             System.Windows.Forms.TreeNode e = eventArgs.Node;
-            RefreshNodeControls(Convert.ToString(e.Name));
+            RefreshNodeControls(e.Name);
         }
 
         public System.Windows.Forms.ImageList imlIcons;
@@ -542,7 +542,7 @@ namespace x12TestsApp
                         {
                             if ((OwnerTest.NodeAr[lpIDX].ParentUID == TNptr.Name))
                             {
-                                lpNextKey = Convert.ToString(OwnerTest.NodeAr[lpIDX].UniqueID);
+                                lpNextKey = OwnerTest.NodeAr[lpIDX].UniqueID;
                                 if (TNptr.Parent is null)
                                 {
                                     OwnerTest.NodeAr[lpIDX].ParentUID = "";
@@ -633,7 +633,7 @@ namespace x12TestsApp
 
                     modMain.ShowNodeEnabled(lpkey, tmpNode.Enabled);
                     tv.SelectedNode = lpkey;
-                    RefreshNodeControls(Convert.ToString(lpkey.Name));
+                    RefreshNodeControls(lpkey.Name);
                 }
                 else
                 {
@@ -650,7 +650,7 @@ namespace x12TestsApp
 
                     tv.SelectedNode = lpkey;
                     modMain.ShowNodeEnabled(lpkey, tmpNode.Enabled);
-                    RefreshNodeControls(Convert.ToString(lpkey.Name));
+                    RefreshNodeControls(lpkey.Name);
                 }
 
                 UpdateSortIndex(tv.Nodes);
@@ -937,7 +937,7 @@ namespace x12TestsApp
             if (grdInfo.SelectedRows.Count > 0)
             {
                 for (i = 0; i <= grdInfo.SelectedRows.Count - 1; i++)
-                    reslist[i] = Convert.ToInt32(grdInfo.SelectedRows[i].Index);
+                    reslist[i] = grdInfo.SelectedRows[i].Index;
                 Array.Resize(ref reslist, i - 1 + 1);
             }
             else
@@ -989,7 +989,7 @@ namespace x12TestsApp
                     //add in missing columns
                     for (int i = grdStats.Columns.Count; i < x.Results.Columns.Count; i++)
                     {
-                        var col = Convert.ToString(x.Results.Columns[i].ColumnName);
+                        var col = x.Results.Columns[i].ColumnName;
                         grdStats.Columns.Add(new System.Windows.Forms.DataGridViewColumn(grdStats.Columns[1].CellTemplate) { HeaderText = col, DataPropertyName = col });
                     }
                 }
@@ -1057,7 +1057,7 @@ namespace x12TestsApp
             try
             {
 
-                int IDX = Convert.ToInt32(OwnerTest.colResults.Count - ColResultsCount);
+                int IDX = OwnerTest.colResults.Count - ColResultsCount;
 
                 if (IDX < 0)
                     return;
@@ -1083,7 +1083,7 @@ namespace x12TestsApp
                     if (SubsetRsltCrossRef.Count == 0)
                         ptrIDX = 0;
                     else
-                        ptrIDX = Convert.ToInt32(grfdata.PeData.Subsets);
+                        ptrIDX = grfdata.PeData.Subsets;
                     SubsetRsltCrossRef.Add(rslt);
                     grfdata.PeData.RandomSubsetsToGraph[-1] = 0;
                 }
@@ -1101,8 +1101,8 @@ namespace x12TestsApp
                     {
                         float[] ax = null;
                         float[] ay = null;
-                        int srcPNT = Convert.ToInt32(grfdata.PeData.Points);
-                        ax = new float[Convert.ToInt32(grfdata.PeData.Points * grfdata.PeData.Subsets) - 1 + 1];
+                        int srcPNT = grfdata.PeData.Points;
+                        ax = new float[(grfdata.PeData.Points * grfdata.PeData.Subsets) - 1 + 1];
                         ay = new float[ax.Length - 1 + 1];
 
                         Gigasoft.ProEssentials.Api.PEvgetW(grfdata.PeSpecial.HObject, PEP_faXDATA, ax);
@@ -1115,14 +1115,14 @@ namespace x12TestsApp
                         // restore back data up to our subsets value
                         float[] x = null;
                         float[] y = null;
-                        x = new float[Convert.ToInt32(grfdata.PeData.Points) - 1 + 1];
+                        x = new float[grfdata.PeData.Points - 1 + 1];
                         y = new float[x.Length - 1 + 1];
-                        for (int jj = 0; jj <= Convert.ToInt32(grfdata.PeData.Subsets - 1); jj++)
+                        for (int jj = 0; jj <= (grfdata.PeData.Subsets - 1); jj++)
                         {
                             Array.ConstrainedCopy(ax, jj * srcPNT, x, 0, srcPNT);
                             Array.ConstrainedCopy(ay, jj * srcPNT, y, 0, srcPNT);
-                            Gigasoft.ProEssentials.Api.PEvsetEx(grfdata.PeSpecial.HObject, PEP_faXDATA, Convert.ToInt32(grfdata.PeData.Points * jj), srcPNT, x, ref f);
-                            Gigasoft.ProEssentials.Api.PEvsetEx(grfdata.PeSpecial.HObject, PEP_faYDATA, Convert.ToInt32(grfdata.PeData.Points * jj), srcPNT, y, ref f);
+                            Gigasoft.ProEssentials.Api.PEvsetEx(grfdata.PeSpecial.HObject, PEP_faXDATA, grfdata.PeData.Points * jj, srcPNT, x, ref f);
+                            Gigasoft.ProEssentials.Api.PEvsetEx(grfdata.PeSpecial.HObject, PEP_faYDATA, grfdata.PeData.Points * jj, srcPNT, y, ref f);
                         }
                     }
                     else
@@ -1131,7 +1131,7 @@ namespace x12TestsApp
                     }
                 }
 
-                lpcnt = Convert.ToInt32(grfdata.PeData.Points - numRows.Length);
+                lpcnt = grfdata.PeData.Points - numRows.Length;
                 // update subset pointer
 
                 int subptr = (int)((ptrIDX)) + subsnum;
@@ -1152,8 +1152,8 @@ namespace x12TestsApp
                 if (lpcnt > 0)
                 {
                     // nullcurve beyond current data space
-                    Gigasoft.ProEssentials.Api.PEvsetEx(grfdata.PeSpecial.HObject, PEP_faXDATA, Convert.ToInt32(grfdata.PeData.Points * subptr) + numRows.Length, lpcnt, 0, ref nullY);
-                    Gigasoft.ProEssentials.Api.PEvsetEx(grfdata.PeSpecial.HObject, PEP_faYDATA, Convert.ToInt32(grfdata.PeData.Points * subptr) + responce.Length, lpcnt, 0, ref nullX);
+                    Gigasoft.ProEssentials.Api.PEvsetEx(grfdata.PeSpecial.HObject, PEP_faXDATA, (grfdata.PeData.Points * subptr) + numRows.Length, lpcnt, 0, ref nullY);
+                    Gigasoft.ProEssentials.Api.PEvsetEx(grfdata.PeSpecial.HObject, PEP_faYDATA, (grfdata.PeData.Points * subptr) + responce.Length, lpcnt, 0, ref nullX);
                 }
 
                 // plot options
@@ -1202,7 +1202,7 @@ namespace x12TestsApp
                     if (NumRows < 1)
                         return;
 
-                    int NP = Convert.ToInt32(grfdata.PeData.Subsets);
+                    int NP = grfdata.PeData.Subsets;
                     XVals = new float[(NP * NumRows)];
                     YVals = new float[(NP * NumRows)];
 
@@ -1286,7 +1286,7 @@ namespace x12TestsApp
             try
             {
 
-                int IDX = Convert.ToInt32(grdInfo.CurrentRow.Index);
+                int IDX = grdInfo.CurrentRow.Index;
                 DataPTR.Open();
                 var dap = new System.Data.OleDb.OleDbDataAdapter("SELECT * FROM (SELECT TOP 500 * FROM [Data_" + clsLifeCycle.StripIllegalChars(OwnerTest.UserName) + "] WHERE HD=" + IDX.ToString() + " ORDER BY Cycle DESC) ORDER BY Cycle ASC", DataPTR);
                 rs = new System.Data.DataTable();
@@ -1371,7 +1371,7 @@ namespace x12TestsApp
             grfdata.PeData.NullDataValue = ChartNullY;
             grfdata.PeFunction.ReinitializeResetImage();
             grfdata.PeConfigure.PrepareImages = true;
-            long sh = Convert.ToInt64(OwnerTest.StatsToHide);
+            long sh = OwnerTest.StatsToHide;
 
             // convert hide into visible check marks
             foreach (System.Windows.Forms.ToolStripItem TI in StatisticsToolStripMenuItem.DropDownItems)
@@ -1442,8 +1442,8 @@ namespace x12TestsApp
                 Invoke(new DTimerSynch(OwnerTest_TimerSynch), new object[] { sender, ep });
                 return;
             }
-            if (ep.ElapsedTime >= 0) LocalElapsedTime = Convert.ToSingle(ep.ElapsedTime);
-            if (ep.CurrentWaitTime >= 0) currentwaittimeS = Convert.ToSingle(ep.CurrentWaitTime);
+            if (ep.ElapsedTime >= 0) LocalElapsedTime = ep.ElapsedTime;
+            if (ep.CurrentWaitTime >= 0) currentwaittimeS = ep.CurrentWaitTime;
             if (ep.CompletionDate != DateTime.MinValue) ApproximateCompletion = ep.CompletionDate;
         }
 
@@ -1469,7 +1469,7 @@ namespace x12TestsApp
             }
             for (int i = 0; i < OwnerTest.NodeAr.Count; i++)
             {
-                string Key = Convert.ToString(OwnerTest.NodeAr[i].UniqueID);
+                string Key = OwnerTest.NodeAr[i].UniqueID;
                 var Nd = modMain.Lookup(tv, Key);
                 if ((!(Nd == null)))
                 {
@@ -1504,7 +1504,7 @@ namespace x12TestsApp
                     TR = O;
                     if ((TR.TestPtr is not null) && (TR.TestPtr is iStressModule))
                     {
-                        StressRef.Add(new TestAndSetup(TR.TestID, Convert.ToInt16(TR.Setup)));
+                        StressRef.Add(new TestAndSetup(TR.TestID, TR.Setup));
                         cmbModule.Items.Add(TR.TestID + "." + TR.UserName);
                     }
                 }
@@ -1792,12 +1792,12 @@ namespace x12TestsApp
                     NextPtr.EnsureVisible();
                     if ((TNptr.GetNodeCount(false) > 0))
                     {
-                        CopyAllChildNodes(ref tvC, Convert.ToString(TNptr.Name), Convert.ToString(NextPtr.Name));
+                        CopyAllChildNodes(ref tvC, TNptr.Name, NextPtr.Name);
                     }
 
                     if ((TNptr.NextNode is not null))
                     {
-                        temPtr = Convert.ToString(TNptr.NextNode.Name);
+                        temPtr = TNptr.NextNode.Name;
                         tvC.Nodes.RemoveByKey(TNptr.Name);
                         NextPtr.Name = NextPtr.Name.Substring(1, NextPtr.Name.Length - 1);
                         TNptr = tvC.Nodes.Find(temPtr, true)[0];

@@ -128,7 +128,7 @@ namespace x12TestsApp
 
         public void RunTimeInit(ref clsQSTTestNET lOwnerTest)
         {
-            OwnerTestKey = Convert.ToString(lOwnerTest.Key);
+            OwnerTestKey = lOwnerTest.Key;
             OwnerTest = (clsPreTest)lOwnerTest;
         }
 
@@ -242,7 +242,7 @@ namespace x12TestsApp
             {
                 if (grdBar.CurrentCell == null) return;
 
-                absHdNum = Convert.ToInt32(grdBar.CurrentCell.RowIndex);
+                absHdNum = grdBar.CurrentCell.RowIndex;
 
                 // Rows with an empty head name have no head behind them, so nothing is refreshed
                 // for them.
@@ -267,7 +267,7 @@ namespace x12TestsApp
             {
                 if (AbsHdNum == -1)
                 {
-                    AbsHdNum = Convert.ToInt32(grdBar.CurrentCell.RowIndex);
+                    AbsHdNum = grdBar.CurrentCell.RowIndex;
                 }
 
                 // Heads that were not enabled before the test have no statistics to show, so the
@@ -323,13 +323,13 @@ namespace x12TestsApp
                     X[hds] = hds + 1;
                     if (OwnerTest.HeadEnabled(hds))
                     {
-                        Y1[hds] = Convert.ToSingle(OwnerTest.GetSingleResult(hds, tests));
+                        Y1[hds] = OwnerTest.GetSingleResult(hds, tests);
                         Y2[hds] = 0f;
                     }
                     else
                     {
                         Y1[hds] = 0f;
-                        Y2[hds] = Convert.ToSingle(OwnerTest.GetSingleResult(hds, tests));
+                        Y2[hds] = OwnerTest.GetSingleResult(hds, tests);
                     }
                 }
 

@@ -153,7 +153,7 @@ namespace x12TestsApp
 
         public void RunTimeInit(ref clsQSTTestNET lOwnerTest)
         {
-            OwnerTestKey = Convert.ToString(lOwnerTest.Key);
+            OwnerTestKey = lOwnerTest.Key;
             OwnerTest = (cls12xPulsed)lOwnerTest;
             OwnerTest.NewInfoAvailable += OwnerTest_NewInfoAvailable;
             OwnerTest.UpdateElapsedTime += OwnerTest_UpdateElapsedTime;

@@ -35,7 +35,7 @@ namespace x12TestsApp
 		    // Empty or non-numeric text is ignored in these Leave handlers. Each writes the stored
 		    // value back, so the box shows what the setter kept.
 		    if (float.TryParse(this.txtMaxBias.Text, out float maxBias)) OwnerTest.MaxBias = maxBias;
-		    this.txtMaxBias.Text = Convert.ToString(OwnerTest.MaxBias.ToString("0.###"));
+		    this.txtMaxBias.Text = OwnerTest.MaxBias.ToString("0.###");
 		}
 
 		void CheckBias()
@@ -172,7 +172,7 @@ namespace x12TestsApp
 		void txtBias_Leave(System.Object eventSender, System.EventArgs eventArgs)
 		{
 			if (float.TryParse(this.txtBias.Text, out float bias)) OwnerTest.Bias = bias;
-			txtBias.Text = Convert.ToString(OwnerTest.Bias.ToString("0.###"));
+			txtBias.Text = OwnerTest.Bias.ToString("0.###");
 
 		}	
 		void txtCycleDelay_Leave(System.Object eventSender, System.EventArgs eventArgs)

@@ -28,7 +28,7 @@ namespace x12TestsApp
 
         private void chkHeaterOff_checkedchanged(System.Object eventSender, System.EventArgs eventArgs)
         {
-            this.OwnerTest.HeaterOffAtTheEnd = System.Convert.ToBoolean(this.chkHeaterOff.Checked);
+            this.OwnerTest.HeaterOffAtTheEnd = this.chkHeaterOff.Checked;
         }
 
         private void cmdCheck_Click(System.Object eventSender, System.EventArgs eventArgs)
@@ -489,7 +489,7 @@ namespace x12TestsApp
 
         public void RunTimeInit(ref clsQSTTestNET lOwnerTest)
         {
-            OwnerTestKey = Convert.ToString(lOwnerTest.Key);
+            OwnerTestKey = lOwnerTest.Key;
             // Throws InvalidCastException if the test passed in is not a clsTemperature.
             OwnerTest = (clsTemperature)lOwnerTest;
         }
