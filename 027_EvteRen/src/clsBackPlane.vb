@@ -135,7 +135,7 @@ Public Class clsBackPlane
 
             ' Any value other than the first board ID, including an empty or failed read, selects
             ' board type 1.
-            If EEI2C.EEGetReadField(0) = BRDIDs(0, 0) Then
+            If EEI2C.EEGetReadField(EEBRDFLDS.BRDID) = BRDIDs(0, 0) Then
                 BoardType = 0
             Else
                 BoardType = 1

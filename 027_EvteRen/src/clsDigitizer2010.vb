@@ -267,7 +267,7 @@ Partial Public Class clsDigitizer2010
             EESPI.EEReceive()
             EESPI.ID = ErrSource & EESPI.ID
 
-            If EESPI.Initialized = EEPROM.EEINIT.SUCCESS And EESPI.EEGetReadField(0) = BRDIDs(0, 0) Then
+            If EESPI.Initialized = EEPROM.EEINIT.SUCCESS And EESPI.EEGetReadField(SPIFLDS.BRDID) = BRDIDs(0, 0) Then
                 Call EESPI.EEImageCopyReadToWrite()
                 mvarPresent = True
             End If

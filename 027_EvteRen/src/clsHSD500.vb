@@ -2693,13 +2693,13 @@ Buffer_Full:
             Me.HSDEE.EEReceive()
 
             ' The board counts as present only if field 0 reads "POPCORN" and the read succeeded.
-            If Me.EE.EEGetReadField(0) = Me.BRDIDs(0, 0) And Me.EE.Initialized = EEPROM.EEINIT.SUCCESS Then
+            If Me.EE.EEGetReadField(eeFields.BOARDID) = Me.BRDIDs(0, 0) And Me.EE.Initialized = EEPROM.EEINIT.SUCCESS Then
                 ' Copies the read image so later writes keep the stored fields.
                 Me.EE.EEImageCopyReadToWrite()
                 ' Must come before AlteraLoad, which returns at once while mvarPresent is False.
                 Me.mvarPresent = True
                 Me.AlteraLoad()
-                objIF.UpdateUserStatus(Me.BRDIDs(0, 1) & " was detected [" & Me.EE.EEGetReadField(0) & "]")  'Update user
+                objIF.UpdateUserStatus(Me.BRDIDs(0, 1) & " was detected [" & Me.EE.EEGetReadField(eeFields.BOARDID) & "]")  'Update user
 
                 ' 0 is DELAYNONE, which sets both CLAMPDEL bits.
                 Me.ClampDelay = 0

@@ -265,7 +265,7 @@ Partial Public Class clsRIA
             EEI2C.EEReceive()
             ' The card counts as present only if the EEPROM read succeeded and field 0 matches
             ' BRDIDs(0, 0). The EEPROM is added to the list either way.
-            If (EEI2C.Initialized = EEPROM.EEINIT.SUCCESS) And (EEI2C.EEGetReadField(0) = BRDIDs(0, 0)) Then
+            If (EEI2C.Initialized = EEPROM.EEINIT.SUCCESS) And (EEI2C.EEGetReadField(EEFields.BRDID) = BRDIDs(0, 0)) Then
                 EEI2C.ID = logText & BRDIDs(0, 1) & " @ " & CStr(SlotNumber)
                 ' Seeds the write image from the read image before any field is changed.
                 EEI2C.EEImageCopyReadToWrite()

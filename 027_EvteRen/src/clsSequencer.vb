@@ -171,7 +171,7 @@ Partial Public Class clsSequencer
             lFabrev = ParseNext(tmp, delim)
             ' The card counts as present only when the EEPROM read succeeded and its first field
             ' matches the board ID in BRDIDs(0, 0).
-            If EEI2C.Initialized = EEPROM.EEINIT.SUCCESS And EEI2C.EEGetReadField(0) = BRDIDs(0, 0) Then
+            If EEI2C.Initialized = EEPROM.EEINIT.SUCCESS And EEI2C.EEGetReadField(EEBRDFLDS.BRDID) = BRDIDs(0, 0) Then
                 'card was present try to read eeprom.
                 EEI2C.EEImageCopyReadToWrite()
                 mvarPresent = True

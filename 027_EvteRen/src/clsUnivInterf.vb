@@ -354,7 +354,7 @@ Public Class clsUnivInterf
                 msgres = MsgBoxResult.Ignore
                 UNIVEE.EEReceive()
                 'find out if the page is filled in
-                If (UNIVEE.EEGetReadField(0) = "UNIV") Then
+                If (UNIVEE.EEGetReadField(EEUNIVFLDS.BRDID) = "UNIV") Then
                     mvarPresent = True
                     objIF.UpdateUserStatus("Universal Interface Board - Detected")
                     Me.UNIVEE.EEImageCopyReadToWrite()
