@@ -818,7 +818,7 @@ Partial Public Class clsQSTG5
         Dim mult As Single = ADCMax * 2 / ADCBitDepth
         '+++Read only+++
         StatMem.MemBurstSelAddr(startingAddr, True)
-        StatMem.objIF.GetRegBlock(StatMem.BaseAddr + 4, ibuf, 1)
+        StatMem.objIF.GetRegBlock(StatMem.BaseAddr + clsStatMem.Regs.dataRD, ibuf, 1)
         ReDim sBuf(UBound(ibuf))
         'Convert the values to volts
         For I As Integer = 0 To UBound(ibuf)

@@ -22,13 +22,13 @@ Friend Class ucStaticMem
             Dim bLoadFreeze As Boolean
             ' Bit 3 of the register at BaseAddr + 3 is sampled first so it can be set back to 1
             ' after the access; if it was 0, nothing is restored.
-            bLoadFreeze = (DeviceObj.objIF.RegValue(CUShort(DeviceObj.BaseAddr + 3), 3) = 1)
+            bLoadFreeze = (DeviceObj.objIF.RegValue(CUShort(DeviceObj.BaseAddr + clsStatMem.Regs.memAddrMux), 3) = 1)
             ' Address and data are plain hex with no "0x" prefix; data above FFFF overflows UInt16
             ' and is reported by the handler.
             DeviceObj.MemSingleSelAddr(UInt32.Parse(txtSingleWriteAddr.Text, System.Globalization.NumberStyles.HexNumber))
             DeviceObj.MemSingleWrite(UInt16.Parse(txtWriteMemVal.Text, System.Globalization.NumberStyles.HexNumber))
             If bLoadFreeze Then
-                DeviceObj.objIF.SetRegB(CUShort(DeviceObj.BaseAddr + 3), 3, 1)
+                DeviceObj.objIF.SetRegB(CUShort(DeviceObj.BaseAddr + clsStatMem.Regs.memAddrMux), 3, 1)
             End If
         Catch ex As Exception
             ExceptionHandler(ex, errModID, "btnWriteMem")
@@ -38,13 +38,13 @@ Friend Class ucStaticMem
     Private Sub btnReadMem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReadMem.Click
         Try
             Dim bLoadFreeze As Boolean
-            bLoadFreeze = (DeviceObj.objIF.RegValue(CUShort(DeviceObj.BaseAddr + 3), 3) = 1)
+            bLoadFreeze = (DeviceObj.objIF.RegValue(CUShort(DeviceObj.BaseAddr + clsStatMem.Regs.memAddrMux), 3) = 1)
             DeviceObj.MemSingleSelAddr(UInt32.Parse(txtSingleReadAddr.Text, System.Globalization.NumberStyles.HexNumber))
             ' X4 pads to four digits, e.g. 0x2A shows as "002A".
             txtReadMemVal.Text = DeviceObj.MemSingleread.ToString("X4")
 
             If bLoadFreeze Then
-                DeviceObj.objIF.SetRegB(CUShort(DeviceObj.BaseAddr + 3), 3, 1)
+                DeviceObj.objIF.SetRegB(CUShort(DeviceObj.BaseAddr + clsStatMem.Regs.memAddrMux), 3, 1)
             End If
         Catch ex As Exception
             ExceptionHandler(ex, errModID, "btnReadMem")
@@ -54,7 +54,7 @@ Friend Class ucStaticMem
     Private Sub btnBurstRead_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBurstRead.Click
         Try
             Dim bLoadFreeze As Boolean
-            bLoadFreeze = (DeviceObj.objIF.RegValue(CUShort(DeviceObj.BaseAddr + 3), 3) = 1)
+            bLoadFreeze = (DeviceObj.objIF.RegValue(CUShort(DeviceObj.BaseAddr + clsStatMem.Regs.memAddrMux), 3) = 1)
             Dim saveStr As String = AppDataPath & StatMeMFolder & "\" & txtBurstRead.Text & ".csv"
             If System.IO.File.Exists(saveStr) Then
                 Dim ans As MsgBoxResult
@@ -70,7 +70,7 @@ Friend Class ucStaticMem
             Dim values(Int32.Parse(txtNumWords.Text, System.Globalization.NumberStyles.Integer) - 1) As UInt16
             DeviceObj.MemBurstSelAddr(UInt32.Parse(txtBurstReadAddr.Text, System.Globalization.NumberStyles.HexNumber), True)
             ' Burst reads come from BaseAddr + 4, while burst writes go to BaseAddr + 0.
-            DeviceObj.objIF.GetRegBlock(CUShort(DeviceObj.BaseAddr + 4), values, CType(1, Int16))
+            DeviceObj.objIF.GetRegBlock(CUShort(DeviceObj.BaseAddr + clsStatMem.Regs.dataRD), values, CType(1, Int16))
 
             '     '     '     '     save values to file     '     '     '     '
             Using sw As New System.IO.StreamWriter(saveStr, False)
@@ -82,7 +82,7 @@ Friend Class ucStaticMem
             End Using
 
             If bLoadFreeze Then
-                DeviceObj.objIF.SetRegB(CUShort(DeviceObj.BaseAddr + 3), 3, 1)
+                DeviceObj.objIF.SetRegB(CUShort(DeviceObj.BaseAddr + clsStatMem.Regs.memAddrMux), 3, 1)
             End If
         Catch ex As Exception
             ExceptionHandler(ex, errModID, "btnBurstRead")
@@ -125,7 +125,7 @@ Friend Class ucStaticMem
     Private Sub btnBurstWrite_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBurstWrite.Click
         Try
             Dim bLoadFreeze As Boolean
-            bLoadFreeze = (DeviceObj.objIF.RegValue(CUShort(DeviceObj.BaseAddr + 3), 3) = 1)
+            bLoadFreeze = (DeviceObj.objIF.RegValue(CUShort(DeviceObj.BaseAddr + clsStatMem.Regs.memAddrMux), 3) = 1)
             ' With nothing selected, SelectedItem is Nothing and ToString throws into the handler.
             Dim saveStr As String = AppDataPath & StatMeMFolder & "\" & cmbBurstWrite.SelectedItem.ToString & ".csv"
             If Not System.IO.File.Exists(saveStr) Then
@@ -146,12 +146,12 @@ Friend Class ucStaticMem
                 values = valueList.ToArray
             End Using
             DeviceObj.MemBurstSelAddr(UInt32.Parse(txtBurstWriteAddr.Text, System.Globalization.NumberStyles.HexNumber), False)
-            DeviceObj.objIF.SetRegBlock(CUShort(DeviceObj.BaseAddr + 0), values, CType(1, Int16))
+            DeviceObj.objIF.SetRegBlock(CUShort(DeviceObj.BaseAddr + clsStatMem.Regs.dataWR), values, CType(1, Int16))
             ' For example, 256 words gives "Found 256 [0x100] words in the file".
             RaiseEvent UpdateStatus("Found " & numValues & " [0x" & numValues.ToString("X") & "] words in the file")
 
             If bLoadFreeze Then
-                DeviceObj.objIF.SetRegB(CUShort(DeviceObj.BaseAddr + 3), 3, 1)
+                DeviceObj.objIF.SetRegB(CUShort(DeviceObj.BaseAddr + clsStatMem.Regs.memAddrMux), 3, 1)
             End If
 
         Catch ex As Exception
