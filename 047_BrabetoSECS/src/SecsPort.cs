@@ -2639,13 +2639,13 @@ namespace Brabeto.SECS
             if (rcx[0] == "0")
                 errmsg.Append("The OPC logic is using directory \"" + rcx[1]
                    + "\" for your OPC configuration data.\n");
-            string a = Environment.GetEnvironmentVariable("BRABETO_OPC_DATA_DIR");
-            if (a == null)
+            string opcDataDir = Environment.GetEnvironmentVariable("BRABETO_OPC_DATA_DIR");
+            if (opcDataDir == null)
             {
                 errmsg.Append("Environment variable BRABETO_OPC_DATA_DIR has not been defined.\n");
                 errmsg.Append("You may want to define this variable to specify the directory of your OPC configuration.\n");
             } else
-                errmsg.Append("Environment variable BRABETO_OPC_DATA_DIR is set: \"" + a + "\"\n");
+                errmsg.Append("Environment variable BRABETO_OPC_DATA_DIR is set: \"" + opcDataDir + "\"\n");
             errmsg.Append("The error diagnostic is:" + message + "\n");
             errmsg.Append("If the server is running with the correct configuration,\n");
             errmsg.Append("check the identifier values in your method calls for errors.\n");
