@@ -233,7 +233,7 @@ namespace Brabeto.SECS
 				// After four failed attempts, DMH tracing is switched on so that the rest of the
 				// retries show on the console. It is switched off again once connected.
 				if (i == 3) // turn on some useful messages
-					dmh.Tracebits = (DmhClient.Tracebit)16;
+					dmh.Tracebits = DmhClient.Tracebit.Connect;
 				Thread.Sleep(500);
 			}
 			// Init may give up without an exception, so the connection state decides success.
