@@ -28,7 +28,7 @@ public class clsPreTest : clsQSTTestNET, iStressModule
         public float pmax { get; set; }
         public short pSetup { get; set; }
         public string pResult { get; set; } = "";
-        public Result.ResultStats pStat { get; set; } = (Result.ResultStats)1;
+        public Result.ResultStats pStat { get; set; } = Result.ResultStats.AVG;
         public string pTestID { get; set; } = "";
     }
 
