@@ -284,9 +284,9 @@ Imports EvteRen.clsR16XCS
                     ' left as it was, but the range is still selected below.
                     Select Case Ptr2xBar.SliderType
                         Case 0
-                            Ptr2xBar.MuxAddr = 84
+                            Ptr2xBar.MuxAddr = MUXCOMBO.rddown
                         Case 1
-                            Ptr2xBar.MuxAddr = 50
+                            Ptr2xBar.MuxAddr = MUXCOMBO.rdup
                         Case Else
                     End Select
                 End If
@@ -371,9 +371,9 @@ Imports EvteRen.clsR16XCS
                 Else
                     Select Case Ptr2xBar.SliderType
                         Case 0
-                            Ptr2xBar.MuxAddr = 84
+                            Ptr2xBar.MuxAddr = MUXCOMBO.rddown
                         Case 1
-                            Ptr2xBar.MuxAddr = 50
+                            Ptr2xBar.MuxAddr = MUXCOMBO.rdup
                         Case Else
                     End Select
                 End If
