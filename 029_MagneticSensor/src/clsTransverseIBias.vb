@@ -861,8 +861,8 @@ Public Class clsTransverseIBias
 	Private Sub CalcTransferNew(ByVal rslt As ResultNet, ByRef fBuf() As Double, ByVal tv As clsTempVar)
         Dim ch As Short
 
-        Dim Herr As Double
-        Dim Serr As Double
+        Dim yMin As Double
+        Dim yMax As Double
         Dim PkPkAsymPercent As Double
         Dim asymDenom As Double
         Dim drRFerr As Double
@@ -928,10 +928,10 @@ Public Class clsTransverseIBias
 
 			maxPos = 0
 			minPos = 0
-			gFrCW.MaxMin1D(Y1D, Serr, maxPos, Herr, minPos, 0, -1)
-			ResultDefs.AddNativeResult(rslt, myNV.Min, Math.Round(Herr, 3), myc)
-            ResultDefs.AddNativeResult(rslt, myNV.Max, Math.Round(Serr, 3), myc)
-            lbjErr = Serr - Herr
+			gFrCW.MaxMin1D(Y1D, yMax, maxPos, yMin, minPos, 0, -1)
+			ResultDefs.AddNativeResult(rslt, myNV.Min, Math.Round(yMin, 3), myc)
+            ResultDefs.AddNativeResult(rslt, myNV.Max, Math.Round(yMax, 3), myc)
+            lbjErr = yMax - yMin
             ResultDefs.AddNativeResult(rslt, myNV.PkpKAmp, Math.Round(lbjErr, 3), myc)
             ' maxGap separates forward from reverse. The two loops find the point nearest
             ' SweepCenter on each half, and FwRevMnHC is the mean of their amplitudes, used as the
@@ -949,17 +949,17 @@ Public Class clsTransverseIBias
             Next
             FwRevMnHC = (Y1D(minIdx) + Y1D(maxIdx)) * 0.5
 
-            If Serr = 0 Then
-                Serr = 0.0000000001
+            If yMax = 0 Then
+                yMax = 0.0000000001
             End If
 
             ' Asymmetry compares how far the maximum and the minimum lie from that reference
             ' level. Max 10, Min -6 and a reference of 1 give (9 - 7) / 16 * 100 = 12.5 %. The
             ' result stays 0 when max and min both equal the reference.
-            asymDenom = Math.Abs(Serr - FwRevMnHC) + Math.Abs(Herr - FwRevMnHC)
+            asymDenom = Math.Abs(yMax - FwRevMnHC) + Math.Abs(yMin - FwRevMnHC)
             PkPkAsymPercent = 0
             If asymDenom <> 0 Then
-                PkPkAsymPercent = (Math.Abs(Serr - FwRevMnHC) - Math.Abs(Herr - FwRevMnHC)) / asymDenom * 100
+                PkPkAsymPercent = (Math.Abs(yMax - FwRevMnHC) - Math.Abs(yMin - FwRevMnHC)) / asymDenom * 100
             End If
 
             ResultDefs.AddNativeResult(rslt, myNV.PkPkAsym, Math.Round(PkPkAsymPercent, 3), myc)
@@ -982,9 +982,9 @@ Public Class clsTransverseIBias
                 ResultDefs.AddNativeResult(rslt, myNV.Hyst, Math.Round(Mhyst2, 3), myc)
 
                 ' The denominator is the area of the summed curves after LinEvArray with 0.5 and
-                ' -Herr. HystPerc is 0 when that area is 0.
+                ' -yMin. HystPerc is 0 when that area is 0.
                 FrontY1D = gFrCW.AddArray(FrontY1D, BackY1D)
-                FrontY1D = gFrCW.LinEvArray(FrontY1D, 0.5, -Herr)
+                FrontY1D = gFrCW.LinEvArray(FrontY1D, 0.5, -yMin)
                 avgRho = 0
                 For outIdx = 1 To ArrayTmp.GetUpperBound(0) - 1
                     avgRho += (Math.Abs(FrontY1D(outIdx)) * (FrontX1D(outIdx) - FrontX1D(outIdx - 1)))
@@ -1059,10 +1059,10 @@ Public Class clsTransverseIBias
                     drRFerr = 100 * RemoveBleedOff(lbjErr * 0.001F / amp) / lhc
                 End If
 
-                drrrminerr = CSng(100 * (0.001 * Serr - 0.001 * Herr) / (0.001 * Herr + tv.MRV(ch)))     'delta R/R with respect to Rmin
+                drrrminerr = CSng(100 * (0.001 * yMax - 0.001 * yMin) / (0.001 * yMin + tv.MRV(ch)))     'delta R/R with respect to Rmin
                 ' LowRangeThreshold is 100, and here, as in the mV and Ohm branches, it acts as
                 ' the percent factor of dR/Ravg. Changing the threshold would rescale this result.
-                drrravgerr = CSng(LowRangeThreshold * lbjErr / ((Serr + Herr) / 2 + 1000 * tv.MRV(ch)))
+                drrravgerr = CSng(LowRangeThreshold * lbjErr / ((yMax + yMin) / 2 + 1000 * tv.MRV(ch)))
 
             ElseIf _AmpUnits = UnitsEnum.mV Then
 
@@ -1070,8 +1070,8 @@ Public Class clsTransverseIBias
                     drRFerr = 100 * RemoveBleedOff(lbjErr / amp) / lhc
                 End If
 
-                drrrminerr = CSng(100 * (Serr - Herr) / Herr)     'delta R/R with respect to Rmin
-                drrravgerr = CSng(LowRangeThreshold * lbjErr / ((Serr + Herr) / 2))
+                drrrminerr = CSng(100 * (yMax - yMin) / yMin)     'delta R/R with respect to Rmin
+                drrravgerr = CSng(LowRangeThreshold * lbjErr / ((yMax + yMin) / 2))
             ElseIf _AmpUnits = UnitsEnum.Ohm Then
 
 				If lhc <> 0 Then
@@ -1079,23 +1079,23 @@ Public Class clsTransverseIBias
                 End If
 
                 'TRK2959: Error in calculation of Delta R/R ohm
-                drrrminerr = 100 * (lbjErr / Herr)
+                drrrminerr = 100 * (lbjErr / yMin)
 
-                drrravgerr = LowRangeThreshold * lbjErr / ((Serr + Herr) / 2)
+                drrravgerr = LowRangeThreshold * lbjErr / ((yMax + yMin) / 2)
             End If
 
             ResultDefs.AddNativeResult(rslt, myNV.Drr, drRFerr, myc)
             ResultDefs.AddNativeResult(rslt, myNV.DrRmin, drrrminerr, myc)
             ResultDefs.AddNativeResult(rslt, myNV.DrRavg, drrravgerr, myc)
             'TRK9021 - Round Mean Amp to 3 digits
-            ResultDefs.AddNativeResult(rslt, myNV.MeanAmp, Math.Round((Serr + Herr) / 2, 3), myc)
+            ResultDefs.AddNativeResult(rslt, myNV.MeanAmp, Math.Round((yMax + yMin) / 2, 3), myc)
 
 
 			' Hc on each half is where the curve crosses the mean of max and min. It is found by
 			' linear interpolation between the first pair of points that changes side: Y = 2 at 10
 			' Oe and Y = -2 at 12 Oe, with a mean of 0, give 11 Oe. Equal neighbours take the
 			' later field directly.
-			meanV = (Serr + Herr) / 2
+			meanV = (yMax + yMin) / 2
 			'-----Hc for Forward sweep
 			For outIdx = 1 To maxGap - 2
 				If UTILS.Sign(Y1D(outIdx - 1) - meanV) <> UTILS.Sign(Y1D(outIdx) - meanV) Then Exit For
@@ -1877,7 +1877,7 @@ Public Class clsTransverseIBias
         Dim Y1D2() As Double = Nothing
         Dim gWidth As Integer
         Dim rsDrr As Integer
-        Dim MdHandH, MhystS, mddH, swapTmp As Double
+        Dim windowMin, windowMax, windowPkPk, swapTmp As Double
         Dim CoorVal As Single
         Dim FirstIdx, LastIdx As Short
         Dim FirstVal As Double
@@ -1931,24 +1931,24 @@ Public Class clsTransverseIBias
 
             rsDrr = idxHigh(0) - idxLow(0) + 1
 
-            MdHandH = (Y1D2(idxLow(0)) + Y1D2(idxHigh(1))) / 2
-            MhystS = (Y1D2(idxHigh(0)) + Y1D2(idxLow(1))) / 2
+            windowMin = (Y1D2(idxLow(0)) + Y1D2(idxHigh(1))) / 2
+            windowMax = (Y1D2(idxHigh(0)) + Y1D2(idxLow(1))) / 2
             ' Min and Max are the means of the window ends taken across both curves, swapped if
             ' needed so that Max >= Min.
-            If MdHandH > MhystS Then
-                swapTmp = MhystS
-                MhystS = MdHandH
-                MdHandH = swapTmp
+            If windowMin > windowMax Then
+                swapTmp = windowMax
+                windowMax = windowMin
+                windowMin = swapTmp
             End If
 
-            mddH = MhystS - MdHandH
+            windowPkPk = windowMax - windowMin
 
             'Max Res
 
-            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.PkPk, mddH.ToString("F3"), cyclNum, True)
-            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Max, MhystS.ToString("F3"), cyclNum, True)
+            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.PkPk, windowPkPk.ToString("F3"), cyclNum, True)
+            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Max, windowMax.ToString("F3"), cyclNum, True)
 
-            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Min, MdHandH.ToString("F3"), cyclNum, True)
+            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Min, windowMin.ToString("F3"), cyclNum, True)
 
             'Calculate asymmetry percentage
             CoorVal = (fromF + toF) / 2
@@ -1963,9 +1963,9 @@ Public Class clsTransverseIBias
                 End If
             Next
             FirstVal = (Y1D2(FirstIdx) + Y1D2(LastIdx)) / 2
-            curError = Math.Abs(MhystS - FirstVal) + Math.Abs(MdHandH - FirstVal)
+            curError = Math.Abs(windowMax - FirstVal) + Math.Abs(windowMin - FirstVal)
             If curError <> 0 Then
-                MhystP = (Math.Abs(MhystS - FirstVal) - Math.Abs(MdHandH - FirstVal)) / curError * 100
+                MhystP = (Math.Abs(windowMax - FirstVal) - Math.Abs(windowMin - FirstVal)) / curError * 100
             End If
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.AsymPerc, CStr(Math.Round(MhystP, 3)), cyclNum, True)
 
@@ -1982,7 +1982,7 @@ Public Class clsTransverseIBias
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Hyst, CStr(Math.Round(MhystH, 3)), cyclNum, True)
 
             SumY1D = gFrCW.AddArray(FrontY1D, BackY1D)
-            SumY1D = gFrCW.LinEvArray(SumY1D, 0.5, -MdHandH)
+            SumY1D = gFrCW.LinEvArray(SumY1D, 0.5, -windowMin)
             avgRho = 0
             For maxIdxTmp = 1 To ArrayTmp.GetUpperBound(0) - 1
                 avgRho += (Math.Abs(SumY1D(maxIdxTmp)) * (FrontX1D(maxIdxTmp) - FrontX1D(maxIdxTmp - 1)))
@@ -2042,8 +2042,8 @@ Public Class clsTransverseIBias
 
             ' The jump percentage is relative to the window pk-pk and stays 0 when the window is
             ' flat.
-            If mddH > 0 Then
-                bjPerc = bjVal * 100 / mddH
+            If windowPkPk > 0 Then
+                bjPerc = bjVal * 100 / windowPkPk
             End If
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.BJ, CStr(Math.Round(bjVal, 3)), cyclNum, True)
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.BJPerc, CStr(Math.Round(bjPerc, 3)), cyclNum, True)
@@ -2059,17 +2059,17 @@ Public Class clsTransverseIBias
             End If
             If _AmpUnits = UnitsEnum.uV Then
                 If amp <> 0 Then
-                    drrVal = 100 * (mddH / chanI) / amp
+                    drrVal = 100 * (windowPkPk / chanI) / amp
                 End If
 
             ElseIf _AmpUnits = UnitsEnum.mV Then
 
                 If amp <> 0 Then
-                    drrVal = 100 * (mddH / (chanI / 1000.0)) / amp
+                    drrVal = 100 * (windowPkPk / (chanI / 1000.0)) / amp
                 End If
             Else
                 If amp <> 0 AndAlso amp <> 0 Then
-                    drrVal = 100 * (mddH / amp)
+                    drrVal = 100 * (windowPkPk / amp)
                 End If
 
             End If
