@@ -425,7 +425,7 @@ Partial Public Class clsAngleIBias
                         If Index > 0 Then
                             DE = IIf(algStep.FieldAngles(0, Index) > algStep.FieldAngles(0, Index - 1), OvrsAngle_deg, -OvrsAngle_deg)
                         Else
-                            DE = IIf(_CoarseInc > 0, CSng(OvrsAngle_deg), -OvrsAngle_deg)
+                            DE = IIf(_CoarseInc > 0, OvrsAngle_deg, -OvrsAngle_deg)
                         End If
                         If FSPresent Then FieldSplit.SetFieldAngle(algStep.FieldAngles(0, Index) + DE, algStep.FieldAngles(1, Index))
                     End If

@@ -204,7 +204,7 @@ Partial Public Class clsAngleVBias
             ConvertTC_2Dto1D(fBuf2, tv.VoltBuf, Fbuf1D, VBuf1D)
 
             ' The first half runs from index 0 to midIndx. For 200 points, midIndx is 99.
-            Dim midIndx As Integer = (CInt(Fbuf1D.Length) \ 2) - 1 'Index to end of first half of sweep
+            Dim midIndx As Integer = (Fbuf1D.Length \ 2) - 1 'Index to end of first half of sweep
             Dim subrng0 As Double, subrng1 As Double
             ' A non-numeric argument uses the whole first half of the sweep.
             If Not Double.TryParse(FuncArg, subrng0) Then
@@ -350,7 +350,7 @@ Partial Public Class clsAngleVBias
                 drrP = 0
             Else
             ' drr is MRV / MRI for the channel chosen by the hardware.
-            Dim drr As Single = CSng(tv.MRV(ch) / tv.MRI(ch))
+            Dim drr As Single = tv.MRV(ch) / tv.MRI(ch)
             If _AmpUnits = UnitsEnum.uV Then
                 ' uV peak-to-peak is scaled by 0.001 to match the mV case. Example in mV: VPkPk 2,
                 ' MRI 4, MRV 200 gives drr 50 and a change of 0.5, so drrP = 1.

@@ -227,11 +227,11 @@ Partial Public Class clsAngleVBias
                 ' The range is reset to 1.25 times the first reading scaled by 1000, which leaves
                 ' 25% headroom. A reading of 0.004 gives a range of 5. The second MeasureI at this
                 ' range replaces the first reading.
-                VBiasSelectMeasRange(1.25! * Math.Max(tempVars.MRI(0), tempVars.MRI(1)) * 1000, -1S, CType(1S, Short))
+                VBiasSelectMeasRange(1.25! * Math.Max(tempVars.MRI(0), tempVars.MRI(1)) * 1000, -1S, 1S)
                 MeasureI(CType(2, Short), tempVars.MRI)
             Else
                 MeasureI(algStep.CurChan, tempVars.MRI)
-                VBiasSelectMeasRange(1.25! * tempVars.MRI(algStep.CurChan) * 1000, -1S, CType(1S, Short))
+                VBiasSelectMeasRange(1.25! * tempVars.MRI(algStep.CurChan) * 1000, -1S, 1S)
                 MeasureI(algStep.CurChan, tempVars.MRI)
             End If
             ' The configured range is restored so later steps do not run at the temporary range.
@@ -382,7 +382,7 @@ Partial Public Class clsAngleVBias
         qst.QSTHardware.SkipFieldinAdjustoffset = True
         qst.QSTHardware.AdjustOffsetSmart(2S, False)
         qst.QSTHardware.SkipFieldinAdjustoffset = p
-        qst.QSTHardware.HReadAmpDual(100S, vars.AMR(0), vars.AMR(1), CBool(Me.MeasureRange < ISOLowRangeThreshold))
+        qst.QSTHardware.HReadAmpDual(100S, vars.AMR(0), vars.AMR(1), Me.MeasureRange < ISOLowRangeThreshold)
         ' When the bias on a channel is negative, its reading is negated.
         If (qst.QSTHardware.GetBias(0) < 0) Then vars.AMR(0) = vars.AMR(0) * -1
         If (qst.QSTHardware.GetBias(1) < 0) Then vars.AMR(1) = vars.AMR(1) * -1

@@ -2500,7 +2500,7 @@ Public Class clsPerpTransvVBias
                 For i = 0 To 1
                     If ((.MRChannel + 1) And (i + 1)) Then
                         For IndexX = 0 To pdBuffer.GetUpperBound(1)
-                            pdBuffer(i, IndexX, pdColNum) = CSng(pdBuffer(i, IndexX, pdColNum) * ScalingFactor(i))
+                            pdBuffer(i, IndexX, pdColNum) = pdBuffer(i, IndexX, pdColNum) * ScalingFactor(i)
                         Next
                     End If
                 Next

@@ -1255,7 +1255,7 @@ Public Class clsTransverseIBias
         ' When the swing of the extremes around the measured channel's MRV, plus 5 % headroom, fits below the chosen
         ' range divided by LowRangeThreshold, the range switches to its scaled low form. A swing
         ' of 2 under range 300 makes UsedMeasureRange 3, which later selects the low-range input.
-        If vtcalv < CSng(UsedMeasureRange / LowRangeThreshold) Then
+        If vtcalv < UsedMeasureRange / LowRangeThreshold Then
             UsedMeasureRange /= LowRangeThreshold
         End If
 
@@ -3137,7 +3137,7 @@ Public Class clsTransverseIBias
 		modMain.qst.Normalization.AddResultforRecordNET2(TestID, Setup, "", rslt)
 		RaiseNewResultsAvailable(New Integer() {rsltIDX})
         qst.GradingParameters.GradeTestNet2(Me, rsltIDX)
-		rslt.AddInfo2(Me, CSng(algStep.sw.ElapsedTimems / 1000), qst.QuasiParameters.CurInfo)
+		rslt.AddInfo2(Me, algStep.sw.ElapsedTimems / 1000, qst.QuasiParameters.CurInfo)
 
 		RaiseNewInfoAvailable()
 

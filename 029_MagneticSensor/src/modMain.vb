@@ -264,14 +264,14 @@ Module modMain
         Dim isMatch As Boolean = False
         If chnl >= baseMuxChnl Then
             If MuxChnlTypes.Count > 0 Then      'Make sure last chnl type is within list
-                Dim idx As Short = CShort(chnl - baseMuxChnl)
+                Dim idx As Short = chnl - baseMuxChnl
                 If idx < MuxChnlTypes.Count Then
                     isMatch = (MuxChnlTypes(idx) = chnlName)
                 End If
                 'else volume is coming from default so rebuilt length will be less
                 If Not isMatch Then
                     If MuxChnlTypes.Contains(chnlName) Then
-                        chnl = CShort(CShort(MuxChnlTypes.IndexOf(chnlName)) + baseMuxChnl)
+                        chnl = CShort(MuxChnlTypes.IndexOf(chnlName)) + baseMuxChnl
                         isMatch = True
                     End If
                 End If

@@ -593,7 +593,7 @@ Public Class ucAngleVBias
                 Next
                 OwnerTest.RestoreParameters()
                 RefreshucITImage(Nothing, Nothing)
-                Me.chkUsePolar.Checked = CBool(OwnerTest.UsePolar)
+                Me.chkUsePolar.Checked = OwnerTest.UsePolar
                 Me.txtAvg.Text = CStr(OwnerTest.Average)
                 Me.txtCycles.Text = CStr(OwnerTest.Cycles)
                 Me.txtVBias.Text = CStr(OwnerTest.VBias)
@@ -605,9 +605,9 @@ Public Class ucAngleVBias
                 Me.cmbAmpUnits.SelectedIndex = CInt(OwnerTest.AmpUnits)
                 Me.cmbCycleCharting.SelectedIndex = CInt(OwnerTest.ChartOption)
                 Me.txtField.Text = CStr(OwnerTest.FieldAmplitude)
-                Me.chk4PtCorrection.Checked = CBool(OwnerTest.Apply4ptcorrection)
+                Me.chk4PtCorrection.Checked = OwnerTest.Apply4ptcorrection
                 Me.txtFieldSettle.Text = CStr(OwnerTest.FieldSettleTime)
-                Me.chkHystComp.Checked = CBool(OwnerTest.HystComp)
+                Me.chkHystComp.Checked = OwnerTest.HystComp
                 Me.txtOffsFld.Text = CStr(OwnerTest.OffsetField)
                 Me.cmbChnl.SelectedIndex = OwnerTest.MRChan
                 Me.txtOvrsAng.Text = CStr(OwnerTest.OvrsAngle_deg)
