@@ -941,7 +941,7 @@ Public Class clsPopcornTest
                                     ' fails. The address must match the text in column 0 of the
                                     ' register image exactly.
                                     checkkeyword = False
-                                    If CInt(Int32.Parse(adjstr, System.Globalization.NumberStyles.HexNumber)) <= 32767 Then
+                                    If Int32.Parse(adjstr, System.Globalization.NumberStyles.HexNumber) <= 32767 Then
 
 
                                         For j As Short = 0 To PopPreampRegImg.Rows.Count - 1
@@ -1695,12 +1695,12 @@ Public Class clsPopcornTest
                         ElseIf CBool(SweepArray(0).GenSweepOption) And SweepArray(1).GenSweepOption = swArrayItem.SwOption.Off Then
                             ' Only slot 0 sweeps, so the fixed value of slot 1's parameter is read
                             ' now and fills column 2.
-                            DoRunSweep(rc, CInt(0), False, ocyc, DetermineSw2(1))
+                            DoRunSweep(rc, 0, False, ocyc, DetermineSw2(1))
                         ElseIf SweepArray(0).GenSweepOption = swArrayItem.SwOption.Off And CBool(SweepArray(1).GenSweepOption) Then
-                            DoRunSweep(rc, CInt(1), False, ocyc, DetermineSw2(0))
+                            DoRunSweep(rc, 1, False, ocyc, DetermineSw2(0))
                         ElseIf CBool(SweepArray(0).GenSweepOption) And CBool(SweepArray(1).GenSweepOption) Then
                             ' Both slots sweep: slot 1 is the outer loop and slot 0 the inner one.
-                            DoRunSweep(rc, CInt(1), True, ocyc)
+                            DoRunSweep(rc, 1, True, ocyc)
                         End If
 
 

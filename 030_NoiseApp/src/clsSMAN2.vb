@@ -338,7 +338,7 @@ Public Class clsSMAN2
 
                             ' The reported maximum is the larger of the captured peak and the
                             ' maximum returned by DoRunSMANTest.
-                            tmpStopMaxVal = Math.Max(CDbl(tmpMaxVal), CDbl(tmpStopMaxVal))
+                            tmpStopMaxVal = Math.Max(CDbl(tmpMaxVal), tmpStopMaxVal)
                         Else
                             tmpStopMaxVal = tmpMaxVal
                         End If
@@ -394,7 +394,7 @@ Public Class clsSMAN2
                             End If
                             tmppopw.StartTiming()
 
-                            tmpStopMaxVal = Math.Max(CDbl(tmpMaxVal), CDbl(tmpStopMaxVal))
+                            tmpStopMaxVal = Math.Max(CDbl(tmpMaxVal), tmpStopMaxVal)
 
                             If iCntr * ReadDuration >= 250 Then
                                 i = tmpss(iCntr - 1, 0)

@@ -129,7 +129,7 @@ Partial Friend Class ucPopcorn
                     ' Each dropped result goes to the front of colResults, so the list ends up in
                     ' reverse. Dropping [A, B] leaves B, A, then the old rows. AddTestRun gets the
                     ' count after each insert.
-                    OwnerTest.colResults.Insert(0, CType(rslt, ResultNet))
+                    OwnerTest.colResults.Insert(0, rslt)
                     OwnerTest.AddTestRun(OwnerTest.colResults.Count)
                 Next
                 ' The info grid is rebuilt before the results so both match the new colResults.

@@ -129,9 +129,9 @@ Public Class ucSMANDig
                 'Minor mods to the splitter controls
                 pnlMain.Dock = System.Windows.Forms.DockStyle.Fill
                 ' With AutoScrollMinSize 250x100, the upper pane gets 110 px.
-                Me.pnlParamResult.SplitterDistance = CInt(paramMenu.AutoScrollMinSize.Height + 10)
+                Me.pnlParamResult.SplitterDistance = paramMenu.AutoScrollMinSize.Height + 10
                 ' This leaves the right pane 260 px wide: the 250-px menu plus a 10-px margin.
-                Me.pnlMain.SplitterDistance = CInt(Me.pnlMain.Width - paramMenu.AutoScrollMinSize.Width - 10)
+                Me.pnlMain.SplitterDistance = Me.pnlMain.Width - paramMenu.AutoScrollMinSize.Width - 10
 
                 paramMenu.Dock = System.Windows.Forms.DockStyle.Fill
                 .AutoScroll = True

@@ -61,7 +61,7 @@ Friend Class ucWRRecovery
 
     Public Sub MyActivate()
         Try
-            Text = CStr(OwnerTest.TestID) & "." & OwnerTest.UserName
+            Text = OwnerTest.TestID & "." & OwnerTest.UserName
             btnPreConditioning.Image = IIf(OwnerTest.PreConditioning.HasEnabledStressItems(), My.Resources.checked, My.Resources.unchecked)
         Catch ex As Exception
             ExceptionHandler("Activate", ex, ErrModID)
