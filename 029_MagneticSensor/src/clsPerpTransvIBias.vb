@@ -2710,9 +2710,7 @@ Public Class clsPerpTransvIBias
         End If
     End Function
     Private Function GetVoltages() As Boolean
-        Dim rtr As Boolean
-        rtr = False
-        Return rtr
+        Return False
     End Function
     ''' <summary>
     ''' When UseBestRange picked a different range, the "Measure Range" parameter becomes "set

@@ -3186,9 +3186,7 @@ Public Class clsTransverseIBias
     End Function
 	Private Function GetVoltages() As Boolean
 
-		Dim rtn As Boolean = False
-
-		Return rtn
+		Return False
 	End Function
 
 	''' <summary>
