@@ -183,12 +183,10 @@ Module modMain
     Public Function GetSchRev(ByVal fld As String) As String
         Dim sDelim As String
         Dim sPartNum As String
-        Dim sRev As String
         sDelim = "-"
         sPartNum = ParseNext(fld, sDelim)
         sDelim = "-"
-        sRev = ParseNext(fld, sDelim)
-        Return sRev
+        Return ParseNext(fld, sDelim)
     End Function
 
     ''' <summary>
