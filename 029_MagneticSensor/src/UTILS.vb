@@ -631,7 +631,7 @@ Module UTILS
     Public Sub ExceptionHandler(ByVal FuncName As String, ByVal ex As Exception, ByVal ErrSource As String)
         ' QST and qst are the same identifier, because VB names are not case sensitive.
         If QST IsNot Nothing Then
-            QST.UserMsgBox("[" & FuncName & "] " & ex.Message & vbCrLf & ex.StackTrace, 0, ErrSource, 0)
+            QST.UserMsgBox("[" & FuncName & "] " & ex.Message & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly, ErrSource, 0)
         Else
             MessageBox.Show("[" & FuncName & "] " & ex.Message & vbCrLf & ex.StackTrace, ErrSource, MessageBoxButtons.OK)
         End If

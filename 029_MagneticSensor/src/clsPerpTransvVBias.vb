@@ -115,7 +115,7 @@ Public Class clsPerpTransvVBias
             ' stored when ValidateOffsetField accepts it.
             If value < 0 Then value *= -1
             If value < 10 Then
-                qst.UserMsgBox("Sweep must be larger than 10.", 0, "Magnetic Sensor: " & SharedTestID, 0)
+                qst.UserMsgBox("Sweep must be larger than 10.", MsgBoxStyle.OkOnly, "Magnetic Sensor: " & SharedTestID, 0)
             End If
             Dim adjField As Single
             If ValidateOffsetField(eGAxis.Z, value, adjField) Then
@@ -1400,7 +1400,7 @@ Public Class clsPerpTransvVBias
         Dim SensorFieldXY(1) As Single
 
         If CBool(FieldSplit.GetCustom("ZAvailable", Nothing)) = False Then
-            qst.UserMsgBox("The current magnet hardware/configuration does not support the test.", 0, "Magnetic Sensor: " & SharedTestID, 0)
+            qst.UserMsgBox("The current magnet hardware/configuration does not support the test.", MsgBoxStyle.OkOnly, "Magnetic Sensor: " & SharedTestID, 0)
             Exit Sub
         End If
 
@@ -1409,7 +1409,7 @@ Public Class clsPerpTransvVBias
         ' Thermal compensation is only allowed with the Spliced forward curve.
         If ThermalComp And ForwardCurveOption = eForwCurveOpt.Continuous Then
             qst.UserMsgBox("Thermal Compensation cannot be used with Continuous FORW Curve option." & vbNewLine _
-                            & "Please disable one of them and restart the test.", 0, "Magnetic Sensor: " & SharedTestID, 0)
+                            & "Please disable one of them and restart the test.", MsgBoxStyle.OkOnly, "Magnetic Sensor: " & SharedTestID, 0)
             Exit Sub
         End If
 

@@ -233,7 +233,7 @@ Partial Public Class ucPerpTransvIB
         ' loaded.
         If Not CBool(FieldSplit.GetCustom("ZAvailable", Nothing)) Then
             Enabled = False
-            qst.UserMsgBox("The current magnet hardware/configuration does not support the test.", 0, ErrModID, 0)
+            qst.UserMsgBox("The current magnet hardware/configuration does not support the test.", MsgBoxStyle.OkOnly, ErrModID, 0)
             Exit Sub
         End If
 

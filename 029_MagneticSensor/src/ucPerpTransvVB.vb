@@ -170,7 +170,7 @@ Partial Public Class ucPerpTransvVB
             ' loaded.
             If Not CBool(FieldSplit.GetCustom("ZAvailable", Nothing)) Then
                 Me.Enabled = False
-                qst.UserMsgBox("The current magnet hardware/configuration does not support the test.", 0, ErrModID, 0)
+                qst.UserMsgBox("The current magnet hardware/configuration does not support the test.", MsgBoxStyle.OkOnly, ErrModID, 0)
                 Return
             End If
             Try
