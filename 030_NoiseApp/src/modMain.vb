@@ -263,7 +263,7 @@ Module modMain
         ' Falls back to MessageBox so errors can still be shown before QST is assigned.
         If QST IsNot Nothing Then
             QST.UserMsgBox("[" & FuncName & "] " & ex.Message & vbCr & _
-                     ex.StackTrace & vbCr, 0, ErrSource, 0)
+                     ex.StackTrace & vbCr, MsgBoxStyle.OkOnly, ErrSource, 0)
         Else
             MessageBox.Show("[" & FuncName & "] " & ex.Message & vbCr & _
                          ex.StackTrace & vbCr, ErrSource, MessageBoxButtons.OK)
