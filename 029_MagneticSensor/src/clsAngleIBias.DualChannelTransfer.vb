@@ -25,7 +25,7 @@ Partial Public Class clsAngleIBias
         Dim MaxHystVal, MaxHystAt, BJumpVal, BJumpUp, BJumpDown, PkPkAsym, BJumpPerc, DjumpMax As Double
         Dim MaxHystAtIndex, BJumpAtIndex As Integer
         Dim sweepUp(), ampUp(), linSweeps(), addUpDownLinEv(), DjumpBuf(), sortAbsDiffU_D(), absAddUpDown(), ampArr(), voltArr() As Double
-        Dim Seper As Double
+        Dim chanRes As Double
         Dim AsymSum As Double
         Dim PkPkAmp As Double
         Dim iLeft, iRight As Integer
@@ -60,13 +60,13 @@ Partial Public Class clsAngleIBias
                     ResultDefs.AddNativeResult(rslt, myNVdual.cur_0, System.Math.Round(IBias, 3), sweepDir)
                     'Res is obsolete so to add it for compatibility I must use the convert to Ring method...
                     If Me.BridgeCircuit Then
-                        Seper = System.Double.NaN
+                        chanRes = System.Double.NaN
                     Else
                         ' Resistance is the voltage over the bias current times 1000, passed
                         ' through RemoveBleedOff. Bridge circuits report NaN instead.
-                        Seper = RemoveBleedOff.Invoke(1000 * tv.MRV(i) / IBias)
+                        chanRes = RemoveBleedOff.Invoke(1000 * tv.MRV(i) / IBias)
                     End If
-                    ResultDefs.AddNativeResult(rslt, myNVdual.res_0, Seper.ToString("F2"), sweepDir)
+                    ResultDefs.AddNativeResult(rslt, myNVdual.res_0, chanRes.ToString("F2"), sweepDir)
 
                     ' The abort check comes after the DC results, so overflow, voltage, current
                     ' and resistance are reported even for an aborted test.
@@ -274,11 +274,11 @@ Partial Public Class clsAngleIBias
                     ResultDefs.AddNativeResult(rslt, myNVdual.cur_1, System.Math.Round(IBias, 3), sweepDir)
                     'Res is obsolete so to add it for compatibility I must use the convert to Ring method...
                     If Me.BridgeCircuit Then
-                        Seper = System.Double.NaN
+                        chanRes = System.Double.NaN
                     Else
-                        Seper = RemoveBleedOff.Invoke(1000 * tv.MRV(iOther) / IBias)
+                        chanRes = RemoveBleedOff.Invoke(1000 * tv.MRV(iOther) / IBias)
                     End If
-                    ResultDefs.AddNativeResult(rslt, myNVdual.res_1, Seper.ToString("F2"), sweepDir)
+                    ResultDefs.AddNativeResult(rslt, myNVdual.res_1, chanRes.ToString("F2"), sweepDir)
 
                     If AbortTest Then Exit Sub
 

@@ -751,7 +751,7 @@ Public Class clsDCNoiseVBias
         Dim SelSen0 As Short, SelSen1 As Short
         Dim lSampleCount As Short
         Dim Amps(1) As Double
-        Dim akFlag As Boolean
+        Dim savedSkipField As Boolean
         Dim ISOPAmuxAddr As Short, ISOPAmsipin As Short, ISOGround As Short
         Dim currMRChan As Short, PreviousMRChan As Short
         Dim isWriter As Boolean
@@ -899,10 +899,10 @@ Public Class clsDCNoiseVBias
 
                 ' The offset adjust runs with the field step skipped. The flag is put back
                 ' straight after the adjust.
-                akFlag = qst.QSTHardware.SkipFieldinAdjustoffset
+                savedSkipField = qst.QSTHardware.SkipFieldinAdjustoffset
                 qst.QSTHardware.SkipFieldinAdjustoffset = True
                 qst.QSTHardware.AdjustOffsetSmart(2, False)
-                qst.QSTHardware.SkipFieldinAdjustoffset = akFlag
+                qst.QSTHardware.SkipFieldinAdjustoffset = savedSkipField
                 ' This reading is the DC baseline that VBiasRescaleY subtracts from every captured
                 ' sample.
                 qst.QSTHardware.HReadAmpDual(100, Amps(0), Amps(1), (MeasureRange < LowRangeThreshold))

@@ -1155,12 +1155,12 @@ Public Class clsPerpTransvIBias
 
 
                 'for iteration of user results
-                Dim ults() As String = {myRsType.slp, myRsType.atTest, myRsType.HcMax, myRsType.HSAt, myRsType.CycleRep}
+                Dim userRsTypes() As String = {myRsType.slp, myRsType.atTest, myRsType.HcMax, myRsType.HSAt, myRsType.CycleRep}
                 ' Registers the "Fine " and "HOffs " copies. The names must match the prefix & " "
                 ' & name built in CalculateUserResults and addHoffsSlopeResult, or
                 ' NativeResultsEnabled never finds them.
-                For i = 0 To ults.Length - 1
-                    rt = ults(i)
+                For i = 0 To userRsTypes.Length - 1
+                    rt = userRsTypes(i)
                     ResultList = .ResultTypes(rt).RsList
                     For j As Integer = 0 To ResultList.Count - 1
                         .RegisterNativeResult(FinePrefix & " " & ResultList(j), "", True)
@@ -1562,7 +1562,7 @@ Public Class clsPerpTransvIBias
         Dim MeasAmpMicroV, MRRes As Single
         Dim maxf1, MeanAmp, AsymPoint, AsymSum As Double
         Dim negHalf, posHalf, deltV1 As Double
-        Dim Ward As Single
+        Dim midField As Single
         Dim hbIdx, Idx1, DiffCount, BJIdx1, BJIdx2 As Integer
         Dim BreakIdx, mnIdx, mxIdx As Short
         Dim varBuf(1) As Double
@@ -1616,13 +1616,13 @@ Public Class clsPerpTransvIBias
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.PkPk, deltV1.ToString("F3"), cycle, True)
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Max, posHalf.ToString("F3"), cycle, True)
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Min, negHalf.ToString("F3"), cycle, True)
-            Ward = CSng((varBuf(0) + varBuf(1)) / 2)
+            midField = CSng((varBuf(0) + varBuf(1)) / 2)
             For BreakIdx = 0 To arrFBuf.GetUpperBound(0) \ 2
-                If Math.Abs(arrFBuf(BreakIdx) - Ward) < Math.Abs(arrFBuf(mnIdx) - Ward) Then mnIdx = BreakIdx
+                If Math.Abs(arrFBuf(BreakIdx) - midField) < Math.Abs(arrFBuf(mnIdx) - midField) Then mnIdx = BreakIdx
             Next BreakIdx
             'Check for the second section
             For BreakIdx = arrFBuf.GetUpperBound(0) \ 2 To arrFBuf.GetUpperBound(0)
-                If Math.Abs(arrFBuf(BreakIdx) - Ward) < Math.Abs(arrFBuf(mxIdx) - Ward) Then mxIdx = BreakIdx
+                If Math.Abs(arrFBuf(BreakIdx) - midField) < Math.Abs(arrFBuf(mxIdx) - midField) Then mxIdx = BreakIdx
             Next BreakIdx
             AsymPoint = (arrVoltBuf(mnIdx) + arrVoltBuf(mxIdx)) / 2 'Asymmetry point
 
@@ -1862,7 +1862,7 @@ Public Class clsPerpTransvIBias
 
         Dim savedMute As Single
         Dim FieldSetupInfo As TransvFieldSetup
-        Dim Rtr As Short = -1
+        Dim savedRange As Short = -1
         Dim int_chan As Short
         savedMute = iBias
         If iterFound Then
@@ -1999,11 +1999,11 @@ Public Class clsPerpTransvIBias
                             Precond.RunStress2(Quasi97.clsStress.StressMode.strStoreParams)
                             Precond.RunStress2(Quasi97.clsStress.StressMode.strRunStress)
                         End If
-                        Rtr = -1
+                        savedRange = -1
                         ' The order matters: route the device with zero bias, then set the gain
-                        ' range (saving the old one in Rtr), then apply the bias.
+                        ' range (saving the old one in savedRange), then apply the bias.
                         SelectDeviceUnderTest(_DeviceType, SavedVals, False, BridgeCircuit)
-                        SelectMeasRange(Rtr)
+                        SelectMeasRange(savedRange)
                         ' Starts from the configured range; SelectBestMeasRange2 may replace it on
                         ' cycle 1.
                         UsedMeasureRange = MeasureRange
@@ -2041,13 +2041,13 @@ Public Class clsPerpTransvIBias
                         .PreampABHV(True)
                         If Not qstHw.DualChanMode Then
                             If cycle = 1 Then
-                                Dim TechTrans2 As New TransvPatSetup 'defined in pFields
-                                TechTrans2.CoarseSweep = _CoarseSweep
-                                TechTrans2.CoarseInc = _CoarseInc
-                                TechTrans2.FineSweep = _FineSweep
-                                TechTrans2.FineInc = _FineInc
-                                TechTrans2.SweepCenter = _SweepCenter
-                                TechTrans2.Polarity = qst.QuasiParameters.GetFieldPolarity(qst.QuasiParameters.CurrentHead)
+                                Dim patSetup As New TransvPatSetup 'defined in pFields
+                                patSetup.CoarseSweep = _CoarseSweep
+                                patSetup.CoarseInc = _CoarseInc
+                                patSetup.FineSweep = _FineSweep
+                                patSetup.FineInc = _FineInc
+                                patSetup.SweepCenter = _SweepCenter
+                                patSetup.Polarity = qst.QuasiParameters.GetFieldPolarity(qst.QuasiParameters.CurrentHead)
 
                                 ' A first pass at the highest gain (range 6500) sizes the signal,
                                 ' then SelectBestMeasRange2 picks the range and the result
@@ -2063,7 +2063,7 @@ Public Class clsPerpTransvIBias
                                     Iterator.IterateAction(AddressOf AdjustOffsetMeasureR, False)
                                     .TCSplitSelectInput(UsedMeasureRange < LowRangeThreshold)
 
-                                    If Not GenNProgTCFieldPattern(TechTrans2, FieldSetupInfo, True, algStep.FieldBuf, SwMode = QPSSplitLib.iSweepFieldIntrf.SweepMode.Single) Then AbortTest = True : Exit Sub
+                                    If Not GenNProgTCFieldPattern(patSetup, FieldSetupInfo, True, algStep.FieldBuf, SwMode = QPSSplitLib.iSweepFieldIntrf.SweepMode.Single) Then AbortTest = True : Exit Sub
                                     .TCSplitSetAvg(_Average)
                                     Iterator.IterateAction(AddressOf ReDimPDBuffer2, True)
                                     DoRunTransfer(cycle)
@@ -2077,7 +2077,7 @@ Public Class clsPerpTransvIBias
                                 Iterator.IterateAction(AddressOf AdjustOffsetMeasureR, False)
                                 .TCSplitSelectInput(UsedMeasureRange < LowRangeThreshold)
 
-                                If Not GenNProgTCFieldPattern(TechTrans2, FieldSetupInfo, False, algStep.FieldBuf, SwMode = QPSSplitLib.iSweepFieldIntrf.SweepMode.Single) Then AbortTest = True : Exit Sub
+                                If Not GenNProgTCFieldPattern(patSetup, FieldSetupInfo, False, algStep.FieldBuf, SwMode = QPSSplitLib.iSweepFieldIntrf.SweepMode.Single) Then AbortTest = True : Exit Sub
                                 .TCSplitSetAvg(_Average)
                                 Iterator.IterateAction(AddressOf ReDimPDBuffer2, True)
 
@@ -2113,10 +2113,10 @@ Public Class clsPerpTransvIBias
                     Iterator.IterateAction(AddressOf endoftest, True)
 
                     If Not qstHw.DualChanMode Then
-                        SelectMeasRange(Rtr)
+                        SelectMeasRange(savedRange)
 
                         SelectDeviceUnderTest(_DeviceType, SavedVals, True, False)
-                        Rtr = -1
+                        savedRange = -1
                         .SetField(.FieldChannel, savedFieldChan)
                     End If
 
@@ -2140,8 +2140,8 @@ Public Class clsPerpTransvIBias
                         FieldSplit.StaticFieldY = vr(1)
 
                     End If
-                    If Rtr >= 0 Then
-                        SelectMeasRange(Rtr)
+                    If savedRange >= 0 Then
+                        SelectMeasRange(savedRange)
                         SelectDeviceUnderTest(_DeviceType, SavedVals, True, False)
                     End If
                     qstHw.DualChanMode = notbool

@@ -1635,7 +1635,7 @@ Public Class clsTransverseIBias
 		Try
 			Dim i As Integer
 			Dim lhc As Single
-            Dim micVt As Single = tv.BaseAmp(algStep.CurChan)
+            Dim chanBaseAmp As Single = tv.BaseAmp(algStep.CurChan)
             Select Case _AmpUnits
                 Case UnitsEnum.mV, UnitsEnum.Ohm
                     Dim AvgVoltage As Single
@@ -1643,7 +1643,7 @@ Public Class clsTransverseIBias
                     Dim c As Integer
                     For c = 0 To 1
                         For i = 0 To yVals.GetUpperBound(0)
-                            yVals(i, c) = AvgVoltage + (yVals(i, c) - micVt) * 0.001
+                            yVals(i, c) = AvgVoltage + (yVals(i, c) - chanBaseAmp) * 0.001
                         Next
                     Next
                     ' Zero bias is replaced by 1e-6 mA so the division stays finite.
@@ -1658,7 +1658,7 @@ Public Class clsTransverseIBias
                 Case Else
                     For c As Integer = 0 To 1
                         For i = 0 To yVals.GetUpperBound(0)
-                            yVals(i, c) = yVals(i, c) - micVt
+                            yVals(i, c) = yVals(i, c) - chanBaseAmp
                         Next
                     Next
             End Select

@@ -1211,7 +1211,7 @@ Public Class clsTransverseVBias
     Private Sub CalcSubset(ByRef rslt As Quasi97.ResultNet, ByRef Func As String, ByRef FuncArg As String, ByRef usrPrefix As String, ByRef fBuf2() As Double, tv As clsTempVar)
         Dim i As Short
         Dim BJ As Double, BJPerc As Double, BJAt As Double
-        Dim CERp As Double
+        Dim asymPercent As Double
         Dim EP As Double
         Dim PkPk As Double, Max As Double, Min As Double
         Dim Hyst As Double, HystP As Double
@@ -1295,9 +1295,9 @@ Public Class clsTransverseVBias
 
             Dim div As Double = Math.Abs(Max - CenterAmp) + Math.Abs(Min - CenterAmp)
             If div <> 0 Then
-                CERp = ((Math.Abs(Max - CenterAmp) - Math.Abs(Min - CenterAmp)) / div) * 100.0
+                asymPercent = ((Math.Abs(Max - CenterAmp) - Math.Abs(Min - CenterAmp)) / div) * 100.0
             End If
-            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.AsymPerc, CStr(Math.Round(CERp, 3)), CurCycl, True)
+            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.AsymPerc, CStr(Math.Round(asymPercent, 3)), CurCycl, True)
 
             ' Calculate the hysteresis between the cropped forward and reverse curves.
             IForwDeriv = gFrCW.Subset1D(Ifieldvals, HRange(0), Cutlength)
