@@ -969,13 +969,13 @@ Public Class clsMAN
         Dim rec As New DataTable
         Dim dbAd As New OleDb.OleDbDataAdapter("SELECT * FROM SAMNoise WHERE Setup=?", Dbptr)
         dbAd.SelectCommand.Parameters.AddWithValue("@Setup", Setup)
-        Dim dbCritter As New OleDb.OleDbCommandBuilder(dbAd)
+        Dim cmdBuilder As New OleDb.OleDbCommandBuilder(dbAd)
         ' Column names are bracket-quoted in the generated commands.
-        dbCritter.QuotePrefix = "["
-        dbCritter.QuoteSuffix = "]"
+        cmdBuilder.QuotePrefix = "["
+        cmdBuilder.QuoteSuffix = "]"
         Try
             Dbptr.Open()
-            dbAd.UpdateCommand = dbCritter.GetUpdateCommand
+            dbAd.UpdateCommand = cmdBuilder.GetUpdateCommand
             ' When no row exists, a blank one is added, and Update inserts it through the command
             ' builder.
             If dbAd.Fill(rec) = 0 Then rec.Rows.Add()

@@ -255,7 +255,7 @@ Public Class clsSMAN2
                     tmpMaxcoll = 0
                     If Not .Popcorn2Present Or Not QST.Popcorn2Parameters.HDWStatCalcPreference Then
                         Popcrn.CaptureWaveformNew(AbsArr, tmpPopData, tmpColArr, tmpMaxcoll, 3, Me)
-                        Dim twas As Boolean = Popcrn.GetPopcornCount > 1
+                        Dim multiPopcorn As Boolean = Popcrn.GetPopcornCount > 1
                         ' A trailing zero column is dropped only when at least one other column
                         ' remains.
                         If tmpColArr(0, UBound(tmpColArr, 2)) = 0 And (UBound(tmpColArr, 2) > 0) Then
@@ -289,12 +289,12 @@ Public Class clsSMAN2
                         Dim je As Integer
                         ' The software measurement is skipped only when a single popcorn was
                         ' captured and the initial threshold option is on.
-                        If twas Or (Not twas And Not EnaInitThr) Then
+                        If multiPopcorn Or (Not multiPopcorn And Not EnaInitThr) Then
                             ' The cycle count passed here is 250 us worth of reads. For example,
                             ' 250 / 2.5 = 100 and 250 / 25 = 10.
                             DoRunSMANTest(Me, tmpKey, tmpMaxNAmp, tmpMaxVal, False, CShort(250 / mvarReadDuration), Threshold)
                         End If
-                        If twas Then
+                        If multiPopcorn Then
                             ' Each block of tmpMaxcoll samples is one captured event. The array is
                             ' sized to whole blocks so the inner loop stays in range.
                             ReDim Preserve tmpMagAmp(((UBound(tmpColArr, 2) + 1) * tmpMaxcoll) - 1)
@@ -333,7 +333,7 @@ Public Class clsSMAN2
                             i = Cycles
                         End If
 
-                        If twas Then
+                        If multiPopcorn Then
                             gCWAnalysis.MaxMin1D(tmpMagAmp, tmpStopMaxVal, tmpStopMaxIdx, tmpStartMinVal, tmpStartMinIdx, 0, -1)
 
                             ' The reported maximum is the larger of the captured peak and the

@@ -148,7 +148,7 @@ Public Class clsSMANDig
     Public Overrides Sub RunTest()
         Dim res As New ResultNet
         Dim sw As New CStopWatchMM
-        Dim AbortAborst As Boolean = False
+        Dim abortAfterRun As Boolean = False
         Try
             If QST.OptionsParameters.AutoClearResults = True Then ClearResults(False)
 
@@ -193,7 +193,7 @@ Public Class clsSMANDig
                     Next
                     ' A limit of zero or less turns the abort off. Only the strongest row's peak
                     ' is compared, in both digitize options.
-                    If CSng(Rsmultipeg.Data.Rows(sz)(3)) > AbortIfMoreThan And AbortIfMoreThan > 0 Then AbortAborst = True
+                    If CSng(Rsmultipeg.Data.Rows(sz)(3)) > AbortIfMoreThan And AbortIfMoreThan > 0 Then abortAfterRun = True
                     If DigitizeOption = eDigOption.MaxOpt Then
                         Dim s As String = "F " & Rsmultipeg.Data.Rows(sz)(0).ToString
                         .Add(s, GetType(Single))
@@ -267,7 +267,7 @@ Public Class clsSMANDig
                     QST.QuasiParameters.LogResults(Me, 1, 1, 1, True)
                 End If
                 ' Set last, so this run is still graded, stored and logged before testing stops.
-                If AbortAborst Then QST.QuasiParameters.AbortTest = True
+                If abortAfterRun Then QST.QuasiParameters.AbortTest = True
             End If
         Catch ex As Exception
             ExceptionHandler("RunTest", ex, ErrModId)

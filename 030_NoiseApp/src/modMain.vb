@@ -275,11 +275,11 @@ Module modMain
     Public Function hdwBiasOFFDuringWriteSupport() As Boolean
         ' And does not short-circuit, so both EEPROM fields are read even when the first check
         ' already fails.
-        Dim suppot As Boolean = QST.MainBoardParameters.IsNewMotherBoard And _
+        Dim supported As Boolean = QST.MainBoardParameters.IsNewMotherBoard And _
         (Asc(UTILS.GetSchRev(QST.Hardware.MainEE.EEGetField(0))) >= 67)   '"C" rev and above 
 
-        suppot = suppot And (Asc(UTILS.GetSchRev(QST.SynthBoardParameters.SynthEE.EEGetField(1))) >= 73)  '"I" rev and above 
-        Return suppot
+        supported = supported And (Asc(UTILS.GetSchRev(QST.SynthBoardParameters.SynthEE.EEGetField(1))) >= 73)  '"I" rev and above 
+        Return supported
     End Function
     ''' <summary>
     ''' Reads the flags and then writes the file back, so quasi.xml is rewritten on every call. If
