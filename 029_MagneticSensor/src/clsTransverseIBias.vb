@@ -1491,13 +1491,13 @@ Public Class clsTransverseIBias
 	''' held divided by LowRangeThreshold, so 3 and 300 both give a limit of 285.
 	''' </summary>
 	Private Function CheckOverflow(ByRef maxV As Single) As String
-		Dim ol As Double
+		Dim overflowLimit As Double
 		If UsedMeasureRange < LowRangeThreshold Then
-			ol = Math.Abs(95 * UsedMeasureRange)
+			overflowLimit = Math.Abs(95 * UsedMeasureRange)
 		Else
-			ol = Math.Abs(0.95 * UsedMeasureRange)
+			overflowLimit = Math.Abs(0.95 * UsedMeasureRange)
 		End If
-		If Math.Abs(maxV) > ol Then
+		If Math.Abs(maxV) > overflowLimit Then
 			CheckOverflow = "1"
 		Else
 			CheckOverflow = "0"
