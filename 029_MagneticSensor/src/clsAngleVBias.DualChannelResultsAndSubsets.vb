@@ -192,7 +192,7 @@ Partial Public Class clsAngleVBias
     Private Sub CalcSubset(ByRef rslt As ResultNet, ByRef Func As String, ByRef FuncArg As String, ByRef usrPrefix As String, ByRef fBuf2() As Double, ByVal tv As clsTempVar, ByVal cycleNum As Short)
         Dim BJPerc As Double, HystPerc As Double, BJ As Double, BJAt As Double
         Dim fMaxLeft As Double, fMinRight As Double, fMaxRight As Double, fMinLeft As Double
-        Dim VBuf As Double(), FBuf As Double(), FBufRev As Double(), VDiffAbs As Double(), Hyst As Double, HystRect As Double, VFDiffRect As Double()
+        Dim VBuf As Double(), FBuf As Double(), VBufRev As Double(), VDiffAbs As Double(), Hyst As Double, HystRect As Double, VFDiffRect As Double()
         Dim vdh As Double, Asym As Double, drrP As Double, VPkPk As Double
         Dim SubsIndx0(1) As Integer, SubsIndx1(1) As Integer
         Dim Fbuf1D() As Double = Nothing, VBuf1D() As Double = Nothing
@@ -271,10 +271,10 @@ Partial Public Class clsAngleVBias
 
             FBuf = gFrCW.Subset1D(Fbuf1D, SubsIndx0(0), BufLen)
             VBuf = gFrCW.Subset1D(VBuf1D, SubsIndx0(0), BufLen)
-            ' Despite its name, FBufRev holds second-half voltages in reversed order.
-            FBufRev = gFrCW.Reverse1D(gFrCW.Subset1D(VBuf1D, SubsIndx0(1), BufLen))
+            ' VBufRev holds second-half voltages in reversed order.
+            VBufRev = gFrCW.Reverse1D(gFrCW.Subset1D(VBuf1D, SubsIndx0(1), BufLen))
 
-            VFDiffRect = gFrCW.SubArray(VBuf, FBufRev)
+            VFDiffRect = gFrCW.SubArray(VBuf, VBufRev)
             VFDiffRect = gFrCW.AbsArray(VFDiffRect)    'Get absolute value
             Hyst = 0
             ' Hysteresis is the area between the two branches: |Vforward - Vreverse| times each
@@ -284,7 +284,7 @@ Partial Public Class clsAngleVBias
             Next
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Hyst, Math.Round(Hyst, 3), cycleNum, True)
 
-            Dim VFDiffR As Double() = gFrCW.AddArray(VBuf, FBufRev)
+            Dim VFDiffR As Double() = gFrCW.AddArray(VBuf, VBufRev)
             VFDiffR = gFrCW.LinEvArray(VFDiffR, 0.5, -fMinRight)    'move baseline to half asym
             HystRect = 0
             For i As Integer = 1 To VFDiffRect.GetUpperBound(0) - 1
@@ -318,17 +318,17 @@ Partial Public Class clsAngleVBias
             ' fMaxLeft and MinLeft are used below as the largest forward step and its index.
             gFrCW.MaxMin1D(VDiffAbs, fMaxLeft, MinLeft, 0, 0, 0, -1)
 
-            VDiff_ave_abs = New Double(FBufRev.GetUpperBound(0)) {}
-            For i As Integer = 0 To FBufRev.GetUpperBound(0) - 1
+            VDiff_ave_abs = New Double(VBufRev.GetUpperBound(0)) {}
+            For i As Integer = 0 To VBufRev.GetUpperBound(0) - 1
                 V_tuples_InCoarseRange = i
                 Do
                     ' The reverse voltages are reversed, so they line up with the forward field
-                    ' axis FBuf. That is why FBuf, not FBufRev, gives the field distance here.
+                    ' axis FBuf. That is why FBuf, not VBufRev, gives the field distance here.
                     V_deta = Math.Abs(_CoarseInc - Math.Abs(FBuf(V_tuples_InCoarseRange) - FBuf(i)))
                     V_tuples_InCoarseRange += 1
                 Loop While V_tuples_InCoarseRange <= FBuf.GetUpperBound(0) AndAlso Math.Abs(_CoarseInc - Math.Abs(FBuf(V_tuples_InCoarseRange) - FBuf(i))) <= V_deta
                 V_tuples_InCoarseRange -= 1
-                VDiff_ave_abs(i) = FBufRev(V_tuples_InCoarseRange) - FBufRev(i)
+                VDiff_ave_abs(i) = VBufRev(V_tuples_InCoarseRange) - VBufRev(i)
             Next
             VDiffAbs = gFrCW.AbsArray(VDiff_ave_abs) 'get absolute value
             gFrCW.MaxMin1D(VDiffAbs, fMinLeft, MinRight, 0, 0, 0, -1)
