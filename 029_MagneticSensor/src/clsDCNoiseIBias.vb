@@ -1066,12 +1066,12 @@ Public Class clsDCNoiseIBias
                     Stress.RunStress2(clsStress.StressMode.strRunStress)
                 End If
 
-                Dim F1ic As Single
+                Dim firstField As Single
 
                 MeasrangeRestore = -1
 
                 ' This is the first field of the pattern, with any step part stripped.
-                F1ic = Single.Parse(UTILS.ParseNext(_Field.Split(";"c)(0), "/"))
+                firstField = Single.Parse(UTILS.ParseNext(_Field.Split(";"c)(0), "/"))
 
                 If qst.QSTHardware.DualChanMode = False Then
                     SelectMeasRange(MeasrangeRestore)
@@ -1124,7 +1124,7 @@ Public Class clsDCNoiseIBias
                     End If
 
                     'setting the first field point
-                    qst.QSTHardware.SetField(qst.QSTHardware.FieldChannel, F1ic)
+                    qst.QSTHardware.SetField(qst.QSTHardware.FieldChannel, firstField)
 
                 End If
 

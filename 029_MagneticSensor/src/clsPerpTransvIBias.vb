@@ -466,7 +466,7 @@ Public Class clsPerpTransvIBias
 
                     ' Automatic low-gain calibration is held off for the point-by-point loop, and
                     ' the previous setting is put back afterwards.
-                    Dim sk As Boolean = qst.QSTHardware.SkipAutoLoGainCal
+                    Dim savedSkipLoGainCal As Boolean = qst.QSTHardware.SkipAutoLoGainCal
                     qst.QSTHardware.SkipAutoLoGainCal = True
                     For rowIdx As Integer = 0 To algStep.FieldBuf.GetUpperBound(0)
                         algStep.dataRow = rowIdx
@@ -481,7 +481,7 @@ Public Class clsPerpTransvIBias
                     Next rowIdx
 
                     If ssc IsNot Nothing Then ssc.EndTest(SweepID)
-                    qst.QSTHardware.SkipAutoLoGainCal = sk
+                    qst.QSTHardware.SkipAutoLoGainCal = savedSkipLoGainCal
 
 
                 End If 'Not qstHw.DualChanMode then
@@ -2355,17 +2355,17 @@ Public Class clsPerpTransvIBias
     ''' </summary>
     Private Sub AdjustOffsetMeasureR(ByVal rslt As ResultNet, ByVal tempVars As Object, ByVal stateChanged As Boolean, ByVal rsltIDX As Short, ByVal mux As clsMuxState)
         Dim tv As clsTempVar = CType(tempVars, clsTempVar)
-        Dim tmincal As Boolean
+        Dim savedSkipField As Boolean
         Threading.Thread.Sleep(5)
         Dim ReverseV As Single = 1
         If Iterator.Enabled And Iterator.invertADC Then ReverseV = -1
         MeasureV(_DeviceType, tv)
-        tmincal = qst.QSTHardware.SkipFieldinAdjustoffset
+        savedSkipField = qst.QSTHardware.SkipFieldinAdjustoffset
         ' The offset adjustment is told to leave the field alone, and the previous flag is
         ' restored afterwards.
         qst.QSTHardware.SkipFieldinAdjustoffset = True
         qst.QSTHardware.AdjustOffsetSmart(2, False)
-        qst.QSTHardware.SkipFieldinAdjustoffset = tmincal
+        qst.QSTHardware.SkipFieldinAdjustoffset = savedSkipField
         qst.QSTHardware.HReadAmpDual(100, tv.AMR(0), tv.AMR(1), UsedMeasureRange < LowRangeThreshold)
         tv.HGOffset(0) = qst.QSTHardware.GetOffset(0)
         tv.HGOffset(1) = qst.QSTHardware.GetOffset(1)

@@ -1595,13 +1595,13 @@ Public Class clsTransverseIBias
             Dim idx As Integer
             Dim idxout As Integer
             Dim i As Integer
-            Dim wb As Short
+            Dim extractChan As Short
             Dim wastedBar As Short
             Dim paddedBar As Short
             Dim PointCount As Integer
             ' Only the channel selected at the time of the call is extracted. FastMeasureAmp
             ' restores MRChannel before calling this.
-            wb = qst.QSTHardware.MRChannel
+            extractChan = qst.QSTHardware.MRChannel
 
             wastedBar = qst.QSTHardware.TCSplitWastedSamples
             paddedBar = _Average + qst.QSTHardware.TCSplitWastedSamples
@@ -1615,7 +1615,7 @@ Public Class clsTransverseIBias
             idx = 0 'real data index
             For idxout = 0 To PointCount - 1
                 For i = idx + wastedBar To idx + paddedBar - 1
-                    VoltBuf(idxout) += pdBuff(wb, i, Col)
+                    VoltBuf(idxout) += pdBuff(extractChan, i, Col)
                 Next
                 VoltBuf(idxout) /= _Average
                 idx += paddedBar

@@ -2499,13 +2499,13 @@ Public Class clsTransverseVBias
         Dim tmp1 As Integer
         Dim ooff As Single = 0.0
         tmp1 = algStep.FieldBuf.GetUpperBound(0) + 1
-        Dim pArH As Double = algStep.FieldBuf(tmp1 - 1)
+        Dim lastField As Double = algStep.FieldBuf(tmp1 - 1)
         j = 0
 
         ' j ends at the last index of the leading run of points that keep getting closer to the
         ' final field value. It stops at the first point that does not.
         For i = 1 To tmp1 - 1
-            If (Math.Abs(algStep.FieldBuf(i) - pArH) < Math.Abs(algStep.FieldBuf(j) - pArH)) = True Then
+            If (Math.Abs(algStep.FieldBuf(i) - lastField) < Math.Abs(algStep.FieldBuf(j) - lastField)) = True Then
                 j = i
             Else
                 Exit For
