@@ -130,8 +130,8 @@ Public Class clsACSpectrum
         Dim Fstart, FStop As Single
         Dim ij As Integer
         Dim PeakAmp As Double
-        Dim PeakIDX As Integer
-        Dim PeakF As Double
+        Dim minAmpIDX As Integer
+        Dim minAmp As Double
         Dim PeakAmpIDX As Integer
         Dim rms As Double
         Dim ReadField As Single
@@ -229,7 +229,7 @@ Public Class clsACSpectrum
                 ' become empty.
                 ReDim Preserve xvals(ValidIDX - 1) : ReDim Preserve yvals(ValidIDX - 1)
             End With
-            CW.MaxMin1D(DoubleArray(yvals), PeakAmp, PeakAmpIDX, PeakF, PeakIDX, 0, -1)
+            CW.MaxMin1D(DoubleArray(yvals), PeakAmp, PeakAmpIDX, minAmp, minAmpIDX, 0, -1)
 
             RaiseNewDataAvailable(colResults.Count, 1, -1, 0)
             rslt.CalcStats("Data", 1)

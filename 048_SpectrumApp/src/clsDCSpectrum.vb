@@ -232,14 +232,14 @@ Public Class clsDCSpectrum
         Dim maxi As Integer
         Dim mini As Integer
 
-        Dim PeakValue As Double
+        Dim minValue As Double
 
         Dim levelBuf() As Double
         Dim spectrum() As Double = Nothing
         Dim pulse() As Double
         Dim swTest As New CStopWatchMM
         Dim myResult As New ResultNet
-        Dim xK As Double
+        Dim maxValue As Double
         Dim rms As Double
         Dim AmpBuff As Double
 
@@ -460,11 +460,11 @@ Public Class clsDCSpectrum
                 Next
             End With
 
-            ' xK - Peak value ,maxi - index of peak value
-            CW.MaxMin1D(spectrum, xK, maxi, PeakValue, mini, 0, -1)
+            ' maxValue - Peak value ,maxi - index of peak value
+            CW.MaxMin1D(spectrum, maxValue, maxi, minValue, mini, 0, -1)
 
             myResult.CalcStats("Data", 1)
-            myResult.AddResult(myNV.Peak, xK, 1, False)
+            myResult.AddResult(myNV.Peak, maxValue, 1, False)
             myResult.AddResult(myNV.PeakF, xvals(maxi), 1, False)
             myResult.AddResult(myNV.rms, AmpBuff, 1, False)
             myResult.AddResult(myNV.Scaling, GScales(Scaling), 1, False)
