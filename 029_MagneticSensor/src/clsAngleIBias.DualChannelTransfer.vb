@@ -22,14 +22,14 @@ Partial Public Class clsAngleIBias
         Dim i As Short
         Dim iOther As Short
         Dim HystPerc As Double
-        Dim MaxHystVal, MaxHystAt, BJumpVal, BJumpUp, BJumpDown, PkPkAsym, BJumpPerc, DjumpMax As Double
+        Dim MaxHystVal, MaxHystAt, BJumpVal, BJumpUp, BJumpDown, PkPkAsym, BJumpPerc, minVolt As Double
         Dim MaxHystAtIndex, BJumpAtIndex As Integer
         Dim sweepUp(), ampUp(), linSweeps(), addUpDownLinEv(), DjumpBuf(), sortAbsDiffU_D(), absAddUpDown(), ampArr(), voltArr() As Double
         Dim chanRes As Double
         Dim AsymSum As Double
         Dim PkPkAmp As Double
         Dim iLeft, iRight As Integer
-        Dim PkPkMult As Double
+        Dim maxVolt As Double
         Dim NoBhysTrigger As Double
         Dim nearX As Double
         Dim Drr_Res As Double
@@ -75,14 +75,14 @@ Partial Public Class clsAngleIBias
                     'get buffers into mV/Ohms and measurements
                     UTILS.ConvertTC_2Dto1D(fBuf, tv.VoltBuf, ampArr, voltArr)
 
-                    ' Here PkPkMult receives the maximum output and DjumpMax the minimum; the rest
+                    ' Here maxVolt receives the maximum output and minVolt the minimum; the rest
                     ' of the method uses them that way.
-                    gFrCW.MaxMin1D(voltArr, PkPkMult, 0, DjumpMax, 0)
-                    ResultDefs.AddNativeResult(rslt, myNVdual.Min_0, System.Math.Round(DjumpMax, 3), sweepDir)
-                    ResultDefs.AddNativeResult(rslt, myNVdual.Max_0, System.Math.Round(PkPkMult, 3), sweepDir)
+                    gFrCW.MaxMin1D(voltArr, maxVolt, 0, minVolt, 0)
+                    ResultDefs.AddNativeResult(rslt, myNVdual.Min_0, System.Math.Round(minVolt, 3), sweepDir)
+                    ResultDefs.AddNativeResult(rslt, myNVdual.Max_0, System.Math.Round(maxVolt, 3), sweepDir)
 
                     'calc the means
-                    PkPkAmp = PkPkMult - DjumpMax
+                    PkPkAmp = maxVolt - minVolt
                     ResultDefs.AddNativeResult(rslt, myNVdual.PkpKAmp_0, System.Math.Round(PkPkAmp, 3), sweepDir)
 
                     ' get the middle index
@@ -107,12 +107,12 @@ Partial Public Class clsAngleIBias
                     ' against it.
                     nearX = (voltArr(iMax) + voltArr(i_Min)) / 2
 
-                    If PkPkMult = 0 Then PkPkMult = 1.0E-10
-                    AsymSum = System.Math.Abs(PkPkMult - nearX) + System.Math.Abs(DjumpMax - nearX)
+                    If maxVolt = 0 Then maxVolt = 1.0E-10
+                    AsymSum = System.Math.Abs(maxVolt - nearX) + System.Math.Abs(minVolt - nearX)
                     If AsymSum <> 0 Then
                         ' Example: max 10, min -6, nearX 1 gives (9 - 7) / 16 * 100 = 12.5. When
                         ' AsymSum is 0, PkPkAsym keeps its previous value.
-                        PkPkAsym = ((System.Math.Abs(PkPkMult - nearX) - System.Math.Abs(DjumpMax - nearX)) / (AsymSum)) * 100
+                        PkPkAsym = ((System.Math.Abs(maxVolt - nearX) - System.Math.Abs(minVolt - nearX)) / (AsymSum)) * 100
                     End If
                     ResultDefs.AddNativeResult(rslt, myNVdual.PkPkAsym_0, System.Math.Round(PkPkAsym, 3), sweepDir)
 
@@ -136,7 +136,7 @@ Partial Public Class clsAngleIBias
                         ResultDefs.AddNativeResult(rslt, myNVdual.Hyst_0, System.Math.Round(Hys, 3), sweepDir)
 
                         addUpDownLinEv = gFrCW.AddArray(sweepUp, linSweeps)
-                        addUpDownLinEv = gFrCW.LinEvArray(addUpDownLinEv, 0.5, -DjumpMax)
+                        addUpDownLinEv = gFrCW.LinEvArray(addUpDownLinEv, 0.5, -minVolt)
 
                         Hyst2 = 0.0#
                         For j = 1 To absAddUpDown.GetUpperBound(0) - 1
@@ -209,18 +209,18 @@ Partial Public Class clsAngleIBias
                             ' Res units: the amplitude is turned into a resistance change and
                             ' taken as a percent of the DC resistance workingAmp.
                             Drr_Res = (100 * RemoveBleedOff.Invoke(PkPkAmp / IBias)) / workingAmp
-                            Drr_Ohm = (100 * ((0.001 * PkPkMult) - (0.001 * (DjumpMax)))) / (0.001F * DjumpMax + tv.MRV(i))
+                            Drr_Ohm = (100 * ((0.001 * maxVolt) - (0.001 * (minVolt)))) / (0.001F * minVolt + tv.MRV(i))
                         Case UnitsEnum.Ohm
                             Drr_Res = (100 * RemoveBleedOff.Invoke(PkPkAmp / workingAmp))
                             ' Ohm units: peak-to-peak as a percent of the minimum output.
-                            Drr_Ohm = (100 * (PkPkAmp / DjumpMax))
+                            Drr_Ohm = (100 * (PkPkAmp / minVolt))
                     End Select
                     ResultDefs.AddNativeResult(rslt, myNVdual.Drr_0, Drr_Res, sweepDir)
                     ResultDefs.AddNativeResult(rslt, myNVdual.DrRmin_0, Drr_Ohm, sweepDir)
                     'For the first sweep where we have bi-directional sweeps get the mean amp
-                    ResultDefs.AddNativeResult(rslt, myNVdual.MeanAmp_0, System.Math.Round((PkPkMult + DjumpMax) / 2, 3), sweepDir)
+                    ResultDefs.AddNativeResult(rslt, myNVdual.MeanAmp_0, System.Math.Round((maxVolt + minVolt) / 2, 3), sweepDir)
 
-                    Dim y_Mean As Double = (PkPkMult + DjumpMax) / 2
+                    Dim y_Mean As Double = (maxVolt + minVolt) / 2
                     ' Find the first crossing of the mean output in the up half. If there is no
                     ' crossing, the For loop leaves iLeft at nTotPts - 1.
                     For iLeft = 1 To nTotPts - 2    '** Start at - Amp Maxima &
@@ -286,12 +286,12 @@ Partial Public Class clsAngleIBias
                     ' second channel's sweep before this call.
                     UTILS.ConvertTC_2Dto1D(fBuf, dualChanVoltBuf, ampArr, voltArr)
 
-                    gFrCW.MaxMin1D(voltArr, PkPkMult, 0, DjumpMax, 0)
-                    ResultDefs.AddNativeResult(rslt, myNVdual.Min_1, System.Math.Round(DjumpMax, 3), sweepDir)
-                    ResultDefs.AddNativeResult(rslt, myNVdual.Max_1, System.Math.Round(PkPkMult, 3), sweepDir)
+                    gFrCW.MaxMin1D(voltArr, maxVolt, 0, minVolt, 0)
+                    ResultDefs.AddNativeResult(rslt, myNVdual.Min_1, System.Math.Round(minVolt, 3), sweepDir)
+                    ResultDefs.AddNativeResult(rslt, myNVdual.Max_1, System.Math.Round(maxVolt, 3), sweepDir)
 
                     'calc the means
-                    PkPkAmp = PkPkMult - DjumpMax
+                    PkPkAmp = maxVolt - minVolt
                     ResultDefs.AddNativeResult(rslt, myNVdual.PkpKAmp_1, System.Math.Round(PkPkAmp, 3), sweepDir)
 
                     ' get the middle index
@@ -310,10 +310,10 @@ Partial Public Class clsAngleIBias
                     Next
                     nearX = (voltArr(iMax) + voltArr(i_Min)) / 2
 
-                    If PkPkMult = 0 Then PkPkMult = 1.0E-10
-                    AsymSum = System.Math.Abs(PkPkMult - nearX) + System.Math.Abs(DjumpMax - nearX)
+                    If maxVolt = 0 Then maxVolt = 1.0E-10
+                    AsymSum = System.Math.Abs(maxVolt - nearX) + System.Math.Abs(minVolt - nearX)
                     If AsymSum <> 0 Then
-                        PkPkAsym = ((System.Math.Abs(PkPkMult - nearX) - System.Math.Abs(DjumpMax - nearX)) / (AsymSum)) * 100
+                        PkPkAsym = ((System.Math.Abs(maxVolt - nearX) - System.Math.Abs(minVolt - nearX)) / (AsymSum)) * 100
                     End If
                     ResultDefs.AddNativeResult(rslt, myNVdual.PkPkAsym_1, System.Math.Round(PkPkAsym, 3), sweepDir)
 
@@ -331,7 +331,7 @@ Partial Public Class clsAngleIBias
                         ResultDefs.AddNativeResult(rslt, myNVdual.Hyst_1, System.Math.Round(Hys, 3), sweepDir)
 
                         addUpDownLinEv = gFrCW.AddArray(sweepUp, linSweeps)
-                        addUpDownLinEv = gFrCW.LinEvArray(addUpDownLinEv, 0.5, -DjumpMax)
+                        addUpDownLinEv = gFrCW.LinEvArray(addUpDownLinEv, 0.5, -minVolt)
 
                         Hyst2 = 0.0#
                         For j = 1 To absAddUpDown.GetUpperBound(0) - 1
@@ -383,18 +383,18 @@ Partial Public Class clsAngleIBias
                     Select Case _AmpUnits
                         Case UnitsEnum.mV
                             Drr_Res = (100 * RemoveBleedOff.Invoke(PkPkAmp / IBias)) / workingAmp
-                            Drr_Ohm = (100 * ((0.001 * PkPkMult) - (0.001 * (DjumpMax)))) / (0.001F * DjumpMax + tv.MRV(iOther))
+                            Drr_Ohm = (100 * ((0.001 * maxVolt) - (0.001 * (minVolt)))) / (0.001F * minVolt + tv.MRV(iOther))
                         Case UnitsEnum.Ohm
                             Drr_Res = (100 * RemoveBleedOff.Invoke(PkPkAmp / workingAmp))
-                            Drr_Ohm = (100 * (PkPkAmp / DjumpMax))
+                            Drr_Ohm = (100 * (PkPkAmp / minVolt))
                     End Select
                     ResultDefs.AddNativeResult(rslt, myNVdual.Drr_1, Drr_Res, sweepDir)
                     ResultDefs.AddNativeResult(rslt, myNVdual.DrRmin_1, Drr_Ohm, sweepDir)
                     'For the first sweep where we have bi-directional sweeps get the mean amp
-                    ResultDefs.AddNativeResult(rslt, myNVdual.MeanAmp_1, System.Math.Round((PkPkMult + DjumpMax) / 2, 3), sweepDir)
+                    ResultDefs.AddNativeResult(rslt, myNVdual.MeanAmp_1, System.Math.Round((maxVolt + minVolt) / 2, 3), sweepDir)
                     Dim HC() As Double
                     ReDim HC(1)
-                    Dim y_Mean As Double = (PkPkMult + DjumpMax) / 2
+                    Dim y_Mean As Double = (maxVolt + minVolt) / 2
                     For iLeft = 1 To nTotPts - 2    '** Start at - Amp Maxima &
                         '** compare Y values of Vout buffer to decide when to change sign
                         If UTILS.Sign(voltArr(iLeft - 1) - y_Mean) <> UTILS.Sign(voltArr(iLeft) - y_Mean) Then Exit For

@@ -191,14 +191,14 @@ Partial Public Class clsAngleVBias
     ''' </summary>
     Private Sub CalcSubset(ByRef rslt As ResultNet, ByRef Func As String, ByRef FuncArg As String, ByRef usrPrefix As String, ByRef fBuf2() As Double, ByVal tv As clsTempVar, ByVal cycleNum As Short)
         Dim BJPerc As Double, HystPerc As Double, BJ As Double, BJAt As Double
-        Dim fMaxLeft As Double, fMinRight As Double, fMaxRight As Double, fMinLeft As Double
+        Dim fwdJump As Double, fMinRight As Double, fMaxRight As Double, revJump As Double
         Dim VBuf As Double(), FBuf As Double(), VBufRev As Double(), VDiffAbs As Double(), Hyst As Double, HystRect As Double, VFDiffRect As Double()
         Dim vdh As Double, Asym As Double, drrP As Double, VPkPk As Double
         Dim SubsIndx0(1) As Integer, SubsIndx1(1) As Integer
         Dim Fbuf1D() As Double = Nothing, VBuf1D() As Double = Nothing
         Dim ch As Short = modMain.qst.QSTHardware.MRChannel
-        Dim MinLeft As Integer, MaxLeft As Integer
-        Dim MinRight As Integer, MaxRight As Integer
+        Dim fwdJumpIdx As Integer, MaxLeft As Integer
+        Dim revJumpIdx As Integer, MaxRight As Integer
 
         Try
             ConvertTC_2Dto1D(fBuf2, tv.VoltBuf, Fbuf1D, VBuf1D)
@@ -315,8 +315,8 @@ Partial Public Class clsAngleVBias
                 VDiff_ave_abs(i) = VBuf(V_tuples_InCoarseRange) - VBuf(i)
             Next
             VDiffAbs = gFrCW.AbsArray(VDiff_ave_abs) 'get absolute value
-            ' fMaxLeft and MinLeft are used below as the largest forward step and its index.
-            gFrCW.MaxMin1D(VDiffAbs, fMaxLeft, MinLeft, 0, 0, 0, -1)
+            ' fwdJump and fwdJumpIdx are used below as the largest forward step and its index.
+            gFrCW.MaxMin1D(VDiffAbs, fwdJump, fwdJumpIdx, 0, 0, 0, -1)
 
             VDiff_ave_abs = New Double(VBufRev.GetUpperBound(0)) {}
             For i As Integer = 0 To VBufRev.GetUpperBound(0) - 1
@@ -331,11 +331,11 @@ Partial Public Class clsAngleVBias
                 VDiff_ave_abs(i) = VBufRev(V_tuples_InCoarseRange) - VBufRev(i)
             Next
             VDiffAbs = gFrCW.AbsArray(VDiff_ave_abs) 'get absolute value
-            gFrCW.MaxMin1D(VDiffAbs, fMinLeft, MinRight, 0, 0, 0, -1)
+            gFrCW.MaxMin1D(VDiffAbs, revJump, revJumpIdx, 0, 0, 0, -1)
 
             ' The larger of the forward and reverse steps is reported. BJAt is the field where
             ' that step starts.
-            If Math.Abs(fMaxLeft) > Math.Abs(fMinLeft) Then BJ = fMaxLeft : BJAt = FBuf(MinLeft) Else BJ = fMinLeft : BJAt = FBuf(MinRight)
+            If Math.Abs(fwdJump) > Math.Abs(revJump) Then BJ = fwdJump : BJAt = FBuf(fwdJumpIdx) Else BJ = revJump : BJAt = FBuf(revJumpIdx)
 
             ' BJPerc stays 0 unless VPkPk is positive.
             If VPkPk > 0 Then BJPerc = BJ * 100 / VPkPk

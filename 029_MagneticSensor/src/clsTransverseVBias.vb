@@ -526,8 +526,8 @@ Public Class clsTransverseVBias
         Dim tmpF As Double, tmpP2 As Double
         Dim Hyst, MaxH, AsymExtrn, Hystp As Double
         Dim FldAtMaxH As Double
-        Dim minO1 As Double
-        Dim c1Idx As Integer
+        Dim maxJump As Double
+        Dim maxJumpIdx As Integer
         Dim ForwAmpAt, RevAmpAt As Int32
         Dim Npoints As Integer
         Dim i, k As Integer
@@ -635,9 +635,9 @@ Public Class clsTransverseVBias
                     fv(i) = InterLeavedVoltage(k) - InterLeavedVoltage(i)
                 Next
                 Dim AbsFv() As Double = gFrCW.AbsArray(fv)
-                gFrCW.MaxMin1D(AbsFv, minO1, c1Idx, 0, 0)
-                BJ = minO1
-                BJAt = ForwardField(c1Idx)
+                gFrCW.MaxMin1D(AbsFv, maxJump, maxJumpIdx, 0, 0)
+                BJ = maxJump
+                BJAt = ForwardField(maxJumpIdx)
 
                 ' The jump is given as a percentage of the Pk-Pk amplitude mv. A flat curve (mv of
                 ' 0) reports 0.
@@ -1218,8 +1218,8 @@ Public Class clsTransverseVBias
         Dim Area2 As Double
         Dim Ifieldvals() As Double = Nothing, IFile() As Double = Nothing
         Dim IForwDeriv(), ForwDeriv(), ReverseDeriv(), HystAr1(), HystAr2(), AbsFv() As Double
-        Dim minO1, minO2 As Double
-        Dim c1Idx, c2Idx As Integer
+        Dim fwdJump, revJump As Double
+        Dim fwdJumpIdx, revJumpIdx As Integer
         Dim RvalPt As Single
         Dim tmpV As Double, tmpI1 As Integer
         Dim npts As Integer
@@ -1344,7 +1344,7 @@ Public Class clsTransverseVBias
             Next
 
             AbsFv = gFrCW.AbsArray(fv)
-            gFrCW.MaxMin1D(AbsFv, minO1, c1Idx, 0, 0)
+            gFrCW.MaxMin1D(AbsFv, fwdJump, fwdJumpIdx, 0, 0)
 
             ' The reverse window uses the forward field array for spacing, which relies on the
             ' alignment made above.
@@ -1359,14 +1359,14 @@ Public Class clsTransverseVBias
                 fv(i) = ReverseDeriv(tmpI1) - ReverseDeriv(i)
             Next
             AbsFv = gFrCW.AbsArray(fv)
-            gFrCW.MaxMin1D(AbsFv, minO2, c2Idx, 0, 0)
+            gFrCW.MaxMin1D(AbsFv, revJump, revJumpIdx, 0, 0)
 
-            If Math.Abs(minO1) > Math.Abs(minO2) Then
-                BJ = minO1
-                BJAt = IForwDeriv(c1Idx)
+            If Math.Abs(fwdJump) > Math.Abs(revJump) Then
+                BJ = fwdJump
+                BJAt = IForwDeriv(fwdJumpIdx)
             Else
-                BJ = minO2
-                BJAt = IForwDeriv(c2Idx)
+                BJ = revJump
+                BJAt = IForwDeriv(revJumpIdx)
             End If
 
             ' BJPerc stays 0 when PkPk is not positive.
