@@ -146,8 +146,8 @@ Partial Public Class clsAngleIBias
             ' zero. Near the end Idx stops at the last point, so the step there can be shorter
             ' than _CoarseInc.
             ReDim DeltaJ(diffUD.GetUpperBound(0))
-            Dim bjMax, bjMin As Double
-            Dim bjMaxIdx, bjMinIdx As Integer
+            Dim bjFwd, bjRev As Double
+            Dim bjFwdIdx, bjRevIdx As Integer
             For jIdx As Integer = 0 To diffUD.GetUpperBound(0) - 1
                 Idx = jIdx              'shadow counter
                 Do
@@ -163,7 +163,7 @@ Partial Public Class clsAngleIBias
                 DeltaJ(jIdx) = diffUD(Idx) - diffUD(jIdx)
             Next jIdx
             difDiffUD = gFrCW.AbsArray(DeltaJ)
-            gFrCW.MaxMin1D(difDiffUD, bjMax, bjMaxIdx, 0, 0, 0, -1)
+            gFrCW.MaxMin1D(difDiffUD, bjFwd, bjFwdIdx, 0, 0, 0, -1)
 
             ReDim DeltaJ(revdiffUD.GetUpperBound(0))
             For jIdx As Integer = 0 To revdiffUD.GetUpperBound(0) - 1
@@ -176,16 +176,16 @@ Partial Public Class clsAngleIBias
                 DeltaJ(jIdx) = revdiffUD(Idx) - revdiffUD(jIdx)
             Next jIdx
             difDiffUD = gFrCW.AbsArray(DeltaJ)
-            gFrCW.MaxMin1D(difDiffUD, bjMin, bjMinIdx, 0, 0, 0, -1)
+            gFrCW.MaxMin1D(difDiffUD, bjRev, bjRevIdx, 0, 0, 0, -1)
             Dim BaseJump, OffsetBJ As Double
             ' The larger of the forward and reverse jumps is reported, with its position read from
             ' fieldUD, which indexes both branches.
-            If Abs(bjMax) > Abs(bjMin) Then
-                BaseJump = bjMax
-                OffsetBJ = fieldUD(bjMaxIdx)
+            If Abs(bjFwd) > Abs(bjRev) Then
+                BaseJump = bjFwd
+                OffsetBJ = fieldUD(bjFwdIdx)
             Else
-                BaseJump = bjMin
-                OffsetBJ = fieldUD(bjMinIdx)
+                BaseJump = bjRev
+                OffsetBJ = fieldUD(bjRevIdx)
             End If
             Dim BaseJPerc As Double
             ' BJPerc stays 0 when pp is zero.
