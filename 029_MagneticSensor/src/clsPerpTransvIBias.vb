@@ -616,7 +616,7 @@ Public Class clsPerpTransvIBias
                    ByVal tv As clsTempVar)
 
         Dim maxf1, maxf2, maxp1, maxp2, HSlope12, ResVal, ResVal12, CurVal, HO1 As Double
-        Dim s1, v1, maxhyst, BJumpVal, bjPerc As Double
+        Dim ampMax, ampMin, maxhyst, BJumpVal, bjPerc As Double
         Dim DrRmin, DrRavg, RavgVal, MRRes, MeanAmp1, lbias As Double
         Dim pkpk As Single
         Dim MaxHystIdx, BJumpIdx, Index, MaxF1Idx As Integer
@@ -645,12 +645,12 @@ Public Class clsPerpTransvIBias
 
             UTILS.ConvertTC_2Dto1D(fBuf, tv.VoltBuf, rebFBuf, rebVBuf)
 
-            gFrCW.MaxMin1D(rebVBuf, s1, 0, v1, 0, 0, -1)
+            gFrCW.MaxMin1D(rebVBuf, ampMax, 0, ampMin, 0, 0, -1)
 
-            ResultDefs.AddNativeResult(rslt, myNV.Min, CStr(Math.Round(v1, 3)), cyc)
+            ResultDefs.AddNativeResult(rslt, myNV.Min, CStr(Math.Round(ampMin, 3)), cyc)
 
-            ResultDefs.AddNativeResult(rslt, myNV.Max, CStr(Math.Round(s1, 3)), cyc)
-            pkpk = CSng(s1 - v1)
+            ResultDefs.AddNativeResult(rslt, myNV.Max, CStr(Math.Round(ampMax, 3)), cyc)
+            pkpk = CSng(ampMax - ampMin)
 
             ResultDefs.AddNativeResult(rslt, myNV.PkpKAmp, CStr(Math.Round(pkpk, 3)), cyc)
 
@@ -672,14 +672,14 @@ Public Class clsPerpTransvIBias
 
             CurVal = (rebVBuf(AbsZipIdx1) + rebVBuf(AbsZipIdx2)) * 0.5
 
-            If s1 = 0 Then s1 = 0.0000000001
+            If ampMax = 0 Then ampMax = 0.0000000001
             ' Asymmetry compares the distance from CurVal to the max with the distance to the min.
-            ' With s1 = 10, v1 = -6 and CurVal = 0 the result is (10 - 6) / 16 * 100 = 25 %. A
+            ' With ampMax = 10, ampMin = -6 and CurVal = 0 the result is (10 - 6) / 16 * 100 = 25 %. A
             ' flat curve (ResVal12 = 0) leaves it at 0.
-            ResVal12 = Math.Abs(s1 - CurVal) + Math.Abs(v1 - CurVal)
+            ResVal12 = Math.Abs(ampMax - CurVal) + Math.Abs(ampMin - CurVal)
 
             If ResVal12 <> 0 Then
-                maxp1 = ((Math.Abs(s1 - CurVal) - Math.Abs(v1 - CurVal)) _
+                maxp1 = ((Math.Abs(ampMax - CurVal) - Math.Abs(ampMin - CurVal)) _
                                   / ResVal12) * 100
             End If
 
@@ -705,7 +705,7 @@ Public Class clsPerpTransvIBias
                 Next Index
                 ResultDefs.AddNativeResult(rslt, myNV.Hyst, CStr(Math.Round(HSlope12, 3)), cyc)
                 arrAvg = gFrCW.AddArray(v21, v22)
-                arrAvg = gFrCW.LinEvArray(arrAvg, 0.5, -v1)
+                arrAvg = gFrCW.LinEvArray(arrAvg, 0.5, -ampMin)
 
                 ResVal = 0
                 For Index = 1 To DeltaV2.GetUpperBound(0) - 1
@@ -773,34 +773,34 @@ Public Class clsPerpTransvIBias
                 lbias = _IBias
                 MRRes = RemoveBleedOff(1000 * tv.MRV(curchan) / lbias)
             End If
-            ' The ratio formulas differ per AmpUnits because s1 and v1 are in uV, mV or Ohm. In
+            ' The ratio formulas differ per AmpUnits because ampMax and ampMin are in uV, mV or Ohm. In
             ' the uV branch the curve values are multiplied by 0.001 to match MRV, which is in mV.
             If _AmpUnits = UnitsEnum.uV Then
                 If MRRes <> 0 Then DrRmin = 100 * RemoveBleedOff(pkpk * 0.001F / lbias) / MRRes
-                DrRavg = CSng(100 * (0.001 * s1 - _
-                                0.001 * v1) / _
-                                (0.001 * v1 + tv.MRV(curchan)))
+                DrRavg = CSng(100 * (0.001 * ampMax - _
+                                0.001 * ampMin) / _
+                                (0.001 * ampMin + tv.MRV(curchan)))
 
-                RavgVal = CSng(LowRangeThreshold * pkpk / ((s1 + v1) / 2 + 1000 * tv.MRV(curchan)))
+                RavgVal = CSng(LowRangeThreshold * pkpk / ((ampMax + ampMin) / 2 + 1000 * tv.MRV(curchan)))
 
             ElseIf _AmpUnits = UnitsEnum.mV Then
                 If MRRes <> 0 Then DrRmin = 100 * RemoveBleedOff(pkpk / lbias) / MRRes
 
-                DrRavg = CSng(100 * (s1 - v1) / v1)
+                DrRavg = CSng(100 * (ampMax - ampMin) / ampMin)
 
-                RavgVal = CSng(LowRangeThreshold * pkpk / ((s1 + v1) / 2))
+                RavgVal = CSng(LowRangeThreshold * pkpk / ((ampMax + ampMin) / 2))
 
             ElseIf _AmpUnits = UnitsEnum.Ohm Then
                 If MRRes <> 0 Then DrRmin = 100 * RemoveBleedOff(pkpk / MRRes)
-                DrRavg = 100 * (pkpk / v1)
-                RavgVal = LowRangeThreshold * pkpk / ((s1 + v1) / 2)
+                DrRavg = 100 * (pkpk / ampMin)
+                RavgVal = LowRangeThreshold * pkpk / ((ampMax + ampMin) / 2)
             End If
 
             ResultDefs.AddNativeResult(rslt, myNV.Drr, CStr(DrRmin), cyc)
             ResultDefs.AddNativeResult(rslt, myNV.DrRmin, CStr(DrRavg), cyc)
             ResultDefs.AddNativeResult(rslt, myNV.DrRavg, CStr(RavgVal), cyc)
-            ResultDefs.AddNativeResult(rslt, myNV.MeanAmp, CStr(Math.Round((s1 + v1) / 2, 3)), cyc)
-            MeanAmp1 = (s1 + v1) / 2
+            ResultDefs.AddNativeResult(rslt, myNV.MeanAmp, CStr(Math.Round((ampMax + ampMin) / 2, 3)), cyc)
+            MeanAmp1 = (ampMax + ampMin) / 2
 
             ' The forward crossing is the first sign change of amplitude minus MeanAmp1 in the
             ' forward half. If no crossing is found, the For loop leaves Index at MaxF1Idx and the
