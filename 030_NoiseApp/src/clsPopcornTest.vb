@@ -809,7 +809,7 @@ Public Class clsPopcornTest
     Public Function UpdatePopSweepLabel() As ArrayList
 
         Dim pNaN() As String = {""}
-        Dim ej() As String = {"", ""}
+        Dim sweepParams() As String = {"", ""}
 
 
 
@@ -820,14 +820,14 @@ Public Class clsPopcornTest
 
             For j As Short = 0 To 1
                 If PopSweep.myLabels.Contains(SweepArray(j).GenParameter) Then
-                    ej(j) = SweepArray(j).GenParameter
+                    sweepParams(j) = SweepArray(j).GenParameter
                 Else
-                    ej(j) = SweepArray(j).GenParameter
-                    If Left(ej(j), 1) = "[" Then ej(j) = Mid(ej(j), 2, Len(ej(j)) - 2)
+                    sweepParams(j) = SweepArray(j).GenParameter
+                    If Left(sweepParams(j), 1) = "[" Then sweepParams(j) = Mid(sweepParams(j), 2, Len(sweepParams(j)) - 2)
 
-                    sweepitem = ParseNext(ej(j), ".")
+                    sweepitem = ParseNext(sweepParams(j), ".")
 
-                    QST.CustomStressParameters.RegisterStressParameter(sweepitem, ej(j), pNaN, False, False)
+                    QST.CustomStressParameters.RegisterStressParameter(sweepitem, sweepParams(j), pNaN, False, False)
                 End If
             Next
 

@@ -665,7 +665,7 @@ Public Class clsWRRecovery
         Dim curResult As New ResultNet
         Dim curFreq As Single
         Dim curWC As Single
-        Dim curObo As Boolean
+        Dim savedOscSwitch As Boolean
         Dim gnsel As Short
         Dim curDualChanMde As Boolean
         Dim wkTimer As New CStopWatchMM
@@ -705,7 +705,7 @@ Public Class clsWRRecovery
             ' Finally writes the system default write current and frequency back, not the values
             ' in use before the test. Only the oscillator switch returns to its prior state.
             curWC = QST.SystemParameters.DefaultWriteCurrent
-            curObo = QST.Hardware.OscSwitch
+            savedOscSwitch = QST.Hardware.OscSwitch
 
             PreConditioning.RunStress(1)
 
@@ -778,7 +778,7 @@ Public Class clsWRRecovery
             If curFreq <> 0 Then QST.SynthBoardParameters.Frequency = curFreq
             'Restore hardware current
             QST.Hardware.PrWriteCurrent = curWC
-            QST.Hardware.OscSwitch = curObo
+            QST.Hardware.OscSwitch = savedOscSwitch
             QST.Hardware.SensorsEnabled = True
         End Try
 
