@@ -77,17 +77,17 @@ Partial Public Class clsAngleIBias
                         Case eMRChan.CH0
                             If Not qst.Barx2G3Parameters.ChannelEnabled(0) Then _
                                 Throw New Exception("Cannot run on CH0 because the channel is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
-                            qst.QSTHardware.MRChannel = 0
+                            qst.QSTHardware.MRChannel = MR1
                         Case eMRChan.CH1
                             If Not qst.Barx2G3Parameters.ChannelEnabled(1) Then _
                                 Throw New Exception("Cannot run on CH1 because the channel is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
-                            qst.QSTHardware.MRChannel = 1
+                            qst.QSTHardware.MRChannel = MR2
                         ' BOTH starts on channel 0 and forces capture of both channels.
                         ' CaptureBothChannels is put back from CBoth in the Finally block.
                         Case eMRChan.BOTH
                             If Not qst.Barx2G3Parameters.ChannelEnabled(0) Or Not qst.Barx2G3Parameters.ChannelEnabled(1) Then _
                                 Throw New Exception("Cannot run in dual channel mode because one of the channels is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
-                            qst.QSTHardware.MRChannel = 0
+                            qst.QSTHardware.MRChannel = MR1
                             CBBH = True
                             qst.QuasiParameters.CaptureBothChannels = True
                         Case eMRChan.Selected

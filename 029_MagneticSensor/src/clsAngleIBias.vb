@@ -409,7 +409,7 @@ Partial Public Class clsAngleIBias
                 If qstHW.TesterConfig <> 1 Then
                     ' On configs other than 1 without a pin mux, channel 2 is forced so both
                     ' boxcar voltages are read during the sweep.
-                    If Not qst.Barx2G3Parameters.PinMuxPresent Then qstHW.MRChannel = 2
+                    If Not qst.Barx2G3Parameters.PinMuxPresent Then qstHW.MRChannel = MR1MR2
                 End If
 
                 'Add main loop over dataRows

@@ -447,7 +447,7 @@ Partial Public Class clsAngleVBias
             pA = modMain.qst.QSTHardware.MRChannel
             ' The simultaneous read needs MRChannel set to 2. The caller's selection is saved
             ' first and put back after the read.
-            modMain.qst.QSTHardware.MRChannel = 2
+            modMain.qst.QSTHardware.MRChannel = MR1MR2
             modMain.qst.QSTHardware.HReadADCRet(10, 0, MRIG3(0), MRIG3(1))
             ' The reading is divided by the channel gain, then the DC and isolation amp offsets
             ' are subtracted, both scaled by 1/1000.

@@ -539,13 +539,13 @@ Partial Public Class clsAngleVBias
                                 If Not qst.Barx2G3Parameters.ChannelEnabled(0) Then
                                     Throw New System.Exception("Cannot run on CH0 because the channel is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
                                 Else
-                                    qst.QSTHardware.MRChannel = 0
+                                    qst.QSTHardware.MRChannel = MR1
                                 End If
                             Case eMRChan.CH1
                                 If Not qst.Barx2G3Parameters.ChannelEnabled(1) Then
                                     Throw New System.Exception("Cannot run on CH1 because the channel is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
                                 Else
-                                    qst.QSTHardware.MRChannel = 1
+                                    qst.QSTHardware.MRChannel = MR2
                                 End If
                             ' BOTH forces _DualChan and CaptureBothChannels on with channel 0 as
                             ' the current one. CaptureBothChannels is restored in the Finally.
@@ -553,7 +553,7 @@ Partial Public Class clsAngleVBias
                                 If Not qst.Barx2G3Parameters.ChannelEnabled(0) Or Not qst.Barx2G3Parameters.ChannelEnabled(1) Then
                                     Throw New System.Exception("Cannot run in dual channel mode because one of the channel is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
                                 Else
-                                    qst.QSTHardware.MRChannel = 0
+                                    qst.QSTHardware.MRChannel = MR1
                                     _DualChan = True
                                     qst.QuasiParameters.CaptureBothChannels = True
                                 End If

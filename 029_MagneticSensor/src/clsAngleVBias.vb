@@ -390,7 +390,7 @@ Partial Public Class clsAngleVBias
                 If Not .DualChanMode Then
                     MR = .MRChannel 'Save the current setup, restore when done
                     If (.TesterConfig <> 1) AndAlso (Not qst.Barx2G3Parameters.PinMuxPresent) Then
-                        .MRChannel = 2
+                        .MRChannel = MR1MR2
                     End If
                     Dim a, Psa As Single
                     For k = 0 To algStep.AngleBuf.GetUpperBound(0)

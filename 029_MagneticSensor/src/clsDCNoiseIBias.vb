@@ -1008,10 +1008,10 @@ Public Class clsDCNoiseIBias
                             ' A disabled channel is reported and AbortTest is set; the run still
                             ' goes on.
                             If Not qst.Barx2G3Parameters.ChannelEnabled(0) Then Throw New Exception("Cannot run on CH0 because the channel is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
-                            qst.QSTHardware.MRChannel = 0
+                            qst.QSTHardware.MRChannel = MR1
                         Case eMRChan.CH1
                             If qst.Barx2G3Parameters.ChannelEnabled(1) = False Then Throw New Exception("Cannot run on CH1 because the channel is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
-                            qst.QSTHardware.MRChannel = 1
+                            qst.QSTHardware.MRChannel = MR2
                         Case eMRChan.Selected
                     End Select
                 Catch ex2 As Exception
@@ -1146,14 +1146,14 @@ Public Class clsDCNoiseIBias
                     If (qst.QSTHardware.TesterConfig <> 1) AndAlso (Not qst.Barx2G3Parameters.PinMuxPresent) Then
                         ' Without a pin mux, or with the pin mux in 4-channel state, capture runs
                         ' on MRChannel 2. The saved channel is put back after the capture.
-                        qst.QSTHardware.MRChannel = 2
+                        qst.QSTHardware.MRChannel = MR1MR2
                     End If
 
 
                     If qst.Barx2G3Parameters.PinMuxPresent Then
                         If qst.Barx2G3Parameters.PinMux.State = iPinMuxControl.MuxState.Mux_4Chan _
                         Then
-                            qst.QSTHardware.MRChannel = 2
+                            qst.QSTHardware.MRChannel = MR1MR2
                         End If
                     End If
                     SweepFieldPolarity = qst.QuasiParameters.GetFieldPolarity(qst.QuasiParameters.CurrentHead)

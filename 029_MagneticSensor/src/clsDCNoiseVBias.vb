@@ -254,7 +254,7 @@ Public Class clsDCNoiseVBias
         If chan = 2 Then
             qst.QSTHardware.TCSplitSelectInput(False)
             mc = qst.QSTHardware.MRChannel
-            qst.QSTHardware.MRChannel = 2
+            qst.QSTHardware.MRChannel = MR1MR2
 
             qst.QSTHardware.HReadADCRet(10, 0, MRIV(0), MRIV(1))
             MRIV(0) = MRIV(0) / q.DCVGain(0) - barxg3.DCVOffset(0) / 1000 - 0.001F * qst.Barx2G3Parameters.ISOAmpOffset(0)
@@ -803,13 +803,13 @@ Public Class clsDCNoiseVBias
                     Case eMRChan.CH0
                         If Not qst.Barx2G3Parameters.ChannelEnabled(0) Then Throw New Exception _
                             ("Cannot run on CH0 because the channel is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
-                        qst.QSTHardware.MRChannel = 0
+                        qst.QSTHardware.MRChannel = MR1
                     Case eMRChan.CH1
                         If Not qst.Barx2G3Parameters.ChannelEnabled(1) Then
                             Throw New Exception _
                             ("Cannot run on CH1 because the channel is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
                         End If
-                        qst.QSTHardware.MRChannel = 1
+                        qst.QSTHardware.MRChannel = MR2
                     Case eMRChan.Selected
                 End Select
 
@@ -930,12 +930,12 @@ Public Class clsDCNoiseVBias
 
             If Not qst.QSTHardware.DualChanMode Then
                 If (qst.QSTHardware.TesterConfig <> 1) AndAlso (qst.Barx2G3Parameters.PinMuxPresent = False) Then
-                    qst.QSTHardware.MRChannel = 2
+                    qst.QSTHardware.MRChannel = MR1MR2
                 End If
 
                 If (qst.Barx2G3Parameters.PinMuxPresent = True) Then
                     If (qst.Barx2G3Parameters.PinMux.State = iPinMuxControl.MuxState.omsDual) Then
-                        qst.QSTHardware.MRChannel = 2
+                        qst.QSTHardware.MRChannel = MR1MR2
                     End If
                 End If
 

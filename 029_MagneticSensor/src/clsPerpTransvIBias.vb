@@ -1932,13 +1932,13 @@ Public Class clsPerpTransvIBias
                                 If Not qst.Barx2G3Parameters.ChannelEnabled(0) Then
                                     Throw New Exception("Cannot run on CH0 because the channel is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
                                 Else
-                                    .MRChannel = 0
+                                    .MRChannel = MR1
                                 End If
                             Case eMRChan.CH1
                                 If Not qst.Barx2G3Parameters.ChannelEnabled(1) Then
                                     Throw New Exception("Cannot run on CH1 because the channel is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
                                 Else
-                                    .MRChannel = 1
+                                    .MRChannel = MR2
                                 End If
                             Case eMRChan.Selected
                         End Select
@@ -2430,10 +2430,10 @@ Public Class clsPerpTransvIBias
             ' On a TesterConfig other than 1 with no pin mux, or with the pin mux in state 0, both
             ' channels are captured by setting MRChannel to 2. The original channel is restored
             ' right after the capture.
-            If hw.TesterConfig <> 1 AndAlso Not qst.Barx2G3Parameters.PinMuxPresent Then hw.MRChannel = 2
+            If hw.TesterConfig <> 1 AndAlso Not qst.Barx2G3Parameters.PinMuxPresent Then hw.MRChannel = MR1MR2
 
             If qst.Barx2G3Parameters.PinMuxPresent AndAlso qst.Barx2G3Parameters.PinMux.State = 0 Then
-                hw.MRChannel = 2
+                hw.MRChannel = MR1MR2
             End If
             hw.TCSplitSetAvg(_Average)
             hw.TCSplitCaptureWaveform(tv.pdBufferSub, algStep.Cycle, 1)

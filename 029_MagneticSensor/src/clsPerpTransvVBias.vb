@@ -1455,12 +1455,12 @@ Public Class clsPerpTransvVBias
                                 If Not qst.Barx2G3Parameters.ChannelEnabled(CShort(0)) Then
                                     Throw New Exception("Cannot run on CH0 because the channel is not enabled. Please check the channel selections in your Wafer Driver." + vbCrLf)
                                 End If
-                                qst.QSTHardware.MRChannel = 0
+                                qst.QSTHardware.MRChannel = MR1
                             Case eMRChan.CH1
                                 If Not qst.Barx2G3Parameters.ChannelEnabled(CShort(1)) Then
                                     Throw New Exception("Cannot run on CH1 because the channel is not enabled. Please check the channel selections in your Wafer Driver." + vbCrLf)
                                 End If
-                                qst.QSTHardware.MRChannel = 1
+                                qst.QSTHardware.MRChannel = MR2
                             Case eMRChan.Selected
                         End Select
                     Catch ex As Exception
@@ -1674,7 +1674,7 @@ Public Class clsPerpTransvVBias
                     qst.QSTHardware.TCSplitSelectInput(False)
 
                     idx = qst.QSTHardware.MRChannel
-                    qst.QSTHardware.MRChannel = 2
+                    qst.QSTHardware.MRChannel = MR1MR2
                     qst.QSTHardware.HReadADCRet(10, 0, vals(0), vals(1))
                     vals(0) = CSng(vals(0) / .DCVGain(0) - qst.Barx2G3Parameters.DCVOffset(0) / 1000.0# - 0.001F * qst.Barx2G3Parameters.ISOAmpOffset(0))
                     vals(1) = CSng(vals(1) / .DCVGain(1) - qst.Barx2G3Parameters.DCVOffset(1) / 1000.0# - 0.001F * qst.Barx2G3Parameters.ISOAmpOffset(1))
@@ -2282,10 +2282,10 @@ Public Class clsPerpTransvVBias
                 save = .MRChannel
 
                 ' record
-                If .TesterConfig <> 1 AndAlso Not qst.Barx2G3Parameters.PinMuxPresent Then .MRChannel = 2
+                If .TesterConfig <> 1 AndAlso Not qst.Barx2G3Parameters.PinMuxPresent Then .MRChannel = MR1MR2
                 If qst.Barx2G3Parameters.PinMuxPresent Then
                     If qst.Barx2G3Parameters.PinMux.State = iPinMuxControl.MuxState.Disconnected Then
-                        .MRChannel = 2
+                        .MRChannel = MR1MR2
                     End If
                 End If
 

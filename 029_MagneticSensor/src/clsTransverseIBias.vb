@@ -2323,11 +2323,11 @@ Public Class clsTransverseIBias
                                 If Not qst.Barx2G3Parameters.ChannelEnabled(0) Then Throw New Exception("Cannot run on CH0 because the channel is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
 
 
-                                qst.QSTHardware.MRChannel = 0
+                                qst.QSTHardware.MRChannel = MR1
                             Case eMRChan.CH1
                                 'existing barx2 check
                                 If Not qst.Barx2G3Parameters.ChannelEnabled(1) Then Throw New Exception("Cannot run on CH1 because the channel is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
-                                qst.QSTHardware.MRChannel = 1
+                                qst.QSTHardware.MRChannel = MR2
 
                             Case eMRChan.Selected
 
@@ -2877,9 +2877,9 @@ Public Class clsTransverseIBias
         Dim SaveCh As Short
         SaveCh = qt.MRChannel
         If Not qt.DualChanMode Then
-            If qt.TesterConfig <> 1 AndAlso Not qst.Barx2G3Parameters.PinMuxPresent Then qt.MRChannel = 2
+            If qt.TesterConfig <> 1 AndAlso Not qst.Barx2G3Parameters.PinMuxPresent Then qt.MRChannel = MR1MR2
 
-            If qst.Barx2G3Parameters.PinMuxPresent AndAlso qst.Barx2G3Parameters.PinMux.State = iPinMuxControl.MuxState.MVX Then qt.MRChannel = 2
+            If qst.Barx2G3Parameters.PinMuxPresent AndAlso qst.Barx2G3Parameters.PinMux.State = iPinMuxControl.MuxState.MVX Then qt.MRChannel = MR1MR2
             qt.TCSplitSetAvg(_Average)
 
             qt.TCSplitCaptureWaveform(tv.pdBufferSub, algStep.Cycle, 1)

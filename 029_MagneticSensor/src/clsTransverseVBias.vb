@@ -1590,13 +1590,13 @@ Public Class clsTransverseVBias
                         Select Case (Me.MRChan)
                             Case (eMRChan.CH0)
                                 If (qst.Barx2G3Parameters.ChannelEnabled(0)) Then
-                                    qst.QSTHardware.MRChannel = 0
+                                    qst.QSTHardware.MRChannel = MR1
                                 Else
                                     Throw New Exception("Cannot run on CH0 because the channel is not enabled. Please check the channel selections in your Wafer Driver." + vbCrLf)
                                 End If
                             Case (eMRChan.CH1)
                                 If (qst.Barx2G3Parameters.ChannelEnabled(1)) Then
-                                    qst.QSTHardware.MRChannel = 1
+                                    qst.QSTHardware.MRChannel = MR2
                                 Else
                                     Throw New Exception("Cannot run on CH1 because the channel is not enabled. Please check the channel selections in your Wafer Driver." + vbCrLf)
                                 End If
@@ -1827,7 +1827,7 @@ Public Class clsTransverseVBias
                 If chan = 2 Then
                     .TCSplitSelectInput(False)
                     Dim savedch As Short = qst.QSTHardware.MRChannel
-                    qst.QSTHardware.MRChannel = 2
+                    qst.QSTHardware.MRChannel = MR1MR2
                     .HReadADCRet(10, 0, MRVal(0), MRVal(1))
                     MRVal(0) = MRVal(0) / .DCVGain(0) - qst.Barx2G3Parameters.DCVOffset(0) / 1000.0# - 0.001F * qst.Barx2G3Parameters.ISOAmpOffset(0)
                     MRVal(1) = MRVal(1) / .DCVGain(1) - qst.Barx2G3Parameters.DCVOffset(1) / 1000.0# - 0.001F * qst.Barx2G3Parameters.ISOAmpOffset(1)
@@ -2432,10 +2432,10 @@ Public Class clsTransverseVBias
 
                 CaptureCh = .MRChannel ' note the channel may be changed while TCSplit is active.
                 If .TesterConfig <> eBrdType.HR3 AndAlso qst.Barx2G3Parameters.PinMuxPresent = False Then
-                    .MRChannel = 2      ' boards are in amp/bar mode for cal and the split must be on this to support the note above
+                    .MRChannel = MR1MR2      ' boards are in amp/bar mode for cal and the split must be on this to support the note above
                 End If
                 If qst.Barx2G3Parameters.PinMuxPresent = True AndAlso qst.Barx2G3Parameters.PinMux.State = 0 Then
-                    .MRChannel = 2      ' boards are in amp/bar mode for cal and the split must be on this to support the note above
+                    .MRChannel = MR1MR2      ' boards are in amp/bar mode for cal and the split must be on this to support the note above
                 End If
 
                 .TCSplitSetAvg(_Average)
