@@ -169,7 +169,7 @@ Public Class clsDCNoise
             QST.Hardware.MRChannel = savMRChannel
             ' Capture uses channel 2 unless the tester is Thin Film. The saved channel is restored
             ' right after the capture.
-            If QST.Hardware.TesterConfig <> CONFIGHSA Then QST.Hardware.MRChannel = 2
+            If QST.Hardware.TesterConfig <> CONFIGHSA Then QST.Hardware.MRChannel = MR1MR2
 
             If DisablePreField = False And Not QST.Hardware.DualChanMode Then
                 QST.Hardware.SetField(0, mvarField)

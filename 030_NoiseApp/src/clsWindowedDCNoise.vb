@@ -353,7 +353,7 @@ Public Class clsWindowedDCNoise
             End If
 
             If QST.QSTHardware.TesterConfig <> 1 Then
-                QST.QSTHardware.MRChannel = 2
+                QST.QSTHardware.MRChannel = MR1MR2
             End If
             SetSampleRate(SampRate, myresult)
             Dim tmp(0) As Double
