@@ -378,7 +378,7 @@ Public Class clsDCSpectrum
                     ' On tester configs 4 and 8 capture switches to MR channel 2 each pass. The
                     ' saved channel is put back before the pulse is extracted.
                     Case 4, 8
-                        qst.QSTHardware.MRChannel = 2
+                        qst.QSTHardware.MRChannel = MR1MR2
                 End Select
 
                 'Use opposite channel to capture waveform
