@@ -406,7 +406,7 @@ Partial Public Class clsAngleIBias
                 ' setting is put back afterwards.
                 SkipHPSave = qstHW.SkipAutoLoGainCal
                 qstHW.SkipAutoLoGainCal = True
-                If qstHW.TesterConfig <> 1 Then
+                If qstHW.TesterConfig <> CONFIGHSA Then
                     ' On configs other than 1 without a pin mux, channel 2 is forced so both
                     ' boxcar voltages are read during the sweep.
                     If Not qst.Barx2G3Parameters.PinMuxPresent Then qstHW.MRChannel = MR1MR2

@@ -389,7 +389,7 @@ Partial Public Class clsAngleVBias
                 ' measured here, but extraction still runs.
                 If Not .DualChanMode Then
                     MR = .MRChannel 'Save the current setup, restore when done
-                    If (.TesterConfig <> 1) AndAlso (Not qst.Barx2G3Parameters.PinMuxPresent) Then
+                    If (.TesterConfig <> CONFIGHSA) AndAlso (Not qst.Barx2G3Parameters.PinMuxPresent) Then
                         .MRChannel = MR1MR2
                     End If
                     Dim a, Psa As Single

@@ -988,7 +988,7 @@ Public Class clsDCNoiseIBias
                 ' Both channels are captured only when CaptureBothChannels is set and the hardware
                 ' is not in dual-channel mode. Tester configuration 1 always captures one channel.
                 DualChanMode = (qst.QuasiParameters.CaptureBothChannels And Not qst.Hardware.DualChanMode)
-                If qst.SystemParameters.TesterConfig = 1 Then DualChanMode = False
+                If qst.SystemParameters.TesterConfig = CONFIGHSA Then DualChanMode = False
 
                 'adding columns
                 With rn.Data.Columns
@@ -1143,7 +1143,7 @@ Public Class clsDCNoiseIBias
                 If RestoreMR Then _Device = eDevices.aux
 
                 If Not qst.QSTHardware.DualChanMode Then
-                    If (qst.QSTHardware.TesterConfig <> 1) AndAlso (Not qst.Barx2G3Parameters.PinMuxPresent) Then
+                    If (qst.QSTHardware.TesterConfig <> CONFIGHSA) AndAlso (Not qst.Barx2G3Parameters.PinMuxPresent) Then
                         ' Without a pin mux, or with the pin mux in 4-channel state, capture runs
                         ' on MRChannel 2. The saved channel is put back after the capture.
                         qst.QSTHardware.MRChannel = MR1MR2

@@ -788,7 +788,7 @@ Public Class clsDCNoiseVBias
             ' Gain-variation correction needs both channels captured in single-channel mode, and
             ' is turned off for tester config 1.
             VariationGainCorr = (qst.QuasiParameters.CaptureBothChannels And qst.Hardware.DualChanMode = False)
-            If qst.SystemParameters.TesterConfig = 1 Then VariationGainCorr = False
+            If qst.SystemParameters.TesterConfig = CONFIGHSA Then VariationGainCorr = False
 
             If qst.Hardware.DualChanMode = False Then
                 BaseAmpNotChan = 0
@@ -929,7 +929,7 @@ Public Class clsDCNoiseVBias
             If isWriter Then _Device = Application.eDevices.aux
 
             If Not qst.QSTHardware.DualChanMode Then
-                If (qst.QSTHardware.TesterConfig <> 1) AndAlso (qst.Barx2G3Parameters.PinMuxPresent = False) Then
+                If (qst.QSTHardware.TesterConfig <> CONFIGHSA) AndAlso (qst.Barx2G3Parameters.PinMuxPresent = False) Then
                     qst.QSTHardware.MRChannel = MR1MR2
                 End If
 

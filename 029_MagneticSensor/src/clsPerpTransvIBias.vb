@@ -2430,7 +2430,7 @@ Public Class clsPerpTransvIBias
             ' On a TesterConfig other than 1 with no pin mux, or with the pin mux in state 0, both
             ' channels are captured by setting MRChannel to 2. The original channel is restored
             ' right after the capture.
-            If hw.TesterConfig <> 1 AndAlso Not qst.Barx2G3Parameters.PinMuxPresent Then hw.MRChannel = MR1MR2
+            If hw.TesterConfig <> CONFIGHSA AndAlso Not qst.Barx2G3Parameters.PinMuxPresent Then hw.MRChannel = MR1MR2
 
             If qst.Barx2G3Parameters.PinMuxPresent AndAlso qst.Barx2G3Parameters.PinMux.State = 0 Then
                 hw.MRChannel = MR1MR2

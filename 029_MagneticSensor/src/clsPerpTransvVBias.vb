@@ -2282,7 +2282,7 @@ Public Class clsPerpTransvVBias
                 save = .MRChannel
 
                 ' record
-                If .TesterConfig <> 1 AndAlso Not qst.Barx2G3Parameters.PinMuxPresent Then .MRChannel = MR1MR2
+                If .TesterConfig <> CONFIGHSA AndAlso Not qst.Barx2G3Parameters.PinMuxPresent Then .MRChannel = MR1MR2
                 If qst.Barx2G3Parameters.PinMuxPresent Then
                     If qst.Barx2G3Parameters.PinMux.State = iPinMuxControl.MuxState.Disconnected Then
                         .MRChannel = MR1MR2

@@ -2877,7 +2877,7 @@ Public Class clsTransverseIBias
         Dim SaveCh As Short
         SaveCh = qt.MRChannel
         If Not qt.DualChanMode Then
-            If qt.TesterConfig <> 1 AndAlso Not qst.Barx2G3Parameters.PinMuxPresent Then qt.MRChannel = MR1MR2
+            If qt.TesterConfig <> CONFIGHSA AndAlso Not qst.Barx2G3Parameters.PinMuxPresent Then qt.MRChannel = MR1MR2
 
             If qst.Barx2G3Parameters.PinMuxPresent AndAlso qst.Barx2G3Parameters.PinMux.State = iPinMuxControl.MuxState.MVX Then qt.MRChannel = MR1MR2
             qt.TCSplitSetAvg(_Average)
