@@ -1047,7 +1047,7 @@ Public Class clsPopcornTest
 
 
                             Select Case QST.Hardware.TesterConfig
-                                Case 1
+                                Case CONFIGHSA
                                     If QST.CurPreampParameters Is Nothing Then Exit Select
                                     ' On tester configuration 1, the start bias goes through
                                     ' ValidateHSABias with the system maximum bias current. Other

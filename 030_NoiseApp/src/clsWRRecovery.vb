@@ -272,7 +272,7 @@ Public Class clsWRRecovery
                 ' On tester configuration 3 the first 60 samples of every record are dropped. The
                 ' x values are cut the same way, so both arrays stay aligned.
                 Select Case QST.QSTHardware.TesterConfig
-                    Case 3
+                    Case CONFIG2XHGA
                         startEvent = 60
                     Case Else
                         startEvent = 0
@@ -345,7 +345,7 @@ Public Class clsWRRecovery
                 End Select
 
                 Select Case QST.QSTHardware.TesterConfig
-                    Case 3
+                    Case CONFIG2XHGA
                         startEvent = 60
                     Case Else
                         startEvent = 0

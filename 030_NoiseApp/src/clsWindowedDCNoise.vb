@@ -255,7 +255,7 @@ Public Class clsWindowedDCNoise
             ' Qualification runs only in production mode on a single channel, and never with
             ' TesterConfig 1.
             qualify = (QST.QuasiParameters.ProductionMode And (Not QST.Hardware.DualChanMode))
-            If QST.SystemParameters.TesterConfig = 1 Then
+            If QST.SystemParameters.TesterConfig = CONFIGHSA Then
                 qualify = False
             End If
 
@@ -352,7 +352,7 @@ Public Class clsWindowedDCNoise
                 ReDim burstbuf(1, mvarSamples + 2, 1)
             End If
 
-            If QST.QSTHardware.TesterConfig <> 1 Then
+            If QST.QSTHardware.TesterConfig <> CONFIGHSA Then
                 QST.QSTHardware.MRChannel = MR1MR2
             End If
             SetSampleRate(SampRate, myresult)
