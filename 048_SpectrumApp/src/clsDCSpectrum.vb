@@ -377,7 +377,7 @@ Public Class clsDCSpectrum
                 Select Case qst.QSTHardware.TesterConfig
                     ' On tester configs 4 and 8 capture switches to MR channel 2 each pass. The
                     ' saved channel is put back before the pulse is extracted.
-                    Case 4, 8
+                    Case CONFIG2XBAR, CONFIG2XBARG3
                         qst.QSTHardware.MRChannel = MR1MR2
                 End Select
 
