@@ -21,10 +21,9 @@ Partial Public Class clsAngleVBias
             Dim ResIn As ResultNet
             Dim RsList As List(Of String)
             Dim j As Short
-            Dim ch As Short = chan
 
 
-            Select Case ch
+            Select Case chan
                 Case 0
                     ResIn = New ResultNet
 

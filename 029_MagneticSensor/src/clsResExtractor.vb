@@ -45,8 +45,7 @@ Public Class clsResExtractor
             ' Channel results carry their label under clsIterator.ParameterName, and a match
             ' needs the exact string, case included.
             If sortest.colResults(i).GetParameter(clsIterator.ParameterName).ToString = ChannelLabel Then
-                Dim rr = sortest.colResults(i)
-                colResults.Add(rr)
+                colResults.Add(sortest.colResults(i))
                 Exit For
             End If
         Next

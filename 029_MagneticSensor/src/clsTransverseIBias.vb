@@ -815,9 +815,8 @@ Public Class clsTransverseIBias
         Dim savedISOMux As Short
         Dim savedMux As Short
         Dim savedADCFlag As Boolean
-        Dim qst2001 = qst.QSTHardware
 
-        If Not qst2001.DualChanMode Then
+        If Not qst.QSTHardware.DualChanMode Then
 			mybarG = qst.Barx2G3Parameters
 
 			ch = qst.QSTHardware.MRChannel
@@ -1273,8 +1272,7 @@ Public Class clsTransverseIBias
             Optional ByVal Restoreparams As Boolean = False, Optional ByVal Bridge As Boolean = False)
 
 
-        Dim qst2001 = qst.QSTHardware
-        If Not qst2001.DualChanMode Then
+        If Not qst.QSTHardware.DualChanMode Then
 
             Dim myBarG As cls2xBarG3
             Dim DACChan As cls2xBarG3.eDACCHAN

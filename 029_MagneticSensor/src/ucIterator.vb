@@ -111,8 +111,7 @@ Public Class ucIterator
         Try
             ' The grid row index is used as the CHList index; with no current row this throws and
             ' is reported.
-            Dim CH As clsMuxState = dataObj.CHList(grdMultiChan.CurrentRow.Index)
-            dataObj.settoCurrent(CH)
+            dataObj.settoCurrent(dataObj.CHList(grdMultiChan.CurrentRow.Index))
             ClsMuxStateBindingSource.ResetBindings(False)
         Catch ex As Exception
             ExceptionHandler("getCurrent", ex, ErrModID)
