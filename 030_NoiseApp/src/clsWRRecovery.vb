@@ -91,10 +91,9 @@ Public Class clsWRRecovery
     Public Property AmpQualify As Boolean
         Get
             'this test always requires amplitude qualification.
-            Dim retval = True
             ' The setter ignores its value, so amplitude qualification is always on and
             ' SetWRRecoveryParams passes True to the synth board.
-            Return retval
+            Return True
         End Get
         Set(value As Boolean)
 
