@@ -655,14 +655,14 @@ Partial Public Class clsAngleIBias
         Dim params As clsTempVar
         params = tempVars
         MeasureV(_DeviceType, params)
-        Dim origDevPorts As Boolean = qst.QSTHardware.SkipFieldinAdjustoffset
+        Dim savedSkipField As Boolean = qst.QSTHardware.SkipFieldinAdjustoffset
         Dim ADCWF As Single = 1
         If Iterator.Enabled And Iterator.invertADC Then ADCWF = -1
         ' The field is skipped during the offset adjust, and the previous setting is put back
         ' afterwards.
         qst.QSTHardware.SkipFieldinAdjustoffset = True
         qst.QSTHardware.AdjustOffsetSmart(2, False)  'for calibrating all 
-        qst.QSTHardware.SkipFieldinAdjustoffset = origDevPorts
+        qst.QSTHardware.SkipFieldinAdjustoffset = savedSkipField
         qst.QSTHardware.HReadAmpDual(100, params.AMR(0), params.AMR(1), UsedMeasureRange < 100)
         params.HGOffset(0) = qst.QSTHardware.GetOffset(0)
         params.HGOffset(1) = qst.QSTHardware.GetOffset(1)

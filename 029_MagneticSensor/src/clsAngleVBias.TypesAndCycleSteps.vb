@@ -376,12 +376,12 @@ Partial Public Class clsAngleVBias
     Private Sub AdjustOffsetMeasurR(ByVal rslt As ResultNet, ByVal tempvars As Object, ByVal stateChanged As Boolean, ByVal rsltIDX As Short, ByVal mux As clsMuxState)
         Dim vars As clsTempVar = CType(tempvars, clsTempVar)
 
-        Dim p = qst.QSTHardware.SkipFieldinAdjustoffset
+        Dim savedSkipField = qst.QSTHardware.SkipFieldinAdjustoffset
         ' The flag is saved and restored around the call so that only this offset adjustment skips
         ' the field.
         qst.QSTHardware.SkipFieldinAdjustoffset = True
         qst.QSTHardware.AdjustOffsetSmart(2S, False)
-        qst.QSTHardware.SkipFieldinAdjustoffset = p
+        qst.QSTHardware.SkipFieldinAdjustoffset = savedSkipField
         qst.QSTHardware.HReadAmpDual(100S, vars.AMR(0), vars.AMR(1), Me.MeasureRange < ISOLowRangeThreshold)
         ' When the bias on a channel is negative, its reading is negated.
         If (qst.QSTHardware.GetBias(0) < 0) Then vars.AMR(0) = vars.AMR(0) * -1

@@ -2264,7 +2264,7 @@ Public Class clsTransverseVBias
 
         Dim SavedCh As Int16 = -1
         Dim tmp1 As Single
-        Dim Resetgains As Boolean
+        Dim savedSkipField As Boolean
         ' In the low range, the current is first read at a wide 1000 range. The range is then set
         ' to 1.25 times that reading and the current is read again. A reading of 0.2 gives a range
         ' of 250.
@@ -2312,10 +2312,10 @@ Public Class clsTransverseVBias
         End If
         ' SkipFieldinAdjustoffset is forced on only for the AdjustOffsetSmart call, then put back
         ' to its previous value.
-        Resetgains = qst.QSTHardware.SkipFieldinAdjustoffset
+        savedSkipField = qst.QSTHardware.SkipFieldinAdjustoffset
         qst.QSTHardware.SkipFieldinAdjustoffset = True
         qst.QSTHardware.AdjustOffsetSmart(2) 'this is required to make sure offsets are reset, no shortcul code in he case when skipfieldinadjuseoffset is TRUE
-        qst.QSTHardware.SkipFieldinAdjustoffset = Resetgains
+        qst.QSTHardware.SkipFieldinAdjustoffset = savedSkipField
         qst.QSTHardware.HReadAmpDual(100, tv.AMR(0), tv.AMR(1), UsedMeasureRange < UTILS.ISOLowRangeThreshold)
         tv.HGOffset(0) = qst.QSTHardware.GetOffset(0)
         tv.HGOffset(1) = qst.QSTHardware.GetOffset(1)
