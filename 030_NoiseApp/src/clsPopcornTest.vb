@@ -1540,7 +1540,7 @@ Public Class clsPopcornTest
         Dim OrigWriteCurrent As Single
         Dim OrigField As Single
         Dim OrigNoWrite As Boolean
-        Dim Sensors As Boolean
+        Dim savedOscSwitch As Boolean
         Dim sa As Boolean
         Dim logit As Boolean
         Dim SWatch2 As New CStopWatchMM
@@ -1563,7 +1563,7 @@ Public Class clsPopcornTest
             OrigField = mvarField
             OrigNoWrite = NoWrite
             Threshold = mvarThreshold
-            Sensors = QST.Hardware.OscSwitch
+            savedOscSwitch = QST.Hardware.OscSwitch
             WriteDuration = mvarWriteDuration
             DelayDuration = mvarDelayDuration
             ReadDuration = mvarReadDuration
@@ -1804,7 +1804,7 @@ Public Class clsPopcornTest
                     mvarWriteCurrent = OrigWriteCurrent
                     mvarField = OrigField
                     NoWrite = OrigNoWrite
-                    QST.Hardware.OscSwitch = Sensors
+                    QST.Hardware.OscSwitch = savedOscSwitch
                     QST.Hardware.SensorsEnabled = True
                     If TestMode = PopTestMode.POPCORNSWEEP Then
                         If (SweepArray(0).GenParameter = PopSweep.SETREGVAL And CBool(SweepArray(0).GenSweepOption)) Or (SweepArray(1).GenParameter = PopSweep.SETREGVAL And CBool(SweepArray(1).GenSweepOption)) Then
