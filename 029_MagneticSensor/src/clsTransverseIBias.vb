@@ -2238,7 +2238,7 @@ Public Class clsTransverseIBias
         Dim i As Short
         Dim amplbuf(1) As Single
         Dim Cbuf(2) As Single
-        Dim BridgeSave As Boolean
+        Dim savedDualChanMode As Boolean
         Dim qst2001 As QST2001Plus
         Dim savedCh As Boolean
         Dim deviceTypeSaved As Application.eDevices
@@ -2284,7 +2284,7 @@ Public Class clsTransverseIBias
 				Cbuf(0) = FieldSplit.StaticFieldX
 				Cbuf(1) = FieldSplit.StaticFieldY
 				Cbuf(2) = FieldSplit.StaticFieldZ
-				BridgeSave = qst2001.DualChanMode
+				savedDualChanMode = qst2001.DualChanMode
 				Try
                     ' CaptureBothChannels is honoured only outside dual-channel mode.
                     Dim CaptureBothChannels As Boolean = qst.QuasiParameters.CaptureBothChannels And Not qst.Hardware.DualChanMode
@@ -2564,7 +2564,7 @@ Public Class clsTransverseIBias
                     If StressNeeedPrecond Then
                         Precond.RunStress2(clsStress.StressMode.strrestoreparams)
                     End If
-                    qst2001.DualChanMode = BridgeSave
+                    qst2001.DualChanMode = savedDualChanMode
                     qst2001.SensorsEnabled = savedCh
                     FieldSplit.StaticFieldX = Cbuf(0)
                     FieldSplit.StaticFieldY = Cbuf(1)
