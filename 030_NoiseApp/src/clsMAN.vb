@@ -811,7 +811,7 @@ Public Class clsMAN
         ' from mvarWriteCurrent.
         Dim WriteCurrent As Single
         Dim threshjump As Single
-        Dim BiasOffDuringWrite As Boolean
+        Dim savedDualChanMode As Boolean
         Dim OldOscSwitch As Boolean
         Dim HardwareSaved As Boolean
         Try
@@ -826,9 +826,9 @@ Public Class clsMAN
             If Not ValidateTestParameters() Then Exit Sub
             HardwareSaved = True
 
-            ' DualChanMode is saved in BiasOffDuringWrite and forced off for the run; the Finally
+            ' DualChanMode is saved in savedDualChanMode and forced off for the run; the Finally
             ' block restores it.
-            BiasOffDuringWrite = QST.Hardware.DualChanMode
+            savedDualChanMode = QST.Hardware.DualChanMode
             QST.Hardware.DualChanMode = False
 
             ' Waits for the preheat timer while keeping the UI responsive.
@@ -929,7 +929,7 @@ Public Class clsMAN
             If HardwareSaved Then
                 PreConditioning.RunStress(2)
 
-                QST.Hardware.DualChanMode = BiasOffDuringWrite
+                QST.Hardware.DualChanMode = savedDualChanMode
 
                 Popcrn.ClampDelay = 0
 

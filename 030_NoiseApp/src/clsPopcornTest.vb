@@ -1541,8 +1541,8 @@ Public Class clsPopcornTest
         Dim OrigField As Single
         Dim OrigNoWrite As Boolean
         Dim savedOscSwitch As Boolean
-        Dim sa As Boolean
-        Dim logit As Boolean
+        Dim savedDualChanMode As Boolean
+        Dim savedSystemChanged As Boolean
         Dim SWatch2 As New CStopWatchMM
         Dim ocyc As Short
         Dim step0MaxSw1, step0MaxSw2 As Single
@@ -1577,8 +1577,8 @@ Public Class clsPopcornTest
 
                 ' A validation failure leaves through Finally, which still restores hardware
                 ' state.
-                logit = QST.SystemParameters.SystemChanged
-                sa = QST.Hardware.DualChanMode
+                savedSystemChanged = QST.SystemParameters.SystemChanged
+                savedDualChanMode = QST.Hardware.DualChanMode
                 QST.CustomStressParameters.StoreCustomStressParameters(lStressParamLayer)
                 If Not ValidateTestParameters() Then Exit Sub
                 QST.Hardware.DualChanMode = False
@@ -1767,7 +1767,7 @@ Public Class clsPopcornTest
                 RaiseNewDataAvailable(colResults.Count, 0, -1, 0)
 
                 RaiseNewResultsAvailable(New Integer(0) {})
-                QST.SystemParameters.SystemChanged = logit
+                QST.SystemParameters.SystemChanged = savedSystemChanged
 
                 ' Results are logged only when the run was not aborted and production mode is off.
                 If Not AbortTest Then
@@ -1786,7 +1786,7 @@ Public Class clsPopcornTest
                     QST.CustomStressParameters.RestoreCustomStressParameters(lStressParamLayer)
 
                     QST.Hardware.PreampABHV(True)
-                    QST.Hardware.DualChanMode = sa
+                    QST.Hardware.DualChanMode = savedDualChanMode
                     Popcrn.ClampDelay = 0
                     QST.Hardware.SetBias(QST.Hardware.MRChannel, ReadBias)
 
@@ -1816,7 +1816,7 @@ Public Class clsPopcornTest
                         End If
                     End If
 
-                    QST.SystemParameters.SystemChanged = logit
+                    QST.SystemParameters.SystemChanged = savedSystemChanged
 
                 Catch ex As Exception
                     ExceptionHandler("RunTest2", ex, ErrModID)

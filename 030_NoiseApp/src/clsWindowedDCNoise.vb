@@ -220,7 +220,7 @@ Public Class clsWindowedDCNoise
         Dim dat() As Double
         Dim mysmallwindow() As Double
         Dim iMaxPts As Short
-        Dim WinCount As Short
+        Dim savedMRChannel As Short
         Dim PreFieldAmplitude As Single
         Dim PreAmp As Double
         ' Static, so it keeps its value between runs. In dual-channel mode it is not reset, and
@@ -299,7 +299,7 @@ Public Class clsWindowedDCNoise
             PreFieldAmplitude = QST.Hardware.GetField(0)
             ' Holds the channel selection to restore after capture, here and in Finally, because
             ' MRChannel is switched to 2 for the burst.
-            WinCount = QST.Hardware.MRChannel
+            savedMRChannel = QST.Hardware.MRChannel
             stateSaved = True
             Stress.RunStress(3)
             Do While (QST.GetMainModNew.tmrPreHeatEnabled)
@@ -315,7 +315,7 @@ Public Class clsWindowedDCNoise
             Do
                 QST.QSTHardware.ADCSaturatedFlag = False
                 QST.Hardware.SetField(0, PreFieldAmplitude)
-                QST.Hardware.MRChannel = WinCount
+                QST.Hardware.MRChannel = savedMRChannel
                 adjoffsets(0) = QST.QSTHardware.GetOffset(0) ' make sure we have offsets for AMR if we are NOT in dual chan mode
                 adjoffsets(1) = QST.QSTHardware.GetOffset(1) ' make sure we have offsets for GMR
                 retryOffsets = False
@@ -360,7 +360,7 @@ Public Class clsWindowedDCNoise
             QST.Hardware.GenerateLevel(tmp, mvarSamples + 1, mvarField, QST.QuasiParameters.GetFieldPolarity(QST.QuasiParameters.CurrentHead))
             QST.Hardware.CaptureBurst2(tmp, segments, burstbuf)
 
-            QST.Hardware.MRChannel = WinCount
+            QST.Hardware.MRChannel = savedMRChannel
             Dim tmploop(0) As Double
             QST.Hardware.ExtractPulse(tmploop, segments, burstbuf)
 
@@ -432,7 +432,7 @@ Public Class clsWindowedDCNoise
             If stressStarted Then Stress.RunStress(2)
             If stateSaved Then
                 QST.Hardware.SetField(0, PreFieldAmplitude)
-                QST.Hardware.MRChannel = WinCount
+                QST.Hardware.MRChannel = savedMRChannel
             End If
             QST.QstStatus.Progress = 0
 
