@@ -617,7 +617,7 @@ Public Class clsPerpTransvIBias
 
         Dim maxf1, maxf2, maxp1, maxp2, HSlope12, ResVal, ResVal12, CurVal, HO1 As Double
         Dim ampMax, ampMin, maxhyst, BJumpVal, bjPerc As Double
-        Dim DrRmin, DrRavg, RavgVal, MRRes, MeanAmp1, lbias As Double
+        Dim drrPct, drrMinPct, drrAvgPct, MRRes, MeanAmp1, lbias As Double
         Dim pkpk As Single
         Dim MaxHystIdx, BJumpIdx, Index, MaxF1Idx As Integer
         Dim AbsZipIdx1, AbsZipIdx2, tmpidx As Integer
@@ -764,7 +764,7 @@ Public Class clsPerpTransvIBias
                 ResultDefs.AddNativeResult(rslt, myNV.BJumpAt, CStr(Math.Round(maxf2, 3)), cyc)
             End If
 
-            If _IBias = 0 Then DrRmin = 0
+            If _IBias = 0 Then drrPct = 0
             ' Zero bias would divide by zero, so 1e-6 and 1e6 stand in to keep the ratios finite.
             If _IBias = 0 Then
                 lbias = 0.000001
@@ -776,29 +776,29 @@ Public Class clsPerpTransvIBias
             ' The ratio formulas differ per AmpUnits because ampMax and ampMin are in uV, mV or Ohm. In
             ' the uV branch the curve values are multiplied by 0.001 to match MRV, which is in mV.
             If _AmpUnits = UnitsEnum.uV Then
-                If MRRes <> 0 Then DrRmin = 100 * RemoveBleedOff(pkpk * 0.001F / lbias) / MRRes
-                DrRavg = CSng(100 * (0.001 * ampMax - _
+                If MRRes <> 0 Then drrPct = 100 * RemoveBleedOff(pkpk * 0.001F / lbias) / MRRes
+                drrMinPct = CSng(100 * (0.001 * ampMax - _
                                 0.001 * ampMin) / _
                                 (0.001 * ampMin + tv.MRV(curchan)))
 
-                RavgVal = CSng(LowRangeThreshold * pkpk / ((ampMax + ampMin) / 2 + 1000 * tv.MRV(curchan)))
+                drrAvgPct = CSng(LowRangeThreshold * pkpk / ((ampMax + ampMin) / 2 + 1000 * tv.MRV(curchan)))
 
             ElseIf _AmpUnits = UnitsEnum.mV Then
-                If MRRes <> 0 Then DrRmin = 100 * RemoveBleedOff(pkpk / lbias) / MRRes
+                If MRRes <> 0 Then drrPct = 100 * RemoveBleedOff(pkpk / lbias) / MRRes
 
-                DrRavg = CSng(100 * (ampMax - ampMin) / ampMin)
+                drrMinPct = CSng(100 * (ampMax - ampMin) / ampMin)
 
-                RavgVal = CSng(LowRangeThreshold * pkpk / ((ampMax + ampMin) / 2))
+                drrAvgPct = CSng(LowRangeThreshold * pkpk / ((ampMax + ampMin) / 2))
 
             ElseIf _AmpUnits = UnitsEnum.Ohm Then
-                If MRRes <> 0 Then DrRmin = 100 * RemoveBleedOff(pkpk / MRRes)
-                DrRavg = 100 * (pkpk / ampMin)
-                RavgVal = LowRangeThreshold * pkpk / ((ampMax + ampMin) / 2)
+                If MRRes <> 0 Then drrPct = 100 * RemoveBleedOff(pkpk / MRRes)
+                drrMinPct = 100 * (pkpk / ampMin)
+                drrAvgPct = LowRangeThreshold * pkpk / ((ampMax + ampMin) / 2)
             End If
 
-            ResultDefs.AddNativeResult(rslt, myNV.Drr, CStr(DrRmin), cyc)
-            ResultDefs.AddNativeResult(rslt, myNV.DrRmin, CStr(DrRavg), cyc)
-            ResultDefs.AddNativeResult(rslt, myNV.DrRavg, CStr(RavgVal), cyc)
+            ResultDefs.AddNativeResult(rslt, myNV.Drr, CStr(drrPct), cyc)
+            ResultDefs.AddNativeResult(rslt, myNV.DrRmin, CStr(drrMinPct), cyc)
+            ResultDefs.AddNativeResult(rslt, myNV.DrRavg, CStr(drrAvgPct), cyc)
             ResultDefs.AddNativeResult(rslt, myNV.MeanAmp, CStr(Math.Round((ampMax + ampMin) / 2, 3)), cyc)
             MeanAmp1 = (ampMax + ampMin) / 2
 
@@ -1557,7 +1557,7 @@ Public Class clsPerpTransvIBias
     Private Sub CalcSubset(ByRef rslt As ResultNet, ByRef Func As String, ByRef FuncArg As String, ByRef usrPrefix As String,
         ByRef fBuf2() As Double, ByVal tv As clsTempVar)
 
-        Dim pctArea1, pctArea2, PkpK2, DrRmin, DrRVal, DeMax2, MaxHyst2, MaxDelta1, MaxDelta2 As Double
+        Dim pctArea1, pctArea2, asymPct, hystArea, DrRVal, DeMax2, MaxHyst2, MaxDelta1, MaxDelta2 As Double
         Dim subFBuf(), subVBuf(), revVBuf(), arrHyst(), arrAbsHyst() As Double
         Dim MeasAmpMicroV, MRRes As Single
         Dim maxf1, MeanAmp, AsymPoint, AsymSum As Double
@@ -1629,8 +1629,8 @@ Public Class clsPerpTransvIBias
             AsymSum = Math.Abs(posHalf - AsymPoint) + Math.Abs(negHalf - AsymPoint)
             ' Same asymmetry formula as the native result, with AsymPoint as the reference; it is
             ' 0 when AsymSum is 0.
-            If AsymSum <> 0 Then PkpK2 = ((Math.Abs(posHalf - AsymPoint) - Math.Abs(negHalf - AsymPoint)) / AsymSum) * 100
-            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.AsymPerc, CStr(Math.Round(PkpK2, 3)), cycle, True)
+            If AsymSum <> 0 Then asymPct = ((Math.Abs(posHalf - AsymPoint) - Math.Abs(negHalf - AsymPoint)) / AsymSum) * 100
+            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.AsymPerc, CStr(Math.Round(asymPct, 3)), cycle, True)
 
             subFBuf = gFrCW.Subset1D(arrFBuf, BrkIn(0), DiffCount)
             subVBuf = gFrCW.Subset1D(arrVoltBuf, BrkIn(0), DiffCount)
@@ -1639,11 +1639,11 @@ Public Class clsPerpTransvIBias
             arrAbsHyst = gFrCW.SubArray(subVBuf, revVBuf)
             arrAbsHyst = gFrCW.AbsArray(arrAbsHyst)
             'What is below is a way to calculate area under curves.
-            DrRmin = 0
+            hystArea = 0
             For BreakIdx = 1 To arrAbsHyst.GetUpperBound(0) - 1
-                DrRmin += arrAbsHyst(BreakIdx) * (subFBuf(BreakIdx) - subFBuf(BreakIdx - 1))
+                hystArea += arrAbsHyst(BreakIdx) * (subFBuf(BreakIdx) - subFBuf(BreakIdx - 1))
             Next BreakIdx
-            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Hyst, CStr(Math.Round(DrRmin, 3)), cycle, True)
+            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Hyst, CStr(Math.Round(hystArea, 3)), cycle, True)
 
             arrHyst = gFrCW.AddArray(subVBuf, revVBuf)
             arrHyst = gFrCW.LinEvArray(arrHyst, 1.0# / 2.0#, -negHalf)
@@ -1651,7 +1651,7 @@ Public Class clsPerpTransvIBias
             For BreakIdx = 1 To arrAbsHyst.GetUpperBound(0) - 1
                 MeanAmp += Math.Abs(arrHyst(BreakIdx)) * (subFBuf(BreakIdx) - subFBuf(BreakIdx - 1))
             Next BreakIdx
-            If MeanAmp <> 0 Then pctArea2 = (DrRmin / MeanAmp) * 100 Else pctArea2 = 0
+            If MeanAmp <> 0 Then pctArea2 = (hystArea / MeanAmp) * 100 Else pctArea2 = 0
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.HystP, CStr(Math.Round(pctArea2, 3)), cycle, True)
             ReDim deltarr(subVBuf.GetUpperBound(0))
 
