@@ -549,10 +549,10 @@ Partial Public Class clsAngleIBias
     Private Sub CalcTransferNew(ByVal rslt As ResultNet, ByRef fBuf() As Double, ByVal tv As clsTempVar)
         'CALCULATE THE FOLLOWING PARAMETERS--DATA IS IN UNPACKED Tc IN ARRAYS FIELDVAL AND VOLTVAL
         Dim Index, Index2, axesBounds As Integer
-        Dim FrAmpMin, FrAmpMax, DRR, drrMin, DrPkPos, hcD, hmax As Double
-        Dim PkpKAmp, MeanAmp, origin, PkPkAsymmetry, PositiveEr, asymDenom As Double
+        Dim FrAmpMin, FrAmpMax, DRR, drrMin, bjVal, hystPct, hmax As Double
+        Dim PkpKAmp, MeanAmp, origin, PkPkAsymmetry, bjPct, asymDenom As Double
         Dim MaxHcInd, idxArR As Integer
-        Dim HmaxLoc, FR2, jumpVal, drPkMax As Double
+        Dim HmaxLoc, bjField, jumpVal, drPkMax As Double
         Dim cat(), up(), down(), absXYArray(), diffArray(), jumpAbs(), VoltJump() As Double
         Dim FieldVals(), voltVal() As Double
         Dim val1, val2 As Double
@@ -646,11 +646,11 @@ Partial Public Class clsAngleIBias
                     Sigma += Math.Abs(diffArray(Index2)) * (cat(Index2) - cat(Index2 - 1))
                 Next
                 If Sigma <> 0 Then
-                    hcD = area / Sigma * 100
+                    hystPct = area / Sigma * 100
                 Else
-                    hcD = 0.0!
+                    hystPct = 0.0!
                 End If
-                ResultDefs.AddNativeResult(rslt, myNV.HystPerc, CStr(Math.Round(hcD, 3)), myCycle)
+                ResultDefs.AddNativeResult(rslt, myNV.HystPerc, CStr(Math.Round(hystPct, 3)), myCycle)
 
             End If
 
@@ -686,18 +686,18 @@ Partial Public Class clsAngleIBias
                 Next
                 jumpAbs = gFrCW.AbsArray(VoltJump)
                 gFrCW.MaxMin1D(jumpAbs, drPkMax, idxArR, 0, 0, 0, -1)
-                DrPkPos = drPkMax
-                FR2 = FieldVals(idxArR)
+                bjVal = drPkMax
+                bjField = FieldVals(idxArR)
                 If PkpKAmp > 0 Then
                     ' The jump is given as a percentage of peak-to-peak, and as 0 when
                     ' peak-to-peak is not positive.
-                    PositiveEr = DrPkPos * 100 / PkpKAmp
+                    bjPct = bjVal * 100 / PkpKAmp
                 Else
-                    PositiveEr = 0.0!
+                    bjPct = 0.0!
                 End If
-                ResultDefs.AddNativeResult(rslt, myNV.BJump, CStr(Math.Round(DrPkPos, 3)), myCycle)
-                ResultDefs.AddNativeResult(rslt, myNV.BJumpPerc, CStr(Math.Round(PositiveEr, 3)), myCycle)
-                ResultDefs.AddNativeResult(rslt, myNV.BJumpAt, CStr(Math.Round(FR2, 3)), myCycle)
+                ResultDefs.AddNativeResult(rslt, myNV.BJump, CStr(Math.Round(bjVal, 3)), myCycle)
+                ResultDefs.AddNativeResult(rslt, myNV.BJumpPerc, CStr(Math.Round(bjPct, 3)), myCycle)
+                ResultDefs.AddNativeResult(rslt, myNV.BJumpAt, CStr(Math.Round(bjField, 3)), myCycle)
 
             End If
 

@@ -615,7 +615,7 @@ Public Class clsPerpTransvIBias
                    ByRef fBuf() As Double,
                    ByVal tv As clsTempVar)
 
-        Dim maxf1, maxf2, maxp1, maxp2, HSlope12, ResVal, ResVal12, CurVal, HO1 As Double
+        Dim maxHystField, bjField, pkpkAsymPct, hystRatioPct, hystIntegral, ResVal, ResVal12, CurVal, HO1 As Double
         Dim ampMax, ampMin, maxhyst, BJumpVal, bjPerc As Double
         Dim drrPct, drrMinPct, drrAvgPct, MRRes, MeanAmp1, lbias As Double
         Dim pkpk As Single
@@ -679,11 +679,11 @@ Public Class clsPerpTransvIBias
             ResVal12 = Math.Abs(ampMax - CurVal) + Math.Abs(ampMin - CurVal)
 
             If ResVal12 <> 0 Then
-                maxp1 = ((Math.Abs(ampMax - CurVal) - Math.Abs(ampMin - CurVal)) _
+                pkpkAsymPct = ((Math.Abs(ampMax - CurVal) - Math.Abs(ampMin - CurVal)) _
                                   / ResVal12) * 100
             End If
 
-            ResultDefs.AddNativeResult(rslt, myNV.PkPkAsym, CStr(Math.Round(maxp1, 3)), cyc)
+            ResultDefs.AddNativeResult(rslt, myNV.PkPkAsym, CStr(Math.Round(pkpkAsymPct, 3)), cyc)
 
             ' This list includes MaxHyst and MaxHystAt because the next block reuses DeltaV2 built
             ' here. Keep both name lists in step, or DeltaV2 is Nothing when that block runs.
@@ -695,15 +695,15 @@ Public Class clsPerpTransvIBias
                 v22 = gFrCW.Reverse1D(gFrCW.Subset1D(rebVBuf, MaxF1Idx + 1, MaxF1Idx + 1))
                 DeltaV2 = gFrCW.SubArray(v21, v22)
                 DeltaV2 = gFrCW.AbsArray(DeltaV2)
-                HSlope12 = 0
+                hystIntegral = 0
 
                 ' Rectangle sum of |forward - reverse| times the field step; index 0 and the last
                 ' point add nothing. The unit is Oe times AmpUnits, which matches the label
                 ' CheckUnits gives Hyst.
                 For Index = 1 To DeltaV2.GetUpperBound(0) - 1
-                    HSlope12 = HSlope12 + DeltaV2(Index) * (a1(Index) - a1(Index - 1))
+                    hystIntegral = hystIntegral + DeltaV2(Index) * (a1(Index) - a1(Index - 1))
                 Next Index
-                ResultDefs.AddNativeResult(rslt, myNV.Hyst, CStr(Math.Round(HSlope12, 3)), cyc)
+                ResultDefs.AddNativeResult(rslt, myNV.Hyst, CStr(Math.Round(hystIntegral, 3)), cyc)
                 arrAvg = gFrCW.AddArray(v21, v22)
                 arrAvg = gFrCW.LinEvArray(arrAvg, 0.5, -ampMin)
 
@@ -713,19 +713,19 @@ Public Class clsPerpTransvIBias
                 Next Index
                 ' Percent of the area under the averaged curve, or 0 when that area is zero.
                 If ResVal <> 0 Then
-                    maxp2 = (HSlope12 / ResVal) * 100
+                    hystRatioPct = (hystIntegral / ResVal) * 100
                 Else
-                    maxp2 = 0
+                    hystRatioPct = 0
                 End If
-                ResultDefs.AddNativeResult(rslt, myNV.HystPerc, CStr(Math.Round(maxp2, 3)), cyc)
+                ResultDefs.AddNativeResult(rslt, myNV.HystPerc, CStr(Math.Round(hystRatioPct, 3)), cyc)
             End If
             If ResultDefs.NativeResultsEnabled(New String() {myNV.MaxHyst, myNV.MaxHystAt}) Then
                 gFrCW.MaxMin1D(DeltaV2, maxhyst, MaxHystIdx, 0, 0, 0, -1)
                 ' MaxHystIdx indexes the forward half, so the field is taken from the forward part
                 ' of rebFBuf.
-                maxf1 = rebFBuf(MaxHystIdx)
+                maxHystField = rebFBuf(MaxHystIdx)
                 ResultDefs.AddNativeResult(rslt, myNV.MaxHyst, maxhyst.ToString("F3"), cyc)
-                ResultDefs.AddNativeResult(rslt, myNV.MaxHystAt, CStr(Math.Round(maxf1, 2)), cyc)
+                ResultDefs.AddNativeResult(rslt, myNV.MaxHystAt, CStr(Math.Round(maxHystField, 2)), cyc)
             End If
 
             If ResultDefs.NativeResultsEnabled(New String() {myNV.BJump, myNV.BJumpAt, myNV.BJumpPerc}) Then
@@ -748,7 +748,7 @@ Public Class clsPerpTransvIBias
 
                 AbsdelV = gFrCW.AbsArray(DeltaV)
                 gFrCW.MaxMin1D(AbsdelV, BJumpVal, BJumpIdx, 0, 0, 0, -1)
-                maxf2 = rebFBuf(BJumpIdx)
+                bjField = rebFBuf(BJumpIdx)
 
                 ' Percent of peak-to-peak. A flat curve reports 0 instead of dividing by zero.
                 If pkpk > 0 Then
@@ -761,7 +761,7 @@ Public Class clsPerpTransvIBias
 
                 ResultDefs.AddNativeResult(rslt, myNV.BJumpPerc, CStr(Math.Round(bjPerc, 3)), cyc)
 
-                ResultDefs.AddNativeResult(rslt, myNV.BJumpAt, CStr(Math.Round(maxf2, 3)), cyc)
+                ResultDefs.AddNativeResult(rslt, myNV.BJumpAt, CStr(Math.Round(bjField, 3)), cyc)
             End If
 
             If _IBias = 0 Then drrPct = 0
