@@ -39,7 +39,7 @@ Partial Public Class clsAngleVBias
         Dim Index2 As Integer
 
         Dim NumPts As Integer
-        Dim tIndex As Integer, FwhtMid As Double, tDanResVoltRmin As Double
+        Dim tIndex As Integer, FwhtMid As Double, drrMinPct As Double
         Dim currentCycle As Short
         currentCycle = algStep.Cycle
 
@@ -195,23 +195,23 @@ Partial Public Class clsAngleVBias
                     ' values.
                     If _AmpUnits = 0 Then           'ohms
                         HrrPct = 100 * RemoveBleedOff(tv.MRV(pA) / (tv.MRI(pA) + MinValue * 0.001F) - tv.MRV(pA) / (tv.MRI(pA) + MaxVal * 0.001F)) / HrrPctRmin
-                        tDanResVoltRmin = 100 * RemoveBleedOff(tv.MRV(pA) / (tv.MRI(pA) + MinValue * 0.001) - tv.MRV(pA) / (tv.MRI(pA) + MaxVal * 0.001F)) / RemoveBleedOff(tv.MRV(pA) / (tv.MRI(pA) + 0.001F * MaxVal))
+                        drrMinPct = 100 * RemoveBleedOff(tv.MRV(pA) / (tv.MRI(pA) + MinValue * 0.001) - tv.MRV(pA) / (tv.MRI(pA) + MaxVal * 0.001F)) / RemoveBleedOff(tv.MRV(pA) / (tv.MRI(pA) + 0.001F * MaxVal))
                     ElseIf _AmpUnits = UnitsEnum.uV Then                  'uV
                         HrrPct = 100 * RemoveBleedOff(PeakValue * 0.001 / tv.MRI(pA)) / HrrPctRmin
-                        tDanResVoltRmin = 100 * RemoveBleedOff(0.001 * MaxVal - 0.001 * MinValue) / RemoveBleedOff(0.001F * MinValue + tv.MRV(pA))
+                        drrMinPct = 100 * RemoveBleedOff(0.001 * MaxVal - 0.001 * MinValue) / RemoveBleedOff(0.001F * MinValue + tv.MRV(pA))
                     ElseIf _AmpUnits = UnitsEnum.mV Or _AmpUnits = UnitsEnum.mV4Pt Then     'mV
                         HrrPct = 100 * (RemoveBleedOff(MaxVal / tv.MRI(pA)) - RemoveBleedOff(MinValue / tv.MRI(pA))) / HrrPctRmin
                         ' Example: Max 12, Min 10 gives 20. A zero minimum gives an infinite or
                         ' NaN Double rather than an exception.
-                        tDanResVoltRmin = 100 * (MaxVal - MinValue) / MinValue
+                        drrMinPct = 100 * (MaxVal - MinValue) / MinValue
                     ElseIf _AmpUnits = UnitsEnum.Ohm Then             'ohms
                         HrrPct = 100 * (RemoveBleedOff(PeakValue) / HrrPctRmin)
-                        tDanResVoltRmin = 100 * (PeakValue / MinValue)
+                        drrMinPct = 100 * (PeakValue / MinValue)
                     End If
 
                     If tv.MRI(pA) = 0 Then HrrPct = 0
                     ResultDefs.AddNativeResult(rslt, myNVdual.Drr_0, HrrPct, currentCycle)
-                    ResultDefs.AddNativeResult(rslt, myNVdual.DrRmin_0, tDanResVoltRmin, currentCycle)
+                    ResultDefs.AddNativeResult(rslt, myNVdual.DrRmin_0, drrMinPct, currentCycle)
                     ResultDefs.AddNativeResult(rslt, myNVdual.MeanAmp_0, Math.Round((MaxVal + MinValue) / 2, 3), currentCycle)
 
                     MeanAmp = (MaxVal + MinValue) / 2
@@ -376,21 +376,21 @@ Partial Public Class clsAngleVBias
 
                     If _AmpUnits = 0 Then           'ohms
                         HrrPct = 100 * RemoveBleedOff(tv.MRV(pB) / (tv.MRI(pB) + MinValue * 0.001F) - tv.MRV(pB) / (tv.MRI(pB) + MaxVal * 0.001F)) / HrrPctRmin
-                        tDanResVoltRmin = 100 * RemoveBleedOff(tv.MRV(pB) / (tv.MRI(pB) + MinValue * 0.001) - tv.MRV(pB) / (tv.MRI(pB) + MaxVal * 0.001F)) / RemoveBleedOff(tv.MRV(pB) / (tv.MRI(pB) + 0.001F * MaxVal))
+                        drrMinPct = 100 * RemoveBleedOff(tv.MRV(pB) / (tv.MRI(pB) + MinValue * 0.001) - tv.MRV(pB) / (tv.MRI(pB) + MaxVal * 0.001F)) / RemoveBleedOff(tv.MRV(pB) / (tv.MRI(pB) + 0.001F * MaxVal))
                     ElseIf _AmpUnits = UnitsEnum.uV Then                  'uV
                         HrrPct = 100 * RemoveBleedOff(PeakValue * 0.001 / tv.MRI(pB)) / HrrPctRmin
-                        tDanResVoltRmin = 100 * RemoveBleedOff(0.001 * MaxVal - 0.001 * MinValue) / RemoveBleedOff(0.001F * MinValue + tv.MRV(pB))
+                        drrMinPct = 100 * RemoveBleedOff(0.001 * MaxVal - 0.001 * MinValue) / RemoveBleedOff(0.001F * MinValue + tv.MRV(pB))
                     ElseIf _AmpUnits = UnitsEnum.mV Or _AmpUnits = UnitsEnum.mV4Pt Then     'mV
                         HrrPct = 100 * (RemoveBleedOff(MaxVal / tv.MRI(pB)) - RemoveBleedOff(MinValue / tv.MRI(pB))) / HrrPctRmin
-                        tDanResVoltRmin = 100 * (MaxVal - MinValue) / MinValue
+                        drrMinPct = 100 * (MaxVal - MinValue) / MinValue
                     ElseIf _AmpUnits = UnitsEnum.Ohm Then             'ohms
                         HrrPct = 100 * (RemoveBleedOff(PeakValue) / HrrPctRmin)
-                        tDanResVoltRmin = 100 * (PeakValue / MinValue)
+                        drrMinPct = 100 * (PeakValue / MinValue)
                     End If
 
                     If tv.MRI(pB) = 0 Then HrrPct = 0
                     ResultDefs.AddNativeResult(rslt, myNVdual.Drr_1, HrrPct, currentCycle)
-                    ResultDefs.AddNativeResult(rslt, myNVdual.DrRmin_1, tDanResVoltRmin, currentCycle)
+                    ResultDefs.AddNativeResult(rslt, myNVdual.DrRmin_1, drrMinPct, currentCycle)
                     ResultDefs.AddNativeResult(rslt, myNVdual.MeanAmp_1, Math.Round((MaxVal + MinValue) / 2, 3), currentCycle)
 
                     MeanAmp = (MaxVal + MinValue) / 2

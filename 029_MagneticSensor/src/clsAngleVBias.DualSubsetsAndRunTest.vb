@@ -248,7 +248,7 @@ Partial Public Class clsAngleVBias
         Dim fwdDeg As Double()
         Dim revDeg As Double()
 
-        Dim singleValue As Double
+        Dim fwdMin As Double
 
         Dim FwdBJ As Double
         Dim FwdBJAt As Int32
@@ -304,10 +304,10 @@ Partial Public Class clsAngleVBias
             fwdVolt = gFrCW.Subset1D(tmpBufVolt, arrHS(0), diffHE)
             fwdDeg = gFrCW.Subset1D(tmpBufXTalk, arrHS(0), diffHE)
             revDeg = gFrCW.Reverse1D(gFrCW.Subset1D(tmpBufXTalk, arrHS(1), diffHE))
-            gFrCW.MaxMin1D(fwdDeg, FwdBJ, FwdBJAt, singleValue, fwdMinAt, 0, -1)
+            gFrCW.MaxMin1D(fwdDeg, FwdBJ, FwdBJAt, fwdMin, fwdMinAt, 0, -1)
             AddUserResult(rslt, Func, usrPrefix, myURExtremas.ForwMax, CStr(Math.Round(FwdBJ, 2)), cycleNum, True)
             AddUserResult(rslt, Func, usrPrefix, myURExtremas.ForwMaxAt, fwdVolt(FwdBJAt).ToString("F2"), cycleNum, True)
-            AddUserResult(rslt, Func, usrPrefix, myURExtremas.ForwMin, CStr(Math.Round(singleValue, 2)), cycleNum, True)
+            AddUserResult(rslt, Func, usrPrefix, myURExtremas.ForwMin, CStr(Math.Round(fwdMin, 2)), cycleNum, True)
             AddUserResult(rslt, Func, usrPrefix, myURExtremas.ForwMinAt, fwdVolt(fwdMinAt).ToString("F2"), cycleNum, True)
 
             ' Reverse extremes are located through fwdVolt because revDeg was reversed onto the

@@ -516,7 +516,7 @@ Public Class clsTransverseVBias
     Private Sub CalcTransferNew(rslt As Quasi97.ResultNet, ByRef fBuf() As Double, tv As clsTempVar)
         Dim CurChanEnab As Short = qst.QSTHardware.MRChannel
         Dim AvgHOffs As Double, BJ As Double, BJPerc As Double, BJAt As Double
-        Dim EP As Double, DrRminVal As Double
+        Dim drrPct As Double, DrRminVal As Double
         Dim maxIdx, minIdx As Integer
         Dim mv As Double, mp As Double
         Dim ForwardField() As Double = Nothing, InterLeavedVoltage() As Double = Nothing
@@ -652,31 +652,31 @@ Public Class clsTransverseVBias
             End If
 
             If tv.MRI(CurChanEnab) = 0 Then
-                EP = 0
+                drrPct = 0
             End If
 
-            ' EP and DrRmin depend on AmpUnits. If any of these divisions throws, both keep their
+            ' drrPct and DrRmin depend on AmpUnits. If any of these divisions throws, both keep their
             ' previous values, which are 0 unless the current is zero.
             Try
                 Dim Rval As Single = RemoveBleedOff(tv.MRV(CurChanEnab) / (tv.MRI(CurChanEnab)))
 
                 If _AmpUnits = UnitsEnum.uA Then
-                    EP = 100.0 * RemoveBleedOff(tv.MRV(CurChanEnab) / (tv.MRI(CurChanEnab) + Miny * 0.001) - tv.MRV(CurChanEnab) / (tv.MRI(CurChanEnab) + Maxy * 0.001)) / Rval
+                    drrPct = 100.0 * RemoveBleedOff(tv.MRV(CurChanEnab) / (tv.MRI(CurChanEnab) + Miny * 0.001) - tv.MRV(CurChanEnab) / (tv.MRI(CurChanEnab) + Maxy * 0.001)) / Rval
                     DrRminVal = 100.0 * RemoveBleedOff(tv.MRV(CurChanEnab) / (tv.MRI(CurChanEnab) + Miny * 0.001) - tv.MRV(CurChanEnab) / (tv.MRI(CurChanEnab) + Maxy * 0.001)) / RemoveBleedOff(tv.MRV(CurChanEnab) / (tv.MRI(CurChanEnab) + 0.001 * Maxy))
                 ElseIf _AmpUnits = UnitsEnum.uV Then
-                    EP = 100.0 * RemoveBleedOff(mv * 0.001 / tv.MRI(CurChanEnab)) / Rval
+                    drrPct = 100.0 * RemoveBleedOff(mv * 0.001 / tv.MRI(CurChanEnab)) / Rval
                     DrRminVal = 100.0 * (0.001 * Maxy - 0.001 * Miny) / (0.001 * Miny + tv.MRV(CurChanEnab))
                 ElseIf _AmpUnits = UnitsEnum.mV Or _AmpUnits = UnitsEnum.mV4Pt Then
-                    EP = 100.0 * (RemoveBleedOff((Maxy) / tv.MRI(CurChanEnab)) - RemoveBleedOff((Miny) / tv.MRI(CurChanEnab))) / Rval
+                    drrPct = 100.0 * (RemoveBleedOff((Maxy) / tv.MRI(CurChanEnab)) - RemoveBleedOff((Miny) / tv.MRI(CurChanEnab))) / Rval
                     DrRminVal = 100.0 * (Maxy - Miny) / Miny
                 ElseIf _AmpUnits = UnitsEnum.Ohm Then
-                    EP = 100.0 * (RemoveBleedOff((mv)) / Rval)
+                    drrPct = 100.0 * (RemoveBleedOff((mv)) / Rval)
                     DrRminVal = 100.0 * (mv / Miny)
                 End If
             Catch
             End Try
 
-            ResultDefs.AddNativeResult(rslt, myNV.Drr, CStr(EP), CurCycl)
+            ResultDefs.AddNativeResult(rslt, myNV.Drr, CStr(drrPct), CurCycl)
             ResultDefs.AddNativeResult(rslt, myNV.DrRmin, CStr(DrRminVal), CurCycl)
             ResultDefs.AddNativeResult(rslt, myNV.MeanAmp, CStr(Math.Round((Maxy + Miny) * 0.5, 3)), CurCycl)
 
@@ -1212,7 +1212,7 @@ Public Class clsTransverseVBias
         Dim i As Short
         Dim BJ As Double, BJPerc As Double, BJAt As Double
         Dim asymPercent As Double
-        Dim EP As Double
+        Dim drrPct As Double
         Dim PkPk As Double, Max As Double, Min As Double
         Dim Hyst As Double, HystP As Double
         Dim Area2 As Double
@@ -1378,19 +1378,19 @@ Public Class clsTransverseVBias
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.BJAt, CStr(Math.Round(BJAt, 3)), CurCycl, True)
 
             If tv.MRI(CurChanEnab) = 0 Then
-                EP = 0
+                drrPct = 0
             End If
 
             Try
                 RvalPt = tv.MRV(CurChanEnab) / tv.MRI(CurChanEnab)
                 If _AmpUnits = UnitsEnum.uV Then
-                    EP = 100.0 * (PkPk * 0.001F / tv.MRI(CurChanEnab)) / RvalPt
+                    drrPct = 100.0 * (PkPk * 0.001F / tv.MRI(CurChanEnab)) / RvalPt
                 ElseIf _AmpUnits = UnitsEnum.mV Or _AmpUnits = UnitsEnum.mV4Pt Then
-                    EP = 100.0 * (PkPk / tv.MRI(CurChanEnab)) / RvalPt
+                    drrPct = 100.0 * (PkPk / tv.MRI(CurChanEnab)) / RvalPt
                 Else
-                    EP = 100.0 * (PkPk / RvalPt)
+                    drrPct = 100.0 * (PkPk / RvalPt)
                 End If
-                ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.drr, CStr(Math.Round(EP, 3)), CurCycl, True)
+                ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.drr, CStr(Math.Round(drrPct, 3)), CurCycl, True)
             Catch
             End Try
         Catch ex As Exception
