@@ -1880,9 +1880,9 @@ Public Class clsTransverseIBias
         Dim FirstIdx, LastIdx As Short
         Dim FirstVal As Double
         Dim curError As Double
-        Dim MhystP As Double
+        Dim asymPct As Double
         Dim FrontX1D(), FrontY1D(), BackY1D(), ArrayTmp(), SumY1D() As Double
-        Dim MhystH, avgRho, HystPerc As Double
+        Dim hystArea, avgRho, HystPerc As Double
         Dim r() As Double
         Dim fwdJump, revJump As Double
         Dim fwdJumpIdx, revJumpIdx As Integer
@@ -1963,21 +1963,21 @@ Public Class clsTransverseIBias
             FirstVal = (Y1D2(FirstIdx) + Y1D2(LastIdx)) / 2
             curError = Math.Abs(windowMax - FirstVal) + Math.Abs(windowMin - FirstVal)
             If curError <> 0 Then
-                MhystP = (Math.Abs(windowMax - FirstVal) - Math.Abs(windowMin - FirstVal)) / curError * 100
+                asymPct = (Math.Abs(windowMax - FirstVal) - Math.Abs(windowMin - FirstVal)) / curError * 100
             End If
-            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.AsymPerc, CStr(Math.Round(MhystP, 3)), cyclNum, True)
+            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.AsymPerc, CStr(Math.Round(asymPct, 3)), cyclNum, True)
 
             FrontX1D = gFrCW.Subset1D(X1D2, idxLow(0), rsDrr)
             FrontY1D = gFrCW.Subset1D(Y1D2, idxLow(0), rsDrr)
             BackY1D = gFrCW.Reverse1D(gFrCW.Subset1D(Y1D2, idxLow(1), rsDrr))
             ArrayTmp = gFrCW.SubArray(FrontY1D, BackY1D)
             ArrayTmp = gFrCW.AbsArray(ArrayTmp)
-            MhystH = 0
+            hystArea = 0
             For maxIdxTmp = 1 To ArrayTmp.GetUpperBound(0) - 1
-                MhystH += (ArrayTmp(maxIdxTmp) * (FrontX1D(maxIdxTmp) - FrontX1D(maxIdxTmp - 1)))
+                hystArea += (ArrayTmp(maxIdxTmp) * (FrontX1D(maxIdxTmp) - FrontX1D(maxIdxTmp - 1)))
             Next
 
-            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Hyst, CStr(Math.Round(MhystH, 3)), cyclNum, True)
+            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Hyst, CStr(Math.Round(hystArea, 3)), cyclNum, True)
 
             SumY1D = gFrCW.AddArray(FrontY1D, BackY1D)
             SumY1D = gFrCW.LinEvArray(SumY1D, 0.5, -windowMin)
@@ -1986,7 +1986,7 @@ Public Class clsTransverseIBias
                 avgRho += (Math.Abs(SumY1D(maxIdxTmp)) * (FrontX1D(maxIdxTmp) - FrontX1D(maxIdxTmp - 1)))
             Next
             If avgRho <> 0 Then
-                HystPerc = MhystH / avgRho * 100
+                HystPerc = hystArea / avgRho * 100
             Else
                 HystPerc = 0
             End If
