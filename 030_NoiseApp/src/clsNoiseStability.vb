@@ -640,7 +640,7 @@ Public Class clsNoiseStability
         Dim prevAmp, ThresholdmV As Single
         Dim IdxDataColStart, qualPeakNSTotal, qualTroughNSTotal, LongestTimeHighNS, LongestTimeLowNS As Int32
         Dim LongestHNSTimeRMS, LongestLNSTimeRMS, RMSRatio As Single
-        Dim tmpIdx As Int32
+        Dim highNSCount As Int32
 
         Try
 
@@ -708,7 +708,7 @@ Public Class clsNoiseStability
                                 ' high-state count. The longest-run and total-time figures include
                                 ' every run.
                                 If qualPeakNS >= qualThreshold Then
-                                    tmpIdx = tmpIdx + 1
+                                    highNSCount = highNSCount + 1
                                 End If
 
                                 qualPeakNSTotal = qualPeakNSTotal + qualPeakNS
@@ -725,7 +725,7 @@ Public Class clsNoiseStability
                             End If
 
                             If (qualPeakNS >= qualThreshold) Then
-                                tmpIdx = tmpIdx + 1
+                                highNSCount = highNSCount + 1
                             End If
 
                             qualPeakNSTotal = qualPeakNSTotal + qualPeakNS
@@ -762,7 +762,7 @@ Public Class clsNoiseStability
             rslt.AddResult(myNV.nRMSdelta, Math.Round(myResults.nRMSdelta, 3), CShort(idy + 1))
             ' Spread as a percentage of the lowest RMS, e.g. 4 * 100 / 10 = 40.
             rslt.AddResult(myNV.nRMSthr, Math.Round(ThresholdmV * 100 / myResults.nRMSmin, 3), CShort(idy + 1))
-            rslt.AddResult(myNV.nHighNSCount, tmpIdx, CShort(idy + 1))
+            rslt.AddResult(myNV.nHighNSCount, highNSCount, CShort(idy + 1))
             ' Run lengths are in data points; multiplying by the resolution gives microseconds,
             ' e.g. 5 points at 100 us is 500 us.
             rslt.AddResult(myNV.nLTimeHighNS, LongestTimeHighNS * mvarTimeResolutionus, CShort(idy + 1))
