@@ -105,7 +105,7 @@ Public Class clsDCNoiseIBias
         End Get
         Set(ByVal value As Single)
             ' Out-of-range values are ignored and the previous value is kept.
-            If Math.Abs(value) <= qst.Barx2G3Parameters.AuxBiasMaxVal(CType(2, cls2xBarG3.eDACCHAN), CType(1, cls2xBarG3.EAuxMode)) Then
+            If Math.Abs(value) <= qst.Barx2G3Parameters.AuxBiasMaxVal(cls2xBarG3.eDACCHAN.aux2, cls2xBarG3.EAuxMode.Voltage) Then
                 _vBias = value
             End If
         End Set
@@ -160,7 +160,7 @@ Public Class clsDCNoiseIBias
         Set(ByVal value As Single)
             ' The setting is in uA and the limit in mA, hence the division. Out-of-range values
             ' are ignored.
-            If Math.Abs(value / 1000.0) <= qst.Barx2G3Parameters.AuxBiasMaxVal(CType(2, cls2xBarG3.eDACCHAN), CType(2, cls2xBarG3.EAuxMode)) Then
+            If Math.Abs(value / 1000.0) <= qst.Barx2G3Parameters.AuxBiasMaxVal(cls2xBarG3.eDACCHAN.aux2, cls2xBarG3.EAuxMode.Current20mA) Then
                 _IBias = value
             End If
         End Set
@@ -680,11 +680,11 @@ Public Class clsDCNoiseIBias
         ' the read bias, and every other device uses DAC channels 2 and 3.
         If DeviceType = Application.eDevices.aux Then
             If Not doRestore Then
-                SavedBias(0) = qst.Barx2G3Parameters.AuxBias(CType(0, cls2xBarG3.eDACCHAN))
-                SavedBias(1) = qst.Barx2G3Parameters.AuxBias(CType(1, cls2xBarG3.eDACCHAN))
+                SavedBias(0) = qst.Barx2G3Parameters.AuxBias(cls2xBarG3.eDACCHAN.aux0)
+                SavedBias(1) = qst.Barx2G3Parameters.AuxBias(cls2xBarG3.eDACCHAN.aux1)
             End If
-            If ((chan + 1) And 1) <> 0 Then qst.Barx2G3Parameters.AuxBias(CType(0, cls2xBarG3.eDACCHAN)) = biasVals(0)
-            If ((chan + 1) And 2) <> 0 Then qst.Barx2G3Parameters.AuxBias(CType(1, cls2xBarG3.eDACCHAN)) = biasVals(1)
+            If ((chan + 1) And 1) <> 0 Then qst.Barx2G3Parameters.AuxBias(cls2xBarG3.eDACCHAN.aux0) = biasVals(0)
+            If ((chan + 1) And 2) <> 0 Then qst.Barx2G3Parameters.AuxBias(cls2xBarG3.eDACCHAN.aux1) = biasVals(1)
         ElseIf DeviceType = 0 Then
             If Not doRestore Then
                 SavedBias(0) = qst.QSTHardware.GetReadBias(0)
@@ -694,11 +694,11 @@ Public Class clsDCNoiseIBias
             If ((chan + 1) And 2) <> 0 Then qst.QSTHardware.SetBias(1, biasVals(1))
         Else
             If Not doRestore Then
-                SavedBias(0) = qst.Barx2G3Parameters.AuxBias(CType(2, cls2xBarG3.eDACCHAN))
-                SavedBias(1) = qst.Barx2G3Parameters.AuxBias(CType(3, cls2xBarG3.eDACCHAN))
+                SavedBias(0) = qst.Barx2G3Parameters.AuxBias(cls2xBarG3.eDACCHAN.aux2)
+                SavedBias(1) = qst.Barx2G3Parameters.AuxBias(cls2xBarG3.eDACCHAN.aux3)
             End If
-            If ((chan + 1) And 1) <> 0 Then qst.Barx2G3Parameters.AuxBias(CType(2, cls2xBarG3.eDACCHAN)) = biasVals(0)
-            If ((chan + 1) And 2) <> 0 Then qst.Barx2G3Parameters.AuxBias(CType(3, cls2xBarG3.eDACCHAN)) = biasVals(1)
+            If ((chan + 1) And 1) <> 0 Then qst.Barx2G3Parameters.AuxBias(cls2xBarG3.eDACCHAN.aux2) = biasVals(0)
+            If ((chan + 1) And 2) <> 0 Then qst.Barx2G3Parameters.AuxBias(cls2xBarG3.eDACCHAN.aux3) = biasVals(1)
         End If
     End Sub
 
@@ -713,9 +713,9 @@ Public Class clsDCNoiseIBias
             Dim curChan As Short = qst.QSTHardware.MRChannel
             Dim dacChan As cls2xBarG3.eDACCHAN
             If devtype = Application.eDevices.aux Then
-                dacChan = CType(0, cls2xBarG3.eDACCHAN)
+                dacChan = cls2xBarG3.eDACCHAN.aux0
             Else
-                dacChan = CType(2, cls2xBarG3.eDACCHAN)
+                dacChan = cls2xBarG3.eDACCHAN.aux2
             End If
 
             If Restoreparams Then
@@ -737,9 +737,9 @@ Public Class clsDCNoiseIBias
                 savedELG.SavedBiasMode = barx.AuxBiasMode(dacChan)
                 savedELG.SavedRBias = qst.QSTHardware.GetBias(curChan)
 
-                Dim auxMode As cls2xBarG3.EAuxMode = CType(0, cls2xBarG3.EAuxMode)
+                Dim auxMode As cls2xBarG3.EAuxMode = cls2xBarG3.EAuxMode.Current
                 If Bridge Then
-                    auxMode = CType(1, cls2xBarG3.EAuxMode)
+                    auxMode = cls2xBarG3.EAuxMode.Voltage
                 Else
                     ' Without a bridge, the aux range is picked from the bias current; a bridge
                     ' always uses mode 1.
@@ -748,26 +748,26 @@ Public Class clsDCNoiseIBias
 
                 Select Case devtype
                     Case Application.eDevices.Reader
-                        barx.SafeSwitch(dacChan, CType(3, cls2xBarG3.eELGPins), auxMode, 0, 0, 1)
+                        barx.SafeSwitch(dacChan, cls2xBarG3.eELGPins.Reader, auxMode, 0, 0, 1)
                         If barx.SliderType = 0 Then
                             barx.MuxAddr = 84
                         Else
                             barx.MuxAddr = 50
                         End If
                     Case Application.eDevices.aux
-                        barx.SafeSwitch(dacChan, CType(1, cls2xBarG3.eELGPins), auxMode, 0, 0, 1)
+                        barx.SafeSwitch(dacChan, cls2xBarG3.eELGPins.AUX, auxMode, 0, 0, 1)
                         barx.MuxAddr = 153
                     Case Application.eDevices.elga
-                        barx.SafeSwitch(dacChan, CType(1, cls2xBarG3.eELGPins), auxMode, 0, 0, 1)
+                        barx.SafeSwitch(dacChan, cls2xBarG3.eELGPins.AUX, auxMode, 0, 0, 1)
                         barx.MuxAddr = 186
                     Case Application.eDevices.elgb
-                        barx.SafeSwitch(dacChan, CType(2, cls2xBarG3.eELGPins), auxMode, 0, 0, 1)
+                        barx.SafeSwitch(dacChan, cls2xBarG3.eELGPins.ELGB, auxMode, 0, 0, 1)
                         barx.MuxAddr = 219
                     Case Application.eDevices.elgc
-                        barx.SafeSwitch(dacChan, CType(4, cls2xBarG3.eELGPins), auxMode, 0, 0, 1)
+                        barx.SafeSwitch(dacChan, cls2xBarG3.eELGPins.ELGC, auxMode, 0, 0, 1)
                         barx.MuxAddr = 102
                     Case Application.eDevices.elgd
-                        barx.SafeSwitch(dacChan, CType(5, cls2xBarG3.eELGPins), auxMode, 0, 0, 1)
+                        barx.SafeSwitch(dacChan, cls2xBarG3.eELGPins.ELGD, auxMode, 0, 0, 1)
                         barx.MuxAddr = 152
                         barx.ISOMuxAddr = 48
                 End Select
@@ -784,13 +784,13 @@ Public Class clsDCNoiseIBias
     Private Function BestBiasRange(ByVal biasuA As Single) As cls2xBarG3.EAuxMode
         Dim biasmA As Single = Math.Abs(biasuA / 1000)
         If biasmA > 20 Then
-            BestBiasRange = CType(2, cls2xBarG3.EAuxMode)
+            BestBiasRange = cls2xBarG3.EAuxMode.Current20mA
         ElseIf biasmA > 5 Then
-            BestBiasRange = CType(0, cls2xBarG3.EAuxMode)
+            BestBiasRange = cls2xBarG3.EAuxMode.Current
         ElseIf biasmA > 2 Then
-            BestBiasRange = CType(3, cls2xBarG3.EAuxMode)
+            BestBiasRange = cls2xBarG3.EAuxMode.Current5mA
         Else
-            BestBiasRange = CType(4, cls2xBarG3.EAuxMode)
+            BestBiasRange = cls2xBarG3.EAuxMode.Current1mA
         End If
     End Function
 
