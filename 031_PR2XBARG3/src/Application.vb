@@ -27,7 +27,7 @@ Imports PreampBaseNET
 
     '
     'REL 0.92:Coming from Rev. C code:
-    'STEP 6: set product-specific FixtureDefinitions
+    'set product-specific FixtureDefinitions
     'Description:
     ' MultiTest' Initialize2 has been called in Quasi97.SetMTCollection.
     ' now it's time to register the product test universe (tests with Active = False)
