@@ -114,18 +114,12 @@ Imports Microsoft.Win32
 
     Public ReadOnly Property Present() As Boolean
         Get
-            Dim returnValue As Boolean
-
-            returnValue = True
-            Return returnValue
+            Return True
         End Get
     End Property
 
     Public ReadOnly Property EventInterests() As Integer
         Get
-            Dim returnValue As Integer
-
-            returnValue = 0
             'Note: return value should be a combination of the EV_* constants:
             'Windows API and actual EV_* value
             'WAITCOMMEVENT EV_BREAK 0x40
@@ -137,15 +131,12 @@ Imports Microsoft.Win32
             'WAITCOMMEVENT EV_RXFLAG 0x2 
             'WAITCOMMEVENT EV_RXCHAR 0x1
             'WAITCOMMEVENT EV_TXEMPTY 0x4
-            Return returnValue
+            Return 0
         End Get
     End Property
 
     Public Function GetUserControlClass() As String
-        Dim returnValue As String
-
-        returnValue = ""
-        Return returnValue
+        Return ""
     End Function
 
     Public Sub ShowDiagnostics()
@@ -165,11 +156,7 @@ Imports Microsoft.Win32
 
     Public Function Initialize(Optional ByRef currentapp As String = "") As Boolean
 
-        Dim returnValue As Boolean
-
-        returnValue = True
-
-        Return returnValue
+        Return True
     End Function
     Public Sub DetectAllNew(ByRef Devs1Based As String())
 
@@ -189,9 +176,7 @@ Imports Microsoft.Win32
         Return 0
     End Function
     Public Function Status() As Short
-        Dim returnValue As Short = 0
-
-        Return returnValue
+        Return 0
     End Function
     Public Sub NotifyOptionsUpdated()
 
