@@ -401,14 +401,14 @@ Public Class ResistanceDeltaTest
                         End If
 
                         'Measure res and temp and add to the rowss
-                        locRow.Item(0) = CType(rbias, Single)
+                        locRow.Item(0) = rbias
                         ' Column 0 is overwritten each cycle, while columns 1 and 3 are
                         ' running sums. RunTest later divides them by the cycle count.
                         locRow.Item(1) = CType(locRow.Item(1), Single) + ReadRes
                         ' With KBetaConstant 0, no temperature is computed and column 3 stays
                         ' 0.
                         If qst.SystemParameters.KBetaConstant <> 0 Then
-                            locRow.Item(3) = CType(locRow.Item(3), Single) + CType(AmbientTemp, Single) + (ReadRes - Rprev) / Rprev / CType(qst.SystemParameters.KBetaConstant, Single)
+                            locRow.Item(3) = CType(locRow.Item(3), Single) + AmbientTemp + (ReadRes - Rprev) / Rprev / CType(qst.SystemParameters.KBetaConstant, Single)
                         End If
                     End If
                     PointCount += 1
