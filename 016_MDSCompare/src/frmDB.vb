@@ -341,7 +341,7 @@ Friend Class frmDB
 
         ' The report is overwritten on every comparison. It lists only rows whose state is not
         ' "=", each prefixed with its index in the summary table.
-        Dim sWriter As New Global.System.IO.StreamWriter(CStr(WorkFolder & "\MDSCompareFieldValues.csv")) 'csv for comparison
+        Dim sWriter As New Global.System.IO.StreamWriter(WorkFolder & "\MDSCompareFieldValues.csv") 'csv for comparison
         Try
             sWriter.WriteLine("Tables")
             sWriter.WriteLine("#,State,TableName")
@@ -573,7 +573,7 @@ Friend Class frmDB
     ''' </summary>
     Private Sub grdMain_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles grdMain.CellBeginEdit
         If modeSingle() Then Exit Sub
-        Dim table As String = CStr(cmbTable1.Text)
+        Dim table As String = cmbTable1.Text
 
         ' "-" rows exist only in the reference, so the edited file has no record to change.
         If grdMain.Rows(e.RowIndex).DataBoundItem.item(COMPOUTCOMECOLUMN) = "-" Then
@@ -613,7 +613,7 @@ Friend Class frmDB
 
         Dim drv As DataRowView = CType(grdMain.Rows(e.RowIndex).DataBoundItem, DataRowView)
         Dim dr As DataRow = drv.Row
-        Dim table As String = CStr(cmbTable1.Text)
+        Dim table As String = cmbTable1.Text
 
         Try
 
