@@ -262,14 +262,14 @@ Friend Class ucKelvinTest
 
             ' Each value must be a valid index into the rebuilt list. Otherwise SelectedIndex
             ' throws and the Catch skips the rest of Load, including the grid bindings.
-            cmbAuxBiasMode.SelectedIndex = CShort(OwnerTest.AuxBiasMode)
-            cmbELGBiasMode.SelectedIndex = CShort(OwnerTest.ElgBiasMode)
+            cmbAuxBiasMode.SelectedIndex = OwnerTest.AuxBiasMode
+            cmbELGBiasMode.SelectedIndex = OwnerTest.ElgBiasMode
 
-            cmbAuxOut.SelectedIndex = CShort(OwnerTest.AuxOutput)
+            cmbAuxOut.SelectedIndex = OwnerTest.AuxOutput
             ' Changing this from -1 raises cmbELGOut_SelectedIndexChanged. That handler reruns
             ' RefreshBias2Col with the restored values, because the earlier call ran before
             ' RestoreParameters.
-            cmbELGOut.SelectedIndex = CShort(OwnerTest.ELGOutput)
+            cmbELGOut.SelectedIndex = OwnerTest.ELGOutput
 
             chkADC16Bit.CheckState = IIf(OwnerTest.Adc16bit, CheckState.Checked, CheckState.Unchecked)
 
