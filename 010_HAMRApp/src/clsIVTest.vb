@@ -748,7 +748,7 @@ Public Class clsIVTest
 		Select Case qst.SystemParameters.TesterConfig
 			Case 1
 				If Not qst.CurPreampParameters Is Nothing Then
-					If (CLng(qst.CurPreampParameters.FeatureVectorL) And 1) Then
+					If (qst.CurPreampParameters.FeatureVectorL And 1) Then
 						Return ValidateItem(item, qst.QuasiParameters.MinReadBias, qst.QuasiParameters.MaxReadBias, label)
 					Else
 						Try
