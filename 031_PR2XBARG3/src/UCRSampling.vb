@@ -51,7 +51,7 @@ Partial Public Class UCRSampling
 
         ' Type 0 offers only "System Default" and "20mA"; any other type gets the full BiasRanges
         ' list.
-        If CType(OwnerTest.TestType, clsRSamplingTest.eTestTypes) > 0 Then
+        If OwnerTest.TestType > 0 Then
             Dim br As Integer
             For br = 0 To UBound(OwnerTest.BiasRanges)
                 cmbBiasRange.Items.Add(OwnerTest.BiasRanges(br))
@@ -121,7 +121,7 @@ Partial Public Class UCRSampling
             ' selection fires a handler that writes the combo's index back into OwnerTest.
             OwnerTest.RestoreParameters()
 
-            If CType(OwnerTest.TestType, clsRSamplingTest.eTestTypes) < cmbMeasureType.Items.Count Then
+            If OwnerTest.TestType < cmbMeasureType.Items.Count Then
                 ' Selecting the type fires its handler, which rebuilds the bias range list to fit
                 ' that type.
                 cmbMeasureType.SelectedIndex = OwnerTest.TestType

@@ -128,10 +128,10 @@ Partial Public Class clsStaticCustom1Test
             ' Clearing the low bit gives the even member of the DAC pair, so both bias values of
             ' the pair are saved and SafeSwitch can restore them together. Channel 5 saves 4 and
             ' 5.
-            cnst = bsw And Not CShort(&H1S)
+            cnst = bsw And Not &H1S
             b1(0, 0) = q2.AuxBias(cnst)
             b1(0, 1) = q2.AuxBias(CType(cnst + 1, cls2xBarG3.eDACCHAN))
-            cnst = abbsw And Not CShort(&H1S)
+            cnst = abbsw And Not &H1S
             b1(1, 0) = q2.AuxBias(cnst)
             b1(1, 1) = q2.AuxBias(CType(cnst + 1, cls2xBarG3.eDACCHAN))
 
