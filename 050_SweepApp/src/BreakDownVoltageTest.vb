@@ -751,7 +751,7 @@ Public Class BreakDownVoltageTest
         ' With no current preamp, every bias is rejected. With preamp feature bit 0 set, the
         ' read-bias limits apply. Any exception during validation rejects the value.
         If qst.CurPreampParameters IsNot Nothing Then
-          If CLng(qst.CurPreampParameters.FeatureVectorL) And 1 Then
+          If qst.CurPreampParameters.FeatureVectorL And 1 Then
             Return ValidateItem(item, qst.QuasiParameters.MinReadBias, qst.QuasiParameters.MaxReadBias, label)
           Else
             Try
@@ -1375,7 +1375,7 @@ Public Class BreakDownVoltageTest
 
       ' With preamp feature bit 0 set, StressMode is ignored. The bias is held for StressTime
       ' and the value returned is the bias read back, not MeasureV.
-      If CType(qst.CurPreampParameters.FeatureVectorL, Long) And 2 ^ 0 Then
+      If qst.CurPreampParameters.FeatureVectorL And 2 ^ 0 Then
         MyDevice.SetBias(stressVal)
         Do
           System.Windows.Forms.Application.DoEvents()
