@@ -190,10 +190,10 @@ Public Class ucMultiTab
             ' disabled.
             Try
                 modMain.SetParent(CInt(frmPtr.handle), CInt(mytab.Handle))
-                EnableMenuItem(GetSystemMenu(CInt(frmPtr.handle), False), 61536, 2)
+                EnableMenuItem(GetSystemMenu(CInt(frmPtr.handle), False), SC_CLOSE, MF_DISABLED)
             Catch ex As Exception
                 modMain.SetParent(CInt(frmPtr.hwnd), CInt(mytab.Handle))
-                EnableMenuItem(GetSystemMenu(CInt(frmPtr.hwnd), False), 61536, 2)
+                EnableMenuItem(GetSystemMenu(CInt(frmPtr.hwnd), False), SC_CLOSE, MF_DISABLED)
             End Try
         End Try
 
