@@ -231,7 +231,7 @@ Module modMain
 
     Public Sub ExceptionHandler(ByVal FuncName As String, ex As Exception, ErrSource As String)
         If Not qst Is Nothing Then
-            qst.UserMsgBox("[" & FuncName & "] " & ex.Message & vbCr & ex.StackTrace & vbCr, 0, ErrSource, 0)
+            qst.UserMsgBox("[" & FuncName & "] " & ex.Message & vbCr & ex.StackTrace & vbCr, MsgBoxStyle.OkOnly, ErrSource, 0)
         Else
             MessageBox.Show("[" & FuncName & "] " & ex.Message & vbCr & ex.StackTrace & vbCr, ErrSource, Windows.Forms.MessageBoxButtons.OK)
         End If
