@@ -124,7 +124,7 @@ Module modMain
 
     Public Sub ExceptionHandler(ByVal ex As Exception, ByVal FuncName As String, ByVal ErrSource As String)
         If Not (qst Is Nothing) Then
-            qst.UserMsgBox("[" & FuncName & "] " & ex.Message & vbCr & ex.StackTrace & vbCr, 0, ErrSource, 0)
+            qst.UserMsgBox("[" & FuncName & "] " & ex.Message & vbCr & ex.StackTrace & vbCr, MsgBoxStyle.OkOnly, ErrSource, 0)
         Else
             MessageBox.Show("[" & FuncName & "] " & ex.Message & vbCr & _
                              ex.StackTrace & vbCr, ErrSource, MessageBoxButtons.OK)
