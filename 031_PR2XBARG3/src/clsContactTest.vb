@@ -419,26 +419,26 @@ Public Class clsContactTest
                     If GetSchRev(QST.Barx2G3Parameters.BarInterfEE.EEGetField(1)) >= "D" Then
                         QST.Barx2G3Parameters.MuxAddr = 231
                     Else
-                        QST.Barx2G3Parameters.MuxAddr = 247
+                        QST.Barx2G3Parameters.MuxAddr = Quasi97.cls2xBarG3.MUXCOMBO.rd2pt
                     End If
                 End If
             Case 1
                 If fourPt Then
-                    QST.Barx2G3Parameters.MuxAddr = 153
+                    QST.Barx2G3Parameters.MuxAddr = Quasi97.cls2xBarG3.MUXCOMBO.DFH4PT
                 Else
-                    QST.Barx2G3Parameters.MuxAddr = 252
+                    QST.Barx2G3Parameters.MuxAddr = Quasi97.cls2xBarG3.MUXCOMBO.DFH2PT
                 End If
             Case 2
                 If fourPt Then
-                    QST.Barx2G3Parameters.MuxAddr = 186
+                    QST.Barx2G3Parameters.MuxAddr = Quasi97.cls2xBarG3.MUXCOMBO.ELGA4PT
                 Else
-                    QST.Barx2G3Parameters.MuxAddr = 253
+                    QST.Barx2G3Parameters.MuxAddr = Quasi97.cls2xBarG3.MUXCOMBO.ELGA2PT
                 End If
             Case 3
                 If fourPt Then
-                    QST.Barx2G3Parameters.MuxAddr = 219
+                    QST.Barx2G3Parameters.MuxAddr = Quasi97.cls2xBarG3.MUXCOMBO.ELGb4PT
                 Else
-                    QST.Barx2G3Parameters.MuxAddr = 254
+                    QST.Barx2G3Parameters.MuxAddr = Quasi97.cls2xBarG3.MUXCOMBO.ELGB2PT
                 End If
         End Select
     End Sub

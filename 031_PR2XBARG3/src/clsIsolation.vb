@@ -382,12 +382,12 @@ Public Class clsIsolation
                     bias(1) = objSystem.DefaultReadBias(1)
 
                     If .SliderType = 1 Then
-                        If .MuxAddr <> 50 Then
-                            .MuxAddr = 50
+                        If .MuxAddr <> cls2xBarG3.MUXCOMBO.rdup Then
+                            .MuxAddr = cls2xBarG3.MUXCOMBO.rdup
                         End If
                     Else ' Chip option is straightbypass
-                        If .MuxAddr <> 84 Then
-                            .MuxAddr = 84
+                        If .MuxAddr <> cls2xBarG3.MUXCOMBO.rddown Then
+                            .MuxAddr = cls2xBarG3.MUXCOMBO.rddown
                         End If
                     End If
 

@@ -32,19 +32,19 @@ Partial Public Class clsStaticCustom1Test
         Select Case nChnl
             Case eChnlTypes.aux
                 elgp = cls2xBarG3.eELGPins.pinA_TGL
-                mAddr = 153
+                mAddr = cls2xBarG3.MUXCOMBO.DFH4PT
             Case eChnlTypes.elga
                 elgp = cls2xBarG3.eELGPins.pinA_TGL
-                mAddr = 186
+                mAddr = cls2xBarG3.MUXCOMBO.ELGA4PT
             Case eChnlTypes.elgb
                 elgp = cls2xBarG3.eELGPins.pinB_TGH
-                mAddr = 219
+                mAddr = cls2xBarG3.MUXCOMBO.ELGb4PT
             Case eChnlTypes.elgc
                 elgp = cls2xBarG3.eELGPins.pinC_TSH
-                mAddr = 102
+                mAddr = cls2xBarG3.MUXCOMBO.ELGC4PT
             Case eChnlTypes.elgd
                 elgp = cls2xBarG3.eELGPins.pinD_TSL
-                mAddr = 152
+                mAddr = cls2xBarG3.MUXCOMBO.ELGD4Pt
                 ' Only elgd changes ISOMuxAddr, and only the reader channels change DeviceType.
                 ' Execute saves and restores both.
                 q2.ISOMuxAddr = 48

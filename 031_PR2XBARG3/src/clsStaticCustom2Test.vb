@@ -25,25 +25,25 @@ Partial Public Class clsStaticCustom2Test
             Select Case nChnl
                 Case eChnlTypes.aux
                     elgp = 1
-                    mAddr = IIf(riso, CType(252, cls2xBarG3.MUXCOMBO), CType(153, cls2xBarG3.MUXCOMBO))
+                    mAddr = IIf(riso, cls2xBarG3.MUXCOMBO.DFH2PT, cls2xBarG3.MUXCOMBO.DFH4PT)
                 Case eChnlTypes.elga
                     elgp = 1
-                    mAddr = IIf(riso, CType(253, cls2xBarG3.MUXCOMBO), CType(186, cls2xBarG3.MUXCOMBO))
+                    mAddr = IIf(riso, cls2xBarG3.MUXCOMBO.ELGA2PT, cls2xBarG3.MUXCOMBO.ELGA4PT)
                 Case eChnlTypes.elgb
                     elgp = 2
-                    mAddr = IIf(riso, CType(254, cls2xBarG3.MUXCOMBO), CType(219, cls2xBarG3.MUXCOMBO))
+                    mAddr = IIf(riso, cls2xBarG3.MUXCOMBO.ELGB2PT, cls2xBarG3.MUXCOMBO.ELGb4PT)
                 Case eChnlTypes.elgc
                     elgp = 4
-                    mAddr = IIf(riso, CType(127, cls2xBarG3.MUXCOMBO), CType(102, cls2xBarG3.MUXCOMBO))
+                    mAddr = IIf(riso, cls2xBarG3.MUXCOMBO.ELGC2PT, cls2xBarG3.MUXCOMBO.ELGC4PT)
                 Case eChnlTypes.elgd
                     elgp = 5
-                    mAddr = IIf(riso, 248, 152)
+                    mAddr = IIf(riso, cls2xBarG3.MUXCOMBO.ELGD2Pt, cls2xBarG3.MUXCOMBO.ELGD4Pt)
                     ' elgd is the only channel that also changes ISOMuxAddr. Execute saves and
                     ' restores that value.
                     .ISOMuxAddr = 48
                 Case eChnlTypes.reader14, eChnlTypes.reader16
                     elgp = 0
-                    mAddr = IIf(.SliderType = 1, CType(50, cls2xBarG3.MUXCOMBO), CType(84, cls2xBarG3.MUXCOMBO))
+                    mAddr = IIf(.SliderType = 1, cls2xBarG3.MUXCOMBO.rdup, cls2xBarG3.MUXCOMBO.rddown)
                     ' Reader channels reset DeviceType. Execute restores it from savegnd2.
                     .DeviceType = 0
             End Select
