@@ -1569,7 +1569,7 @@ Public Class BreakDownVoltageTest
             Case SupportedDevStr(1)
               elg = 0 + HdwChannel
               qst.Barx2G3Parameters.AuxBiasMode(elg) = mode
-              qst.Barx2G3Parameters.MuxAddr = 153
+              qst.Barx2G3Parameters.MuxAddr = cls2xBarG3.MUXCOMBO.DFH4PT
               qst.Barx2G3Parameters.AuxBiasEnable(elg) = 1
               qst.Barx2G3Parameters.AuxBiasOnInReadMode(elg) = 1
               SetBias = New iSetBias(AddressOf SetAuxBias)
@@ -1579,7 +1579,7 @@ Public Class BreakDownVoltageTest
               elg = 2 + HdwChannel
               qst.Barx2G3Parameters.AuxBiasMode(elg) = mode
               qst.Barx2G3Parameters.ELGPins(elg) = cls2xBarG3.eELGPins.A
-              qst.Barx2G3Parameters.MuxAddr = 186
+              qst.Barx2G3Parameters.MuxAddr = cls2xBarG3.MUXCOMBO.ELGA4PT
               qst.Barx2G3Parameters.AuxBiasEnable(elg) = 1
               qst.Barx2G3Parameters.AuxBiasOnInReadMode(elg) = 1
               SetBias = New iSetBias(AddressOf SetAuxBias)
@@ -1589,7 +1589,7 @@ Public Class BreakDownVoltageTest
               elg = 2 + HdwChannel
               qst.Barx2G3Parameters.AuxBiasMode(elg) = mode
               qst.Barx2G3Parameters.ELGPins(elg) = cls2xBarG3.eELGPins.B
-              qst.Barx2G3Parameters.MuxAddr = 219
+              qst.Barx2G3Parameters.MuxAddr = cls2xBarG3.MUXCOMBO.ELGb4PT
               qst.Barx2G3Parameters.AuxBiasEnable(elg) = 1
               qst.Barx2G3Parameters.AuxBiasOnInReadMode(elg) = 1
               SetBias = New iSetBias(AddressOf SetAuxBias)
@@ -1599,7 +1599,7 @@ Public Class BreakDownVoltageTest
               elg = 2 + HdwChannel
               qst.Barx2G3Parameters.AuxBiasMode(elg) = mode
               qst.Barx2G3Parameters.ELGPins(elg) = cls2xBarG3.eELGPins.C
-              qst.Barx2G3Parameters.MuxAddr = 102
+              qst.Barx2G3Parameters.MuxAddr = cls2xBarG3.MUXCOMBO.ELGC4PT
               qst.Barx2G3Parameters.AuxBiasEnable(elg) = 1
               qst.Barx2G3Parameters.AuxBiasOnInReadMode(elg) = 1
               SetBias = New iSetBias(AddressOf SetAuxBias)
@@ -1611,7 +1611,7 @@ Public Class BreakDownVoltageTest
               qst.Barx2G3Parameters.ELGPins(elg) = cls2xBarG3.eELGPins.D
               ' ELG D also sets ISOMuxAddr in addition to MuxAddr.
               qst.Barx2G3Parameters.ISOMuxAddr = 48
-              qst.Barx2G3Parameters.MuxAddr = 152
+              qst.Barx2G3Parameters.MuxAddr = cls2xBarG3.MUXCOMBO.ELGD4Pt
               qst.Barx2G3Parameters.AuxBiasEnable(elg) = 1
               qst.Barx2G3Parameters.AuxBiasOnInReadMode(elg) = 1
               SetBias = New iSetBias(AddressOf SetAuxBias)
