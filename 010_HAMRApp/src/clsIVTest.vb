@@ -897,19 +897,19 @@ Public Class clsIVTest
 		Select Case confChnl
 			Case eChnlTypes.Aux
 				nMux = cls2xBarG3.eELGPins.A
-				muxAddr = 153
+				muxAddr = cls2xBarG3.MUXCOMBO.DFH4PT
 			Case eChnlTypes.elga
 				nMux = cls2xBarG3.eELGPins.A
-				muxAddr = 186
+				muxAddr = cls2xBarG3.MUXCOMBO.ELGA4PT
 			Case eChnlTypes.elgb
 				nMux = cls2xBarG3.eELGPins.B
-				muxAddr = 219
+				muxAddr = cls2xBarG3.MUXCOMBO.ELGb4PT
 			Case eChnlTypes.elgc
 				nMux = cls2xBarG3.eELGPins.C
-				muxAddr = 102
+				muxAddr = cls2xBarG3.MUXCOMBO.ELGC4PT
 			Case eChnlTypes.elgd
 				nMux = cls2xBarG3.eELGPins.D
-				muxAddr = 152
+				muxAddr = cls2xBarG3.MUXCOMBO.ELGD4Pt
 				modMain.qst.Barx2G3Parameters.ISOMuxAddr = 48
 			Case eChnlTypes.reader14, eChnlTypes.reader16
 				nMux = cls2xBarG3.eELGPins.Reader14
