@@ -456,20 +456,20 @@ Public Class clsAtBias : Inherits clsQSTTestNET
     Private Function ProperMuxAddr(Optional ByRef for2pt As Boolean = False) As Short
         Select Case TestType
             Case eTestTypes.aux
-                If for2pt Then Return 252 Else Return 153
+                If for2pt Then Return cls2xBarG3.MUXCOMBO.DFH2PT Else Return cls2xBarG3.MUXCOMBO.DFH4PT
             Case eTestTypes.elga
-                If for2pt Then Return 253 Else Return 186
+                If for2pt Then Return cls2xBarG3.MUXCOMBO.ELGA2PT Else Return cls2xBarG3.MUXCOMBO.ELGA4PT
             Case eTestTypes.elgb
-                If for2pt Then Return 254 Else Return 219
+                If for2pt Then Return cls2xBarG3.MUXCOMBO.ELGB2PT Else Return cls2xBarG3.MUXCOMBO.ELGb4PT
             Case eTestTypes.elgc
-                If for2pt Then Return 127 Else Return 102
+                If for2pt Then Return cls2xBarG3.MUXCOMBO.ELGC2PT Else Return cls2xBarG3.MUXCOMBO.ELGC4PT
             Case eTestTypes.elgd
-                If for2pt Then Return 248 Else Return 152
+                If for2pt Then Return cls2xBarG3.MUXCOMBO.ELGD2Pt Else Return cls2xBarG3.MUXCOMBO.ELGD4Pt
             Case eTestTypes.reader14, eTestTypes.reader16
                 If for2pt Then
-                    If GetSchRev(Main.QST.Barx2G3Parameters.BarInterfEE.EEGetField(1)) < "D" Then Return 247 Else Return 231
+                    If GetSchRev(Main.QST.Barx2G3Parameters.BarInterfEE.EEGetField(1)) < "D" Then Return cls2xBarG3.MUXCOMBO.rd2pt Else Return 231
                 Else
-                    If QST.Barx2G3Parameters.SliderType = 1 Then Return 50 Else Return 84
+                    If QST.Barx2G3Parameters.SliderType = 1 Then Return cls2xBarG3.MUXCOMBO.rdup Else Return cls2xBarG3.MUXCOMBO.rddown
                 End If
             Case Else
                 Return 0

@@ -444,48 +444,48 @@ Public Class clsRSamplingTest
         Select Case TestType
             Case eTestTypes.aux
                 If for2pt Then
-                    Return 252
+                    Return MUXCOMBO.DFH2PT
                 Else
-                    Return 153
+                    Return MUXCOMBO.DFH4PT
                 End If
             Case eTestTypes.elga
                 If for2pt Then
-                    Return 253
+                    Return MUXCOMBO.ELGA2PT
                 Else
-                    Return 186
+                    Return MUXCOMBO.ELGA4PT
                 End If
             Case eTestTypes.elgb
                 If for2pt Then
-                    Return 254
+                    Return MUXCOMBO.ELGB2PT
                 Else
-                    Return 219
+                    Return MUXCOMBO.ELGb4PT
                 End If
             Case eTestTypes.elgc
                 If for2pt Then
-                    Return 127
+                    Return MUXCOMBO.ELGC2PT
                 Else
-                    Return 102
+                    Return MUXCOMBO.ELGC4PT
                 End If
             Case eTestTypes.elgd
                 If for2pt Then 'send zero or explicit steering to board
-                    Return 248    'new to G3-2000
+                    Return MUXCOMBO.ELGD2Pt    'new to G3-2000
                 Else
-                    Return 152
+                    Return MUXCOMBO.ELGD4Pt
                 End If
             Case eTestTypes.reader14, eTestTypes.reader16
                 If for2pt Then
                     ' The schematic revision is compared as a string, so revisions sorting before
                     ' "D" get 247 and the rest get 231.
                     If GetSchRev(Main.QST.Barx2G3Parameters.BarInterfEE.EEGetField(1)) < "D" Then
-                        Return 247
+                        Return MUXCOMBO.rd2pt
                     Else
                         Return 231
                     End If
                 Else
                     If Main.QST.Barx2G3Parameters.SliderType = 1 Then
-                        Return 50
+                        Return MUXCOMBO.rdup
                     Else
-                        Return 84
+                        Return MUXCOMBO.rddown
                     End If
                 End If
             Case eTestTypes.WriterRes
