@@ -381,7 +381,7 @@ Public Class clsIVTest
 	End Sub
 
 	Public Overrides Sub RunTest()
-		Dim setownders As New CStopWatchMM
+		Dim testTimer As New CStopWatchMM
 		Dim myELGPins(1) As cls2xBarG3.eELGPins
 		Dim myAuxMode(1) As cls2xBarG3.EAuxMode
 		Dim myAuxBias(1, 1) As Single
@@ -459,7 +459,7 @@ Public Class clsIVTest
 
 				If qst.OptionsParameters.AutoClearResults Then ClearResults(False)
 				qst.QstStatus.Message = "Running " & TestID
-				setownders.Reset()
+				testTimer.Reset()
 				Dim rslt As New ResultNet
 				' Newest result goes first, and colResults.Count identifies it in the events
 				' below.
@@ -566,7 +566,7 @@ Public Class clsIVTest
 
 				qst.Normalization.AddResultforRecordNET2(TestID, Setup, "", rslt)
 				qst.GradingParameters.GradeTestNet2(Me, 0)
-				rslt.AddInfo2(Me, setownders.ElapsedMilliseconds / 1000.0F, qst.QuasiParameters.CurInfo)
+				rslt.AddInfo2(Me, testTimer.ElapsedMilliseconds / 1000.0F, qst.QuasiParameters.CurInfo)
 				RaiseNewResultsAvailable(New Integer(0) {})
 				RaiseNewInfoAvailable()
 				' Results are logged here only outside production mode.
