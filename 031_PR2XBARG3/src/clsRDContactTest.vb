@@ -30,7 +30,7 @@ Public Class clsRDContactTest
             Try
                 ' Only the channel parity matters here.
                 Dim selector As Short = relay.MRChannel Mod 2   'Channel = 0 or 1
-                Dim lh3 As Short = test.Average
+                Dim avgCount As Short = test.Average
                 XP2G3.ResistanceGainSelect = 3
                 upref0 = relay.GetBias(selector)
 
@@ -48,10 +48,10 @@ Public Class clsRDContactTest
                 For refcnt = 1 To maxcyc
                     XP2G3.MuxAddr = gain
                     Dim tref0 As Single = 1000
-                    RV1 = tref0 * CorrectForReadSenseResistor(relay.HReadLoGain(selector, lh3))
+                    RV1 = tref0 * CorrectForReadSenseResistor(relay.HReadLoGain(selector, avgCount))
                     XP2G3.MuxAddr = mux
                     Dim tref1 As Single = 1000
-                    RV2 = tref1 * CorrectForReadSenseResistor(relay.HReadLoGain(selector, lh3))
+                    RV2 = tref1 * CorrectForReadSenseResistor(relay.HReadLoGain(selector, avgCount))
 
                     ' -1 marks an unusable cycle: zero bias, or either reading above 95 in magnitude.
                     If upref0 = 0 Or Math.Abs(RV1) > 95 Or Math.Abs(RV2) > 95 Then

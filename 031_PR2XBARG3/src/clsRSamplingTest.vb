@@ -1039,7 +1039,7 @@ Public Class clsRSamplingTest
         Dim OldTestType As eTestTypes
         Dim OldTestTypeName As String
         Dim IsMux As Boolean = mvarTestType >= eTestTypes.TypeName
-        Dim wdas1 As Boolean
+        Dim hasStressItems As Boolean
         ' A missing custom channel ends the run before any hardware setting is changed.
         If IsMux Then
             Dim x As Quasi97.clsChannelManager.CustomChannel = Main.QST.ChannelManager.GetChannel(mvarTestTypeName)
@@ -1073,12 +1073,12 @@ Public Class clsRSamplingTest
                 .Add(nvResObj.Curr, GetType(Single))
                 .Add(nvResObj.Cont, GetType(Single))
             End With
-            wdas1 = Stress.HasEnabledStressItems
+            hasStressItems = Stress.HasEnabledStressItems
             'measurement loop
             colResults.Insert(0, ResultX)
             Main.QST.Barx2G3Parameters.UseQSTADC = False
             ' Stress runs phase 1 here, phase 3 just before measuring and phase 2 after logging.
-            If wdas1 Then Stress.RunStress2(1)
+            If hasStressItems Then Stress.RunStress2(1)
             ResultX.AddParameters(colParameters)
             ResultX.AddStressParameters(Stress, Stress.ID)
 
@@ -1088,7 +1088,7 @@ Public Class clsRSamplingTest
                 mvarTestType = eTestTypes.aux
                 Main.QST.ChannelManager.CurrentCustomChannel = mvarTestTypeName
             End If
-            If wdas1 Then
+            If hasStressItems Then
                 Stress.RunStress2(3)
             End If
             If Not DontChangeField Then Main.QST.QSTHardware.SetField(0, Field)
@@ -1131,7 +1131,7 @@ Public Class clsRSamplingTest
                 End If
             End If
 
-            If wdas1 Then Stress.RunStress2(2)
+            If hasStressItems Then Stress.RunStress2(2)
         Catch ex As Exception
             Main.ExceptionHandler("RunTest", ex, ErrModID)
         Finally

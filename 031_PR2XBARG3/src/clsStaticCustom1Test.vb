@@ -222,16 +222,16 @@ Partial Public Class clsStaticCustom1Test
         ' generally this is when the test result is being setup (registered)
         ' note: when writing results from the initialize function
         ' flag the implicit register/write result process to be active
-        Dim bed As Boolean
+        Dim implregison As Boolean
         ' The implicit register flag is saved and restored so it does not stay set after this
         ' test.
-        bed = test.ImplicitRegHdResultsNow
+        implregison = test.ImplicitRegHdResultsNow
         test.ImplicitRegHdResultsNow = True
         test.RegisterResult("Custom R1 (Ohm)")
         test.RegisterResult("Custom R2 (Ohm)")
         test.RegisterResult("Custom R3 (Ohm)")
 
-        test.ImplicitRegHdResultsNow = bed
+        test.ImplicitRegHdResultsNow = implregison
     End Sub
 
 End Class
