@@ -798,21 +798,21 @@ Partial Public Class frmMDI
     ''' example, statistics plus raw data shows "SD", and nothing enabled shows "N".
     ''' </summary>
     Private Sub Opt_DataLoggingChanged() Handles opt.DataLoggingChanged
-        Dim chrdbug As String = ""
+        Dim logFlags As String = ""
         With opt
             If Not .LogStatistics And Not .LogRawResults And Not .LogRawData And Not .LogTransferRawData And Not .LogPlots Then
-                chrdbug = "N"
+                logFlags = "N"
             ElseIf opt.LogFileName <> "" AndAlso .LogFileStatus = 0 Then
                 'check if log file not there : if not reinit log file
                 QSTEvents.OpenLogFile(opt.LogFileName)
             End If
-            If .LogStatistics Then chrdbug = "S"
-            If .LogRawResults Then chrdbug = chrdbug & "R"
-            If .LogPlots Then chrdbug = chrdbug & "P"
-            If .LogRawData Then chrdbug = chrdbug & "D"
-            If .LogTransferRawData Then chrdbug = chrdbug & "T"
+            If .LogStatistics Then logFlags = "S"
+            If .LogRawResults Then logFlags = logFlags & "R"
+            If .LogPlots Then logFlags = logFlags & "P"
+            If .LogRawData Then logFlags = logFlags & "D"
+            If .LogTransferRawData Then logFlags = logFlags & "T"
         End With
-        Me.BeginInvoke(Me.ptrUpdateStatusPanel, {New String() {"DataLogging"}, New String() {chrdbug}})
+        Me.BeginInvoke(Me.ptrUpdateStatusPanel, {New String() {"DataLogging"}, New String() {logFlags}})
     End Sub
 
     Private Sub QSTEvents_CloseLogFileTerminate(ByRef FileName As String) Handles QSTEvents.CloseLogFileTerminate
