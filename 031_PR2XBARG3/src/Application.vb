@@ -34,9 +34,8 @@ Imports PreampBaseNET
 
 
     'Coming from ModTests.SetGlobals
-    Sub Initialize2(ByRef q As Object) '527288
+    Sub Initialize2(ByRef q As Object)
         Try
-            '531087
             If QST Is Nothing Then _
                 QST = q
             QSTEventLog = (QST IsNot Nothing)
@@ -51,7 +50,6 @@ Imports PreampBaseNET
             VividColors(7) = Color.FromArgb(255, Color.FromArgb(&H0))    ' RGB(0, 0, 0)    'still black, no kidding, maybe lack of white somewhere
 
 
-            '3174
             GetAppDataPath()
             ' MYDBASETABLE starts with a backslash, so a folder "C:\Data" gives
             ' "C:\Data\BarG3Tests.mda".
