@@ -111,7 +111,7 @@ Module ModMain
         If ftdiDeviceCount = 0 Then
             InitUSB = ftStatus
         Else
-            If ReturnValue = 0 Then
+            If ReturnValue = FTDI.FT_STATUS.FT_OK Then
                 ' ReDim with the count gives count + 1 slots; only the first listed device is
                 ' opened.
                 ReDim ftdiDeviceInfoList(ftdiDeviceCount)
@@ -389,7 +389,7 @@ Module ModMain
         OutputBuffer(dwNumBytesToSend) = &H2
         dwNumBytesToSend += 1
         'SPI_TransferSize
-        OutputBuffer(dwNumBytesToSend) = &HC0
+        OutputBuffer(dwNumBytesToSend) = READ
         dwNumBytesToSend += 1
 
         ' Passing -1 (the default) leaves out the address phase entirely, and only the opcode is
