@@ -34,7 +34,6 @@ Public Class frmBatchConvert
     Private Sub cmdSelect_Click(sender As Object, e As EventArgs) Handles cmdSelect.Click
         Dim F As FolderBrowserDialog
         Dim path As String
-        Dim selectErr As Exception
         Try
             F = New FolderBrowserDialog
             F.ShowNewFolderButton = True
@@ -48,8 +47,7 @@ Public Class frmBatchConvert
             End If
             F = Nothing
         Catch ex As Exception
-            selectErr = ex
-            AddStatus("Select Path: " & selectErr.Message)
+            AddStatus("Select Path: " & ex.Message)
         End Try
     End Sub
     Public Sub AddStatus(msg As String, Optional snum As Integer = -1)
@@ -79,7 +77,6 @@ Public Class frmBatchConvert
         Dim defTopIndex As Integer
         defTopIndex = lstSetups.ClientSize.Height \ lstSetups.ItemHeight
         Dim stp As String
-        Dim undoErr As Exception
         Dim i As Integer
         If MessageBox.Show("This will revert all mds_4 files in the current location to MDS extension. Do you wish to proceed?", "Undo convert", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then Exit Sub
 
@@ -108,10 +105,9 @@ Public Class frmBatchConvert
                 End If
             Next
         Catch ex As Exception
-            undoErr = ex
             ' An error stops the loop; files after it stay unrestored, but the button is still
             ' re-enabled.
-            AddStatus("Select Path: " & undoErr.Message)
+            AddStatus("Select Path: " & ex.Message)
         End Try
         sender.enabled = True
 
@@ -210,22 +206,18 @@ Public Class frmBatchConvert
     End Sub
     Public Sub GuiBatchProc(stp As String, Optional snum As Integer = -1)
         'gui thread processing
-        Dim stepex As Exception
-        Dim ex As Exception
         Try
             qst.QuasiParameters.OpenSetupFile(stp)
             AddStatus("Stage 2 Complete", snum)
         Catch ex1 As Exception
-            stepex = ex1
-            AddStatus("Stage 2 conversion error:" & stepex.Message, snum)
+            AddStatus("Stage 2 conversion error:" & ex1.Message, snum)
         End Try
         Try
             ' Closing is attempted even if opening failed.
             qst.QuasiParameters.CloseSetupFile(-1)
             AddStatus("Setup Saved", snum)
         Catch ex2 As Exception
-            ex = ex2
-            AddStatus("Error Saving setup:" & ex.Message, snum)
+            AddStatus("Error Saving setup:" & ex2.Message, snum)
         End Try
 
 

@@ -36,7 +36,6 @@ Public Module modUtils
 
 		Dim db As DAO.Database
 		Dim i As Short
-        Dim msg As String
 		Dim str As String
 		Dim j As Short
         Dim r As Short
@@ -111,8 +110,7 @@ Public Module modUtils
             db = Nothing
 		Catch ex As Exception
 			' Any failure is rethrown with the file name; the backup copy is left in place.
-			msg = ex.Message
-			Throw New ConvertFailedException(msg, srcFile)
+			Throw New ConvertFailedException(ex.Message, srcFile)
         Finally
             If Not db Is Nothing Then
                 Try
