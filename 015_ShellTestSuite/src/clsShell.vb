@@ -165,7 +165,7 @@ Public Class clsShell
         Get
             ' Only localAbort (64 in TestFeatures) is claimed. Sweep and static head features are
             ' never reported, whatever the subtest supports.
-            Return 64
+            Return TestFeatures.localAbort
         End Get
     End Property
 
