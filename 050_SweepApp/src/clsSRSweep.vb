@@ -463,7 +463,7 @@ Public Class clsSRSweep
     End Property
     Public Overrides ReadOnly Property FeatureVector As UInt32
         Get
-            Return 64
+            Return TestFeatures.localAbort
         End Get
     End Property
 
