@@ -186,7 +186,7 @@ Public Class PointPointTests
                     jFirstPin = CType(mvarPinArray.Item(i).PinMapsTo, Short)
 
                     'save name of present pin that is driven by the matrix
-                    sFirstPinSelect = CType(mvarPinArray.Item(i).PinName(), String)
+                    sFirstPinSelect = mvarPinArray.Item(i).PinName()
 
                     'this second loop start with the "next" pin number after loop i.
                     'If I = MvarPinArray.count, then the loop doesn't run
@@ -201,7 +201,7 @@ Public Class PointPointTests
                         kSecondPin = CType(mvarPinArray.Item(j).PinMapsTo, Short)
 
                         'save name of present pin that monitors the matrix
-                        sSecondPinSelect = CType(mvarPinArray.Item(j).PinName, String)
+                        sSecondPinSelect = mvarPinArray.Item(j).PinName
 
                         'look at every element in the relaxation array if we need to exclude this measurement
                         For m = 0 To CType(mvarPinExceptArray.Count - 1, Short)
