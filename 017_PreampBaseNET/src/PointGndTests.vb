@@ -14,7 +14,7 @@ Public Class PointGndTests
             Dim ResponseCode As String
 
             Dim pin As Int16
-            Dim tMin As String
+            Dim pinName As String
             Dim fdata As Single
 
             ResponseCode = "OK"
@@ -29,19 +29,19 @@ Public Class PointGndTests
                 Reseq = ""
                 ' An abort inside the pin loop still records that cycle's partial results.
                 If qst.QuasiParameters.AbortTest Then Exit For
-                For xyz As Int16 = 0 To mvarPinArray.Count - 1
+                For pinIdx As Int16 = 0 To mvarPinArray.Count - 1
                     ' This lets the UI run so the abort flag can be set mid-cycle.
                     System.Windows.Forms.Application.DoEvents()
                     If qst.QuasiParameters.AbortTest Then Exit For
 
-                    pin = mvarPinArray(xyz).PinMapsTo
-                    tMin = mvarPinArray(xyz).PinName
+                    pin = mvarPinArray(pinIdx).PinMapsTo
+                    pinName = mvarPinArray(pinIdx).PinName
                     ' True means the pin reads below the threshold, which counts as a short.
                     If Hdw.HReadPinToGnd(pin, _
-                        mvarPinArray(xyz).InSeriesRes + gPTPTFAILSHORTRES, fdata) Then
+                        mvarPinArray(pinIdx).InSeriesRes + gPTPTFAILSHORTRES, fdata) Then
                         ResponseCode = "FAIL"
                         ' Failing pin names are joined with semicolons, for example "A;B;".
-                        Reseq = Reseq & tMin & ";"
+                        Reseq = Reseq & pinName & ";"
                     End If
                 Next
 
