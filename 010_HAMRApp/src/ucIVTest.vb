@@ -94,7 +94,7 @@ Partial Public Class ucIVTest
                 .PeData.X(0, -1) = 0.0
                 .PeData.Y(0, -1) = 0.0
                 .PeData.AutoScaleData = False 'quasi97_ivtestForms.cls 1010 05-22-06
-                'disabled granularity for IV Test. see test case 8471
+                'disabled granularity for IV Test.
                 .PePlot.Option.CurveGranularity = CType(1, Gigasoft.ProEssentials.Enums.CurveGranularity)
                 .PePlot.DataShadows = Gigasoft.ProEssentials.Enums.DataShadows.None
 
@@ -225,7 +225,7 @@ Partial Public Class ucIVTest
         If OwnerTest Is Nothing Then Exit Sub
         Try
 
-            'case 8415 (Prevent Initial Param Validation) ; see where mvarLoading is reset
+            'Prevent Initial Param Validation; see where mvarLoading is reset
             mvarLoading = True
             cmbBiasRange.Items.Clear()
             cmbMeasureGain.Items.Clear()
