@@ -98,15 +98,15 @@ Partial Public Class clsStaticCustom1Test
         'this sub is called to perform the measurements
         Dim average As Short
         average = test.Average
-        Dim fd As Boolean
-        Dim qp As Boolean
-        Dim elga(0 To 1) As cls2xBarG3.eELGPins
-        Dim m1e(0 To 1) As cls2xBarG3.EAuxMode
-        Dim b1(0 To 1, 0 To 1) As Single
-        Dim a1(0 To 1) As Short
-        Dim a2(0 To 1) As Short
-        Dim i1, i2 As Short
-        Dim oc, occ As Short
+        Dim savedFloatUnselected As Boolean
+        Dim savedStart As Boolean
+        Dim savedELGPins(0 To 1) As cls2xBarG3.eELGPins
+        Dim savedAuxMode(0 To 1) As cls2xBarG3.EAuxMode
+        Dim savedAuxBias(0 To 1, 0 To 1) As Single
+        Dim savedAuxEnable(0 To 1) As Short
+        Dim savedAuxOnInRead(0 To 1) As Short
+        Dim savedMuxAddr, savedGainSelect As Short
+        Dim savedIsoMuxAddr, savedDeviceType As Short
         Dim bsw, bchw, abbsw, abachw As cls2xBarG3.eDACCHAN
         Dim va, vareturn, vb, vbreturn As Single
         Dim saved As Boolean = False
@@ -117,40 +117,40 @@ Partial Public Class clsStaticCustom1Test
         Try
             ChannelSetup(curhdw, eChnlTypes.elga, bsw, bchw)
             ChannelSetup(curhdw, eChnlTypes.elgb, abbsw, abachw)
-            i1 = q2.MuxAddr
-            i2 = q2.ResistanceGainSelect
-            oc = q2.ISOMuxAddr
-            occ = q2.DeviceType
-            elga(0) = q2.ELGPins(bsw)
-            elga(1) = q2.ELGPins(abbsw)
+            savedMuxAddr = q2.MuxAddr
+            savedGainSelect = q2.ResistanceGainSelect
+            savedIsoMuxAddr = q2.ISOMuxAddr
+            savedDeviceType = q2.DeviceType
+            savedELGPins(0) = q2.ELGPins(bsw)
+            savedELGPins(1) = q2.ELGPins(abbsw)
 
             Dim cnst As cls2xBarG3.eDACCHAN
             ' Clearing the low bit gives the even member of the DAC pair, so both bias values of
             ' the pair are saved and SafeSwitch can restore them together. Channel 5 saves 4 and
             ' 5.
             cnst = bsw And Not &H1S
-            b1(0, 0) = q2.AuxBias(cnst)
-            b1(0, 1) = q2.AuxBias(CType(cnst + 1, cls2xBarG3.eDACCHAN))
+            savedAuxBias(0, 0) = q2.AuxBias(cnst)
+            savedAuxBias(0, 1) = q2.AuxBias(CType(cnst + 1, cls2xBarG3.eDACCHAN))
             cnst = abbsw And Not &H1S
-            b1(1, 0) = q2.AuxBias(cnst)
-            b1(1, 1) = q2.AuxBias(CType(cnst + 1, cls2xBarG3.eDACCHAN))
+            savedAuxBias(1, 0) = q2.AuxBias(cnst)
+            savedAuxBias(1, 1) = q2.AuxBias(CType(cnst + 1, cls2xBarG3.eDACCHAN))
 
-            m1e(0) = q2.AuxBiasMode(bsw)
-            m1e(1) = q2.AuxBiasMode(abbsw)
+            savedAuxMode(0) = q2.AuxBiasMode(bsw)
+            savedAuxMode(1) = q2.AuxBiasMode(abbsw)
 
-            a1(0) = q2.AuxBiasEnable(bsw)
-            a1(1) = q2.AuxBiasEnable(abbsw)
+            savedAuxEnable(0) = q2.AuxBiasEnable(bsw)
+            savedAuxEnable(1) = q2.AuxBiasEnable(abbsw)
             ' determine if read bias is on before or after
-            a2(0) = q2.AuxBiasOnInReadMode(bsw)
-            a2(1) = q2.AuxBiasOnInReadMode(abbsw)
+            savedAuxOnInRead(0) = q2.AuxBiasOnInReadMode(bsw)
+            savedAuxOnInRead(1) = q2.AuxBiasOnInReadMode(abbsw)
 
-            qp = QST.QuasiParameters.Start
-            fd = QST.SystemParameters.FloatUnselectedChannels
+            savedStart = QST.QuasiParameters.Start
+            savedFloatUnselected = QST.SystemParameters.FloatUnselectedChannels
             saved = True
             q2.ResistanceGainSelect = 3 'both high and low gain elgs on, so both bias's and reads cause the same input voltage
             QST.SystemParameters.FloatUnselectedChannels = True
             ' Start is set again only when it was already on before the changes.
-            If qp Then QST.QuasiParameters.Start = True
+            If savedStart Then QST.QuasiParameters.Start = True
             ' we need 1mA
             DoExecute(curhdw, 1, average, eChnlTypes.elga, eChnlTypes.elgb, va, vb)
             ' The second pass swaps the roles, so the four voltages read each channel with each
@@ -198,20 +198,20 @@ Partial Public Class clsStaticCustom1Test
             ExceptionHandler("Execute", ex, ID)
         Finally
             If saved Then
-                QST.SystemParameters.FloatUnselectedChannels = fd
+                QST.SystemParameters.FloatUnselectedChannels = savedFloatUnselected
                 ' Start is written only when it differs from the saved value.
-                If qp <> QST.QuasiParameters.Start Then QST.QuasiParameters.Start = qp
-                q2.DeviceType = occ
-                q2.ISOMuxAddr = oc
-                q2.ResistanceGainSelect = i2
+                If savedStart <> QST.QuasiParameters.Start Then QST.QuasiParameters.Start = savedStart
+                q2.DeviceType = savedDeviceType
+                q2.ISOMuxAddr = savedIsoMuxAddr
+                q2.ResistanceGainSelect = savedGainSelect
                 ' Gain and mux are restored before the bias switches are put back.
-                q2.MuxAddr = i1
-                q2.SafeSwitch(bsw, elga(0), m1e(0), b1(0, 0), b1(0, 1), a1(0))
-                q2.AuxBiasOnInReadMode(bsw) = a2(0)
+                q2.MuxAddr = savedMuxAddr
+                q2.SafeSwitch(bsw, savedELGPins(0), savedAuxMode(0), savedAuxBias(0, 0), savedAuxBias(0, 1), savedAuxEnable(0))
+                q2.AuxBiasOnInReadMode(bsw) = savedAuxOnInRead(0)
                 ' Both ELG channels may map to the same DAC channel, and then one restore covers both.
                 If bsw <> abbsw Then
-                    q2.SafeSwitch(abbsw, elga(1), m1e(1), b1(1, 0), b1(1, 1), a1(1))
-                    q2.AuxBiasOnInReadMode(abbsw) = a2(1)
+                    q2.SafeSwitch(abbsw, savedELGPins(1), savedAuxMode(1), savedAuxBias(1, 0), savedAuxBias(1, 1), savedAuxEnable(1))
+                    q2.AuxBiasOnInReadMode(abbsw) = savedAuxOnInRead(1)
                 End If
             End If
         End Try
