@@ -77,7 +77,7 @@ Partial Public Class clsStaticCustom1Test
         voltA = curhdw.HReadLoGain(curhdw.MRChannel, average, 0)
 
         ' now negate the bias on the other channel and read it in direct mode
-        Dim fd As Boolean = q2.DirectMode
+        Dim savedDirectMode As Boolean = q2.DirectMode
         Try
             ChannelSetup(curhdw, gndChnl, biasN, gndN)
             q2.DirectMode = True
@@ -87,7 +87,7 @@ Partial Public Class clsStaticCustom1Test
         Finally
             ' DirectMode goes back to its prior value even if switching to the ground channel
             ' throws.
-            q2.DirectMode = fd
+            q2.DirectMode = savedDirectMode
         End Try
         voltB = curhdw.HReadLoGain(curhdw.MRChannel, average, 0)
 

@@ -83,19 +83,19 @@ Partial Public Class clsStaticCustom2Test
                     ByRef voltA As Single, ByRef voltB As Single)
 
         Dim mainx2 As cls2xBarG3, bias As cls2xBarG3.eDACCHAN, gnd As cls2xBarG3.eDACCHAN
-        Dim e As cls2xBarG3.eELGPins, a As Short
+        Dim elgp As cls2xBarG3.eELGPins, mAddr As Short
 
         mainx2 = Main.QST.Barx2G3Parameters
         ChannelSetup(curhdw, biasChnl, bias, gnd)
-        ELGMux(biasChnl, e, a)
-        mainx2.MuxAddr = a
+        ELGMux(biasChnl, elgp, mAddr)
+        mainx2.MuxAddr = mAddr
 
         ' The low bit of the DAC channel picks which slot of the pair carries the bias. The other
         ' slot stays 0 so its partner is not driven.
         Dim i As Short = bias And 1
         Dim bbias(1) As Single
         bbias(i) = biasmA
-        mainx2.SafeSwitch(bias, e, CType(2, cls2xBarG3.EAuxMode), bbias(0), bbias(1), 1)
+        mainx2.SafeSwitch(bias, elgp, CType(2, cls2xBarG3.EAuxMode), bbias(0), bbias(1), 1)
         mainx2.AuxBiasOnInReadMode(bias) = 1
         ' Start from the full mask and clear only the ground channel's bit. The Or keeps bit 4 set
         ' even when the ground channel is aux and FloatReturn cleared it.
@@ -115,9 +115,9 @@ Partial Public Class clsStaticCustom2Test
             ' DirectMode is forced on only while the ground channel is switched to electrometer
             ' use. Finally puts the caller's setting back even if a switch throws.
             mainx2.DirectMode = True
-            ELGMux(gndChnl, e, a)
-            mainx2.ELGPins(bias) = e
-            mainx2.MuxAddr = a
+            ELGMux(gndChnl, elgp, mAddr)
+            mainx2.ELGPins(bias) = elgp
+            mainx2.MuxAddr = mAddr
         Finally
             mainx2.DirectMode = isdm
         End Try
@@ -141,18 +141,18 @@ Partial Public Class clsStaticCustom2Test
                 ByRef voltAB As Single, ByRef voltBA As Single)
 
         Dim mainx2 As cls2xBarG3, bias As cls2xBarG3.eDACCHAN, gnd As cls2xBarG3.eDACCHAN
-        Dim e As cls2xBarG3.eELGPins, a As Short
+        Dim elgp As cls2xBarG3.eELGPins, mAddr As Short
 
         mainx2 = Main.QST.Barx2G3Parameters
         'setup first channel
         ChannelSetup(curhdw, chnlA, bias, gnd)
-        ELGMux(chnlA, e, a)
-        mainx2.MuxAddr = a
+        ELGMux(chnlA, elgp, mAddr)
+        mainx2.MuxAddr = mAddr
 
         Dim i As Short = bias And 1
         Dim bbias(1) As Single
         bbias(i) = biasmA
-        mainx2.SafeSwitch(bias, e, CType(2, cls2xBarG3.EAuxMode), bbias(0), bbias(1), 1)
+        mainx2.SafeSwitch(bias, elgp, CType(2, cls2xBarG3.EAuxMode), bbias(0), bbias(1), 1)
         mainx2.AuxBiasOnInReadMode(bias) = 1
         Dim shield As Short = 118
         FloatReturn(chnlA, shield)
@@ -164,15 +164,15 @@ Partial Public Class clsStaticCustom2Test
         voltAB = curhdw.HReadLoGain(mrChnl, average, 0.0F)
 
         ChannelSetup(curhdw, chnlB, bias, gnd)
-        ELGMux(chnlB, e, a)
-        mainx2.MuxAddr = a
+        ELGMux(chnlB, elgp, mAddr)
+        mainx2.MuxAddr = mAddr
 
         i = bias And 1
         ' ReDim without Preserve zeroes both slots, so the first channel's bias does not carry
         ' into the second SafeSwitch.
         ReDim bbias(1)
         bbias(i) = biasmA
-        mainx2.SafeSwitch(bias, e, CType(2, cls2xBarG3.EAuxMode), bbias(0), bbias(1), 1)
+        mainx2.SafeSwitch(bias, elgp, CType(2, cls2xBarG3.EAuxMode), bbias(0), bbias(1), 1)
         mainx2.AuxBiasOnInReadMode(bias) = 1
         shield = 118
         FloatReturn(chnlB, shield)
