@@ -53,8 +53,7 @@ Imports PreampBaseNET
             GetAppDataPath()
             ' MYDBASETABLE starts with a backslash, so a folder "C:\Data" gives
             ' "C:\Data\BarG3Tests.mda".
-            Dim l1 As String = AppDataPath & MYDBASETABLE
-            Quasi97.ADOUtils.SynchronizeDatabases(l1, QST.QuasiParameters.SetupTmpFileName)
+            Quasi97.ADOUtils.SynchronizeDatabases(AppDataPath & MYDBASETABLE, QST.QuasiParameters.SetupTmpFileName)
 
 
             QST.QuasiParameters.RegisterTestClassNET(clsRSamplingTest.SharedTestID, AssyTitle, AssyTitle & ".clsRSamplingTest", My.Resources.rsample, AssyTitle & ".ucRSampling")
