@@ -809,8 +809,7 @@ Friend Class frmDB
     Private Sub btnRemove_Click(sender As System.Object, e As System.EventArgs) Handles btnRemove.Click
         Try
             ' grdFilter is bound to ExclusionList, so the grid row index is the list index.
-            Dim row As String = CStr(grdFilter.CurrentCell.RowIndex)
-            ExclusionList.RemoveAt(CInt(row))
+            ExclusionList.RemoveAt(grdFilter.CurrentCell.RowIndex)
             compareSingleTable(cmbTable1.Text)
             If modeSingle() = False Then
                 RefreshCompareGrid()
