@@ -156,8 +156,7 @@ Module Main
     Public Sub ExceptionHandler(ByVal FuncName As String, ByVal ex As Exception, ByVal ErrSource As String)
 
         ' Chr(13) puts the stack trace on its own line in the dialog.
-        Dim ErrMesg As String = "[" & FuncName & "] " & ex.Message & Chr(13) & ex.StackTrace & Chr(13)
-        Call MyMesgBox(ErrMesg)
+        Call MyMesgBox("[" & FuncName & "] " & ex.Message & Chr(13) & ex.StackTrace & Chr(13))
 
     End Sub
     Public Function MyMesgBox(ByRef Prompt As String, Optional ByRef style As MsgBoxStyle = MsgBoxStyle.OkOnly) As MsgBoxResult
