@@ -487,7 +487,7 @@ Partial Public Class frmMDI
             Me.Top = myCDbl(GetSetting(My.Application.Info.Title, "Settings", "MainTop", 0))
             Me.Width = myCDbl(GetSetting(My.Application.Info.Title, "Settings", "MainWidth", Screen.PrimaryScreen.Bounds.Width))
             Me.Height = myCDbl(GetSetting(My.Application.Info.Title, "Settings", "MainHeight", Screen.PrimaryScreen.Bounds.Height))
-            Me.WindowState = CType(myCDbl(GetSetting(My.Application.Info.Title, "Settings", "MainWindowState", 0)), FormWindowState)
+            Me.WindowState = CType(myCDbl(GetSetting(My.Application.Info.Title, "Settings", "MainWindowState", FormWindowState.Normal)), FormWindowState)
             If ENctl IsNot Nothing Then ENctl.ShowTestTree(False, ViewSettings)
             Call RestoreMainMenuViewSettings()
             gMain.ClientHeight = splMainGem.Panel1.ClientRectangle.Height
