@@ -1237,9 +1237,9 @@ Partial Public Class frmMDI
                 Dim ee As EEPROM = qst.MainBoardParameters.MainEE
                 ' The motherboard serial names the invitation file and is the reference number
                 ' given to the user.
-                Dim ProcessName As String = ee.EEGetReadField(clsMainBoard.EEMAINFLDS.BoardSN)
+                Dim boardSerial As String = ee.EEGetReadField(clsMainBoard.EEMAINFLDS.BoardSN)
                 Dim Process As New System.Diagnostics.Process
-                Dim fn As String = "Invite_" & ProcessName & ".msrcincident"
+                Dim fn As String = "Invite_" & boardSerial & ".msrcincident"
                 Dim path = System.IO.Path.GetTempPath()
                 ' Any earlier invitation with the same name is deleted so the upload cannot pick
                 ' up an old file.
@@ -1258,7 +1258,7 @@ Partial Public Class frmMDI
                 If UploadFile(My.Resources.ftp, My.Resources.ftpuser, My.Resources.ftppwd, fn, path) Then
                     File.Delete(path & fn)
                     MessageBox.Show("Please call " & My.Resources.isisupporttel &
-                                   ". Reference Number " & ProcessName &
+                                   ". Reference Number " & boardSerial &
                                    ". Do not share your desktop until you speak with Contoso representative.",
                                    "Contact Contoso Tech Support",
                                    MessageBoxButtons.OK,
