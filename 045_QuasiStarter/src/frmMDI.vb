@@ -1282,14 +1282,14 @@ Partial Public Class frmMDI
             request.Method = WebRequestMethods.Ftp.UploadFile
             request.Credentials = New NetworkCredential(usr, pwd)
 
-            Dim Btye() As Byte
+            Dim fileBytes() As Byte
             Using sR As New StreamReader(filePath & file)
-                Btye = System.Text.Encoding.UTF8.GetBytes(sR.ReadToEnd())
+                fileBytes = System.Text.Encoding.UTF8.GetBytes(sR.ReadToEnd())
                 sR.Close()
             End Using
-            request.ContentLength = Btye.Length
+            request.ContentLength = fileBytes.Length
             Using sTream As IO.Stream = request.GetRequestStream()
-                sTream.Write(Btye, 0, Btye.Length)
+                sTream.Write(fileBytes, 0, fileBytes.Length)
                 sTream.Close()
             End Using
             Using Response As FtpWebResponse = DirectCast(request.GetResponse(), FtpWebResponse)
