@@ -123,12 +123,12 @@ Public Class BiasAngleTest
             qst.OptionsParameters.LogRawResults = False
 
 
-            Dim BitasAngleOptimal As Single
+            Dim BiasAngleOptimal As Single
             ' The optimal bias angle is 45 degrees for linear heads and 90 degrees otherwise.
             If qst.SystemParameters.HeadType = HDTYPEAMR Then
-                BitasAngleOptimal = 45
+                BiasAngleOptimal = 45
             Else
-                BitasAngleOptimal = 90
+                BiasAngleOptimal = 90
             End If
 
             ' Number of sweep points, used only for progress. Example: From 2, To 10, Inc 1 gives
@@ -187,7 +187,7 @@ Public Class BiasAngleTest
                 Dim sng As Single = CSng(Transfer.colResults(0).GetResult("Bias Angle (Deg)"))
                 ' tmpbest starts at 0, so opt keeps its initial 0 unless some angle lies closer to
                 ' the optimum than 0 degrees does.
-                If Abs(sng - BitasAngleOptimal) < Abs(tmpbest - BitasAngleOptimal) Then
+                If Abs(sng - BiasAngleOptimal) < Abs(tmpbest - BiasAngleOptimal) Then
                     tmpbest = sng
                     opt = tmpval
                 End If
