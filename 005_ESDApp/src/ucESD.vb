@@ -275,7 +275,7 @@ Public Class ucESD
         With grfdata
             ' Index 1 of cmbTestEvery is "Pulse", so X becomes the running point number from 1 to
             ' RunArray.Count instead of voltage.
-            If OwnerTest.TestEveryPulse = 1 Then
+            If OwnerTest.TestEveryPulse = ESDTest.PULSEOPTENUM.EVERYPULSE Then
                 .PeString.XAxisLabel = pnlModuleType.Text + " Data Point"
                 .PeGrid.Configure.ManualMinX = 1
                 .PeGrid.Configure.ManualMaxX = OwnerTest.RunArray.Count
