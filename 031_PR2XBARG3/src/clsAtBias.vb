@@ -159,7 +159,7 @@ Public Class clsAtBias : Inherits clsQSTTestNET
         End Get
         Set(ByVal Value As Byte)
             Select Case mvarTestType
-                Case 0
+                Case eTestTypes.reader14
                     ' reader14 keeps only 0 or 1, so 3 becomes 1. BRangeLookup shows "20mA" for
                     ' reader14 whatever is stored.
                     mvarBiasRange = Value Mod 2
@@ -180,7 +180,7 @@ Public Class clsAtBias : Inherits clsQSTTestNET
             ' first. Changing them later does not recheck a stored Bias. A value that fails
             ' validation leaves the old Bias.
             Select Case mvarTestType
-                Case 0 'reader14
+                Case eTestTypes.reader14
                     If BiasUnits = eBiasUnits.mA Then
                         If ValidateItem(Value, -20, 20) Then mvarBias = Value
                     Else
