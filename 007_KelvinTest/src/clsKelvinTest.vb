@@ -186,7 +186,7 @@ Public Class clsKelvinTest
     Private mvarELGOut As ELGPaths
     Public Stress As New Quasi97.clsStress() With {.ID = "Stress"}
     Private pdbuffer(,,) As Single
-    Private AWK As muParserNET2.Parser
+    Private FormulaParser As muParserNET2.Parser
     Dim xVar As New muParserNET2.ParserVariable
     Dim Dbptr As OleDb.OleDbConnection
     Public HDWConfigured As Boolean
@@ -872,8 +872,8 @@ Public Class clsKelvinTest
     Private Function ExeCustomFormula(ByVal X As Single, ByRef Meas As OneMeasurement) As Boolean
         Try
             xVar.Value = X
-            AWK.SetExpr(Meas.formula.ToLower)
-            Meas.CalculatedV = AWK.Eval
+            FormulaParser.SetExpr(Meas.formula.ToLower)
+            Meas.CalculatedV = FormulaParser.Eval
 
             Return True
         Catch ex As Exception
@@ -948,18 +948,18 @@ Public Class clsKelvinTest
             gTimer.Wait(SettleTime)
 
             '   OBTAIN VARIABLES 
-            AWK.GetVar("abias").Value = mvarAuxBias(0)
-            AWK.GetVar("abias2").Value = mvarAuxBias(1)
-            AWK.GetVar("ebias").Value = mvarELGBias(0)
-            AWK.GetVar("ebias2").Value = mvarELGBias(1)
-            AWK.GetVar("rbias").Value = mvarRdBias(0)
-            AWK.GetVar("rbias2").Value = mvarRdBias(1)
-            AWK.GetVar("wbias").Value = mvarWrCurrent
+            FormulaParser.GetVar("abias").Value = mvarAuxBias(0)
+            FormulaParser.GetVar("abias2").Value = mvarAuxBias(1)
+            FormulaParser.GetVar("ebias").Value = mvarELGBias(0)
+            FormulaParser.GetVar("ebias2").Value = mvarELGBias(1)
+            FormulaParser.GetVar("rbias").Value = mvarRdBias(0)
+            FormulaParser.GetVar("rbias2").Value = mvarRdBias(1)
+            FormulaParser.GetVar("wbias").Value = mvarWrCurrent
             ' These three values are read for the 0 or 1 channel found above, not the raw
             ' MRChannel.
-            AWK.GetVar("isogain").Value = qst.Barx2G3Parameters.ISOMeasureGain(mrChan)
-            AWK.GetVar("isooffs").Value = qst.Barx2G3Parameters.ISOMeasureOffset(mrChan)
-            AWK.GetVar("isovoffs").Value = qst.Barx2G3Parameters.ISOAmpOffset(mrChan)
+            FormulaParser.GetVar("isogain").Value = qst.Barx2G3Parameters.ISOMeasureGain(mrChan)
+            FormulaParser.GetVar("isooffs").Value = qst.Barx2G3Parameters.ISOMeasureOffset(mrChan)
+            FormulaParser.GetVar("isovoffs").Value = qst.Barx2G3Parameters.ISOAmpOffset(mrChan)
 
 
             '------------------SET THE RESULTS TABLE
@@ -1021,8 +1021,8 @@ Public Class clsKelvinTest
                         ' The name is lowercased, and so is every formula before parsing, so a
                         ' later row's formula can use this mean under its VarName regardless of
                         ' case. Errors here are swallowed.
-                        AWK.RemoveVar(SingleMeasurement.VarName.ToLower)
-                        AWK.DefineVar(SingleMeasurement.VarName.ToLower, New muParserNET2.ParserVariable(newdata))
+                        FormulaParser.RemoveVar(SingleMeasurement.VarName.ToLower)
+                        FormulaParser.DefineVar(SingleMeasurement.VarName.ToLower, New muParserNET2.ParserVariable(newdata))
                     Catch
                     End Try
                     rslt.AddResult2(Measurements(measidx).ResultName, "", 1, False)
@@ -1226,18 +1226,18 @@ Public Class clsKelvinTest
 
 
             ' Every name that RunTest sets through GetVar must be defined here first.
-            AWK = InitParser()
-            AWK.DefineVar("x", xVar)
-            AWK.DefineVar("abias", New muParserNET2.ParserVariable)
-            AWK.DefineVar("abias2", New muParserNET2.ParserVariable)
-            AWK.DefineVar("ebias", New muParserNET2.ParserVariable)
-            AWK.DefineVar("ebias2", New muParserNET2.ParserVariable)
-            AWK.DefineVar("rbias", New muParserNET2.ParserVariable)
-            AWK.DefineVar("rbias2", New muParserNET2.ParserVariable)
-            AWK.DefineVar("wbias", New muParserNET2.ParserVariable)
-            AWK.DefineVar("isogain", New muParserNET2.ParserVariable)
-            AWK.DefineVar("isooffs", New muParserNET2.ParserVariable)
-            AWK.DefineVar("isovoffs", New muParserNET2.ParserVariable)
+            FormulaParser = InitParser()
+            FormulaParser.DefineVar("x", xVar)
+            FormulaParser.DefineVar("abias", New muParserNET2.ParserVariable)
+            FormulaParser.DefineVar("abias2", New muParserNET2.ParserVariable)
+            FormulaParser.DefineVar("ebias", New muParserNET2.ParserVariable)
+            FormulaParser.DefineVar("ebias2", New muParserNET2.ParserVariable)
+            FormulaParser.DefineVar("rbias", New muParserNET2.ParserVariable)
+            FormulaParser.DefineVar("rbias2", New muParserNET2.ParserVariable)
+            FormulaParser.DefineVar("wbias", New muParserNET2.ParserVariable)
+            FormulaParser.DefineVar("isogain", New muParserNET2.ParserVariable)
+            FormulaParser.DefineVar("isooffs", New muParserNET2.ParserVariable)
+            FormulaParser.DefineVar("isovoffs", New muParserNET2.ParserVariable)
 
             Measurements.Clear()
         Catch ex As Exception
