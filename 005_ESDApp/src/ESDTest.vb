@@ -277,7 +277,7 @@ Public Class ESDTest
     End Function
 
     Private Function RunTestSweep(ByRef rslt As Quasi97.ResultNet, baseAmp0 As Int16) As String
-        Dim ESDKeyH As Integer
+        Dim runIdx As Integer
         Dim numPulse As Short
         Dim PulseVolts As Double
         Dim RSLT2 As Double
@@ -298,8 +298,8 @@ Public Class ESDTest
             ' group, because it is switched off for firing.
             Dim MRBIAs = qst.QSTHardware.GetReadBias(qst.QSTHardware.MRChannel)
             Iterations(0, True)
-            For ESDKeyH = 0 To RunArray.Count - 1
-                PulseVolts = RunArray(ESDKeyH)
+            For runIdx = 0 To RunArray.Count - 1
+                PulseVolts = RunArray(runIdx)
                 System.Windows.Forms.Application.DoEvents()
 
                 qst.Hardware.SensorsEnabled = False
@@ -405,9 +405,9 @@ Public Class ESDTest
 
                     tmpDataRow.Item(2 + ii) = FailOnParam.LastV.ToString("F2")
                     If FailOnParam.ePlot Then
-                        ' The point index is ESDKeyH + 1 because point 0 is the baseline row.
+                        ' The point index is runIdx + 1 because point 0 is the baseline row.
                         ' tmpPtrCnt counts only entries that are plotted.
-                        RaiseNewDataAvailable(colResults.Count, 2 + ii, ESDKeyH + 1, tmpPtrCnt)
+                        RaiseNewDataAvailable(colResults.Count, 2 + ii, runIdx + 1, tmpPtrCnt)
                         tmpPtrCnt += 1
                     End If
                 Next
@@ -418,7 +418,7 @@ Public Class ESDTest
                 ' and the sweep stops there.
                 If qst.QuasiParameters.AbortTest Or TestFailedFlag Then rslt.AddResult(myNV.ESDFailPt, PulseVolts, 1) : Exit For
                 If RunArray.Count > 0 Then
-                    qst.QstStatus.Progress = (ESDKeyH - NumberOfESDTests) * 100 / RunArray.Count
+                    qst.QstStatus.Progress = (runIdx - NumberOfESDTests) * 100 / RunArray.Count
                 End If
             Next
 
