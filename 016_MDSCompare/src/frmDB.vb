@@ -640,12 +640,12 @@ Friend Class frmDB
             ' dEdit has no rows for "-" records, so the row's index in ds is shifted down by the
             ' number of "-" rows above it. With rows "=", "-", "+", editing ds row 2 writes
             ' dEdit row 1.
-            Dim er As Integer = 0
-            er = ds.Rows.IndexOf(dr)
+            Dim editRow As Integer = 0
+            editRow = ds.Rows.IndexOf(dr)
             If Not modeSingle() Then
                 Dim ii As Integer
-                For ii = er - 1 To 0 Step -1
-                    If ds.Rows(ii).Item(COMPOUTCOMECOLUMN) = "-" Then er -= 1
+                For ii = editRow - 1 To 0 Step -1
+                    If ds.Rows(ii).Item(COMPOUTCOMECOLUMN) = "-" Then editRow -= 1
                 Next
             End If
 
@@ -653,10 +653,10 @@ Friend Class frmDB
             ' into dEdit.
             grdMain.CommitEdit(DataGridViewDataErrorContexts.Commit)
 
-            Dim S As String = grdMain.Columns(e.ColumnIndex).DataPropertyName
+            Dim colName As String = grdMain.Columns(e.ColumnIndex).DataPropertyName
 
             'dEdit is a mirror of ds but does not have an extra column. We update dEdit from ds and update the dataadapter from dEdit
-            dEdit.Rows(er)(S) = dr(S)
+            dEdit.Rows(editRow)(colName) = dr(colName)
 
             ' Only the changed row is written, through the update command built from the same
             ' SELECT. It goes into the working copy; the user's file changes only when the edits
