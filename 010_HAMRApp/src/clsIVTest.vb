@@ -28,10 +28,8 @@ Public Class clsIVTest
 	Public mvarBiasRange As Short
 	Property BiasDelay() As Single
 		Get
-			Dim lngtmp As Single
 			'UPGRADE_WARNING: Couldn't resolve default property of object BiasDelay. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-			lngtmp = mvarBiasDelay
-			BiasDelay = lngtmp
+			BiasDelay = mvarBiasDelay
 		End Get
 		Set(ByVal Val As Single)
 			' Only 0 up to but not including 10000 is accepted; anything else is ignored and
@@ -60,10 +58,8 @@ Public Class clsIVTest
 	''' </summary>
 	Property BiasRange() As Short
 		Get
-			Dim lngtmp As Short
 			'UPGRADE_WARNING: Couldn't resolve default property of object BiasRange. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-			lngtmp = mvarBiasRange
-			BiasRange = lngtmp
+			BiasRange = mvarBiasRange
 		End Get
 		Set(ByVal Val As Short)
 			'UPGRADE_WARNING: Couldn't resolve default property of object mvarBiasRange. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -77,10 +73,8 @@ Public Class clsIVTest
 
 	Property MeasureGain() As Short
 		Get
-			Dim lngtmp As Short
 			'UPGRADE_WARNING: Couldn't resolve default property of object MeasureGain. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-			lngtmp = mvarMeasureGain
-			MeasureGain = lngtmp
+			MeasureGain = mvarMeasureGain
 		End Get
 		Set(ByVal Val As Short)
 			'UPGRADE_WARNING: Couldn't resolve default property of object mvarMeasureGain. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -93,10 +87,8 @@ Public Class clsIVTest
 	''' </summary>
 	Public Overrides Property Cycles() As Integer
 		Get
-			Dim lngtmp As Short
 			'UPGRADE_WARNING: Couldn't resolve default property of object Cycles. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-			lngtmp = mvarCycles
-			Cycles = lngtmp
+			Cycles = mvarCycles
 		End Get
 		Set(ByVal Val As Integer)
 			'UPGRADE_WARNING: Couldn't resolve default property of object mvarCycles. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -105,10 +97,8 @@ Public Class clsIVTest
 	End Property
 	Property SweepTo() As Single
 		Get
-			Dim lngtmp As Single
 			'UPGRADE_WARNING: Couldn't resolve default property of object SweepTo. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-			lngtmp = mvarSweepTo
-			SweepTo = lngtmp
+			SweepTo = mvarSweepTo
 		End Get
 		Set(ByVal Val As Single)
 			Dim myLabel As String = SharedTestID & " Sweep To"
@@ -120,10 +110,8 @@ Public Class clsIVTest
 	End Property
 	Property SweepInc() As Single
 		Get
-			Dim lngtmp As Single
 			'UPGRADE_WARNING: Couldn't resolve default property of object SweepInc. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-			lngtmp = mvarSweepInc
-			SweepInc = lngtmp
+			SweepInc = mvarSweepInc
 		End Get
 		Set(ByVal Val As Single)
 
@@ -137,10 +125,8 @@ Public Class clsIVTest
 	End Property
 	Property SweepFrom() As Single
 		Get
-			Dim lngtmp As Single
 			'UPGRADE_WARNING: Couldn't resolve default property of object SweepFrom. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-			lngtmp = mvarSweepFrom
-			SweepFrom = lngtmp
+			SweepFrom = mvarSweepFrom
 		End Get
 		Set(ByVal Val As Single)
 			Dim myLabel As String = SharedTestID & " Sweep From"
