@@ -321,7 +321,6 @@ Partial Public Class QuasiCls
                         LogCSVRawData(TShell, rsltidx)
                     End If
                 Else
-                    'Notecard#11
                     If TShell.TestPtr.DataColumns.count() > 0 And TShell.TestPtr.colResults(rsltidx).data.count(1) > 0 Then
                         Dim ResultData(,) As Object
                         Dim Datastring() As String

@@ -114,7 +114,7 @@ Partial Public Class QuasiCls
             ' The current system set falls back to the unbound null set once tests are
             ' unregistered.
             SysParams.SysVolatileCurrent = SysParams.SysVolatileNull
-            UnregisterTestClass2(clsAlterSystem.sharedtestid)      'Bug 871
+            UnregisterTestClass2(clsAlterSystem.sharedtestid)
 
             'Remove production test from the test collection if it is there
             If Not TestSeq Is Nothing Then
@@ -402,7 +402,7 @@ Partial Public Class QuasiCls
             UTILS.SetProgressStatus(10)
             UTILS.SetStatusMessage("Restoring System Parameters...")
 
-            'STEP 1: Load System, MTS, Channel and HDW config
+            'Load System, MTS, Channel and HDW config
             SysParams.SetDBase(SetupTmpFileName, AppDataUserPath + "\preamps2k.mds")
             ' SysVolatileNull is bound to the working copy, becomes the current system set, and is
             ' registered later as the System_Reset test.
