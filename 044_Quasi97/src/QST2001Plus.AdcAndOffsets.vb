@@ -51,7 +51,7 @@ Partial Public Class QST2001Plus
                 ' Bit 0 of the argument maps to 0x400 and bit 1 maps to 0x1000. For example, 3
                 ' gives 0x1400. The 0x1400 mask leaves the other bits of register A0 unchanged.
                 If (CInt(val_Renamed) And CInt(&H1S)) <> 0 Then ExtCtlEnable = CInt(&H400S)
-                If (CInt(val_Renamed) And CInt(&H2S)) <> 0 Then ExtCtlEnable = CInt(CInt(ExtCtlEnable) Or CInt(&H1000S))
+                If (CInt(val_Renamed) And CInt(&H2S)) <> 0 Then ExtCtlEnable = CInt(ExtCtlEnable) Or CInt(&H1000S)
 
                 SetRegBits(CInt(&HA0S), CInt(&H1400S), ExtCtlEnable)
             End If

@@ -593,7 +593,7 @@ Public Class StaticTests
                 sys.SystemChanged = SaveSystemChanged
                 If Not Quasi.AbortTest Then
                     RaiseNewInfoAvailable()
-                    RaiseNewResultsAvailable({CType(0, Integer)})
+                    RaiseNewResultsAvailable({0})
                     If Quasi.ProductionMode = False Then
                         Quasi.LogResults2(Me, 0, 1, 1, True)
 
@@ -729,19 +729,19 @@ Public Class StaticTests
                     Test = StaticTestType.Item(TestTitle)
                     Select Case Test
                         Case StaticTestEnum.tsklHead
-                            TestTypes(CInt(TestNum)) = CByte(CByte(StaticTestEnum.tsklHead))
+                            TestTypes(CInt(TestNum)) = CByte(StaticTestEnum.tsklHead)
                             hden = True
                         Case StaticTestEnum.tsklSys
-                            TestTypes(CInt(TestNum)) = CByte(CByte(StaticTestEnum.tsklSys))
+                            TestTypes(CInt(TestNum)) = CByte(StaticTestEnum.tsklSys)
                             sten = True
                     End Select
                 Else
                     Try
                         TestTitle = CStr(StaticsColnonPreampTests.Item(TestTitle).iD)
-                        TestTypes(CInt(TestNum)) = CByte(CByte(StaticTestEnum.tsklNonPreamp))
+                        TestTypes(CInt(TestNum)) = CByte(StaticTestEnum.tsklNonPreamp)
                         sten = True : hden = True
                     Catch Ex
-                        TestTypes(CInt(TestNum)) = CByte(CByte(StaticTestEnum.tsklUnknown))
+                        TestTypes(CInt(TestNum)) = CByte(StaticTestEnum.tsklUnknown)
                         ExceptionHandler(" Could not find test " & TestTitle & " anywhere. ", Ex, ErrModID)
                     End Try
 

@@ -63,7 +63,7 @@ Public Class frm2xBarG3LL
 
   Private Sub rMenu_SetRegister(ByVal Addr As Short, ByRef setVal As Short) Handles rMenu.SetRegister
     ' CShort of a Boolean gives -1 when bit 15 is set and 0 otherwise.
-    modMain.BarG3.SetRegister(LocAddrSpace(Addr), CShort(setVal), CShort((setVal And &H8000S) <> 0))
+    modMain.BarG3.SetRegister(LocAddrSpace(Addr), setVal, CShort((setVal And &H8000S) <> 0))
   End Sub
 
   Private Function LocAddrSpace(ByVal Addr As Short) As Short

@@ -270,7 +270,7 @@ Partial Class frmDiag2001
     End Sub
 
     Private Sub cmbCurrentSense_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbCurrentSense.SelectedIndexChanged
-        CurHdw.CurrentSenseMux() = CInt(cmbCurrentSense.SelectedIndex)
+        CurHdw.CurrentSenseMux() = cmbCurrentSense.SelectedIndex
     End Sub
     Private Sub cmbScope1_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbScope1.SelectedIndexChanged
         If cmbScope1.SelectedIndex <> -1 Then
@@ -292,7 +292,7 @@ Partial Class frmDiag2001
     End Sub
 
     Private Sub cmbVoltSense_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbVoltSense.SelectedIndexChanged
-        CurHdw.VoltSenseMux() = CInt(cmbVoltSense.SelectedIndex)
+        CurHdw.VoltSenseMux() = cmbVoltSense.SelectedIndex
     End Sub
     Private Sub cmdSelectPeripheral_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSelectPeripheral.Click
         Dim speriph As Short

@@ -2,7 +2,7 @@ Imports Quasi97.clsQSTTestNET
 Imports Quasi97.Characterizer
 
 Public Class frmTechnician
-       Const ErrModID As String = CStr("frmTechnician")
+       Const ErrModID As String = "frmTechnician"
        Private Sub cmdRunTest_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRunTest.Click
            Dim TestShl As TestShell
            Dim sTest As clsQSTTestNET

@@ -23,7 +23,7 @@ Public Class ucSysACSetHSA : Inherits SysContainer
     End Sub
 
     Private Sub chkAdjustGainForMRRes_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkAdjustGainForMRRes.CheckedChanged
-        _sys.AdjustGainForMRRes = CBool(chkAdjustGainForMRRes.Checked)
+        _sys.AdjustGainForMRRes = chkAdjustGainForMRRes.Checked
     End Sub
     ' Manages when you select a preamp in the prompt window
     Private Sub PreampEvents_PreampRdxRdyGainChanged(newG As Single, gFormula As String)
