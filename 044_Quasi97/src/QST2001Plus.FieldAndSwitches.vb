@@ -18,17 +18,13 @@ Partial Public Class QST2001Plus
     End Property
     Public ReadOnly Property MinField As Single Implements iQST2001Plus.MinField
         Get
-            Dim ret As Single
             ' The usable range is symmetric around zero.
-            ret = -MaxField
-            Return ret
+            Return -MaxField
         End Get
     End Property
     Public ReadOnly Property FieldDacRes As Single Implements iQST2001Plus.FieldDacRes
         Get
-            Dim ret As Single
-            ret = modMain.PatGen.FldDacRes
-            Return ret
+            Return modMain.PatGen.FldDacRes
         End Get
     End Property
     Public Property FieldPolarity As Short Implements iQST2001Plus.FieldPolarity
@@ -459,10 +455,8 @@ Partial Public Class QST2001Plus
 
 
     Public Function HReadPinToGnd(ByVal Pin As Short, ByVal FailRes As Single, ByRef Res As Single) As Boolean Implements iQST2001Plus.HReadPinToGnd
-        Dim ret As Boolean
         If Dut.Present Then
-            ret = Dut.HReadPinToGnd(Pin, FailRes, Res)
-            Return ret
+            Return Dut.HReadPinToGnd(Pin, FailRes, Res)
         Else
             Throw New Exception("Unsupported function 'HReadPinToGnd'")
         End If
@@ -470,11 +464,9 @@ Partial Public Class QST2001Plus
 
     End Function
     Public Function HReadPinToPinRes(ByVal pin1 As Short, ByVal pin2 As Short) As Single Implements iQST2001Plus.HReadPinToPinRes
-        Dim ret As Single
 
         If Dut.Present Then
-            ret = Dut.HReadPinToPinRes(pin1, pin2)
-            Return ret
+            Return Dut.HReadPinToPinRes(pin1, pin2)
         Else
             Throw New Exception("Unsupported function 'HReadPinToPinRes'")
         End If
@@ -482,10 +474,8 @@ Partial Public Class QST2001Plus
 
     End Function
     Public Function HreadPinToPinShortNew(ByVal pin1 As Short, ByVal pin2 As Short, ByVal KnownRes As Single) As Boolean Implements iQST2001Plus.HreadPinToPinShortNew
-        Dim ret As Boolean
         If Dut.Present Then
-            ret = Dut.HreadPinToPinShortNew(pin1, pin2, KnownRes)
-            Return ret
+            Return Dut.HreadPinToPinShortNew(pin1, pin2, KnownRes)
         Else
 
 

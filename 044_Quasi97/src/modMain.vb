@@ -2078,7 +2078,6 @@ Friend Module modMain
         ''' more give 0.
         ''' </summary>
         Public Shared Function DigitsAfterDecimal(ByVal resol As Double) As Short
-            Dim retVal As Short
             Dim counter As Integer
             If resol = 0 Then
                 Return 0
@@ -2089,8 +2088,7 @@ Friend Module modMain
                 counter += 1
             End While
 
-            retVal = CShort(counter)
-            Return retVal
+            Return CShort(counter)
         End Function
 
         ''' <summary>
