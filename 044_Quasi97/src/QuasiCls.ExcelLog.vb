@@ -88,7 +88,7 @@ Partial Public Class QuasiCls
             Dim nInfo As Short
 
 
-            maxcol = CType(IIf(OptParams.LogFileType = 2, 255, 16384), Short)   'really 256 for xls
+            maxcol = CType(IIf(OptParams.LogFileType = LogTypes.CSV, 255, 16384), Short)   'really 256 for xls
             SetStatusMessage("Logging Results")
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 

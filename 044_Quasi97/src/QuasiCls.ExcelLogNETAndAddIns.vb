@@ -71,7 +71,7 @@ Partial Public Class QuasiCls
 
 
             ' Column limit per logged row: 255 when LogFileType is 2, otherwise 16384.
-            LogColCnt = CShort(IIf(OptParams.LogFileType = 2, 255, 16384))
+            LogColCnt = CShort(IIf(OptParams.LogFileType = LogTypes.CSV, 255, 16384))
 
 
             '////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////

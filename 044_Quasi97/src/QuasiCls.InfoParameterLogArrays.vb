@@ -209,7 +209,7 @@ Partial Public Class QuasiCls
 
 					' For file types 3 and 4, Part ID, Date Key, Setup File and Head Timestamp are
 					' inserted right after column 0.
-					If col = 0 And (OptParams.LogFileType = 3 Or OptParams.LogFileType = 4) Then
+					If col = 0 And (OptParams.LogFileType = LogTypes.LVF Or OptParams.LogFileType = LogTypes.DFF) Then
 						''Part ID	Date Key	Setup File
 						InfoList.Add("Part ID")
 						InfoHdrList.Add(TShell.TestPtr.info(rsltidx - 1, TestInfoCol.colPartID))
@@ -231,9 +231,9 @@ Partial Public Class QuasiCls
 							InfoHdrList.Add(TestDate.ToString("HH:mm:ss"))
 						End If
 					End If
-				ElseIf col = 7 And OptParams.LogFileType <> 3 And OptParams.LogFileType <> 4 Then
+				ElseIf col = 7 And OptParams.LogFileType <> LogTypes.LVF And OptParams.LogFileType <> LogTypes.DFF Then
 					InfoList.Add(TShell.TestPtr.InfoColumns(col + 1))
-					If OptParams.LogFileType = 2 Or OptParams.LogFileType = 5 Then
+					If OptParams.LogFileType = LogTypes.CSV Or OptParams.LogFileType = LogTypes.XLSX Then
 						' A leading apostrophe makes Excel store the value as text.
 						InfoHdrList.Add("'" & CStr(TShell.TestPtr.info(rsltidx - 1, col)))
 					Else

@@ -358,7 +358,7 @@ Partial Public Class QuasiCls
             ' The file is opened only when there is data, and in append mode so each part adds a
             ' block to the same file.
             If res.Data.Rows.Count Then
-                If OptParams.LogFileType = 4 Or OptParams.LogFileType = 3 Then
+                If OptParams.LogFileType = LogTypes.DFF Or OptParams.LogFileType = LogTypes.LVF Then
                     Sw = New StreamWriter(OptParams.LogFileName + "_data." + OptParams.LogFileExtension, True) 'filename and extension to append?
                 Else
                     Sw = New StreamWriter(OptParams.LogFileName + "_data" & ".CSV", True)
@@ -492,7 +492,7 @@ Partial Public Class QuasiCls
             ' written.
             If UBound(RawDataArray, 2) > 1 Then
                 Dim FileSpec As String = ""
-                If OptParams.LogFileType = 4 Or OptParams.LogFileType = 3 Then
+                If OptParams.LogFileType = LogTypes.DFF Or OptParams.LogFileType = LogTypes.LVF Then
                     FileSpec = OptParams.LogFileName + "." + TestSetID + "_data." + OptParams.LogFileExtension 'filename and extension to append?
 
                 Else
@@ -527,7 +527,7 @@ Partial Public Class QuasiCls
         'oct 6 19: replaced by LogPlotFiles
         'FileName format is "chart_dsbVDrt, see CreateChartNET
 
-        If test.ContainsGraph AndAlso (OptParams.LogFileType = 4 Or OptParams.LogFileType = 3) Then
+        If test.ContainsGraph AndAlso (OptParams.LogFileType = LogTypes.DFF Or OptParams.LogFileType = LogTypes.LVF) Then
             ' And binds tighter than Or, so a non-empty FileName forces the chart to be saved even
             ' when plot logging is off or the test is not selected for it.
             If OptParams.LogPlots And OptParams.IsTestAvailbleForPlotLogging(test) Or FileName <> "" Then
@@ -563,7 +563,7 @@ Partial Public Class QuasiCls
         Dim HeadNumber As Short = test.colResults(rsltidx).HeadNumber
         ' A negative head number is clamped to 0 so it can index hdSelect.
         If HeadNumber < 0 Then HeadNumber = 0
-        If OptParams.LogFileType <> 3 And OptParams.LogFileType <> 4 Then
+        If OptParams.LogFileType <> LogTypes.LVF And OptParams.LogFileType <> LogTypes.DFF Then
             InfoColumns = 1
         End If
 
@@ -581,7 +581,7 @@ Partial Public Class QuasiCls
                     tmpInfoArray.Add(TmpStr)
                     ' For types 3 and 4 the part ID goes right after column 0, and Production
                     ' tests also get date key, setup file and head timestamp there.
-                    If HdrIdx = 0 And (OptParams.LogFileType = 3 Or OptParams.LogFileType = 4) Then
+                    If HdrIdx = 0 And (OptParams.LogFileType = LogTypes.LVF Or OptParams.LogFileType = LogTypes.DFF) Then
                         InfoHdrArrayArr.Add("Part ID")
                         tmpInfoArray.Add(res.PartID)
                         If test.TestID = "Production" Then
@@ -594,9 +594,9 @@ Partial Public Class QuasiCls
                             tmpInfoArray.Add(res.Datecol + " " + res.TimeCol)
                         End If
                     End If
-                ElseIf HdrIdx = 7 And Not (OptParams.LogFileType = 3 Or OptParams.LogFileType = 4) Then
+                ElseIf HdrIdx = 7 And Not (OptParams.LogFileType = LogTypes.LVF Or OptParams.LogFileType = LogTypes.DFF) Then
                     InfoHdrArrayArr.Add(ColumnHdr(HdrIdx))
-                    If (OptParams.LogFileType = 2 Or OptParams.LogFileType = 5) Then
+                    If (OptParams.LogFileType = LogTypes.CSV Or OptParams.LogFileType = LogTypes.XLSX) Then
                         ' Log types 2 and 5 get an apostrophe before the column 7 value.
                         tmpInfoArray.Add("'" + CStr(ColumnData(HdrIdx)))
                     Else

@@ -73,7 +73,7 @@ Partial Public Class QuasiCls
                 ' Open XML. If the save fails, Excel is shut down and an empty name is returned.
                 If ExcelWorkBookEvents.FileFormat = Excel.XlFileFormat.xlExcel9795 Then
                     Try
-                        If OptParams.LogFileType = 2 Then
+                        If OptParams.LogFileType = LogTypes.CSV Then
                             ExcelWorkBookEvents.SaveAs(RsltFileName, Excel.XlFileFormat.xlWorkbookNormal)
                         Else
                             ExcelWorkBookEvents.SaveAs(RsltFileName, Excel.XlFileFormat.xlOpenXMLWorkbook)
@@ -115,7 +115,7 @@ Partial Public Class QuasiCls
                     ' SaveAs runs before LogFileName is updated, so a failed save leaves the
                     ' previous name in OptParams.
                     ExcelWorkBookEvents = XlApp.Workbooks.Add
-                    If OptParams.LogFileType = 2 Then
+                    If OptParams.LogFileType = LogTypes.CSV Then
                         ExcelWorkBookEvents.SaveAs(RsltFileName, Excel.XlFileFormat.xlWorkbookNormal)
                     Else
                         ExcelWorkBookEvents.SaveAs(RsltFileName, Excel.XlFileFormat.xlOpenXMLWorkbook)
@@ -305,14 +305,14 @@ Partial Public Class QuasiCls
                 If TestObjPtr Is Nothing Then Exit Sub 'test not set. probably in the foundation
                 If TestObjPtr.NETOBJ Then
                     LogFileType = OptParams.LogFileType
-                    If (LogFileType = 2) OrElse (LogFileType = 5) Then
+                    If (LogFileType = LogTypes.CSV) OrElse (LogFileType = LogTypes.XLSX) Then
                         LogExcelResultsNET(TestObjPtr.TestPtr, rsltidx, RowIdx, colidx, Save)
                     Else
                         LogTextResultsNET(TestObjPtr.TestPtr, rsltidx, RowIdx, colidx, Save)
                     End If
                 Else
                     LogFileType = OptParams.LogFileType
-                    If (LogFileType = 2) OrElse (LogFileType = 5) Then
+                    If (LogFileType = LogTypes.CSV) OrElse (LogFileType = LogTypes.XLSX) Then
                         ' Legacy tests take a one-based result index and .NET tests take the
                         ' zero-based rsltidx. For example, rsltidx 0 reaches LogExcelResults as 1.
                         LogExcelResults(TestObjPtr, CShort(1 + rsltidx), RowIdx, colidx, Save)

@@ -249,7 +249,7 @@ Partial Public Class QuasiCls
     ''' </summary>
     Sub LogCSVPlot(ByRef TShell As TestShell, Optional ByRef FileName As String = "")
         Dim MSize As New Gigasoft.ProEssentials.Structs.Point
-        If (TShell.TestPtr.ContainsGraph And (OptParams.LogFileType = 4 Or OptParams.LogFileType = 3)) AndAlso
+        If (TShell.TestPtr.ContainsGraph And (OptParams.LogFileType = LogTypes.DFF Or OptParams.LogFileType = LogTypes.LVF)) AndAlso
             ((OptParams.LogPlots And OptParams.IsTestAvailbleForPlotLogging(TShell)) Or (FileName <> "")) Then
             If Not Directory.Exists(OptParams.LogFileName) = True Then
                 Directory.CreateDirectory(OptParams.LogFileName)
@@ -385,7 +385,7 @@ Partial Public Class QuasiCls
 
             ' No file is written unless there is at least one data row beyond the name row.
             If UBound(DataMatrix, 2) > 1 Then
-                If OptParams.LogFileType = 4 Or OptParams.LogFileType = 3 Then
+                If OptParams.LogFileType = LogTypes.DFF Or OptParams.LogFileType = LogTypes.LVF Then
 
                     twt = New StreamWriter(OptParams.LogFileName & "." & LineBuffer & "_data." & OptParams.LogFileExtension, True)
                 Else
