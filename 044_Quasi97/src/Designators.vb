@@ -34,8 +34,8 @@ Public Class Designators
         Dim retrow As DataRow
         If TConfig.Feat.SinglePartID Then Return HdSerNumber.Table.Rows(0)
         'Try finding a row
-        retrow = HdSerNumber.Table.Rows.Find(OptParams.hdSelect(CShort(hdnum), 2) & "-" & (hdnum + 1).ToString)
-        If retrow Is Nothing Then retrow = HdSerNumber.Table.Rows.Find(OptParams.hdSelect(CShort(hdnum), 2))
+        retrow = HdSerNumber.Table.Rows.Find(OptParams.hdSelect(CShort(hdnum), Options.HDSelEnum.HDLabelNew) & "-" & (hdnum + 1).ToString)
+        If retrow Is Nothing Then retrow = HdSerNumber.Table.Rows.Find(OptParams.hdSelect(CShort(hdnum), Options.HDSelEnum.HDLabelNew))
         If retrow Is Nothing Then
             Return HdSerNumber.Table.Rows(0)
         Else
@@ -218,7 +218,7 @@ Public Class Designators
         BarCodeParams.GetBarCodeHeadArrFromStr(HdAct, HeadListStr)
         ' HdAct needs an entry for every head up to the hdSelect upper bound.
         For Hd As Short = 0 To OptParams.hdSelect.Upperbound(1)
-            OptParams.hdSelect(Hd, 1) = HdAct(Hd)
+            OptParams.hdSelect(Hd, Options.HDSelEnum.hdenablenew) = HdAct(Hd)
         Next Hd
     End Sub
 

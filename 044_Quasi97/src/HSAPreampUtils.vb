@@ -759,7 +759,7 @@ Public Class HSAPreampUtils
         ' Selected heads are tried in order until one calibrates. If none is selected or none
         ' succeeds, the loop ends at NumberOfHeads.
         Do
-            If CBool(OptParams.hdSelect(index, 1)) Then
+            If CBool(OptParams.hdSelect(index, Options.HDSelEnum.hdenablenew)) Then
                 Quasi.CurrentHead = index
                 done = CalcABHVOffset2()
             End If

@@ -107,9 +107,9 @@ Partial Public Class QuasiCls
 						End If
 						Select Case .Result
 							Case "CAL: Res Offs"
-								InfoList.Add(UserFormat(CStr(ChanMan.DCChannel.ResOffset(OptParams.hdSelect(HeadNumber, 5))), .eFormat, .Quotes))
+								InfoList.Add(UserFormat(CStr(ChanMan.DCChannel.ResOffset(OptParams.hdSelect(HeadNumber, Options.HDSelEnum.HDChanNum))), .eFormat, .Quotes))
 							Case "CAL: V Offs"
-								InfoList.Add(UserFormat(TConfig(OptParams.hdSelect(HeadNumber, 5)), .eFormat, .Quotes))
+								InfoList.Add(UserFormat(TConfig(OptParams.hdSelect(HeadNumber, Options.HDSelEnum.HDChanNum)), .eFormat, .Quotes))
 
 							Case "Date Key"
 								Dim strDateKey As String
@@ -244,10 +244,10 @@ Partial Public Class QuasiCls
 
 			' The value is added before its label, but the two lists stay index-aligned because
 			' each step adds exactly one entry to each list.
-			InfoHdrList.Add(ChanMan.DCChannel.ResOffset(OptParams.hdSelect(HeadNumber, 5)))
+			InfoHdrList.Add(ChanMan.DCChannel.ResOffset(OptParams.hdSelect(HeadNumber, Options.HDSelEnum.HDChanNum)))
 
 			InfoList.Add("CAL: Res Offs")
-			InfoHdrList.Add(TConfig(OptParams.hdSelect(HeadNumber, 5)))
+			InfoHdrList.Add(TConfig(OptParams.hdSelect(HeadNumber, Options.HDSelEnum.HDChanNum)))
 			InfoList.Add("CAL: V Offs")
 
 			Dim strGradeFails As String = ""

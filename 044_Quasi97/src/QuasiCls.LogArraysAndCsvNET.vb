@@ -607,9 +607,9 @@ Partial Public Class QuasiCls
             Next
 
             '</Resistive offset not in rslt.CalData array Oct 2013>
-            tmpInfoArray.Add(ChanMan.DCChannel.ResOffset(CType(OptParams.hdSelect(HeadNumber, 5), Short)))
+            tmpInfoArray.Add(ChanMan.DCChannel.ResOffset(CType(OptParams.hdSelect(HeadNumber, Options.HDSelEnum.HDChanNum), Short)))
             InfoHdrArrayArr.Add("CAL: Res Offs")
-            tmpInfoArray.Add(TConfig(CType(OptParams.hdSelect(HeadNumber, 5), Short)))
+            tmpInfoArray.Add(TConfig(CType(OptParams.hdSelect(HeadNumber, Options.HDSelEnum.HDChanNum), Short)))
             InfoHdrArrayArr.Add("CAL: V Offs")
             Dim lsf As String = "", lsm As String = ""
             test.colResults(rsltidx).GetGradeFailStr(lsf, lsm)

@@ -287,7 +287,7 @@ Partial Public Class QuasiCls
                 ' their switch succeeds; for the other toolings it is recorded here.
                 If Not (TypeOf TConfig Is clsHSABuffBoard OrElse TypeOf TConfig Is cls2xBarG3) Then
                     mvarCurrentHead = Value
-                    CurInfo.Head = OptParams.hdSelect(Value, 2).ToString
+                    CurInfo.Head = OptParams.hdSelect(Value, Options.HDSelEnum.HDLabelNew).ToString
                 End If
 
                 RaiseEvent CurrentHeadTerminate(Value)

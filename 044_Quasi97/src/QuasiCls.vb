@@ -226,10 +226,10 @@ Partial Public Class QuasiCls
                     Select Case .Result
                         Case "CAL: Res Offs"
                             'CAL: Res Offs
-                            data.Add(UserFormat(CStr(ChanMan.DCChannel.ResOffset(CShort(OptParams.hdSelect(grdidx, 5)))), .eFormat, .Quotes))
+                            data.Add(UserFormat(CStr(ChanMan.DCChannel.ResOffset(CShort(OptParams.hdSelect(grdidx, Options.HDSelEnum.HDChanNum)))), .eFormat, .Quotes))
                         Case "CAL: V Offs"
                             'CAL: V Offs
-                            data.Add(UserFormat(CStr(TConfig(CShort(OptParams.hdSelect(grdidx, 5)))), .eFormat, .Quotes))
+                            data.Add(UserFormat(CStr(TConfig(CShort(OptParams.hdSelect(grdidx, Options.HDSelEnum.HDChanNum)))), .eFormat, .Quotes))
                         Case "Date Key"
                             ' Only a clsTestSeqNET carries a sequence start time; any other test
                             ' logs the current time, so its Date Key can differ between rows.

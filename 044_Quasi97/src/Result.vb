@@ -87,7 +87,7 @@ Imports VB = Microsoft.VisualBasic
             If Quasi.CurrentHead = -1 Then
                 test.info(infoIDX, TestInfoCol.ColHead) = "Static"
             Else
-                test.info(infoIDX, TestInfoCol.ColHead) = OptParams.hdSelect(Quasi.CurrentHead, 2)
+                test.info(infoIDX, TestInfoCol.ColHead) = OptParams.hdSelect(Quasi.CurrentHead, Options.HDSelEnum.HDLabelNew)
             End If
 
             ' Example: 12.34567 becomes "12.346" and 3 becomes "3.0".
