@@ -910,8 +910,8 @@ Public Class Options
         Cartridges.Table.Rows.Add({"Far", "Far", False})
 
         ProductionHotKeysNet.Clear()
-        ProductionHotKeysNet.Add(New ProdKey With {.KeyName = "None", .KeyCode = 0})
-        ProductionHotKeysNet.Add(New ProdKey With {.KeyName = "Space", .KeyCode = 32})
+        ProductionHotKeysNet.Add(New ProdKey With {.KeyName = "None", .KeyCode = Windows.Forms.Keys.None})
+        ProductionHotKeysNet.Add(New ProdKey With {.KeyName = "Space", .KeyCode = Windows.Forms.Keys.Space})
         ProductionHotKeysNet.Add(New ProdKey With {.KeyName = "F1", .KeyCode = Windows.Forms.Keys.F1})
         ProductionHotKeysNet.Add(New ProdKey With {.KeyName = "F12", .KeyCode = Windows.Forms.Keys.F12})
 

@@ -49,7 +49,7 @@ Public Class frmPreampControl
         ' This must be read before the assignment below; otherwise the two values would always
         ' match and the warning would never show.
         Dim isChanged As Boolean = (SysParams.EnabCalcABHVOffset <> chkEnabCalcABHVOffset.Checked)
-        SysParams.EnabCalcABHVOffset = chkEnabCalcABHVOffset.CheckState <> 0
+        SysParams.EnabCalcABHVOffset = chkEnabCalcABHVOffset.CheckState <> CheckState.Unchecked
         If isChanged Then gUserMsgBox("Preamp Offset impacts Resistance Calibration." & vbCr & "Please Verify calibration was done with Preamp Offset " & CStr(IIf(SysParams.EnabCalcABHVOffset, "On", "Off")) & " or set calibration value to zero.", MsgBoxStyle.OkOnly, "Quasi 97", 0)
 
     End Sub

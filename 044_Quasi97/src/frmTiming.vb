@@ -41,7 +41,7 @@ Public Class frmTiming
     Private Sub chkDefault_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkDefault.CheckedChanged
         ' CheckState 0 is Unchecked, so both Checked and Indeterminate select default timing. This
         ' also runs when Load sets Checked.
-        TimingParams.DefaultTiming = Not (chkDefault.CheckState = 0)
+        TimingParams.DefaultTiming = Not (chkDefault.CheckState = CheckState.Unchecked)
         EnableAllTiming(Not TimingParams.DefaultTiming)
         Me.ShowTimingVars()
     End Sub

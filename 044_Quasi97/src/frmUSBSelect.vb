@@ -5,7 +5,7 @@ Friend Class frmUSBSelect
     Private Sub chkRemember_checkedchanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkRemember.CheckedChanged
         ' Any state other than Unchecked counts as true, so Indeterminate also sets
         ' DontAskNextTime.
-        DontAskNextTime = (chkRemember.CheckState <> 0)
+        DontAskNextTime = (chkRemember.CheckState <> CheckState.Unchecked)
     End Sub
     Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
         ' With nothing selected, UserSelection keeps its earlier value (Nothing unless the caller
