@@ -292,46 +292,46 @@ Partial Public Class QuasiCls
         ' Create the complete system parameter arrays.  Need to include parameters from Quasi97 AND Part Number Data
         ' These arrays are then needed for VB, for Xlog, we copy them into 2 LISTS.
         ' HAVE TO UPDATE THE ' CREATE SYSTEM LOG ARRAY in clsMisc...
-        Dim i As Short, ary1 As ArrayList
-        Dim ary2 As ArrayList
+        Dim i As Short, hdrList As ArrayList
+        Dim valList As ArrayList
         Dim FormatType As Short
-        ' ary1 holds headers and ary2 holds values; every Add to one must be matched by an Add to
+        ' hdrList holds headers and valList holds values; every Add to one must be matched by an Add to
         ' the other so header i always labels value i.
-        ary1 = New ArrayList
-        ary2 = New ArrayList
+        hdrList = New ArrayList
+        valList = New ArrayList
         FormatType = OptParams.LogFileType
         ' Formats 3 and 4 begin with a "System" section column and also carry Part ID, and the
         ' date key when one is given.
         If FormatType = 3 Or FormatType = 4 Then   'XLog and others
-            ary1.Add("")
-            ary2.Add("System")
+            hdrList.Add("")
+            valList.Add("System")
             ' 4/9/13 removing to be consistent with Qsetup2k info capture.
-            ary1.Add("Part ID") 'this is correct
-            ary2.Add(SysParams.PartID)
+            hdrList.Add("Part ID") 'this is correct
+            valList.Add(SysParams.PartID)
             ' A start time equal to OLE Automation date 0 is treated as unset, so Date Key and
             ' Setup File are left out.
             If TestStartTime <> Date.FromOADate(0) Then   '9/15/13 only add if used, not blank.
-                ary1.Add("Date Key")
-                ary2.Add(TestStartTime.ToString("dd/MMM/yyyy HH:mm:ss"))
+                hdrList.Add("Date Key")
+                valList.Add(TestStartTime.ToString("dd/MMM/yyyy HH:mm:ss"))
 
                 Dim setupFileNoPath As String = UTILS.FileNameNoPath(SetupFileName)
-                ary1.Add("Setup File")
-                ary2.Add(setupFileNoPath)
+                hdrList.Add("Setup File")
+                valList.Add(setupFileNoPath)
             End If
         End If
         'this portion should be done in both cases.
-        ary1.Add("Tester SN")
-        ary2.Add(CurHdw.QSTSerNumber)
-        ary1.Add("Date")
-        ary2.Add(Today & " " & TimeOfDay)
-        ary1.Add("Grade Params") 'this will help a lot in post processing and subset testing.
-        ary2.Add(CreateGradeString())
-        ary1.Add("Application Version")
-        ary2.Add(RunningVersionQuasi97)
-        ary1.Add("Preamp Version")
-        ary2.Add(HSABuffBrd._curPreamp.DLLVersion)
-        ary1.Add("Preamp Update")
-        ary2.Add(LASTPREAMPDATE)
+        hdrList.Add("Tester SN")
+        valList.Add(CurHdw.QSTSerNumber)
+        hdrList.Add("Date")
+        valList.Add(Today & " " & TimeOfDay)
+        hdrList.Add("Grade Params") 'this will help a lot in post processing and subset testing.
+        valList.Add(CreateGradeString())
+        hdrList.Add("Application Version")
+        valList.Add(RunningVersionQuasi97)
+        hdrList.Add("Preamp Version")
+        valList.Add(HSABuffBrd._curPreamp.DLLVersion)
+        hdrList.Add("Preamp Update")
+        valList.Add(LASTPREAMPDATE)
         'now get the xtra parameters.
 
         Dim params As New List(Of String)  ' 3/20/09 .net 3.5 concept.
@@ -354,28 +354,28 @@ Partial Public Class QuasiCls
         ' With no params the range is 0 to -1 and the loop does not run; vals must hold at least
         ' as many items as params.
         For i = 0 To CShort(params.Count - 1)
-            ary2.Add(vals.Item(i))
-            ary1.Add(params.Item(i))
+            valList.Add(vals.Item(i))
+            hdrList.Add(params.Item(i))
         Next
 
-        ary1.Add("ABHV Offset")
-        ary2.Add(TConfig.Item(CurHdw.MRChannel))
-        ary1.Add("DaughterBoard SN")
-        ary2.Add(HSABuffBrd.DaughterBoardSN)
-        ary1.Add("Production Count")
-        ary2.Add(HSABuffBrd.ProdCount)
+        hdrList.Add("ABHV Offset")
+        valList.Add(TConfig.Item(CurHdw.MRChannel))
+        hdrList.Add("DaughterBoard SN")
+        valList.Add(HSABuffBrd.DaughterBoardSN)
+        hdrList.Add("Production Count")
+        valList.Add(HSABuffBrd.ProdCount)
         ' A and B are added only when both are nonzero, so the column count changes with them.
         If HSAUtils.A_3rd <> 0 And HSAUtils.B_3rd <> 0 Then
-            ary1.Add("A")
-            ary2.Add(HSAUtils.A_3rd)    '6/21/17
-            ary1.Add("B")
-            ary2.Add(HSAUtils.B_3rd)    '6/21/17
+            hdrList.Add("A")
+            valList.Add(HSAUtils.A_3rd)    '6/21/17
+            hdrList.Add("B")
+            valList.Add(HSAUtils.B_3rd)    '6/21/17
         End If
 
 
         ' This cast requires every header to be a String, or the conversion throws.
-        SysHdrArray = CType(ary1.ToArray(GetType(System.String)), String())   'this changes it into strings.
-        SysArray = ary2.ToArray
+        SysHdrArray = CType(hdrList.ToArray(GetType(System.String)), String())   'this changes it into strings.
+        SysArray = valList.ToArray
 
         ' add any planned stress. (memory in this case)
         TimingParams.CreateLogArray(SysHdrArray, SysArray)
