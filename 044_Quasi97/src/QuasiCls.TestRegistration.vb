@@ -302,7 +302,7 @@ Partial Public Class QuasiCls
         FormatType = OptParams.LogFileType
         ' Formats 3 and 4 begin with a "System" section column and also carry Part ID, and the
         ' date key when one is given.
-        If FormatType = 3 Or FormatType = 4 Then   'XLog and others
+        If FormatType = LogTypes.LVF Or FormatType = LogTypes.DFF Then   'XLog and others
             hdrList.Add("")
             valList.Add("System")
             ' 4/9/13 removing to be consistent with Qsetup2k info capture.
@@ -340,10 +340,10 @@ Partial Public Class QuasiCls
         ' A negative idx means CreateLogArrays marked no special entry.
         If idx >= 0 Then 'we now have the vals.. need to put them into gsys
             ' Formats 2 and 5 keep the entry but prefix an apostrophe to its value.
-            If FormatType = 2 Or FormatType = 5 Then
+            If FormatType = LogTypes.CSV Or FormatType = LogTypes.XLSX Then
                 vals(idx) = "'" & vals(idx)
             End If
-            If FormatType = 3 Or FormatType = 4 Then
+            If FormatType = LogTypes.LVF Or FormatType = LogTypes.DFF Then
                 ' Formats 3 and 4 drop the entry from both lists together, keeping the lists the
                 ' same length.
                 params.RemoveAt(idx)
