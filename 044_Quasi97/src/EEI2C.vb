@@ -118,7 +118,7 @@ Public Class EEI2C
                     CStopWatchMM.ControlledSleep(5, False)
                     ' The next row's address is its predecessor's address plus that row's length.
                     If i < RowUsed Then
-                        bytePtr = CType((bytePtr + CShort(EEImg(i, 4))), Short)
+                        bytePtr = bytePtr + CShort(EEImg(i, 4))
                     End If
                     ' A single-row table would divide by zero here. For 5 rows, i = 2 shows 50%.
                     If RowUsed > 0 Then
@@ -253,7 +253,7 @@ Public Class EEI2C
                         CurHdw.SerialRead(TyB)
                         CurHdw.SerialWrite(PreB)
                         chk = 0
-                        stringBuilder += ReceiveChar(nextRecord, (CType(EEGetByte(TyB, chk), Byte)))
+                        stringBuilder += ReceiveChar(nextRecord, EEGetByte(TyB, chk))
                     Next bitPtr
                     ' Past the part rows, a record that reads as all STRING255 or STRING0 marks
                     ' the end, and the table is trimmed to the records before it.

@@ -769,7 +769,7 @@ Public Class Grading
             For gs = 0 To GradeList.Count - 1
                 For st = 0 To GradeList(gs).GradeCriteria.Count - 1
 
-                    Dim gradeItem As clsGradeCriterion = CType(GradeList(gs).GradeCriteria.Item(st), clsGradeCriterion)
+                    Dim gradeItem As clsGradeCriterion = GradeList(gs).GradeCriteria.Item(st)
                     With gradeItem
 
                         If .TestKey <> "" Then

@@ -667,7 +667,7 @@ Public Class HSAPreampUtils
                 ' Example: (3 - 0) / 6 gives a step of 0.5, so the points are 0 to 2.5 and endBias
                 ' itself is not measured. Raising the step to ReadBiasRes can push the last points
                 ' past endBias.
-                biasStep = CSng(((endBias - StartBias) / iX))
+                biasStep = (endBias - StartBias) / iX
                 If biasStep < TConfig.PreampIC.ReadBiasRes Then biasStep = CSng(TConfig.PreampIC.ReadBiasRes)
 
                 ReDim curV(iX - 1)
@@ -688,7 +688,7 @@ Public Class HSAPreampUtils
                         ' Each point is the sum of Iterations readings, scaled by 1000, and
                         ' divided by 2. That is an average only while Iterations is 2, so changing
                         ' one requires changing the other.
-                        curA(index) += 1000 * CSng(CurHdw.HReadLoGain(CurHdw.MRChannel, 10))
+                        curA(index) += 1000 * CurHdw.HReadLoGain(CurHdw.MRChannel, 10)
                     Next
                     curA(index) /= 2 'Makes c=(a+b)/2
                 Next

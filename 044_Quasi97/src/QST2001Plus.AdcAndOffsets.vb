@@ -24,7 +24,7 @@ Partial Public Class QST2001Plus
                 Case 0 'IOMode.NoneMode 'AC or pulse
                     ' Mode 0 clears both bit 0x10 and bit 0x20. Modes 32 and 16 each set their own
                     ' bit and clear the other, so the two bits are never set together.
-                    SetImg(-1, CShort(GetImg(-1) And &HFFEFS And &HFFDFS))
+                    SetImg(-1, GetImg(-1) And &HFFEFS And &HFFDFS)
                 Case 32 'IOMode.IOSigIO 'Power Sweep or use Bias connection to decive
                     SetImg(-1, CShort((GetImg(-1) And &HFFEFS) Or 32))
                 Case 16 'IOMode.IOSigRF 'S-Parm or other RF loopback
@@ -87,7 +87,7 @@ Partial Public Class QST2001Plus
                     Else
                         ' Bit 0x2000 of register A0 is pulsed high then low and left cleared.
                         SetRegBits(CInt(&HA0S), CInt(&H2000S), CInt(&H2000S))
-                        SetRegBits(CInt(&HA0S), CInt(&H2000S), CInt(0))
+                        SetRegBits(CInt(&HA0S), CInt(&H2000S), 0)
 
                         RelaysHSA = Value
                         RelaysMR1 = Value
@@ -205,7 +205,7 @@ Partial Public Class QST2001Plus
                 If Value >= 0 AndAlso Value <= 7 Then
                     ' Value fills bits 4–6 of register C0. For example, 5 writes 0x50, and bit
                     ' 0x80 is set after it.
-                    SetRegBits(&HC0S, &H70S, CShort(Value << 4))
+                    SetRegBits(&HC0S, &H70S, Value << 4)
                     SetRegBits(&HC0S, &H80S, &H80S)
                     _VoltSenseMux = Value
                 Else
@@ -417,7 +417,7 @@ Implements iQST2001Plus.HReadADC
 
                 ' The 0x20 bit is set only for a single-pass read. The mask 0x26 covers it, so an
                 ' interleaved read clears it.
-                SetRegBits(&H30S, &H26S, CShort(&H6S Or dataAdcioRegSet))
+                SetRegBits(&H30S, &H26S, &H6S Or dataAdcioRegSet)
 
                 'enable register on mother board.
                 If NewMotherBoardDetected Then
@@ -907,7 +907,7 @@ Implements iQST2001Plus.HReadADC
         Get
             ' GetRegBits is nonzero only when bit 0x2 of register B0 is set. CInt(True) is -1 in
             ' VB, so multiplying by -1 gives 1 for set and 0 for clear.
-            Input1 = CShort(CInt(GetRegBits(CInt(&HB0), CInt(&H2)) <> 0) * -1)
+            Input1 = CShort(CInt(GetRegBits(&HB0, &H2) <> 0) * -1)
         End Get
     End Property
 
@@ -915,7 +915,7 @@ Implements iQST2001Plus.HReadADC
         Get
             ' Same conversion as Input1, but for bit 0x20 of register B0. The result is 1 when the
             ' bit is set and 0 otherwise.
-            Input2 = CShort(CInt(GetRegBits(CInt(&HB0), CInt(&H20)) <> 0) * -1)
+            Input2 = CShort(CInt(GetRegBits(&HB0, &H20) <> 0) * -1)
         End Get
     End Property
 

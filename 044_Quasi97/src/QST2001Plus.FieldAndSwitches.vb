@@ -158,7 +158,7 @@ Partial Public Class QST2001Plus
     Public Function GetField(ByVal chan As Short) As Single Implements iQST2001Plus.GetField
         Dim ret As Single
         ' Returns the stored image with no hardware read; chan is ignored.
-        ret = CSng(ImgField)
+        ret = ImgField
 
         Return ret
 
@@ -196,7 +196,7 @@ Partial Public Class QST2001Plus
                 ' and 499.91 is stored in FieldBufFull.
                 Dim i16 As Double = Fix(CSng((fv - Off) / gn) / 0.0012207776!)
                 If Math.Abs(i16) > 8191 Then
-                    s2 = "Setting " & CSng(Math.Sign(i16) * 8191 * 0.0012207776! * gn + Off).ToString("F1") & " instead of " & fv.ToString("F1")
+                    s2 = "Setting " & (Math.Sign(i16) * 8191 * 0.0012207776! * gn + Off).ToString("F1") & " instead of " & fv.ToString("F1")
                     i16 = Math.Sign(i16) * 8191
                 End If
                 ' Only the low 14 bits are sent, so negative counts go out as 14-bit two's

@@ -376,10 +376,10 @@ Partial Public Class QST2001Plus
             ' stay paired in this order.
             SetOffset(chan, 4)
             offs1 = HReadOffset(chan, 10)
-            Summ1 = CDbl(HReadLoGain(chan, 10) * TConfig.DCVGain(chan) / 2)
+            Summ1 = HReadLoGain(chan, 10) * TConfig.DCVGain(chan) / 2
             SetOffset(chan, -4)
             offs2 = HReadOffset(chan, 10)
-            Summ2 = CDbl(HReadLoGain(chan, 10) * TConfig.DCVGain(chan) / 2)
+            Summ2 = HReadLoGain(chan, 10) * TConfig.DCVGain(chan) / 2
             ' The gain is the slope between the two offset settings. Example: offsets 0.4 and -0.4
             ' with sums 1.0 and 0.2 give (0.2 - 1.0) / (-0.8) = 1.0. Equal offset readings divide
             ' by zero in Single arithmetic and give infinity or NaN, not -1. The -1 comes only

@@ -374,7 +374,7 @@ Partial Public Class QuasiCls
 
                 'New code for read rawdata
                 sb.Clear()
-                For ColNo = 0 To CInt(res.Data.Columns.Count - 2)
+                For ColNo = 0 To res.Data.Columns.Count - 2
                     sb.Append(res.Data.Columns(ColNo).ColumnName & comma)
                 Next
                 ' After the loop ColNo points at the last column, which is written without a
@@ -386,7 +386,7 @@ Partial Public Class QuasiCls
                     sb.Clear()
                     With res.Data.Rows(RowNo)
                         Dim o() As Object = .ItemArray
-                        For ColNo = 0 To CInt(UBound(o) - 1)
+                        For ColNo = 0 To UBound(o) - 1
                             sb.Append(o(ColNo).ToString + ",")
                         Next
                         ' After the loop ColNo equals UBound(o), the last cell of the row.
@@ -648,7 +648,7 @@ Partial Public Class QuasiCls
         ReDim ParArray(NumParameters - 1)
 
         For ParIdx = 0 To NumParameters - 1
-            ParHdrArray(ParIdx) = CStr(prm(ParIdx).Key)
+            ParHdrArray(ParIdx) = prm(ParIdx).Key
             ParArray(ParIdx) = prm(ParIdx).Value
         Next
 

@@ -232,7 +232,7 @@ Partial Public Class QuasiCls
             ' gets whatever headers and values were built so far; StatColumns counts values, not
             ' headers.
             StatHdrArray = CType(HeadersFileArray.ToArray(GetType(String)), String())
-            StatArray = CType(LogFileArray.ToArray(), Object())
+            StatArray = LogFileArray.ToArray()
             StatColumns = CType(LogFileArray.Count, Int16)
             R = Nothing
         End Try

@@ -80,7 +80,7 @@ Partial Public Class QuasiCls
             ' Always takes and removes item 1, because Collection is 1-based and shifts items down
             ' on Remove. The loop count is fixed at the start.
             For i = 1 To DiagTestsCol.Count
-                obj = DiagTestsCol.Item(CInt(1))
+                obj = DiagTestsCol.Item(1)
                 AddDiagTest(obj, False, diagmode)
                 DiagTestsCol.Remove(1)
             Next i

@@ -284,8 +284,8 @@ Partial Public Class QuasiCls
                                     Datastr = CStr(infoArrayValues(col))
                                     ' CR and LF are stripped so a multi-line value cannot break
                                     ' one result across several log lines.
-                                    Datastr = Datastr.Replace(CStr(vbCr), "")
-                                    Datastr = Datastr.Replace(CStr(vbLf), "")
+                                    Datastr = Datastr.Replace(vbCr, "")
+                                    Datastr = Datastr.Replace(vbLf, "")
                                     data.Add(UserFormat(Datastr, .eFormat, .Quotes))
                                     Exit While
                                 End If

@@ -159,11 +159,11 @@ Public Class StaticTests
                                 Case StaticTestEnum.tsklHead
                                     Test.ImplicitRegHdResultsNow = True
                                     Test.ImplicitRegSysResultsNow = False
-                                    CType(HSAUtils.colHdTests.Item(TestTitle), iPreampTest).Initialize(Test)
+                                    HSAUtils.colHdTests.Item(TestTitle).Initialize(Test)
                                 Case StaticTestEnum.tsklSys
                                     Test.ImplicitRegHdResultsNow = False
                                     Test.ImplicitRegSysResultsNow = True
-                                    CType(HSAUtils.ColSystemTests.Item(TestTitle), iPreampTest).Initialize(Test)
+                                    HSAUtils.ColSystemTests.Item(TestTitle).Initialize(Test)
                             End Select
                         Catch ex As Exception
                         End Try
@@ -468,9 +468,9 @@ Public Class StaticTests
             'START Loop
             Do
 
-                DoStaticTests = CType(New StaticTestsCOM With {.Cycles = Cycles, .Average = Averages,
+                DoStaticTests = New StaticTestsCOM With {.Cycles = Cycles, .Average = Averages,
                                                                .SmallDriveVoiceCoil = SmallDriveVoiceCoil,
-                                                               .Frequency = If(Frequency, CSng(sys.DefaultWriteFrequency))}, StaticTestsCOM)
+                                                               .Frequency = If(Frequency, sys.DefaultWriteFrequency)}
 
                 StaticTestsResult = InitComResult()
                 ' Rows start empty (0 to -1), and columns run from 0 to 7 + Cycles. Cycles = 3

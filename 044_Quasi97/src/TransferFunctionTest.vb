@@ -183,7 +183,7 @@ Public Class TransferFunctionTest
                     maxInc = 5
                 End If
             Else
-                maxInc = Math.Abs(CSng(mvarSweepTo - mvarSweepFrom))
+                maxInc = Math.Abs(mvarSweepTo - mvarSweepFrom)
             End If
             If modMain.ValidateItemExcep(value, fg, maxInc, TestID & ": Sweep Inc") Then
                 mvarSweepInc = value

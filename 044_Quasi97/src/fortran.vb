@@ -129,7 +129,7 @@ Module fortran
 
     Public Function IABS(ByRef i As Short) As Short
         ' Math.Abs throws OverflowException for -32768.
-        IABS = CShort(Math.Abs(i))
+        IABS = Math.Abs(i)
     End Function
 
 

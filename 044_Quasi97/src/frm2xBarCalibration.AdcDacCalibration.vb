@@ -429,7 +429,7 @@ Partial Friend Class frm2xBarCalibration
                     Else
                         ' The row's Range text is divided by 1000. For example, the "20" row
                         ' passes 0.02.
-                        AgilentTool.SetCurrentMeasure(CDbl(Double.Parse(DACCalibration(BKmark).Range)) / 1000)
+                        AgilentTool.SetCurrentMeasure(Double.Parse(DACCalibration(BKmark).Range) / 1000)
                     End If
             End Select
             If cmbVoltCur.SelectedIndex = 0 Then             ' Voltages
@@ -489,7 +489,7 @@ Partial Friend Class frm2xBarCalibration
                 ' With the remote meter selected, its current range is set for each row before
                 ' that row is calibrated.
                 If cmbManual.SelectedIndex = 2 Then
-                    AgilentTool.SetCurrentMeasure(CDbl(Double.Parse(DACCalibration(BKmark).Range)) / 1000)
+                    AgilentTool.SetCurrentMeasure(Double.Parse(DACCalibration(BKmark).Range) / 1000)
                 End If
                 If cmbVoltCur.SelectedIndex = 0 Then             ' Voltages
                     BarG3.CalVSingleRow(CShort(cmbDacChan.SelectedIndex), Scale, Offset, chkUseFile.Checked, lstFeedBack)

@@ -316,7 +316,7 @@ Partial Friend Class frm2xBarCalibration
             ' WR is seeded from RD only after the refresh, so the write column starts out equal to
             ' what was just read.
             For Idx = 0 To FECtlReg.Count - 1
-                FECtlReg.Item(Idx).WR = CBool(FECtlReg.Item(Idx).RD)
+                FECtlReg.Item(Idx).WR = FECtlReg.Item(Idx).RD
             Next Idx
             DGVRebind(grdFECtlReg)
         Catch excep As Exception

@@ -161,8 +161,8 @@ Partial Friend Class frm2xBarCalibration
             ' ticked WR, so unticked bits listed here are written as 0.
             For i = 0 To FECtlReg.Count - 1
                 If FECtlReg(i).RegAddr = RegAddr Then
-                    RegMask = RegMask Or CInt(FECtlReg(i).BitMask)
-                    If FECtlReg(i).WR Then RegData = RegData Or CInt(FECtlReg(i).BitMask)
+                    RegMask = RegMask Or FECtlReg(i).BitMask
+                    If FECtlReg(i).WR Then RegData = RegData Or FECtlReg(i).BitMask
                     FECtlReg(i).RD = (RegData And FECtlReg(i).BitMask)
                 End If
             Next

@@ -324,7 +324,7 @@ Partial Class frmDiag2001
 
             ' Disable CLK (required by diag software)
             reg17 = CurHdw.GetRegWord(160)
-            Call CurHdw.SerialAddWord(shcmd, CShort(reg17 Or &H80S), ser, True) ' force disable  X80 = set bitmask for bit 8 (CLK disabled)
+            Call CurHdw.SerialAddWord(shcmd, reg17 Or &H80S, ser, True) ' force disable  X80 = set bitmask for bit 8 (CLK disabled)
 
             Call CurHdw.SerialAddBlock(shcmd, ser1, ser)
 

@@ -21,7 +21,7 @@ Public Class frmOptions
         For Each c As Control In fr.Controls
             If c.DataBindings.Count > 0 Then
                 c.DataBindings(0).DataSourceUpdateMode = Windows.Forms.DataSourceUpdateMode.OnPropertyChanged
-            ElseIf CBool(c.HasChildren) Then
+            ElseIf c.HasChildren Then
                 CheckboxBindingBehaviorChange(c)
             End If
         Next

@@ -39,7 +39,7 @@ Public Class frmPreampAutoDetect
                 ' A field from BitFrom to BitTo is 1 + BitTo - BitFrom bits wide, so it offers
                 ' every value from 0 to 2^width - 1. For example, bits 2 to 4 give 3 bits, which
                 ' offers "0" to "7" in hex.
-                For I = 0 To CInt((1 << (1 + Itm.BitTo - Itm.BitFrom)) - 1)
+                For I = 0 To (1 << (1 + Itm.BitTo - Itm.BitFrom)) - 1
                     lst.Add(I.ToString("X"))
                 Next
                 ' The list is rebuilt each time editing starts, so the offered values follow the

@@ -143,7 +143,7 @@ Public Class frmPreampControl
             grdPreampActions.AutoGenerateColumns = False
             DoubleBufferedDGV(grdPreampActions, True)
 
-            cmbABHVOffsetCalcMode.Text = CStr(SysParams.CalcABHVOffsetMode)
+            cmbABHVOffsetCalcMode.Text = SysParams.CalcABHVOffsetMode
 
             enHGrid = New clsGridCopyPaste(grdPreampActions)
 

@@ -1670,7 +1670,7 @@ Friend Module modMain
                             .GradeList(i).GradeCriteria.RemoveAt(j - gridLstCount)
                             gridLstCount = CShort(gridLstCount + 1)
                         Else
-                            .GradeList(i).GradeCriteria(CShort(j - gridLstCount)).Result = newname
+                            .GradeList(i).GradeCriteria(j - gridLstCount).Result = newname
                         End If
                     End If
                 Next

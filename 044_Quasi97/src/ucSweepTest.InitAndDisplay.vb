@@ -92,7 +92,7 @@ Partial Public Class ucSweepTest
             ' Each item's Tag is a bit number in StatsToHide, and a set bit hides that statistic.
             ' With Tag "3" and StatsToHide = 8 the item is unchecked. Items whose Tag reads as
             ' zero are skipped.
-            If myCDbl(menuItem.Tag) Then menuItem.Checked = CBool((tStats And (1 << Byte.Parse(CStr(menuItem.Tag)))) = 0)
+            If myCDbl(menuItem.Tag) Then menuItem.Checked = (tStats And (1 << Byte.Parse(CStr(menuItem.Tag)))) = 0
         Next
         clsQSTTestNET.RefreshStatColumns(grdStats, lOwnerTest.StatsToHide)
 
@@ -401,7 +401,7 @@ Partial Public Class ucSweepTest
 
                 .PeData.X(dtPoint \ PointsPerSubset, dtPoint Mod PointsPerSubset) = CSng(lResult.Data.Rows(dtPoint)(swp))
                 .PeData.Y(dtPoint \ PointsPerSubset, dtPoint Mod PointsPerSubset) = CSng(lResult.Data.Rows(dtPoint)(ResultToGraph))
-                .PeData.Z(dtPoint \ PointsPerSubset, dtPoint Mod PointsPerSubset) = CSng(lResult.Data.Rows(dtPoint)(CInt(lResult.Data.Columns.Count - 1)))
+                .PeData.Z(dtPoint \ PointsPerSubset, dtPoint Mod PointsPerSubset) = CSng(lResult.Data.Rows(dtPoint)(lResult.Data.Columns.Count - 1))
                 U = True
                 If U Then
                     ' Rebuild the 3D polygons from the new X/Y/Z values before resetting the

@@ -226,7 +226,7 @@ Namespace x12tconfig
         <UserAPI(isStrictLimit:=True, LimitsVals:={0, 1, 2, 3}, LimitsDisp:={"off", "read", "write", "ReadWrite"})> _
         Public Property RWMode() As Integer
             Get
-                Return CType(bSource.DynamicBEControl, x12BiasSource.DynBE)
+                Return bSource.DynamicBEControl
             End Get
             Set(ByVal value As Integer)
                 bSource.DynamicBEControl = value
