@@ -78,7 +78,7 @@ Public Class EEI2C
                 RowUsed = CShort(EEImg.Table.Rows.Count - 1)
                 ' Nine entries, 0 to 8.
                 EE_Preamble = New Short(8) {}
-                If I2cType = 0 Then
+                If I2cType = eI2cType.eei2c Then
                     BarG3.SerialComPreset(24, True)
                 Else
                     HSABuffBrd.SetRegBits(1, &H4000, 1)
@@ -132,7 +132,7 @@ Public Class EEI2C
             Finally
                 Raise_Event(1)
                 gStatus.Clear()
-                If I2cType = 0 Then
+                If I2cType = eI2cType.eei2c Then
                     BarG3.SerialComPreset(24, False)
                 Else
                     HSABuffBrd.SetRegBits(1, &H4000, 0)

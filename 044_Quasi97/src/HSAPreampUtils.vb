@@ -206,7 +206,7 @@ Public Class HSAPreampUtils
                 ExceptionHandler("RestoreParameters ", Err, ErrModID)
             Finally
                 ' The Finally blocks close a connection only if it is not already closed.
-                If DBPtr.State <> 0 Then DBPtr.Close()
+                If DBPtr.State <> ConnectionState.Closed Then DBPtr.Close()
             End Try
         End If
 
@@ -303,7 +303,7 @@ Public Class HSAPreampUtils
             Catch Err As Exception
                 ExceptionHandler("StoreParameters ", Err, ErrModID)
             Finally
-                If DBPtr.State <> 0 Then DBPtr.Close()
+                If DBPtr.State <> ConnectionState.Closed Then DBPtr.Close()
             End Try
         End If
 
@@ -382,8 +382,8 @@ Public Class HSAPreampUtils
             Catch ex As Exception
                 ExceptionHandler("PopulatePreampAutoDetectXarr", ex, ErrModID)
             Finally
-                If DBPtr.State <> 0 Then DBPtr.Close()
-                If DBPreamps.State <> 0 Then DBPreamps.Close()
+                If DBPtr.State <> ConnectionState.Closed Then DBPtr.Close()
+                If DBPreamps.State <> ConnectionState.Closed Then DBPreamps.Close()
             End Try
         End If
     End Sub
@@ -407,7 +407,7 @@ Public Class HSAPreampUtils
         Catch ex As Exception
             ExceptionHandler("SetPreampAutoDetectList ", ex, ErrModID)
         Finally
-            If DBPreamps IsNot Nothing AndAlso DBPreamps.State <> 0 Then DBPreamps.Close()
+            If DBPreamps IsNot Nothing AndAlso DBPreamps.State <> ConnectionState.Closed Then DBPreamps.Close()
         End Try
     End Sub
 

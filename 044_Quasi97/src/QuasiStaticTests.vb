@@ -373,7 +373,7 @@ Public Class QuasiStaticTests
             For i As Short = 0 To 19
                 ' Twenty tests start disabled, with field 50, bias 0 and type AmpAtOe (value 0).
                 ' RestoreParameters and the database columns expect exactly twenty.
-                Dim tTSI As New QSTTestItem("Test " & CStr(i + 1), 0, 50, 0, False)
+                Dim tTSI As New QSTTestItem("Test " & CStr(i + 1), QSTSimpleTestsEn.AmpAtOe, 50, 0, False)
                 TestSequence.Add(tTSI)
             Next i
 
@@ -606,7 +606,7 @@ Public Class QuasiStaticTests
         Catch e As Exception
             ExceptionHandler("CheckRecords ", e, ErrModID)
         Finally
-            If Not DB.State = 0 Then DB.Close()
+            If Not DB.State = ConnectionState.Closed Then DB.Close()
         End Try
         Return CurRecords
     End Function
@@ -658,7 +658,7 @@ Public Class QuasiStaticTests
             Catch e As Exception
                 ExceptionHandler("removeRecord ", e, ErrModID)
             Finally
-                If Not DbPtr.State = 0 Then DbPtr.Close()
+                If Not DbPtr.State = ConnectionState.Closed Then DbPtr.Close()
                 DbPtr = Nothing
             End Try
         End If
@@ -710,7 +710,7 @@ Public Class QuasiStaticTests
             Catch e As Exception
                 ExceptionHandler("RestoreParameters ", e, ErrModID)
             Finally
-                If Not DbPtr.State = 0 Then DbPtr.Close()
+                If Not DbPtr.State = ConnectionState.Closed Then DbPtr.Close()
             End Try
         End If
     End Sub
@@ -1223,7 +1223,7 @@ Public Class QuasiStaticTests
         ' configured here and opened by each database operation.
         If NewDBase = "" Then
             If Not DbPtr Is Nothing Then
-                If Not DbPtr.State = 0 Then DbPtr.Close()
+                If Not DbPtr.State = ConnectionState.Closed Then DbPtr.Close()
             End If
             DbPtr = Nothing
         Else
@@ -1288,7 +1288,7 @@ Public Class QuasiStaticTests
             Catch e As Exception
                 ExceptionHandler("StoreParameters ", e, ErrModID)
             Finally
-                If Not DbPtr.State = 0 Then DbPtr.Close()
+                If Not DbPtr.State = ConnectionState.Closed Then DbPtr.Close()
             End Try
         End If
     End Sub
