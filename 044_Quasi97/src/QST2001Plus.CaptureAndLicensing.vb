@@ -320,16 +320,16 @@ Partial Public Class QST2001Plus
                     Synth.EnabWriteClock = False
                 Else
                     OscSwitch = True
-                    PrWrRdMode = 0
+                    PrWrRdMode = PRWR
                     Hdelay(usec - 1000)
-                    PrWrRdMode = 1
+                    PrWrRdMode = PRRD
                 End If
             Catch ex As Exception
                 ExceptionHandler("WriteACDuration", ex, ErrModID)
             End Try
 
             ' This is outside the Try, so read mode is restored even after an exception.
-            PrWrRdMode = 1 ' just in case rd sequence leaves the emitter follower output disconnected from field preamp(error free shutdown), since RdSeq is now automatically used
+            PrWrRdMode = PRRD ' just in case rd sequence leaves the emitter follower output disconnected from field preamp(error free shutdown), since RdSeq is now automatically used
 
             OscSwitch = False
         End If
@@ -343,14 +343,14 @@ Partial Public Class QST2001Plus
                     Synth.RunSequence(1)
                     Hdelay(usec)
                 Else
-                    PrWrRdMode = 0
+                    PrWrRdMode = PRWR
                     Hdelay(usec - 1000)
                 End If
             Catch ex As Exception
                 ExceptionHandler("WriteDCDuration", ex, ErrModID)
             Finally
                 ' Read mode is restored even if the write fails.
-                PrWrRdMode = 1
+                PrWrRdMode = PRRD
             End Try
         End If
     End Sub

@@ -198,7 +198,7 @@ Partial Public Class QST2001Plus
 
                 Synth = New clsSynthesizer
 
-                PrWrRdMode = 0
+                PrWrRdMode = PRWR
 
                 CStopWatchMM.ControlledSleep(100, True)
 
@@ -218,7 +218,7 @@ Partial Public Class QST2001Plus
 
                 InitFrontEnd()
 
-                PrWrRdMode = 1
+                PrWrRdMode = PRRD
 
                 ' Two-point calibration of each offset DAC: drive raw +4, then -4, and read the
                 ' offset each time.

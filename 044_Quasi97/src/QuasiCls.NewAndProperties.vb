@@ -314,7 +314,7 @@ Partial Public Class QuasiCls
                 Dim svrwmode = CurHdw.PrWrRdMode
                 ' Forces PrWrRdMode 1 while bias comes up; the previous mode is restored
                 ' afterwards.
-                CurHdw.PrWrRdMode = 1
+                CurHdw.PrWrRdMode = PRRD
                 If Not CurHdw.RelaysSwitch Then CurHdw.RelaysSwitch = True
                 ' The stored state is read back from hardware, not taken from Value.
                 mvarReadBias = CurHdw.BiasSwitch

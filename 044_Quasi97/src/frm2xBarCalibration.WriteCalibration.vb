@@ -50,7 +50,7 @@ Partial Friend Class frm2xBarCalibration
 
                     ' Mode 0 is held only for the two channel reads and set back to 1 straight
                     ' after, for each slider half.
-                    CurHdw.PrWrRdMode = 0
+                    CurHdw.PrWrRdMode = PRWR
                     .ResistanceGainSelect = 1
                     ' Select the channel before each read. The channel number must match the first
                     ' argument of HReadLoGain and the AllVals offset.
@@ -61,7 +61,7 @@ Partial Friend Class frm2xBarCalibration
                     BarG3.SelectChannel = 1
                     nwrCalVals.AllVals(CurMux + 1) = Math.Abs(CurHdw.HReadLoGain(1, VCLAMPDACSTEPS, 0) * 1000 / WrCalFactor)
 
-                    CurHdw.PrWrRdMode = 1
+                    CurHdw.PrWrRdMode = PRRD
 
                     Dim SecondHalf As Short
                     ' Start is held off while the operator moves the slider. Answering No leaves
@@ -86,14 +86,14 @@ Partial Friend Class frm2xBarCalibration
 
                     ChanMan.WRSrc.Level(cls2xBarG3.WRCurrentLevel.lvl20ua) = WrCalFactor
 
-                    CurHdw.PrWrRdMode = 0
+                    CurHdw.PrWrRdMode = PRWR
                     .ResistanceGainSelect = 1
                     BarG3.SelectChannel = 0
                     nwrCalVals.AllVals(SecondHalf + 0) = Math.Abs(CurHdw.HReadLoGain(0, VCLAMPDACSTEPS, 0) * 1000 / WrCalFactor)
                     BarG3.SelectChannel = 1
                     nwrCalVals.AllVals(SecondHalf + 1) = Math.Abs(CurHdw.HReadLoGain(1, VCLAMPDACSTEPS, 0) * 1000 / WrCalFactor)
 
-                    CurHdw.PrWrRdMode = 1
+                    CurHdw.PrWrRdMode = PRRD
 
                     ' A point is added only after both slider halves are read, so each entry has
                     ' all four values.
