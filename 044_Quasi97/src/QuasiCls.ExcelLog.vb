@@ -93,7 +93,7 @@ Partial Public Class QuasiCls
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
             ' MiscOptions bit 128 suppresses system-setting logging even when settings changed.
-            If (SysParams.SystemChanged Or Not TimingParams.IsLogged Or Not CustomStress.IsLogged) And (OptParams.MiscOptions And 128) = 0 Then
+            If (SysParams.SystemChanged Or Not TimingParams.IsLogged Or Not CustomStress.IsLogged) And (OptParams.MiscOptions And Options.eMiscOptions.LogSysOnResRow) = 0 Then
                 Dim col1() As String = Nothing
                 Dim col2() As Object = Nothing
                 Dim SysCount As Short = 0
@@ -314,7 +314,7 @@ Partial Public Class QuasiCls
                 Dim FirstCol As Integer = 0
 
                 'CSV Logging
-                If (OptParams.MiscOptions And 1) <> 0 Then
+                If (OptParams.MiscOptions And Options.eMiscOptions.UseCSVRawDataLogging) <> 0 Then
                     If TypeOf TShell.Test Is clsTestSeqNET Then
                         LogCSVRawDataInProduction(CType(TShell.Test, clsQSTTestNET))
                     Else

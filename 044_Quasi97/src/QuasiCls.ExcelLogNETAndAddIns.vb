@@ -77,7 +77,7 @@ Partial Public Class QuasiCls
             '////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////////
             '/////////////////////////////////////////////////// SYSTEM PARAMETERS   ///////////////////////////////////////////////////////////////////////////////////////////
 
-            If (SysParams.SystemChanged Or Not TimingParams.IsLogged Or Not CustomStress.IsLogged) And ((OptParams.MiscOptions And 128) = 0) Then
+            If (SysParams.SystemChanged Or Not TimingParams.IsLogged Or Not CustomStress.IsLogged) And ((OptParams.MiscOptions And Options.eMiscOptions.LogSysOnResRow) = 0) Then
 
                 Dim SysID() As String = Nothing
                 Dim SysIDObj() As Object = Nothing
@@ -311,7 +311,7 @@ Partial Public Class QuasiCls
             If ((CustomLogVector And LogVector.NODAT) = 0) And OptParams.IsTestAvailbleForRawDataLogging(TestNet) And ((OptParams.LogRawData And Not (TypeOf (TestNet) Is TransferFunctionTest)) Or (OptParams.LogTransferRawData And TypeOf (TestNet) Is TransferFunctionTest)) Then
                 r = TestNet.colResults(rsltidx)
                 ' Bit 1 of MiscOptions sends raw data to CSV files instead of a worksheet.
-                If (OptParams.MiscOptions And 1) <> 0 Then
+                If (OptParams.MiscOptions And Options.eMiscOptions.UseCSVRawDataLogging) <> 0 Then
                     If TestNet.TestID = "Production" Then
                         LogCSVRawDataInProduction(TestNet)
                     Else

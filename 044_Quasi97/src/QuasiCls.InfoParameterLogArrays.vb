@@ -80,14 +80,14 @@ Partial Public Class QuasiCls
 		' Only the chosen columns are logged when selected results are on and default logging is
 		' off. MiscOptions bit 16 forces the full set for non-Production tests.
 		SelectedonlyValue = OptParams.SelectLoggedResults = True And OptParams.UseDefaultInfoParamLogging = False
-		If (OptParams.MiscOptions And 16) <> 0 And TShell.TestID <> "Production" Then
+		If (OptParams.MiscOptions And Options.eMiscOptions.LogSelectiveInProductionOnly) <> 0 And TShell.TestID <> "Production" Then
 			SelectedonlyValue = False
 		End If
 
 		If SelectedonlyValue = False Then
 			CreateCompleteInfoLogArrays(TShell, InfoHdrArray, InfoArray, InfoColumns, rsltidx)
 			' Bit 128 appends system data in both paths.
-			If (OptParams.MiscOptions And 128) <> 0 Then
+			If (OptParams.MiscOptions And Options.eMiscOptions.LogSysOnResRow) <> 0 Then
 				AppendSysDataToInfo(InfoHdrArray, InfoArray, InfoColumns)
 			End If
 		Else
@@ -179,7 +179,7 @@ Partial Public Class QuasiCls
 			' equals the header count.
 			InfoColumns = CShort(InfoList.Count)
 
-			If (OptParams.MiscOptions And 128) <> 0 Then
+			If (OptParams.MiscOptions And Options.eMiscOptions.LogSysOnResRow) <> 0 Then
 				AppendSysDataToInfo(InfoHdrArray, InfoArray, InfoColumns)
 			End If
 		End If
@@ -278,7 +278,7 @@ Partial Public Class QuasiCls
 		Dim SelectedonlyValue As Boolean
 
 		SelectedonlyValue = OptParams.SelectLoggedResults = True And OptParams.UseDefaultInfoParamLogging = False
-		If (OptParams.MiscOptions And 16) <> 0 And test.TestID <> "Production" Then
+		If (OptParams.MiscOptions And Options.eMiscOptions.LogSelectiveInProductionOnly) <> 0 And test.TestID <> "Production" Then
 			SelectedonlyValue = False
 		End If
 		' In selected-only mode, ParHdrArray, ParArray and parColumns are returned unchanged.

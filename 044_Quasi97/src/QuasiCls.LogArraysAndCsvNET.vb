@@ -48,7 +48,7 @@ Partial Public Class QuasiCls
             SelLogResChk = OptParams.SelectLoggedResults
             ' MiscOptions bit value 16 turns off selected logging for every test but Production,
             ' which then falls back to the full stat dump below.
-            If (OptParams.MiscOptions And 16) <> 0 And (test.TestID <> "Production") Then
+            If (OptParams.MiscOptions And Options.eMiscOptions.LogSelectiveInProductionOnly) <> 0 And (test.TestID <> "Production") Then
                 SelLogResChk = False
             End If
 

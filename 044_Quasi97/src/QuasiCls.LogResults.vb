@@ -159,7 +159,7 @@ Partial Public Class QuasiCls
             End If
 
             If SecurityLevel = 1 And _
-              ((OptParams.MiscOptions And 64) <> 0) Then
+              ((OptParams.MiscOptions And Options.eMiscOptions.LogOnDemand) <> 0) Then
                 XlApp.Visible = True
             End If
             If OptParams.LogFileName <> "" Then SysParams.SystemChanged = True
@@ -287,7 +287,7 @@ Partial Public Class QuasiCls
             ' While a test is running at security level 1 with MiscOptions bit 64 set, nothing is
             ' logged and neither event is raised. The same settings make Excel visible after a log
             ' file is opened.
-            If gRunTestInProgress And SecurityLevel = 1 And ((OptParams.MiscOptions And 64) <> 0) Then
+            If gRunTestInProgress And SecurityLevel = 1 And ((OptParams.MiscOptions And Options.eMiscOptions.LogOnDemand) <> 0) Then
                 Return ' kill all log results throughout the program
 
             End If

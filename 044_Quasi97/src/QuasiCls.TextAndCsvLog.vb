@@ -89,7 +89,7 @@ Partial Public Class QuasiCls
             End If
             ' Bit 128 of MiscOptions suppresses the system header block. Writing that block also
             ' sets RefreshLogHeader, so the column header row follows it.
-            If ((SysParams.SystemChanged Or TimingParams.IsLogged = False Or CustomStress.IsLogged = False) And (OptParams.MiscOptions And 128) = 0) Then
+            If ((SysParams.SystemChanged Or TimingParams.IsLogged = False Or CustomStress.IsLogged = False) And (OptParams.MiscOptions And Options.eMiscOptions.LogSysOnResRow) = 0) Then
                 v.RefreshLogHeader = True
                 Dim NumberOfColumns As Short = 0
                 Call SysParams.StoreParameters()

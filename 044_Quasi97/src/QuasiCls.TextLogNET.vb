@@ -77,7 +77,7 @@ Partial Public Class QuasiCls
 
                 'Creates the System Part of the LogFile if the Machine Parameters have Changed or if it is the first time creating the LogFile
                 If (SysParams.SystemChanged Or Not TimingParams.IsLogged Or Not CustomStress.IsLogged) And
-                        (OptParams.MiscOptions And 128) = 0 Then
+                        (OptParams.MiscOptions And Options.eMiscOptions.LogSysOnResRow) = 0 Then
                     ' Writing the system block also forces the info, parameter and statistics
                     ' header row below. Bit 128 of MiscOptions suppresses the whole block.
                     TestNet.RefreshLogHeader = True

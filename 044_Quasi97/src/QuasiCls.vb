@@ -185,12 +185,12 @@ Partial Public Class QuasiCls
         SelectLoggedResults = OptParams.SelectLoggedResults And Not OptParams.UseDefaultInfoParamLogging
         ' Bit value 16 of MiscOptions forces complete info logging for every test except the one
         ' with TestID "Production", even when the operator selected columns.
-        If CBool(OptParams.MiscOptions And 16) And test.TestID <> "Production" Then SelectLoggedResults = False
+        If CBool(OptParams.MiscOptions And Options.eMiscOptions.LogSelectiveInProductionOnly) And test.TestID <> "Production" Then SelectLoggedResults = False
         If SelectLoggedResults = False Then
             CreateCompleteInfoLogArraysNET(test, InfoHdrArray, InfoArray, InfoColumns, rsltidx)
             ' Bit value 128 of MiscOptions appends the system columns to the info row, so this
             ' must be checked on the complete path as well as after the selected path.
-            If CBool(modMain.OptParams.MiscOptions And 128) Then
+            If CBool(modMain.OptParams.MiscOptions And Options.eMiscOptions.LogSysOnResRow) Then
                 AppendSysDataToInfo(InfoHdrArray, InfoArray, InfoColumns)
 
             End If
@@ -304,7 +304,7 @@ Partial Public Class QuasiCls
         InfoHdrArray = hdr.ToArray(GetType(String))
         InfoArray = data.ToArray()
         InfoColumns = CShort(data.Count)
-        If CBool(modMain.OptParams.MiscOptions And 128) Then
+        If CBool(modMain.OptParams.MiscOptions And Options.eMiscOptions.LogSysOnResRow) Then
             AppendSysDataToInfo(InfoHdrArray, InfoArray, InfoColumns)
         End If
     End Sub
@@ -318,7 +318,7 @@ Partial Public Class QuasiCls
         Dim SelectLoggedResults As Boolean
 
         SelectLoggedResults = OptParams.SelectLoggedResults And Not OptParams.UseDefaultInfoParamLogging
-        If CBool(OptParams.MiscOptions And 16) And test.TestID <> "Production" Then SelectLoggedResults = False
+        If CBool(OptParams.MiscOptions And Options.eMiscOptions.LogSelectiveInProductionOnly) And test.TestID <> "Production" Then SelectLoggedResults = False
         If SelectLoggedResults = False Then
             CreateCompleteParameterLogArraysNET(test, ParHdrArray, ParArray, rsltidx, 0)
             ' The column count is taken from the header array returned by the complete builder.
