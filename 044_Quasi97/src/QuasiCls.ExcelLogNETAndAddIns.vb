@@ -477,12 +477,12 @@ Partial Public Class QuasiCls
             ' file if it exists.
             Select Case OptParams.LogFileType
 
-                Case 2, 5    'presumably Excel
+                Case LogTypes.CSV, LogTypes.XLSX    'presumably Excel
                     If OptParams.LogFileStatus = 0 Then
                         Call OpenLogFile(OptParams.LogFileName)
                     End If
                     XlApp.Visible = True
-                Case 4
+                Case LogTypes.DFF
                     Dim LogDir As String = Path.GetDirectoryName(OptParams.LogFileName)
                     Dim LogFileOnly As String = Path.GetFileName(OptParams.LogFileName)
 
@@ -492,7 +492,7 @@ Partial Public Class QuasiCls
                     If File.Exists(OptParams.LogFileName & ".Production.1." & OptParams.LogFileExtension) Then
                         Process.Start(OptParams.LogFileName & ".Production.1." & OptParams.LogFileExtension)
                     End If
-                Case 3
+                Case LogTypes.LVF
                     Dim LogDir As String = Path.GetDirectoryName(OptParams.LogFileName)
                     Dim LogFileOnly As String = Path.GetFileName(OptParams.LogFileName)
 

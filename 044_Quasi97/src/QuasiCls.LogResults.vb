@@ -222,9 +222,9 @@ Partial Public Class QuasiCls
                 ' question below.
                 .OverwritePrompt = False
                 Select Case OptParams.LogFileType
-                    Case 2
+                    Case LogTypes.CSV
                         .Filter = "Microsoft Excel Workbook " & FilterSpec & "All Files (*.*)|*.*"
-                    Case 5
+                    Case LogTypes.XLSX
                         .Filter = "Microsoft Excel 7 Workbook " & FilterSpec & "All Files (*.*)|*.*"
                     Case Else
                         .Filter = "Text File Comma Delimited " & FilterSpec & "All Files (*.*)|*.*"
