@@ -59,7 +59,7 @@ Partial Public Class QuasiCls
 
         ' A chosen file whose status is not 1 is reopened. With no file chosen the cursor is reset
         ' here, because this exit comes before the Finally block.
-        If (OptParams.LogFileName = "") Or (OptParams.LogFileStatus <> 1) Then
+        If (OptParams.LogFileName = "") Or (OptParams.LogFileStatus <> LOGFILEOPEN) Then
             If OptParams.LogFileName = "" Then
                 'log file has not been chosen
                 MsgPrompt = "Please open log file before logging results"

@@ -49,7 +49,7 @@ Partial Public Class QuasiCls
 
         ' With a file name but a status other than 1 the file is reopened and logging goes on;
         ' with no file name the user is told and nothing is logged.
-        If OptParams.LogFileName = "" Or OptParams.LogFileStatus <> 1 Then
+        If OptParams.LogFileName = "" Or OptParams.LogFileStatus <> LOGFILEOPEN Then
             If OptParams.LogFileName = "" Then
                 Call gUserMsgBox("Please open log file before logging results", vbOKOnly)
                 Cursor.Current = Cursors.Default
@@ -478,7 +478,7 @@ Partial Public Class QuasiCls
             Select Case OptParams.LogFileType
 
                 Case LogTypes.CSV, LogTypes.XLSX    'presumably Excel
-                    If OptParams.LogFileStatus = 0 Then
+                    If OptParams.LogFileStatus = LOGFILECLOSED Then
                         Call OpenLogFile(OptParams.LogFileName)
                     End If
                     XlApp.Visible = True

@@ -35,7 +35,7 @@ Partial Public Class QuasiCls
         Dim XlBookFileName As String
         Dim RsltFileName As String
         Try
-            If OptParams.LogFileStatus = 1 Then CloseLogFile()
+            If OptParams.LogFileStatus = LOGFILEOPEN Then CloseLogFile()
             ' A listener may set Cancel. The name is then recorded without opening anything and an
             ' empty string is returned. OpenExcelLogFileTerminate is still raised by the Finally
             ' block.
@@ -94,7 +94,7 @@ Partial Public Class QuasiCls
                 AddExcelSheet("System")
                 ExcelWorkBookEvents.Worksheets("System").Move(Before:=ExcelWorkBookEvents.Sheets(1))
 
-                OptParams.LogFileStatus = 1 ' the previous log file has been closed
+                OptParams.LogFileStatus = LOGFILEOPEN ' the previous log file has been closed
                 ' A failed header refresh is tolerated here, unlike the new-workbook branch, where
                 ' it reaches the outer handler.
                 Try
@@ -128,7 +128,7 @@ Partial Public Class QuasiCls
                 End Try
                 OptParams.LogFileName = FileName
                 RsltFileName = FileName & "." & OptParams.LogFileExtension
-                OptParams.LogFileStatus = 1 ' the prevous log file has been closed
+                OptParams.LogFileStatus = LOGFILEOPEN ' the prevous log file has been closed
 
                 'easiest way to refresh headers with new log file name
                 ForceHeaderRefresh()
@@ -183,10 +183,10 @@ Partial Public Class QuasiCls
         Try
             RaiseEvent OpenTextLogFileInitiate(FileName, Cancel)
             If Cancel Then Return ""
-            If OptParams.LogFileStatus = 1 Then CloseLogFile()
+            If OptParams.LogFileStatus = LOGFILEOPEN Then CloseLogFile()
             OptParams.LogFileName = FileName
             Dim RsltFileName As String = FileName & "." & OptParams.LogFileExtension
-            OptParams.LogFileStatus = 1
+            OptParams.LogFileStatus = LOGFILEOPEN
             ' refresh headers with new log file name
             ForceHeaderRefresh()
             OpenTextLogFile = OptParams.LogFileName

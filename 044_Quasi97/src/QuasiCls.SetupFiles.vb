@@ -193,7 +193,7 @@ Partial Public Class QuasiCls
             End If
             gModMain.DBSetupName = ""
 
-            If OptParams.LogFileStatus = 1 Then
+            If OptParams.LogFileStatus = LOGFILEOPEN Then
                 CloseLogFile()
             End If
 
@@ -605,7 +605,7 @@ Partial Public Class QuasiCls
                     .LogFileName = GetLogFileInitDir() + "\" + TempName
                     OpenLogFile(.LogFileName)
                 ElseIf .LogFileName <> "" And (.LogStatistics Or .LogRawResults Or .LogRawData) Then
-                    If OptParams.LogFileStatus <> 1 Then   ' this is needed to avoid the App Crash( CSC *)
+                    If OptParams.LogFileStatus <> LOGFILEOPEN Then   ' this is needed to avoid the App Crash( CSC *)
                         OpenLogFile((OptParams.LogFileName))
                     End If
                 End If
