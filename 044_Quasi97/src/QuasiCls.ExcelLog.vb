@@ -135,7 +135,7 @@ Partial Public Class QuasiCls
             Dim StatCol() As Object = Nothing
             Dim nStats As Short
 
-            If OptParams.LogStatistics And ((CustomLogVector And 2) = 0) Then
+            If OptParams.LogStatistics And ((CustomLogVector And LogVector.NOSTAT) = 0) Then
                 CreateStatArrays(TShell, rsltidx, StatCol, StatColDesc, nStats)
 
                 ' Trims stats so the row fits, e.g. maxcol 255, nInfo 10, nPRM 20, nStats 300
@@ -174,7 +174,7 @@ Partial Public Class QuasiCls
             End If
 
             ' ****************** Logging Plots *****************************************************
-            If OptParams.IsTestAvailbleForPlotLogging(TShell) And OptParams.LogPlots And ((CustomLogVector And 8) = 0) _
+            If OptParams.IsTestAvailbleForPlotLogging(TShell) And OptParams.LogPlots And ((CustomLogVector And LogVector.NOPLOT) = 0) _
                         And TShell.TestPtr.ContainsGraph <> 0 Then
 
                 Try
@@ -254,7 +254,7 @@ Partial Public Class QuasiCls
             End If
 
             ' ****************** Logging Raw Results *****************************************************
-            If OptParams.LogRawResults And ((CustomLogVector And 4) = 0) Then
+            If OptParams.LogRawResults And ((CustomLogVector And LogVector.NORESULT) = 0) Then
                 Dim ResultColDesc(,) As String = Nothing
                 Dim ResultData(,) As Object = Nothing
                 Dim nRows As Integer
@@ -303,7 +303,7 @@ Partial Public Class QuasiCls
                 Paste2DinExcel(ExcelWB, LastRow, nH, ResultData)
             End If
 
-            If (CustomLogVector And 32) = 0 And OptParams.IsTestAvailbleForRawDataLogging(TShell) And ((OptParams.LogRawData And Not TypeOf TShell.Test Is TransferFunctionTest) _
+            If (CustomLogVector And LogVector.NODAT) = 0 And OptParams.IsTestAvailbleForRawDataLogging(TShell) And ((OptParams.LogRawData And Not TypeOf TShell.Test Is TransferFunctionTest) _
                     Or (OptParams.LogTransferRawData And TypeOf TShell.Test Is TransferFunctionTest)) Then
                 '==== Laboratory Raw DATA =================
 

@@ -74,7 +74,7 @@ Partial Public Class QuasiCls
                                     ' With bit &H40 every enabled entry whose test exists gets a
                                     ' column, not just the current test; otherwise only entries
                                     ' keyed to this test are filled.
-                                    If CustomLogVector And &H40 Then
+                                    If CustomLogVector And Options.DataLogMode.ShowUserTest Then
                                         'short name is appended
                                         LogChanFlag(idx) = True
                                     ElseIf TestProdName = TestKey Then
@@ -118,7 +118,7 @@ Partial Public Class QuasiCls
                                         str = .Result
                                     End If
 
-                                    If CustomLogVector And &H40 Then
+                                    If CustomLogVector And Options.DataLogMode.ShowUserTest Then
                                         'refresh custom header by appending short name of the test, and current status
                                         If TestProdName <> "Production" Then EnclQuotes = TestListLegacy.Item(.TestKey).UserName + "."
                                         ' Example: UserName "T1", result "Amp", TestID "dcX" gives

@@ -214,7 +214,7 @@ Partial Public Class QuasiCls
                 End If
             End If   'make sure you close this for line balancing.
             ' Bit 32 of CustomLogVector turns off raw data logging, whatever the options say.
-            If (OptParams.LogRawData Or OptParams.LogTransferRawData) And (CustomLogVector And 32) = 0 Then
+            If (OptParams.LogRawData Or OptParams.LogTransferRawData) And (CustomLogVector And LogVector.NODAT) = 0 Then
                 If OptParams.IsTestAvailbleForRawDataLogging(TShell) Then
                     If TypeOf v Is clsTestSeqNET Then
                         LogCSVRawDataInProduction(CType(v, clsQSTTestNET))

@@ -186,7 +186,7 @@ Partial Public Class QuasiCls
 
                 ' Bit 32 of CustomLogVector turns off raw data logging even when raw logging
                 ' options are set.
-                If (OptParams.LogRawData Or OptParams.LogTransferRawData) And ((CustomLogVector And 32) = 0) AndAlso
+                If (OptParams.LogRawData Or OptParams.LogTransferRawData) And ((CustomLogVector And LogVector.NODAT) = 0) AndAlso
                    OptParams.IsTestAvailbleForRawDataLogging(TestNet) Then            'write raw logfile
 
                     If TestNet.TestID = "Production" Then
