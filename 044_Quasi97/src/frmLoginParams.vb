@@ -6,7 +6,7 @@ Public Class frmLoginParams
     ''' Handling this event stops the grid's default error dialog, and the error goes no further.
     ''' </summary>
     Private Sub grdLoginFields_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles grdLoginFields.DataError
-        Dim sngErrnum As String = e.Exception.Message()
+        Dim errMsg As String = e.Exception.Message()
     End Sub
 
 
