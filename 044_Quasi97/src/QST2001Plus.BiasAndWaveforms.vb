@@ -485,8 +485,6 @@ Partial Public Class QST2001Plus
     ''' <returns>Settling time in microseconds</returns>
     Private Function CalculateOptimalADCSettle(ByVal Avg As Short, ByVal mrtsource As Single) As Integer
 
-        Dim optimal_time As Integer = CInt(GetADCSettleTime)
-
-        Return optimal_time
+        Return CInt(GetADCSettleTime)
     End Function
 End Class

@@ -156,11 +156,8 @@ Partial Public Class QST2001Plus
         End Try
     End Sub
     Public Function GetField(ByVal chan As Short) As Single Implements iQST2001Plus.GetField
-        Dim ret As Single
         ' Returns the stored image with no hardware read; chan is ignored.
-        ret = ImgField
-
-        Return ret
+        Return ImgField
 
     End Function
 
@@ -587,7 +584,6 @@ Partial Public Class QST2001Plus
 
     End Function
     Public Function ReadInnerSensor() As Boolean Implements iQST2001Plus.ReadInnerSensor
-        Dim ret As Boolean
         ' Without hardware the sensor reads as set.
         If Not HardwarePresent Then Return True
         SyncLock usb
@@ -596,9 +592,7 @@ Partial Public Class QST2001Plus
             _lastStatus = GetRegWord(1)
         End SyncLock
         ' Only bit &H100 of register 1 is reported.
-        ret = ((_lastStatus And &H100) <> &H0)
-
-        Return ret
+        Return ((_lastStatus And &H100) <> &H0)
 
     End Function
     <Obsolete("use usb directly")> Public ReadOnly Property PowerFault As Boolean Implements iQST2001Plus.PowerFault

@@ -148,14 +148,12 @@ Public Class clsTimingCTRL
     ''' gives 60; On 10, Off -40 gives 50; On 10, Off 5 gives 10.
     ''' </summary>
     Public Function MinimumWriteTime() As Single
-        Dim RetVal As Single
         Dim TotalTime As Single
 
         If BEWithWriteOn > 0 Then TotalTime = BEWithWriteOn
         If BEwithWriteOff < 0 Then TotalTime = TotalTime + Math.Abs(BEwithWriteOff)
-        RetVal = TotalTime
 
-        Return RetVal
+        Return TotalTime
     End Function
     ''' <summary>
     ''' Appends three columns after Arr's last index; ArrHdr is resized to match Arr, growing or
