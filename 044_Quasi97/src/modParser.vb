@@ -63,10 +63,9 @@ Module modParser
                     builder.Append(mystr(i))
                 End If
             Next
-            Dim uu As String = builder.ToString
             ' Backslash becomes //, the integer-division operator defined in InitParser. The open
             ' parenthesis keeps sqr( from matching sqrt(.
-            Return Replace(Replace(Replace(uu.Replace("\", "//"), _
+            Return Replace(Replace(Replace(builder.ToString.Replace("\", "//"), _
                   "log(", "ln(", StringComparison.OrdinalIgnoreCase), _
                   "sqr(", "sqrt(", StringComparison.OrdinalIgnoreCase), _
                   "atn(", "atan(", StringComparison.OrdinalIgnoreCase)
