@@ -89,8 +89,8 @@ Public Class paramContainer
         Return True
     End Function
 
-    Public Sub addCTRLassociation(ct As Control, v As String, dV As String, ParamArray pi() As Object)
-        CTRLList.Add(New CtPropAssoc(ct, v, dV, pi))
+    Public Sub addCTRLassociation(ct As Control, propName As String, dV As String, ParamArray pi() As Object)
+        CTRLList.Add(New CtPropAssoc(ct, propName, dV, pi))
         ' Validated fires after an edit is accepted, refreshing that control's marker.
         AddHandler ct.Validated, AddressOf genericValidated
     End Sub
