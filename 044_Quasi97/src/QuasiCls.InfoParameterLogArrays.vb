@@ -200,7 +200,7 @@ Partial Public Class QuasiCls
 			For col = 0 To TShell.TestPtr.InfoColumns.count - 1
 				' Columns 7 to 11 are left out here, and column 7 is handled in the ElseIf only
 				' when LogFileType is not 3 or 4.
-				If col <> 11 And col <> 8 And col <> 9 And col <> 10 And col <> 7 Then
+				If col <> TestInfoCol.colLotID And col <> TestInfoCol.colOperatorID And col <> TestInfoCol.colTesterID And col <> TestInfoCol.colSpecID And col <> TestInfoCol.colPartID Then
 					InfoList.Add(TShell.TestPtr.InfoColumns(col + 1))
 					InfoCol = TShell.TestPtr.info(rsltidx - 1, col)
 					InfoCol = InfoCol.Replace(vbCr, "")
@@ -209,7 +209,7 @@ Partial Public Class QuasiCls
 
 					' For file types 3 and 4, Part ID, Date Key, Setup File and Head Timestamp are
 					' inserted right after column 0.
-					If col = 0 And (OptParams.LogFileType = LogTypes.LVF Or OptParams.LogFileType = LogTypes.DFF) Then
+					If col = TestInfoCol.ColHead And (OptParams.LogFileType = LogTypes.LVF Or OptParams.LogFileType = LogTypes.DFF) Then
 						''Part ID	Date Key	Setup File
 						InfoList.Add("Part ID")
 						InfoHdrList.Add(TShell.TestPtr.info(rsltidx - 1, TestInfoCol.colPartID))
@@ -231,7 +231,7 @@ Partial Public Class QuasiCls
 							InfoHdrList.Add(TestDate.ToString("HH:mm:ss"))
 						End If
 					End If
-				ElseIf col = 7 And OptParams.LogFileType <> LogTypes.LVF And OptParams.LogFileType <> LogTypes.DFF Then
+				ElseIf col = TestInfoCol.colPartID And OptParams.LogFileType <> LogTypes.LVF And OptParams.LogFileType <> LogTypes.DFF Then
 					InfoList.Add(TShell.TestPtr.InfoColumns(col + 1))
 					If OptParams.LogFileType = LogTypes.CSV Or OptParams.LogFileType = LogTypes.XLSX Then
 						' A leading apostrophe makes Excel store the value as text.

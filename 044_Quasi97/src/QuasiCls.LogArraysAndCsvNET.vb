@@ -572,7 +572,7 @@ Partial Public Class QuasiCls
         With OptParams
             For HdrIdx = 0 To CShort(UBound(ColumnHdr))
                 'debug -  use sorted list of received params
-                If HdrIdx <> 11 And HdrIdx <> 8 And HdrIdx <> 9 And HdrIdx <> 10 And HdrIdx <> 7 Then
+                If HdrIdx <> TestInfoCol.colLotID And HdrIdx <> TestInfoCol.colOperatorID And HdrIdx <> TestInfoCol.colTesterID And HdrIdx <> TestInfoCol.colSpecID And HdrIdx <> TestInfoCol.colPartID Then
                     InfoHdrArrayArr.Add(ColumnHdr(HdrIdx))
                     TmpStr = CStr(ColumnData(HdrIdx))
                     ' Line breaks are removed so each value stays in one log cell.
@@ -581,7 +581,7 @@ Partial Public Class QuasiCls
                     tmpInfoArray.Add(TmpStr)
                     ' For types 3 and 4 the part ID goes right after column 0, and Production
                     ' tests also get date key, setup file and head timestamp there.
-                    If HdrIdx = 0 And (OptParams.LogFileType = LogTypes.LVF Or OptParams.LogFileType = LogTypes.DFF) Then
+                    If HdrIdx = TestInfoCol.ColHead And (OptParams.LogFileType = LogTypes.LVF Or OptParams.LogFileType = LogTypes.DFF) Then
                         InfoHdrArrayArr.Add("Part ID")
                         tmpInfoArray.Add(res.PartID)
                         If test.TestID = "Production" Then
@@ -594,7 +594,7 @@ Partial Public Class QuasiCls
                             tmpInfoArray.Add(res.Datecol + " " + res.TimeCol)
                         End If
                     End If
-                ElseIf HdrIdx = 7 And Not (OptParams.LogFileType = LogTypes.LVF Or OptParams.LogFileType = LogTypes.DFF) Then
+                ElseIf HdrIdx = TestInfoCol.colPartID And Not (OptParams.LogFileType = LogTypes.LVF Or OptParams.LogFileType = LogTypes.DFF) Then
                     InfoHdrArrayArr.Add(ColumnHdr(HdrIdx))
                     If (OptParams.LogFileType = LogTypes.CSV Or OptParams.LogFileType = LogTypes.XLSX) Then
                         ' Log types 2 and 5 get an apostrophe before the column 7 value.
