@@ -335,13 +335,13 @@ Partial Public Class cls2xBarG3
     Friend Sub SetFeatureBit(fbit As Features, v As Boolean)
         ' Feature field 4 is a hex string, and empty or non-hex text throws FormatException.
         ' It is written back as uppercase hex without leading zeros.
-        Dim fvs As Long = Long.Parse(BarInterfEE.EEGetField(4), NumberStyles.HexNumber)
+        Dim fvs As Long = Long.Parse(BarInterfEE.EEGetField(EEBarG3FLDS.brdFeatures), NumberStyles.HexNumber)
         If v Then
             fvs = fvs Or fbit
         Else
             fvs = fvs And (Not fbit)
         End If
-        BarInterfEE.EESetField(4, fvs.ToString("X"))
+        BarInterfEE.EESetField(EEBarG3FLDS.brdFeatures, fvs.ToString("X"))
     End Sub
 
     ''' <summary>
@@ -356,13 +356,13 @@ Partial Public Class cls2xBarG3
 
     Public ReadOnly Property ACInputTermination() As Single
         Get
-            Return modMain.myCDbl(RDEEprom.EEGetField(6))
+            Return modMain.myCDbl(RDEEprom.EEGetField(EERDFLDS.brdInputTerm))
         End Get
     End Property
 
     Public ReadOnly Property ACRNominal() As Single
         Get
-            Return modMain.myCDbl(RDEEprom.EEGetField(7))
+            Return modMain.myCDbl(RDEEprom.EEGetField(EERDFLDS.brdRNom))
         End Get
     End Property
 
@@ -434,14 +434,14 @@ Partial Public Class cls2xBarG3
     <Obsolete("Use CheckFeatureBit")>
     Public ReadOnly Property FeatureVector() As Short
         Get
-            Return Int16.Parse(_BarInterfEE.EEGetField(4), NumberStyles.HexNumber)
+            Return Int16.Parse(_BarInterfEE.EEGetField(EEBarG3FLDS.brdFeatures), NumberStyles.HexNumber)
         End Get
     End Property
 
     <ComVisible(False)>
     Public Function CheckFeatureBit(fbit As Long) As Boolean
         ' True only when every bit of fbit is set, so fbit 0 always returns True.
-        Return (Int64.Parse(_BarInterfEE.EEGetField(4), NumberStyles.HexNumber) And fbit) = fbit
+        Return (Int64.Parse(_BarInterfEE.EEGetField(EEBarG3FLDS.brdFeatures), NumberStyles.HexNumber) And fbit) = fbit
     End Function
 
     ''' <summary>
@@ -656,7 +656,7 @@ Partial Public Class cls2xBarG3
     Public ReadOnly Property PreampChip() As String
         Get
             ' Exact, case-sensitive match on writer EEPROM field 4.
-            If WREEprom.EEGetField(4) = "TI1984W" Then
+            If WREEprom.EEGetField(EEBARWRITERFLDS.BRDPREAMP) = "TI1984W" Then
                 Return "TISR1984W"
             Else
                 Return "TISR1984"

@@ -399,7 +399,7 @@ Partial Public Class cls2xBarG3
 
     Public ReadOnly Property SenseResistor As Single
         Get
-            Return CSng(PREEprom1.EEGetField(10))
+            Return CSng(PREEprom1.EEGetField(EEPROBECARDFLDS.brdSenseRes))
         End Get
     End Property
 
@@ -526,16 +526,16 @@ Partial Public Class cls2xBarG3
             ' The per-channel gain comes from the read board EEPROM when it identifies as
             ' "2xBar_RD", otherwise from the writer EEPROM. Channel 1 uses field 5 there (or 6 on
             ' the writer), and other channels use 4 (or 5).
-            If RDEEprom.EEGetReadField(0) = "2xBar_RD" Then
+            If RDEEprom.EEGetReadField(EERDFLDS.BRDID) = "2xBar_RD" Then
                 If ChanNum = 1 Then
-                    PreampRdxRdyGain = CSng(ACGainof6xMux * CDbl(RDEEprom.EEGetField(5)) * CDbl(BarInterfEE.EEGetField(6)) * 2)
+                    PreampRdxRdyGain = CSng(ACGainof6xMux * CDbl(RDEEprom.EEGetField(EERDFLDS.BRDACGAIN1)) * CDbl(BarInterfEE.EEGetField(EEBarG3FLDS.BRDACGAIN)) * 2)
                 Else
-                    PreampRdxRdyGain = CSng(ACGainof6xMux * CDbl(RDEEprom.EEGetField(4)) * CDbl(BarInterfEE.EEGetField(6)) * 2)
+                    PreampRdxRdyGain = CSng(ACGainof6xMux * CDbl(RDEEprom.EEGetField(EERDFLDS.BRDACGAIN0)) * CDbl(BarInterfEE.EEGetField(EEBarG3FLDS.BRDACGAIN)) * 2)
                 End If
             ElseIf ChanNum = 1 Then
-                PreampRdxRdyGain = CSng(ACGainof6xMux * CDbl(Bar2xWriterEE.EEGetField(6)) * CDbl(BarInterfEE.EEGetField(6)) * 2)
+                PreampRdxRdyGain = CSng(ACGainof6xMux * CDbl(Bar2xWriterEE.EEGetField(EEBARWRITERFLDS.BRDACGAIN1)) * CDbl(BarInterfEE.EEGetField(EEBarG3FLDS.BRDACGAIN)) * 2)
             Else
-                PreampRdxRdyGain = CSng(ACGainof6xMux * CDbl(Bar2xWriterEE.EEGetField(5)) * CDbl(BarInterfEE.EEGetField(6)) * 2)
+                PreampRdxRdyGain = CSng(ACGainof6xMux * CDbl(Bar2xWriterEE.EEGetField(EEBARWRITERFLDS.BRDACGAIN0)) * CDbl(BarInterfEE.EEGetField(EEBarG3FLDS.BRDACGAIN)) * 2)
             End If
         End Get
         Set(ByVal Value As Single)
@@ -561,18 +561,18 @@ Partial Public Class cls2xBarG3
                 polyIdx = Npolynom
             End If
             If ChanNum > 1 Then
-                WriteCalibrationFactor = CSng(Bar2xWriterEE.EEGetField(22))
+                WriteCalibrationFactor = CSng(Bar2xWriterEE.EEGetField(EEBARWRITERFLDS.BRDWRiteCURRENT))
             Else
                 If SliderType = 1 Then
                     If ChanNum = 1 Then
-                        fieldVal = Bar2xWriterEE.EEGetField(10 + (2 - polyIdx))
+                        fieldVal = Bar2xWriterEE.EEGetField(EEBARWRITERFLDS.BRDWRCURA1 + (2 - polyIdx))
                     Else
-                        fieldVal = Bar2xWriterEE.EEGetField(7 + (2 - polyIdx))
+                        fieldVal = Bar2xWriterEE.EEGetField(EEBARWRITERFLDS.BRDWRCURA0 + (2 - polyIdx))
                     End If
                 ElseIf ChanNum = 1 Then
-                    fieldVal = Bar2xWriterEE.EEGetField(18 + (2 - polyIdx))
+                    fieldVal = Bar2xWriterEE.EEGetField(EEBARWRITERFLDS.BRDWRCURdnA1 + (2 - polyIdx))
                 Else
-                    fieldVal = Bar2xWriterEE.EEGetField(15 + (2 - polyIdx))
+                    fieldVal = Bar2xWriterEE.EEGetField(EEBARWRITERFLDS.BRDWRCURdnA0 + (2 - polyIdx))
                 End If
                 WriteCalibrationFactor = CSng(myCDbl(fieldVal))
             End If
@@ -584,23 +584,23 @@ Partial Public Class cls2xBarG3
             End If
             Dim polyStr As String
             If ChanNum > 1 Then
-                Bar2xWriterEE.EESetField(22, fieldVal)
+                Bar2xWriterEE.EESetField(EEBARWRITERFLDS.BRDWRiteCURRENT, fieldVal)
                 Exit Property
             End If
             polyStr = CStr(Npolynom)
             If SliderType = 1 Then
                 If ChanNum = 1 Then
-                    Bar2xWriterEE.EESetField(CShort(10 + (2 - CDbl(polyStr))), fieldVal)
+                    Bar2xWriterEE.EESetField(CShort(EEBARWRITERFLDS.BRDWRCURA1 + (2 - CDbl(polyStr))), fieldVal)
                     Exit Property
                 End If
-                Bar2xWriterEE.EESetField(CShort(7 + (2 - CDbl(polyStr))), fieldVal)
+                Bar2xWriterEE.EESetField(CShort(EEBARWRITERFLDS.BRDWRCURA0 + (2 - CDbl(polyStr))), fieldVal)
                 Exit Property
             End If
             If ChanNum = 1 Then
-                Bar2xWriterEE.EESetField(CShort(18 + (2 - CDbl(polyStr))), fieldVal)
+                Bar2xWriterEE.EESetField(CShort(EEBARWRITERFLDS.BRDWRCURdnA1 + (2 - CDbl(polyStr))), fieldVal)
                 Exit Property
             End If
-            Bar2xWriterEE.EESetField(CShort(15 + (2 - CDbl(polyStr))), fieldVal)
+            Bar2xWriterEE.EESetField(CShort(EEBARWRITERFLDS.BRDWRCURdnA0 + (2 - CDbl(polyStr))), fieldVal)
         End Set
     End Property
 
@@ -612,11 +612,11 @@ Partial Public Class cls2xBarG3
         Get
             Select Case isopt
                 Case 2, 7
-                    ISOExistingShort = CSng(Bar2xWriterEE.EEGetField(13 + ChanNum))
+                    ISOExistingShort = CSng(Bar2xWriterEE.EEGetField(EEBARWRITERFLDS.BRDWRTOGND0 + ChanNum))
                 Case 5
                     ' Option 5 returns 1000000 only when the schematic revision letter sorts below
                     ' "H" and feature bit 1 is clear.
-                    If Mid(GetSchRev(_BarInterfEE.EEGetField(1)), 1, 1) < "H" And Not CheckFeatureBit(1) Then
+                    If Mid(GetSchRev(_BarInterfEE.EEGetField(EEBarG3FLDS.brdRev)), 1, 1) < "H" And Not CheckFeatureBit(1) Then
                         ISOExistingShort = 1000000.0
                     Else
                         ISOExistingShort = 500
@@ -630,7 +630,7 @@ Partial Public Class cls2xBarG3
         Set(Value As Single)
             Select Case isopt
                 Case 2, 7
-                    Bar2xWriterEE.EESetField(13 + ChanNum, CStr(Value))
+                    Bar2xWriterEE.EESetField(EEBARWRITERFLDS.BRDWRTOGND0 + ChanNum, CStr(Value))
             End Select
         End Set
     End Property
@@ -640,7 +640,7 @@ Partial Public Class cls2xBarG3
     ''' </summary>
     Public ReadOnly Property Gen3B As Boolean
         Get
-            Return _BarInterfEE.EEGetField(0) = "2xBarG3B" Or CheckFeatureBit(1)
+            Return _BarInterfEE.EEGetField(EEBarG3FLDS.BRDID) = "2xBarG3B" Or CheckFeatureBit(1)
         End Get
     End Property
 
@@ -658,7 +658,7 @@ Partial Public Class cls2xBarG3
 
     Private ReadOnly Property ReferenceResistor As Single
         Get
-            Return CSng(myCDbl(BarInterfEE.EEGetField(15)))
+            Return CSng(myCDbl(BarInterfEE.EEGetField(EEBarG3FLDS.brdRefResistor)))
         End Get
     End Property
 #End Region

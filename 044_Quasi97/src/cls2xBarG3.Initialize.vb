@@ -40,13 +40,13 @@ Partial Public Class cls2xBarG3
 
         BarInterfEE.EEReceive()
         Dim s As String
-        s = BarInterfEE.EEGetReadField(0)
+        s = BarInterfEE.EEGetReadField(EEBarG3FLDS.BRDID)
         ' The board counts as present only if the ID matches and the EEPROM initialized. Copying
         ' the read image to the write image makes later writes start from the stored contents.
         If myBoardIDs.Contains(s) And BarInterfEE.Initialized = EEPROM.EEPROMINIT.SUCCESS Then
             BarInterfEE.EEImageCopyReadToWrite()
             mvarPresent = True
-            gStatus.Message = BarInterfEE.iD & " " & BarInterfEE.EEGetReadField(1) & " [" & BarInterfEE.EEGetReadField(2) & "] - FOUND"
+            gStatus.Message = BarInterfEE.iD & " " & BarInterfEE.EEGetReadField(EEBarG3FLDS.brdRev) & " [" & BarInterfEE.EEGetReadField(EEBarG3FLDS.BRDSN) & "] - FOUND"
             ' Hard code slider if no EEPROM  that tellers it which one.
             SliderType = SliderMode.IndivSlider ''' THIS SHOULD BE CONSISTENT WITH THE PROBE CARD
         Else
@@ -111,8 +111,8 @@ Partial Public Class cls2xBarG3
         End If
 
         ' These offsets are read even when the interface board was not found.
-        CurGNDOffset0 = BarInterfEE.EEGetField(13)
-        CurGNDOffset1 = BarInterfEE.EEGetField(14)
+        CurGNDOffset0 = BarInterfEE.EEGetField(EEBarG3FLDS.brdRefOffs0)
+        CurGNDOffset1 = BarInterfEE.EEGetField(EEBarG3FLDS.brdRefOffs1)
 
 
     End Sub
@@ -188,23 +188,23 @@ Partial Public Class cls2xBarG3
         Select Case monName
 
             Case "Production Count"
-                CheckMonitor = PREEprom1.EEGetField(7)
+                CheckMonitor = PREEprom1.EEGetField(EEPROBECARDFLDS.BRDCYCLECNT)
 
             Case "Max Count"
-                CheckMonitor = PREEprom1.EEGetField(8)
+                CheckMonitor = PREEprom1.EEGetField(EEPROBECARDFLDS.brdLifetime)
 
             Case "Probe Card SN"
-                CheckMonitor = PREEprom1.EEGetField(2)
+                CheckMonitor = PREEprom1.EEGetField(EEPROBECARDFLDS.BRDSN)
 
             Case "Slider Type"
                 ' With Option Strict Off, the enum is returned as its numeric text.
                 CheckMonitor = _SliderType
 
             Case "Probe Card Date"
-                CheckMonitor = PREEprom1.EEGetField(6)
+                CheckMonitor = PREEprom1.EEGetField(EEPROBECARDFLDS.brdDate)
 
             Case "Probe Card ID"
-                CheckMonitor = PREEprom1.EEGetField(4)
+                CheckMonitor = PREEprom1.EEGetField(EEPROBECARDFLDS.BRDPARTID)
             Case Else
                 ' An unknown monitor name yields an empty string instead of an error.
                 CheckMonitor = ""

@@ -398,9 +398,9 @@ Partial Public Class cls2xBarG3
                     ' back only when field 2 matches, i.e. the same card is read again.
                     RelayPlacement = CInt(PREEprom1.EEGetField(PBCOMMENT))
                     PREEprom1.EEReceive()
-                    If (PREEprom1.EEGetReadField(0) = "ProbePCB") And PREEprom1.Initialized = EEPROM.EEPROMINIT.SUCCESS Then
+                    If (PREEprom1.EEGetReadField(EEPROBECARDFLDS.BRDID) = "ProbePCB") And PREEprom1.Initialized = EEPROM.EEPROMINIT.SUCCESS Then
                         gStatus.Message = "2xBar G3 Probe Card #1 - FOUND"
-                        Dim SameCard As Boolean = (PREEprom1.EEGetField(2) = PREEprom1.EEGetReadField(2))
+                        Dim SameCard As Boolean = (PREEprom1.EEGetField(EEPROBECARDFLDS.BRDSN) = PREEprom1.EEGetReadField(EEPROBECARDFLDS.BRDSN))
                         PREEprom1.EEImageCopyReadToWrite()
                         If SameCard Then
                             PREEprom1.EESetField(PBCOMMENT, CStr(RelayPlacement)) 'this var is not written to the EEPROM, so it needs to set along as eeprom stuff
@@ -458,7 +458,7 @@ Partial Public Class cls2xBarG3
             End If
 
 
-            If (PREEprom1.EEGetField(4) = "HALL") Then
+            If (PREEprom1.EEGetField(EEPROBECARDFLDS.BRDPARTID) = "HALL") Then
                 If (Not Quiet) Then
                     gUserMsgBox("Hall-Effect probe card detected. Writer functionality is disabled.", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information, "Quasi 97", 0)
 

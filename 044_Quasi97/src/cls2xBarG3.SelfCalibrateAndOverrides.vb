@@ -48,21 +48,21 @@ Partial Public Class cls2xBarG3
         Select Case idx
             Case 0
                 If pos Then
-                    refV = CSng(BarInterfEE.EEGetField(7))
+                    refV = CSng(BarInterfEE.EEGetField(EEBarG3FLDS.BRDTST2KP))
                 Else
-                    refV = CSng(BarInterfEE.EEGetField(8))
+                    refV = CSng(BarInterfEE.EEGetField(EEBarG3FLDS.BRDTST2Kn))
                 End If
             Case 1
                 If pos Then
-                    refV = CSng(BarInterfEE.EEGetField(9))
+                    refV = CSng(BarInterfEE.EEGetField(EEBarG3FLDS.BRDTST200P))
                 Else
-                    refV = CSng(BarInterfEE.EEGetField(10))
+                    refV = CSng(BarInterfEE.EEGetField(EEBarG3FLDS.BRDTST200n))
                 End If
             Case 2
                 If pos Then
-                    refV = CSng(BarInterfEE.EEGetField(11))
+                    refV = CSng(BarInterfEE.EEGetField(EEBarG3FLDS.BRDTST20P))
                 Else
-                    refV = CSng(BarInterfEE.EEGetField(12))
+                    refV = CSng(BarInterfEE.EEGetField(EEBarG3FLDS.BRDTST20n))
                 End If
         End Select
         Return refV
@@ -178,22 +178,22 @@ Partial Public Class cls2xBarG3
             Dim cycles, maxCycles As Integer
             ' Counting happens only when field 2 in memory matches the value read from the card. A
             ' negative count in field 7 turns counting off.
-            If PREEprom1.EEGetField(2) = PREEprom1.EEGetReadField(2) Then
-                cycles = CInt(myCDbl(PREEprom1.EEGetField(7)))
+            If PREEprom1.EEGetField(EEPROBECARDFLDS.BRDSN) = PREEprom1.EEGetReadField(EEPROBECARDFLDS.BRDSN) Then
+                cycles = CInt(myCDbl(PREEprom1.EEGetField(EEPROBECARDFLDS.BRDCYCLECNT)))
                 If cycles >= 0 Then
                     cycles += 1
-                    maxCycles = CInt(PREEprom1.EEGetField(8))
+                    maxCycles = CInt(PREEprom1.EEGetField(EEPROBECARDFLDS.brdLifetime))
                     ' A negative maximum in field 8 means no limit. For example, count 4999 with
                     ' max 5000 becomes 5000 and aborts the test. Only in that case is the count
                     ' sent at once; otherwise StoreProbeCount sends it later.
                     If cycles >= maxCycles And maxCycles >= 0 Then
                         Quasi.AbortTest = True
                         gUserMsgBox("Maximum number of re-probes reached. Please replace the probe card board.", MsgBoxStyle.Information, "Quasi 97", 0)
-                        PREEprom1.EESetField(7, CStr(cycles))
+                        PREEprom1.EESetField(EEPROBECARDFLDS.BRDCYCLECNT, CStr(cycles))
                         PREEprom1.EESend(False)
                         Exit Sub
                     End If
-                    PREEprom1.EESetField(7, CStr(cycles))
+                    PREEprom1.EESetField(EEPROBECARDFLDS.BRDCYCLECNT, CStr(cycles))
                 End If
             End If
         End If
@@ -209,9 +209,9 @@ Partial Public Class cls2xBarG3
             If TConfig IsNot Me Or Not HardwarePresent Or Not CurHdw.RelaysSwitch Then
                 Return False
             End If
-            If Not SkipProbeCardRead And CDbl(PREEprom1.EEGetField(7)) >= 0 Then
-                If PREEprom1.EEGetReadField(0) = "ProbePCB" Then
-                    If PREEprom1.EEGetField(2) = PREEprom1.EEGetReadField(2) Then
+            If Not SkipProbeCardRead And CDbl(PREEprom1.EEGetField(EEPROBECARDFLDS.BRDCYCLECNT)) >= 0 Then
+                If PREEprom1.EEGetReadField(EEPROBECARDFLDS.BRDID) = "ProbePCB" Then
+                    If PREEprom1.EEGetField(EEPROBECARDFLDS.BRDSN) = PREEprom1.EEGetReadField(EEPROBECARDFLDS.BRDSN) Then
                         If DateDiff(DateInterval.Second, lastStoreTime, Now) < 1200 Then
                             Return False
                         End If
@@ -230,7 +230,7 @@ Partial Public Class cls2xBarG3
 
     Public ReadOnly Property BoardSN As String
         Get
-            Return BarInterfEE.EEGetField(2).Trim
+            Return BarInterfEE.EEGetField(EEBarG3FLDS.BRDSN).Trim
         End Get
     End Property
 
@@ -363,7 +363,7 @@ Partial Public Class cls2xBarG3
     Public Overrides Function isCalibrationOK() As Boolean
         ' Field 5 holds the tester serial written by setCalQSTSN. Calibration counts as valid only
         ' for that tester.
-        Return myCDbl(BarInterfEE.EEGetField(5)) = CDbl(CurHdw.QSTSerNumber)
+        Return myCDbl(BarInterfEE.EEGetField(EEBarG3FLDS.BRDQSTSN)) = CDbl(CurHdw.QSTSerNumber)
     End Function
 
     Friend Sub CalVSingleRow(dacchan As Short, ByRef offs As Double, ByRef Gain As Double, Optional writeToFile As Boolean = False, Optional lstFeedback As System.Windows.Forms.ListBox = Nothing)
@@ -507,7 +507,7 @@ Partial Public Class cls2xBarG3
     <ComVisible(False)>
     Public ReadOnly Property RDSenseResistor As Single
         Get
-            Return CSng(PREEprom1.EEGetField(12))
+            Return CSng(PREEprom1.EEGetField(EEPROBECARDFLDS.brdReaderSenseRes))
         End Get
     End Property
 
@@ -595,7 +595,7 @@ Partial Public Class cls2xBarG3
     End Sub
 
     Friend Overrides Sub setCalQSTSN(qSTSerNumber As String)
-        BarInterfEE.EESetField(5, qSTSerNumber)
+        BarInterfEE.EESetField(EEBarG3FLDS.BRDQSTSN, qSTSerNumber)
     End Sub
 
     Friend Overrides Sub SynthDetermineBiasState(biasInWrite As Short, biasInRead As Short)

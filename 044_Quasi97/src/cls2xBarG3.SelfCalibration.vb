@@ -573,7 +573,7 @@ Partial Public Class cls2xBarG3
                 Return
             End If
             ' The EEPROM field is written before the new factors are stored.
-            Bar2xWriterEE.EESetField(21, FormatEENum(IntermediateBoardMarker, 8))
+            Bar2xWriterEE.EESetField(EEBARWRITERFLDS.brdeerev, FormatEENum(IntermediateBoardMarker, 8))
 
             Me.WriteCalibrationFactor(CurChan, 2) = CSng(FormatEENum(CalibSlope, 8))
             Me.WriteCalibrationFactor(CurChan, 1) = CSng(FormatEENum(CalibIntercept, 8))
