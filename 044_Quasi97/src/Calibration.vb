@@ -81,7 +81,7 @@ Imports Quasi97.regress
 			With modMain.MainBrd
 				' Field 9 receives the offset written by CalibrateFieldOffsetNew. Zeroing it first
 				' keeps the old offset out of these readings.
-				.MainEE.EESetField(9, CStr(0))
+				.MainEE.EESetField(clsMainBoard.EEMAINFLDS.HFIELDOFFS, CStr(0))
 			End With
 			FSet(0) = CurHdw.FieldGain
 			FSet(1) = -CurHdw.FieldGain
@@ -104,7 +104,7 @@ Imports Quasi97.regress
 			Dim Mg As Single = CSng((Math.Abs(FMeas(0)) + Math.Abs(FMeas(1))) / 2)
 
 			With modMain.MainBrd
-				.MainEE.EESetField(8, CStr(Mg))
+				.MainEE.EESetField(clsMainBoard.EEMAINFLDS.HFIELDGAIN, CStr(Mg))
 			End With
 			CurHdw.FieldGain = Mg
 
@@ -131,7 +131,7 @@ Imports Quasi97.regress
 		Try
 			If (PatGen.Present = True) Then PatGen.EnablePGOut = True
 			With modMain.MainBrd
-				.MainEE.EESetField(9, CStr(0))
+				.MainEE.EESetField(clsMainBoard.EEMAINFLDS.HFIELDOFFS, CStr(0))
 			End With
 			CalibrateFieldOffsetNew(FSet, FMeas)
 		Catch ex As Exception
@@ -190,7 +190,7 @@ Imports Quasi97.regress
 			a *= -1.0R
 		End If
 		With modMain.MainBrd
-			.MainEE.EESetField(9, Format(a, "0.###"))
+			.MainEE.EESetField(clsMainBoard.EEMAINFLDS.HFIELDOFFS, Format(a, "0.###"))
 		End With
 	End Sub
 
@@ -385,13 +385,13 @@ Imports Quasi97.regress
 			CurHdw.PtPtMode = True
 			' Field 6 is zeroed before reading so the reading is raw. The stored value is target
 			' minus reading, for example 10.0 - 9.87 = 0.13.
-			HSABuffBrd.BuffEE.EESetField(6, CStr(0))
+			HSABuffBrd.BuffEE.EESetField(clsHSABuffBoard.EEHSABUFFLDS.BRDVCRESOFFS, CStr(0))
 			val = _VCRes - CurHdw.HReadVCRes(100)
 			val = System.Math.Round(val, 3)
-			HSABuffBrd.BuffEE.EESetField(6, CStr(val))
+			HSABuffBrd.BuffEE.EESetField(clsHSABuffBoard.EEHSABUFFLDS.BRDVCRESOFFS, CStr(val))
 
 			'Always write VC Serial Number
-			HSABuffBrd.BuffEE.EESetField(7, CurHdw.QSTSerNumber)
+			HSABuffBrd.BuffEE.EESetField(clsHSABuffBoard.EEHSABUFFLDS.BRDQSTSN, CurHdw.QSTSerNumber)
 			CurHdw.PtPtMode = False
 		Catch ex As Exception
 			ExceptionHandler(ex)

@@ -508,7 +508,7 @@ Option Explicit On
                 ' nonzero image back into True.
                 ImgOscSwitch = Value
                 'set pr wr/rd / to rd mode if oscsw
-                If ImgPrWrRdMode = 0 And Asc(GetSchRev(Synth.SynthEE.EEGetField(1))) < Asc("I") Then
+                If ImgPrWrRdMode = 0 And Asc(GetSchRev(Synth.SynthEE.EEGetField(clsSynthesizer.SYNTHEEFLDS.BoardRev))) < Asc("I") Then
                     ' Reapplies read mode after a switch change, but only for read mode on synth
                     ' revs below "I".
                     PrWrRdMode = ImgPrWrRdMode
@@ -531,7 +531,7 @@ Option Explicit On
                 ' And binds tighter than Or: no synthesizer, or (Value 0 and OscSwitch off and
                 ' synth rev below "I"). Or does not short-circuit, so the EEPROM rev is read in
                 ' every case.
-                If (Not Synth.Present) Or (Value = 0 And ImgOscSwitch = 0) And Asc(GetSchRev(Synth.SynthEE.EEGetField(1))) < Asc("I") Then
+                If (Not Synth.Present) Or (Value = 0 And ImgOscSwitch = 0) And Asc(GetSchRev(Synth.SynthEE.EEGetField(clsSynthesizer.SYNTHEEFLDS.BoardRev))) < Asc("I") Then
                     If Synth.Present Then Synth.WriteOper = False
                     If Value = 0 Then
                         CurHdw.SetRegBits(DUTADDR.CONTROLSEL, DUTREGVMEASMUXENA, DUTREGVMEASMUXENA)
@@ -588,7 +588,7 @@ Option Explicit On
                         highmargin = -0.06!
                         lowmargin = -0.09!
                     Else
-                        If Asc(GetSchRev(DutEE.EEGetField(4))) > Asc("F") Then
+                        If Asc(GetSchRev(DutEE.EEGetField(DUTEEFLDS.PTPTBoardRev))) > Asc("F") Then
                             highmargin = 0.1!
                             lowmargin = -0.1!
                         Else
@@ -734,7 +734,7 @@ Option Explicit On
             'read res
             Dim vmeas As Double = CurHdw.HReadADC(0, Avg, 100) / PTPTMEASGAIN / PTPTVOLTGAIN
             Dim vres As Double = Math.Abs(vmeas / DutEE.EEGetField(DUTEEFLDS.PTPTDrvDCCurrent))
-            HReadVCRes = Math.Round(CSng(vres + HSABuffBrd.BuffEE.EEGetField(6)), 8)
+            HReadVCRes = Math.Round(CSng(vres + HSABuffBrd.BuffEE.EEGetField(clsHSABuffBoard.EEHSABUFFLDS.BRDVCRESOFFS)), 8)
         Catch e As Exception
             ExceptionHandler("HReadVCRes", e, ErrModID)
             HReadVCRes = 0.0#
@@ -850,8 +850,8 @@ Option Explicit On
             Induct = fortran.Sqrt(indsq) / (6.2831853071795862 * GetPtPtDrvAC() * 1000) * 1000000.0#
             ' Calibration offsets come from buffer board EEPROM fields 6 (resistance) and 9
             ' (inductance).
-            RES = Math.Round(RES + myCDbl(HSABuffBrd.BuffEE.EEGetField(6)), 8)
-            Induct = Math.Round(Induct + myCDbl(HSABuffBrd.BuffEE.EEGetField(9)), 8)
+            RES = Math.Round(RES + myCDbl(HSABuffBrd.BuffEE.EEGetField(clsHSABuffBoard.EEHSABUFFLDS.BRDVCRESOFFS)), 8)
+            Induct = Math.Round(Induct + myCDbl(HSABuffBrd.BuffEE.EEGetField(clsHSABuffBoard.EEHSABUFFLDS.BRDVCINDOFFS)), 8)
         Catch e As Exception
             ExceptionHandler("HReadVCResInduct", e, ErrModID)
         Finally
@@ -1556,7 +1556,7 @@ Option Explicit On
                     highmargin = -0.06!
                     lowmargin = -0.09!
                 Else
-                    If Asc(GetSchRev(DutEE.EEGetField(4))) > Asc("F") Then
+                    If Asc(GetSchRev(DutEE.EEGetField(DUTEEFLDS.PTPTBoardRev))) > Asc("F") Then
                         highmargin = 0.1
                         lowmargin = -0.1
                     Else

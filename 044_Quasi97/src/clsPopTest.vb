@@ -671,7 +671,7 @@ Public Class clsPopTest
         Try
 
             'get data before changing
-            SaveGainJumpers = Popcrn.popEE.EEGetField(5)
+            SaveGainJumpers = Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.PopcornMode)
 
             'for this routine, no amp-delay
             Me.AmpQualify = True 'indicate none
@@ -683,7 +683,7 @@ Public Class clsPopTest
             Me.NoWrite = True
             Popcrn.AmpThreshold = 0
             Me.DigitizePulse = True
-            Popcrn.popEE.EESetField(5, "1") 'want always have clampdelay to 0.3us when take offset.
+            Popcrn.popEE.EESetField(clsPopcorn.POPEEFLDS.PopcornMode, "1") 'want always have clampdelay to 0.3us when take offset.
 
             Me.AcquireDuringDelay = False 'we have Amp-Q now, so don't need to degauss
 
@@ -700,10 +700,10 @@ Public Class clsPopTest
             'make sure we start on gain1
             Popcrn.GainSelect = 1
             'also set gainchange offset values to 0 (defaults) - use constant offset for all ranges
-            Popcrn.popEE.EESetField(12, "0") 'set default
+            Popcrn.popEE.EESetField(clsPopcorn.POPEEFLDS.ChanOffsetA, "0") 'set default
             ' Offsets are cleared before measuring so the old correction does not bias the new
             ' reading.
-            Popcrn.popEE.EESetField(13, "0") 'set default
+            Popcrn.popEE.EESetField(clsPopcorn.POPEEFLDS.ChanOffsetB, "0") 'set default
             Popcrn.GainSelect = 1 'force these new eeoptions to take effect
             Me.MeasureADCOffset(A_Sum, b_Sum, True)
             If Popcrn2.Present Then
@@ -712,8 +712,8 @@ Public Class clsPopTest
                 A_Sum = (A_Sum + b_Sum) / 2
                 b_Sum = A_Sum
             End If
-            Popcrn.popEE.EESetField(12, FormatEENum(A_Sum, 8)) 'store A offset
-            Popcrn.popEE.EESetField(13, FormatEENum(b_Sum, 8)) 'store B offset
+            Popcrn.popEE.EESetField(clsPopcorn.POPEEFLDS.ChanOffsetA, FormatEENum(A_Sum, 8)) 'store A offset
+            Popcrn.popEE.EESetField(clsPopcorn.POPEEFLDS.ChanOffsetB, FormatEENum(b_Sum, 8)) 'store B offset
 
             If Popcrn2.Present Then
                 'null the offset for each of the 4 gain settings
@@ -747,7 +747,7 @@ Public Class clsPopTest
             End If
 
             'previous gain
-            Popcrn.popEE.EESetField(5, SaveGainJumpers) 'restore data
+            Popcrn.popEE.EESetField(clsPopcorn.POPEEFLDS.PopcornMode, SaveGainJumpers) 'restore data
 
             Popcrn.GainSelect = 1
         Catch ex As Exception

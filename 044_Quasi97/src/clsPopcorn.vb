@@ -1784,7 +1784,7 @@ END_CAPTURE:
         If tmpgain = 0 Then tmpgain = 1
 
         ' SHOULD BE BOARDMOD
-        ACgainA = tmpgain * Single.Parse(UnivInterf.UNIVEE.EEGetField(3)) * 0.5F * CurHdw.BufferBoardACGain
+        ACgainA = tmpgain * Single.Parse(UnivInterf.UNIVEE.EEGetField(clsUnivInterf.EEUNIVFLDS.BRDACGAIN1)) * 0.5F * CurHdw.BufferBoardACGain
 
         ' Example: high gain 10, universal field 3 of 2 and buffer gain 1 give 10 × 2 × 0.5 × 1 =
         ' 10 before the preamp factor.

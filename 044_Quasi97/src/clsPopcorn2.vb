@@ -328,7 +328,7 @@ Imports ISIServdotNet
         ' DelayValues is ByRef. An empty caller string comes back holding the two characters taken
         ' from EEPROM field 21. The field is read even when DoRestore is set.
         If DelayValues = "" Then
-            DelayValues = Popcrn.popEE.EEGetField(21)
+            DelayValues = Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.SyncDelays)
             DelayValues = Mid(DelayValues, 2, 2)
         End If
 
@@ -502,7 +502,7 @@ Imports ISIServdotNet
     Public ReadOnly Property Present() As Boolean
         Get
             'Fab revision "Q" (81) or later
-            Return Asc(GetFabRev(Popcrn.popEE.EEGetField(1))) >= 81 And HSDEE.Initialized = EEPROM.EEPROMINIT.SUCCESS
+            Return Asc(GetFabRev(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.BoardRev))) >= 81 And HSDEE.Initialized = EEPROM.EEPROMINIT.SUCCESS
 
         End Get
     End Property
@@ -561,7 +561,7 @@ Imports ISIServdotNet
 
                 ' The EEPROM field is multiplied by 16. Example: "256" gives 4096, so codes
                 ' 0-4095. A field above 2047 overflows Int16 and ends in the handler.
-                MaxBits = Short.Parse(Popcrn.popEE.EEGetField(10)) * &H10
+                MaxBits = Short.Parse(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.RateThrDacSteps)) * &H10
                 CurrentResolution = GetRateThresholdResolution()
 
                 ' The sign of Value is dropped, and codes above MaxBits - 1 clamp there.
@@ -662,7 +662,7 @@ Imports ISIServdotNet
 
                 ''//Sets the amp hardware threshold register to the requested value.
 
-                MaxBits = Short.Parse(Popcrn.popEE.EEGetField(8)) * &H10
+                MaxBits = Short.Parse(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.ampThrDacSteps)) * &H10
                 CurrentResolution = GetAmpThresholdResolution()
 
                 If (Math.Abs(Value) / CurrentResolution) > (MaxBits - 1) Then
@@ -1215,7 +1215,7 @@ Imports ISIServdotNet
             Call InitAuxEEPROM()
 
             'Fab revision "Q" (81) or later
-            If HardwarePresent And Asc(GetFabRev(Popcrn.popEE.EEGetField(1))) >= 81 Then
+            If HardwarePresent And Asc(GetFabRev(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.BoardRev))) >= 81 Then
                 ' Writes the fixed restore value (&H1200) to the sync delays.
                 Call SetProperSyncDelays(True, "")
                 Call SelectGain(CType(1, Int16))
@@ -1435,16 +1435,16 @@ Imports ISIServdotNet
             Select Case gainsel
 
                 Case 1
-                    locoffset = myCDbl(Popcrn.popEE.EEGetField(26))
+                    locoffset = myCDbl(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.HGainOffset))
                 Case 2
-                    locoffset = myCDbl(Popcrn.popEE.EEGetField(23))
+                    locoffset = myCDbl(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.LGainOffset))
                 Case 3
-                    locoffset = myCDbl(Popcrn.popEE.EEGetField(24))
+                    locoffset = myCDbl(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.MHGainOffset))
                 Case 4
-                    locoffset = myCDbl(Popcrn.popEE.EEGetField(25))
+                    locoffset = myCDbl(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.MLGainOffset))
             End Select
 
-        Else : locoffset = (myCDbl(Popcrn.popEE.EEGetField(12)) + myCDbl(Popcrn.popEE.EEGetField(13))) / 2
+        Else : locoffset = (myCDbl(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.ChanOffsetA)) + myCDbl(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.ChanOffsetB))) / 2
             '160MS/s is only available if both low gains are on.
         End If
         ADCOffsetV = locoffset
@@ -1455,11 +1455,11 @@ Imports ISIServdotNet
         Dim MaxBits As Int16
         Dim CurrentResolution As Single
 
-        MaxBits = Short.Parse(Popcrn.popEE.EEGetField(8)) * &H10
+        MaxBits = Short.Parse(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.ampThrDacSteps)) * &H10
 
         ' Full scale divided by the top code. Example: with MaxBits 4096 the full-scale field is
         ' divided by 4095.
-        CurrentResolution = Single.Parse(Popcrn.popEE.EEGetField(7)) _
+        CurrentResolution = Single.Parse(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.AmpThrDacMax)) _
                             / CShort(MaxBits - 1)
 
         GetAmpThresholdResolution = CurrentResolution
@@ -1471,9 +1471,9 @@ Imports ISIServdotNet
         Dim MaxBits As Int16
         Dim CurrentResolution As Single
 
-        MaxBits = Short.Parse(Popcrn.popEE.EEGetField(10)) * &H10
+        MaxBits = Short.Parse(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.RateThrDacSteps)) * &H10
 
-        CurrentResolution = Single.Parse(Popcrn.popEE.EEGetField(9)) _
+        CurrentResolution = Single.Parse(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.RateThrDacMax)) _
                             / (MaxBits - 1)
 
         GetRateThresholdResolution = CurrentResolution
@@ -2348,7 +2348,7 @@ Imports ISIServdotNet
             End With
             LFCutoff = 2
 
-            Vadc = Single.Parse(UnivInterf.UNIVEE.EEGetField(3)) * 0.5F * CurHdw.BufferBoardACGain * _
+            Vadc = Single.Parse(UnivInterf.UNIVEE.EEGetField(clsUnivInterf.EEUNIVFLDS.BRDACGAIN1)) * 0.5F * CurHdw.BufferBoardACGain * _
                 Popcrn.PreampRdxRdyGain
 
             stoff = Dac(DACSelEnum.offs)
@@ -2471,7 +2471,7 @@ Imports ISIServdotNet
 
             LFCutoff = 2
 
-            Vadc = Single.Parse(UnivInterf.UNIVEE.EEGetField(3)) * 0.5F * CurHdw.BufferBoardACGain _
+            Vadc = Single.Parse(UnivInterf.UNIVEE.EEGetField(clsUnivInterf.EEUNIVFLDS.BRDACGAIN1)) * 0.5F * CurHdw.BufferBoardACGain _
                 * Popcrn.PreampRdxRdyGain
 
             stoff = Dac(DACSelEnum.offs)

@@ -73,11 +73,11 @@ Partial Public Class clsPreampRdChannel
     <Q97Shared.UserAPI> Public Overrides Property ResOffset(ByVal ch As Short) As Double
         Get
             Dim R As Single
-            Dim LastDUT As String = HSABuffBrd.BuffEE.EEGetField(7)
+            Dim LastDUT As String = HSABuffBrd.BuffEE.EEGetField(clsHSABuffBoard.EEHSABUFFLDS.BRDQSTSN)
             ' The stored offset applies only when the buffer EEPROM's serial field (7) matches
             ' this tester or reads 0; otherwise 0 is used.
             If myCDbl(LastDUT) = myCDbl(CurHdw.QSTSerNumber) Or myCDbl(LastDUT) = 0 Then
-                R = CSng(HSABuffBrd.BuffEE.EEGetField(5))        'returned value should be as obtained from the quasi (no conversion)
+                R = CSng(HSABuffBrd.BuffEE.EEGetField(clsHSABuffBoard.EEHSABUFFLDS.BRDMRRESOFFS))        'returned value should be as obtained from the quasi (no conversion)
             Else
                 R = 0
             End If
@@ -85,7 +85,7 @@ Partial Public Class clsPreampRdChannel
         End Get
         Set(ByVal Value As Double)
             ' Writes field 5 only; field 7 is left as is.
-            HSABuffBrd.BuffEE.EESetField(5, Value)
+            HSABuffBrd.BuffEE.EESetField(clsHSABuffBoard.EEHSABUFFLDS.BRDMRRESOFFS, Value)
         End Set
     End Property
     Public Overrides Sub FullConfigure(dAPIs As Dictionary(Of String, Q97Shared.DiscoveredAPI))
