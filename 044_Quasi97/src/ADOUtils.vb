@@ -216,7 +216,7 @@ Public Class ADOUtils
                 ' dtend until the Update call below writes them back.
                 Dim cmdDel As New OleDbCommand("DELETE * FROM [" & tname & "]", dbDest)
                 cmdDel.ExecuteNonQuery()
-                Dim strarray As String = CStr(sCmdPk.ToString)
+                Dim strarray As String = sCmdPk.ToString
                 strarray = strarray.Replace("[", "")
                 strarray = strarray.Replace("]", "")
                 Dim sAr() As String = strarray.Split(",")

@@ -587,7 +587,7 @@ Partial Public Class cls2xBarG3
                     IsValidParam = False
                 End If
 
-            Case CInt(PulseBias_SID)
+            Case PulseBias_SID
                 ' The magnitude must be 1..65000.
                 If Math.Abs(myCDbl(StressParam)) <= CDbl(65000) Then
                     If Math.Abs(myCDbl(StressParam)) >= 1 Then
@@ -607,7 +607,7 @@ Partial Public Class cls2xBarG3
                     IsValidParam = False
                 End If
 
-            Case CInt(PulseBiasPercent_SID)
+            Case PulseBiasPercent_SID
                 ' The magnitude must be 1..10000.
                 If Math.Abs(myCDbl(StressParam)) <= 10000 Then
                     If Math.Abs(myCDbl(StressParam)) >= 1 Then

@@ -575,7 +575,7 @@ Partial Public Class cls2xBarG3
         'IMAGE write here
         'X0 value written here
         RegImage(eSet.evclamp) = (RegImage(eSet.evclamp) And Not 255) Or (VCLAMPDACSTEPS - X0)
-        SetRegBits(eSet.evclamp, CInt(VCLAMPDACSTEPS), X0)
+        SetRegBits(eSet.evclamp, VCLAMPDACSTEPS, X0)
         ' The settle delay scales with X0, so a single sample waits nothing.
         HPDelay(CSng(X0 * VClampSettlingDelay)) 'same as tiwait in XM
 

@@ -556,7 +556,7 @@ Partial Public Class cls2xBarG3
                     Me.PrWrRdMode = 0
                     measedR(iMeas) = Math.Abs(MeasureV(CurChan, VCLAMPDACSTEPS) * 1000.0# / Me.WriteCalibrationFactor(2, 0))
                     Me.PrWrRdMode = 1
-                    msg = msg & CStr(measedR(iMeas).ToString("F3")) & " -> " & CStr(knownR(iMeas)) & vbCr
+                    msg = msg & measedR(iMeas).ToString("F3") & " -> " & CStr(knownR(iMeas)) & vbCr
                     tw.WriteLine(knownR(iMeas).ToString & "," & measedR(iMeas).ToString)
                     iMeas = CShort(iMeas + 1)
                 End If

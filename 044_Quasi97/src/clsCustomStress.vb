@@ -775,7 +775,7 @@ Public Class clsCustomStress
                             StressS = StressS.Replace(",", ";")
                             StressP = .Rows(Istress)(1)
                             StressP = StressP.Replace(",", ";")
-                            Arr(ArStart + i) = Arr(ArStart + i) & StressS & CStr(" ") & StressP & CStr(" ") & CLogic(.Rows(Istress)(2)) & ";"
+                            Arr(ArStart + i) = Arr(ArStart + i) & StressS & " " & StressP & " " & CLogic(.Rows(Istress)(2)) & ";"
                         Else
                             If .Rows(Istress)(1).ToString.Contains("()") Then
                                 Call GetFormattedParameters(.Rows(Istress)(1), StressS)
@@ -793,7 +793,7 @@ Public Class clsCustomStress
                             StressP = GetFormattedParameters(.Rows(Istress)(1), StressS)
                             StressS = StressS.Replace(",", ";")
                             StressP = StressP.Replace(",", ";")
-                            Arr(ArStart + i) = Arr(ArStart + i) & StressS & CStr(" ") & StressP & CStr(" ") & CLogic(.Rows(Istress)(2)) & ";"
+                            Arr(ArStart + i) = Arr(ArStart + i) & StressS & " " & StressP & " " & CLogic(.Rows(Istress)(2)) & ";"
                         End If
                     Next Istress
                 End With

@@ -892,8 +892,8 @@ Public Class clsPopTest
             'ultra fast 0.23 ms for all 4 curves
 
             'ok to misalign x and y as long as they are correct size
-            PEvsetEx(grfdata.PeSpecial.HObject, 2135, CInt((s * grfdata.PeData.Points)), CInt(UBound(xV, 1) + 1), xV, 0) 'x data
-            PEvsetEx(grfdata.PeSpecial.HObject, 2140, CInt((s * grfdata.PeData.Points)), CInt(UBound(yV, 1) + 1), yV, 0) 'y data
+            PEvsetEx(grfdata.PeSpecial.HObject, 2135, CInt((s * grfdata.PeData.Points)), UBound(xV, 1) + 1, xV, 0) 'x data
+            PEvsetEx(grfdata.PeSpecial.HObject, 2140, CInt((s * grfdata.PeData.Points)), UBound(yV, 1) + 1, yV, 0) 'y data
             grfdata.PeString.SubsetLabels(s) = label
             ' Colors repeat every eight subsets, so the ninth subset is blue again.
             grfdata.PePlot.SubsetColors(s) = VividColors(s Mod (UBound(VividColors) + 1))

@@ -1342,7 +1342,7 @@ Imports ISIServdotNet
                 ReDim Preserve tmpbuf(0 To sampcount)
                 ' One row per possible 8-word record. Example: 40 kept words give 5 rows. Rows
                 ' after the last decoded record stay 0.
-                ReDim events(0 To CInt(UBound(tmpbuf) + 1) \ 8 - 1, 0 To 6)
+                ReDim events(0 To (UBound(tmpbuf) + 1) \ 8 - 1, 0 To 6)
                 sampcount = 0
 
                 Do

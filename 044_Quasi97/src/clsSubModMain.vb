@@ -510,7 +510,7 @@ Imports Quasi97.Quasi97Shared
         ss = "\"
         UTILS.ParseLast(clog, ss)
         '20230817
-        RaiseEvent evQSTCaption(RunningVersionQuasi97 + " | SETUP <" & CStr(csuf) & "> | LOG <" & clog & ">")
+        RaiseEvent evQSTCaption(RunningVersionQuasi97 + " | SETUP <" & csuf & "> | LOG <" & clog & ">")
 
     End Sub
 

@@ -905,7 +905,7 @@ Partial Public Class clsSweepTest
                     .Item("Sweep2DiscreteEnable") = CBool(SweepArray(1).GenSweepOption = swArrayItem.SwOption.Discrete)
                     .Item("TestName") = mvarSweepTestID
                     .Item("TestSetup") = mvarSweepTestSetup
-                    .Item("TwoDPlot") = CBool(TwoDPlot)
+                    .Item("TwoDPlot") = TwoDPlot
                     .Item("ResultToGraph") = CInt(ResultToGraph)
                     .Item("setup") = CInt(Setup)
                 End With
