@@ -310,12 +310,12 @@ Imports Quasi97.regress
 			' The meter reading and the present bias must have the same sign, otherwise the probes
 			' are reversed and the sweep would fit an inverted gain.
 			If (CDbl(FlukeRead("VAL?")) > 0 And CurHdw.GetBias(CurHdw.MRChannel) < 0) Or (CDbl(FlukeRead("VAL?")) < 0 And CurHdw.GetBias(CurHdw.MRChannel) > 0) Then
-				gUserMsgBox("Swap Positive and Negative Probes on the Amp Meter", CType(MsgBoxStyle.Critical, MsgBoxStyle) Or MsgBoxStyle.SystemModal)
+				gUserMsgBox("Swap Positive and Negative Probes on the Amp Meter", MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal)
 				Exit Sub
 			End If
 
 			If CDbl(FlukeRead("VAL?")) = 0.0 Then
-				gUserMsgBox("Measuring 0 mA. Check that the ECHO is turned off.", CType(MsgBoxStyle.Critical, MsgBoxStyle) Or MsgBoxStyle.SystemModal)
+				gUserMsgBox("Measuring 0 mA. Check that the ECHO is turned off.", MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal)
 				Exit Sub
 			End If
 		End If
