@@ -22,8 +22,7 @@ Public Class clsPZTtest
     Public Sub TryConnectingToCMeter()
         Dim CMO As clsHardwareOption = HOptManager.GetPointerByFunctionNET("CMeter")
         If Not CMO Is Nothing AndAlso Not CMO.GetHandle Is Nothing Then
-            Dim h = CMO.GetHandle.Hardware
-            CMeterHDW = h
+            CMeterHDW = CMO.GetHandle.Hardware
         Else
             CMeterHDW = Nothing
         End If

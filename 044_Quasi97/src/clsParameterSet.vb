@@ -83,12 +83,10 @@ Public Class clsParameterSet
     Public CustomList As New List(Of paramItem)
 
     Function GetCustomParamInteger(pName As String) As Integer
-        Dim pi As paramItem = CustomList.Find(Function(p) p.ParamName = pName)
-        Return pi.ParseUserSelection()
+        Return CustomList.Find(Function(p) p.ParamName = pName).ParseUserSelection()
     End Function
     Function GetCustomParamString(pName As String) As String
-        Dim pi As paramItem = CustomList.Find(Function(p) p.ParamName = pName)
-        Return pi.FormulaOrValue
+        Return CustomList.Find(Function(p) p.ParamName = pName).FormulaOrValue
     End Function
 
     ''' <summary>
