@@ -477,7 +477,7 @@ Partial Public Class cls2xBarG3
             OptParams.Cartridges(0, 2) = (IndexBT And eID.eCartUp) <> 0
             OptParams.Cartridges(1, 2) = (IndexBT And eID.eCartDown) <> 0
 
-            'added 4/25/2018 to handle cable swaps GH-88
+            'added 4/25/2018 to handle cable swaps
             CheckCableSwap()
 
         Catch ex As Exception

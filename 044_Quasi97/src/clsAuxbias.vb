@@ -687,7 +687,6 @@ Public Class clsAuxChannel
        End Sub
 
        Public Overrides Sub FullConfigure(ByVal dAPIs As System.Collections.Generic.Dictionary(Of String, DiscoveredAPI))
-           ' SNCAL-346
            modMain.CurHdw.PrWrRdMode = modMain.PrWrModes.prmRead
            ' Dictionary lookup throws if a key is missing. Clamp and range are applied before
            ' both bias values, and the output is enabled only after every level is set.

@@ -37,7 +37,7 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
     Friend _curPreamp As clsPreampHSA
     Private _PreampBoardPresent As Boolean = False
     Private _previousSetupFileName As String = ""
-    'ROB-20 (02/02/2018) - Added property RDXRDYInput to allow the RdX input pin (3 or 5) on the HSA buffer board to be user defined.
+    '(02/02/2018) - Added property RDXRDYInput to allow the RdX input pin (3 or 5) on the HSA buffer board to be user defined.
     Private _RdxRdyInput As Short = 1
     Private _EnableCheckContact As Boolean
 
@@ -173,7 +173,7 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
         BRDMAXPRODCOUNT = 11
         BrdType = 12
         BRDACGAIN = 13        'HSABufferBoard.v30 
-        'AWG-260 (10/03/2011) - Added define of gain modifer
+        '(10/03/2011) - Added define of gain modifer
         brdFeatures = 14
         BRDRDCGain = 15
         BRDABHVDCGain = 16
@@ -187,7 +187,7 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
         CustomACTermination = 1
         ''GEN2 Board does not terminate the AC Signal- Preamp Chip does the TErmination
         HSAFeatGEN2 = 2
-        'AWG-347 (05/23/2012) - Added a feature bit for the buffer board, allowing for a switchable rdx input.
+        '(05/23/2012) - Added a feature bit for the buffer board, allowing for a switchable rdx input.
         RDxInputSwitchable = 4
     End Enum
 
@@ -613,7 +613,7 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
                 .iD = "HSA Buffer Board EEPROM"
                 .Address = &H2
                 .AddressType = EEFrEnd.EETYPE.EEEXTCTL
-                'AWG-265 (10/10/2011) - Added Board Rev to the Buff Board EEPROM
+                '(10/10/2011) - Added Board Rev to the Buff Board EEPROM
                 .AddItem("Board ID", "BUFF")
                 .AddItem("Board Rev.", "A-A")
                 .AddItem("Board SN.", "001")
@@ -628,9 +628,8 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
                 ' -1 disables the production limit in ProdEvents_RunTestInitiate.
                 .AddItem("Max Production Count", "-1")
                 .AddItem("Board Type", "0")
-                'AWG-260 (10/03/2011) - Buffer Board configuration string length has increased,added AC Gain field
+                '(10/03/2011) - Buffer Board configuration string length has increased,added AC Gain field
                 .AddItem("AC Gain", 1)           'gain modifier
-                'AWG-260 END
                 .AddItem("Features", "0")
                 .AddItem("DC Gain (R)", "2")
                 .AddItem("DC Gain ABHV", "2")
@@ -680,7 +679,7 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
                 .ProtectedFields.Clear()
                 .ProtectedFields.AddRange(New Short() {EEDAUGHTERFLDS.BRDSN})
 
-                'AWG-309 (08/17/2011) - Added daughterboard Ipr output offset parameters
+                '(08/17/2011) - Added daughterboard Ipr output offset parameters
                 PreampBoardEE = New EEFrEnd
                 ' Second layout over the same address as DaughterEE. Fields 0..5 are the header,
                 ' followed by 8 fields per channel.
@@ -842,7 +841,7 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
         ' The daughter and preamp boards share one EEPROM address and type, so the board ID read
         ' through DaughterEE decides which layout applies.
         If DaughterEE.EEGetReadField(EEDAUGHTERFLDS.BRDID) = DTBoardID Then
-            '' Moved this for AWG-1048 improvement to preamp board detection (09/29/2016)
+            '' Moved this to improve preamp board detection (09/29/2016)
             '' Daughter card Detected
 
             NewDTCardroutine()
@@ -1172,7 +1171,6 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
             ''Bits by 4 field
             If (hd And 1) Then itmp = itmp Or &H200S      '   'MiscIO_1 'Was D9
             If (hd And 2) Then itmp = itmp Or &H100S
-            'AWG-139 (10/26/2009) -
             If (hd And 4) Then itmp = itmp Or &H10S      '   'MiscIO_3
             If (hd And 8) Then itmp = itmp Or &H40S       '   'MiscIO_4
             ' Mask &H350 covers exactly the four bits set above. For example, hd = 5 gives &H210.
@@ -1495,8 +1493,8 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
         Return PreampIC.CheckFeatureBit(32)
     End Function
 
-    ''-AWG-1038 - HSA QSt2k Error when running Autoload - Quasi HDA Dut "V" number is incorrect in the documentation module
-    ''Due to caching of PreampChip from HSA Buffer Board and then resetting will cause this Defect-AWG-1041 Commenting this resetting of preamp chip.
+    ''HSA QSt2k Error when running Autoload - Quasi HDA Dut "V" number is incorrect in the documentation module
+    ''Due to caching of PreampChip from HSA Buffer Board and then resetting will cause this defect. Commenting this resetting of preamp chip.
     ''This functionality to reset of preampchip is moved to autodetectpreamp function. 03/27/2015-07/08/2014
     Friend Overrides Sub QuasiclsStartPartial(ByRef dostart As Boolean)
         ''if this is a start
