@@ -438,16 +438,16 @@ Public Class clsPrWriter
 
                Case AdjustGainforMRResOptions.Use4Terminal
                    Dim ReadBias As Double
-                   Dim zUF As Double
+                   Dim gainCorrection As Double
                    Try
                        ReadBias = Bias(ch)
-                       zUF = CurHdw.ExePreampGainFormula2(SysParams.AdjustGainCorrfactor, RR(ch), ReadBias)
+                       gainCorrection = CurHdw.ExePreampGainFormula2(SysParams.AdjustGainCorrfactor, RR(ch), ReadBias)
                    Catch ex As Exception
                        ExceptionHandler("AdjustedACGain", ex, "clsRDChannel")
                        ' On error the divisor is 1, which leaves the gain unchanged.
-                       zUF = 1
+                       gainCorrection = 1
                    End Try
-                   ACGain /= zUF
+                   ACGain /= gainCorrection
 
                Case AdjustGainforMRResOptions.no
                    ' Do nothing

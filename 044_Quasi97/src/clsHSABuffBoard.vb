@@ -1050,7 +1050,7 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
             '''Before going into pr writ rds mode - disabling bias line.   MODIFIED 4/20/07 - C_P 188
             Try
                 Dim bEnAutoBiasSw As Boolean = (SysParams.BEMethod = clsSystem.BECtrl.Pin)
-                Dim trmp As Short
+                Dim frontEndMode As Short
 
                 ''Pre-emption code.
                 ''Ensure HW Present
@@ -1076,13 +1076,13 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
                     bWtRdBiasSaved = False
                 End If
 
-                trmp = value      ''Set FrontEnd Mode
+                frontEndMode = value      ''Set FrontEnd Mode
                 ' With a DUT present the mode goes to the DUT. Otherwise bit 1 of register 160
                 ' carries it: 1 for read, 0 for write.
                 If Dut.Present Then
-                    Dut.PrWrRdMode = trmp
+                    Dut.PrWrRdMode = frontEndMode
                 Else
-                    If trmp <> 0 Then
+                    If frontEndMode <> 0 Then
                         ''Read is Set =1
                         CurHdw.SetRegBits(160, 1, 1) ''Set Pr Rd/Wr = 1 for Rd/Wr mode.
                     Else

@@ -719,7 +719,7 @@ Partial Public Class clsx12HGA
 	Public Overrides WriteOnly Property QuickCurrentHead As Short
 		Set(value As Short)
 
-			Dim arhc As New clsHeadCtrlIDX With {.Head = value}
+			Dim newHead As New clsHeadCtrlIDX With {.Head = value}
 			Dim freshpair As Boolean = False
 
 			Dim fresh As Boolean = False
@@ -727,7 +727,7 @@ Partial Public Class clsx12HGA
 			' Bias is switched off on the old pair only when a valid head was selected before. A
 			' move within the same pair leaves bias and board activation alone and changes only
 			' the routing below.
-			If Me._curhead.HeadPair <> arhc.HeadPair Or Me._curhead.Head < 0 Then
+			If Me._curhead.HeadPair <> newHead.HeadPair Or Me._curhead.Head < 0 Then
 				If Me._curhead.Head >= 0 Then
 					Me.EnableBias(False, SysParams)
 				End If
@@ -739,13 +739,13 @@ Partial Public Class clsx12HGA
 			Me._curhead.Head = value
 			' The index is side * 3 + dtcNum, range 0 to 5. Example: head 7 gives index 3, route
 			' 4.
-			Me.objx12.HFRoute = Me.HFRouteMap(arhc.side * 3 + arhc.dtcNum)
-			Me.objx12.x6FE(arhc.side).ACRoutes(arhc.dtcNum).RDACChan = arhc.ch
-			Me.objx12.x6FE(arhc.side).MuxRoot = 0 + arhc.dtcNum 'Changed frontend multiplexer address space
-			Me.objx12.ABHVSelector = arhc.side
+			Me.objx12.HFRoute = Me.HFRouteMap(newHead.side * 3 + newHead.dtcNum)
+			Me.objx12.x6FE(newHead.side).ACRoutes(newHead.dtcNum).RDACChan = newHead.ch
+			Me.objx12.x6FE(newHead.side).MuxRoot = 0 + newHead.dtcNum 'Changed frontend multiplexer address space
+			Me.objx12.ABHVSelector = newHead.side
 
-			mvarChannel = arhc.ch
-			CurHdw.MRChannel = arhc.ch
+			mvarChannel = newHead.ch
+			CurHdw.MRChannel = newHead.ch
 			CurHdw.FieldPolarity = GetFieldPolarity(Quasi.mvarCurrentHead)
 			Quasi.CurInfo.Head = OptParams.hdSelect(Quasi.mvarCurrentHead, 2)
 			If freshpair Then
