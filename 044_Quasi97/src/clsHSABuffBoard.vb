@@ -1177,8 +1177,7 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
             CurHdw.SetRegBits(160, &H350, itmp)
 
             ' Bit 0 of hd also drives nBHV, which only has an effect under software control.
-            Dim trmp As Short = hd And 1S
-            nBHVEN(trmp)
+            nBHVEN(hd And 1S)
 
         Catch ex As Exception
             ExceptionHandler("MiscIO ", ex, ErrModID)
