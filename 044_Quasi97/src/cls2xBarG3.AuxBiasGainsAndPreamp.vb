@@ -616,7 +616,7 @@ Partial Public Class cls2xBarG3
                 Case 5
                     ' Option 5 returns 1000000 only when the schematic revision letter sorts below
                     ' "H" and feature bit 1 is clear.
-                    If Mid(GetSchRev(_BarInterfEE.EEGetField(EEBarG3FLDS.brdRev)), 1, 1) < "H" And Not CheckFeatureBit(1) Then
+                    If Mid(GetSchRev(_BarInterfEE.EEGetField(EEBarG3FLDS.brdRev)), 1, 1) < "H" And Not CheckFeatureBit(Features.fGen3B) Then
                         ISOExistingShort = 1000000.0
                     Else
                         ISOExistingShort = 500
@@ -640,13 +640,13 @@ Partial Public Class cls2xBarG3
     ''' </summary>
     Public ReadOnly Property Gen3B As Boolean
         Get
-            Return _BarInterfEE.EEGetField(EEBarG3FLDS.BRDID) = "2xBarG3B" Or CheckFeatureBit(1)
+            Return _BarInterfEE.EEGetField(EEBarG3FLDS.BRDID) = "2xBarG3B" Or CheckFeatureBit(Features.fGen3B)
         End Get
     End Property
 
     Public ReadOnly Property HGAVersion As Boolean
         Get
-            Return CheckFeatureBit(2)
+            Return CheckFeatureBit(Features.fHGAVer)
         End Get
     End Property
 
