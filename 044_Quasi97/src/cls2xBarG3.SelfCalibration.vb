@@ -553,9 +553,9 @@ Partial Public Class cls2xBarG3
                     knownR(iMeas) = myCDbl(retval)
                     ' The measurement is taken with PrWrRdMode 0. The mode returns to 1 afterwards
                     ' and again in Finally.
-                    Me.PrWrRdMode = 0
+                    Me.PrWrRdMode = PrWrModes.prmWrite
                     measedR(iMeas) = Math.Abs(MeasureV(CurChan, VCLAMPDACSTEPS) * 1000.0# / Me.WriteCalibrationFactor(2, 0))
-                    Me.PrWrRdMode = 1
+                    Me.PrWrRdMode = PrWrModes.prmRead
                     msg = msg & measedR(iMeas).ToString("F3") & " -> " & CStr(knownR(iMeas)) & vbCr
                     tw.WriteLine(knownR(iMeas).ToString & "," & measedR(iMeas).ToString)
                     iMeas = CShort(iMeas + 1)
@@ -585,7 +585,7 @@ Partial Public Class cls2xBarG3
         Finally
             If Not sr Is Nothing Then sr.Close()
             If Not tw Is Nothing Then tw.Close()
-            Me.PrWrRdMode = 1
+            Me.PrWrRdMode = PrWrModes.prmRead
             ChanMan.WRSrc.Level(2) = SysParams.DefaultWriteCurrent
         End Try
     End Sub

@@ -508,7 +508,7 @@ Option Explicit On
                 ' nonzero image back into True.
                 ImgOscSwitch = Value
                 'set pr wr/rd / to rd mode if oscsw
-                If ImgPrWrRdMode = 0 And Asc(GetSchRev(Synth.SynthEE.EEGetField(clsSynthesizer.SYNTHEEFLDS.BoardRev))) < Asc("I") Then
+                If ImgPrWrRdMode = PrWrModes.prmWrite And Asc(GetSchRev(Synth.SynthEE.EEGetField(clsSynthesizer.SYNTHEEFLDS.BoardRev))) < Asc("I") Then
                     ' Reapplies read mode after a switch change, but only for read mode on synth
                     ' revs below "I".
                     PrWrRdMode = ImgPrWrRdMode

@@ -38,7 +38,7 @@ Public Class clsHSAPrWriter
         Get
             ' Output is on only when PrWrRdMode is 0. Setting True writes 0 and setting False
             ' writes 1.
-            Output = (CurHdw.PrWrRdMode = 0)
+            Output = (CurHdw.PrWrRdMode = PrWrModes.prmWrite)
         End Get
         Set(ByVal Value As Boolean)
             CurHdw.PrWrRdMode = CType(IIf(Value, 0S, 1S), Short)

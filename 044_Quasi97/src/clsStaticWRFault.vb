@@ -35,13 +35,13 @@ Public Class clsStaticWRFault
             ' With Cycles below 1 no results are recorded.
             For I As Integer = 1 To test.Cycles
                 Dim intData As Integer
-                CurHdw.PrWrRdMode = 1
+                CurHdw.PrWrRdMode = PrWrModes.prmRead
 
                 CurHdw.OscSwitch = True
                 .wrIO.SetRegister(x12core.x12Preamp.Reg18.addr, 0)
 
                 ' now set up for writing
-                CurHdw.PrWrRdMode = 0
+                CurHdw.PrWrRdMode = PrWrModes.prmWrite
 
                 ' The fault is sampled only after Reg18 has been cleared in mode 1 and mode 0 has
                 ' been selected with the oscillator on, so it reflects this cycle's write.
@@ -57,7 +57,7 @@ Public Class clsStaticWRFault
                 test.colResults.Item(1).AddResult(myNV.OTF, UTILS.CLogic(intData And x12core.x12Preamp.Reg18.OTF), I)
                 ' Restores mode 1 and the oscillator state each cycle, so every cycle starts alike
                 ' and the loop ends with the oscillator off.
-                CurHdw.PrWrRdMode = 1
+                CurHdw.PrWrRdMode = PrWrModes.prmRead
 
                 CurHdw.OscSwitch = False
             Next I

@@ -684,7 +684,7 @@ Public Class clsStress
                 ' Mode 1 is what a switch value of 0 sets in RunSingleStressItem. WriteOn is set
                 ' only by the two switch items; the timed Write AC/DC items turn writing off
                 ' themselves.
-                CurHdw.PrWrRdMode = 1
+                CurHdw.PrWrRdMode = PrWrModes.prmRead
 
             End If
             RaiseEvent StressTerminate()

@@ -23,7 +23,7 @@ Public Class clsWRChannel
     End Property
 
     Public Overrides Function SelectMe() As MeasChannel
-        CurHdw.PrWrRdMode = 0
+        CurHdw.PrWrRdMode = PrWrModes.prmWrite
         Return MyBase.SelectMe()
     End Function
 End Class

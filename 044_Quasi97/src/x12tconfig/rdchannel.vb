@@ -190,7 +190,7 @@ Namespace x12tconfig
 
         End Sub
         Public Overrides Function SelectMe() As MeasChannel
-            CurHdw.PrWrRdMode = 1
+            CurHdw.PrWrRdMode = PrWrModes.prmRead
             ' Assigning SensePair to itself writes the mux again for the current RDType.
             ' wrChannel.SelectMe overwrites the front-end mux with its own I/R pair, so this
             ' restores the read path.

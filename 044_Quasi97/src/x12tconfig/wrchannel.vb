@@ -50,13 +50,13 @@ Namespace x12tconfig
             x12HGA.objx12.x6FE(x12HGA._curhead.side).MuxSelect = New x12core.x12FrontEnd.MuxConfig With {.Pos = x12FrontEnd.MuxConfig.posConst.I, _
                                                       .Neg = x12FrontEnd.MuxConfig.negConst.R}
             CurHdw.OscSwitch = False
-            CurHdw.PrWrRdMode = 0
+            CurHdw.PrWrRdMode = PrWrModes.prmWrite
             Return MyBase.SelectMe()
         End Function
         Public Overrides Sub UndoModifications(ByVal dAPIs As Dictionary(Of String, DiscoveredAPI))
             x12HGA.sysResetWrite(SysParams)
             ' This restores the read mode (1) that SelectMe cleared to 0.
-            CurHdw.PrWrRdMode = 1
+            CurHdw.PrWrRdMode = PrWrModes.prmRead
         End Sub
 
         Public Overrides Function MeasureR(ByVal chan As Short, ByVal Avg As Short, Optional ByVal Bias As Double = 0) As Double
