@@ -563,7 +563,7 @@ Partial Public Class cls2xBarG3
             If ChanNum > 1 Then
                 WriteCalibrationFactor = CSng(Bar2xWriterEE.EEGetField(EEBARWRITERFLDS.BRDWRiteCURRENT))
             Else
-                If SliderType = 1 Then
+                If SliderType = SliderMode.UP Then
                     If ChanNum = 1 Then
                         fieldVal = Bar2xWriterEE.EEGetField(EEBARWRITERFLDS.BRDWRCURA1 + (2 - polyIdx))
                     Else
@@ -588,7 +588,7 @@ Partial Public Class cls2xBarG3
                 Exit Property
             End If
             polyStr = CStr(Npolynom)
-            If SliderType = 1 Then
+            If SliderType = SliderMode.UP Then
                 If ChanNum = 1 Then
                     Bar2xWriterEE.EESetField(CShort(EEBARWRITERFLDS.BRDWRCURA1 + (2 - CDbl(polyStr))), fieldVal)
                     Exit Property

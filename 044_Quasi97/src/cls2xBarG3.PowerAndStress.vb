@@ -89,7 +89,7 @@ Partial Public Class cls2xBarG3
                 ' 3 << 4 Or 2 = 50 and 5 << 4 Or 4 = 84. These are the two addresses the MuxSelect
                 ' stress reports as "Reader" or "Writer", depending on SliderType.
                 MuxAddr = 3 << 4 Or 2
-            ElseIf (_SliderType = 0) Then
+            ElseIf (_SliderType = SliderMode.DOWN) Then
                 MuxAddr = 5 << 4 Or 4
             Else
                 MuxAddr = 7 << 5 Or 7
@@ -453,7 +453,7 @@ Partial Public Class cls2xBarG3
                                 temp = "ELGB"
 
                             Case Else
-                                If ((SliderType = 1 And MuxAddr = 84) Or (SliderType = 0 And MuxAddr = 50)) Then
+                                If ((SliderType = SliderMode.UP And MuxAddr = 84) Or (SliderType = SliderMode.DOWN And MuxAddr = 50)) Then
                                     temp = "Writer"
                                 ElseIf MuxAddr = 35 Or MuxAddr = 69 Then
                                     temp = "Reader-Invert"
@@ -480,21 +480,21 @@ Partial Public Class cls2xBarG3
                                 MuxAddr = 153
                                 DeviceType = eBrdType.BrdPostAmp
                             Case "Writer"
-                                If (SliderType = 1) Then
+                                If (SliderType = SliderMode.UP) Then
                                     MuxAddr = 84
                                 Else
                                     MuxAddr = 50
                                 End If
                                 DeviceType = eBrdType.BrdRW
                             Case "Reader"
-                                If (SliderType = 1) Then
+                                If (SliderType = SliderMode.UP) Then
                                     MuxAddr = 50
                                 Else
                                     MuxAddr = 84
                                 End If
                                 DeviceType = 0
                             Case "Reader-Invert"
-                                If (SliderType = 1) Then
+                                If (SliderType = SliderMode.UP) Then
                                     MuxAddr = 35
                                 Else
                                     MuxAddr = 69

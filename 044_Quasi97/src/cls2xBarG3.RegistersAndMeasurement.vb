@@ -687,9 +687,9 @@ Partial Public Class cls2xBarG3
             Select Case True
                 Case pin1 = 1 And pin2 = 3  'TCR - Aux
                     MuxAddr = 247
-                Case (pin1 = 2 And pin2 = 4 And SliderType = CType(1, Short)) Or (pin1 = 6 And pin2 = 8 And SliderType = CType(0, Short))
+                Case (pin1 = 2 And pin2 = 4 And SliderType = SliderMode.UP) Or (pin1 = 6 And pin2 = 8 And SliderType = SliderMode.DOWN)
                     MuxAddr = 50  'P4-P7
-                Case (pin1 = 2 And pin2 = 4 And SliderType = CType(0, Short)) Or (pin1 = 6 And pin2 = 8 And SliderType = CType(1, Short))
+                Case (pin1 = 2 And pin2 = 4 And SliderType = SliderMode.DOWN) Or (pin1 = 6 And pin2 = 8 And SliderType = SliderMode.UP)
                     MuxAddr = 84  'P6-P8-P
             End Select
             ReadPinPinRes = ReadRes(chan, Avg, Bias)

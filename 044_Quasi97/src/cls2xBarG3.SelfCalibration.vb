@@ -442,15 +442,15 @@ Partial Public Class cls2xBarG3
                 Else
                     ' An unassigned ELG pin shifts the AuxBias index by 4.
                     g0 = 4
-                    If SliderType = 1 Then
+                    If SliderType = SliderMode.UP Then
                         MuxAddr = 50
                     Else
                         MuxAddr = 84
                     End If
                 End If
-            ElseIf SliderType = 1 Then
+            ElseIf SliderType = SliderMode.UP Then
                 MuxAddr = 50
-            ElseIf _SliderType = 0 Then
+            ElseIf _SliderType = SliderMode.DOWN Then
                 MuxAddr = 84
             Else
                 MuxAddr = 247
@@ -516,7 +516,7 @@ Partial Public Class cls2xBarG3
         ' below, so the ratio reads as resistance.
         ChanMan.WRSrc.Level(2) = Me.WriteCalibrationFactor(2, 0)
 
-        If SliderType = 1 Then
+        If SliderType = SliderMode.UP Then
             MuxAddr = 84
         Else
             MuxAddr = 50
