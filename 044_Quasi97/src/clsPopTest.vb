@@ -549,7 +549,7 @@ Public Class clsPopTest
             ChanMan.WRSrc.Level(2) = Me.WriteCurrent
 
             Me.SetProperClampDelay(Me, Me.NoWrite)
-            Popcrn.OperMode = 3
+            Popcrn.OperMode = clsPopcorn.POPOPERMODE.MULTIPLESHORTBURSTQUAL
 
             'added code so Bfield is on through entire write and read
             'pulse time.  Force DC Iwrite, 3x multiplexing and use Init triangle wave command
@@ -687,7 +687,7 @@ Public Class clsPopTest
 
             Me.AcquireDuringDelay = False 'we have Amp-Q now, so don't need to degauss
 
-            Popcrn.OperMode = 3 'use 3x simultaneous acquire/dac board
+            Popcrn.OperMode = clsPopcorn.POPOPERMODE.MULTIPLESHORTBURSTQUAL 'use 3x simultaneous acquire/dac board
 
             'build and assign object variables
             Synth.GenerateRunSequenceNew(Me)
@@ -698,13 +698,13 @@ Public Class clsPopTest
 
             'get data from peak values to do null for all 4 gain
             'make sure we start on gain1
-            Popcrn.GainSelect = 1
+            Popcrn.GainSelect = clsPopcorn.POPGAINSEL.HighGain
             'also set gainchange offset values to 0 (defaults) - use constant offset for all ranges
             Popcrn.popEE.EESetField(clsPopcorn.POPEEFLDS.ChanOffsetA, "0") 'set default
             ' Offsets are cleared before measuring so the old correction does not bias the new
             ' reading.
             Popcrn.popEE.EESetField(clsPopcorn.POPEEFLDS.ChanOffsetB, "0") 'set default
-            Popcrn.GainSelect = 1 'force these new eeoptions to take effect
+            Popcrn.GainSelect = clsPopcorn.POPGAINSEL.HighGain 'force these new eeoptions to take effect
             Me.MeasureADCOffset(A_Sum, b_Sum, True)
             If Popcrn2.Present Then
                 ' With Popcrn2 present, A and B are averaged and the same offset is stored for
@@ -720,21 +720,21 @@ Public Class clsPopTest
 
                 gStatus.Progress = 20
                 Popcrn2.SamplingRate = 500 'set to up mode
-                Popcrn.GainSelect = 1
+                Popcrn.GainSelect = clsPopcorn.POPGAINSEL.HighGain
                 ' Each gain has its own adjust field, and the indexes are not in gain order: gain
                 ' 1 uses 26, gain 2 uses 23, gain 3 uses 24 and gain 4 uses 25.
                 MeasureADCOffsetBinary(26)
 
                 gStatus.Progress = 40
-                Popcrn.GainSelect = 2
+                Popcrn.GainSelect = clsPopcorn.POPGAINSEL.LOWGAIN
                 MeasureADCOffsetBinary(23)
 
                 gStatus.Progress = 60
-                Popcrn.GainSelect = 3
+                Popcrn.GainSelect = clsPopcorn.POPGAINSEL.midhigh
                 MeasureADCOffsetBinary(24)
 
                 gStatus.Progress = 80
-                Popcrn.GainSelect = 4
+                Popcrn.GainSelect = clsPopcorn.POPGAINSEL.midlow
                 MeasureADCOffsetBinary(25)
 
                 gStatus.Progress = 0
@@ -749,7 +749,7 @@ Public Class clsPopTest
             'previous gain
             Popcrn.popEE.EESetField(clsPopcorn.POPEEFLDS.PopcornMode, SaveGainJumpers) 'restore data
 
-            Popcrn.GainSelect = 1
+            Popcrn.GainSelect = clsPopcorn.POPGAINSEL.HighGain
         Catch ex As Exception
             ExceptionHandler("VerifyOffsetAB", ex, ErrModID)
         End Try

@@ -1663,13 +1663,13 @@ END_CAPTURE:
                     End Select
                     Select Case StressParam
                         Case "High Gain"
-                            Me.GainSelect = 1
+                            Me.GainSelect = POPGAINSEL.HighGain
                         Case "Low Gain"
-                            Me.GainSelect = 2
+                            Me.GainSelect = POPGAINSEL.LOWGAIN
                         Case "Mid High"
-                            Me.GainSelect = 3
+                            Me.GainSelect = POPGAINSEL.midhigh
                         Case "Mid Low"
-                            Me.GainSelect = 4
+                            Me.GainSelect = POPGAINSEL.midlow
                     End Select
                     StressParam = garray
                 End If
@@ -1825,10 +1825,10 @@ END_CAPTURE:
                 ' ClampDelay and GainSelect write ALTCONTROL, so they come after ReloadAltera.
                 ClampDelay = 0
                 If Popcorn2Present() = False Then
-                    GainSelect = 1
+                    GainSelect = POPGAINSEL.HighGain
                 Else
                     ' Only the cached value is set here; the hardware gain is not written.
-                    _GainSelect = 1  ' Select high gain when initializing the popcorn
+                    _GainSelect = POPGAINSEL.HighGain  ' Select high gain when initializing the popcorn
                 End If
                 EnableACGainStress(True)
             Else

@@ -1943,7 +1943,7 @@ Imports ISIServdotNet
                            CType(TST_GEN_CTRL_PRT.TST_RAte_QUAL_BIT Or TST_GEN_CTRL_PRT.TST_AMP_QUAL_BIT, Int16),
                             CType(TST_GEN_CTRL_PRT.TST_AMP_QUAL_BIT, Int16))
 
-                Popcrn.OperMode = 3
+                Popcrn.OperMode = clsPopcorn.POPOPERMODE.MULTIPLESHORTBURSTQUAL
                 Synth.GenerateRunSeqNewTSafe(SelfTestCounts)
 
 
@@ -1978,7 +1978,7 @@ Imports ISIServdotNet
                 SetRegBits(CType(TST_GEN_CTRL_PRT.Addr, Int16),
                             CType(TST_GEN_CTRL_PRT.TST_RAte_QUAL_BIT Or TST_GEN_CTRL_PRT.TST_AMP_QUAL_BIT, Int16),
                              CType(TST_GEN_CTRL_PRT.TST_RAte_QUAL_BIT, Int16))
-                Popcrn.OperMode = 3
+                Popcrn.OperMode = clsPopcorn.POPOPERMODE.MULTIPLESHORTBURSTQUAL
                 Synth.GenerateRunSeqNewTSafe(SelfTestCounts)
 
                 Synth.RunSequence(1)
@@ -2007,7 +2007,7 @@ Imports ISIServdotNet
 
             Popcrn.RateThreshold = 0
             Popcrn.AmpThreshold = 0
-            Popcrn.GainSelect = 1
+            Popcrn.GainSelect = clsPopcorn.POPGAINSEL.HighGain
 
             '//first create a counts run with amp qualifier enabled
             If STState Or ContFlag Then
@@ -2049,14 +2049,14 @@ Imports ISIServdotNet
             SelfTestCounts.AcquireDuringDelay = False
 
             If (STState Or ContFlag) Then
-                Popcrn.GainSelect = 2
+                Popcrn.GainSelect = clsPopcorn.POPGAINSEL.LOWGAIN
 
                 Popcrn.AmpThreshold = 3000
                 Popcrn.RateThreshold = 3000
 
                 SelfTestCounts.AmpQualify = False
                 SelfTestCounts.RateQualify = False
-                Popcrn.OperMode = 1
+                Popcrn.OperMode = clsPopcorn.POPOPERMODE.SINGLELONGBURST
 
                 Synth.GenerateRunSeqNewTSafe(SelfTestCounts)
                 Synth.RunSequence(1)
@@ -2076,7 +2076,7 @@ Imports ISIServdotNet
 
             'Ramp test mode
             If STState Or ContFlag Then
-                Popcrn.OperMode = 1
+                Popcrn.OperMode = clsPopcorn.POPOPERMODE.SINGLELONGBURST
 
                 ' -4096 is &HF000, the TST_GEN_CTRL field. 4096 writes 1 into it, and 12288 below
                 ' writes 3.
@@ -2121,7 +2121,7 @@ Imports ISIServdotNet
                 ' Two alternating levels are programmed. The check below expects samples 0 and 2
                 ' of every group of four to equal the first and samples 1 and 3 the second.
                 SetTestModeSamples(CType(341, Int16), CType(682, Int16), 341, 682)
-                Popcrn.OperMode = 1
+                Popcrn.OperMode = clsPopcorn.POPOPERMODE.SINGLELONGBURST
                 SetRegBits(CType(TST_GEN_CTRL_PRT.Addr, Int16), CType(-4096, Int16), 12288)
 
                 Synth.GenerateRunSeqNewTSafe(SelfTestCounts)
@@ -2170,7 +2170,7 @@ Imports ISIServdotNet
                 ' UpdateStatOffsReg at the end of this block restores it.
                 SetRegBits(CType(Stat_Offs_CTRL.Addr, Int16), CType(Stat_Offs_CTRL.OFFS_CORR, Int16), CType(0, Int16))
 
-                Popcrn.OperMode = 1
+                Popcrn.OperMode = clsPopcorn.POPOPERMODE.SINGLELONGBURST
                 Synth.GenerateRunSeqNewTSafe(SelfTestCounts)
                 ' -2048 is &HF800, so this write also sets TST_AMP_QUAL_BIT. 14336 is &H3800,
                 ' field 3 plus &H800.
@@ -2341,7 +2341,7 @@ Imports ISIServdotNet
                 .Threshold = 0
                 .DigitizePulse = True
                 .Cycles = 1
-                Popcrn.OperMode = 2
+                Popcrn.OperMode = clsPopcorn.POPOPERMODE.SINGLELONGBURSTQUAL
 
                 Synth.GeneratePopcornSeqTSafe(PocketPopTest)
 
@@ -2465,7 +2465,7 @@ Imports ISIServdotNet
 
             AdjustOffset = False
 
-            Popcrn.OperMode = 2
+            Popcrn.OperMode = clsPopcorn.POPOPERMODE.SINGLELONGBURSTQUAL
 
             Synth.GeneratePopcornSeqTSafe(PocketPopTest)
 
@@ -2563,9 +2563,9 @@ Imports ISIServdotNet
                 .AcquireDuringDelay = False
             End With
 
-            Popcrn.GainSelect = 2
+            Popcrn.GainSelect = clsPopcorn.POPGAINSEL.LOWGAIN
             LFCutoff = 2
-            Popcrn.OperMode = 3
+            Popcrn.OperMode = clsPopcorn.POPOPERMODE.MULTIPLESHORTBURSTQUAL
             Synth.GenerateRunSeqNewTSafe(PocketPopTest)
 
             offmin = -1         'offset for minimum code
@@ -2713,11 +2713,11 @@ Imports ISIServdotNet
                 grfData.PeFunction.ReinitializeResetImage()
             End If
 
-            Popcrn.OperMode = 2
+            Popcrn.OperMode = clsPopcorn.POPOPERMODE.SINGLELONGBURSTQUAL
 
             Synth.GenerateRunSeqNewTSafe(PocketPopTest)
 
-            Popcrn.GainSelect = 1
+            Popcrn.GainSelect = clsPopcorn.POPGAINSEL.HighGain
             Popcrn2.LFCutoff = 2
 
             stoff = Popcrn2.Dac(DACSelEnum.offs)     'returns the middle of the calibration routine
