@@ -197,15 +197,15 @@ Partial Public Class cls2xBarG3
         ' Gen3B is False.
         mask = 53 Or GEN3BFLAG
         dum = True
-        If dum = CBool((RegImage(Addr) And mask) = (eBias.eBiasOn Or GEN3BFLAG)) Then
+        If dum = ((RegImage(Addr) And mask) = (eBias.eBiasOn Or GEN3BFLAG)) Then
             AuxBiasModeReg = EAuxMode.zround
-        ElseIf dum = CBool((RegImage(Addr) And mask) = GEN3BFLAG) Then
+        ElseIf dum = ((RegImage(Addr) And mask) = GEN3BFLAG) Then
             AuxBiasModeReg = EAuxMode.Off
-        ElseIf dum = CBool((RegImage(Addr) And mask) = (eBias.eBiasOn Or eBias.eGain1 Or eBias.aBias4)) Then
+        ElseIf dum = ((RegImage(Addr) And mask) = (eBias.eBiasOn Or eBias.eGain1 Or eBias.aBias4)) Then
             AuxBiasModeReg = EAuxMode.Writer
-        ElseIf dum = CBool((RegImage(Addr) And mask) = (eBias.eGain1 Or eBias.aBias4)) Then
+        ElseIf dum = ((RegImage(Addr) And mask) = (eBias.eGain1 Or eBias.aBias4)) Then
             AuxBiasModeReg = EAuxMode.ELGalways
-        ElseIf dum = CBool((RegImage(Addr) And mask) = 37) Then
+        ElseIf dum = ((RegImage(Addr) And mask) = 37) Then
             AuxBiasModeReg = EAuxMode.ReadInvert
         End If
 

@@ -197,7 +197,7 @@ Public Class clsQuasiResChannel
             ' A level matching one from an earlier pass (from the second on) ends the loop, since
             ' retrying it cannot converge.
             For i As Integer = 1 To List.Count - 1
-                repeat = repeat Or CBool(List(i) = mptr)
+                repeat = repeat Or (List(i) = mptr)
             Next 'do not repeat the same amplifier level
 
             List.Add(mptr)

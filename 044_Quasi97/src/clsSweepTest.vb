@@ -895,14 +895,14 @@ Partial Public Class clsSweepTest
                     .Item("Sweep1Inc") = SweepArray(0).GenInc
                     .Item("Sweep1Discrete") = SweepArray(0).GenDiscrete
                     .Item("Sweep1Enable") = CBool(SweepArray(0).GenSweepOption)
-                    .Item("Sweep1DiscreteEnable") = CBool(SweepArray(0).GenSweepOption = swArrayItem.SwOption.Discrete)
+                    .Item("Sweep1DiscreteEnable") = (SweepArray(0).GenSweepOption = swArrayItem.SwOption.Discrete)
                     .Item("Sweep2ParamName") = SweepArray(1).GenParameter
                     .Item("Sweep2From") = SweepArray(1).GenFrom
                     .Item("Sweep2To") = SweepArray(1).GenTo
                     .Item("Sweep2Inc") = SweepArray(1).GenInc
                     .Item("Sweep2Discrete") = SweepArray(1).GenDiscrete
                     .Item("Sweep2Enable") = CBool(SweepArray(1).GenSweepOption)
-                    .Item("Sweep2DiscreteEnable") = CBool(SweepArray(1).GenSweepOption = swArrayItem.SwOption.Discrete)
+                    .Item("Sweep2DiscreteEnable") = (SweepArray(1).GenSweepOption = swArrayItem.SwOption.Discrete)
                     .Item("TestName") = mvarSweepTestID
                     .Item("TestSetup") = mvarSweepTestSetup
                     .Item("TwoDPlot") = TwoDPlot

@@ -31,8 +31,8 @@ Namespace x12tconfig
 
                 ' Same mask as the read channel: bit 0 enables subchannel 0, and bit 1 enables
                 ' subchannel 1.
-                bsource.Disable(0) = CBool((value And 1) = 0)
-                bsource.Disable(1) = CBool((value And 2) = 0)
+                bsource.Disable(0) = ((value And 1) = 0)
+                bsource.Disable(1) = ((value And 2) = 0)
                 _channelMask = value
             End Set
         End Property
