@@ -1652,13 +1652,13 @@ END_CAPTURE:
                     ' gives an empty string. Names must match those registered in
                     ' EnableACGainStress, and an unknown name leaves the gain unchanged.
                     Select Case _GainSelect
-                        Case 1
+                        Case POPGAINSEL.HighGain
                             garray = "High Gain"
-                        Case 2
+                        Case POPGAINSEL.LOWGAIN
                             garray = "Low Gain"
-                        Case 3
+                        Case POPGAINSEL.midhigh
                             garray = "Mid High"
-                        Case 4
+                        Case POPGAINSEL.midlow
                             garray = "Mid Low"
                     End Select
                     Select Case StressParam

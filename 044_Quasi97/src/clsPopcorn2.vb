@@ -1434,13 +1434,13 @@ Imports ISIServdotNet
             ' gainsel outside 1-4 leaves the offset at 0.
             Select Case gainsel
 
-                Case 1
+                Case clsPopcorn.POPGAINSEL.HighGain
                     locoffset = myCDbl(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.HGainOffset))
-                Case 2
+                Case clsPopcorn.POPGAINSEL.LOWGAIN
                     locoffset = myCDbl(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.LGainOffset))
-                Case 3
+                Case clsPopcorn.POPGAINSEL.midhigh
                     locoffset = myCDbl(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.MHGainOffset))
-                Case 4
+                Case clsPopcorn.POPGAINSEL.midlow
                     locoffset = myCDbl(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.MLGainOffset))
             End Select
 
