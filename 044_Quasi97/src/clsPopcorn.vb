@@ -1642,7 +1642,7 @@ END_CAPTURE:
     End Sub
 
     Private Sub CustomStressEvts_RunStress(ByVal mode As Short, ByVal EventID As Short, ByRef StressParam As String) Handles CustomStressEvts.RunStress
-        Dim garray As String = ""
+        Dim oldGainName As String = ""
         Select Case mode
             Case 1 ' register
                 CustomStressEvts.CurrentParamLayer.AddParam(Gain_sid, False)
@@ -1653,13 +1653,13 @@ END_CAPTURE:
                     ' EnableACGainStress, and an unknown name leaves the gain unchanged.
                     Select Case _GainSelect
                         Case POPGAINSEL.HighGain
-                            garray = "High Gain"
+                            oldGainName = "High Gain"
                         Case POPGAINSEL.LOWGAIN
-                            garray = "Low Gain"
+                            oldGainName = "Low Gain"
                         Case POPGAINSEL.midhigh
-                            garray = "Mid High"
+                            oldGainName = "Mid High"
                         Case POPGAINSEL.midlow
-                            garray = "Mid Low"
+                            oldGainName = "Mid Low"
                     End Select
                     Select Case StressParam
                         Case "High Gain"
@@ -1671,7 +1671,7 @@ END_CAPTURE:
                         Case "Mid Low"
                             Me.GainSelect = POPGAINSEL.midlow
                     End Select
-                    StressParam = garray
+                    StressParam = oldGainName
                 End If
         End Select
     End Sub
