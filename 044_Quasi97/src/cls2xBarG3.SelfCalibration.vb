@@ -539,14 +539,14 @@ Partial Public Class cls2xBarG3
                 If Not sr Is Nothing Then
                     If sr.EndOfStream = False Then
                         retval = sr.ReadLine
-                        If gUserMsgBox("Connect " & retval & " ohm and click OK" & Chr(13) & msg, vbOKCancel, "Quasi 97", 0) = MsgBoxResult.Cancel Then
+                        If gUserMsgBox("Connect " & retval & " ohm and click OK" & vbCr & msg, vbOKCancel, "Quasi 97", 0) = MsgBoxResult.Cancel Then
                             retval = ""
                         End If
                     Else
                         retval = ""
                     End If
                 Else
-                    retval = InputBox("Connect resistor and enter its value. Click cancel to stop." & Chr(13) & msg, "Write Resistance Calibration", CStr(0), -1, -1)
+                    retval = InputBox("Connect resistor and enter its value. Click cancel to stop." & vbCr & msg, "Write Resistance Calibration", CStr(0), -1, -1)
                 End If
 
                 If IsNumeric(retval) Then
@@ -569,7 +569,7 @@ Partial Public Class cls2xBarG3
             ReDim Preserve measedR(iMeas - 1)
             Call regress.RegressionQ(measedR, knownR, iMeas - 1, CalibSlope, CalibIntercept, stdev, CalResistor, num)
 
-            If gUserMsgBox("The calibration showed R = " & FormatEENum(100 * CalResistor, 8) & Chr(13) & "Ok to continue?", vbOKCancel, "Quasi 97", 0) = MsgBoxResult.Cancel Then
+            If gUserMsgBox("The calibration showed R = " & FormatEENum(100 * CalResistor, 8) & vbCr & "Ok to continue?", vbOKCancel, "Quasi 97", 0) = MsgBoxResult.Cancel Then
                 Return
             End If
             ' The EEPROM field is written before the new factors are stored.

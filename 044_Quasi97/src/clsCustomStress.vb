@@ -765,7 +765,7 @@ Public Class clsCustomStress
                 With CustStressItems(i - 1).Stress.StressList.Table
                     'Test events is not supposed to be modified at the moment of
                     'Logging
-                    Arr(ArStart + i) = Chr(34)
+                    Arr(ArStart + i) = ControlChars.Quote
                     For Istress = 0 To .Rows.Count - 1
                         If myCDbl(.Rows(Istress)(0)) <= 15 Then
                             'below is the old-fashion stress
@@ -797,7 +797,7 @@ Public Class clsCustomStress
                         End If
                     Next Istress
                 End With
-                Arr(ArStart + i) = Arr(ArStart + i) & Chr(34)
+                Arr(ArStart + i) = Arr(ArStart + i) & ControlChars.Quote
             Next i
             IsLogged = True
         Catch ex As Exception
