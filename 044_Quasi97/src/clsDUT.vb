@@ -1164,13 +1164,13 @@ Option Explicit On
             CurHdw.SetRegBits(DUTADDR.ADCMUX, -4096, -8192)
             ' 1000 * reading / 4 is in mV after the gain of 4. A short needs more than 100 mV in
             ' both drive/sense directions and again after a further delay.
-            If (1000 * CurHdw.HReadADC(0, 1, 100) / 4) > 100 Then
+            If (1000 * CurHdw.HReadADC(0, 1, 100) / PTPTMEASGAIN) > 100 Then
                 SetPtPtDrvMux(gpin2)
                 SetPtPtSnsMux(gpin1)
                 CurHdw.Hdelay(10000)
-                If (1000 * CurHdw.HReadADC(0, 1, 100) / 4) > 100 Then
+                If (1000 * CurHdw.HReadADC(0, 1, 100) / PTPTMEASGAIN) > 100 Then
                     CurHdw.Hdelay(70500)
-                    If (1000 * CurHdw.HReadADC(0, 1, 100) / 4) > 100 Then
+                    If (1000 * CurHdw.HReadADC(0, 1, 100) / PTPTMEASGAIN) > 100 Then
                         ' KnownResistance -1 (the default) skips the resistance check. Otherwise
                         ' the pair is a short only if the measured resistance exceeds the known
                         ' value by less than 500 ohm.
@@ -1475,11 +1475,11 @@ Option Explicit On
         ' /4 is the measurement gain. A fitted board follows the drive roughly 2:1 between 0.8 V
         ' and 0.4 V. A ratio above 1.5 with a positive low reading counts as present; zero or
         ' negative readings do not.
-        Dim Vhigh As Double = CurHdw.HReadADC(0, 1, 100) / 4
+        Dim Vhigh As Double = CurHdw.HReadADC(0, 1, 100) / PTPTMEASGAIN
         'set difout to .4
         SetPtPtDrvDC(0.4)
         'read a to d for diffout=.4
-        Dim Vlow As Double = CurHdw.HReadADC(0, 1, 100) / 4
+        Dim Vlow As Double = CurHdw.HReadADC(0, 1, 100) / PTPTMEASGAIN
 
         'added error check here because vdsp returns inf when 0 is divided by zero
         'also a -ve denominator, which occurs when there's either a shorted or
