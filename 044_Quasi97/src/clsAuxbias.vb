@@ -646,11 +646,11 @@ Public Class clsAuxChannel
        End Sub
 
        Public Overrides Function MeasureR(ByVal chan As Short, ByVal Avg As Short, Optional ByVal Bias As Double = 0) As Double
-           Dim Im As Double
+           Dim measuredR As Double
            ' Unlike the read channels, this never updates the stored R or the AC channel.
-           Im = Bar.ReadRes(chan, Avg, Bias) - ResOffset(chan Mod 2)
-           Im = Math.Round(Im, 4)
-           MeasureR = Im
+           measuredR = Bar.ReadRes(chan, Avg, Bias) - ResOffset(chan Mod 2)
+           measuredR = Math.Round(measuredR, 4)
+           MeasureR = measuredR
        End Function
 
        <UserAPI(isStrictLimit:=False, SubChannels:=2, LimitsDisp:={"-5000", "5000"}, Expert:=False)> Default Public Overrides Property Bias(ByVal chan As Short) As Double
