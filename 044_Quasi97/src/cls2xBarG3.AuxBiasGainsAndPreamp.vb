@@ -487,13 +487,13 @@ Partial Public Class cls2xBarG3
             ' Register 61 bits 2-3 select the channel. Servo mode sets both bits; leaving it sets
             ' only the selected channel's bit: 4 for channel 0, 8 for channel 1.
             If value Then
-                SetRegBits(61, 12, 12)
+                SetRegBits(REGS.DACGainSelectRegister, 12, 12)
                 PreampIC.RaisePreampEvent("ServoMode ON")
             Else
                 If _SelectChannel = 0 Then
-                    SetRegBits(61, 12, 4)
+                    SetRegBits(REGS.DACGainSelectRegister, 12, 4)
                 Else
-                    SetRegBits(61, 12, 8)
+                    SetRegBits(REGS.DACGainSelectRegister, 12, 8)
                 End If
                 PreampIC.RaisePreampEvent("ServoMode OFF")
             End If

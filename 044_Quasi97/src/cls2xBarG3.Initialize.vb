@@ -57,7 +57,7 @@ Partial Public Class cls2xBarG3
         gStatus.Clear()
 
 
-        SetRegBits(14, 1, 1)
+        SetRegBits(REGS.SOFTRESET, 1, 1)
 
 
         G2EEprom.EEReceive()
@@ -124,7 +124,7 @@ Partial Public Class cls2xBarG3
         ' Register 40 takes the selector from bit 8 up and the DAC value in the low byte, within
         ' mask 1023. For example, dSel 2 and predac 100 give 512 Or 100 = 612. The clamp to 0..254
         ' runs first and, since predac is ByRef, the caller sees the clamped value.
-        SetRegBits(40, 1023, dSel * 256 Or predac)
+        SetRegBits(REGS.VClampDACREG, 1023, dSel * 256 Or predac)
     End Sub
 
     ' compute and send only gain
@@ -133,7 +133,7 @@ Partial Public Class cls2xBarG3
         ' This builds a one-hot gain bit shifted into bits 8 to 11 (mask 3840). For example,
         ' NewGain 2 gives 4 << 8 = 1024. Only NewGain 0 to 3 lands inside the mask.
         krec = (1 << NewGain) << 8
-        SetRegBits(56, 3840, krec)
+        SetRegBits(REGS.DCMEAS, 3840, krec)
         _GainSet = NewGain
 
     End Sub

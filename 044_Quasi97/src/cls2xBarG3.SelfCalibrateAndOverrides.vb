@@ -416,10 +416,10 @@ Partial Public Class cls2xBarG3
         ' DAC channels 0 and 1 use register 57 and mux 252. Channels 2 and 3 use register 58 and
         ' mux 253. The ADC side is picked by dacchan Mod 2.
         If dacchan < 2 Then
-            SetRegBits(57, 64, 64)
+            SetRegBits(REGS.Gen3Regstr2, 64, 64)
             MuxAddr = 252
         Else
-            SetRegBits(58, 64, 64)
+            SetRegBits(REGS.Gen3Regstr3, 64, 64)
             MuxAddr = 253
         End If
         ' Unity gain and zero offset are set before the sweep, so the fit compares raw readings
@@ -492,14 +492,14 @@ Partial Public Class cls2xBarG3
     Public Function EnsureResetMonDone() As Boolean
         Dim sw As New CStopWatchMM
         Dim waited As Boolean = False
-        Dim resetDone As Integer = GetRegBits(8, -32768)
+        Dim resetDone As Integer = GetRegBits(REGS.STATUSREG, -32768)
         ' Polls register 8 bit 15 (-32768 is &H8000) every 25 ms for up to 500 ms, unless settings
         ' are already programmed. The return value says whether it waited, not whether the reset
         ' completed.
         Do While Not mvarSettingsProgrammed And resetDone = 0 And sw.ElapsedTime < 500
             CStopWatchMM.ControlledSleep(25, False)
             waited = True
-            resetDone = GetRegBits(8, -32768)
+            resetDone = GetRegBits(REGS.STATUSREG, -32768)
         Loop
         Return waited
     End Function
