@@ -809,12 +809,12 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
             ' the previous interface is restored.
             If CheckFeatureBit(HSAFeatures.HSAFeatGEN2) Then
                 i = Dut.DutInterface
-                If i <> 3 Then
-                    Dut.DutInterface = 3
+                If i <> clsDUT.DUTINTERFMODE.NORMALUNGND Then
+                    Dut.DutInterface = clsDUT.DUTINTERFMODE.NORMALUNGND
                     HPDelay(0.1)
                 End If
-                SetRegBits(1, &HFFFF, 0)
-                If i <> 3 Then Dut.DutInterface = i     'reset the dev type
+                SetRegBits(HSAReg1.Addr, &HFFFF, 0)
+                If i <> clsDUT.DUTINTERFMODE.NORMALUNGND Then Dut.DutInterface = i     'reset the dev type
             End If
 
             ' A stored QST serial of 0 raises no warning. Only a nonzero value that differs from
