@@ -73,10 +73,10 @@ Partial Public Class clsPreampRdChannel
     <Q97Shared.UserAPI> Public Overrides Property ResOffset(ByVal ch As Short) As Double
         Get
             Dim R As Single
-            Dim LastDUT As String = HSABuffBrd.BuffEE.EEGetField(clsHSABuffBoard.EEHSABUFFLDS.BRDQSTSN)
+            Dim storedQSTSN As String = HSABuffBrd.BuffEE.EEGetField(clsHSABuffBoard.EEHSABUFFLDS.BRDQSTSN)
             ' The stored offset applies only when the buffer EEPROM's serial field (7) matches
             ' this tester or reads 0; otherwise 0 is used.
-            If myCDbl(LastDUT) = myCDbl(CurHdw.QSTSerNumber) Or myCDbl(LastDUT) = 0 Then
+            If myCDbl(storedQSTSN) = myCDbl(CurHdw.QSTSerNumber) Or myCDbl(storedQSTSN) = 0 Then
                 R = CSng(HSABuffBrd.BuffEE.EEGetField(clsHSABuffBoard.EEHSABUFFLDS.BRDMRRESOFFS))        'returned value should be as obtained from the quasi (no conversion)
             Else
                 R = 0
