@@ -1125,7 +1125,7 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
     Public Overrides Property MagnetResponseTime() As Single
         Get
             Dim mrt As Single
-            mrt = CSng(MainBrd.MainEE.EEImg(16, 1))
+            mrt = CSng(MainBrd.MainEE.EEImg(clsMainBoard.EEMAINFLDS.HMAGNETRESPONSE, 1))
             ' Values below 1.0 are raised to 1.0 unless feature bit 256 is set. The message is
             ' shown once per hardware object.
             If (mrt < 1.0!) And (Not CurHdw.CheckFeatureBit(256)) Then
@@ -1138,7 +1138,7 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
             Return mrt
         End Get
         Set(ByVal value As Single)
-            MainBrd.MainEE.EEImg(16, 1) = value.ToString("F3")
+            MainBrd.MainEE.EEImg(clsMainBoard.EEMAINFLDS.HMAGNETRESPONSE, 1) = value.ToString("F3")
         End Set
     End Property
 

@@ -69,12 +69,12 @@ Public Class clsMBIBias
     Public Overrides ReadOnly Property Max() As Double
         Get
             ' Single.Parse throws if EEPROM row 3 is not numeric.
-            Return Single.Parse(MainBrd.MainEE.EEImg(3, 1))
+            Return Single.Parse(MainBrd.MainEE.EEImg(clsMainBoard.EEMAINFLDS.maxBias, 1))
         End Get
     End Property
     Public Overrides ReadOnly Property Min() As Double
         Get
-            Return -Single.Parse(MainBrd.MainEE.EEImg(3, 1))
+            Return -Single.Parse(MainBrd.MainEE.EEImg(clsMainBoard.EEMAINFLDS.maxBias, 1))
         End Get
     End Property
     Public Overrides Property Level(Chan As Short) As Double

@@ -123,7 +123,7 @@ Public Class clsPatGen
     Public ReadOnly Property FldDacGain As Single
         Get
             ' Both branches run, so MainBrd.MainEE must exist even when this board is present.
-            FldDacGain = IIf(Present, myCDbl(PatGenEE.EEImg(PATGENEEFLDS.FLDDACGN, 1)), myCDbl(MainBrd.MainEE.EEImg(15, 1)))
+            FldDacGain = IIf(Present, myCDbl(PatGenEE.EEImg(PATGENEEFLDS.FLDDACGN, 1)), myCDbl(MainBrd.MainEE.EEImg(clsMainBoard.EEMAINFLDS.HFIELDDACGAIN, 1)))
         End Get
     End Property
     Public ReadOnly Property FldDacRes As Single
@@ -176,7 +176,7 @@ Public Class clsPatGen
         PatGenEE.EEReceive()
         ' Only a matching Board ID copies the read image to the write image and sets Present.
         ' The Fld properties use Present to choose board values over fallbacks.
-        If PatGenEE.EEGetReadField(0) = "PATGEN" Then
+        If PatGenEE.EEGetReadField(PATGENEEFLDS.BOARDID) = "PATGEN" Then
             PatGenEE.EEImageCopyReadToWrite()
             Present = True
             gStatus.Message = "Pattern Generator Board 2 - FOUND"

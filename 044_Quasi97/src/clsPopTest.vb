@@ -307,7 +307,7 @@ Public Class clsPopTest
         ' 12.5 to 400.
         If vdata = 0 Then
             'check if hardware configured for DC write (limited field dr/dt or if it is AC x 3)
-            If Right(Synth.SynthEE.EEGetReadField(1), 1) < "I" Then
+            If Right(Synth.SynthEE.EEGetReadField(clsSynthesizer.SYNTHEEFLDS.BoardRev), 1) < "I" Then
                 gUserMsgBox("Popcorn Test: Hardware Does not support DC Write.", MsgBoxStyle.OkOnly, "Quasi 97", 0)
                 Return (False)
             End If

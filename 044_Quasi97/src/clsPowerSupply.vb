@@ -119,7 +119,7 @@ Public Class clsPowerSupply
                     psEE.EEImageCopyReadToWrite()
 
                     'Require good measurement of Magnet Resistance before beginning the test
-                    Dim MagRes As Single = Single.Parse(MainBrd.MainEE.EEGetReadField(7))
+                    Dim MagRes As Single = Single.Parse(MainBrd.MainEE.EEGetReadField(clsMainBoard.EEMAINFLDS.HMAGRES))
                     ' A stored value of zero or less skips the resistance check entirely.
                     If MagRes > 0 And HardwarePresent Then
                         Dim r As Single

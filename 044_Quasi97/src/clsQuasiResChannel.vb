@@ -175,7 +175,7 @@ Public Class clsQuasiResChannel
 
         ' Voltage resolution from mainframe EEPROM rows 17 and 18, then divided by the DC
         ' voltmeter gain.
-        Dim bres As Single = (CSng(MainBrd.MainEE.EEImg(17, 1)) / CSng(MainBrd.MainEE.EEImg(18, 1))) * 1000 'takes bias resolution from the Memory of the Mainframe board
+        Dim bres As Single = (CSng(MainBrd.MainEE.EEImg(clsMainBoard.EEMAINFLDS.MEASMAX, 1)) / CSng(MainBrd.MainEE.EEImg(clsMainBoard.EEMAINFLDS.MEASSTEPS, 1))) * 1000 'takes bias resolution from the Memory of the Mainframe board
         Dim List As New List(Of Single)
         bres /= CSng(TConfig.DCVGain(c))
 

@@ -988,14 +988,14 @@ Public Class clsSynthesizer
         InitEEPROM()
         ' Detection reads the EEPROM ID field and retries the read once.
         SynthEE.EEReceive()
-        If SynthEE.EEGetReadField(0) = "SYNTH" Then ' synth board EEPROM ID
+        If SynthEE.EEGetReadField(SYNTHEEFLDS.BOARDID) = "SYNTH" Then ' synth board EEPROM ID
             Present = True
             gStatus.Message = "Synthesizer Board - Detected"
             SynthEE.EEImageCopyReadToWrite()
         Else
             Present = False
             SynthEE.EEReceive()
-            If SynthEE.EEGetReadField(0) = "SYNTH" Then ' synth board EEPROM ID
+            If SynthEE.EEGetReadField(SYNTHEEFLDS.BOARDID) = "SYNTH" Then ' synth board EEPROM ID
                 Present = True
                 gStatus.Message = "Synthesizer Board - Detected"
                 SynthEE.EEImageCopyReadToWrite()

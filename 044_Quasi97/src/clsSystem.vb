@@ -971,7 +971,7 @@ Public Class clsSystem
                     DBPreamps.Close()
                 End Try
                 If HardwarePresent Then
-                    If saveName <> _PreampChip And UnivInterf.UNIVEE.EEGetReadField(0) <> "UNIV" Then
+                    If saveName <> _PreampChip And UnivInterf.UNIVEE.EEGetReadField(clsUnivInterf.EEUNIVFLDS.BRDID) <> "UNIV" Then
                     End If
                 End If
                 RaiseEvent PreampChipChanged(value)

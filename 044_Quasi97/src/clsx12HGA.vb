@@ -212,9 +212,9 @@ Partial Public Class clsx12HGA
 				.AddItem("Board SN.", "001")
 				.CRCField = EEFields.brdcrc
 				.ProtectedFields.Clear()
-				' 2 equals EEFields.brdrev, so the board revision and serial number are protected
+				' The board revision and serial number are protected
 				' fields.
-				.ProtectedFields.AddRange(New Short() {2, EEFields.brdSN})
+				.ProtectedFields.AddRange(New Short() {EEFields.brdrev, EEFields.brdSN})
 				CurHdw.AddEE(EE)
 			End With
 
@@ -857,7 +857,7 @@ Partial Public Class clsx12HGA
 		EE.EEReceive()
 		' Field 0 is brdid. And evaluates both conditions, so the EEPROM status is checked even
 		' when the ID does not match.
-		If Me.myBoardIDs.Contains(EE.EEGetReadField(0)) And EE.Initialized = EEPROM.EEPROMINIT.SUCCESS Then
+		If Me.myBoardIDs.Contains(EE.EEGetReadField(EEFields.brdid)) And EE.Initialized = EEPROM.EEPROMINIT.SUCCESS Then
 			EE.EEImageCopyReadToWrite()
 			mvarPresent = True
 			gStatus.Message = String.Format("QST {0} {1} - Detected", Me.UserID, EE.EEGetReadField(EEFields.brdSN))
@@ -876,7 +876,7 @@ Partial Public Class clsx12HGA
 			' The second detected entry is the one used. With fewer than two, neither IO
 			' initialisation nor ConnectDeep runs.
 			If usb.Length < 2 Then
-				gStatus.Message = String.Format("{0} {1} - USB Connection MISSING", Me.UserID, Me.EE.EEGetReadField(0))
+				gStatus.Message = String.Format("{0} {1} - USB Connection MISSING", Me.UserID, Me.EE.EEGetReadField(EEFields.brdid))
 			Else
 				CType(Me.objx12, x12core.ix12Board).IO.Initialize(usb(1))
 				Me.objx12.ConnectDeep()
