@@ -453,7 +453,7 @@ Partial Public Class clsTestSeqNET
             '1st fill in the "A, B, C, ...variables
             FillVariables(RsltLocal)
 
-            Dim elmx As String
+            Dim formula As String
             Dim OmitRslt As Boolean
             Dim retval As Double
             Dim idx As Short
@@ -462,13 +462,13 @@ Partial Public Class clsTestSeqNET
             ' a later result.
             For idx = 0 To CustomResults.Count - 1
                 If CustomResults(idx).resultEnable And CustomResults(idx).resultStaticHead = (RsltLocal.HeadNumber = -1) Then
-                    elmx = CustomResults(idx).resultformula
+                    formula = CustomResults(idx).resultformula
                     OmitRslt = False
                     Try
                         ' FillVariables defines variables with lowercase names, so the formula is
                         ' lowercased too; variable names in formulas are therefore
                         ' case-insensitive.
-                        AWK.SetExpr(elmx.ToLower) 'set the equation to be parsed
+                        AWK.SetExpr(formula.ToLower) 'set the equation to be parsed
                         retval = AWK.Eval           'compute the value
                     Catch ex As ParserException
                         ' Only parser errors mark the result for omission. Any other exception
