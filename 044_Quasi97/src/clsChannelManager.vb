@@ -352,8 +352,7 @@ Public Class clsChannelManager
                 jj.UserName = reader.Item("ChannelName").ToString
                 ' The field text is converted to Boolean.
                 jj.Enable = reader.Item("Enable").ToString
-                Dim chCfg As String = reader("ChannelConfiguration").ToString
-                jj.RestoreFromXMLString(chCfg)
+                jj.RestoreFromXMLString(reader("ChannelConfiguration").ToString)
                 CustomChannels.Add(jj)
             End While
         Catch ex As Exception

@@ -69,8 +69,7 @@ Public Shared Function ToCollection(ByVal c As ICollection) As clsCollection
         Try
             o = c.GetEnumerator
             While o.MoveNext = True
-                Dim xo As Object = o.Current
-                tmpThis.Add(xo)
+                tmpThis.Add(o.Current)
             End While
         Finally
             If TypeOf o Is IDisposable Then

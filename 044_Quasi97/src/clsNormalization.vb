@@ -851,8 +851,7 @@ Public Class clsNormalization
         Vars = {DependencyVars, AdaptiveVars}
       End If
       For irOffset As Short = 0 To CShort(Steps.Length - 1)
-        Dim arr = Steps(irOffset)
-        For i = 0 To CShort(arr.Count - 1)
+        For i = 0 To CShort(Steps(irOffset).Count - 1)
           If Steps(irOffset)(i).Enable And TestKey = Steps(irOffset)(i).test_key Then
             ' Rerun clears every variable in the formulas so their tests run again. It also passes
             ' CalculateOnly False, so this happens in production mode too.

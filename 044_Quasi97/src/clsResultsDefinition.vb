@@ -137,8 +137,7 @@ Public Class clsResultsDefinition
 
     Public Function RegisterNativeResult(ByVal rsltname As String, Optional ByRef rsltTypeDesc As String = "", Optional ByRef rsltOptional As Boolean = True) As Boolean
         ' A duplicate name returns False and leaves the existing entry unchanged.
-        Dim rs As NativeResult = NativeResults.Find(Function(o) o.rsName = rsltname)
-        If rs Is Nothing Then
+        If NativeResults.Find(Function(o) o.rsName = rsltname) Is Nothing Then
             NativeResults.Add(New NativeResult(rsltname, True, rsltTypeDesc, rsltOptional))
             Return True
         Else

@@ -599,8 +599,7 @@ Public Class clsSynthesizer
     End Sub
 
     Public Sub GenerateRunSeqNew(ByRef tst As Object)
-        Dim tmpTst As iPopTest = New clsDummyPopTestBase(tst)
-        GenerateRunSeqNewTSafe(tmpTst)
+        GenerateRunSeqNewTSafe(New clsDummyPopTestBase(tst))
     End Sub
 
     <System.Runtime.InteropServices.ComVisible(False)> Public Sub GeneratePopcornSeqTSafe(ByVal tst As iPopTest)
@@ -692,8 +691,7 @@ Public Class clsSynthesizer
     End Sub
 
     Public Sub GeneratePopcornSeq(ByRef tst As Object)
-        Dim tmpTst As iPopTest = New clsDummyPopTestBase(tst)
-        GeneratePopcornSeqTSafe(tmpTst)
+        GeneratePopcornSeqTSafe(New clsDummyPopTestBase(tst))
     End Sub
 
     ''' <summary>

@@ -1514,8 +1514,7 @@ Public Class clsSystem
                 'make sure things are still locked at this point
                 'prevent second branch of writes
                 StaticTestType.Clear() 'clear static types
-                Dim stc As StaticTestsCOM = Statics
-                ClearCollection(stc.colResultNames)        '10/20/06 - Remove the default statics
+                ClearCollection(Statics.colResultNames)        '10/20/06 - Remove the default statics
                 TConfig.PreampIC.Initialize(CurHdw, Statics)
                 ' The implicit registration flags are switched before each placeholder. This puts
                 ' the first placeholder and the system tests (type 1) in the system group, and the
