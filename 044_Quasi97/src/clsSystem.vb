@@ -1586,13 +1586,13 @@ Public Class clsSystem
             ' feature bit 16, and both the device and the synthesizer accept the BE pin. Otherwise
             ' the method falls back to Bit.
             If (TConfig.PreampIC.CheckFeatureBit(16) And (Dut.ValidForBEPin() And Synth.ValidForBEPin())) = False Then
-                BEMethod = 0
+                BEMethod = BECtrl.Bit
             End If
         Else
-            BEMethod = 0
+            BEMethod = BECtrl.Bit
         End If
         TimingParams.DetermineDefaultTiming()             'set timingparams default value
-        If BEMethod = 0 Then
+        If BEMethod = BECtrl.Bit Then
             TimingParams.DefaultTiming = True   'set timingparams default value
             ' this doesnt' work anymore -> DefaultTimingChanged in timingparams class
         End If
