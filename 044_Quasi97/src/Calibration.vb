@@ -602,7 +602,7 @@ Imports Quasi97.regress
 		Catch ex As Exception
 			ExceptionHandler("RestoreParameters ", ex, ErrModID)
 		Finally
-			If dbPtr.State <> 0 Then dbPtr.Close()
+			If dbPtr.State <> ConnectionState.Closed Then dbPtr.Close()
 		End Try
 	End Sub
 
@@ -643,7 +643,7 @@ Imports Quasi97.regress
 		Catch ex As Exception
 			ExceptionHandler("RestoreParameters ", ex, ErrModID)
 		Finally
-			If dbPtr.State <> 0 Then dbPtr.Close()
+			If dbPtr.State <> ConnectionState.Closed Then dbPtr.Close()
 		End Try
 	End Sub
 
@@ -870,7 +870,7 @@ Imports Quasi97.regress
 			' An empty path detaches the database. Any other path builds an ACE OLE DB connection
 			' and loads the stored parameters right away.
 			If (DbStr = "") Then
-				If dbPtr.State = 0 Then dbPtr.Close()
+				If dbPtr.State = ConnectionState.Closed Then dbPtr.Close()
 				dbPtr = Nothing
 			Else
 				dbPtr = New OleDbConnection()
