@@ -373,7 +373,7 @@ Public Class clsOptionManager
         Dim Newprop As CustomProperty
         Dim cpidx As Short
         Dim tcps As String()
-        Dim usbidx As Short
+        Dim choiceIdx As Short
         Dim NewProps As New Collection
         Dim modName As String = ""
         Dim gNewProp As String(,)
@@ -405,8 +405,8 @@ Public Class clsOptionManager
             ' For example, "1;2;5" gives Availlist {"1", "2", "5"}.
             tcps = gNewProp(3, cpidx).ToString.Split(";")
             ReDim Newprop.Availlist(UBound(tcps))
-            For usbidx = 0 To UBound(tcps)
-                Newprop.Availlist(usbidx) = tcps(usbidx)
+            For choiceIdx = 0 To UBound(tcps)
+                Newprop.Availlist(choiceIdx) = tcps(choiceIdx)
             Next
             ColProperties.Add(Newprop)
 
@@ -527,7 +527,7 @@ Public Class clsOptionManager
                       Optional ByRef Optionless As Boolean = False)
         Dim gHoptSerLive As clsHardwareOption
         Dim ModuleIdxSer As Short  'used only if option is being served live
-        Dim usbnms As String() = Nothing
+        Dim funcNames As String() = Nothing
         Dim ChangeMade As Boolean
         Dim s As String()
         Try
@@ -569,7 +569,7 @@ Public Class clsOptionManager
                     End With
                     ModuleList(ModuleIdxSer).hPtr = gHoptSerLive
                     With gHoptSerLive
-                        Call .GetAllFunctions(usbnms)
+                        Call .GetAllFunctions(funcNames)
                         ' Optionless only suppresses the failure message here. In the full pass it
                         ' also skips activation.
                         If Not .Present And Not Optionless Then
