@@ -225,7 +225,7 @@ Public Class clsHardware
         Dim bGainComplete As Boolean
         Dim bPrevRead As Boolean
         Dim fGainPrev As Single
-        Dim sngAttVal As Single
+        Dim fOffset0Prev As Single
         Dim coffset As Single
         Dim MeasVal(1) As Double, RealVal(1) As Double
         Dim Offs As Double
@@ -239,7 +239,7 @@ Public Class clsHardware
             ' used for calibration.
             ReDim mvarCableOffsets(UBound(mvarCableOffsets))
             fGainPrev = CapGain
-            sngAttVal = CapOffset(0)
+            fOffset0Prev = CapOffset(0)
             coffset = CapOffset(4)
             bPrevRead = True
             ' A neutral gain and zero offsets make GetCapacitance return raw counts for the
@@ -294,7 +294,7 @@ Public Class clsHardware
         Finally
             ' On failure the gain, the channel 0 parasitic and the reference offset are put back. These setters
             ' change only the EEPROM image.
-            If bGainComplete = False AndAlso bPrevRead Then CapGain = fGainPrev : CapOffset(0) = sngAttVal : CapOffset(4) = coffset
+            If bGainComplete = False AndAlso bPrevRead Then CapGain = fGainPrev : CapOffset(0) = fOffset0Prev : CapOffset(4) = coffset
         End Try
     End Sub
 
@@ -307,8 +307,8 @@ Public Class clsHardware
             ' A resistance request sets bit 128 and also bit 1, because resistance is divided by
             ' that channel's capacitance.
             If (RMask And BitMask) <> 0 Then REGs(i) = REGs(i) Or &H81S
-            If (SmallCMask And BitMask) <> 0 Then REGs(i) = REGs(i) Or &H10S
-            If (CMask And BitMask) <> 0 Then REGs(i) = REGs(i) Or &H1S
+            If (SmallCMask And BitMask) <> 0 Then REGs(i) = REGs(i) Or REGBits.MaskMeas_CCRef
+            If (CMask And BitMask) <> 0 Then REGs(i) = REGs(i) Or REGBits.MaskMeas_c
             ' LastMask records which result blocks LoadResultsNew must read and whether the
             ' reference was included.
             LastMask(i) = REGs(i)
@@ -317,7 +317,7 @@ Public Class clsHardware
         ' The mask bytes fill registers 64..68, the timeout step goes to 69, and the final 1 lands
         ' in CMDReg (70) as MStart. That one write therefore also starts the measurement.
         REGs(5) = mvarResTimeout
-        REGs(6) = &H1S
+        REGs(6) = REGBits.CMDReg_MStart
         SerialWrite(clsHardware.REGs.MASKMeas, REGs)
         MeasState = MeasStates.Started
     End Sub
@@ -357,13 +357,13 @@ Public Class clsHardware
                 ' NaN marks a channel as not measured in this run.
                 LastRawCapValues(i) = Single.NaN
                 LastRawResValues(i) = Single.NaN
-                offset = 8 'REGs.ResultSize
+                offset = REGs.ResultSize
                 If (LastMask(i) <> 0) Then
                     ReDim CRResp(3)
                     ' Each channel's result block is 8 bytes starting at register 72. Bytes 0-1
                     ' are the cap mantissa, 2-3 the divisor and 4-7 the resistance, so channel 4
                     ' starts at 104.
-                    SerialRead(72S + i * offset, CRResp)
+                    SerialRead(REGs.Result0 + i * offset, CRResp)
                     Dim DivFactor As Integer = CRResp(3) * 256 + CRResp(2)
                     Dim Cap As Integer = CRResp(1) * 256 + CRResp(0)
                     ' Unless feature bit 1 is set, bit 15 of the mantissa is forced on; for
@@ -383,7 +383,7 @@ Public Class clsHardware
                 End If
                 If (LastMask(i) And REGBits.MaskMeas_r) <> 0 Then
                     ReDim CRResp(3)
-                    SerialRead(72S + i * offset + 4, CRResp)
+                    SerialRead(REGs.Result0 + i * offset + REGBits.Result_ROffs, CRResp)
                     ' Bit 7 of the top byte flags a resistance overflow. Bit 0 supplies count bit
                     ' 24, giving a 25-bit count.
                     If CRResp(3) And &H80S Then
@@ -473,7 +473,7 @@ Public Class clsHardware
                 .AddItem("Features", "0")
             End With
             ' Field 3 is the CRC field (BRDCRC).
-            EEMain.CRCField = 3
+            EEMain.CRCField = eeFields.BRDCRC
             If Not qst.QSTHardware Is Nothing Then
                 Dim eeold As EEPROM
                 Try
@@ -719,7 +719,7 @@ Public Class clsHardware
             'store on disk
             Try
                 wr = XmlWriter.Create(dbFileName, New XmlWriterSettings With {.OmitXmlDeclaration = True, .Indent = True})
-                CType(xmlDOC, XmlDocument).WriteTo(wr)
+                xmlDOC.WriteTo(wr)
                 wr.Close()
             Catch ex As Exception
                 ExceptionHandler("Storeparameters", ex, errModID)
@@ -802,7 +802,7 @@ Public Class clsHardware
             If Not xmlCfg Is Nothing Then xmlCfg.RemoveAll()
             Try
                 wr = XmlWriter.Create(dbFileName, New XmlWriterSettings With {.OmitXmlDeclaration = True, .Indent = True})
-                CType(xmlDOC, XmlDocument).WriteTo(wr)
+                xmlDOC.WriteTo(wr)
                 wr.Close()
             Catch ex As Exception
                 ExceptionHandler("FlushCableOffsets Write", ex, errModID)

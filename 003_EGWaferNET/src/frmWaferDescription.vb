@@ -15,7 +15,7 @@ Friend Class frmWaferDescription
     End Sub
 
 
-    'SCR #324 Change Combo box to return productionOrder as 1 (Row->Col) or 0 (Col>Row)
+    'The combo box returns productionOrder as 1 (Row->Col) or 0 (Col>Row)
     'Emulates Question 6 in Standard Probe Setup
     Private Sub cmbProdOrder_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbProdOrder.SelectedIndexChanged
 
@@ -122,7 +122,7 @@ Friend Class frmWaferDescription
             CurWS.RowRefOffset = PosNow.Y - RefRowPos
             ' Applies the theta compensation only when the tester is not already compensating for
             ' angle and the prober reports a non-zero theta.
-            If objTester.CompForAngle = 0 AndAlso objProber.ReadTheta <> 0 Then
+            If objTester.CompForAngle = clsTester.tCompAngle.AngleComp AndAlso objProber.ReadTheta <> 0 Then
                 objProber.CompensatePosition(CurWS.ColRefOffset, CurWS.RowRefOffset, True)
             End If
 

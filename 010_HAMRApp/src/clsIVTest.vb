@@ -28,10 +28,8 @@ Public Class clsIVTest
 	Public mvarBiasRange As Short
 	Property BiasDelay() As Single
 		Get
-			Dim lngtmp As Single
 			'UPGRADE_WARNING: Couldn't resolve default property of object BiasDelay. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-			lngtmp = mvarBiasDelay
-			BiasDelay = lngtmp
+			BiasDelay = mvarBiasDelay
 		End Get
 		Set(ByVal Val As Single)
 			' Only 0 up to but not including 10000 is accepted; anything else is ignored and
@@ -60,10 +58,8 @@ Public Class clsIVTest
 	''' </summary>
 	Property BiasRange() As Short
 		Get
-			Dim lngtmp As Short
 			'UPGRADE_WARNING: Couldn't resolve default property of object BiasRange. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-			lngtmp = mvarBiasRange
-			BiasRange = lngtmp
+			BiasRange = mvarBiasRange
 		End Get
 		Set(ByVal Val As Short)
 			'UPGRADE_WARNING: Couldn't resolve default property of object mvarBiasRange. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -77,10 +73,8 @@ Public Class clsIVTest
 
 	Property MeasureGain() As Short
 		Get
-			Dim lngtmp As Short
 			'UPGRADE_WARNING: Couldn't resolve default property of object MeasureGain. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-			lngtmp = mvarMeasureGain
-			MeasureGain = lngtmp
+			MeasureGain = mvarMeasureGain
 		End Get
 		Set(ByVal Val As Short)
 			'UPGRADE_WARNING: Couldn't resolve default property of object mvarMeasureGain. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -93,10 +87,8 @@ Public Class clsIVTest
 	''' </summary>
 	Public Overrides Property Cycles() As Integer
 		Get
-			Dim lngtmp As Short
 			'UPGRADE_WARNING: Couldn't resolve default property of object Cycles. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-			lngtmp = mvarCycles
-			Cycles = lngtmp
+			Cycles = mvarCycles
 		End Get
 		Set(ByVal Val As Integer)
 			'UPGRADE_WARNING: Couldn't resolve default property of object mvarCycles. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -105,10 +97,8 @@ Public Class clsIVTest
 	End Property
 	Property SweepTo() As Single
 		Get
-			Dim lngtmp As Single
 			'UPGRADE_WARNING: Couldn't resolve default property of object SweepTo. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-			lngtmp = mvarSweepTo
-			SweepTo = lngtmp
+			SweepTo = mvarSweepTo
 		End Get
 		Set(ByVal Val As Single)
 			Dim myLabel As String = SharedTestID & " Sweep To"
@@ -120,10 +110,8 @@ Public Class clsIVTest
 	End Property
 	Property SweepInc() As Single
 		Get
-			Dim lngtmp As Single
 			'UPGRADE_WARNING: Couldn't resolve default property of object SweepInc. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-			lngtmp = mvarSweepInc
-			SweepInc = lngtmp
+			SweepInc = mvarSweepInc
 		End Get
 		Set(ByVal Val As Single)
 
@@ -137,10 +125,8 @@ Public Class clsIVTest
 	End Property
 	Property SweepFrom() As Single
 		Get
-			Dim lngtmp As Single
 			'UPGRADE_WARNING: Couldn't resolve default property of object SweepFrom. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-			lngtmp = mvarSweepFrom
-			SweepFrom = lngtmp
+			SweepFrom = mvarSweepFrom
 		End Get
 		Set(ByVal Val As Single)
 			Dim myLabel As String = SharedTestID & " Sweep From"
@@ -381,7 +367,7 @@ Public Class clsIVTest
 	End Sub
 
 	Public Overrides Sub RunTest()
-		Dim setownders As New CStopWatchMM
+		Dim testTimer As New CStopWatchMM
 		Dim myELGPins(1) As cls2xBarG3.eELGPins
 		Dim myAuxMode(1) As cls2xBarG3.EAuxMode
 		Dim myAuxBias(1, 1) As Single
@@ -459,7 +445,7 @@ Public Class clsIVTest
 
 				If qst.OptionsParameters.AutoClearResults Then ClearResults(False)
 				qst.QstStatus.Message = "Running " & TestID
-				setownders.Reset()
+				testTimer.Reset()
 				Dim rslt As New ResultNet
 				' Newest result goes first, and colResults.Count identifies it in the events
 				' below.
@@ -566,7 +552,7 @@ Public Class clsIVTest
 
 				qst.Normalization.AddResultforRecordNET2(TestID, Setup, "", rslt)
 				qst.GradingParameters.GradeTestNet2(Me, 0)
-				rslt.AddInfo2(Me, setownders.ElapsedMilliseconds / 1000.0F, qst.QuasiParameters.CurInfo)
+				rslt.AddInfo2(Me, testTimer.ElapsedMilliseconds / 1000.0F, qst.QuasiParameters.CurInfo)
 				RaiseNewResultsAvailable(New Integer(0) {})
 				RaiseNewInfoAvailable()
 				' Results are logged here only outside production mode.
@@ -748,7 +734,7 @@ Public Class clsIVTest
 		Select Case qst.SystemParameters.TesterConfig
 			Case 1
 				If Not qst.CurPreampParameters Is Nothing Then
-					If (CLng(qst.CurPreampParameters.FeatureVectorL) And 1) Then
+					If (qst.CurPreampParameters.FeatureVectorL And 1) Then
 						Return ValidateItem(item, qst.QuasiParameters.MinReadBias, qst.QuasiParameters.MaxReadBias, label)
 					Else
 						Try
@@ -897,19 +883,19 @@ Public Class clsIVTest
 		Select Case confChnl
 			Case eChnlTypes.Aux
 				nMux = cls2xBarG3.eELGPins.A
-				muxAddr = 153
+				muxAddr = cls2xBarG3.MUXCOMBO.DFH4PT
 			Case eChnlTypes.elga
 				nMux = cls2xBarG3.eELGPins.A
-				muxAddr = 186
+				muxAddr = cls2xBarG3.MUXCOMBO.ELGA4PT
 			Case eChnlTypes.elgb
 				nMux = cls2xBarG3.eELGPins.B
-				muxAddr = 219
+				muxAddr = cls2xBarG3.MUXCOMBO.ELGb4PT
 			Case eChnlTypes.elgc
 				nMux = cls2xBarG3.eELGPins.C
-				muxAddr = 102
+				muxAddr = cls2xBarG3.MUXCOMBO.ELGC4PT
 			Case eChnlTypes.elgd
 				nMux = cls2xBarG3.eELGPins.D
-				muxAddr = 152
+				muxAddr = cls2xBarG3.MUXCOMBO.ELGD4Pt
 				modMain.qst.Barx2G3Parameters.ISOMuxAddr = 48
 			Case eChnlTypes.reader14, eChnlTypes.reader16
 				nMux = cls2xBarG3.eELGPins.Reader14

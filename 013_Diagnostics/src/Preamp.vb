@@ -231,7 +231,7 @@ Public Class Preamp
         ' This drives the head-select output to 0 directly, without changing the stored
         ' HeadSelect value.
         CurHdw.MiscIO(0)
-        CurHdw.SerialEnable(1, 0)
+        CurHdw.SerialEnable(SERDEVICEHSA, 0)
         CurHdw.PrWrRdMode = PRRD
         CurHdw.BiasEnable = 0
     End Sub
@@ -295,10 +295,7 @@ Public Class Preamp
     Public Function GetRegBits(ByRef addr As Short, ByRef mask As Short) As Short
         'VB6 SOURCE
 
-        Dim temp As Short
-
-        temp = GetRegister(addr)
-        GetRegBits = CShort(temp And mask)
+        GetRegBits = GetRegister(addr) And mask
     End Function
     ''' <summary>
     ''' Shifts out 8 bits, most significant first: address bits 2 to 0, then data bits 4 to 0.

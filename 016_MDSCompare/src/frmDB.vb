@@ -341,7 +341,7 @@ Friend Class frmDB
 
         ' The report is overwritten on every comparison. It lists only rows whose state is not
         ' "=", each prefixed with its index in the summary table.
-        Dim sWriter As New Global.System.IO.StreamWriter(CStr(WorkFolder & "\MDSCompareFieldValues.csv")) 'csv for comparison
+        Dim sWriter As New Global.System.IO.StreamWriter(WorkFolder & "\MDSCompareFieldValues.csv") 'csv for comparison
         Try
             sWriter.WriteLine("Tables")
             sWriter.WriteLine("#,State,TableName")
@@ -573,7 +573,7 @@ Friend Class frmDB
     ''' </summary>
     Private Sub grdMain_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles grdMain.CellBeginEdit
         If modeSingle() Then Exit Sub
-        Dim table As String = CStr(cmbTable1.Text)
+        Dim table As String = cmbTable1.Text
 
         ' "-" rows exist only in the reference, so the edited file has no record to change.
         If grdMain.Rows(e.RowIndex).DataBoundItem.item(COMPOUTCOMECOLUMN) = "-" Then
@@ -613,7 +613,7 @@ Friend Class frmDB
 
         Dim drv As DataRowView = CType(grdMain.Rows(e.RowIndex).DataBoundItem, DataRowView)
         Dim dr As DataRow = drv.Row
-        Dim table As String = CStr(cmbTable1.Text)
+        Dim table As String = cmbTable1.Text
 
         Try
 
@@ -640,12 +640,12 @@ Friend Class frmDB
             ' dEdit has no rows for "-" records, so the row's index in ds is shifted down by the
             ' number of "-" rows above it. With rows "=", "-", "+", editing ds row 2 writes
             ' dEdit row 1.
-            Dim er As Integer = 0
-            er = ds.Rows.IndexOf(dr)
+            Dim editRow As Integer = 0
+            editRow = ds.Rows.IndexOf(dr)
             If Not modeSingle() Then
                 Dim ii As Integer
-                For ii = er - 1 To 0 Step -1
-                    If ds.Rows(ii).Item(COMPOUTCOMECOLUMN) = "-" Then er -= 1
+                For ii = editRow - 1 To 0 Step -1
+                    If ds.Rows(ii).Item(COMPOUTCOMECOLUMN) = "-" Then editRow -= 1
                 Next
             End If
 
@@ -653,10 +653,10 @@ Friend Class frmDB
             ' into dEdit.
             grdMain.CommitEdit(DataGridViewDataErrorContexts.Commit)
 
-            Dim S As String = grdMain.Columns(e.ColumnIndex).DataPropertyName
+            Dim colName As String = grdMain.Columns(e.ColumnIndex).DataPropertyName
 
             'dEdit is a mirror of ds but does not have an extra column. We update dEdit from ds and update the dataadapter from dEdit
-            dEdit.Rows(er)(S) = dr(S)
+            dEdit.Rows(editRow)(colName) = dr(colName)
 
             ' Only the changed row is written, through the update command built from the same
             ' SELECT. It goes into the working copy; the user's file changes only when the edits
@@ -809,8 +809,7 @@ Friend Class frmDB
     Private Sub btnRemove_Click(sender As System.Object, e As System.EventArgs) Handles btnRemove.Click
         Try
             ' grdFilter is bound to ExclusionList, so the grid row index is the list index.
-            Dim row As String = CStr(grdFilter.CurrentCell.RowIndex)
-            ExclusionList.RemoveAt(CInt(row))
+            ExclusionList.RemoveAt(grdFilter.CurrentCell.RowIndex)
             compareSingleTable(cmbTable1.Text)
             If modeSingle() = False Then
                 RefreshCompareGrid()

@@ -295,8 +295,7 @@ Public Class clsCTest
             If Not dbReader.Read Then
                 dbReader.Close()
 
-                Dim cmdStr = "INSERT INTO " + myTableName + " (Setup) VALUES (" & Setup & ")"
-                Dim iCmdQ As New OleDbCommand(cmdStr, dbPTR)
+                Dim iCmdQ As New OleDbCommand("INSERT INTO " + myTableName + " (Setup) VALUES (" & Setup & ")", dbPTR)
                 iCmdQ.ExecuteNonQuery()
 
                 cmdQ.ExecuteNonQuery()
@@ -331,7 +330,7 @@ Public Class clsCTest
         Finally
             ' Closes the connection only if it is open, so a failure before Open does not throw
             ' here.
-            If dbPTR IsNot Nothing AndAlso dbPTR.State <> 0 Then dbPTR.Close()
+            If dbPTR IsNot Nothing AndAlso dbPTR.State <> ConnectionState.Closed Then dbPTR.Close()
         End Try
     End Sub
 
@@ -468,7 +467,7 @@ Public Class clsCTest
                 MyMesgBox("Reference capacitor value changed signficantly [" & Math.Round(RefC_NF, 3) & " vs " & _
                           Math.Round(CMeterHDW.GetRefCapnF, 3) & "]. The capacitance meter module may be broken. Please contact VELVOVO", _
                           MsgBoxStyle.OkCancel, "CMeterApp", Not VerifiedCalOnce)
-                errC = -4
+                errC = ErrCodeInfo.eTestInfo.ettTestGradingError
             End If
 
             If MeasMask.Count < 4 Then CaptMask = CaptMask And (Not 16)
@@ -592,31 +591,31 @@ Public Class clsCTest
     Public Overrides Sub StoreParameters()
         If dbPTR Is Nothing Then Exit Sub
 
-        Dim dt As Integer
+        Dim chanBit As Integer
 
         Dim dbDt As New DataTable
         Dim stAdapt As New OleDb.OleDbDataAdapter("SELECT * FROM " & myTableName & " WHERE Setup=" & Setup, dbPTR)
-        Dim DocuBuilder As New OleDbCommandBuilder(stAdapt) With {.QuotePrefix = "[", .QuoteSuffix = "]"}
+        Dim cmdBuilder As New OleDbCommandBuilder(stAdapt) With {.QuotePrefix = "[", .QuoteSuffix = "]"}
 
         Dim CMask As Integer
         Dim RMask As Integer
 
         Try
             dbPTR.Open()
-            stAdapt.UpdateCommand = DocuBuilder.GetUpdateCommand
+            stAdapt.UpdateCommand = cmdBuilder.GetUpdateCommand
 
             ' A new setup gets a blank row, and the command builder turns it into an INSERT on
             ' Update.
             If stAdapt.Fill(dbDt) = 0 Then dbDt.Rows.Add()
-            dt = 1
+            chanBit = 1
             For Ch As Integer = 0 To MeasMask.Count - 1
                 If MeasMask(Ch).Enable Then
                     ' Both masks are written from the same Enable flag, so they always hold equal
                     ' values.
-                    CMask = CMask Or dt
-                    RMask = RMask Or dt
+                    CMask = CMask Or chanBit
+                    RMask = RMask Or chanBit
                 End If
-                dt = dt << 1
+                chanBit = chanBit << 1
             Next
 
             dbDt.Rows(0)("Setup") = Setup
@@ -637,7 +636,7 @@ Public Class clsCTest
             ExceptionHandler("StoreParameters2", ex, ErrModID)
         Finally
             ' The connection opened in the first Try is closed here, even when the update fails.
-            If dbPTR.State <> 0 Then dbPTR.Close()
+            If dbPTR.State <> ConnectionState.Closed Then dbPTR.Close()
         End Try
     End Sub
     Public Overrides Sub GetSeriesColor(Ridx As Integer, dataColIDX As Integer, ByRef cl As Color, ByRef LineType As Integer)

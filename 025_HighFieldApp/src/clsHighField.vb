@@ -418,7 +418,7 @@ Public Class clsHighField
 
                 Dim cmd As OleDb.OleDbCommand
 
-                cmd = New OleDb.OleDbCommand("INSERT INTO " & tableName & " (Setup, SortIndex) VALUES (" & CStr(Setup.ToString) & ",0)", Dbptr)
+                cmd = New OleDb.OleDbCommand("INSERT INTO " & tableName & " (Setup, SortIndex) VALUES (" & Setup.ToString & ",0)", Dbptr)
 
                 cmd.ExecuteNonQuery()
 
@@ -488,14 +488,14 @@ Public Class clsHighField
             ' Rows are replaced, not updated: all rows of the setup are deleted, then one row per
             ' range is inserted with its list index as SortIndex. With an empty FieldSweepArr no
             ' row is written, so Averages and Cycles are not stored either.
-            Dscmd = New OleDb.OleDbCommand("DELETE * FROM " & tableName & " WHERE Setup=" & CStr(Setup.ToString), Dbptr)
+            Dscmd = New OleDb.OleDbCommand("DELETE * FROM " & tableName & " WHERE Setup=" & Setup.ToString, Dbptr)
             Dscmd.ExecuteNonQuery()
 
             DsCommand = New OleDb.OleDbCommand("", Dbptr)
 
             For i = 0 To FieldSweepArr.Count - 1
 
-                DsCommand.CommandText = "INSERT INTO " & tableName & "(SortIndex,ToOe,IncOe,Averages,[Setup],Cycles,[Dir]) VALUES (" & CStr(i.ToString) & ", " & FieldSweepArr(i).swTo.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & FieldSweepArr(i).swInc.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & CType(Averages, String) & ", " & CStr(Setup) & ", " & Cycles & ", " & FieldSweepArr(i).swdir.ToString & ")"
+                DsCommand.CommandText = "INSERT INTO " & tableName & "(SortIndex,ToOe,IncOe,Averages,[Setup],Cycles,[Dir]) VALUES (" & i.ToString & ", " & FieldSweepArr(i).swTo.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & FieldSweepArr(i).swInc.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & CType(Averages, String) & ", " & CStr(Setup) & ", " & Cycles & ", " & FieldSweepArr(i).swdir.ToString & ")"
 
                 DsCommand.ExecuteNonQuery()
 
@@ -534,7 +534,7 @@ Public Class clsHighField
         Dim FwdRes, preswitch_Volt As Single
         Dim RevRes, ampReading As Single
         Dim Idx As Integer
-        Dim s4, s5 As Boolean
+        Dim saturated, nearFull As Boolean
         Dim saveMRChannel As Short
         Dim saveSensiEnabled As Boolean
         Dim newResult As ResultNet
@@ -659,7 +659,7 @@ Public Class clsHighField
 
                 PrepareForHreadAmp(saveMRChannel)
 
-                RevRes = HReadAmp(saveMRChannel, Averages, s4, s5)
+                RevRes = HReadAmp(saveMRChannel, Averages, saturated, nearFull)
 
                 ' One row per distinct field; in the example, 11 - 4 gives 7 rows. Rows are only
                 ' added in the first cycle, and later cycles write new columns into the same rows.
@@ -704,12 +704,12 @@ Public Class clsHighField
 
                     rrow(0) = AvVoltage
 
-                    ampReading = HReadAmp(saveMRChannel, Averages, s4, s5)
+                    ampReading = HReadAmp(saveMRChannel, Averages, saturated, nearFull)
 
                     ' The offset is re-nulled, RevRes becomes the new reference, and the previous
                     ' stored point is carried in preswitch_hreadamp before the current field is
                     ' read again. The first point is never re-read.
-                    If (s4 = True And listIdx > 0) Then
+                    If (saturated = True And listIdx > 0) Then
 
                         qst.QSTHardware.SetField(0, preswitch_Volt)
 
@@ -717,7 +717,7 @@ Public Class clsHighField
 
                         PrepareForHreadAmp(saveMRChannel)
 
-                        RevRes = HReadAmp(saveMRChannel, Averages, s4, s5)
+                        RevRes = HReadAmp(saveMRChannel, Averages, saturated, nearFull)
 
                         If FieldArrLen > 0 Then
                             preswitch_hreadamp = cell
@@ -725,7 +725,7 @@ Public Class clsHighField
 
                         qst.QSTHardware.SetField(0, AvVoltage)
 
-                        ampReading = HReadAmp(saveMRChannel, Averages, s4, s5)
+                        ampReading = HReadAmp(saveMRChannel, Averages, saturated, nearFull)
 
                     End If
 
@@ -737,11 +737,11 @@ Public Class clsHighField
                     ' Here the re-null happens after the current value is stored, so this point's
                     ' value becomes the carry for the points that follow. This is not done on the
                     ' last point.
-                    If (s5 = True And listIdx < UBound(FieldArr)) Then
+                    If (nearFull = True And listIdx < UBound(FieldArr)) Then
 
                         AdjustOffset(saveMRChannel)
                         PrepareForHreadAmp(saveMRChannel)
-                        RevRes = HReadAmp(saveMRChannel, Averages, s4, s5)
+                        RevRes = HReadAmp(saveMRChannel, Averages, saturated, nearFull)
 
                         preswitch_hreadamp = CType(rrow(dataIndex), Single)
 
@@ -1115,7 +1115,7 @@ Public Class clsHighField
                 ' set, Bias / RES replaces Bias. A zero RES or Bias gives 0.
                 drr = dr / 1000
                 If (RES <> 0 And Bias <> 0) Then
-                    If (CType(qst.CurPreampParameters.FeatureVectorL, Long) And 1) > 0 Then
+                    If (qst.CurPreampParameters.FeatureVectorL And 1) > 0 Then
                         drr = 100 * (drr / (Bias / RES)) / RES
                     Else
                         drr = 100 * (drr / Bias) / RES

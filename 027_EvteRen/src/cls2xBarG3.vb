@@ -261,9 +261,7 @@ Imports EvteRen.clsR16XCS
             End Property
             Public Overrides ReadOnly Property BiasRanges As String()
                 Get
-                    Dim VSelect As String() = New String(3) {"50", "20", "5", "2"}
-
-                    Return VSelect
+                    Return New String(3) {"50", "20", "5", "2"}
                 End Get
             End Property
             Public Overrides Function ReadResistance(ByVal numAvg As UShort, ByVal subChan As Byte) As Double
@@ -286,9 +284,9 @@ Imports EvteRen.clsR16XCS
                     ' left as it was, but the range is still selected below.
                     Select Case Ptr2xBar.SliderType
                         Case 0
-                            Ptr2xBar.MuxAddr = 84
+                            Ptr2xBar.MuxAddr = MUXCOMBO.rddown
                         Case 1
-                            Ptr2xBar.MuxAddr = 50
+                            Ptr2xBar.MuxAddr = MUXCOMBO.rdup
                         Case Else
                     End Select
                 End If
@@ -373,9 +371,9 @@ Imports EvteRen.clsR16XCS
                 Else
                     Select Case Ptr2xBar.SliderType
                         Case 0
-                            Ptr2xBar.MuxAddr = 84
+                            Ptr2xBar.MuxAddr = MUXCOMBO.rddown
                         Case 1
-                            Ptr2xBar.MuxAddr = 50
+                            Ptr2xBar.MuxAddr = MUXCOMBO.rdup
                         Case Else
                     End Select
                 End If

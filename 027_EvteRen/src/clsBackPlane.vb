@@ -135,7 +135,7 @@ Public Class clsBackPlane
 
             ' Any value other than the first board ID, including an empty or failed read, selects
             ' board type 1.
-            If EEI2C.EEGetReadField(0) = BRDIDs(0, 0) Then
+            If EEI2C.EEGetReadField(EEBRDFLDS.BRDID) = BRDIDs(0, 0) Then
                 BoardType = 0
             Else
                 BoardType = 1
@@ -162,7 +162,7 @@ Public Class clsBackPlane
         End Try
     End Sub
     Public Function SerialNumber() As String
-        SerialNumber = EEI2C.EEGetField(2)
+        SerialNumber = EEI2C.EEGetField(EEBRDFLDS.BRDSN)
     End Function
     Public Overrides Sub ShutDownDevice()
         Try
@@ -175,7 +175,7 @@ Public Class clsBackPlane
 
     Public Overrides ReadOnly Property FABNum As String
         Get
-            FABNum = EEI2C.EEGetField(0)
+            FABNum = EEI2C.EEGetField(EEBRDFLDS.BRDID)
         End Get
     End Property
 
@@ -188,7 +188,7 @@ Public Class clsBackPlane
         ' constructor.
         ReDim tmp(ADCData.Count - 1)
         Try
-            objIF.GetRegBlock(CUShort(&HF2F0US), tmp, 1S)
+            objIF.GetRegBlock(&HF2F0US, tmp, 1S)
             For iVal As Integer = 0 To UBound(tmp)
                 With ADCData(iVal)
                     .HexVal = "0x" & tmp(iVal).ToString("X4")

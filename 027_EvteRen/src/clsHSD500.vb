@@ -169,7 +169,7 @@ Partial Public Class clsHSD500
     Public Sub SetTestModeSamples(ByVal ParamArray Subsets() As UInt16)
         If UBound(Subsets) < 4 Then
             ' Sample 0 goes to bits 9..0, leaving the test-control bits untouched.
-            SetRegB(54, 1023, CUShort(Subsets(0) And 1023))
+            SetRegB(TST_GEN_CTRL_PRT.Addr, TST_GEN_CTRL_PRT.SMPL0_TST_LEV, CUShort(Subsets(0) And 1023))
             Dim vdata As UShort
             If (Subsets(1) And 512) > 0 Then
                 vdata = &H8000US
@@ -178,18 +178,18 @@ Partial Public Class clsHSD500
             End If
             ' Sample 1 bits 8..0 go to bits 14..6 and bit 9 goes to bit 15. Example: 682 (0x2AA)
             ' writes 0xAA80.
-            SetRegB(57, 65472, ((Subsets(1) And 511) * 64US) Or vdata)
+            SetRegB(TST_LEV12_PRT.Addr, TST_LEV12_PRT.SMPL1_TST_LEV, ((Subsets(1) And 511) * 64US) Or vdata)
             ' Sample 2 is split: bits 9..4 go to 0x39 bits 5..0 here, then bits 2..0 go to 0x3A
             ' bits 14..12 and bit 3 to bit 15 below.
-            SetRegB(57, 63, (CUShort(Subsets(2) And &H3F0US) \ 16US))
+            SetRegB(TST_LEV12_PRT.Addr, TST_LEV12_PRT.SMPL2_TST_LEV, ((Subsets(2) And &H3F0US) \ 16US))
             If (Subsets(2) And 8) > 0 Then
                 vdata = &H8000US
             Else
                 vdata = 0
             End If
-            SetRegB(58, 61440, ((Subsets(2) And 7) * 4096US) Or vdata)
+            SetRegB(TST_LEV23_PRT.Addr, TST_LEV23_PRT.SMPL2_TST_LEV2, ((Subsets(2) And 7) * 4096US) Or vdata)
             ' Sample 3 goes to bits 11..2, leaving the hold-write bits 1..0 untouched.
-            SetRegB(58, 4092, CUShort((Subsets(3) And 1023US) * 4UI))
+            SetRegB(TST_LEV23_PRT.Addr, TST_LEV23_PRT.SMPL3_TST_LEV, CUShort((Subsets(3) And 1023US) * 4UI))
         End If
     End Sub
 
@@ -537,7 +537,7 @@ Partial Public Class clsHSD500
                 Me.OperMode = POPOPERMODE.SINGLELONGBURST
                 ' Sets the TST_GEN_CTRL field to 1 for the ramp step. The DC level step uses 3,
                 ' and both steps clear the field to 0 afterwards.
-                Me.SetRegB(54, 61440, &H1000S)
+                Me.SetRegB(TST_GEN_CTRL_PRT.Addr, TST_GEN_CTRL_PRT.TST_GEN_CTRL, &H1000S)
                 modMain.QST.SynthBoardParameters.GenerateRunSeqNewTSafe(PopK)
                 modMain.QST.SynthBoardParameters.RunSequence(1)
                 HDelayus(modMain.QST.SynthBoardParameters.SequenceTime_uS + 1000)
@@ -562,7 +562,7 @@ Partial Public Class clsHSD500
                         End If
                     Next Index
                 End If
-                Me.SetRegB(54, 61440, 0)
+                Me.SetRegB(TST_GEN_CTRL_PRT.Addr, TST_GEN_CTRL_PRT.TST_GEN_CTRL, 0)
             End If
             objIF.UpdateUserProgress(80)
             'DC level test
@@ -573,7 +573,7 @@ Partial Public Class clsHSD500
                 ' alternate -171 and 170 in every group of four.
                 Me.SetTestModeSamples(341US, 682US, 341US, 682US)
                 Me.OperMode = POPOPERMODE.SINGLELONGBURST
-                Me.SetRegB(54, 61440, &H3000S)
+                Me.SetRegB(TST_GEN_CTRL_PRT.Addr, TST_GEN_CTRL_PRT.TST_GEN_CTRL, &H3000S)
                 modMain.QST.SynthBoardParameters.GenerateRunSeqNewTSafe(PopK)
                 modMain.QST.SynthBoardParameters.RunSequence(1)
                 HDelayus(modMain.QST.SynthBoardParameters.SequenceTime_uS + 1000)
@@ -606,7 +606,7 @@ Partial Public Class clsHSD500
                         Next
                     End If
                 End If
-                Me.SetRegB(54, 61440, 0)
+                Me.SetRegB(TST_GEN_CTRL_PRT.Addr, TST_GEN_CTRL_PRT.TST_GEN_CTRL, 0)
             End If
             objIF.UpdateUserProgress(90)
             '*****************************************************************************
@@ -626,7 +626,7 @@ Partial Public Class clsHSD500
                 ' Mask 0xF800 covers TST_GEN_CTRL and TST_AMP_QUAL_BIT. 14336 (0x3800) sets field
                 ' 3 plus the amp-qual override. It is written after the sequence is built and
                 ' before it runs.
-                Me.SetRegB(54, 63488, 14336)
+                Me.SetRegB(TST_GEN_CTRL_PRT.Addr, 63488, 14336)
                 modMain.QST.SynthBoardParameters.RunSequence(1)
                 HDelayus(modMain.QST.SynthBoardParameters.SequenceTime_uS + 1000)
                 If Not Me.CaptureStats(qualsarray, True) Then
@@ -655,7 +655,7 @@ Partial Public Class clsHSD500
                         DoProceed = False
                     End If
                 End If
-                Me.SetRegB(54, 63488, 0US)
+                Me.SetRegB(TST_GEN_CTRL_PRT.Addr, 63488, 0US)
                 Me.UpdateStatOffsReg()
             End If
 
@@ -708,7 +708,7 @@ Partial Public Class clsHSD500
     ''' </summary>
     Public Sub SetPage(ByVal Addr As UInt16)
         Dim newpage As UInt16
-        newpage = CUShort(Addr And &HF0US) >> 4
+        newpage = (Addr And &HF0US) >> 4
         If (Pop2RegImg(PageAddr) And PageMask) <> newpage Then
             Me.SetRegB(PageAddr, PageMask, newpage)
             Pop2RegImg(PageAddr) = (Pop2RegImg(PageAddr) And Not (PageMask)) Or (newpage And PageMask)
@@ -734,7 +734,7 @@ Partial Public Class clsHSD500
             Me.SetPage(RegAddr)
         End If
         ' Only the low nibble reaches the bus; the page register already holds the high nibble.
-        Me.objIF.SetRegWord(CUShort(Me.mvarBaseAddr + (RegAddr And PageMask)), wordtoWrite)
+        Me.objIF.SetRegWord(Me.mvarBaseAddr + (RegAddr And PageMask), wordtoWrite)
         If Not (Me.NotifyCOMM Is Nothing) Then
             Me.NotifyCOMM.Invoke("SetRegister", RegAddr, wordtoWrite)
         End If
@@ -756,7 +756,7 @@ Partial Public Class clsHSD500
         If RegAddr <> PageAddr Then 'Special case
             Me.SetPage(RegAddr)
         End If
-        wordRead = Me.objIF.GetRegWord(CUShort(Me.mvarBaseAddr + (RegAddr And PageMask)))
+        wordRead = Me.objIF.GetRegWord(Me.mvarBaseAddr + (RegAddr And PageMask))
         If Not (Me.NotifyCOMM Is Nothing) Then
             Me.NotifyCOMM.Invoke("GetRegister", RegAddr, wordRead)
         End If
@@ -921,8 +921,8 @@ Partial Public Class clsHSD500
                 Else
                     Exit Property
                 End If
-                ReDim w(System.Math.Abs(CShort(Value - Me.mvarCLKDelay)))
-                For i = 1 To System.Math.Abs(CShort(Value - Me.mvarCLKDelay))
+                ReDim w(System.Math.Abs(Value - Me.mvarCLKDelay))
+                For i = 1 To System.Math.Abs(Value - Me.mvarCLKDelay)
                     Me.SetRegB(DataCtrl_Prt.Addr, DataCtrl_Prt.DLY_INCR_EN, DataCtrl_Prt.DLY_INCR_EN)
                 Next
                 Me.SetRegB(DataCtrl_Prt.Addr, DataCtrl_Prt.DLY_INCR_EN, 0)
@@ -1098,7 +1098,7 @@ Partial Public Class clsHSD500
                 adcBase = -1
             End If
             Me.SetPage(Stat_RB.Addr)
-            Me.objIF.GetRegBlockSpecial(CUShort(Me.mvarBaseAddr + Stat_RB.Addr), buf, readSize, 30, extTrig)
+            Me.objIF.GetRegBlockSpecial(Me.mvarBaseAddr + Stat_RB.Addr, buf, readSize, 30, extTrig)
             Me.ResetPage()
             ' Walks back to the last pair of words that both have bit 15 clear and drops
             ' everything after it. With no such pair, or fewer than two words, ndx ends at 0 and
@@ -1327,21 +1327,21 @@ Partial Public Class clsHSD500
             If Not ((Short.Parse(Me.EE.EEGetField(eeFields.PopcornMode)) And 16) <> 0) Then
                 Select Case Value
                     Case POPOPERMODE.COUNTMODE
-                        Me.SetRegB(13, 4, 0)
-                        Me.SetRegB(13, 1, 0)
-                        Me.SetRegB(13, 2, 0)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.MULTLSHORTBURSTQUAL, 0)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.SINGLONGBURST, 0)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.SINGLONGBURSTQUAL, 0)
                     Case POPOPERMODE.MULTIPLESHORTBURSTQUAL
-                        Me.SetRegB(13, 4, 4)
-                        Me.SetRegB(13, 1, 0)
-                        Me.SetRegB(13, 2, 0)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.MULTLSHORTBURSTQUAL, ALTERACONTROL.MULTLSHORTBURSTQUAL)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.SINGLONGBURST, 0)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.SINGLONGBURSTQUAL, 0)
                     Case POPOPERMODE.SINGLELONGBURST
-                        Me.SetRegB(13, 4, 0)
-                        Me.SetRegB(13, 1, 1)
-                        Me.SetRegB(13, 2, 0)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.MULTLSHORTBURSTQUAL, 0)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.SINGLONGBURST, ALTERACONTROL.SINGLONGBURST)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.SINGLONGBURSTQUAL, 0)
                     Case POPOPERMODE.SINGLELONGBURSTQUAL
-                        Me.SetRegB(13, 4, 0)
-                        Me.SetRegB(13, 1, 0)
-                        Me.SetRegB(13, 2, 2)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.MULTLSHORTBURSTQUAL, 0)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.SINGLONGBURST, 0)
+                        Me.SetRegB(POPREGADDR.ALTCONTROL, ALTERACONTROL.SINGLONGBURSTQUAL, ALTERACONTROL.SINGLONGBURSTQUAL)
                 End Select
                 Me.mvarOperMode = Value
             End If
@@ -1548,7 +1548,7 @@ Partial Public Class clsHSD500
                 ' Reorders the 12-bit code into the register layout: bits 11..4 go to bits 7..0,
                 ' bits 2..0 to bits 14..12, and bit 3 (next line) to bit 15. Example: 0xFFF
                 ' becomes 0xF0FF and 0x800 becomes 0x0080.
-                datatowrite = CUShort((datatowrite And &HFF0US) >> 4) Or CUShort((datatowrite And 7US) * &H1000S)
+                datatowrite = ((datatowrite And &HFF0US) >> 4) Or CUShort((datatowrite And 7US) * &H1000S)
                 If (Value And &H8S) <> 0 Then datatowrite = datatowrite Or &H8000US
                 ' DacNUM lands in bits 9..8 (SPI_Sel), and the mask spares bits 11..10. The offset
                 ' DAC (2) set to 0x800 writes 0x0280.
@@ -1662,7 +1662,7 @@ Partial Public Class clsHSD500
             ExtTriggerRead = False
             icount = 0
 
-            Me.objIF.GetRegBlockSpecial(CUShort(Me.mvarBaseAddr + POPREGADDR.FIFODATA), buf, Me.BuffSize, 30, ExtTriggerRead)
+            Me.objIF.GetRegBlockSpecial(Me.mvarBaseAddr + POPREGADDR.FIFODATA, buf, Me.BuffSize, 30, ExtTriggerRead)
             ReDim Preserve yvals(CInt(UBound(yvals) + UBound(buf) * 1.5))
             ReDim Preserve xvals(CInt(UBound(yvals) + UBound(buf) * 1.5))
             For counter = 0 To UBound(buf) - 4 Step 4
@@ -1752,7 +1752,7 @@ Partial Public Class clsHSD500
 
             itest = False
             icount = 0
-            Me.objIF.GetRegBlockSpecial(CUShort(Me.mvarBaseAddr + POPREGADDR.FIFODRCT), buf, Me.BuffSize, 30, itest)
+            Me.objIF.GetRegBlockSpecial(Me.mvarBaseAddr + POPREGADDR.FIFODRCT, buf, Me.BuffSize, 30, itest)
             ReDim Preserve yvals(CInt(UBound(yvals) + UBound(buf) * 1.5))
             ReDim Preserve xvals(CInt(UBound(yvals) + UBound(buf) * 1.5))
             For counter = 0 To UBound(buf) - 1
@@ -1858,7 +1858,7 @@ Partial Public Class clsHSD500
         Dim digitizePulse As Boolean
         Dim Swr As System.IO.StreamWriter = Nothing
         Dim pause As Single
-        Dim tmp2 As Int32
+        Dim schRevCode As Int32
         Dim k As Short
         Dim fixedSize As Boolean
         Dim fValues(5) As Single
@@ -1888,10 +1888,10 @@ Partial Public Class clsHSD500
                 cnvScale = 1
             Else
                 gainnum = 1000000
-                tmp2 = Asc(GetSchRev(Me.EE.EEGetField(eeFields.BoardRev)))
+                schRevCode = Asc(GetSchRev(Me.EE.EEGetField(eeFields.BoardRev)))
                 ' Boards whose schematic-revision character code is 76 to 80 get a negated scale,
                 ' which inverts the waveform.
-                If tmp2 >= 76 And tmp2 < 81 Then
+                If schRevCode >= 76 And schRevCode < 81 Then
                     gainnum = -1 * gainnum
                 End If
                 ' Output = (volts + offset) / DigampFactor, that is volts × 1e6 / total gain.
@@ -1923,7 +1923,7 @@ Partial Public Class clsHSD500
             ' giving 3180.
             ExactSize = CInt(Int(delaydur / pause) * Math.Abs(CShort(digitizePulse)) + Int(readdelay / pause) - 1.5 * testStartSpace)
             ExactSize = 6 * (ExactSize \ 6)
-            Me.objIF.GetRegBlockSpecial(CUShort(Me.mvarBaseAddr + POPREGADDR.FIFODATA), vData, Me.BuffSize, 30, ExtTriggerRead)
+            Me.objIF.GetRegBlockSpecial(Me.mvarBaseAddr + POPREGADDR.FIFODATA, vData, Me.BuffSize, 30, ExtTriggerRead)
 
             i = 0
             ' newvec shrinks to the shortest record seen, in samples. 67500 only stands until a
@@ -2102,7 +2102,7 @@ Buffer_Full2:
         Dim gainnum As Single
         Dim digitizepulse As Boolean
         Dim Swr As System.IO.StreamWriter = Nothing
-        Dim tmp2 As Int32
+        Dim schRevCode As Int32
         Dim k As Short
         Dim fValues(5) As Single
         Dim datasampellimit As Single
@@ -2127,8 +2127,8 @@ Buffer_Full2:
                 cnvScale = 1
             Else
                 gainnum = 1000000
-                tmp2 = Asc(GetSchRev(Me.EE.EEGetField(eeFields.BoardRev)))
-                If tmp2 >= 76 And tmp2 < 81 Then
+                schRevCode = Asc(GetSchRev(Me.EE.EEGetField(eeFields.BoardRev)))
+                If schRevCode >= 76 And schRevCode < 81 Then
                     gainnum = -1 * gainnum
                 End If
                 DigampFactor = CSng(Me.GetChannelGain() * Math.Abs(Me.GetDigAmpFactor()) * Me.PreampRdxRdyGain / gainnum)
@@ -2161,7 +2161,7 @@ Buffer_Full2:
             ' Rounds up to the next multiple of 6, even when the value already is one: 3182 gives
             ' 3186, and 3180 also gives 3186.
             numpoints = 6 * (numpoints \ 6 + 1)
-            Me.objIF.GetRegBlockSpecial(CUShort(Me.mvarBaseAddr + POPREGADDR.FIFODATA), vData, Me.BuffSize, 30, ExtTriggerRead)
+            Me.objIF.GetRegBlockSpecial(Me.mvarBaseAddr + POPREGADDR.FIFODATA, vData, Me.BuffSize, 30, ExtTriggerRead)
         Catch ex As Exception
             ExceptionHandler(ex, ErrModId, "CapturePopcorn ")
         End Try
@@ -2336,8 +2336,8 @@ Buffer_Full2:
 
             gainnum = 1 * 10 ^ 6
 
-            Dim tmp2 As Int32 = Asc(GetSchRev(Me.EE.EEGetField(eeFields.BoardRev)))
-            If tmp2 >= 76 And tmp2 <= 81 Then
+            Dim schRevCode As Int32 = Asc(GetSchRev(Me.EE.EEGetField(eeFields.BoardRev)))
+            If schRevCode >= 76 And schRevCode <= 81 Then
                 gainnum = -1 * gainnum
             End If
 
@@ -2358,7 +2358,7 @@ Buffer_Full2:
             ' Example at 160 MHz with usec 10 and 12 skip words: 1600 - 18 = 1582, giving 1578.
             ExactSize = CInt(Int(usec / pause) - 1.5 * skipwords)
             ExactSize = Int(ExactSize \ 6) * 6
-            Me.objIF.GetRegBlockSpecial(CUShort(Me.mvarBaseAddr + POPREGADDR.FIFODATA), buf, Me.BuffSize, 30, ExtTriggerRead)
+            Me.objIF.GetRegBlockSpecial(Me.mvarBaseAddr + POPREGADDR.FIFODATA, buf, Me.BuffSize, 30, ExtTriggerRead)
 
             ReDim yvals(CInt(UBound(yvals) + UBound(buf) * 1.5))
             ReDim xvals(CInt(UBound(yvals) + UBound(buf) * 1.5))
@@ -2373,8 +2373,8 @@ Buffer_Full2:
                     'Event header: time stamp and channel information
                     sdlEvents = True
                     IndexDir = 0
-                    val0 = CUShort(buf(counter) And &H7FFFUS)
-                    val1 = CUShort(buf(counter + 1) And &H1FUS)
+                    val0 = buf(counter) And &H7FFFUS
+                    val1 = buf(counter + 1) And &H1FUS
                     valuu = (val0 >> 4) Or (val1 << 11)
                     start = start + 1
                     ReDim Preserve events(1, start)
@@ -2484,7 +2484,7 @@ Buffer_Full:
             ExactSize = CInt(Int(tst.DelayDuration / pause) + Int(tst.ReadDuration / pause) - skipwords - aSkipWords)
             ExactSize = Int(ExactSize \ 2) * 2
 
-            Me.objIF.GetRegBlockSpecial(CUShort(Me.mvarBaseAddr + POPREGADDR.FIFODRCT), buf, Me.BuffSize, 30, ExtTriggerRead)
+            Me.objIF.GetRegBlockSpecial(Me.mvarBaseAddr + POPREGADDR.FIFODRCT, buf, Me.BuffSize, 30, ExtTriggerRead)
 
             ReDim yvals(CInt(UBound(yvals) + UBound(buf) * 1.5))
             ReDim xvals(CInt(UBound(yvals) + UBound(buf) * 1.5))
@@ -2495,7 +2495,7 @@ Buffer_Full:
                 If (buf(counter) And &H8000US) <> 0 And Not sdlEvents Then
                     sdlEvents = True
                     IndexDir = 0
-                    valu = CUShort(buf(counter) And &H7FFFUS)
+                    valu = buf(counter) And &H7FFFUS
                     ' events(0, n) is only the header's bits 14..4 (11 bits), unlike the FIFODATA
                     ' decoders.
                     val0 = valu >> 4
@@ -2693,13 +2693,13 @@ Buffer_Full:
             Me.HSDEE.EEReceive()
 
             ' The board counts as present only if field 0 reads "POPCORN" and the read succeeded.
-            If Me.EE.EEGetReadField(0) = Me.BRDIDs(0, 0) And Me.EE.Initialized = EEPROM.EEINIT.SUCCESS Then
+            If Me.EE.EEGetReadField(eeFields.BOARDID) = Me.BRDIDs(0, 0) And Me.EE.Initialized = EEPROM.EEINIT.SUCCESS Then
                 ' Copies the read image so later writes keep the stored fields.
                 Me.EE.EEImageCopyReadToWrite()
                 ' Must come before AlteraLoad, which returns at once while mvarPresent is False.
                 Me.mvarPresent = True
                 Me.AlteraLoad()
-                objIF.UpdateUserStatus(Me.BRDIDs(0, 1) & " was detected [" & Me.EE.EEGetReadField(0) & "]")  'Update user
+                objIF.UpdateUserStatus(Me.BRDIDs(0, 1) & " was detected [" & Me.EE.EEGetReadField(eeFields.BOARDID) & "]")  'Update user
 
                 ' 0 is DELAYNONE, which sets both CLAMPDEL bits.
                 Me.ClampDelay = 0

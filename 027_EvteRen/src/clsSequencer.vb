@@ -171,7 +171,7 @@ Partial Public Class clsSequencer
             lFabrev = ParseNext(tmp, delim)
             ' The card counts as present only when the EEPROM read succeeded and its first field
             ' matches the board ID in BRDIDs(0, 0).
-            If EEI2C.Initialized = EEPROM.EEINIT.SUCCESS And EEI2C.EEGetReadField(0) = BRDIDs(0, 0) Then
+            If EEI2C.Initialized = EEPROM.EEINIT.SUCCESS And EEI2C.EEGetReadField(EEBRDFLDS.BRDID) = BRDIDs(0, 0) Then
                 'card was present try to read eeprom.
                 EEI2C.EEImageCopyReadToWrite()
                 mvarPresent = True
@@ -261,7 +261,7 @@ Partial Public Class clsSequencer
 
     Public Overrides ReadOnly Property FABNum() As String
         Get
-            Return EEI2C.EEGetField(0)
+            Return EEI2C.EEGetField(EEBRDFLDS.BRDID)
         End Get
     End Property
     Public Overrides ReadOnly Property FABRev() As String
@@ -325,11 +325,11 @@ Partial Public Class clsSequencer
                         ' The first supported type that claims the ID wins, so the order in
                         ' InitSupportedDeviceList matters. A matching type that is not a clsSeqDT
                         ' makes CType throw, and that ends discovery.
-                        Dim tmp2 As clsSeqDT = CType(Activator.CreateInstance(AvailDevs(j).GetType()), clsSeqDT)
-                        tmp2.ParentDev = Me
-                        tmp2.Initialize(objIF, CShort(i))
-                        devCol.Add(tmp2)
-                        tmp2.DiscoverDevices(devCol)
+                        Dim seqCard As clsSeqDT = CType(Activator.CreateInstance(AvailDevs(j).GetType()), clsSeqDT)
+                        seqCard.ParentDev = Me
+                        seqCard.Initialize(objIF, CShort(i))
+                        devCol.Add(seqCard)
+                        seqCard.DiscoverDevices(devCol)
                         Exit For
                     End If
                 Next

@@ -122,7 +122,7 @@ Friend Class frmHSD500
 
             ' Field 16 is set to 1 before any sweep. It receives the measured rate/amp ratio later
             ' on.
-            DeviceObj.EE.EESetField(16, "1")
+            DeviceObj.EE.EESetField(clsHSD500.eeFields.RateThrAmpThrGainFctr, "1")
             ' Index 1 is the "HIGH" entry of cmbGain.
             DeviceObj.GainSelect = 1
 
@@ -148,7 +148,7 @@ Friend Class frmHSD500
             grfdata.PeData.Points = 300
             ' Sweep thresholds are in device units divided by v2. For example, a PreampRdxRdyGain
             ' of 2,000,000 gives v2 = 2, so a device threshold of 100 appears as 50.
-            Dim v2 = CSng(DeviceObj.PreampRdxRdyGain / 1000000)
+            Dim v2 = DeviceObj.PreampRdxRdyGain / 1000000
 
             QST.SynthBoardParameters.GenerateRunSeqNew(popt)
             grfdata.PeData.X(0, 0) = 0
@@ -180,7 +180,7 @@ Friend Class frmHSD500
                 DeviceObj.GetRateThresholdResolution, False, "Rate Fine Sweep", mc)
             If rateth = 0 Then Exit Sub
             ' Stores the ratio with 8 decimals. For example, rateth 12 and ampth 10 store 1.2.
-            DeviceObj.EE.EESetField(16, FormatEENum((rateth / ampth), 8))
+            DeviceObj.EE.EESetField(clsHSD500.eeFields.RateThrAmpThrGainFctr, FormatEENum((rateth / ampth), 8))
             DeviceObj.EE.EESend()
             ' Cleared so the verify rate sweep computes its own target. The verify amp sweep then
             ' reuses that target through mc.
@@ -198,7 +198,7 @@ Friend Class frmHSD500
                 DeviceObj.GetAmpThresholdResolution, True, "Verify Amp Fine Sweep", mc)
 
             lstComMonitor.Items.Insert(0, "")
-            lstComMonitor.Items.Insert(0, "Rate/Amp gain factor = " & DeviceObj.EE.EEGetField(16))
+            lstComMonitor.Items.Insert(0, "Rate/Amp gain factor = " & DeviceObj.EE.EEGetField(clsHSD500.eeFields.RateThrAmpThrGainFctr))
             ' For example, rt = 98 and ver = 100 give a Delta of 2%.
             lstComMonitor.Items.Insert(0, "Delta (%) = " & Math.Round(100 * (1 - rt / ver), 2))
 
@@ -223,7 +223,7 @@ Friend Class frmHSD500
 
         ThrSweep = 0
         Dim PcMatchPercent As Single = (Val(txtMatchCountPercent.Text) * 0.01)
-        v2 = CSng(DeviceObj.PreampRdxRdyGain / 1000000)
+        v2 = DeviceObj.PreampRdxRdyGain / 1000000
         ' The array gets (To-From)/Inc + 1 points. For example, 0 to 50 in steps of 1 gives 51
         ' points.
         ReDim yvals(CInt((ThrTo - ThrFrom) / ThrInc))

@@ -406,10 +406,10 @@ Partial Public Class clsAngleIBias
                 ' setting is put back afterwards.
                 SkipHPSave = qstHW.SkipAutoLoGainCal
                 qstHW.SkipAutoLoGainCal = True
-                If qstHW.TesterConfig <> 1 Then
+                If qstHW.TesterConfig <> CONFIGHSA Then
                     ' On configs other than 1 without a pin mux, channel 2 is forced so both
                     ' boxcar voltages are read during the sweep.
-                    If Not qst.Barx2G3Parameters.PinMuxPresent Then qstHW.MRChannel = 2
+                    If Not qst.Barx2G3Parameters.PinMuxPresent Then qstHW.MRChannel = MR1MR2
                 End If
 
                 'Add main loop over dataRows
@@ -425,7 +425,7 @@ Partial Public Class clsAngleIBias
                         If Index > 0 Then
                             DE = IIf(algStep.FieldAngles(0, Index) > algStep.FieldAngles(0, Index - 1), OvrsAngle_deg, -OvrsAngle_deg)
                         Else
-                            DE = IIf(_CoarseInc > 0, CSng(OvrsAngle_deg), -OvrsAngle_deg)
+                            DE = IIf(_CoarseInc > 0, OvrsAngle_deg, -OvrsAngle_deg)
                         End If
                         If FSPresent Then FieldSplit.SetFieldAngle(algStep.FieldAngles(0, Index) + DE, algStep.FieldAngles(1, Index))
                     End If
@@ -549,10 +549,10 @@ Partial Public Class clsAngleIBias
     Private Sub CalcTransferNew(ByVal rslt As ResultNet, ByRef fBuf() As Double, ByVal tv As clsTempVar)
         'CALCULATE THE FOLLOWING PARAMETERS--DATA IS IN UNPACKED Tc IN ARRAYS FIELDVAL AND VOLTVAL
         Dim Index, Index2, axesBounds As Integer
-        Dim FrAmpMin, FrAmpMax, DRR, drrMin, DrPkPos, hcD, hmax As Double
-        Dim PkpKAmp, MeanAmp, origin, PkPkAsymmetry, PositiveEr, asymDenom As Double
+        Dim FrAmpMin, FrAmpMax, DRR, drrMin, bjVal, hystPct, hmax As Double
+        Dim PkpKAmp, MeanAmp, origin, PkPkAsymmetry, bjPct, asymDenom As Double
         Dim MaxHcInd, idxArR As Integer
-        Dim HmaxLoc, FR2, jumpVal, drPkMax As Double
+        Dim HmaxLoc, bjField, jumpVal, drPkMax As Double
         Dim cat(), up(), down(), absXYArray(), diffArray(), jumpAbs(), VoltJump() As Double
         Dim FieldVals(), voltVal() As Double
         Dim val1, val2 As Double
@@ -646,11 +646,11 @@ Partial Public Class clsAngleIBias
                     Sigma += Math.Abs(diffArray(Index2)) * (cat(Index2) - cat(Index2 - 1))
                 Next
                 If Sigma <> 0 Then
-                    hcD = area / Sigma * 100
+                    hystPct = area / Sigma * 100
                 Else
-                    hcD = 0.0!
+                    hystPct = 0.0!
                 End If
-                ResultDefs.AddNativeResult(rslt, myNV.HystPerc, CStr(Math.Round(hcD, 3)), myCycle)
+                ResultDefs.AddNativeResult(rslt, myNV.HystPerc, CStr(Math.Round(hystPct, 3)), myCycle)
 
             End If
 
@@ -686,18 +686,18 @@ Partial Public Class clsAngleIBias
                 Next
                 jumpAbs = gFrCW.AbsArray(VoltJump)
                 gFrCW.MaxMin1D(jumpAbs, drPkMax, idxArR, 0, 0, 0, -1)
-                DrPkPos = drPkMax
-                FR2 = FieldVals(idxArR)
+                bjVal = drPkMax
+                bjField = FieldVals(idxArR)
                 If PkpKAmp > 0 Then
                     ' The jump is given as a percentage of peak-to-peak, and as 0 when
                     ' peak-to-peak is not positive.
-                    PositiveEr = DrPkPos * 100 / PkpKAmp
+                    bjPct = bjVal * 100 / PkpKAmp
                 Else
-                    PositiveEr = 0.0!
+                    bjPct = 0.0!
                 End If
-                ResultDefs.AddNativeResult(rslt, myNV.BJump, CStr(Math.Round(DrPkPos, 3)), myCycle)
-                ResultDefs.AddNativeResult(rslt, myNV.BJumpPerc, CStr(Math.Round(PositiveEr, 3)), myCycle)
-                ResultDefs.AddNativeResult(rslt, myNV.BJumpAt, CStr(Math.Round(FR2, 3)), myCycle)
+                ResultDefs.AddNativeResult(rslt, myNV.BJump, CStr(Math.Round(bjVal, 3)), myCycle)
+                ResultDefs.AddNativeResult(rslt, myNV.BJumpPerc, CStr(Math.Round(bjPct, 3)), myCycle)
+                ResultDefs.AddNativeResult(rslt, myNV.BJumpAt, CStr(Math.Round(bjField, 3)), myCycle)
 
             End If
 

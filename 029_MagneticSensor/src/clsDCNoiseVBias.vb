@@ -254,7 +254,7 @@ Public Class clsDCNoiseVBias
         If chan = 2 Then
             qst.QSTHardware.TCSplitSelectInput(False)
             mc = qst.QSTHardware.MRChannel
-            qst.QSTHardware.MRChannel = 2
+            qst.QSTHardware.MRChannel = MR1MR2
 
             qst.QSTHardware.HReadADCRet(10, 0, MRIV(0), MRIV(1))
             MRIV(0) = MRIV(0) / q.DCVGain(0) - barxg3.DCVOffset(0) / 1000 - 0.001F * qst.Barx2G3Parameters.ISOAmpOffset(0)
@@ -751,7 +751,7 @@ Public Class clsDCNoiseVBias
         Dim SelSen0 As Short, SelSen1 As Short
         Dim lSampleCount As Short
         Dim Amps(1) As Double
-        Dim akFlag As Boolean
+        Dim savedSkipField As Boolean
         Dim ISOPAmuxAddr As Short, ISOPAmsipin As Short, ISOGround As Short
         Dim currMRChan As Short, PreviousMRChan As Short
         Dim isWriter As Boolean
@@ -788,7 +788,7 @@ Public Class clsDCNoiseVBias
             ' Gain-variation correction needs both channels captured in single-channel mode, and
             ' is turned off for tester config 1.
             VariationGainCorr = (qst.QuasiParameters.CaptureBothChannels And qst.Hardware.DualChanMode = False)
-            If qst.SystemParameters.TesterConfig = 1 Then VariationGainCorr = False
+            If qst.SystemParameters.TesterConfig = CONFIGHSA Then VariationGainCorr = False
 
             If qst.Hardware.DualChanMode = False Then
                 BaseAmpNotChan = 0
@@ -803,13 +803,13 @@ Public Class clsDCNoiseVBias
                     Case eMRChan.CH0
                         If Not qst.Barx2G3Parameters.ChannelEnabled(0) Then Throw New Exception _
                             ("Cannot run on CH0 because the channel is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
-                        qst.QSTHardware.MRChannel = 0
+                        qst.QSTHardware.MRChannel = MR1
                     Case eMRChan.CH1
                         If Not qst.Barx2G3Parameters.ChannelEnabled(1) Then
                             Throw New Exception _
                             ("Cannot run on CH1 because the channel is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
                         End If
-                        qst.QSTHardware.MRChannel = 1
+                        qst.QSTHardware.MRChannel = MR2
                     Case eMRChan.Selected
                 End Select
 
@@ -899,10 +899,10 @@ Public Class clsDCNoiseVBias
 
                 ' The offset adjust runs with the field step skipped. The flag is put back
                 ' straight after the adjust.
-                akFlag = qst.QSTHardware.SkipFieldinAdjustoffset
+                savedSkipField = qst.QSTHardware.SkipFieldinAdjustoffset
                 qst.QSTHardware.SkipFieldinAdjustoffset = True
                 qst.QSTHardware.AdjustOffsetSmart(2, False)
-                qst.QSTHardware.SkipFieldinAdjustoffset = akFlag
+                qst.QSTHardware.SkipFieldinAdjustoffset = savedSkipField
                 ' This reading is the DC baseline that VBiasRescaleY subtracts from every captured
                 ' sample.
                 qst.QSTHardware.HReadAmpDual(100, Amps(0), Amps(1), (MeasureRange < LowRangeThreshold))
@@ -929,13 +929,13 @@ Public Class clsDCNoiseVBias
             If isWriter Then _Device = Application.eDevices.aux
 
             If Not qst.QSTHardware.DualChanMode Then
-                If (qst.QSTHardware.TesterConfig <> 1) AndAlso (qst.Barx2G3Parameters.PinMuxPresent = False) Then
-                    qst.QSTHardware.MRChannel = 2
+                If (qst.QSTHardware.TesterConfig <> CONFIGHSA) AndAlso (qst.Barx2G3Parameters.PinMuxPresent = False) Then
+                    qst.QSTHardware.MRChannel = MR1MR2
                 End If
 
                 If (qst.Barx2G3Parameters.PinMuxPresent = True) Then
                     If (qst.Barx2G3Parameters.PinMux.State = iPinMuxControl.MuxState.omsDual) Then
-                        qst.QSTHardware.MRChannel = 2
+                        qst.QSTHardware.MRChannel = MR1MR2
                     End If
                 End If
 

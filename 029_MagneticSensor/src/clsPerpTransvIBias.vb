@@ -466,7 +466,7 @@ Public Class clsPerpTransvIBias
 
                     ' Automatic low-gain calibration is held off for the point-by-point loop, and
                     ' the previous setting is put back afterwards.
-                    Dim sk As Boolean = qst.QSTHardware.SkipAutoLoGainCal
+                    Dim savedSkipLoGainCal As Boolean = qst.QSTHardware.SkipAutoLoGainCal
                     qst.QSTHardware.SkipAutoLoGainCal = True
                     For rowIdx As Integer = 0 To algStep.FieldBuf.GetUpperBound(0)
                         algStep.dataRow = rowIdx
@@ -481,7 +481,7 @@ Public Class clsPerpTransvIBias
                     Next rowIdx
 
                     If ssc IsNot Nothing Then ssc.EndTest(SweepID)
-                    qst.QSTHardware.SkipAutoLoGainCal = sk
+                    qst.QSTHardware.SkipAutoLoGainCal = savedSkipLoGainCal
 
 
                 End If 'Not qstHw.DualChanMode then
@@ -615,9 +615,9 @@ Public Class clsPerpTransvIBias
                    ByRef fBuf() As Double,
                    ByVal tv As clsTempVar)
 
-        Dim maxf1, maxf2, maxp1, maxp2, HSlope12, ResVal, ResVal12, CurVal, HO1 As Double
-        Dim s1, v1, maxhyst, BJumpVal, bjPerc As Double
-        Dim DrRmin, DrRavg, RavgVal, MRRes, MeanAmp1, lbias As Double
+        Dim maxHystField, bjField, pkpkAsymPct, hystRatioPct, hystIntegral, ResVal, ResVal12, CurVal, HO1 As Double
+        Dim ampMax, ampMin, maxhyst, BJumpVal, bjPerc As Double
+        Dim drrPct, drrMinPct, drrAvgPct, MRRes, MeanAmp1, lbias As Double
         Dim pkpk As Single
         Dim MaxHystIdx, BJumpIdx, Index, MaxF1Idx As Integer
         Dim AbsZipIdx1, AbsZipIdx2, tmpidx As Integer
@@ -645,12 +645,12 @@ Public Class clsPerpTransvIBias
 
             UTILS.ConvertTC_2Dto1D(fBuf, tv.VoltBuf, rebFBuf, rebVBuf)
 
-            gFrCW.MaxMin1D(rebVBuf, s1, 0, v1, 0, 0, -1)
+            gFrCW.MaxMin1D(rebVBuf, ampMax, 0, ampMin, 0, 0, -1)
 
-            ResultDefs.AddNativeResult(rslt, myNV.Min, CStr(Math.Round(v1, 3)), cyc)
+            ResultDefs.AddNativeResult(rslt, myNV.Min, CStr(Math.Round(ampMin, 3)), cyc)
 
-            ResultDefs.AddNativeResult(rslt, myNV.Max, CStr(Math.Round(s1, 3)), cyc)
-            pkpk = CSng(s1 - v1)
+            ResultDefs.AddNativeResult(rslt, myNV.Max, CStr(Math.Round(ampMax, 3)), cyc)
+            pkpk = CSng(ampMax - ampMin)
 
             ResultDefs.AddNativeResult(rslt, myNV.PkpKAmp, CStr(Math.Round(pkpk, 3)), cyc)
 
@@ -672,18 +672,18 @@ Public Class clsPerpTransvIBias
 
             CurVal = (rebVBuf(AbsZipIdx1) + rebVBuf(AbsZipIdx2)) * 0.5
 
-            If s1 = 0 Then s1 = 0.0000000001
+            If ampMax = 0 Then ampMax = 0.0000000001
             ' Asymmetry compares the distance from CurVal to the max with the distance to the min.
-            ' With s1 = 10, v1 = -6 and CurVal = 0 the result is (10 - 6) / 16 * 100 = 25 %. A
+            ' With ampMax = 10, ampMin = -6 and CurVal = 0 the result is (10 - 6) / 16 * 100 = 25 %. A
             ' flat curve (ResVal12 = 0) leaves it at 0.
-            ResVal12 = Math.Abs(s1 - CurVal) + Math.Abs(v1 - CurVal)
+            ResVal12 = Math.Abs(ampMax - CurVal) + Math.Abs(ampMin - CurVal)
 
             If ResVal12 <> 0 Then
-                maxp1 = ((Math.Abs(s1 - CurVal) - Math.Abs(v1 - CurVal)) _
+                pkpkAsymPct = ((Math.Abs(ampMax - CurVal) - Math.Abs(ampMin - CurVal)) _
                                   / ResVal12) * 100
             End If
 
-            ResultDefs.AddNativeResult(rslt, myNV.PkPkAsym, CStr(Math.Round(maxp1, 3)), cyc)
+            ResultDefs.AddNativeResult(rslt, myNV.PkPkAsym, CStr(Math.Round(pkpkAsymPct, 3)), cyc)
 
             ' This list includes MaxHyst and MaxHystAt because the next block reuses DeltaV2 built
             ' here. Keep both name lists in step, or DeltaV2 is Nothing when that block runs.
@@ -695,17 +695,17 @@ Public Class clsPerpTransvIBias
                 v22 = gFrCW.Reverse1D(gFrCW.Subset1D(rebVBuf, MaxF1Idx + 1, MaxF1Idx + 1))
                 DeltaV2 = gFrCW.SubArray(v21, v22)
                 DeltaV2 = gFrCW.AbsArray(DeltaV2)
-                HSlope12 = 0
+                hystIntegral = 0
 
                 ' Rectangle sum of |forward - reverse| times the field step; index 0 and the last
                 ' point add nothing. The unit is Oe times AmpUnits, which matches the label
                 ' CheckUnits gives Hyst.
                 For Index = 1 To DeltaV2.GetUpperBound(0) - 1
-                    HSlope12 = HSlope12 + DeltaV2(Index) * (a1(Index) - a1(Index - 1))
+                    hystIntegral = hystIntegral + DeltaV2(Index) * (a1(Index) - a1(Index - 1))
                 Next Index
-                ResultDefs.AddNativeResult(rslt, myNV.Hyst, CStr(Math.Round(HSlope12, 3)), cyc)
+                ResultDefs.AddNativeResult(rslt, myNV.Hyst, CStr(Math.Round(hystIntegral, 3)), cyc)
                 arrAvg = gFrCW.AddArray(v21, v22)
-                arrAvg = gFrCW.LinEvArray(arrAvg, 0.5, -v1)
+                arrAvg = gFrCW.LinEvArray(arrAvg, 0.5, -ampMin)
 
                 ResVal = 0
                 For Index = 1 To DeltaV2.GetUpperBound(0) - 1
@@ -713,19 +713,19 @@ Public Class clsPerpTransvIBias
                 Next Index
                 ' Percent of the area under the averaged curve, or 0 when that area is zero.
                 If ResVal <> 0 Then
-                    maxp2 = (HSlope12 / ResVal) * 100
+                    hystRatioPct = (hystIntegral / ResVal) * 100
                 Else
-                    maxp2 = 0
+                    hystRatioPct = 0
                 End If
-                ResultDefs.AddNativeResult(rslt, myNV.HystPerc, CStr(Math.Round(maxp2, 3)), cyc)
+                ResultDefs.AddNativeResult(rslt, myNV.HystPerc, CStr(Math.Round(hystRatioPct, 3)), cyc)
             End If
             If ResultDefs.NativeResultsEnabled(New String() {myNV.MaxHyst, myNV.MaxHystAt}) Then
                 gFrCW.MaxMin1D(DeltaV2, maxhyst, MaxHystIdx, 0, 0, 0, -1)
                 ' MaxHystIdx indexes the forward half, so the field is taken from the forward part
                 ' of rebFBuf.
-                maxf1 = rebFBuf(MaxHystIdx)
+                maxHystField = rebFBuf(MaxHystIdx)
                 ResultDefs.AddNativeResult(rslt, myNV.MaxHyst, maxhyst.ToString("F3"), cyc)
-                ResultDefs.AddNativeResult(rslt, myNV.MaxHystAt, CStr(Math.Round(maxf1, 2)), cyc)
+                ResultDefs.AddNativeResult(rslt, myNV.MaxHystAt, CStr(Math.Round(maxHystField, 2)), cyc)
             End If
 
             If ResultDefs.NativeResultsEnabled(New String() {myNV.BJump, myNV.BJumpAt, myNV.BJumpPerc}) Then
@@ -748,7 +748,7 @@ Public Class clsPerpTransvIBias
 
                 AbsdelV = gFrCW.AbsArray(DeltaV)
                 gFrCW.MaxMin1D(AbsdelV, BJumpVal, BJumpIdx, 0, 0, 0, -1)
-                maxf2 = rebFBuf(BJumpIdx)
+                bjField = rebFBuf(BJumpIdx)
 
                 ' Percent of peak-to-peak. A flat curve reports 0 instead of dividing by zero.
                 If pkpk > 0 Then
@@ -761,10 +761,10 @@ Public Class clsPerpTransvIBias
 
                 ResultDefs.AddNativeResult(rslt, myNV.BJumpPerc, CStr(Math.Round(bjPerc, 3)), cyc)
 
-                ResultDefs.AddNativeResult(rslt, myNV.BJumpAt, CStr(Math.Round(maxf2, 3)), cyc)
+                ResultDefs.AddNativeResult(rslt, myNV.BJumpAt, CStr(Math.Round(bjField, 3)), cyc)
             End If
 
-            If _IBias = 0 Then DrRmin = 0
+            If _IBias = 0 Then drrPct = 0
             ' Zero bias would divide by zero, so 1e-6 and 1e6 stand in to keep the ratios finite.
             If _IBias = 0 Then
                 lbias = 0.000001
@@ -773,34 +773,34 @@ Public Class clsPerpTransvIBias
                 lbias = _IBias
                 MRRes = RemoveBleedOff(1000 * tv.MRV(curchan) / lbias)
             End If
-            ' The ratio formulas differ per AmpUnits because s1 and v1 are in uV, mV or Ohm. In
+            ' The ratio formulas differ per AmpUnits because ampMax and ampMin are in uV, mV or Ohm. In
             ' the uV branch the curve values are multiplied by 0.001 to match MRV, which is in mV.
             If _AmpUnits = UnitsEnum.uV Then
-                If MRRes <> 0 Then DrRmin = 100 * RemoveBleedOff(pkpk * 0.001F / lbias) / MRRes
-                DrRavg = CSng(100 * (0.001 * s1 - _
-                                0.001 * v1) / _
-                                (0.001 * v1 + tv.MRV(curchan)))
+                If MRRes <> 0 Then drrPct = 100 * RemoveBleedOff(pkpk * 0.001F / lbias) / MRRes
+                drrMinPct = CSng(100 * (0.001 * ampMax - _
+                                0.001 * ampMin) / _
+                                (0.001 * ampMin + tv.MRV(curchan)))
 
-                RavgVal = CSng(LowRangeThreshold * pkpk / ((s1 + v1) / 2 + 1000 * tv.MRV(curchan)))
+                drrAvgPct = CSng(LowRangeThreshold * pkpk / ((ampMax + ampMin) / 2 + 1000 * tv.MRV(curchan)))
 
             ElseIf _AmpUnits = UnitsEnum.mV Then
-                If MRRes <> 0 Then DrRmin = 100 * RemoveBleedOff(pkpk / lbias) / MRRes
+                If MRRes <> 0 Then drrPct = 100 * RemoveBleedOff(pkpk / lbias) / MRRes
 
-                DrRavg = CSng(100 * (s1 - v1) / v1)
+                drrMinPct = CSng(100 * (ampMax - ampMin) / ampMin)
 
-                RavgVal = CSng(LowRangeThreshold * pkpk / ((s1 + v1) / 2))
+                drrAvgPct = CSng(LowRangeThreshold * pkpk / ((ampMax + ampMin) / 2))
 
             ElseIf _AmpUnits = UnitsEnum.Ohm Then
-                If MRRes <> 0 Then DrRmin = 100 * RemoveBleedOff(pkpk / MRRes)
-                DrRavg = 100 * (pkpk / v1)
-                RavgVal = LowRangeThreshold * pkpk / ((s1 + v1) / 2)
+                If MRRes <> 0 Then drrPct = 100 * RemoveBleedOff(pkpk / MRRes)
+                drrMinPct = 100 * (pkpk / ampMin)
+                drrAvgPct = LowRangeThreshold * pkpk / ((ampMax + ampMin) / 2)
             End If
 
-            ResultDefs.AddNativeResult(rslt, myNV.Drr, CStr(DrRmin), cyc)
-            ResultDefs.AddNativeResult(rslt, myNV.DrRmin, CStr(DrRavg), cyc)
-            ResultDefs.AddNativeResult(rslt, myNV.DrRavg, CStr(RavgVal), cyc)
-            ResultDefs.AddNativeResult(rslt, myNV.MeanAmp, CStr(Math.Round((s1 + v1) / 2, 3)), cyc)
-            MeanAmp1 = (s1 + v1) / 2
+            ResultDefs.AddNativeResult(rslt, myNV.Drr, CStr(drrPct), cyc)
+            ResultDefs.AddNativeResult(rslt, myNV.DrRmin, CStr(drrMinPct), cyc)
+            ResultDefs.AddNativeResult(rslt, myNV.DrRavg, CStr(drrAvgPct), cyc)
+            ResultDefs.AddNativeResult(rslt, myNV.MeanAmp, CStr(Math.Round((ampMax + ampMin) / 2, 3)), cyc)
+            MeanAmp1 = (ampMax + ampMin) / 2
 
             ' The forward crossing is the first sign change of amplitude minus MeanAmp1 in the
             ' forward half. If no crossing is found, the For loop leaves Index at MaxF1Idx and the
@@ -1155,12 +1155,12 @@ Public Class clsPerpTransvIBias
 
 
                 'for iteration of user results
-                Dim ults() As String = {myRsType.slp, myRsType.atTest, myRsType.HcMax, myRsType.HSAt, myRsType.CycleRep}
+                Dim userRsTypes() As String = {myRsType.slp, myRsType.atTest, myRsType.HcMax, myRsType.HSAt, myRsType.CycleRep}
                 ' Registers the "Fine " and "HOffs " copies. The names must match the prefix & " "
                 ' & name built in CalculateUserResults and addHoffsSlopeResult, or
                 ' NativeResultsEnabled never finds them.
-                For i = 0 To ults.Length - 1
-                    rt = ults(i)
+                For i = 0 To userRsTypes.Length - 1
+                    rt = userRsTypes(i)
                     ResultList = .ResultTypes(rt).RsList
                     For j As Integer = 0 To ResultList.Count - 1
                         .RegisterNativeResult(FinePrefix & " " & ResultList(j), "", True)
@@ -1557,12 +1557,12 @@ Public Class clsPerpTransvIBias
     Private Sub CalcSubset(ByRef rslt As ResultNet, ByRef Func As String, ByRef FuncArg As String, ByRef usrPrefix As String,
         ByRef fBuf2() As Double, ByVal tv As clsTempVar)
 
-        Dim pctArea1, pctArea2, PkpK2, DrRmin, DrRVal, DeMax2, MaxHyst2, MaxDelta1, MaxDelta2 As Double
+        Dim pctArea1, pctArea2, asymPct, hystArea, DrRVal, DeMax2, MaxHyst2, MaxDelta1, MaxDelta2 As Double
         Dim subFBuf(), subVBuf(), revVBuf(), arrHyst(), arrAbsHyst() As Double
         Dim MeasAmpMicroV, MRRes As Single
         Dim maxf1, MeanAmp, AsymPoint, AsymSum As Double
         Dim negHalf, posHalf, deltV1 As Double
-        Dim Ward As Single
+        Dim midField As Single
         Dim hbIdx, Idx1, DiffCount, BJIdx1, BJIdx2 As Integer
         Dim BreakIdx, mnIdx, mxIdx As Short
         Dim varBuf(1) As Double
@@ -1616,21 +1616,21 @@ Public Class clsPerpTransvIBias
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.PkPk, deltV1.ToString("F3"), cycle, True)
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Max, posHalf.ToString("F3"), cycle, True)
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Min, negHalf.ToString("F3"), cycle, True)
-            Ward = CSng((varBuf(0) + varBuf(1)) / 2)
+            midField = CSng((varBuf(0) + varBuf(1)) / 2)
             For BreakIdx = 0 To arrFBuf.GetUpperBound(0) \ 2
-                If Math.Abs(arrFBuf(BreakIdx) - Ward) < Math.Abs(arrFBuf(mnIdx) - Ward) Then mnIdx = BreakIdx
+                If Math.Abs(arrFBuf(BreakIdx) - midField) < Math.Abs(arrFBuf(mnIdx) - midField) Then mnIdx = BreakIdx
             Next BreakIdx
             'Check for the second section
             For BreakIdx = arrFBuf.GetUpperBound(0) \ 2 To arrFBuf.GetUpperBound(0)
-                If Math.Abs(arrFBuf(BreakIdx) - Ward) < Math.Abs(arrFBuf(mxIdx) - Ward) Then mxIdx = BreakIdx
+                If Math.Abs(arrFBuf(BreakIdx) - midField) < Math.Abs(arrFBuf(mxIdx) - midField) Then mxIdx = BreakIdx
             Next BreakIdx
             AsymPoint = (arrVoltBuf(mnIdx) + arrVoltBuf(mxIdx)) / 2 'Asymmetry point
 
             AsymSum = Math.Abs(posHalf - AsymPoint) + Math.Abs(negHalf - AsymPoint)
             ' Same asymmetry formula as the native result, with AsymPoint as the reference; it is
             ' 0 when AsymSum is 0.
-            If AsymSum <> 0 Then PkpK2 = ((Math.Abs(posHalf - AsymPoint) - Math.Abs(negHalf - AsymPoint)) / AsymSum) * 100
-            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.AsymPerc, CStr(Math.Round(PkpK2, 3)), cycle, True)
+            If AsymSum <> 0 Then asymPct = ((Math.Abs(posHalf - AsymPoint) - Math.Abs(negHalf - AsymPoint)) / AsymSum) * 100
+            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.AsymPerc, CStr(Math.Round(asymPct, 3)), cycle, True)
 
             subFBuf = gFrCW.Subset1D(arrFBuf, BrkIn(0), DiffCount)
             subVBuf = gFrCW.Subset1D(arrVoltBuf, BrkIn(0), DiffCount)
@@ -1639,11 +1639,11 @@ Public Class clsPerpTransvIBias
             arrAbsHyst = gFrCW.SubArray(subVBuf, revVBuf)
             arrAbsHyst = gFrCW.AbsArray(arrAbsHyst)
             'What is below is a way to calculate area under curves.
-            DrRmin = 0
+            hystArea = 0
             For BreakIdx = 1 To arrAbsHyst.GetUpperBound(0) - 1
-                DrRmin += arrAbsHyst(BreakIdx) * (subFBuf(BreakIdx) - subFBuf(BreakIdx - 1))
+                hystArea += arrAbsHyst(BreakIdx) * (subFBuf(BreakIdx) - subFBuf(BreakIdx - 1))
             Next BreakIdx
-            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Hyst, CStr(Math.Round(DrRmin, 3)), cycle, True)
+            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Hyst, CStr(Math.Round(hystArea, 3)), cycle, True)
 
             arrHyst = gFrCW.AddArray(subVBuf, revVBuf)
             arrHyst = gFrCW.LinEvArray(arrHyst, 1.0# / 2.0#, -negHalf)
@@ -1651,7 +1651,7 @@ Public Class clsPerpTransvIBias
             For BreakIdx = 1 To arrAbsHyst.GetUpperBound(0) - 1
                 MeanAmp += Math.Abs(arrHyst(BreakIdx)) * (subFBuf(BreakIdx) - subFBuf(BreakIdx - 1))
             Next BreakIdx
-            If MeanAmp <> 0 Then pctArea2 = (DrRmin / MeanAmp) * 100 Else pctArea2 = 0
+            If MeanAmp <> 0 Then pctArea2 = (hystArea / MeanAmp) * 100 Else pctArea2 = 0
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.HystP, CStr(Math.Round(pctArea2, 3)), cycle, True)
             ReDim deltarr(subVBuf.GetUpperBound(0))
 
@@ -1862,7 +1862,7 @@ Public Class clsPerpTransvIBias
 
         Dim savedMute As Single
         Dim FieldSetupInfo As TransvFieldSetup
-        Dim Rtr As Short = -1
+        Dim savedRange As Short = -1
         Dim int_chan As Short
         savedMute = iBias
         If iterFound Then
@@ -1932,13 +1932,13 @@ Public Class clsPerpTransvIBias
                                 If Not qst.Barx2G3Parameters.ChannelEnabled(0) Then
                                     Throw New Exception("Cannot run on CH0 because the channel is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
                                 Else
-                                    .MRChannel = 0
+                                    .MRChannel = MR1
                                 End If
                             Case eMRChan.CH1
                                 If Not qst.Barx2G3Parameters.ChannelEnabled(1) Then
                                     Throw New Exception("Cannot run on CH1 because the channel is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
                                 Else
-                                    .MRChannel = 1
+                                    .MRChannel = MR2
                                 End If
                             Case eMRChan.Selected
                         End Select
@@ -1999,11 +1999,11 @@ Public Class clsPerpTransvIBias
                             Precond.RunStress2(Quasi97.clsStress.StressMode.strStoreParams)
                             Precond.RunStress2(Quasi97.clsStress.StressMode.strRunStress)
                         End If
-                        Rtr = -1
+                        savedRange = -1
                         ' The order matters: route the device with zero bias, then set the gain
-                        ' range (saving the old one in Rtr), then apply the bias.
+                        ' range (saving the old one in savedRange), then apply the bias.
                         SelectDeviceUnderTest(_DeviceType, SavedVals, False, BridgeCircuit)
-                        SelectMeasRange(Rtr)
+                        SelectMeasRange(savedRange)
                         ' Starts from the configured range; SelectBestMeasRange2 may replace it on
                         ' cycle 1.
                         UsedMeasureRange = MeasureRange
@@ -2041,13 +2041,13 @@ Public Class clsPerpTransvIBias
                         .PreampABHV(True)
                         If Not qstHw.DualChanMode Then
                             If cycle = 1 Then
-                                Dim TechTrans2 As New TransvPatSetup 'defined in pFields
-                                TechTrans2.CoarseSweep = _CoarseSweep
-                                TechTrans2.CoarseInc = _CoarseInc
-                                TechTrans2.FineSweep = _FineSweep
-                                TechTrans2.FineInc = _FineInc
-                                TechTrans2.SweepCenter = _SweepCenter
-                                TechTrans2.Polarity = qst.QuasiParameters.GetFieldPolarity(qst.QuasiParameters.CurrentHead)
+                                Dim patSetup As New TransvPatSetup 'defined in pFields
+                                patSetup.CoarseSweep = _CoarseSweep
+                                patSetup.CoarseInc = _CoarseInc
+                                patSetup.FineSweep = _FineSweep
+                                patSetup.FineInc = _FineInc
+                                patSetup.SweepCenter = _SweepCenter
+                                patSetup.Polarity = qst.QuasiParameters.GetFieldPolarity(qst.QuasiParameters.CurrentHead)
 
                                 ' A first pass at the highest gain (range 6500) sizes the signal,
                                 ' then SelectBestMeasRange2 picks the range and the result
@@ -2063,7 +2063,7 @@ Public Class clsPerpTransvIBias
                                     Iterator.IterateAction(AddressOf AdjustOffsetMeasureR, False)
                                     .TCSplitSelectInput(UsedMeasureRange < LowRangeThreshold)
 
-                                    If Not GenNProgTCFieldPattern(TechTrans2, FieldSetupInfo, True, algStep.FieldBuf, SwMode = QPSSplitLib.iSweepFieldIntrf.SweepMode.Single) Then AbortTest = True : Exit Sub
+                                    If Not GenNProgTCFieldPattern(patSetup, FieldSetupInfo, True, algStep.FieldBuf, SwMode = QPSSplitLib.iSweepFieldIntrf.SweepMode.Single) Then AbortTest = True : Exit Sub
                                     .TCSplitSetAvg(_Average)
                                     Iterator.IterateAction(AddressOf ReDimPDBuffer2, True)
                                     DoRunTransfer(cycle)
@@ -2077,7 +2077,7 @@ Public Class clsPerpTransvIBias
                                 Iterator.IterateAction(AddressOf AdjustOffsetMeasureR, False)
                                 .TCSplitSelectInput(UsedMeasureRange < LowRangeThreshold)
 
-                                If Not GenNProgTCFieldPattern(TechTrans2, FieldSetupInfo, False, algStep.FieldBuf, SwMode = QPSSplitLib.iSweepFieldIntrf.SweepMode.Single) Then AbortTest = True : Exit Sub
+                                If Not GenNProgTCFieldPattern(patSetup, FieldSetupInfo, False, algStep.FieldBuf, SwMode = QPSSplitLib.iSweepFieldIntrf.SweepMode.Single) Then AbortTest = True : Exit Sub
                                 .TCSplitSetAvg(_Average)
                                 Iterator.IterateAction(AddressOf ReDimPDBuffer2, True)
 
@@ -2113,10 +2113,10 @@ Public Class clsPerpTransvIBias
                     Iterator.IterateAction(AddressOf endoftest, True)
 
                     If Not qstHw.DualChanMode Then
-                        SelectMeasRange(Rtr)
+                        SelectMeasRange(savedRange)
 
                         SelectDeviceUnderTest(_DeviceType, SavedVals, True, False)
-                        Rtr = -1
+                        savedRange = -1
                         .SetField(.FieldChannel, savedFieldChan)
                     End If
 
@@ -2140,8 +2140,8 @@ Public Class clsPerpTransvIBias
                         FieldSplit.StaticFieldY = vr(1)
 
                     End If
-                    If Rtr >= 0 Then
-                        SelectMeasRange(Rtr)
+                    If savedRange >= 0 Then
+                        SelectMeasRange(savedRange)
                         SelectDeviceUnderTest(_DeviceType, SavedVals, True, False)
                     End If
                     qstHw.DualChanMode = notbool
@@ -2355,17 +2355,17 @@ Public Class clsPerpTransvIBias
     ''' </summary>
     Private Sub AdjustOffsetMeasureR(ByVal rslt As ResultNet, ByVal tempVars As Object, ByVal stateChanged As Boolean, ByVal rsltIDX As Short, ByVal mux As clsMuxState)
         Dim tv As clsTempVar = CType(tempVars, clsTempVar)
-        Dim tmincal As Boolean
+        Dim savedSkipField As Boolean
         Threading.Thread.Sleep(5)
         Dim ReverseV As Single = 1
         If Iterator.Enabled And Iterator.invertADC Then ReverseV = -1
         MeasureV(_DeviceType, tv)
-        tmincal = qst.QSTHardware.SkipFieldinAdjustoffset
+        savedSkipField = qst.QSTHardware.SkipFieldinAdjustoffset
         ' The offset adjustment is told to leave the field alone, and the previous flag is
         ' restored afterwards.
         qst.QSTHardware.SkipFieldinAdjustoffset = True
         qst.QSTHardware.AdjustOffsetSmart(2, False)
-        qst.QSTHardware.SkipFieldinAdjustoffset = tmincal
+        qst.QSTHardware.SkipFieldinAdjustoffset = savedSkipField
         qst.QSTHardware.HReadAmpDual(100, tv.AMR(0), tv.AMR(1), UsedMeasureRange < LowRangeThreshold)
         tv.HGOffset(0) = qst.QSTHardware.GetOffset(0)
         tv.HGOffset(1) = qst.QSTHardware.GetOffset(1)
@@ -2430,10 +2430,10 @@ Public Class clsPerpTransvIBias
             ' On a TesterConfig other than 1 with no pin mux, or with the pin mux in state 0, both
             ' channels are captured by setting MRChannel to 2. The original channel is restored
             ' right after the capture.
-            If hw.TesterConfig <> 1 AndAlso Not qst.Barx2G3Parameters.PinMuxPresent Then hw.MRChannel = 2
+            If hw.TesterConfig <> CONFIGHSA AndAlso Not qst.Barx2G3Parameters.PinMuxPresent Then hw.MRChannel = MR1MR2
 
             If qst.Barx2G3Parameters.PinMuxPresent AndAlso qst.Barx2G3Parameters.PinMux.State = 0 Then
-                hw.MRChannel = 2
+                hw.MRChannel = MR1MR2
             End If
             hw.TCSplitSetAvg(_Average)
             hw.TCSplitCaptureWaveform(tv.pdBufferSub, algStep.Cycle, 1)
@@ -2710,9 +2710,7 @@ Public Class clsPerpTransvIBias
         End If
     End Function
     Private Function GetVoltages() As Boolean
-        Dim rtr As Boolean
-        rtr = False
-        Return rtr
+        Return False
     End Function
     ''' <summary>
     ''' When UseBestRange picked a different range, the "Measure Range" parameter becomes "set

@@ -115,7 +115,7 @@ Public Class clsPerpTransvVBias
             ' stored when ValidateOffsetField accepts it.
             If value < 0 Then value *= -1
             If value < 10 Then
-                qst.UserMsgBox("Sweep must be larger than 10.", 0, "Magnetic Sensor: " & SharedTestID, 0)
+                qst.UserMsgBox("Sweep must be larger than 10.", MsgBoxStyle.OkOnly, "Magnetic Sensor: " & SharedTestID, 0)
             End If
             Dim adjField As Single
             If ValidateOffsetField(eGAxis.Z, value, adjField) Then
@@ -1400,7 +1400,7 @@ Public Class clsPerpTransvVBias
         Dim SensorFieldXY(1) As Single
 
         If CBool(FieldSplit.GetCustom("ZAvailable", Nothing)) = False Then
-            qst.UserMsgBox("The current magnet hardware/configuration does not support the test.", 0, "Magnetic Sensor: " & SharedTestID, 0)
+            qst.UserMsgBox("The current magnet hardware/configuration does not support the test.", MsgBoxStyle.OkOnly, "Magnetic Sensor: " & SharedTestID, 0)
             Exit Sub
         End If
 
@@ -1409,7 +1409,7 @@ Public Class clsPerpTransvVBias
         ' Thermal compensation is only allowed with the Spliced forward curve.
         If ThermalComp And ForwardCurveOption = eForwCurveOpt.Continuous Then
             qst.UserMsgBox("Thermal Compensation cannot be used with Continuous FORW Curve option." & vbNewLine _
-                            & "Please disable one of them and restart the test.", 0, "Magnetic Sensor: " & SharedTestID, 0)
+                            & "Please disable one of them and restart the test.", MsgBoxStyle.OkOnly, "Magnetic Sensor: " & SharedTestID, 0)
             Exit Sub
         End If
 
@@ -1455,12 +1455,12 @@ Public Class clsPerpTransvVBias
                                 If Not qst.Barx2G3Parameters.ChannelEnabled(CShort(0)) Then
                                     Throw New Exception("Cannot run on CH0 because the channel is not enabled. Please check the channel selections in your Wafer Driver." + vbCrLf)
                                 End If
-                                qst.QSTHardware.MRChannel = 0
+                                qst.QSTHardware.MRChannel = MR1
                             Case eMRChan.CH1
                                 If Not qst.Barx2G3Parameters.ChannelEnabled(CShort(1)) Then
                                     Throw New Exception("Cannot run on CH1 because the channel is not enabled. Please check the channel selections in your Wafer Driver." + vbCrLf)
                                 End If
-                                qst.QSTHardware.MRChannel = 1
+                                qst.QSTHardware.MRChannel = MR2
                             Case eMRChan.Selected
                         End Select
                     Catch ex As Exception
@@ -1674,7 +1674,7 @@ Public Class clsPerpTransvVBias
                     qst.QSTHardware.TCSplitSelectInput(False)
 
                     idx = qst.QSTHardware.MRChannel
-                    qst.QSTHardware.MRChannel = 2
+                    qst.QSTHardware.MRChannel = MR1MR2
                     qst.QSTHardware.HReadADCRet(10, 0, vals(0), vals(1))
                     vals(0) = CSng(vals(0) / .DCVGain(0) - qst.Barx2G3Parameters.DCVOffset(0) / 1000.0# - 0.001F * qst.Barx2G3Parameters.ISOAmpOffset(0))
                     vals(1) = CSng(vals(1) / .DCVGain(1) - qst.Barx2G3Parameters.DCVOffset(1) / 1000.0# - 0.001F * qst.Barx2G3Parameters.ISOAmpOffset(1))
@@ -2282,10 +2282,10 @@ Public Class clsPerpTransvVBias
                 save = .MRChannel
 
                 ' record
-                If .TesterConfig <> 1 AndAlso Not qst.Barx2G3Parameters.PinMuxPresent Then .MRChannel = 2
+                If .TesterConfig <> CONFIGHSA AndAlso Not qst.Barx2G3Parameters.PinMuxPresent Then .MRChannel = MR1MR2
                 If qst.Barx2G3Parameters.PinMuxPresent Then
                     If qst.Barx2G3Parameters.PinMux.State = iPinMuxControl.MuxState.Disconnected Then
-                        .MRChannel = 2
+                        .MRChannel = MR1MR2
                     End If
                 End If
 
@@ -2500,7 +2500,7 @@ Public Class clsPerpTransvVBias
                 For i = 0 To 1
                     If ((.MRChannel + 1) And (i + 1)) Then
                         For IndexX = 0 To pdBuffer.GetUpperBound(1)
-                            pdBuffer(i, IndexX, pdColNum) = CSng(pdBuffer(i, IndexX, pdColNum) * ScalingFactor(i))
+                            pdBuffer(i, IndexX, pdColNum) = pdBuffer(i, IndexX, pdColNum) * ScalingFactor(i)
                         Next
                     End If
                 Next

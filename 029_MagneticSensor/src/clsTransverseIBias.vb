@@ -815,9 +815,8 @@ Public Class clsTransverseIBias
         Dim savedISOMux As Short
         Dim savedMux As Short
         Dim savedADCFlag As Boolean
-        Dim qst2001 = qst.QSTHardware
 
-        If Not qst2001.DualChanMode Then
+        If Not qst.QSTHardware.DualChanMode Then
 			mybarG = qst.Barx2G3Parameters
 
 			ch = qst.QSTHardware.MRChannel
@@ -861,8 +860,8 @@ Public Class clsTransverseIBias
 	Private Sub CalcTransferNew(ByVal rslt As ResultNet, ByRef fBuf() As Double, ByVal tv As clsTempVar)
         Dim ch As Short
 
-        Dim Herr As Double
-        Dim Serr As Double
+        Dim yMin As Double
+        Dim yMax As Double
         Dim PkPkAsymPercent As Double
         Dim asymDenom As Double
         Dim drRFerr As Double
@@ -928,10 +927,10 @@ Public Class clsTransverseIBias
 
 			maxPos = 0
 			minPos = 0
-			gFrCW.MaxMin1D(Y1D, Serr, maxPos, Herr, minPos, 0, -1)
-			ResultDefs.AddNativeResult(rslt, myNV.Min, Math.Round(Herr, 3), myc)
-            ResultDefs.AddNativeResult(rslt, myNV.Max, Math.Round(Serr, 3), myc)
-            lbjErr = Serr - Herr
+			gFrCW.MaxMin1D(Y1D, yMax, maxPos, yMin, minPos, 0, -1)
+			ResultDefs.AddNativeResult(rslt, myNV.Min, Math.Round(yMin, 3), myc)
+            ResultDefs.AddNativeResult(rslt, myNV.Max, Math.Round(yMax, 3), myc)
+            lbjErr = yMax - yMin
             ResultDefs.AddNativeResult(rslt, myNV.PkpKAmp, Math.Round(lbjErr, 3), myc)
             ' maxGap separates forward from reverse. The two loops find the point nearest
             ' SweepCenter on each half, and FwRevMnHC is the mean of their amplitudes, used as the
@@ -949,17 +948,17 @@ Public Class clsTransverseIBias
             Next
             FwRevMnHC = (Y1D(minIdx) + Y1D(maxIdx)) * 0.5
 
-            If Serr = 0 Then
-                Serr = 0.0000000001
+            If yMax = 0 Then
+                yMax = 0.0000000001
             End If
 
             ' Asymmetry compares how far the maximum and the minimum lie from that reference
             ' level. Max 10, Min -6 and a reference of 1 give (9 - 7) / 16 * 100 = 12.5 %. The
             ' result stays 0 when max and min both equal the reference.
-            asymDenom = Math.Abs(Serr - FwRevMnHC) + Math.Abs(Herr - FwRevMnHC)
+            asymDenom = Math.Abs(yMax - FwRevMnHC) + Math.Abs(yMin - FwRevMnHC)
             PkPkAsymPercent = 0
             If asymDenom <> 0 Then
-                PkPkAsymPercent = (Math.Abs(Serr - FwRevMnHC) - Math.Abs(Herr - FwRevMnHC)) / asymDenom * 100
+                PkPkAsymPercent = (Math.Abs(yMax - FwRevMnHC) - Math.Abs(yMin - FwRevMnHC)) / asymDenom * 100
             End If
 
             ResultDefs.AddNativeResult(rslt, myNV.PkPkAsym, Math.Round(PkPkAsymPercent, 3), myc)
@@ -982,9 +981,9 @@ Public Class clsTransverseIBias
                 ResultDefs.AddNativeResult(rslt, myNV.Hyst, Math.Round(Mhyst2, 3), myc)
 
                 ' The denominator is the area of the summed curves after LinEvArray with 0.5 and
-                ' -Herr. HystPerc is 0 when that area is 0.
+                ' -yMin. HystPerc is 0 when that area is 0.
                 FrontY1D = gFrCW.AddArray(FrontY1D, BackY1D)
-                FrontY1D = gFrCW.LinEvArray(FrontY1D, 0.5, -Herr)
+                FrontY1D = gFrCW.LinEvArray(FrontY1D, 0.5, -yMin)
                 avgRho = 0
                 For outIdx = 1 To ArrayTmp.GetUpperBound(0) - 1
                     avgRho += (Math.Abs(FrontY1D(outIdx)) * (FrontX1D(outIdx) - FrontX1D(outIdx - 1)))
@@ -1059,10 +1058,10 @@ Public Class clsTransverseIBias
                     drRFerr = 100 * RemoveBleedOff(lbjErr * 0.001F / amp) / lhc
                 End If
 
-                drrrminerr = CSng(100 * (0.001 * Serr - 0.001 * Herr) / (0.001 * Herr + tv.MRV(ch)))     'delta R/R with respect to Rmin
+                drrrminerr = CSng(100 * (0.001 * yMax - 0.001 * yMin) / (0.001 * yMin + tv.MRV(ch)))     'delta R/R with respect to Rmin
                 ' LowRangeThreshold is 100, and here, as in the mV and Ohm branches, it acts as
                 ' the percent factor of dR/Ravg. Changing the threshold would rescale this result.
-                drrravgerr = CSng(LowRangeThreshold * lbjErr / ((Serr + Herr) / 2 + 1000 * tv.MRV(ch)))
+                drrravgerr = CSng(LowRangeThreshold * lbjErr / ((yMax + yMin) / 2 + 1000 * tv.MRV(ch)))
 
             ElseIf _AmpUnits = UnitsEnum.mV Then
 
@@ -1070,8 +1069,8 @@ Public Class clsTransverseIBias
                     drRFerr = 100 * RemoveBleedOff(lbjErr / amp) / lhc
                 End If
 
-                drrrminerr = CSng(100 * (Serr - Herr) / Herr)     'delta R/R with respect to Rmin
-                drrravgerr = CSng(LowRangeThreshold * lbjErr / ((Serr + Herr) / 2))
+                drrrminerr = CSng(100 * (yMax - yMin) / yMin)     'delta R/R with respect to Rmin
+                drrravgerr = CSng(LowRangeThreshold * lbjErr / ((yMax + yMin) / 2))
             ElseIf _AmpUnits = UnitsEnum.Ohm Then
 
 				If lhc <> 0 Then
@@ -1079,23 +1078,23 @@ Public Class clsTransverseIBias
                 End If
 
                 'TRK2959: Error in calculation of Delta R/R ohm
-                drrrminerr = 100 * (lbjErr / Herr)
+                drrrminerr = 100 * (lbjErr / yMin)
 
-                drrravgerr = LowRangeThreshold * lbjErr / ((Serr + Herr) / 2)
+                drrravgerr = LowRangeThreshold * lbjErr / ((yMax + yMin) / 2)
             End If
 
             ResultDefs.AddNativeResult(rslt, myNV.Drr, drRFerr, myc)
             ResultDefs.AddNativeResult(rslt, myNV.DrRmin, drrrminerr, myc)
             ResultDefs.AddNativeResult(rslt, myNV.DrRavg, drrravgerr, myc)
             'TRK9021 - Round Mean Amp to 3 digits
-            ResultDefs.AddNativeResult(rslt, myNV.MeanAmp, Math.Round((Serr + Herr) / 2, 3), myc)
+            ResultDefs.AddNativeResult(rslt, myNV.MeanAmp, Math.Round((yMax + yMin) / 2, 3), myc)
 
 
 			' Hc on each half is where the curve crosses the mean of max and min. It is found by
 			' linear interpolation between the first pair of points that changes side: Y = 2 at 10
 			' Oe and Y = -2 at 12 Oe, with a mean of 0, give 11 Oe. Equal neighbours take the
 			' later field directly.
-			meanV = (Serr + Herr) / 2
+			meanV = (yMax + yMin) / 2
 			'-----Hc for Forward sweep
 			For outIdx = 1 To maxGap - 2
 				If UTILS.Sign(Y1D(outIdx - 1) - meanV) <> UTILS.Sign(Y1D(outIdx) - meanV) Then Exit For
@@ -1255,7 +1254,7 @@ Public Class clsTransverseIBias
         ' When the swing of the extremes around the measured channel's MRV, plus 5 % headroom, fits below the chosen
         ' range divided by LowRangeThreshold, the range switches to its scaled low form. A swing
         ' of 2 under range 300 makes UsedMeasureRange 3, which later selects the low-range input.
-        If vtcalv < CSng(UsedMeasureRange / LowRangeThreshold) Then
+        If vtcalv < UsedMeasureRange / LowRangeThreshold Then
             UsedMeasureRange /= LowRangeThreshold
         End If
 
@@ -1273,8 +1272,7 @@ Public Class clsTransverseIBias
             Optional ByVal Restoreparams As Boolean = False, Optional ByVal Bridge As Boolean = False)
 
 
-        Dim qst2001 = qst.QSTHardware
-        If Not qst2001.DualChanMode Then
+        If Not qst.QSTHardware.DualChanMode Then
 
             Dim myBarG As cls2xBarG3
             Dim DACChan As cls2xBarG3.eDACCHAN
@@ -1491,13 +1489,13 @@ Public Class clsTransverseIBias
 	''' held divided by LowRangeThreshold, so 3 and 300 both give a limit of 285.
 	''' </summary>
 	Private Function CheckOverflow(ByRef maxV As Single) As String
-		Dim ol As Double
+		Dim overflowLimit As Double
 		If UsedMeasureRange < LowRangeThreshold Then
-			ol = Math.Abs(95 * UsedMeasureRange)
+			overflowLimit = Math.Abs(95 * UsedMeasureRange)
 		Else
-			ol = Math.Abs(0.95 * UsedMeasureRange)
+			overflowLimit = Math.Abs(0.95 * UsedMeasureRange)
 		End If
-		If Math.Abs(maxV) > ol Then
+		If Math.Abs(maxV) > overflowLimit Then
 			CheckOverflow = "1"
 		Else
 			CheckOverflow = "0"
@@ -1595,13 +1593,13 @@ Public Class clsTransverseIBias
             Dim idx As Integer
             Dim idxout As Integer
             Dim i As Integer
-            Dim wb As Short
+            Dim extractChan As Short
             Dim wastedBar As Short
             Dim paddedBar As Short
             Dim PointCount As Integer
             ' Only the channel selected at the time of the call is extracted. FastMeasureAmp
             ' restores MRChannel before calling this.
-            wb = qst.QSTHardware.MRChannel
+            extractChan = qst.QSTHardware.MRChannel
 
             wastedBar = qst.QSTHardware.TCSplitWastedSamples
             paddedBar = _Average + qst.QSTHardware.TCSplitWastedSamples
@@ -1615,7 +1613,7 @@ Public Class clsTransverseIBias
             idx = 0 'real data index
             For idxout = 0 To PointCount - 1
                 For i = idx + wastedBar To idx + paddedBar - 1
-                    VoltBuf(idxout) += pdBuff(wb, i, Col)
+                    VoltBuf(idxout) += pdBuff(extractChan, i, Col)
                 Next
                 VoltBuf(idxout) /= _Average
                 idx += paddedBar
@@ -1635,7 +1633,7 @@ Public Class clsTransverseIBias
 		Try
 			Dim i As Integer
 			Dim lhc As Single
-            Dim micVt As Single = tv.BaseAmp(algStep.CurChan)
+            Dim chanBaseAmp As Single = tv.BaseAmp(algStep.CurChan)
             Select Case _AmpUnits
                 Case UnitsEnum.mV, UnitsEnum.Ohm
                     Dim AvgVoltage As Single
@@ -1643,7 +1641,7 @@ Public Class clsTransverseIBias
                     Dim c As Integer
                     For c = 0 To 1
                         For i = 0 To yVals.GetUpperBound(0)
-                            yVals(i, c) = AvgVoltage + (yVals(i, c) - micVt) * 0.001
+                            yVals(i, c) = AvgVoltage + (yVals(i, c) - chanBaseAmp) * 0.001
                         Next
                     Next
                     ' Zero bias is replaced by 1e-6 mA so the division stays finite.
@@ -1658,7 +1656,7 @@ Public Class clsTransverseIBias
                 Case Else
                     For c As Integer = 0 To 1
                         For i = 0 To yVals.GetUpperBound(0)
-                            yVals(i, c) = yVals(i, c) - micVt
+                            yVals(i, c) = yVals(i, c) - chanBaseAmp
                         Next
                     Next
             End Select
@@ -1877,14 +1875,14 @@ Public Class clsTransverseIBias
         Dim Y1D2() As Double = Nothing
         Dim gWidth As Integer
         Dim rsDrr As Integer
-        Dim MdHandH, MhystS, mddH, swapTmp As Double
+        Dim windowMin, windowMax, windowPkPk, swapTmp As Double
         Dim CoorVal As Single
         Dim FirstIdx, LastIdx As Short
         Dim FirstVal As Double
         Dim curError As Double
-        Dim MhystP As Double
+        Dim asymPct As Double
         Dim FrontX1D(), FrontY1D(), BackY1D(), ArrayTmp(), SumY1D() As Double
-        Dim MhystH, avgRho, HystPerc As Double
+        Dim hystArea, avgRho, HystPerc As Double
         Dim r() As Double
         Dim fwdJump, revJump As Double
         Dim fwdJumpIdx, revJumpIdx As Integer
@@ -1931,24 +1929,24 @@ Public Class clsTransverseIBias
 
             rsDrr = idxHigh(0) - idxLow(0) + 1
 
-            MdHandH = (Y1D2(idxLow(0)) + Y1D2(idxHigh(1))) / 2
-            MhystS = (Y1D2(idxHigh(0)) + Y1D2(idxLow(1))) / 2
+            windowMin = (Y1D2(idxLow(0)) + Y1D2(idxHigh(1))) / 2
+            windowMax = (Y1D2(idxHigh(0)) + Y1D2(idxLow(1))) / 2
             ' Min and Max are the means of the window ends taken across both curves, swapped if
             ' needed so that Max >= Min.
-            If MdHandH > MhystS Then
-                swapTmp = MhystS
-                MhystS = MdHandH
-                MdHandH = swapTmp
+            If windowMin > windowMax Then
+                swapTmp = windowMax
+                windowMax = windowMin
+                windowMin = swapTmp
             End If
 
-            mddH = MhystS - MdHandH
+            windowPkPk = windowMax - windowMin
 
             'Max Res
 
-            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.PkPk, mddH.ToString("F3"), cyclNum, True)
-            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Max, MhystS.ToString("F3"), cyclNum, True)
+            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.PkPk, windowPkPk.ToString("F3"), cyclNum, True)
+            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Max, windowMax.ToString("F3"), cyclNum, True)
 
-            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Min, MdHandH.ToString("F3"), cyclNum, True)
+            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Min, windowMin.ToString("F3"), cyclNum, True)
 
             'Calculate asymmetry percentage
             CoorVal = (fromF + toF) / 2
@@ -1963,32 +1961,32 @@ Public Class clsTransverseIBias
                 End If
             Next
             FirstVal = (Y1D2(FirstIdx) + Y1D2(LastIdx)) / 2
-            curError = Math.Abs(MhystS - FirstVal) + Math.Abs(MdHandH - FirstVal)
+            curError = Math.Abs(windowMax - FirstVal) + Math.Abs(windowMin - FirstVal)
             If curError <> 0 Then
-                MhystP = (Math.Abs(MhystS - FirstVal) - Math.Abs(MdHandH - FirstVal)) / curError * 100
+                asymPct = (Math.Abs(windowMax - FirstVal) - Math.Abs(windowMin - FirstVal)) / curError * 100
             End If
-            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.AsymPerc, CStr(Math.Round(MhystP, 3)), cyclNum, True)
+            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.AsymPerc, CStr(Math.Round(asymPct, 3)), cyclNum, True)
 
             FrontX1D = gFrCW.Subset1D(X1D2, idxLow(0), rsDrr)
             FrontY1D = gFrCW.Subset1D(Y1D2, idxLow(0), rsDrr)
             BackY1D = gFrCW.Reverse1D(gFrCW.Subset1D(Y1D2, idxLow(1), rsDrr))
             ArrayTmp = gFrCW.SubArray(FrontY1D, BackY1D)
             ArrayTmp = gFrCW.AbsArray(ArrayTmp)
-            MhystH = 0
+            hystArea = 0
             For maxIdxTmp = 1 To ArrayTmp.GetUpperBound(0) - 1
-                MhystH += (ArrayTmp(maxIdxTmp) * (FrontX1D(maxIdxTmp) - FrontX1D(maxIdxTmp - 1)))
+                hystArea += (ArrayTmp(maxIdxTmp) * (FrontX1D(maxIdxTmp) - FrontX1D(maxIdxTmp - 1)))
             Next
 
-            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Hyst, CStr(Math.Round(MhystH, 3)), cyclNum, True)
+            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.Hyst, CStr(Math.Round(hystArea, 3)), cyclNum, True)
 
             SumY1D = gFrCW.AddArray(FrontY1D, BackY1D)
-            SumY1D = gFrCW.LinEvArray(SumY1D, 0.5, -MdHandH)
+            SumY1D = gFrCW.LinEvArray(SumY1D, 0.5, -windowMin)
             avgRho = 0
             For maxIdxTmp = 1 To ArrayTmp.GetUpperBound(0) - 1
                 avgRho += (Math.Abs(SumY1D(maxIdxTmp)) * (FrontX1D(maxIdxTmp) - FrontX1D(maxIdxTmp - 1)))
             Next
             If avgRho <> 0 Then
-                HystPerc = MhystH / avgRho * 100
+                HystPerc = hystArea / avgRho * 100
             Else
                 HystPerc = 0
             End If
@@ -2042,8 +2040,8 @@ Public Class clsTransverseIBias
 
             ' The jump percentage is relative to the window pk-pk and stays 0 when the window is
             ' flat.
-            If mddH > 0 Then
-                bjPerc = bjVal * 100 / mddH
+            If windowPkPk > 0 Then
+                bjPerc = bjVal * 100 / windowPkPk
             End If
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.BJ, CStr(Math.Round(bjVal, 3)), cyclNum, True)
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.BJPerc, CStr(Math.Round(bjPerc, 3)), cyclNum, True)
@@ -2059,17 +2057,17 @@ Public Class clsTransverseIBias
             End If
             If _AmpUnits = UnitsEnum.uV Then
                 If amp <> 0 Then
-                    drrVal = 100 * (mddH / chanI) / amp
+                    drrVal = 100 * (windowPkPk / chanI) / amp
                 End If
 
             ElseIf _AmpUnits = UnitsEnum.mV Then
 
                 If amp <> 0 Then
-                    drrVal = 100 * (mddH / (chanI / 1000.0)) / amp
+                    drrVal = 100 * (windowPkPk / (chanI / 1000.0)) / amp
                 End If
             Else
                 If amp <> 0 AndAlso amp <> 0 Then
-                    drrVal = 100 * (mddH / amp)
+                    drrVal = 100 * (windowPkPk / amp)
                 End If
 
             End If
@@ -2240,7 +2238,7 @@ Public Class clsTransverseIBias
         Dim i As Short
         Dim amplbuf(1) As Single
         Dim Cbuf(2) As Single
-        Dim BridgeSave As Boolean
+        Dim savedDualChanMode As Boolean
         Dim qst2001 As QST2001Plus
         Dim savedCh As Boolean
         Dim deviceTypeSaved As Application.eDevices
@@ -2286,7 +2284,7 @@ Public Class clsTransverseIBias
 				Cbuf(0) = FieldSplit.StaticFieldX
 				Cbuf(1) = FieldSplit.StaticFieldY
 				Cbuf(2) = FieldSplit.StaticFieldZ
-				BridgeSave = qst2001.DualChanMode
+				savedDualChanMode = qst2001.DualChanMode
 				Try
                     ' CaptureBothChannels is honoured only outside dual-channel mode.
                     Dim CaptureBothChannels As Boolean = qst.QuasiParameters.CaptureBothChannels And Not qst.Hardware.DualChanMode
@@ -2323,11 +2321,11 @@ Public Class clsTransverseIBias
                                 If Not qst.Barx2G3Parameters.ChannelEnabled(0) Then Throw New Exception("Cannot run on CH0 because the channel is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
 
 
-                                qst.QSTHardware.MRChannel = 0
+                                qst.QSTHardware.MRChannel = MR1
                             Case eMRChan.CH1
                                 'existing barx2 check
                                 If Not qst.Barx2G3Parameters.ChannelEnabled(1) Then Throw New Exception("Cannot run on CH1 because the channel is not enabled. Please check the channel selections in your Wafer Driver." & vbCrLf)
-                                qst.QSTHardware.MRChannel = 1
+                                qst.QSTHardware.MRChannel = MR2
 
                             Case eMRChan.Selected
 
@@ -2566,7 +2564,7 @@ Public Class clsTransverseIBias
                     If StressNeeedPrecond Then
                         Precond.RunStress2(clsStress.StressMode.strrestoreparams)
                     End If
-                    qst2001.DualChanMode = BridgeSave
+                    qst2001.DualChanMode = savedDualChanMode
                     qst2001.SensorsEnabled = savedCh
                     FieldSplit.StaticFieldX = Cbuf(0)
                     FieldSplit.StaticFieldY = Cbuf(1)
@@ -2877,9 +2875,9 @@ Public Class clsTransverseIBias
         Dim SaveCh As Short
         SaveCh = qt.MRChannel
         If Not qt.DualChanMode Then
-            If qt.TesterConfig <> 1 AndAlso Not qst.Barx2G3Parameters.PinMuxPresent Then qt.MRChannel = 2
+            If qt.TesterConfig <> CONFIGHSA AndAlso Not qst.Barx2G3Parameters.PinMuxPresent Then qt.MRChannel = MR1MR2
 
-            If qst.Barx2G3Parameters.PinMuxPresent AndAlso qst.Barx2G3Parameters.PinMux.State = iPinMuxControl.MuxState.MVX Then qt.MRChannel = 2
+            If qst.Barx2G3Parameters.PinMuxPresent AndAlso qst.Barx2G3Parameters.PinMux.State = iPinMuxControl.MuxState.MVX Then qt.MRChannel = MR1MR2
             qt.TCSplitSetAvg(_Average)
 
             qt.TCSplitCaptureWaveform(tv.pdBufferSub, algStep.Cycle, 1)
@@ -3137,7 +3135,7 @@ Public Class clsTransverseIBias
 		modMain.qst.Normalization.AddResultforRecordNET2(TestID, Setup, "", rslt)
 		RaiseNewResultsAvailable(New Integer() {rsltIDX})
         qst.GradingParameters.GradeTestNet2(Me, rsltIDX)
-		rslt.AddInfo2(Me, CSng(algStep.sw.ElapsedTimems / 1000), qst.QuasiParameters.CurInfo)
+		rslt.AddInfo2(Me, algStep.sw.ElapsedTimems / 1000, qst.QuasiParameters.CurInfo)
 
 		RaiseNewInfoAvailable()
 
@@ -3186,9 +3184,7 @@ Public Class clsTransverseIBias
     End Function
 	Private Function GetVoltages() As Boolean
 
-		Dim rtn As Boolean = False
-
-		Return rtn
+		Return False
 	End Function
 
 	''' <summary>

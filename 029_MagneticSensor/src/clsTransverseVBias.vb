@@ -516,7 +516,7 @@ Public Class clsTransverseVBias
     Private Sub CalcTransferNew(rslt As Quasi97.ResultNet, ByRef fBuf() As Double, tv As clsTempVar)
         Dim CurChanEnab As Short = qst.QSTHardware.MRChannel
         Dim AvgHOffs As Double, BJ As Double, BJPerc As Double, BJAt As Double
-        Dim EP As Double, DrRminVal As Double
+        Dim drrPct As Double, DrRminVal As Double
         Dim maxIdx, minIdx As Integer
         Dim mv As Double, mp As Double
         Dim ForwardField() As Double = Nothing, InterLeavedVoltage() As Double = Nothing
@@ -526,8 +526,8 @@ Public Class clsTransverseVBias
         Dim tmpF As Double, tmpP2 As Double
         Dim Hyst, MaxH, AsymExtrn, Hystp As Double
         Dim FldAtMaxH As Double
-        Dim minO1 As Double
-        Dim c1Idx As Integer
+        Dim maxJump As Double
+        Dim maxJumpIdx As Integer
         Dim ForwAmpAt, RevAmpAt As Int32
         Dim Npoints As Integer
         Dim i, k As Integer
@@ -635,9 +635,9 @@ Public Class clsTransverseVBias
                     fv(i) = InterLeavedVoltage(k) - InterLeavedVoltage(i)
                 Next
                 Dim AbsFv() As Double = gFrCW.AbsArray(fv)
-                gFrCW.MaxMin1D(AbsFv, minO1, c1Idx, 0, 0)
-                BJ = minO1
-                BJAt = ForwardField(c1Idx)
+                gFrCW.MaxMin1D(AbsFv, maxJump, maxJumpIdx, 0, 0)
+                BJ = maxJump
+                BJAt = ForwardField(maxJumpIdx)
 
                 ' The jump is given as a percentage of the Pk-Pk amplitude mv. A flat curve (mv of
                 ' 0) reports 0.
@@ -652,31 +652,31 @@ Public Class clsTransverseVBias
             End If
 
             If tv.MRI(CurChanEnab) = 0 Then
-                EP = 0
+                drrPct = 0
             End If
 
-            ' EP and DrRmin depend on AmpUnits. If any of these divisions throws, both keep their
+            ' drrPct and DrRmin depend on AmpUnits. If any of these divisions throws, both keep their
             ' previous values, which are 0 unless the current is zero.
             Try
                 Dim Rval As Single = RemoveBleedOff(tv.MRV(CurChanEnab) / (tv.MRI(CurChanEnab)))
 
                 If _AmpUnits = UnitsEnum.uA Then
-                    EP = 100.0 * RemoveBleedOff(tv.MRV(CurChanEnab) / (tv.MRI(CurChanEnab) + Miny * 0.001) - tv.MRV(CurChanEnab) / (tv.MRI(CurChanEnab) + Maxy * 0.001)) / Rval
+                    drrPct = 100.0 * RemoveBleedOff(tv.MRV(CurChanEnab) / (tv.MRI(CurChanEnab) + Miny * 0.001) - tv.MRV(CurChanEnab) / (tv.MRI(CurChanEnab) + Maxy * 0.001)) / Rval
                     DrRminVal = 100.0 * RemoveBleedOff(tv.MRV(CurChanEnab) / (tv.MRI(CurChanEnab) + Miny * 0.001) - tv.MRV(CurChanEnab) / (tv.MRI(CurChanEnab) + Maxy * 0.001)) / RemoveBleedOff(tv.MRV(CurChanEnab) / (tv.MRI(CurChanEnab) + 0.001 * Maxy))
                 ElseIf _AmpUnits = UnitsEnum.uV Then
-                    EP = 100.0 * RemoveBleedOff(mv * 0.001 / tv.MRI(CurChanEnab)) / Rval
+                    drrPct = 100.0 * RemoveBleedOff(mv * 0.001 / tv.MRI(CurChanEnab)) / Rval
                     DrRminVal = 100.0 * (0.001 * Maxy - 0.001 * Miny) / (0.001 * Miny + tv.MRV(CurChanEnab))
                 ElseIf _AmpUnits = UnitsEnum.mV Or _AmpUnits = UnitsEnum.mV4Pt Then
-                    EP = 100.0 * (RemoveBleedOff((Maxy) / tv.MRI(CurChanEnab)) - RemoveBleedOff((Miny) / tv.MRI(CurChanEnab))) / Rval
+                    drrPct = 100.0 * (RemoveBleedOff((Maxy) / tv.MRI(CurChanEnab)) - RemoveBleedOff((Miny) / tv.MRI(CurChanEnab))) / Rval
                     DrRminVal = 100.0 * (Maxy - Miny) / Miny
                 ElseIf _AmpUnits = UnitsEnum.Ohm Then
-                    EP = 100.0 * (RemoveBleedOff((mv)) / Rval)
+                    drrPct = 100.0 * (RemoveBleedOff((mv)) / Rval)
                     DrRminVal = 100.0 * (mv / Miny)
                 End If
             Catch
             End Try
 
-            ResultDefs.AddNativeResult(rslt, myNV.Drr, CStr(EP), CurCycl)
+            ResultDefs.AddNativeResult(rslt, myNV.Drr, CStr(drrPct), CurCycl)
             ResultDefs.AddNativeResult(rslt, myNV.DrRmin, CStr(DrRminVal), CurCycl)
             ResultDefs.AddNativeResult(rslt, myNV.MeanAmp, CStr(Math.Round((Maxy + Miny) * 0.5, 3)), CurCycl)
 
@@ -1211,15 +1211,15 @@ Public Class clsTransverseVBias
     Private Sub CalcSubset(ByRef rslt As Quasi97.ResultNet, ByRef Func As String, ByRef FuncArg As String, ByRef usrPrefix As String, ByRef fBuf2() As Double, tv As clsTempVar)
         Dim i As Short
         Dim BJ As Double, BJPerc As Double, BJAt As Double
-        Dim CERp As Double
-        Dim EP As Double
+        Dim asymPercent As Double
+        Dim drrPct As Double
         Dim PkPk As Double, Max As Double, Min As Double
         Dim Hyst As Double, HystP As Double
         Dim Area2 As Double
         Dim Ifieldvals() As Double = Nothing, IFile() As Double = Nothing
         Dim IForwDeriv(), ForwDeriv(), ReverseDeriv(), HystAr1(), HystAr2(), AbsFv() As Double
-        Dim minO1, minO2 As Double
-        Dim c1Idx, c2Idx As Integer
+        Dim fwdJump, revJump As Double
+        Dim fwdJumpIdx, revJumpIdx As Integer
         Dim RvalPt As Single
         Dim tmpV As Double, tmpI1 As Integer
         Dim npts As Integer
@@ -1295,9 +1295,9 @@ Public Class clsTransverseVBias
 
             Dim div As Double = Math.Abs(Max - CenterAmp) + Math.Abs(Min - CenterAmp)
             If div <> 0 Then
-                CERp = ((Math.Abs(Max - CenterAmp) - Math.Abs(Min - CenterAmp)) / div) * 100.0
+                asymPercent = ((Math.Abs(Max - CenterAmp) - Math.Abs(Min - CenterAmp)) / div) * 100.0
             End If
-            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.AsymPerc, CStr(Math.Round(CERp, 3)), CurCycl, True)
+            ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.AsymPerc, CStr(Math.Round(asymPercent, 3)), CurCycl, True)
 
             ' Calculate the hysteresis between the cropped forward and reverse curves.
             IForwDeriv = gFrCW.Subset1D(Ifieldvals, HRange(0), Cutlength)
@@ -1344,7 +1344,7 @@ Public Class clsTransverseVBias
             Next
 
             AbsFv = gFrCW.AbsArray(fv)
-            gFrCW.MaxMin1D(AbsFv, minO1, c1Idx, 0, 0)
+            gFrCW.MaxMin1D(AbsFv, fwdJump, fwdJumpIdx, 0, 0)
 
             ' The reverse window uses the forward field array for spacing, which relies on the
             ' alignment made above.
@@ -1359,14 +1359,14 @@ Public Class clsTransverseVBias
                 fv(i) = ReverseDeriv(tmpI1) - ReverseDeriv(i)
             Next
             AbsFv = gFrCW.AbsArray(fv)
-            gFrCW.MaxMin1D(AbsFv, minO2, c2Idx, 0, 0)
+            gFrCW.MaxMin1D(AbsFv, revJump, revJumpIdx, 0, 0)
 
-            If Math.Abs(minO1) > Math.Abs(minO2) Then
-                BJ = minO1
-                BJAt = IForwDeriv(c1Idx)
+            If Math.Abs(fwdJump) > Math.Abs(revJump) Then
+                BJ = fwdJump
+                BJAt = IForwDeriv(fwdJumpIdx)
             Else
-                BJ = minO2
-                BJAt = IForwDeriv(c2Idx)
+                BJ = revJump
+                BJAt = IForwDeriv(revJumpIdx)
             End If
 
             ' BJPerc stays 0 when PkPk is not positive.
@@ -1378,19 +1378,19 @@ Public Class clsTransverseVBias
             ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.BJAt, CStr(Math.Round(BJAt, 3)), CurCycl, True)
 
             If tv.MRI(CurChanEnab) = 0 Then
-                EP = 0
+                drrPct = 0
             End If
 
             Try
                 RvalPt = tv.MRV(CurChanEnab) / tv.MRI(CurChanEnab)
                 If _AmpUnits = UnitsEnum.uV Then
-                    EP = 100.0 * (PkPk * 0.001F / tv.MRI(CurChanEnab)) / RvalPt
+                    drrPct = 100.0 * (PkPk * 0.001F / tv.MRI(CurChanEnab)) / RvalPt
                 ElseIf _AmpUnits = UnitsEnum.mV Or _AmpUnits = UnitsEnum.mV4Pt Then
-                    EP = 100.0 * (PkPk / tv.MRI(CurChanEnab)) / RvalPt
+                    drrPct = 100.0 * (PkPk / tv.MRI(CurChanEnab)) / RvalPt
                 Else
-                    EP = 100.0 * (PkPk / RvalPt)
+                    drrPct = 100.0 * (PkPk / RvalPt)
                 End If
-                ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.drr, CStr(Math.Round(EP, 3)), CurCycl, True)
+                ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.drr, CStr(Math.Round(drrPct, 3)), CurCycl, True)
             Catch
             End Try
         Catch ex As Exception
@@ -1590,13 +1590,13 @@ Public Class clsTransverseVBias
                         Select Case (Me.MRChan)
                             Case (eMRChan.CH0)
                                 If (qst.Barx2G3Parameters.ChannelEnabled(0)) Then
-                                    qst.QSTHardware.MRChannel = 0
+                                    qst.QSTHardware.MRChannel = MR1
                                 Else
                                     Throw New Exception("Cannot run on CH0 because the channel is not enabled. Please check the channel selections in your Wafer Driver." + vbCrLf)
                                 End If
                             Case (eMRChan.CH1)
                                 If (qst.Barx2G3Parameters.ChannelEnabled(1)) Then
-                                    qst.QSTHardware.MRChannel = 1
+                                    qst.QSTHardware.MRChannel = MR2
                                 Else
                                     Throw New Exception("Cannot run on CH1 because the channel is not enabled. Please check the channel selections in your Wafer Driver." + vbCrLf)
                                 End If
@@ -1827,7 +1827,7 @@ Public Class clsTransverseVBias
                 If chan = 2 Then
                     .TCSplitSelectInput(False)
                     Dim savedch As Short = qst.QSTHardware.MRChannel
-                    qst.QSTHardware.MRChannel = 2
+                    qst.QSTHardware.MRChannel = MR1MR2
                     .HReadADCRet(10, 0, MRVal(0), MRVal(1))
                     MRVal(0) = MRVal(0) / .DCVGain(0) - qst.Barx2G3Parameters.DCVOffset(0) / 1000.0# - 0.001F * qst.Barx2G3Parameters.ISOAmpOffset(0)
                     MRVal(1) = MRVal(1) / .DCVGain(1) - qst.Barx2G3Parameters.DCVOffset(1) / 1000.0# - 0.001F * qst.Barx2G3Parameters.ISOAmpOffset(1)
@@ -2264,7 +2264,7 @@ Public Class clsTransverseVBias
 
         Dim SavedCh As Int16 = -1
         Dim tmp1 As Single
-        Dim Resetgains As Boolean
+        Dim savedSkipField As Boolean
         ' In the low range, the current is first read at a wide 1000 range. The range is then set
         ' to 1.25 times that reading and the current is read again. A reading of 0.2 gives a range
         ' of 250.
@@ -2312,10 +2312,10 @@ Public Class clsTransverseVBias
         End If
         ' SkipFieldinAdjustoffset is forced on only for the AdjustOffsetSmart call, then put back
         ' to its previous value.
-        Resetgains = qst.QSTHardware.SkipFieldinAdjustoffset
+        savedSkipField = qst.QSTHardware.SkipFieldinAdjustoffset
         qst.QSTHardware.SkipFieldinAdjustoffset = True
         qst.QSTHardware.AdjustOffsetSmart(2) 'this is required to make sure offsets are reset, no shortcul code in he case when skipfieldinadjuseoffset is TRUE
-        qst.QSTHardware.SkipFieldinAdjustoffset = Resetgains
+        qst.QSTHardware.SkipFieldinAdjustoffset = savedSkipField
         qst.QSTHardware.HReadAmpDual(100, tv.AMR(0), tv.AMR(1), UsedMeasureRange < UTILS.ISOLowRangeThreshold)
         tv.HGOffset(0) = qst.QSTHardware.GetOffset(0)
         tv.HGOffset(1) = qst.QSTHardware.GetOffset(1)
@@ -2432,10 +2432,10 @@ Public Class clsTransverseVBias
 
                 CaptureCh = .MRChannel ' note the channel may be changed while TCSplit is active.
                 If .TesterConfig <> eBrdType.HR3 AndAlso qst.Barx2G3Parameters.PinMuxPresent = False Then
-                    .MRChannel = 2      ' boards are in amp/bar mode for cal and the split must be on this to support the note above
+                    .MRChannel = MR1MR2      ' boards are in amp/bar mode for cal and the split must be on this to support the note above
                 End If
                 If qst.Barx2G3Parameters.PinMuxPresent = True AndAlso qst.Barx2G3Parameters.PinMux.State = 0 Then
-                    .MRChannel = 2      ' boards are in amp/bar mode for cal and the split must be on this to support the note above
+                    .MRChannel = MR1MR2      ' boards are in amp/bar mode for cal and the split must be on this to support the note above
                 End If
 
                 .TCSplitSetAvg(_Average)
@@ -2499,13 +2499,13 @@ Public Class clsTransverseVBias
         Dim tmp1 As Integer
         Dim ooff As Single = 0.0
         tmp1 = algStep.FieldBuf.GetUpperBound(0) + 1
-        Dim pArH As Double = algStep.FieldBuf(tmp1 - 1)
+        Dim lastField As Double = algStep.FieldBuf(tmp1 - 1)
         j = 0
 
         ' j ends at the last index of the leading run of points that keep getting closer to the
         ' final field value. It stops at the first point that does not.
         For i = 1 To tmp1 - 1
-            If (Math.Abs(algStep.FieldBuf(i) - pArH) < Math.Abs(algStep.FieldBuf(j) - pArH)) = True Then
+            If (Math.Abs(algStep.FieldBuf(i) - lastField) < Math.Abs(algStep.FieldBuf(j) - lastField)) = True Then
                 j = i
             Else
                 Exit For

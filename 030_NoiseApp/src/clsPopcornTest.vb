@@ -809,7 +809,7 @@ Public Class clsPopcornTest
     Public Function UpdatePopSweepLabel() As ArrayList
 
         Dim pNaN() As String = {""}
-        Dim ej() As String = {"", ""}
+        Dim sweepParams() As String = {"", ""}
 
 
 
@@ -820,14 +820,14 @@ Public Class clsPopcornTest
 
             For j As Short = 0 To 1
                 If PopSweep.myLabels.Contains(SweepArray(j).GenParameter) Then
-                    ej(j) = SweepArray(j).GenParameter
+                    sweepParams(j) = SweepArray(j).GenParameter
                 Else
-                    ej(j) = SweepArray(j).GenParameter
-                    If Left(ej(j), 1) = "[" Then ej(j) = Mid(ej(j), 2, Len(ej(j)) - 2)
+                    sweepParams(j) = SweepArray(j).GenParameter
+                    If Left(sweepParams(j), 1) = "[" Then sweepParams(j) = Mid(sweepParams(j), 2, Len(sweepParams(j)) - 2)
 
-                    sweepitem = ParseNext(ej(j), ".")
+                    sweepitem = ParseNext(sweepParams(j), ".")
 
-                    QST.CustomStressParameters.RegisterStressParameter(sweepitem, ej(j), pNaN, False, False)
+                    QST.CustomStressParameters.RegisterStressParameter(sweepitem, sweepParams(j), pNaN, False, False)
                 End If
             Next
 
@@ -941,7 +941,7 @@ Public Class clsPopcornTest
                                     ' fails. The address must match the text in column 0 of the
                                     ' register image exactly.
                                     checkkeyword = False
-                                    If CInt(Int32.Parse(adjstr, System.Globalization.NumberStyles.HexNumber)) <= 32767 Then
+                                    If Int32.Parse(adjstr, System.Globalization.NumberStyles.HexNumber) <= 32767 Then
 
 
                                         For j As Short = 0 To PopPreampRegImg.Rows.Count - 1
@@ -1047,7 +1047,7 @@ Public Class clsPopcornTest
 
 
                             Select Case QST.Hardware.TesterConfig
-                                Case 1
+                                Case CONFIGHSA
                                     If QST.CurPreampParameters Is Nothing Then Exit Select
                                     ' On tester configuration 1, the start bias goes through
                                     ' ValidateHSABias with the system maximum bias current. Other
@@ -1540,9 +1540,9 @@ Public Class clsPopcornTest
         Dim OrigWriteCurrent As Single
         Dim OrigField As Single
         Dim OrigNoWrite As Boolean
-        Dim Sensors As Boolean
-        Dim sa As Boolean
-        Dim logit As Boolean
+        Dim savedOscSwitch As Boolean
+        Dim savedDualChanMode As Boolean
+        Dim savedSystemChanged As Boolean
         Dim SWatch2 As New CStopWatchMM
         Dim ocyc As Short
         Dim step0MaxSw1, step0MaxSw2 As Single
@@ -1563,7 +1563,7 @@ Public Class clsPopcornTest
             OrigField = mvarField
             OrigNoWrite = NoWrite
             Threshold = mvarThreshold
-            Sensors = QST.Hardware.OscSwitch
+            savedOscSwitch = QST.Hardware.OscSwitch
             WriteDuration = mvarWriteDuration
             DelayDuration = mvarDelayDuration
             ReadDuration = mvarReadDuration
@@ -1577,8 +1577,8 @@ Public Class clsPopcornTest
 
                 ' A validation failure leaves through Finally, which still restores hardware
                 ' state.
-                logit = QST.SystemParameters.SystemChanged
-                sa = QST.Hardware.DualChanMode
+                savedSystemChanged = QST.SystemParameters.SystemChanged
+                savedDualChanMode = QST.Hardware.DualChanMode
                 QST.CustomStressParameters.StoreCustomStressParameters(lStressParamLayer)
                 If Not ValidateTestParameters() Then Exit Sub
                 QST.Hardware.DualChanMode = False
@@ -1695,12 +1695,12 @@ Public Class clsPopcornTest
                         ElseIf CBool(SweepArray(0).GenSweepOption) And SweepArray(1).GenSweepOption = swArrayItem.SwOption.Off Then
                             ' Only slot 0 sweeps, so the fixed value of slot 1's parameter is read
                             ' now and fills column 2.
-                            DoRunSweep(rc, CInt(0), False, ocyc, DetermineSw2(1))
+                            DoRunSweep(rc, 0, False, ocyc, DetermineSw2(1))
                         ElseIf SweepArray(0).GenSweepOption = swArrayItem.SwOption.Off And CBool(SweepArray(1).GenSweepOption) Then
-                            DoRunSweep(rc, CInt(1), False, ocyc, DetermineSw2(0))
+                            DoRunSweep(rc, 1, False, ocyc, DetermineSw2(0))
                         ElseIf CBool(SweepArray(0).GenSweepOption) And CBool(SweepArray(1).GenSweepOption) Then
                             ' Both slots sweep: slot 1 is the outer loop and slot 0 the inner one.
-                            DoRunSweep(rc, CInt(1), True, ocyc)
+                            DoRunSweep(rc, 1, True, ocyc)
                         End If
 
 
@@ -1767,7 +1767,7 @@ Public Class clsPopcornTest
                 RaiseNewDataAvailable(colResults.Count, 0, -1, 0)
 
                 RaiseNewResultsAvailable(New Integer(0) {})
-                QST.SystemParameters.SystemChanged = logit
+                QST.SystemParameters.SystemChanged = savedSystemChanged
 
                 ' Results are logged only when the run was not aborted and production mode is off.
                 If Not AbortTest Then
@@ -1786,7 +1786,7 @@ Public Class clsPopcornTest
                     QST.CustomStressParameters.RestoreCustomStressParameters(lStressParamLayer)
 
                     QST.Hardware.PreampABHV(True)
-                    QST.Hardware.DualChanMode = sa
+                    QST.Hardware.DualChanMode = savedDualChanMode
                     Popcrn.ClampDelay = 0
                     QST.Hardware.SetBias(QST.Hardware.MRChannel, ReadBias)
 
@@ -1804,7 +1804,7 @@ Public Class clsPopcornTest
                     mvarWriteCurrent = OrigWriteCurrent
                     mvarField = OrigField
                     NoWrite = OrigNoWrite
-                    QST.Hardware.OscSwitch = Sensors
+                    QST.Hardware.OscSwitch = savedOscSwitch
                     QST.Hardware.SensorsEnabled = True
                     If TestMode = PopTestMode.POPCORNSWEEP Then
                         If (SweepArray(0).GenParameter = PopSweep.SETREGVAL And CBool(SweepArray(0).GenSweepOption)) Or (SweepArray(1).GenParameter = PopSweep.SETREGVAL And CBool(SweepArray(1).GenSweepOption)) Then
@@ -1816,7 +1816,7 @@ Public Class clsPopcornTest
                         End If
                     End If
 
-                    QST.SystemParameters.SystemChanged = logit
+                    QST.SystemParameters.SystemChanged = savedSystemChanged
 
                 Catch ex As Exception
                     ExceptionHandler("RunTest2", ex, ErrModID)

@@ -91,10 +91,9 @@ Public Class clsWRRecovery
     Public Property AmpQualify As Boolean
         Get
             'this test always requires amplitude qualification.
-            Dim retval = True
             ' The setter ignores its value, so amplitude qualification is always on and
             ' SetWRRecoveryParams passes True to the synth board.
-            Return retval
+            Return True
         End Get
         Set(value As Boolean)
 
@@ -272,7 +271,7 @@ Public Class clsWRRecovery
                 ' On tester configuration 3 the first 60 samples of every record are dropped. The
                 ' x values are cut the same way, so both arrays stay aligned.
                 Select Case QST.QSTHardware.TesterConfig
-                    Case 3
+                    Case CONFIG2XHGA
                         startEvent = 60
                     Case Else
                         startEvent = 0
@@ -345,7 +344,7 @@ Public Class clsWRRecovery
                 End Select
 
                 Select Case QST.QSTHardware.TesterConfig
-                    Case 3
+                    Case CONFIG2XHGA
                         startEvent = 60
                     Case Else
                         startEvent = 0
@@ -665,7 +664,7 @@ Public Class clsWRRecovery
         Dim curResult As New ResultNet
         Dim curFreq As Single
         Dim curWC As Single
-        Dim curObo As Boolean
+        Dim savedOscSwitch As Boolean
         Dim gnsel As Short
         Dim curDualChanMde As Boolean
         Dim wkTimer As New CStopWatchMM
@@ -705,7 +704,7 @@ Public Class clsWRRecovery
             ' Finally writes the system default write current and frequency back, not the values
             ' in use before the test. Only the oscillator switch returns to its prior state.
             curWC = QST.SystemParameters.DefaultWriteCurrent
-            curObo = QST.Hardware.OscSwitch
+            savedOscSwitch = QST.Hardware.OscSwitch
 
             PreConditioning.RunStress(1)
 
@@ -778,7 +777,7 @@ Public Class clsWRRecovery
             If curFreq <> 0 Then QST.SynthBoardParameters.Frequency = curFreq
             'Restore hardware current
             QST.Hardware.PrWriteCurrent = curWC
-            QST.Hardware.OscSwitch = curObo
+            QST.Hardware.OscSwitch = savedOscSwitch
             QST.Hardware.SensorsEnabled = True
         End Try
 

@@ -263,7 +263,7 @@ Module modMain
         ' Falls back to MessageBox so errors can still be shown before QST is assigned.
         If QST IsNot Nothing Then
             QST.UserMsgBox("[" & FuncName & "] " & ex.Message & vbCr & _
-                     ex.StackTrace & vbCr, 0, ErrSource, 0)
+                     ex.StackTrace & vbCr, MsgBoxStyle.OkOnly, ErrSource, 0)
         Else
             MessageBox.Show("[" & FuncName & "] " & ex.Message & vbCr & _
                          ex.StackTrace & vbCr, ErrSource, MessageBoxButtons.OK)
@@ -275,11 +275,11 @@ Module modMain
     Public Function hdwBiasOFFDuringWriteSupport() As Boolean
         ' And does not short-circuit, so both EEPROM fields are read even when the first check
         ' already fails.
-        Dim suppot As Boolean = QST.MainBoardParameters.IsNewMotherBoard And _
+        Dim supported As Boolean = QST.MainBoardParameters.IsNewMotherBoard And _
         (Asc(UTILS.GetSchRev(QST.Hardware.MainEE.EEGetField(0))) >= 67)   '"C" rev and above 
 
-        suppot = suppot And (Asc(UTILS.GetSchRev(QST.SynthBoardParameters.SynthEE.EEGetField(1))) >= 73)  '"I" rev and above 
-        Return suppot
+        supported = supported And (Asc(UTILS.GetSchRev(QST.SynthBoardParameters.SynthEE.EEGetField(1))) >= 73)  '"I" rev and above 
+        Return supported
     End Function
     ''' <summary>
     ''' Reads the flags and then writes the file back, so quasi.xml is rewritten on every call. If

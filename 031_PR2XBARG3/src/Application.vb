@@ -27,16 +27,15 @@ Imports PreampBaseNET
 
     '
     'REL 0.92:Coming from Rev. C code:
-    'STEP 6: set product-specific FixtureDefinitions
+    'set product-specific FixtureDefinitions
     'Description:
     ' MultiTest' Initialize2 has been called in Quasi97.SetMTCollection.
     ' now it's time to register the product test universe (tests with Active = False)
 
 
     'Coming from ModTests.SetGlobals
-    Sub Initialize2(ByRef q As Object) '527288
+    Sub Initialize2(ByRef q As Object)
         Try
-            '531087
             If QST Is Nothing Then _
                 QST = q
             QSTEventLog = (QST IsNot Nothing)
@@ -51,12 +50,10 @@ Imports PreampBaseNET
             VividColors(7) = Color.FromArgb(255, Color.FromArgb(&H0))    ' RGB(0, 0, 0)    'still black, no kidding, maybe lack of white somewhere
 
 
-            '3174
             GetAppDataPath()
             ' MYDBASETABLE starts with a backslash, so a folder "C:\Data" gives
             ' "C:\Data\BarG3Tests.mda".
-            Dim l1 As String = AppDataPath & MYDBASETABLE
-            Quasi97.ADOUtils.SynchronizeDatabases(l1, QST.QuasiParameters.SetupTmpFileName)
+            Quasi97.ADOUtils.SynchronizeDatabases(AppDataPath & MYDBASETABLE, QST.QuasiParameters.SetupTmpFileName)
 
 
             QST.QuasiParameters.RegisterTestClassNET(clsRSamplingTest.SharedTestID, AssyTitle, AssyTitle & ".clsRSamplingTest", My.Resources.rsample, AssyTitle & ".ucRSampling")

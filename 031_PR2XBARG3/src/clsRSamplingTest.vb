@@ -444,48 +444,48 @@ Public Class clsRSamplingTest
         Select Case TestType
             Case eTestTypes.aux
                 If for2pt Then
-                    Return 252
+                    Return MUXCOMBO.DFH2PT
                 Else
-                    Return 153
+                    Return MUXCOMBO.DFH4PT
                 End If
             Case eTestTypes.elga
                 If for2pt Then
-                    Return 253
+                    Return MUXCOMBO.ELGA2PT
                 Else
-                    Return 186
+                    Return MUXCOMBO.ELGA4PT
                 End If
             Case eTestTypes.elgb
                 If for2pt Then
-                    Return 254
+                    Return MUXCOMBO.ELGB2PT
                 Else
-                    Return 219
+                    Return MUXCOMBO.ELGb4PT
                 End If
             Case eTestTypes.elgc
                 If for2pt Then
-                    Return 127
+                    Return MUXCOMBO.ELGC2PT
                 Else
-                    Return 102
+                    Return MUXCOMBO.ELGC4PT
                 End If
             Case eTestTypes.elgd
                 If for2pt Then 'send zero or explicit steering to board
-                    Return 248    'new to G3-2000
+                    Return MUXCOMBO.ELGD2Pt    'new to G3-2000
                 Else
-                    Return 152
+                    Return MUXCOMBO.ELGD4Pt
                 End If
             Case eTestTypes.reader14, eTestTypes.reader16
                 If for2pt Then
                     ' The schematic revision is compared as a string, so revisions sorting before
                     ' "D" get 247 and the rest get 231.
                     If GetSchRev(Main.QST.Barx2G3Parameters.BarInterfEE.EEGetField(1)) < "D" Then
-                        Return 247
+                        Return MUXCOMBO.rd2pt
                     Else
                         Return 231
                     End If
                 Else
                     If Main.QST.Barx2G3Parameters.SliderType = 1 Then
-                        Return 50
+                        Return MUXCOMBO.rdup
                     Else
-                        Return 84
+                        Return MUXCOMBO.rddown
                     End If
                 End If
             Case eTestTypes.WriterRes
@@ -1039,7 +1039,7 @@ Public Class clsRSamplingTest
         Dim OldTestType As eTestTypes
         Dim OldTestTypeName As String
         Dim IsMux As Boolean = mvarTestType >= eTestTypes.TypeName
-        Dim wdas1 As Boolean
+        Dim hasStressItems As Boolean
         ' A missing custom channel ends the run before any hardware setting is changed.
         If IsMux Then
             Dim x As Quasi97.clsChannelManager.CustomChannel = Main.QST.ChannelManager.GetChannel(mvarTestTypeName)
@@ -1073,12 +1073,12 @@ Public Class clsRSamplingTest
                 .Add(nvResObj.Curr, GetType(Single))
                 .Add(nvResObj.Cont, GetType(Single))
             End With
-            wdas1 = Stress.HasEnabledStressItems
+            hasStressItems = Stress.HasEnabledStressItems
             'measurement loop
             colResults.Insert(0, ResultX)
             Main.QST.Barx2G3Parameters.UseQSTADC = False
             ' Stress runs phase 1 here, phase 3 just before measuring and phase 2 after logging.
-            If wdas1 Then Stress.RunStress2(1)
+            If hasStressItems Then Stress.RunStress2(1)
             ResultX.AddParameters(colParameters)
             ResultX.AddStressParameters(Stress, Stress.ID)
 
@@ -1088,7 +1088,7 @@ Public Class clsRSamplingTest
                 mvarTestType = eTestTypes.aux
                 Main.QST.ChannelManager.CurrentCustomChannel = mvarTestTypeName
             End If
-            If wdas1 Then
+            If hasStressItems Then
                 Stress.RunStress2(3)
             End If
             If Not DontChangeField Then Main.QST.QSTHardware.SetField(0, Field)
@@ -1131,7 +1131,7 @@ Public Class clsRSamplingTest
                 End If
             End If
 
-            If wdas1 Then Stress.RunStress2(2)
+            If hasStressItems Then Stress.RunStress2(2)
         Catch ex As Exception
             Main.ExceptionHandler("RunTest", ex, ErrModID)
         Finally

@@ -25,25 +25,25 @@ Partial Public Class clsStaticCustom2Test
             Select Case nChnl
                 Case eChnlTypes.aux
                     elgp = 1
-                    mAddr = IIf(riso, CType(252, cls2xBarG3.MUXCOMBO), CType(153, cls2xBarG3.MUXCOMBO))
+                    mAddr = IIf(riso, cls2xBarG3.MUXCOMBO.DFH2PT, cls2xBarG3.MUXCOMBO.DFH4PT)
                 Case eChnlTypes.elga
                     elgp = 1
-                    mAddr = IIf(riso, CType(253, cls2xBarG3.MUXCOMBO), CType(186, cls2xBarG3.MUXCOMBO))
+                    mAddr = IIf(riso, cls2xBarG3.MUXCOMBO.ELGA2PT, cls2xBarG3.MUXCOMBO.ELGA4PT)
                 Case eChnlTypes.elgb
                     elgp = 2
-                    mAddr = IIf(riso, CType(254, cls2xBarG3.MUXCOMBO), CType(219, cls2xBarG3.MUXCOMBO))
+                    mAddr = IIf(riso, cls2xBarG3.MUXCOMBO.ELGB2PT, cls2xBarG3.MUXCOMBO.ELGb4PT)
                 Case eChnlTypes.elgc
                     elgp = 4
-                    mAddr = IIf(riso, CType(127, cls2xBarG3.MUXCOMBO), CType(102, cls2xBarG3.MUXCOMBO))
+                    mAddr = IIf(riso, cls2xBarG3.MUXCOMBO.ELGC2PT, cls2xBarG3.MUXCOMBO.ELGC4PT)
                 Case eChnlTypes.elgd
                     elgp = 5
-                    mAddr = IIf(riso, 248, 152)
+                    mAddr = IIf(riso, cls2xBarG3.MUXCOMBO.ELGD2Pt, cls2xBarG3.MUXCOMBO.ELGD4Pt)
                     ' elgd is the only channel that also changes ISOMuxAddr. Execute saves and
                     ' restores that value.
                     .ISOMuxAddr = 48
                 Case eChnlTypes.reader14, eChnlTypes.reader16
                     elgp = 0
-                    mAddr = IIf(.SliderType = 1, CType(50, cls2xBarG3.MUXCOMBO), CType(84, cls2xBarG3.MUXCOMBO))
+                    mAddr = IIf(.SliderType = 1, cls2xBarG3.MUXCOMBO.rdup, cls2xBarG3.MUXCOMBO.rddown)
                     ' Reader channels reset DeviceType. Execute restores it from savegnd2.
                     .DeviceType = 0
             End Select
@@ -83,19 +83,19 @@ Partial Public Class clsStaticCustom2Test
                     ByRef voltA As Single, ByRef voltB As Single)
 
         Dim mainx2 As cls2xBarG3, bias As cls2xBarG3.eDACCHAN, gnd As cls2xBarG3.eDACCHAN
-        Dim e As cls2xBarG3.eELGPins, a As Short
+        Dim elgp As cls2xBarG3.eELGPins, mAddr As Short
 
         mainx2 = Main.QST.Barx2G3Parameters
         ChannelSetup(curhdw, biasChnl, bias, gnd)
-        ELGMux(biasChnl, e, a)
-        mainx2.MuxAddr = a
+        ELGMux(biasChnl, elgp, mAddr)
+        mainx2.MuxAddr = mAddr
 
         ' The low bit of the DAC channel picks which slot of the pair carries the bias. The other
         ' slot stays 0 so its partner is not driven.
         Dim i As Short = bias And 1
         Dim bbias(1) As Single
         bbias(i) = biasmA
-        mainx2.SafeSwitch(bias, e, CType(2, cls2xBarG3.EAuxMode), bbias(0), bbias(1), 1)
+        mainx2.SafeSwitch(bias, elgp, CType(2, cls2xBarG3.EAuxMode), bbias(0), bbias(1), 1)
         mainx2.AuxBiasOnInReadMode(bias) = 1
         ' Start from the full mask and clear only the ground channel's bit. The Or keeps bit 4 set
         ' even when the ground channel is aux and FloatReturn cleared it.
@@ -115,9 +115,9 @@ Partial Public Class clsStaticCustom2Test
             ' DirectMode is forced on only while the ground channel is switched to electrometer
             ' use. Finally puts the caller's setting back even if a switch throws.
             mainx2.DirectMode = True
-            ELGMux(gndChnl, e, a)
-            mainx2.ELGPins(bias) = e
-            mainx2.MuxAddr = a
+            ELGMux(gndChnl, elgp, mAddr)
+            mainx2.ELGPins(bias) = elgp
+            mainx2.MuxAddr = mAddr
         Finally
             mainx2.DirectMode = isdm
         End Try
@@ -141,18 +141,18 @@ Partial Public Class clsStaticCustom2Test
                 ByRef voltAB As Single, ByRef voltBA As Single)
 
         Dim mainx2 As cls2xBarG3, bias As cls2xBarG3.eDACCHAN, gnd As cls2xBarG3.eDACCHAN
-        Dim e As cls2xBarG3.eELGPins, a As Short
+        Dim elgp As cls2xBarG3.eELGPins, mAddr As Short
 
         mainx2 = Main.QST.Barx2G3Parameters
         'setup first channel
         ChannelSetup(curhdw, chnlA, bias, gnd)
-        ELGMux(chnlA, e, a)
-        mainx2.MuxAddr = a
+        ELGMux(chnlA, elgp, mAddr)
+        mainx2.MuxAddr = mAddr
 
         Dim i As Short = bias And 1
         Dim bbias(1) As Single
         bbias(i) = biasmA
-        mainx2.SafeSwitch(bias, e, CType(2, cls2xBarG3.EAuxMode), bbias(0), bbias(1), 1)
+        mainx2.SafeSwitch(bias, elgp, CType(2, cls2xBarG3.EAuxMode), bbias(0), bbias(1), 1)
         mainx2.AuxBiasOnInReadMode(bias) = 1
         Dim shield As Short = 118
         FloatReturn(chnlA, shield)
@@ -164,15 +164,15 @@ Partial Public Class clsStaticCustom2Test
         voltAB = curhdw.HReadLoGain(mrChnl, average, 0.0F)
 
         ChannelSetup(curhdw, chnlB, bias, gnd)
-        ELGMux(chnlB, e, a)
-        mainx2.MuxAddr = a
+        ELGMux(chnlB, elgp, mAddr)
+        mainx2.MuxAddr = mAddr
 
         i = bias And 1
         ' ReDim without Preserve zeroes both slots, so the first channel's bias does not carry
         ' into the second SafeSwitch.
         ReDim bbias(1)
         bbias(i) = biasmA
-        mainx2.SafeSwitch(bias, e, CType(2, cls2xBarG3.EAuxMode), bbias(0), bbias(1), 1)
+        mainx2.SafeSwitch(bias, elgp, CType(2, cls2xBarG3.EAuxMode), bbias(0), bbias(1), 1)
         mainx2.AuxBiasOnInReadMode(bias) = 1
         shield = 118
         FloatReturn(chnlB, shield)

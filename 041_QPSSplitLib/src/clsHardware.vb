@@ -26,7 +26,7 @@ Imports Quasi97
     Enum EEMAINFLDS As Short
         ''' <summary>
         ''' Each value is the index of the matching item added in InitEEPROM, so inserting or moving
-        ''' a field means changing both lists. Initialize also reads the pole map by the literal 23.
+        ''' a field means changing both lists.
         ''' </summary>
         BOARDID = 0                'required if we have a software product we need IDs in the eeprom.  Then you want to make sure
         'this is the ID you are looking for ie. "QPSSplitter", "FLDCTRL", "MAGNETBOARD"  You dont have to really
@@ -494,9 +494,9 @@ Imports Quasi97
             Dim regAddr As UInt16
             Dim lpercent As Single
             Select Case chan
-                Case 0 : regAddr = 5
-                Case 1 : regAddr = 6
-                Case 2 : regAddr = 7
+                Case 0 : regAddr = RegOutput1.Addr
+                Case 1 : regAddr = RegOutput2.Addr
+                Case 2 : regAddr = RegOutput3.Addr
                 Case Else : FieldPercent = 0 : Exit Property
             End Select
             lrbval = Me.mvarReg.GetImageBits(regAddr, maxDACV)
@@ -524,9 +524,9 @@ Imports Quasi97
             ' tie to the nearest even number.
             iVal = CInt(0.01 * Value * (65535 / Me.FieldZoom))
             Select Case chan
-                Case 0 : Call Me.mvarReg.SetRegBits(&H5S, maxDACV, CUShort(iVal And maxDACV))
-                Case 1 : Call Me.mvarReg.SetRegBits(&H6S, maxDACV, CUShort(iVal And maxDACV))
-                Case 2 : Call Me.mvarReg.SetRegBits(&H7S, maxDACV, CUShort(iVal And maxDACV))
+                Case 0 : Call Me.mvarReg.SetRegBits(RegOutput1.Addr, maxDACV, CUShort(iVal And maxDACV))
+                Case 1 : Call Me.mvarReg.SetRegBits(RegOutput2.Addr, maxDACV, CUShort(iVal And maxDACV))
+                Case 2 : Call Me.mvarReg.SetRegBits(RegOutput3.Addr, maxDACV, CUShort(iVal And maxDACV))
             End Select
         End Set
     End Property
@@ -539,7 +539,7 @@ Imports Quasi97
             mvarUSBVMONChannel = Value
             ' Sets ADC_SEL in the config register, which picks the ADC channel that HReadADC
             ' reads.
-            Call mvarReg.SetRegBits(&H10S, &H300S, CUShort(Value))
+            Call mvarReg.SetRegBits(RegQPSConfig.Addr, RegQPSConfig.ADC_SEL, CUShort(Value))
         End Set
     End Property
 
@@ -698,7 +698,7 @@ Imports Quasi97
     ''' </summary>
     Public Sub SetFieldAngleAsynch(Optional ByVal XY_Degree As Single = 0, Optional ByVal XZ_Degree As Single = 0)
         Dim rmagfields(2) As Single
-        Dim puyz, xypart As Single
+        Dim cosXZ, xypart As Single
         Dim currents(2) As Single
         Dim cpole As Short
         Dim SaturationPoint As Single
@@ -717,7 +717,7 @@ Imports Quasi97
         rmagfields(1) = Math.Round((Math.Sin((XY_Degree - OffsetAngleY) / 180 * Math.PI)), 10)
         rmagfields(2) = Math.Round(Math.Sin((XZ_Degree * Math.PI / 180)), 10)
 
-        puyz = Math.Round(Math.Cos((XZ_Degree * Math.PI / 180)), 10)
+        cosXZ = Math.Round(Math.Cos((XZ_Degree * Math.PI / 180)), 10)
 
         'compute the percentage for the max field 
         ' by examining the max field for the current x-y angle
@@ -726,8 +726,8 @@ Imports Quasi97
         ' xypart is the gain of the axis that limits this angle. Example with all gains 100: XY 0
         ' gives xypart 100 and X at 100%. XY 45 gives xypart 100 because the X term is capped at
         ' its gain, and X and Y each get 100*100/100*0.7071 = 70.71%.
-        rmagfields(0) *= puyz
-        rmagfields(1) *= puyz
+        rmagfields(0) *= cosXZ
+        rmagfields(1) *= cosXZ
         rmagfields(0) = 100 * xypart / FieldGain(XQPS) * rmagfields(0)
         rmagfields(1) = 100 * xypart / FieldGain(YQPS) * rmagfields(1)
         rmagfields(2) = 100 * xypart / FieldGain(ZQPS) * rmagfields(2)
@@ -1160,9 +1160,9 @@ Imports Quasi97
                 ' Field 23 is poleassignmap. Its three digits, each 1..3, give the physical
                 ' channel for X, Y and Z and are stored 0-based. Example: 231 maps X to 1, Y to 2
                 ' and Z to 0. A parse error keeps whatever entries were already set.
-                mvarPoleAssign(0) = Short.Parse(Mid(MAINEE.EEGetField(23), 1, 1)) - 1
-                mvarPoleAssign(1) = Short.Parse(Mid(MAINEE.EEGetField(23), 2, 1)) - 1
-                mvarPoleAssign(2) = Short.Parse(Mid(MAINEE.EEGetField(23), 3, 1)) - 1
+                mvarPoleAssign(0) = Short.Parse(Mid(MAINEE.EEGetField(EEMAINFLDS.poleassignmap), 1, 1)) - 1
+                mvarPoleAssign(1) = Short.Parse(Mid(MAINEE.EEGetField(EEMAINFLDS.poleassignmap), 2, 1)) - 1
+                mvarPoleAssign(2) = Short.Parse(Mid(MAINEE.EEGetField(EEMAINFLDS.poleassignmap), 3, 1)) - 1
             Catch
             End Try
 
@@ -1229,7 +1229,7 @@ Imports Quasi97
     ''' </summary>
     Public Function CheckPowerLoss() As Boolean
         If mvarPresent Then
-            CheckPowerLoss = mvarReg.GetRegBits(2, &HFS) <> &H5S
+            CheckPowerLoss = mvarReg.GetRegBits(RegTestRegister.Addr, &HFS) <> &H5S
         Else
             CheckPowerLoss = False
         End If

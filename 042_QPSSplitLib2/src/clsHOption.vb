@@ -115,7 +115,7 @@ Public Class clsHOption
                 Dim tvar As Single
                 tvar = Me.curHDW.GetMagnetTimeConstant(0)
                 If tvar < 1 Then tvar = 1
-                HQST.MainBoardParameters.MainEE.EESetField(16, CStr(tvar.ToString("F2")))
+                HQST.MainBoardParameters.MainEE.EESetField(16, tvar.ToString("F2"))
             End If
             If Math.Abs(HQST.QSTHardware.FieldOffset) > 50 Then
                 strerror = "The field offset is too high: the longitudinal axis gain may have been mistakenly used for field offset. Please check the value in the QST-2002 mainboard eeprom."
@@ -255,13 +255,12 @@ Public Class clsHOption
             For Each obj As Object In Notifier
                 obj.DoEvent("SuspendFlag", True)
             Next
-            HDWSuspended = 2
+            HDWSuspended = HDWOptStat.DeadUnrec
         ElseIf PartLoadedState Then
-            Dim gcs As Boolean = curHDW.CheckStatus
             ' A failed status check sets state 1 (Missing) and stops the tester. Recover then
             ' polls each supply again.
-            If Not gcs Then
-                HDWSuspended = 1
+            If Not curHDW.CheckStatus Then
+                HDWSuspended = HDWOptStat.Missing
                 Result = 1001
                 HQST.QuasiParameters.Start = False
             End If
@@ -356,7 +355,7 @@ Public Class clsHOption
                     ' restores the value captured in Initialize3.
                     HQST.PSBoardParameters.Present = False
                 End If
-                PeriphName = "QPS Splitter Option <" & curHDW.MAINEE.EEGetField(21) & ">"
+                PeriphName = "QPS Splitter Option <" & curHDW.MAINEE.EEGetField(clsHardware.EEMAINFLDS.SYSSN) & ">"
                 If Not HQST.Hardware Is Nothing Then HQST.Hardware.FieldNormCtrl = CType(NormMagCtrl, iNormMagCtrl)
                 ' The host calls ShowUserMenu by name. UnregisterPeripheral uses the same
                 ' PeriphName, so the name must not change between open and close.

@@ -87,7 +87,7 @@ Public Class frmCalibration
                         fldAngX = 0
                         fldAngY = 90
                 End Select
-                sNo &= ChrW(13) & ChrW(10) & ChrW(13) & ChrW(10) & "Click OK when it is ready."
+                sNo &= vbCrLf & vbCrLf & "Click OK when it is ready."
                 If MessageBox.Show(sNo, "Field Gain Calibration", MessageBoxButtons.OKCancel, MessageBoxIcon.Information) <> Windows.Forms.DialogResult.OK Then Exit Sub
             Else
                 useGaussMeter = True
@@ -294,7 +294,7 @@ Public Class frmCalibration
         ' MasterChan2SubChan.
         Dim GunIndex As Short = Array.IndexOf(btnMeasMag, sender)
         Dim magres As Single = curHDW.MagnetResistanceQST(GunIndex)
-        txtRes(GunIndex).Text = CStr(magres.ToString("F2"))
+        txtRes(GunIndex).Text = magres.ToString("F2")
         btnCalibEventState = True
     End Sub
 

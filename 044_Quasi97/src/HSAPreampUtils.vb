@@ -206,7 +206,7 @@ Public Class HSAPreampUtils
                 ExceptionHandler("RestoreParameters ", Err, ErrModID)
             Finally
                 ' The Finally blocks close a connection only if it is not already closed.
-                If DBPtr.State <> 0 Then DBPtr.Close()
+                If DBPtr.State <> ConnectionState.Closed Then DBPtr.Close()
             End Try
         End If
 
@@ -303,7 +303,7 @@ Public Class HSAPreampUtils
             Catch Err As Exception
                 ExceptionHandler("StoreParameters ", Err, ErrModID)
             Finally
-                If DBPtr.State <> 0 Then DBPtr.Close()
+                If DBPtr.State <> ConnectionState.Closed Then DBPtr.Close()
             End Try
         End If
 
@@ -382,8 +382,8 @@ Public Class HSAPreampUtils
             Catch ex As Exception
                 ExceptionHandler("PopulatePreampAutoDetectXarr", ex, ErrModID)
             Finally
-                If DBPtr.State <> 0 Then DBPtr.Close()
-                If DBPreamps.State <> 0 Then DBPreamps.Close()
+                If DBPtr.State <> ConnectionState.Closed Then DBPtr.Close()
+                If DBPreamps.State <> ConnectionState.Closed Then DBPreamps.Close()
             End Try
         End If
     End Sub
@@ -407,7 +407,7 @@ Public Class HSAPreampUtils
         Catch ex As Exception
             ExceptionHandler("SetPreampAutoDetectList ", ex, ErrModID)
         Finally
-            If DBPreamps IsNot Nothing AndAlso DBPreamps.State <> 0 Then DBPreamps.Close()
+            If DBPreamps IsNot Nothing AndAlso DBPreamps.State <> ConnectionState.Closed Then DBPreamps.Close()
         End Try
     End Sub
 
@@ -667,7 +667,7 @@ Public Class HSAPreampUtils
                 ' Example: (3 - 0) / 6 gives a step of 0.5, so the points are 0 to 2.5 and endBias
                 ' itself is not measured. Raising the step to ReadBiasRes can push the last points
                 ' past endBias.
-                biasStep = CSng(((endBias - StartBias) / iX))
+                biasStep = (endBias - StartBias) / iX
                 If biasStep < TConfig.PreampIC.ReadBiasRes Then biasStep = CSng(TConfig.PreampIC.ReadBiasRes)
 
                 ReDim curV(iX - 1)
@@ -688,7 +688,7 @@ Public Class HSAPreampUtils
                         ' Each point is the sum of Iterations readings, scaled by 1000, and
                         ' divided by 2. That is an average only while Iterations is 2, so changing
                         ' one requires changing the other.
-                        curA(index) += 1000 * CSng(CurHdw.HReadLoGain(CurHdw.MRChannel, 10))
+                        curA(index) += 1000 * CurHdw.HReadLoGain(CurHdw.MRChannel, 10)
                     Next
                     curA(index) /= 2 'Makes c=(a+b)/2
                 Next
@@ -759,7 +759,7 @@ Public Class HSAPreampUtils
         ' Selected heads are tried in order until one calibrates. If none is selected or none
         ' succeeds, the loop ends at NumberOfHeads.
         Do
-            If CBool(OptParams.hdSelect(index, 1)) Then
+            If CBool(OptParams.hdSelect(index, Options.HDSelEnum.hdenablenew)) Then
                 Quasi.CurrentHead = index
                 done = CalcABHVOffset2()
             End If

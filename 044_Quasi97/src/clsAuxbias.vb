@@ -438,16 +438,16 @@ Public Class clsPrWriter
 
                Case AdjustGainforMRResOptions.Use4Terminal
                    Dim ReadBias As Double
-                   Dim zUF As Double
+                   Dim gainCorrection As Double
                    Try
                        ReadBias = Bias(ch)
-                       zUF = CurHdw.ExePreampGainFormula2(SysParams.AdjustGainCorrfactor, RR(ch), ReadBias)
+                       gainCorrection = CurHdw.ExePreampGainFormula2(SysParams.AdjustGainCorrfactor, RR(ch), ReadBias)
                    Catch ex As Exception
                        ExceptionHandler("AdjustedACGain", ex, "clsRDChannel")
                        ' On error the divisor is 1, which leaves the gain unchanged.
-                       zUF = 1
+                       gainCorrection = 1
                    End Try
-                   ACGain /= zUF
+                   ACGain /= gainCorrection
 
                Case AdjustGainforMRResOptions.no
                    ' Do nothing
@@ -646,11 +646,11 @@ Public Class clsAuxChannel
        End Sub
 
        Public Overrides Function MeasureR(ByVal chan As Short, ByVal Avg As Short, Optional ByVal Bias As Double = 0) As Double
-           Dim Im As Double
+           Dim measuredR As Double
            ' Unlike the read channels, this never updates the stored R or the AC channel.
-           Im = Bar.ReadRes(chan, Avg, Bias) - ResOffset(chan Mod 2)
-           Im = Math.Round(Im, 4)
-           MeasureR = Im
+           measuredR = Bar.ReadRes(chan, Avg, Bias) - ResOffset(chan Mod 2)
+           measuredR = Math.Round(measuredR, 4)
+           MeasureR = measuredR
        End Function
 
        <UserAPI(isStrictLimit:=False, SubChannels:=2, LimitsDisp:={"-5000", "5000"}, Expert:=False)> Default Public Overrides Property Bias(ByVal chan As Short) As Double
@@ -687,7 +687,6 @@ Public Class clsAuxChannel
        End Sub
 
        Public Overrides Sub FullConfigure(ByVal dAPIs As System.Collections.Generic.Dictionary(Of String, DiscoveredAPI))
-           ' SNCAL-346
            modMain.CurHdw.PrWrRdMode = modMain.PrWrModes.prmRead
            ' Dictionary lookup throws if a key is missing. Clamp and range are applied before
            ' both bias values, and the output is enabled only after every level is set.

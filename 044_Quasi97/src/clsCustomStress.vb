@@ -765,7 +765,7 @@ Public Class clsCustomStress
                 With CustStressItems(i - 1).Stress.StressList.Table
                     'Test events is not supposed to be modified at the moment of
                     'Logging
-                    Arr(ArStart + i) = Chr(34)
+                    Arr(ArStart + i) = ControlChars.Quote
                     For Istress = 0 To .Rows.Count - 1
                         If myCDbl(.Rows(Istress)(0)) <= 15 Then
                             'below is the old-fashion stress
@@ -775,7 +775,7 @@ Public Class clsCustomStress
                             StressS = StressS.Replace(",", ";")
                             StressP = .Rows(Istress)(1)
                             StressP = StressP.Replace(",", ";")
-                            Arr(ArStart + i) = Arr(ArStart + i) & StressS & CStr(" ") & StressP & CStr(" ") & CLogic(.Rows(Istress)(2)) & ";"
+                            Arr(ArStart + i) = Arr(ArStart + i) & StressS & " " & StressP & " " & CLogic(.Rows(Istress)(2)) & ";"
                         Else
                             If .Rows(Istress)(1).ToString.Contains("()") Then
                                 Call GetFormattedParameters(.Rows(Istress)(1), StressS)
@@ -793,11 +793,11 @@ Public Class clsCustomStress
                             StressP = GetFormattedParameters(.Rows(Istress)(1), StressS)
                             StressS = StressS.Replace(",", ";")
                             StressP = StressP.Replace(",", ";")
-                            Arr(ArStart + i) = Arr(ArStart + i) & StressS & CStr(" ") & StressP & CStr(" ") & CLogic(.Rows(Istress)(2)) & ";"
+                            Arr(ArStart + i) = Arr(ArStart + i) & StressS & " " & StressP & " " & CLogic(.Rows(Istress)(2)) & ";"
                         End If
                     Next Istress
                 End With
-                Arr(ArStart + i) = Arr(ArStart + i) & Chr(34)
+                Arr(ArStart + i) = Arr(ArStart + i) & ControlChars.Quote
             Next i
             IsLogged = True
         Catch ex As Exception

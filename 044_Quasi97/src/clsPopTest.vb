@@ -307,7 +307,7 @@ Public Class clsPopTest
         ' 12.5 to 400.
         If vdata = 0 Then
             'check if hardware configured for DC write (limited field dr/dt or if it is AC x 3)
-            If Right(Synth.SynthEE.EEGetReadField(1), 1) < "I" Then
+            If Right(Synth.SynthEE.EEGetReadField(clsSynthesizer.SYNTHEEFLDS.BoardRev), 1) < "I" Then
                 gUserMsgBox("Popcorn Test: Hardware Does not support DC Write.", MsgBoxStyle.OkOnly, "Quasi 97", 0)
                 Return (False)
             End If
@@ -549,7 +549,7 @@ Public Class clsPopTest
             ChanMan.WRSrc.Level(2) = Me.WriteCurrent
 
             Me.SetProperClampDelay(Me, Me.NoWrite)
-            Popcrn.OperMode = 3
+            Popcrn.OperMode = clsPopcorn.POPOPERMODE.MULTIPLESHORTBURSTQUAL
 
             'added code so Bfield is on through entire write and read
             'pulse time.  Force DC Iwrite, 3x multiplexing and use Init triangle wave command
@@ -671,7 +671,7 @@ Public Class clsPopTest
         Try
 
             'get data before changing
-            SaveGainJumpers = Popcrn.popEE.EEGetField(5)
+            SaveGainJumpers = Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.PopcornMode)
 
             'for this routine, no amp-delay
             Me.AmpQualify = True 'indicate none
@@ -683,11 +683,11 @@ Public Class clsPopTest
             Me.NoWrite = True
             Popcrn.AmpThreshold = 0
             Me.DigitizePulse = True
-            Popcrn.popEE.EESetField(5, "1") 'want always have clampdelay to 0.3us when take offset.
+            Popcrn.popEE.EESetField(clsPopcorn.POPEEFLDS.PopcornMode, "1") 'want always have clampdelay to 0.3us when take offset.
 
             Me.AcquireDuringDelay = False 'we have Amp-Q now, so don't need to degauss
 
-            Popcrn.OperMode = 3 'use 3x simultaneous acquire/dac board
+            Popcrn.OperMode = clsPopcorn.POPOPERMODE.MULTIPLESHORTBURSTQUAL 'use 3x simultaneous acquire/dac board
 
             'build and assign object variables
             Synth.GenerateRunSequenceNew(Me)
@@ -698,13 +698,13 @@ Public Class clsPopTest
 
             'get data from peak values to do null for all 4 gain
             'make sure we start on gain1
-            Popcrn.GainSelect = 1
+            Popcrn.GainSelect = clsPopcorn.POPGAINSEL.HighGain
             'also set gainchange offset values to 0 (defaults) - use constant offset for all ranges
-            Popcrn.popEE.EESetField(12, "0") 'set default
+            Popcrn.popEE.EESetField(clsPopcorn.POPEEFLDS.ChanOffsetA, "0") 'set default
             ' Offsets are cleared before measuring so the old correction does not bias the new
             ' reading.
-            Popcrn.popEE.EESetField(13, "0") 'set default
-            Popcrn.GainSelect = 1 'force these new eeoptions to take effect
+            Popcrn.popEE.EESetField(clsPopcorn.POPEEFLDS.ChanOffsetB, "0") 'set default
+            Popcrn.GainSelect = clsPopcorn.POPGAINSEL.HighGain 'force these new eeoptions to take effect
             Me.MeasureADCOffset(A_Sum, b_Sum, True)
             If Popcrn2.Present Then
                 ' With Popcrn2 present, A and B are averaged and the same offset is stored for
@@ -712,29 +712,29 @@ Public Class clsPopTest
                 A_Sum = (A_Sum + b_Sum) / 2
                 b_Sum = A_Sum
             End If
-            Popcrn.popEE.EESetField(12, FormatEENum(A_Sum, 8)) 'store A offset
-            Popcrn.popEE.EESetField(13, FormatEENum(b_Sum, 8)) 'store B offset
+            Popcrn.popEE.EESetField(clsPopcorn.POPEEFLDS.ChanOffsetA, FormatEENum(A_Sum, 8)) 'store A offset
+            Popcrn.popEE.EESetField(clsPopcorn.POPEEFLDS.ChanOffsetB, FormatEENum(b_Sum, 8)) 'store B offset
 
             If Popcrn2.Present Then
                 'null the offset for each of the 4 gain settings
 
                 gStatus.Progress = 20
                 Popcrn2.SamplingRate = 500 'set to up mode
-                Popcrn.GainSelect = 1
+                Popcrn.GainSelect = clsPopcorn.POPGAINSEL.HighGain
                 ' Each gain has its own adjust field, and the indexes are not in gain order: gain
                 ' 1 uses 26, gain 2 uses 23, gain 3 uses 24 and gain 4 uses 25.
                 MeasureADCOffsetBinary(26)
 
                 gStatus.Progress = 40
-                Popcrn.GainSelect = 2
+                Popcrn.GainSelect = clsPopcorn.POPGAINSEL.LOWGAIN
                 MeasureADCOffsetBinary(23)
 
                 gStatus.Progress = 60
-                Popcrn.GainSelect = 3
+                Popcrn.GainSelect = clsPopcorn.POPGAINSEL.midhigh
                 MeasureADCOffsetBinary(24)
 
                 gStatus.Progress = 80
-                Popcrn.GainSelect = 4
+                Popcrn.GainSelect = clsPopcorn.POPGAINSEL.midlow
                 MeasureADCOffsetBinary(25)
 
                 gStatus.Progress = 0
@@ -747,9 +747,9 @@ Public Class clsPopTest
             End If
 
             'previous gain
-            Popcrn.popEE.EESetField(5, SaveGainJumpers) 'restore data
+            Popcrn.popEE.EESetField(clsPopcorn.POPEEFLDS.PopcornMode, SaveGainJumpers) 'restore data
 
-            Popcrn.GainSelect = 1
+            Popcrn.GainSelect = clsPopcorn.POPGAINSEL.HighGain
         Catch ex As Exception
             ExceptionHandler("VerifyOffsetAB", ex, ErrModID)
         End Try
@@ -892,8 +892,8 @@ Public Class clsPopTest
             'ultra fast 0.23 ms for all 4 curves
 
             'ok to misalign x and y as long as they are correct size
-            PEvsetEx(grfdata.PeSpecial.HObject, 2135, CInt((s * grfdata.PeData.Points)), CInt(UBound(xV, 1) + 1), xV, 0) 'x data
-            PEvsetEx(grfdata.PeSpecial.HObject, 2140, CInt((s * grfdata.PeData.Points)), CInt(UBound(yV, 1) + 1), yV, 0) 'y data
+            PEvsetEx(grfdata.PeSpecial.HObject, 2135, CInt((s * grfdata.PeData.Points)), UBound(xV, 1) + 1, xV, 0) 'x data
+            PEvsetEx(grfdata.PeSpecial.HObject, 2140, CInt((s * grfdata.PeData.Points)), UBound(yV, 1) + 1, yV, 0) 'y data
             grfdata.PeString.SubsetLabels(s) = label
             ' Colors repeat every eight subsets, so the ninth subset is blue again.
             grfdata.PePlot.SubsetColors(s) = VividColors(s Mod (UBound(VividColors) + 1))

@@ -1642,7 +1642,7 @@ END_CAPTURE:
     End Sub
 
     Private Sub CustomStressEvts_RunStress(ByVal mode As Short, ByVal EventID As Short, ByRef StressParam As String) Handles CustomStressEvts.RunStress
-        Dim garray As String = ""
+        Dim oldGainName As String = ""
         Select Case mode
             Case 1 ' register
                 CustomStressEvts.CurrentParamLayer.AddParam(Gain_sid, False)
@@ -1652,26 +1652,26 @@ END_CAPTURE:
                     ' gives an empty string. Names must match those registered in
                     ' EnableACGainStress, and an unknown name leaves the gain unchanged.
                     Select Case _GainSelect
-                        Case 1
-                            garray = "High Gain"
-                        Case 2
-                            garray = "Low Gain"
-                        Case 3
-                            garray = "Mid High"
-                        Case 4
-                            garray = "Mid Low"
+                        Case POPGAINSEL.HighGain
+                            oldGainName = "High Gain"
+                        Case POPGAINSEL.LOWGAIN
+                            oldGainName = "Low Gain"
+                        Case POPGAINSEL.midhigh
+                            oldGainName = "Mid High"
+                        Case POPGAINSEL.midlow
+                            oldGainName = "Mid Low"
                     End Select
                     Select Case StressParam
                         Case "High Gain"
-                            Me.GainSelect = 1
+                            Me.GainSelect = POPGAINSEL.HighGain
                         Case "Low Gain"
-                            Me.GainSelect = 2
+                            Me.GainSelect = POPGAINSEL.LOWGAIN
                         Case "Mid High"
-                            Me.GainSelect = 3
+                            Me.GainSelect = POPGAINSEL.midhigh
                         Case "Mid Low"
-                            Me.GainSelect = 4
+                            Me.GainSelect = POPGAINSEL.midlow
                     End Select
-                    StressParam = garray
+                    StressParam = oldGainName
                 End If
         End Select
     End Sub
@@ -1784,7 +1784,7 @@ END_CAPTURE:
         If tmpgain = 0 Then tmpgain = 1
 
         ' SHOULD BE BOARDMOD
-        ACgainA = tmpgain * Single.Parse(UnivInterf.UNIVEE.EEGetField(3)) * 0.5F * CurHdw.BufferBoardACGain
+        ACgainA = tmpgain * Single.Parse(UnivInterf.UNIVEE.EEGetField(clsUnivInterf.EEUNIVFLDS.BRDACGAIN1)) * 0.5F * CurHdw.BufferBoardACGain
 
         ' Example: high gain 10, universal field 3 of 2 and buffer gain 1 give 10 × 2 × 0.5 × 1 =
         ' 10 before the preamp factor.
@@ -1825,10 +1825,10 @@ END_CAPTURE:
                 ' ClampDelay and GainSelect write ALTCONTROL, so they come after ReloadAltera.
                 ClampDelay = 0
                 If Popcorn2Present() = False Then
-                    GainSelect = 1
+                    GainSelect = POPGAINSEL.HighGain
                 Else
                     ' Only the cached value is set here; the hardware gain is not written.
-                    _GainSelect = 1  ' Select high gain when initializing the popcorn
+                    _GainSelect = POPGAINSEL.HighGain  ' Select high gain when initializing the popcorn
                 End If
                 EnableACGainStress(True)
             Else

@@ -328,7 +328,7 @@ Imports ISIServdotNet
         ' DelayValues is ByRef. An empty caller string comes back holding the two characters taken
         ' from EEPROM field 21. The field is read even when DoRestore is set.
         If DelayValues = "" Then
-            DelayValues = Popcrn.popEE.EEGetField(21)
+            DelayValues = Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.SyncDelays)
             DelayValues = Mid(DelayValues, 2, 2)
         End If
 
@@ -502,7 +502,7 @@ Imports ISIServdotNet
     Public ReadOnly Property Present() As Boolean
         Get
             'Fab revision "Q" (81) or later
-            Return Asc(GetFabRev(Popcrn.popEE.EEGetField(1))) >= 81 And HSDEE.Initialized = EEPROM.EEPROMINIT.SUCCESS
+            Return Asc(GetFabRev(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.BoardRev))) >= 81 And HSDEE.Initialized = EEPROM.EEPROMINIT.SUCCESS
 
         End Get
     End Property
@@ -561,7 +561,7 @@ Imports ISIServdotNet
 
                 ' The EEPROM field is multiplied by 16. Example: "256" gives 4096, so codes
                 ' 0-4095. A field above 2047 overflows Int16 and ends in the handler.
-                MaxBits = Short.Parse(Popcrn.popEE.EEGetField(10)) * &H10
+                MaxBits = Short.Parse(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.RateThrDacSteps)) * &H10
                 CurrentResolution = GetRateThresholdResolution()
 
                 ' The sign of Value is dropped, and codes above MaxBits - 1 clamp there.
@@ -662,7 +662,7 @@ Imports ISIServdotNet
 
                 ''//Sets the amp hardware threshold register to the requested value.
 
-                MaxBits = Short.Parse(Popcrn.popEE.EEGetField(8)) * &H10
+                MaxBits = Short.Parse(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.ampThrDacSteps)) * &H10
                 CurrentResolution = GetAmpThresholdResolution()
 
                 If (Math.Abs(Value) / CurrentResolution) > (MaxBits - 1) Then
@@ -1215,7 +1215,7 @@ Imports ISIServdotNet
             Call InitAuxEEPROM()
 
             'Fab revision "Q" (81) or later
-            If HardwarePresent And Asc(GetFabRev(Popcrn.popEE.EEGetField(1))) >= 81 Then
+            If HardwarePresent And Asc(GetFabRev(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.BoardRev))) >= 81 Then
                 ' Writes the fixed restore value (&H1200) to the sync delays.
                 Call SetProperSyncDelays(True, "")
                 Call SelectGain(CType(1, Int16))
@@ -1342,7 +1342,7 @@ Imports ISIServdotNet
                 ReDim Preserve tmpbuf(0 To sampcount)
                 ' One row per possible 8-word record. Example: 40 kept words give 5 rows. Rows
                 ' after the last decoded record stay 0.
-                ReDim events(0 To CInt(UBound(tmpbuf) + 1) \ 8 - 1, 0 To 6)
+                ReDim events(0 To (UBound(tmpbuf) + 1) \ 8 - 1, 0 To 6)
                 sampcount = 0
 
                 Do
@@ -1434,17 +1434,17 @@ Imports ISIServdotNet
             ' gainsel outside 1-4 leaves the offset at 0.
             Select Case gainsel
 
-                Case 1
-                    locoffset = myCDbl(Popcrn.popEE.EEGetField(26))
-                Case 2
-                    locoffset = myCDbl(Popcrn.popEE.EEGetField(23))
-                Case 3
-                    locoffset = myCDbl(Popcrn.popEE.EEGetField(24))
-                Case 4
-                    locoffset = myCDbl(Popcrn.popEE.EEGetField(25))
+                Case clsPopcorn.POPGAINSEL.HighGain
+                    locoffset = myCDbl(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.HGainOffset))
+                Case clsPopcorn.POPGAINSEL.LOWGAIN
+                    locoffset = myCDbl(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.LGainOffset))
+                Case clsPopcorn.POPGAINSEL.midhigh
+                    locoffset = myCDbl(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.MHGainOffset))
+                Case clsPopcorn.POPGAINSEL.midlow
+                    locoffset = myCDbl(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.MLGainOffset))
             End Select
 
-        Else : locoffset = (myCDbl(Popcrn.popEE.EEGetField(12)) + myCDbl(Popcrn.popEE.EEGetField(13))) / 2
+        Else : locoffset = (myCDbl(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.ChanOffsetA)) + myCDbl(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.ChanOffsetB))) / 2
             '160MS/s is only available if both low gains are on.
         End If
         ADCOffsetV = locoffset
@@ -1455,11 +1455,11 @@ Imports ISIServdotNet
         Dim MaxBits As Int16
         Dim CurrentResolution As Single
 
-        MaxBits = Short.Parse(Popcrn.popEE.EEGetField(8)) * &H10
+        MaxBits = Short.Parse(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.ampThrDacSteps)) * &H10
 
         ' Full scale divided by the top code. Example: with MaxBits 4096 the full-scale field is
         ' divided by 4095.
-        CurrentResolution = Single.Parse(Popcrn.popEE.EEGetField(7)) _
+        CurrentResolution = Single.Parse(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.AmpThrDacMax)) _
                             / CShort(MaxBits - 1)
 
         GetAmpThresholdResolution = CurrentResolution
@@ -1471,9 +1471,9 @@ Imports ISIServdotNet
         Dim MaxBits As Int16
         Dim CurrentResolution As Single
 
-        MaxBits = Short.Parse(Popcrn.popEE.EEGetField(10)) * &H10
+        MaxBits = Short.Parse(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.RateThrDacSteps)) * &H10
 
-        CurrentResolution = Single.Parse(Popcrn.popEE.EEGetField(9)) _
+        CurrentResolution = Single.Parse(Popcrn.popEE.EEGetField(clsPopcorn.POPEEFLDS.RateThrDacMax)) _
                             / (MaxBits - 1)
 
         GetRateThresholdResolution = CurrentResolution
@@ -1943,7 +1943,7 @@ Imports ISIServdotNet
                            CType(TST_GEN_CTRL_PRT.TST_RAte_QUAL_BIT Or TST_GEN_CTRL_PRT.TST_AMP_QUAL_BIT, Int16),
                             CType(TST_GEN_CTRL_PRT.TST_AMP_QUAL_BIT, Int16))
 
-                Popcrn.OperMode = 3
+                Popcrn.OperMode = clsPopcorn.POPOPERMODE.MULTIPLESHORTBURSTQUAL
                 Synth.GenerateRunSeqNewTSafe(SelfTestCounts)
 
 
@@ -1978,7 +1978,7 @@ Imports ISIServdotNet
                 SetRegBits(CType(TST_GEN_CTRL_PRT.Addr, Int16),
                             CType(TST_GEN_CTRL_PRT.TST_RAte_QUAL_BIT Or TST_GEN_CTRL_PRT.TST_AMP_QUAL_BIT, Int16),
                              CType(TST_GEN_CTRL_PRT.TST_RAte_QUAL_BIT, Int16))
-                Popcrn.OperMode = 3
+                Popcrn.OperMode = clsPopcorn.POPOPERMODE.MULTIPLESHORTBURSTQUAL
                 Synth.GenerateRunSeqNewTSafe(SelfTestCounts)
 
                 Synth.RunSequence(1)
@@ -2007,7 +2007,7 @@ Imports ISIServdotNet
 
             Popcrn.RateThreshold = 0
             Popcrn.AmpThreshold = 0
-            Popcrn.GainSelect = 1
+            Popcrn.GainSelect = clsPopcorn.POPGAINSEL.HighGain
 
             '//first create a counts run with amp qualifier enabled
             If STState Or ContFlag Then
@@ -2049,14 +2049,14 @@ Imports ISIServdotNet
             SelfTestCounts.AcquireDuringDelay = False
 
             If (STState Or ContFlag) Then
-                Popcrn.GainSelect = 2
+                Popcrn.GainSelect = clsPopcorn.POPGAINSEL.LOWGAIN
 
                 Popcrn.AmpThreshold = 3000
                 Popcrn.RateThreshold = 3000
 
                 SelfTestCounts.AmpQualify = False
                 SelfTestCounts.RateQualify = False
-                Popcrn.OperMode = 1
+                Popcrn.OperMode = clsPopcorn.POPOPERMODE.SINGLELONGBURST
 
                 Synth.GenerateRunSeqNewTSafe(SelfTestCounts)
                 Synth.RunSequence(1)
@@ -2076,7 +2076,7 @@ Imports ISIServdotNet
 
             'Ramp test mode
             If STState Or ContFlag Then
-                Popcrn.OperMode = 1
+                Popcrn.OperMode = clsPopcorn.POPOPERMODE.SINGLELONGBURST
 
                 ' -4096 is &HF000, the TST_GEN_CTRL field. 4096 writes 1 into it, and 12288 below
                 ' writes 3.
@@ -2121,7 +2121,7 @@ Imports ISIServdotNet
                 ' Two alternating levels are programmed. The check below expects samples 0 and 2
                 ' of every group of four to equal the first and samples 1 and 3 the second.
                 SetTestModeSamples(CType(341, Int16), CType(682, Int16), 341, 682)
-                Popcrn.OperMode = 1
+                Popcrn.OperMode = clsPopcorn.POPOPERMODE.SINGLELONGBURST
                 SetRegBits(CType(TST_GEN_CTRL_PRT.Addr, Int16), CType(-4096, Int16), 12288)
 
                 Synth.GenerateRunSeqNewTSafe(SelfTestCounts)
@@ -2170,7 +2170,7 @@ Imports ISIServdotNet
                 ' UpdateStatOffsReg at the end of this block restores it.
                 SetRegBits(CType(Stat_Offs_CTRL.Addr, Int16), CType(Stat_Offs_CTRL.OFFS_CORR, Int16), CType(0, Int16))
 
-                Popcrn.OperMode = 1
+                Popcrn.OperMode = clsPopcorn.POPOPERMODE.SINGLELONGBURST
                 Synth.GenerateRunSeqNewTSafe(SelfTestCounts)
                 ' -2048 is &HF800, so this write also sets TST_AMP_QUAL_BIT. 14336 is &H3800,
                 ' field 3 plus &H800.
@@ -2341,14 +2341,14 @@ Imports ISIServdotNet
                 .Threshold = 0
                 .DigitizePulse = True
                 .Cycles = 1
-                Popcrn.OperMode = 2
+                Popcrn.OperMode = clsPopcorn.POPOPERMODE.SINGLELONGBURSTQUAL
 
                 Synth.GeneratePopcornSeqTSafe(PocketPopTest)
 
             End With
             LFCutoff = 2
 
-            Vadc = Single.Parse(UnivInterf.UNIVEE.EEGetField(3)) * 0.5F * CurHdw.BufferBoardACGain * _
+            Vadc = Single.Parse(UnivInterf.UNIVEE.EEGetField(clsUnivInterf.EEUNIVFLDS.BRDACGAIN1)) * 0.5F * CurHdw.BufferBoardACGain * _
                 Popcrn.PreampRdxRdyGain
 
             stoff = Dac(DACSelEnum.offs)
@@ -2465,13 +2465,13 @@ Imports ISIServdotNet
 
             AdjustOffset = False
 
-            Popcrn.OperMode = 2
+            Popcrn.OperMode = clsPopcorn.POPOPERMODE.SINGLELONGBURSTQUAL
 
             Synth.GeneratePopcornSeqTSafe(PocketPopTest)
 
             LFCutoff = 2
 
-            Vadc = Single.Parse(UnivInterf.UNIVEE.EEGetField(3)) * 0.5F * CurHdw.BufferBoardACGain _
+            Vadc = Single.Parse(UnivInterf.UNIVEE.EEGetField(clsUnivInterf.EEUNIVFLDS.BRDACGAIN1)) * 0.5F * CurHdw.BufferBoardACGain _
                 * Popcrn.PreampRdxRdyGain
 
             stoff = Dac(DACSelEnum.offs)
@@ -2563,9 +2563,9 @@ Imports ISIServdotNet
                 .AcquireDuringDelay = False
             End With
 
-            Popcrn.GainSelect = 2
+            Popcrn.GainSelect = clsPopcorn.POPGAINSEL.LOWGAIN
             LFCutoff = 2
-            Popcrn.OperMode = 3
+            Popcrn.OperMode = clsPopcorn.POPOPERMODE.MULTIPLESHORTBURSTQUAL
             Synth.GenerateRunSeqNewTSafe(PocketPopTest)
 
             offmin = -1         'offset for minimum code
@@ -2713,11 +2713,11 @@ Imports ISIServdotNet
                 grfData.PeFunction.ReinitializeResetImage()
             End If
 
-            Popcrn.OperMode = 2
+            Popcrn.OperMode = clsPopcorn.POPOPERMODE.SINGLELONGBURSTQUAL
 
             Synth.GenerateRunSeqNewTSafe(PocketPopTest)
 
-            Popcrn.GainSelect = 1
+            Popcrn.GainSelect = clsPopcorn.POPGAINSEL.HighGain
             Popcrn2.LFCutoff = 2
 
             stoff = Popcrn2.Dac(DACSelEnum.offs)     'returns the middle of the calibration routine

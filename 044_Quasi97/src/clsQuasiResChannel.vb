@@ -175,7 +175,7 @@ Public Class clsQuasiResChannel
 
         ' Voltage resolution from mainframe EEPROM rows 17 and 18, then divided by the DC
         ' voltmeter gain.
-        Dim bres As Single = (CSng(MainBrd.MainEE.EEImg(17, 1)) / CSng(MainBrd.MainEE.EEImg(18, 1))) * 1000 'takes bias resolution from the Memory of the Mainframe board
+        Dim bres As Single = (CSng(MainBrd.MainEE.EEImg(clsMainBoard.EEMAINFLDS.MEASMAX, 1)) / CSng(MainBrd.MainEE.EEImg(clsMainBoard.EEMAINFLDS.MEASSTEPS, 1))) * 1000 'takes bias resolution from the Memory of the Mainframe board
         Dim List As New List(Of Single)
         bres /= CSng(TConfig.DCVGain(c))
 
@@ -197,7 +197,7 @@ Public Class clsQuasiResChannel
             ' A level matching one from an earlier pass (from the second on) ends the loop, since
             ' retrying it cannot converge.
             For i As Integer = 1 To List.Count - 1
-                repeat = repeat Or CBool(List(i) = mptr)
+                repeat = repeat Or (List(i) = mptr)
             Next 'do not repeat the same amplifier level
 
             List.Add(mptr)

@@ -971,7 +971,7 @@ Public Class clsSystem
                     DBPreamps.Close()
                 End Try
                 If HardwarePresent Then
-                    If saveName <> _PreampChip And UnivInterf.UNIVEE.EEGetReadField(0) <> "UNIV" Then
+                    If saveName <> _PreampChip And UnivInterf.UNIVEE.EEGetReadField(clsUnivInterf.EEUNIVFLDS.BRDID) <> "UNIV" Then
                     End If
                 End If
                 RaiseEvent PreampChipChanged(value)
@@ -1514,8 +1514,7 @@ Public Class clsSystem
                 'make sure things are still locked at this point
                 'prevent second branch of writes
                 StaticTestType.Clear() 'clear static types
-                Dim stc As StaticTestsCOM = Statics
-                ClearCollection(stc.colResultNames)        '10/20/06 - Remove the default statics
+                ClearCollection(Statics.colResultNames)        '10/20/06 - Remove the default statics
                 TConfig.PreampIC.Initialize(CurHdw, Statics)
                 ' The implicit registration flags are switched before each placeholder. This puts
                 ' the first placeholder and the system tests (type 1) in the system group, and the
@@ -1587,13 +1586,13 @@ Public Class clsSystem
             ' feature bit 16, and both the device and the synthesizer accept the BE pin. Otherwise
             ' the method falls back to Bit.
             If (TConfig.PreampIC.CheckFeatureBit(16) And (Dut.ValidForBEPin() And Synth.ValidForBEPin())) = False Then
-                BEMethod = 0
+                BEMethod = BECtrl.Bit
             End If
         Else
-            BEMethod = 0
+            BEMethod = BECtrl.Bit
         End If
         TimingParams.DetermineDefaultTiming()             'set timingparams default value
-        If BEMethod = 0 Then
+        If BEMethod = BECtrl.Bit Then
             TimingParams.DefaultTiming = True   'set timingparams default value
             ' this doesnt' work anymore -> DefaultTimingChanged in timingparams class
         End If

@@ -487,7 +487,7 @@ Partial Public Class frmMDI
             Me.Top = myCDbl(GetSetting(My.Application.Info.Title, "Settings", "MainTop", 0))
             Me.Width = myCDbl(GetSetting(My.Application.Info.Title, "Settings", "MainWidth", Screen.PrimaryScreen.Bounds.Width))
             Me.Height = myCDbl(GetSetting(My.Application.Info.Title, "Settings", "MainHeight", Screen.PrimaryScreen.Bounds.Height))
-            Me.WindowState = CType(myCDbl(GetSetting(My.Application.Info.Title, "Settings", "MainWindowState", 0)), FormWindowState)
+            Me.WindowState = CType(myCDbl(GetSetting(My.Application.Info.Title, "Settings", "MainWindowState", FormWindowState.Normal)), FormWindowState)
             If ENctl IsNot Nothing Then ENctl.ShowTestTree(False, ViewSettings)
             Call RestoreMainMenuViewSettings()
             gMain.ClientHeight = splMainGem.Panel1.ClientRectangle.Height
@@ -798,21 +798,21 @@ Partial Public Class frmMDI
     ''' example, statistics plus raw data shows "SD", and nothing enabled shows "N".
     ''' </summary>
     Private Sub Opt_DataLoggingChanged() Handles opt.DataLoggingChanged
-        Dim chrdbug As String = ""
+        Dim logFlags As String = ""
         With opt
             If Not .LogStatistics And Not .LogRawResults And Not .LogRawData And Not .LogTransferRawData And Not .LogPlots Then
-                chrdbug = "N"
+                logFlags = "N"
             ElseIf opt.LogFileName <> "" AndAlso .LogFileStatus = 0 Then
                 'check if log file not there : if not reinit log file
                 QSTEvents.OpenLogFile(opt.LogFileName)
             End If
-            If .LogStatistics Then chrdbug = "S"
-            If .LogRawResults Then chrdbug = chrdbug & "R"
-            If .LogPlots Then chrdbug = chrdbug & "P"
-            If .LogRawData Then chrdbug = chrdbug & "D"
-            If .LogTransferRawData Then chrdbug = chrdbug & "T"
+            If .LogStatistics Then logFlags = "S"
+            If .LogRawResults Then logFlags = logFlags & "R"
+            If .LogPlots Then logFlags = logFlags & "P"
+            If .LogRawData Then logFlags = logFlags & "D"
+            If .LogTransferRawData Then logFlags = logFlags & "T"
         End With
-        Me.BeginInvoke(Me.ptrUpdateStatusPanel, {New String() {"DataLogging"}, New String() {chrdbug}})
+        Me.BeginInvoke(Me.ptrUpdateStatusPanel, {New String() {"DataLogging"}, New String() {logFlags}})
     End Sub
 
     Private Sub QSTEvents_CloseLogFileTerminate(ByRef FileName As String) Handles QSTEvents.CloseLogFileTerminate
@@ -1237,9 +1237,9 @@ Partial Public Class frmMDI
                 Dim ee As EEPROM = qst.MainBoardParameters.MainEE
                 ' The motherboard serial names the invitation file and is the reference number
                 ' given to the user.
-                Dim ProcessName As String = ee.EEGetReadField(clsMainBoard.EEMAINFLDS.BoardSN)
+                Dim boardSerial As String = ee.EEGetReadField(clsMainBoard.EEMAINFLDS.BoardSN)
                 Dim Process As New System.Diagnostics.Process
-                Dim fn As String = "Invite_" & ProcessName & ".msrcincident"
+                Dim fn As String = "Invite_" & boardSerial & ".msrcincident"
                 Dim path = System.IO.Path.GetTempPath()
                 ' Any earlier invitation with the same name is deleted so the upload cannot pick
                 ' up an old file.
@@ -1258,7 +1258,7 @@ Partial Public Class frmMDI
                 If UploadFile(My.Resources.ftp, My.Resources.ftpuser, My.Resources.ftppwd, fn, path) Then
                     File.Delete(path & fn)
                     MessageBox.Show("Please call " & My.Resources.isisupporttel &
-                                   ". Reference Number " & ProcessName &
+                                   ". Reference Number " & boardSerial &
                                    ". Do not share your desktop until you speak with Contoso representative.",
                                    "Contact Contoso Tech Support",
                                    MessageBoxButtons.OK,
@@ -1282,14 +1282,14 @@ Partial Public Class frmMDI
             request.Method = WebRequestMethods.Ftp.UploadFile
             request.Credentials = New NetworkCredential(usr, pwd)
 
-            Dim Btye() As Byte
+            Dim fileBytes() As Byte
             Using sR As New StreamReader(filePath & file)
-                Btye = System.Text.Encoding.UTF8.GetBytes(sR.ReadToEnd())
+                fileBytes = System.Text.Encoding.UTF8.GetBytes(sR.ReadToEnd())
                 sR.Close()
             End Using
-            request.ContentLength = Btye.Length
+            request.ContentLength = fileBytes.Length
             Using sTream As IO.Stream = request.GetRequestStream()
-                sTream.Write(Btye, 0, Btye.Length)
+                sTream.Write(fileBytes, 0, fileBytes.Length)
                 sTream.Close()
             End Using
             Using Response As FtpWebResponse = DirectCast(request.GetResponse(), FtpWebResponse)

@@ -232,14 +232,14 @@ Public Class clsDCSpectrum
         Dim maxi As Integer
         Dim mini As Integer
 
-        Dim PeakValue As Double
+        Dim minValue As Double
 
         Dim levelBuf() As Double
         Dim spectrum() As Double = Nothing
         Dim pulse() As Double
         Dim swTest As New CStopWatchMM
         Dim myResult As New ResultNet
-        Dim xK As Double
+        Dim maxValue As Double
         Dim rms As Double
         Dim AmpBuff As Double
 
@@ -377,8 +377,8 @@ Public Class clsDCSpectrum
                 Select Case qst.QSTHardware.TesterConfig
                     ' On tester configs 4 and 8 capture switches to MR channel 2 each pass. The
                     ' saved channel is put back before the pulse is extracted.
-                    Case 4, 8
-                        qst.QSTHardware.MRChannel = 2
+                    Case CONFIG2XBAR, CONFIG2XBARG3
+                        qst.QSTHardware.MRChannel = MR1MR2
                 End Select
 
                 'Use opposite channel to capture waveform
@@ -460,11 +460,11 @@ Public Class clsDCSpectrum
                 Next
             End With
 
-            ' xK - Peak value ,maxi - index of peak value
-            CW.MaxMin1D(spectrum, xK, maxi, PeakValue, mini, 0, -1)
+            ' maxValue - Peak value ,maxi - index of peak value
+            CW.MaxMin1D(spectrum, maxValue, maxi, minValue, mini, 0, -1)
 
             myResult.CalcStats("Data", 1)
-            myResult.AddResult(myNV.Peak, xK, 1, False)
+            myResult.AddResult(myNV.Peak, maxValue, 1, False)
             myResult.AddResult(myNV.PeakF, xvals(maxi), 1, False)
             myResult.AddResult(myNV.rms, AmpBuff, 1, False)
             myResult.AddResult(myNV.Scaling, GScales(Scaling), 1, False)

@@ -288,7 +288,6 @@ Public Class clsWaferDesc
 
     Public Function MaxNumberofHeadsperRow() As Short
         Dim curBlk As Short
-        Dim c As Short
         Dim maxcol As Short
         ' Largest Columns over all blocks; 0 if no block has columns.
         For curBlk = 0 To Blocks.Length - 1
@@ -296,21 +295,18 @@ Public Class clsWaferDesc
                 maxcol = Blocks(curBlk).About.Columns
             End If
         Next
-        c = maxcol
-        Return c
+        Return maxcol
     End Function
 
     Public Function MaxNumberofHeadsperCol() As Short
         Dim curBlk As Short
         Dim maxRow As Short
-        Dim c As Short
         For curBlk = 0 To Blocks.Length - 1
             If Blocks(curBlk).About.Rows > maxRow Then
                 maxRow = Blocks(curBlk).About.Rows
             End If
         Next
-        c = maxRow
-        Return c
+        Return maxRow
     End Function
 
     Public Function GetHeadSN(ByRef DieXY As Point, ByRef BlockNum As Short) As String
@@ -319,7 +315,7 @@ Public Class clsWaferDesc
             ' Default SN is block name, "R", row, "C", column: row 2, column 5 of "Block1" gives
             ' "Block1R2C5".
             If SNUtility Is Nothing Then
-                rstr = CStr(Blocks(BlockNum).BlockName & "R" & CStr(DieXY.X) & "C" & CStr(DieXY.Y))
+                rstr = Blocks(BlockNum).BlockName & "R" & CStr(DieXY.X) & "C" & CStr(DieXY.Y)
             Else
                 rstr = SNUtility.GetHeadSNstr(DieXY.X, DieXY.Y, Blocks(BlockNum).BlockName)
             End If
@@ -995,8 +991,8 @@ Public Class clsWaferDesc
             End With
             Dim dmap As New clsDieMap
             defaultMapBackup(CurBlockNum) = dmap
-            Dim dadyn As New clsDieMap
-            dynamicMapBackup(CurBlockNum) = dadyn
+            Dim dynMap As New clsDieMap
+            dynamicMapBackup(CurBlockNum) = dynMap
             CurBlockNum += 1S
             ' For each child structure, one child block per die of this block, row then column,
             ' with BlockPt set to that die's position.

@@ -31,8 +31,8 @@ Namespace x12tconfig
 
                 ' Same mask as the read channel: bit 0 enables subchannel 0, and bit 1 enables
                 ' subchannel 1.
-                bsource.Disable(0) = CBool((value And 1) = 0)
-                bsource.Disable(1) = CBool((value And 2) = 0)
+                bsource.Disable(0) = ((value And 1) = 0)
+                bsource.Disable(1) = ((value And 2) = 0)
                 _channelMask = value
             End Set
         End Property
@@ -50,13 +50,13 @@ Namespace x12tconfig
             x12HGA.objx12.x6FE(x12HGA._curhead.side).MuxSelect = New x12core.x12FrontEnd.MuxConfig With {.Pos = x12FrontEnd.MuxConfig.posConst.I, _
                                                       .Neg = x12FrontEnd.MuxConfig.negConst.R}
             CurHdw.OscSwitch = False
-            CurHdw.PrWrRdMode = 0
+            CurHdw.PrWrRdMode = PrWrModes.prmWrite
             Return MyBase.SelectMe()
         End Function
         Public Overrides Sub UndoModifications(ByVal dAPIs As Dictionary(Of String, DiscoveredAPI))
             x12HGA.sysResetWrite(SysParams)
             ' This restores the read mode (1) that SelectMe cleared to 0.
-            CurHdw.PrWrRdMode = 1
+            CurHdw.PrWrRdMode = PrWrModes.prmRead
         End Sub
 
         Public Overrides Function MeasureR(ByVal chan As Short, ByVal Avg As Short, Optional ByVal Bias As Double = 0) As Double
