@@ -153,7 +153,7 @@ Partial Public Class cls2xBarG3
             End If
             ' Adding OppositeChannel and taking Mod 2 swaps channel 0 and 1. For example, hdSelect
             ' 1 with OppositeChannel 1 selects channel 0.
-            SelectChannel = (OptParams.hdSelect(data, 5) + SysParams.SysVolatileCurrent.OppositeChannel) Mod 2
+            SelectChannel = (OptParams.hdSelect(data, Options.HDSelEnum.HDChanNum) + SysParams.SysVolatileCurrent.OppositeChannel) Mod 2
             mvarHeadSelect = data
             ' Bit 9 of IndexBT drives cartridge 0 and bit 10 drives cartridge 1.
             OptParams.Cartridges(0, 2) = (IndexBT And &H200) <> 0

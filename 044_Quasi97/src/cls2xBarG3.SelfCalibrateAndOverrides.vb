@@ -308,7 +308,7 @@ Partial Public Class cls2xBarG3
                     End If
                 End If
                 CurHdw.FieldPolarity = GetFieldPolarity(Quasi.mvarCurrentHead)
-                Quasi.CurInfo.Head = CStr(OptParams.hdSelect(Quasi.mvarCurrentHead, 2))
+                Quasi.CurInfo.Head = CStr(OptParams.hdSelect(Quasi.mvarCurrentHead, Options.HDSelEnum.HDLabelNew))
             Catch ex As Exception
                 ExceptionHandler("QuickCurrentHead ", ex, ErrModID)
             End Try
@@ -323,7 +323,7 @@ Partial Public Class cls2xBarG3
                 Return 0
             End If
             If Not HGAVersion Then
-                If OptParams.hdSelect(curhead, 5) = 0 Then
+                If OptParams.hdSelect(curhead, Options.HDSelEnum.HDChanNum) = 0 Then
                     Return SysParams.FieldPolarityEven
                 End If
                 Return SysParams.FieldPolarityOdd

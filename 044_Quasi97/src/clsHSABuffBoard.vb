@@ -1270,7 +1270,7 @@ Public Class clsHSABuffBoard : Inherits clsDefTConfig
                 CurHdw.AdjustOffsetSmart(0, True)
                 Hardware.BiasChange(2, 0)
                 CurHdw.FieldPolarity = GetFieldPolarity(Quasi.mvarCurrentHead)
-                Quasi.CurInfo.Head = OptParams.hdSelect(Quasi.mvarCurrentHead, 2).ToString
+                Quasi.CurInfo.Head = OptParams.hdSelect(Quasi.mvarCurrentHead, Options.HDSelEnum.HDLabelNew).ToString
             Catch ex As Exception
                 ExceptionHandler("QuickCurrentHead ", ex, ErrModID)
             End Try

@@ -175,7 +175,7 @@ Public MustInherit Class clsPreampControl
                 ' become False so the plugin always gets a Boolean.
                 PreampCtrlArray.xReDim(0, OptParams.hdSelect.Upperbound(1), 0, 0)
                 For n As Short = 0 To PreampCtrlArray.Upperbound(1)
-                    PreampCtrlArray.Value(n, 0) = OptParams.hdSelect(n, 1)
+                    PreampCtrlArray.Value(n, 0) = OptParams.hdSelect(n, Options.HDSelEnum.hdenablenew)
                     If IsNothing(PreampCtrlArray.Value(n, 0)) Then PreampCtrlArray.Value(n, 0) = False
                 Next
             Case PreampGainListStr

@@ -1023,7 +1023,7 @@ Public Class clsSystem
                     ' and then 0.
                     If Quasi.CurrentHead > value - 1 Then
                         For hd As Short = CShort(value - 1) To 0 Step -1
-                            If OptParams.hdSelect(hd, 1) Then
+                            If OptParams.hdSelect(hd, Options.HDSelEnum.hdenablenew) Then
                                 Quasi.CurrentHead = hd
                                 Exit For
                             End If

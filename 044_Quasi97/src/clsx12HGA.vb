@@ -517,9 +517,9 @@ Partial Public Class clsx12HGA
 					Dim HD As New clsx12HGA.clsHeadCtrlIDX With {.Head = L}
 					' Column 3 gets the other head of the same pair: head 0 gives 1, head 1 gives
 					' 0, head 4 gives 5. Column 5 holds ch, and column 4 is True for even heads.
-					OptParams.hdSelect(L, 3) = 2 * HD.HeadPair + (1 - L Mod 2)
-					OptParams.hdSelect(L, 5) = HD.ch
-					OptParams.hdSelect(L, 4) = (HD.ch = 1)
+					OptParams.hdSelect(L, Options.HDSelEnum.HDDispOrder) = 2 * HD.HeadPair + (1 - L Mod 2)
+					OptParams.hdSelect(L, Options.HDSelEnum.HDChanNum) = HD.ch
+					OptParams.hdSelect(L, Options.HDSelEnum.HDDualChanCapable) = (HD.ch = 1)
 				Next
 
 				Me.objx12.x6FE(0).ISOout = x12core.x12FrontEnd.eISO.idxPreamp
@@ -681,8 +681,8 @@ Partial Public Class clsx12HGA
 
 				For x As Integer = 0 To OptParams.hdSelect.Upperbound(1)
 					Dim HD As New clsx12HGA.clsHeadCtrlIDX With {.Head = x}
-					OptParams.hdSelect(x, 5) = HD.ch
-					OptParams.hdSelect(x, 4) = (HD.ch = 1)
+					OptParams.hdSelect(x, Options.HDSelEnum.HDChanNum) = HD.ch
+					OptParams.hdSelect(x, Options.HDSelEnum.HDDualChanCapable) = (HD.ch = 1)
 				Next
 
 				AddHandler SysParams.PropertyChanged, AddressOf Me.PropertyChangedhandler
@@ -747,7 +747,7 @@ Partial Public Class clsx12HGA
 			mvarChannel = newHead.ch
 			CurHdw.MRChannel = newHead.ch
 			CurHdw.FieldPolarity = GetFieldPolarity(Quasi.mvarCurrentHead)
-			Quasi.CurInfo.Head = OptParams.hdSelect(Quasi.mvarCurrentHead, 2)
+			Quasi.CurInfo.Head = OptParams.hdSelect(Quasi.mvarCurrentHead, Options.HDSelEnum.HDLabelNew)
 			If freshpair Then
 				Me.ResetCurrentPair()
 			End If
@@ -812,11 +812,11 @@ Partial Public Class clsx12HGA
 		' head's drives channel 0, matching ch in clsHeadCtrlIDX. With a shorter hdSelect table,
 		' an absent row leaves that flag at its previous value.
 		If chpair <= OptParams.hdSelect.Upperbound(1) Then
-			Me.ChannelEnabled(1) = OptParams.hdSelect(chpair, 1)
+			Me.ChannelEnabled(1) = OptParams.hdSelect(chpair, Options.HDSelEnum.hdenablenew)
 		End If
 
 		If chpair + 1 <= OptParams.hdSelect.Upperbound(1) Then
-			Me.ChannelEnabled(0) = OptParams.hdSelect(chpair + 1, 1)
+			Me.ChannelEnabled(0) = OptParams.hdSelect(chpair + 1, Options.HDSelEnum.hdenablenew)
 		End If
 
 		' Bit 0 is channel 0 and bit 1 is channel 1; both enabled gives 3.

@@ -16,7 +16,7 @@ Public Class frmTechnician
            Quasi.ReadBias = True
            ' The combo index doubles as the row index into OptParams.hdSelect, because Load fills
            ' the combo in that row order.
-           If Not OptParams.hdSelect(cmbHeadNumber.SelectedIndex, 1) Then
+           If Not OptParams.hdSelect(cmbHeadNumber.SelectedIndex, Options.HDSelEnum.hdenablenew) Then
                gUserMsgBox("Can not select hd " _
                  & cmbHeadNumber.Text, vbOKOnly, "Quasi 97", 0)
                Quasi.ReadBias = OldBias
@@ -110,7 +110,7 @@ Public Class frmTechnician
                gModMain.AdoptForm(CType(Me, Object))
                cmbHeadNumber.Items.Clear()
                For indx = 0 To OptParams.hdSelect.Upperbound(1)
-                   cmbHeadNumber.Items.Add(OptParams.hdSelect(indx, 2).ToString() + " (" + CStr(OptParams.hdSelect(indx, 5)) + ")")
+                   cmbHeadNumber.Items.Add(OptParams.hdSelect(indx, Options.HDSelEnum.HDLabelNew).ToString() + " (" + CStr(OptParams.hdSelect(indx, Options.HDSelEnum.HDChanNum)) + ")")
                Next
                ' With no heads, setting index 0 throws, and the Catch below reports it.
                cmbHeadNumber.SelectedIndex = 0
