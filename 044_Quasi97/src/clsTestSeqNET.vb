@@ -1357,7 +1357,7 @@ Partial Public Class clsTestSeqNET
 
                 TConfig.ProdEvents_RunTestInitiate()
 
-                If OptParams.LogFileType = 3 Then
+                If OptParams.LogFileType = LogTypes.LVF Then
                     SysParams.SystemChanged = True
 
                 End If
