@@ -2315,7 +2315,7 @@ Partial Public Class clsTestSeqNET
                 End If
 
                 If Quasi.CurrentHead <> -1 Then
-                    tw.Head = CStr(OptParams.hdSelect(Quasi.CurrentHead, 2))
+                    tw.Head = CStr(OptParams.hdSelect(Quasi.CurrentHead, Options.HDSelEnum.HDLabelNew))
                 Else
                     tw.Head = "Static"
                 End If
@@ -2352,7 +2352,7 @@ Partial Public Class clsTestSeqNET
                 End If
 
                 If Quasi.CurrentHead <> -1 Then
-                    tw.Head = CStr(OptParams.hdSelect(Quasi.CurrentHead, 2))
+                    tw.Head = CStr(OptParams.hdSelect(Quasi.CurrentHead, Options.HDSelEnum.HDLabelNew))
                 Else
                     tw.Head = "Static"
                 End If
