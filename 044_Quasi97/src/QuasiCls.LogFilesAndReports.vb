@@ -336,7 +336,7 @@ Partial Public Class QuasiCls
 
             ' Text log types reach this point without any file being closed here; only the status
             ' and the caption change.
-            OptParams.LogFileStatus = TriState.False
+            OptParams.LogFileStatus = LOGFILECLOSED
             gModMain.UpdateFrmCaption()
 
         Catch ex As Exception
