@@ -190,7 +190,7 @@ Module ModMain
     Public Sub ExceptionHandler(ByVal errsource As String, ByVal ex As System.Exception, ByVal errmodid As String)
         If QST IsNot Nothing Then
             ' When the tester application is attached, errors go through its message box.
-            QST.UserMsgBox("[" & errsource & "] " & ex.Message & vbCr & ex.StackTrace & vbCr, 0, ex.Source, 0)
+            QST.UserMsgBox("[" & errsource & "] " & ex.Message & vbCr & ex.StackTrace & vbCr, MsgBoxStyle.OkOnly, ex.Source, 0)
         Else
             MessageBox.Show("[" & errsource & "] " & ex.Message & vbCr & ex.StackTrace & vbCr, ex.Source, MessageBoxButtons.OK)
         End If

@@ -58,7 +58,7 @@ Module UTILS
 
     Public Sub ExceptionHandler(ByVal ex As Exception, ByVal FuncName As String, ByVal ErrSource As String)
         If Not QST Is Nothing Then
-            QST.UserMsgBox("[" & FuncName & "] " & ex.Message & vbCr & ex.StackTrace & vbCr, 0, ErrSource, 0)
+            QST.UserMsgBox("[" & FuncName & "] " & ex.Message & vbCr & ex.StackTrace & vbCr, MsgBoxStyle.OkOnly, ErrSource, 0)
         Else
             Dim msg As String = "[" & FuncName & "] " & ex.Message & vbCr & ex.StackTrace & vbCr
             MessageBox.Show(msg, ErrSource)
