@@ -95,7 +95,7 @@ Friend Class frmDiagnostics
                 ' When bit 0 of FeatureVector is clear, bit 15 of the fraction is forced on before
                 ' scaling.
                 If (DeviceObj.FeatureVector And 1) = 0 Then
-                    capFract = capFract Or &H8000S
+                    capFract = capFract Or &H8000
                 End If
                 ' The resistance is 24 bits from bytes 6..4. In byte 7, bit 7 flags a timeout
                 ' (kept as -1 and shown as TOUT), and bit 0 adds 2^24. For example, bytes 6..4 =
