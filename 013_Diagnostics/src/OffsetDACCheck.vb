@@ -50,7 +50,7 @@ Public Class OffsetDACCheck
                 ' tested (200 or 201 points).
                 SetPoint = -10
                 Do
-                    Dev.SetOffset(0, 1)
+                    Dev.SetOffset(0, SetPoint)
                     Dev.ScopePoint2 = &H418 'high gain
                     Meas = Dev.HReadADC(0, 10, 100)
                     ' Only magnitudes are compared, within ±0.1%. At SetPoint -5, a reading of
@@ -71,7 +71,7 @@ Public Class OffsetDACCheck
                         ErrAdd2 = ErrAdd2 & Str(SetPoint) & ", " & _
                             Str(Meas) & "; "
                     End If
-                    Dev.SetOffset(1, 0)
+                    Dev.SetOffset(1, SetPoint)
                     Dev.ScopePoint2 = &H420 'high gain
                     Meas = Dev.HReadADC(0, 10, 100)
                     If Math.Abs(Meas) > Math.Abs(SetPoint) * 1.001 Or _
