@@ -208,10 +208,10 @@ Partial Public Class clsAngleIBias
                         Case UnitsEnum.mV
                             ' Res units: the amplitude is turned into a resistance change and
                             ' taken as a percent of the DC resistance workingAmp.
-                            Drr_Res = (100 * RemoveBleedOff.Invoke(PkPkAmp / IBias)) / workingAmp
+                            If IBias <> 0 Then Drr_Res = (100 * RemoveBleedOff.Invoke(PkPkAmp / IBias)) / workingAmp
                             Drr_Ohm = (100 * ((0.001 * maxVolt) - (0.001 * (minVolt)))) / (0.001F * minVolt + tv.MRV(i))
                         Case UnitsEnum.Ohm
-                            Drr_Res = (100 * RemoveBleedOff.Invoke(PkPkAmp / workingAmp))
+                            If IBias <> 0 Then Drr_Res = (100 * RemoveBleedOff.Invoke(PkPkAmp / workingAmp))
                             ' Ohm units: peak-to-peak as a percent of the minimum output.
                             Drr_Ohm = (100 * (PkPkAmp / minVolt))
                     End Select
@@ -382,10 +382,10 @@ Partial Public Class clsAngleIBias
 
                     Select Case _AmpUnits
                         Case UnitsEnum.mV
-                            Drr_Res = (100 * RemoveBleedOff.Invoke(PkPkAmp / IBias)) / workingAmp
+                            If IBias <> 0 Then Drr_Res = (100 * RemoveBleedOff.Invoke(PkPkAmp / IBias)) / workingAmp
                             Drr_Ohm = (100 * ((0.001 * maxVolt) - (0.001 * (minVolt)))) / (0.001F * minVolt + tv.MRV(iOther))
                         Case UnitsEnum.Ohm
-                            Drr_Res = (100 * RemoveBleedOff.Invoke(PkPkAmp / workingAmp))
+                            If IBias <> 0 Then Drr_Res = (100 * RemoveBleedOff.Invoke(PkPkAmp / workingAmp))
                             Drr_Ohm = (100 * (PkPkAmp / minVolt))
                     End Select
                     ResultDefs.AddNativeResult(rslt, myNVdual.Drr_1, Drr_Res, sweepDir)

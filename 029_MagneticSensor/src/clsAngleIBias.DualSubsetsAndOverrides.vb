@@ -201,11 +201,11 @@ Partial Public Class clsAngleIBias
                 MRFieldAmp = 0.0
             Else
                 MRFieldAmp = tv.MRV(chnl) / IBias
-            End If
-            If _AmpUnits = UnitsEnum.mV Then
-                drr = 100 * (pp / IBias) / MRFieldAmp
-            Else
-                drr = 100 * (pp / MRFieldAmp)
+                If _AmpUnits = UnitsEnum.mV Then
+                    drr = 100 * (pp / IBias) / MRFieldAmp
+                Else
+                    drr = 100 * (pp / MRFieldAmp)
+                End If
             End If
             Me.ResultDefs.AddUserResult(rslt, Func, usrPrefix, GurAtTest.drr, Math.Round(drr, 3), cycleNum, True)
         Catch ex As Exception

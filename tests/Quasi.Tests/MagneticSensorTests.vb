@@ -366,4 +366,23 @@ Public Class MagneticSensorTests
             Assert.Equal(CStr(kept), ui.txtFineSweep.Text)
         End Using
     End Sub
+
+    ''' <summary>
+    ''' The at-test subset of one channel of Angle Transfer IBias with the bias set to zero: Delta R/R
+    ''' has no bias to divide by and is reported as 0.
+    ''' </summary>
+    <Fact>
+    Public Sub AngleIBiasSubsetGivesZeroDrrAtZeroBias()
+        Dim t = CType(F.AddTest("Angle Transfer IBias"), clsAngleIBias)
+        t.IBias = 0
+        Dim tv = Activator.CreateInstance(GetType(clsAngleIBias).GetNestedType("clsTempVar", Reflection.BindingFlags.NonPublic))
+        Dim vbuf(,) As Double = Nothing
+        Dim fbuf = Curve(100, 0.5, 8, vbuf)
+        tv.VoltBuf = vbuf
+        tv.MRV(0) = 250.0!
+        Dim r As New Quasi97.ResultNet
+        GetType(clsAngleIBias).GetMethod("CalcSubsetDualChan", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(t, {r, "AtTest", "", "", fbuf, tv, 1S, 0S})
+        Assert.Equal(0.0, Result(r, "Delta R/R (%)"))
+    End Sub
 End Class
