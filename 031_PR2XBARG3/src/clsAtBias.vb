@@ -73,7 +73,7 @@ Public Class clsAtBias : Inherits clsQSTTestNET
     Private mvarSeedBias As Single = 0.1
     Private mvarMeasureGain As Short = 2
     Private mvarAverages As Short = 1
-    Private mvarBiasSteps As String
+    Private mvarBiasSteps As String = ""
     Private mvarStepDelayms As Single = 0
     Private mvarSoakTimems As Single = 0
     Public Property BiasUnits As eBiasUnits = eBiasUnits.mA

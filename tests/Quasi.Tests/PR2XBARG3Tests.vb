@@ -168,4 +168,15 @@ Public Class PR2XBARG3Tests
             Assert.Equal(CByte(3), t.MeasureGain)
         End Using
     End Sub
+
+    ''' <summary>
+    ''' A new At Bias test whose bias steps were never set: its mV and mW bias loops take the one step to
+    ''' the target, as with an empty Bias Steps box.
+    ''' </summary>
+    <Fact>
+    Public Sub AtBias_NewTestStepsStraightToTheTarget()
+        Dim t As New PR2XBARG3.clsAtBias
+        Dim steps = GetType(PR2XBARG3.clsAtBias).GetMethod("ParseBiasSteps", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(t, Nothing)
+        Assert.Equal({1.0!}, CType(steps, Single()))
+    End Sub
 End Class
