@@ -160,9 +160,9 @@ Friend Class frmDiag
                 Me.cmbQPS.Items.Add("Ch2")
                 Me.cmbQPS.Items.Add("Ch3")
                 ' These assignments raise the ItemChange handlers, so opening the form writes
-                ' channel 0 to USBVMONChannel and QSTMaster before Activated reads them back.
-                Me.cmbADC.SelectedIndex = 0
-                Me.cmbQSTMaster.SelectedIndex = 0
+                ' the current USBVMONChannel and QSTMaster back unchanged.
+                Me.cmbADC.SelectedIndex = CInt(curHDW.USBVMONChannel)
+                Me.cmbQSTMaster.SelectedIndex = CInt(curHDW.Registry.QSTMaster)
                 Me.cmbQPS.SelectedIndex = 0
                 Me.EnhGrid = New clsGridCopyPaste(Me.grdEEPROM)
             Catch ex As Exception

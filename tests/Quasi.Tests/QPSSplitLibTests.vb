@@ -71,6 +71,36 @@ Public Class QPSSplitLibTests
     End Sub
 
     <Fact>
+    Public Sub DiagnosticsReopenedShowsTheMonitorChannelAndQstMasterChosenBefore()
+        Dim opt = AddOption(F)
+        Dim hdw = CType(opt.GetHandle().Hardware, QPSSplitLib.clsHardware)
+        Dim combo = Function(w As Form, name As String) CType(w.Controls.Find(name, True)(0), ComboBox)
+        Dim openDiag = Function()
+                           opt.ShowDiagnostics()
+                           Application.DoEvents()
+                           Return Application.OpenForms.Cast(Of Form).First(Function(w) w.GetType.FullName = "QPSSplitLib.frmDiag")
+                       End Function
+        ' A form left open by an earlier open is closed, so each open below loads a new one.
+        For Each w In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.FullName = "QPSSplitLib.frmDiag").ToList
+            w.Close()
+        Next
+        Dim diag = openDiag()
+        combo(diag, "cmbADC").SelectedIndex = 2
+        combo(diag, "cmbQSTMaster").SelectedIndex = 1
+        diag.Close()
+        diag = openDiag()
+        Try
+            Assert.Equal(2S, hdw.USBVMONChannel)
+            Assert.Equal(2, combo(diag, "cmbADC").SelectedIndex)
+            Assert.Equal(1, combo(diag, "cmbQSTMaster").SelectedIndex)
+        Finally
+            combo(diag, "cmbADC").SelectedIndex = 0
+            combo(diag, "cmbQSTMaster").SelectedIndex = 0
+            diag.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ChannelSelectOnTheMasterChannelWritesTheDummyMaster()
         Dim intrf As New QPSSplitLib.clsInterface
         intrf.QSTMaster = 1
