@@ -62,12 +62,12 @@ Public Class PointGndTests
                 ' Needs at least two entries in mvarPinArray.
                 If Hdw.HReadPinToGnd(Pr.mvarPinArray(0).PinMapsTo, Pr.mvarPinArray(0).InSeriesRes + gPTPTFAILSHORTRES, reading) Then
                     ftest = "FAIL"
-                    msg = msg & "RDBx;"
+                    msg = msg & "RDBy;"
                 End If
 
                 If Hdw.HReadPinToGnd(Pr.mvarPinArray(1).PinMapsTo, Pr.mvarPinArray(1).InSeriesRes + gPTPTFAILSHORTRES, reading) Then
                     ftest = "FAIL"
-                    msg = msg & "RDBy;"
+                    msg = msg & "RDBx;"
                 End If
 
                 ' Reports "NONE" rather than an empty list when no pin fails.

@@ -52,6 +52,20 @@ Public Class PreampDriversIITests
         Assert.Contains("Reader RB Short Fault", RunStatic("Fault Tests"))
     End Sub
 
+    ''' <summary>
+    ''' With no tester every point reads as shorted to ground. Channel B's read pins are checked at
+    ''' the points of RDAy and RDAx, so they are named in that order.
+    ''' </summary>
+    <Fact>
+    Public Sub PRPA5872_PointToGroundNamesReadBPinsByTheirPoints()
+        Choose("PA5872", "PRPA5872")
+        RunStatic("Point to Ground Tests")
+        Dim st = Qst.QuasiParameters.TestList.Values.OfType(Of Quasi97.StaticTests).OrderBy(Function(t) t.Setup).Last
+        Dim fails = CStr(st.colResults(0).Results.Rows.Cast(Of DataRow).First(Function(r) CStr(r(0)) = "P/G FAIL")(1))
+        Assert.StartsWith("RDAy;RDAx;", fails)
+        Assert.EndsWith(";RDBy;RDBx;", fails)
+    End Sub
+
     <Fact>
     Public Sub Prtisr5580_ChosenRunsVCCTests()
         Assert.Contains("Temp-Humid-SHTC1", Choose("TISR5580A8", "prtisr5580"))
