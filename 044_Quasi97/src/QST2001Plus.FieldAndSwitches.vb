@@ -135,12 +135,12 @@ Partial Public Class QST2001Plus
             ' Hdelay gets ten units per unit of field change, so a change of 5 waits Hdelay(50).
             ' There is no ramp and no SetFieldInitiate event here.
             Fstep = CInt(Math.Abs(Field - ImgField) / 0.1)
-            ' The offset is subtracted for reversed polarity and added otherwise, before the sign
-            ' of the DAC value is flipped below.
+            ' The offset is added for reversed polarity and subtracted otherwise, before the sign
+            ' of the DAC value is flipped below, so the DAC gets the value SetField writes.
             If FieldPolarity = 1 Then
-                Field -= FieldOffset
-            Else
                 Field += FieldOffset
+            Else
+                Field -= FieldOffset
             End If
             Dim df As Double
             df = (Field / FieldGain / FieldDacGain)

@@ -392,4 +392,31 @@ Public Class Quasi97TestsTests
             F.Qst.SystemParameters.NumberOfHeads = heads
         End Try
     End Sub
+
+    ''' <summary>
+    ''' With a field offset calibrated, the no-delay field setter sets the field that SetField sets, in
+    ''' either polarity: the field image read back is the field asked for.
+    ''' </summary>
+    <Fact>
+    Public Sub SetFieldNoDelay_WithAFieldOffsetSetsTheFieldAskedFor()
+        Dim hw = F.Qst.QSTHardware
+        Dim ee = F.Qst.MainBoardParameters.MainEE
+        Dim offs = ee.EEGetField(9)
+        Dim pol0 = hw.FieldPolarity
+        Dim field0 = hw.GetField(0)
+        ee.EESetField(9, "2")
+        Try
+            For Each pol As Short In {0, 1}
+                hw.FieldPolarity = pol
+                hw.SetFieldNoDelay(0, 50)
+                Assert.InRange(hw.GetField(0), 49.5F, 50.5F)
+            Next
+        Finally
+            ee.EESetField(9, offs)
+            hw.FieldPolarity = pol0
+            hw.SetFieldNoDelay(0, field0)
+        End Try
+        AssertNoErrors()
+    End Sub
+
 End Class
