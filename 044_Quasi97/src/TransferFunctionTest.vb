@@ -2402,6 +2402,7 @@ Public Class TransferFunctionTest
         RevCol = 2 * cycleNum - 1
         i = 0
         For j = CShort(RsltData.Rows.Count - 1) To 0 Step -1
+            If i >= j Then Exit For
             'swap field axis
             SavePnt = CSng(RsltData.Rows(i).Item(RevCol))
             RsltData.Rows(i).Item(RevCol) = RsltData.Rows(j).Item(RevCol)

@@ -419,4 +419,20 @@ Public Class Quasi97TestsTests
         AssertNoErrors()
     End Sub
 
+    ''' <summary>Software field reverse mirrors the cycle's forward and reverse columns end for end.</summary>
+    <Fact>
+    Public Sub Transverse_SoftwareFieldReverseMirrorsTheCyclesColumns()
+        Dim t = F.AddTest("Transverse")
+        Dim dt As New DataTable
+        For Each c In {"Field", "F1", "R1"}
+            dt.Columns.Add(c, GetType(Single))
+        Next
+        For i = 0 To 4
+            dt.Rows.Add(i, i, 10 + i)
+        Next
+        GetType(Quasi97.TransferFunctionTest).GetMethod("MirrorTransfer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(t, {dt, 1S})
+        Assert.Equal(New Single() {0, 1, 2, 3, 4}, dt.Rows.Cast(Of DataRow).Select(Function(r) CSng(r(0))))
+        Assert.Equal(New Single() {4, 3, 2, 1, 0}, dt.Rows.Cast(Of DataRow).Select(Function(r) CSng(r(1))))
+        Assert.Equal(New Single() {14, 13, 12, 11, 10}, dt.Rows.Cast(Of DataRow).Select(Function(r) CSng(r(2))))
+    End Sub
 End Class
