@@ -40,7 +40,7 @@ Imports System.Runtime.InteropServices
     'Read data from file and looks for creates a serial bit string for clocking into altera restricted to 16 bits at all times
     Private Sub SendData(ByRef data As Byte())
         Dim i, d As Integer
-        Dim b As Short 'altera sends ms bit first
+        Dim b As Short 'bit of data(d) that goes out next, lowest first
         Dim temp As Short
         Dim val(2) As Short
         Dim intwords() As Short
@@ -49,13 +49,13 @@ Imports System.Runtime.InteropServices
             'Set the systems board stuff
             temp = CurHdw.GetRegWord(2064)
             '32 bytes per page x/8 bits per char *8 bits per byte. 3 commands per bit. x 3
-            ReDim intwords((UBound(data) + 1) * 3 - 1) 'handles up to 16 bit address and also writes the dir bit
+            ReDim intwords((UBound(data) + 1) * 8 * 3 - 1) 'handles up to 16 bit address and also writes the dir bit
             d = 0
             For i = 0 To UBound(intwords) - 2 Step 3 'i is intword array index.  d is the character array index
 
                 ' Each triple sets the data bit (&H20), drops the clock and then raises it, so the
                 ' bit is in place before the rising edge.
-                If data(d) And 1 Then 'the LSB is actually the one that goes into the altera first
+                If data(d) And (1 << b) Then 'the LSB is actually the one that goes into the altera first
                     intwords(i) = (temp Or &H20S)     ' -> This will set the value to "1"
                 Else
                     intwords(i) = (temp And &HFFDFS)  ' -> This will set the value to "0"
@@ -68,7 +68,8 @@ Imports System.Runtime.InteropServices
                 intwords(i + 2) = (temp Or &H40S)    'sets clock high
                 temp = intwords(i + 2)
 
-                d = d + 1            'Increments txtbuff index
+                b = b + 1
+                If b = 8 Then b = 0 : d = d + 1 'all eight bits sent: increments txtbuff index
             Next
 
             'Serialized bits ready to send.  Send bytestream:  up to 3 bytes at a time
