@@ -213,7 +213,7 @@ Public Class clsMux6x
         Dim maxSW As Short
 
         If Config = eTConfig.CONFIGHSA Then
-            max = ProbeCardEEPROM.EEGetField(MXEEFLD.ChansPerBoard)
+            max = ProbeCardEEPROM.EEGetField(MXPCard.BankSize)
             maxSW = ProbeCardEEPROM.EEGetField(MXPCard.BankSize)
             ' In HSA mode the head index is shifted by the probe card bank size before the
             ' board is computed.
