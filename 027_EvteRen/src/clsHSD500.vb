@@ -2337,7 +2337,7 @@ Buffer_Full2:
             gainnum = 1 * 10 ^ 6
 
             Dim schRevCode As Int32 = Asc(GetSchRev(Me.EE.EEGetField(eeFields.BoardRev)))
-            If schRevCode >= 76 And schRevCode <= 81 Then
+            If schRevCode >= 76 And schRevCode < 81 Then
                 gainnum = -1 * gainnum
             End If
 

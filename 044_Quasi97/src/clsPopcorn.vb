@@ -1399,7 +1399,7 @@ END_CAPTURE:
             Dim Rval1 As Single
             Rval1 = (1000000.0#)
             schrev = Asc(GetSchRev(popEE.EEGetField(POPEEFLDS.BoardRev)))
-            If schrev >= 76 And schrev <= 81 Then Rval1 = -1 * Rval1 ' schematic revisions "L" to "Q"
+            If schrev >= 76 And schrev < 81 Then Rval1 = -1 * Rval1 ' schematic revisions "L" to "P"
             ' Unlike the other captures, RawGain here excludes the 1E6. Multiplying by Rval1 below
             ' gives the same microvolt scale, with sign.
             RawGain = (GetChannelGain(True) * Math.Abs(GetDigAmpFactor())) ' gain factors for LL G1
