@@ -455,6 +455,7 @@ Partial Public Class clsPreampHSA
             Dim xarr As Object = GStrFunc.NewXarrayDB
             localXarray.GetXar(xarr)
             PreampDll.PreampControlEvent(eventName, xarr, Nothing)
+            localXarray.SetFromXar(xarr)
             xarr = Nothing
 
         End If

@@ -435,4 +435,24 @@ Public Class Quasi97TestsTests
         Assert.Equal(New Single() {4, 3, 2, 1, 0}, dt.Rows.Cast(Of DataRow).Select(Function(r) CSng(r(1))))
         Assert.Equal(New Single() {14, 13, 12, 11, 10}, dt.Rows.Cast(Of DataRow).Select(Function(r) CSng(r(2))))
     End Sub
+
+    ''' <summary>A COM preamp driver (called late bound, with an xarray) that handles the tester configuration's selection.</summary>
+    Public Class ComPreampHandlingSelect
+        Public Sub PreampControlEvent(ByVal EventName As String, ByVal xarr As Object, ByVal extra As Object)
+            If EventName = "SELECTTHISTESTERCONFIG" Then xarr.Value(0, 1) = True
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' The HSA preamp's select event, raised with a COM driver loaded that handles the selection, reports
+    ''' it handled.
+    ''' </summary>
+    <Fact>
+    Public Sub PreampSelect_HandledByAComDriverIsHandled()
+        Dim p As New Quasi97.clsPreampHSA With {.NETPreamp = False}
+        GetType(Quasi97.clsPreampControl).GetField("PreampDll", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(p, New ComPreampHandlingSelect)
+        Dim handled As Boolean
+        p.RaisePreampSelectEvent(True, handled)
+        Assert.True(handled)
+    End Sub
 End Class
