@@ -179,6 +179,7 @@ Imports Quasi97.Quasi97Shared
                 'value is nothing if button cancel clicked
                 If TypeOf Value Is UnknownWrapper Then
                     lCurTestNET = Nothing
+                    Value = Nothing
                 Else
                     lCurTestNET = Value
                 End If

@@ -220,6 +220,27 @@ Public Class Quasi97TestsTests
     End Sub
 
     ''' <summary>
+    ''' The current test set, as a COM caller sets it, to the empty value that its getter hands out with
+    ''' no test chosen is cleared as with Nothing, and the program is told.
+    ''' </summary>
+    <Fact>
+    Public Sub CurTest_SetToTheEmptyValueItHandsOutIsCleared()
+        Dim main = F.Qst.GetMainModNew
+        main.CurTestNet = Nothing
+        Dim told = False
+        Dim h As Quasi97.clsSubModMain.evCurTestChangedEventHandler = Sub(ByRef o As Object) told = o Is Nothing
+        AddHandler main.evCurTestChanged, h
+        Try
+            F.Qst.CurTestParameters = F.Qst.CurTestParameters
+        Finally
+            RemoveHandler main.evCurTestChanged, h
+        End Try
+        AssertNoErrors()
+        Assert.True(told)
+        Assert.Null(main.CurTestNet)
+    End Sub
+
+    ''' <summary>
     ''' A sweep of Transverse's Sweep To from 100 to 200 by 50, reading its first result. The new Sweep
     ''' Test's screen opens with no error (its sweep items are those of a test it holds), and Transverse
     ''' is chosen in the screen's test list as the user chooses it.
