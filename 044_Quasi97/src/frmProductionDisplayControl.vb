@@ -3,9 +3,6 @@ Friend Class frmProductionDisplayControl
 
     Private Sub btnClose_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnClose.Click
 
-        ' Runs before Close, which then triggers the rebind in FormClosing; closing by the title
-        ' bar skips this step.
-        Quasi.ProdMonTest.ReRegisterResults()
         Me.Close()
 
     End Sub
@@ -47,7 +44,9 @@ Friend Class frmProductionDisplayControl
 
     Private Sub frmProductionDisplayControl_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
+        ' However the form is closed, the results are registered again from the rebuilt monitors.
         TestSeq.RebindProdDisplayArray()
+        Quasi.ProdMonTest.ReRegisterResults()
 
     End Sub
 

@@ -385,6 +385,34 @@ Public Class Quasi97TestsTests
         Assert.Single(CType(sh.TestPtr, Quasi97.clsProdMonTest).colResults)
     End Sub
 
+    ''' <summary>
+    ''' A gauge put on the production display under a name of its own, the Production Display Control
+    ''' form then closed by its title bar, gives the Production Display test a result of that name.
+    ''' </summary>
+    <Fact>
+    Public Sub ProductionDisplay_ClosedByTitleBarRegistersTheNewNames()
+        Dim seq = CType(Shell("Production").TestPtr, Quasi97.clsTestSeqNET)
+        Dim mon = CType(Shell("Production Display").TestPtr, Quasi97.clsProdMonTest)
+        Dim item As New Quasi97.clsTestSeqNET.ProdDisplayCTRL With {.DisplayName = "Parts Tested", .CallName = "Gauge Under Test"}
+        Dim monitors = seq.ProductionMonitors.ToList
+        seq.RegisterProductionMonitor(True, item.CallName, 4, Nothing, "test")
+        Dim frm = CType(Activator.CreateInstance(GetType(Quasi97.Application).Assembly.GetType("Quasi97.frmProductionDisplayControl"), True), Form)
+        Try
+            frm.Show()
+            seq.ProductionDisplayControlArr.Add(item)
+            frm.Close()
+            Assert.Contains("Parts Tested", mon.colResultNames.Select(Function(r) r.ResultID))
+        Finally
+            seq.ProductionDisplayControlArr.Remove(item)
+            seq.RegisterProductionMonitor(False, item.CallName, 4, Nothing)
+            seq.ProductionMonitors.Clear()
+            seq.ProductionMonitors.AddRange(monitors)
+            mon.ReRegisterResults()
+            frm.Dispose()
+        End Try
+        AssertNoErrors()
+    End Sub
+
     ''' <summary>An empty Write Frequency, which the test allows, runs at the system's write frequency.</summary>
     <Fact>
     Public Sub StaticTests_RunWithAnEmptyWriteFrequency()
