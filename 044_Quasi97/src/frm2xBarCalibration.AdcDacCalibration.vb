@@ -150,8 +150,8 @@ Partial Friend Class frm2xBarCalibration
 
 
     Private Sub cmdCalFineOffsADC_Click(ByVal eventSender As System.Windows.Forms.Button, ByVal eventArgs As System.EventArgs) Handles cmdCalFineOffsADCAll.Click, cmdCalFineOffsADCOne.Click
-        Dim HoldTemp() As Double = Nothing
-        Dim IData() As Double = Nothing
+        Dim HoldTemp(0) As Double
+        Dim IData(0) As Double
         Dim Temp As Double
 
         Dim j As Short
@@ -212,6 +212,9 @@ Partial Friend Class frm2xBarCalibration
                 ' eight digits through FormatEENum.
                 Temp = 1000 * CurHdw.HReadLoGain(CShort((i \ 5) Mod 2), 100, 0) * BarG3.DCGain(CShort((i \ 5) Mod 2), CShort(i \ 10), -1)
                 If chkUseFile.CheckState <> System.Windows.Forms.CheckState.Unchecked Then
+                    ' The file gets the reading and the row it was taken on.
+                    HoldTemp(j) = Temp
+                    IData(j) = i
                     For ii = 0 To 2 * j
                         sw.WriteLine(HoldTemp(ii).ToString + "," + IData(ii).ToString())
                     Next

@@ -352,6 +352,36 @@ Public Class SystemScreensTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' 2xBar G3 calibration's fine offset calibration of one ADC row, run with the bias on and the file
+    ''' option checked, calibrates the row and adds its reading to BarG3Cal.csv.
+    ''' </summary>
+    <Fact>
+    Public Sub BarG3Calibration_FineOffsetOfOneRowWithTheFileOption()
+        Dim asm = GetType(Quasi97.Application).Assembly
+        Dim csv = IO.Path.Combine(CStr(asm.GetType("Quasi97.modMain").GetField("AppDataUserPath").GetValue(Nothing)), "BarG3Cal.csv")
+        IO.File.Delete(csv)
+        Dim bar = F.Qst.Barx2G3Parameters
+        Dim offs = bar.LowGainOffs(0, 0, 0)
+        Dim frm = CType(Activator.CreateInstance(asm.GetType("Quasi97.frm2xBarCalibration"), True), Windows.Forms.Form)
+        Quasi97TestsTests.Errors(F).Nodes.Clear()
+        frm.Show()
+        Try
+            CType(CallByName(frm, "chkUseFile", CallType.Get), Windows.Forms.CheckBox).Checked = True
+            CType(frm.Controls.Find("cmbDeviceSelection", True).Single, Windows.Forms.ComboBox).SelectedIndex = 0
+            Dim grd = CType(frm.Controls.Find("grdADCCalibration", True).Single, Windows.Forms.DataGridView)
+            grd.CurrentCell = grd.Rows(0).Cells(0)
+            F.Qst.QuasiParameters.Start = True
+            frm.GetType.GetMethod("cmdCalFineOffsADC_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {frm.Controls.Find("cmdCalFineOffsADCOne", True).Single, EventArgs.Empty})
+        Finally
+            F.Qst.QuasiParameters.Start = False
+            frm.Close()
+            bar.LowGainOffs(0, 0, 0) = offs
+        End Try
+        Quasi97TestsTests.AssertNoErrors(F)
+        Assert.Equal(2, IO.File.ReadAllLines(csv).Length)
+    End Sub
+
     <Fact>
     Public Sub DiagnosticsDriveMagnet_ToggleComesBackUpWhenTheDriveStops()
         ' With the bias off the drive stops at once; a toggle left down would start it on the next click.
