@@ -7,8 +7,8 @@ Module complexx
         c2.x = 1 - C1.x * C1.x + C1.Y * C1.Y                          ' 1-z^2
         c2.Y = -2 * C1.x * C1.Y
         Csqrt(c2, z)                         ' (1-z^2)^0.5
-        c2.x = C1.x + z.Y                              ' iz+(1-z^2)^0.5
-        c2.Y = C1.Y - z.x
+        c2.x = C1.x - z.Y                              ' z+i(1-z^2)^0.5
+        c2.Y = C1.Y + z.x
         clog(c2, z)                         ' Ln(...)/i
         c2.x = z.Y
         c2.Y = -z.x

@@ -93,6 +93,27 @@ Public Class FoundationTests
         Assert.Equal(7, Quasi97.ADOUtils.GetXMLItem(file, "Setups", "Missing", 7))
     End Sub
 
+    ''' <summary>Quasi97's complex function of the given name at x + iy, as (real, imaginary).</summary>
+    Private Shared Function Complex(ByVal name As String, ByVal x As Double, ByVal y As Double) As Double()
+        Dim asm = GetType(Quasi97.Application).Assembly
+        Dim t = asm.GetType("Quasi97.global_Renamed+complex")
+        Dim m = asm.GetType("Quasi97.complexx")
+        Dim made = {x, y, Activator.CreateInstance(t)}
+        m.GetMethod("Cmplx").Invoke(Nothing, made)
+        Dim args = {made(2), Activator.CreateInstance(t)}
+        m.GetMethod(name).Invoke(Nothing, args)
+        Return {CDbl(t.GetField("x").GetValue(args(1))), CDbl(t.GetField("Y").GetValue(args(1)))}
+    End Function
+
+    <Fact>
+    Public Sub ComplexArccos_OfZeroAndOfAComplexValue()
+        Assert.Equal(Math.PI / 2, Complex("cacos", 0, 0)(0), 9)
+        ' cos(1.27276 - 0.20773i) = 0.3 + 0.2i
+        Dim r = Complex("cacos", 0.3, 0.2)
+        Assert.Equal(1.2727619269517418, r(0), 9)
+        Assert.Equal(-0.20772637624812307, r(1), 9)
+    End Sub
+
     <Fact>
     Public Sub PreampDateLib_LatestFileLooksInBothDriverFolders()
         Dim com As String = Path.Combine(Dir, "Preamps")
