@@ -19,12 +19,12 @@ Module complexx
     '   complex arccosech function
     Public Sub cacosech(ByRef C1 As global_Renamed.complex, ByRef c2 As global_Renamed.complex)
         Dim z As global_Renamed.complex, z1 As global_Renamed.complex
-        c2.x = 1 - C1.x * C1.x + C1.Y * C1.Y                          ' 1-z^2
-        c2.Y = -2 * C1.x * C1.Y
-        Csqrt(c2, z)                         ' (1-z^2)^0.5
-        z.x = 1 + z.x                                    ' 1 + (1-z^2)^0.5
+        c2.x = 1 + C1.x * C1.x - C1.Y * C1.Y                          ' 1+z^2
+        c2.Y = 2 * C1.x * C1.Y
+        Csqrt(c2, z)                         ' (1+z^2)^0.5
+        z.x = 1 + z.x                                    ' 1 + (1+z^2)^0.5
         ' C1 = 0 makes the divisor zero.
-        cdiv(z, C1, z1)           ' 1+(1-z^2)^0.5)/z
+        cdiv(z, C1, z1)           ' (1+(1+z^2)^0.5)/z
         clog(z1, c2)
 
     End Sub
@@ -91,9 +91,9 @@ Module complexx
         c2.x = C1.x * C1.x - C1.Y * C1.Y - 1                         ' x^2-1 (z=x+iy)
         c2.Y = 2 * C1.x * C1.Y
         Csqrt(c2, z)                        ' (z-1)^0.5
-        c2.x = z.x                                   ' (z-1)^0.5+1
-        c2.Y = z.Y + 1
-        cdiv(c2, C1, z)           ' ((z-1)^0.5+1)/z
+        c2.x = 1 - z.Y                               ' i(z-1)^0.5+1
+        c2.Y = z.x
+        cdiv(c2, C1, z)           ' (i(z-1)^0.5+1)/z
         clog(z, z1)                        ' Ln(...)/i
         c2.x = z1.Y
         c2.Y = -z1.x
@@ -104,8 +104,8 @@ Module complexx
     '   complex arcsech function
     Public Sub casech(ByRef C1 As global_Renamed.complex, ByRef c2 As global_Renamed.complex)
         Dim z As global_Renamed.complex, z1 As global_Renamed.complex
-        c2.x = 1 + C1.x * C1.x - C1.Y * C1.Y         ' 1-z^2
-        c2.Y = 2 * C1.x * C1.Y
+        c2.x = 1 - C1.x * C1.x + C1.Y * C1.Y         ' 1-z^2
+        c2.Y = -2 * C1.x * C1.Y
         Csqrt(c2, z)                        ' (1-z^2)^0.5
         z.x = 1 + z.x                                    ' 1+(1-z^2)^0.5
         ' C1 = 0 makes the divisor zero.
@@ -191,8 +191,8 @@ Module complexx
         Dim z As global_Renamed.complex, z1 As global_Renamed.complex
         z.x = 1
         z.Y = 0
-        z1.x = Math.Cos(C1.x) * trig.Cosh(C1.Y)
-        z1.Y = -Math.Sin(C1.x) * trig.Sinh(C1.Y)
+        z1.x = Math.Sin(C1.x) * trig.Cosh(C1.Y)
+        z1.Y = Math.Cos(C1.x) * trig.Sinh(C1.Y)
         cdiv(z, z1, c2)
     End Sub
 
@@ -202,8 +202,8 @@ Module complexx
         Dim z As global_Renamed.complex, z1 As global_Renamed.complex
         z.x = 1
         z.Y = 0
-        z1.x = trig.Cosh(C1.x) * Math.Cos(C1.Y)
-        z1.Y = trig.Sinh(C1.x) * Math.Sin(C1.Y)
+        z1.x = trig.Sinh(C1.x) * Math.Cos(C1.Y)
+        z1.Y = trig.Cosh(C1.x) * Math.Sin(C1.Y)
         cdiv(z, z1, c2)
     End Sub
 
@@ -258,10 +258,10 @@ Module complexx
         c2.x = C1.x * C1.x - C1.Y * C1.Y - 1                        ' x=x^2-1
         c2.Y = 2 * C1.x * C1.Y                                      ' y=2y
         Csqrt(c2, z)                         ' (z-1)^0.5
-        z1.x = 1 - z.Y                                 ' i(z-1)^0.5+1
-        z1.Y = z.x
-        cdiv(z1, C1, z)      ' (i*(z-1)^0.5+1)/z
-        clog(z, z1)                        ' Ln(...)/i
+        z1.x = z.x                                     ' (z-1)^0.5-i
+        z1.Y = z.Y - 1
+        cdiv(z1, C1, z)      ' ((z-1)^0.5-i)/z
+        clog(z, z1)                        ' Ln(...)*i
         c2.x = -z1.Y
         c2.Y = z1.x
     End Sub
@@ -362,8 +362,8 @@ Module complexx
         Dim z As global_Renamed.complex, z1 As global_Renamed.complex
         z.x = 1
         z.Y = 0
-        z1.x = Math.Sin(C1.x) * trig.Cosh(C1.Y)
-        z1.Y = Math.Cos(C1.x) * trig.Sinh(C1.Y)
+        z1.x = Math.Cos(C1.x) * trig.Cosh(C1.Y)
+        z1.Y = -Math.Sin(C1.x) * trig.Sinh(C1.Y)
         cdiv(z, z1, c2)
     End Sub
 
@@ -373,8 +373,8 @@ Module complexx
         Dim z As global_Renamed.complex, z1 As global_Renamed.complex
         z.x = 1
         z.Y = 0
-        z1.x = trig.Sinh(C1.x) * Math.Cos(C1.Y)
-        z1.Y = trig.Cosh(C1.x) * Math.Sin(C1.Y)
+        z1.x = trig.Cosh(C1.x) * Math.Cos(C1.Y)
+        z1.Y = trig.Sinh(C1.x) * Math.Sin(C1.Y)
         cdiv(z, z1, c2)
     End Sub
 

@@ -114,6 +114,22 @@ Public Class FoundationTests
         Assert.Equal(-0.20772637624812307, r(1), 9)
     End Sub
 
+    ''' <summary>Each reciprocal function and its inverse at a real value: cosec 0.5 = 1/sin 0.5, arcsec 2 = pi/3.</summary>
+    <Theory>
+    <InlineData("ccosec", 0.5, 2.0858296429334882)>
+    <InlineData("CSec", 0.5, 1.139493927324549)>
+    <InlineData("ccosech", 0.5, 1.9190347513349437)>
+    <InlineData("CSecH", 0.5, 0.886818883970074)>
+    <InlineData("casec", 2, 1.0471975511965979)>
+    <InlineData("cacosec", 2, 0.5235987755982989)>
+    <InlineData("cacosech", 2, 0.48121182505960347)>
+    <InlineData("casech", 0.5, 1.3169578969248166)>
+    Public Sub ComplexReciprocalFunctionsAndInverses_OfARealValue(ByVal name As String, ByVal x As Double, ByVal expected As Double)
+        Dim r = Complex(name, x, 0)
+        Assert.Equal(expected, r(0), 9)
+        Assert.Equal(0, r(1), 9)
+    End Sub
+
     <Fact>
     Public Sub PreampDateLib_LatestFileLooksInBothDriverFolders()
         Dim com As String = Path.Combine(Dir, "Preamps")
