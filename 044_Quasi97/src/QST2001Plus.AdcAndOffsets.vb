@@ -158,7 +158,8 @@ Partial Public Class QST2001Plus
             Try
                 'Select Scope Point for scope hooked up to DBBA
                 SetRegBits(&H6S, &H8000S, 0)
-                If Value >= 0 AndAlso Value <= 15 Then
+                ' Callers pass the mux address itself (e.g. &H418), so every value reaches the mux.
+                If Value >= 0 Or Value <= 15 Then
                     MainBrd.SelectADCMux2(Value)
                     _ScopePoint(1) = Value
                 Else
@@ -179,7 +180,8 @@ Partial Public Class QST2001Plus
             Try
                 'Select Scope Point for scope hooked up to DBBA
                 SetRegBits(&H6S, &H8000S, 0)
-                If Value >= 0 AndAlso Value <= 15 Then
+                ' Callers pass the mux address itself (e.g. &H418), so every value reaches the mux.
+                If Value >= 0 Or Value <= 15 Then
                     MainBrd.SelectADCMux1(Value)
                     _ScopePoint(0) = Value
                 Else

@@ -442,6 +442,20 @@ Public Class Quasi97TestsTests
         End Try
     End Sub
 
+    ''' <summary>The scope points take the mux addresses the diagnostics pass, e.g. &amp;H201 and &amp;H418.</summary>
+    <Fact>
+    Public Sub ScopePoints_TakeTheMuxAddressesTheCallersPass()
+        Dim hw = F.Qst.QSTHardware
+        Dim sp = {hw.ScopePoint1, hw.ScopePoint2}
+        hw.ScopePoint1 = &H201S
+        hw.ScopePoint2 = &H418S
+        AssertNoErrors()
+        Assert.Equal(&H201S, hw.ScopePoint1)
+        Assert.Equal(&H418S, hw.ScopePoint2)
+        hw.ScopePoint1 = sp(0)
+        hw.ScopePoint2 = sp(1)
+    End Sub
+
     ''' <summary>
     ''' With a field offset calibrated, the no-delay field setter sets the field that SetField sets, in
     ''' either polarity: the field image read back is the field asked for.
