@@ -220,6 +220,27 @@ Public Class Quasi97TestsTests
     End Sub
 
     ''' <summary>
+    ''' The current test set, as a COM caller sets it, to the empty value that its getter hands out with
+    ''' no test chosen is cleared as with Nothing, and the program is told.
+    ''' </summary>
+    <Fact>
+    Public Sub CurTest_SetToTheEmptyValueItHandsOutIsCleared()
+        Dim main = F.Qst.GetMainModNew
+        main.CurTestNet = Nothing
+        Dim told = False
+        Dim h As Quasi97.clsSubModMain.evCurTestChangedEventHandler = Sub(ByRef o As Object) told = o Is Nothing
+        AddHandler main.evCurTestChanged, h
+        Try
+            F.Qst.CurTestParameters = F.Qst.CurTestParameters
+        Finally
+            RemoveHandler main.evCurTestChanged, h
+        End Try
+        AssertNoErrors()
+        Assert.True(told)
+        Assert.Null(main.CurTestNet)
+    End Sub
+
+    ''' <summary>
     ''' A sweep of Transverse's Sweep To from 100 to 200 by 50, reading its first result. The new Sweep
     ''' Test's screen opens with no error (its sweep items are those of a test it holds), and Transverse
     ''' is chosen in the screen's test list as the user chooses it.
@@ -364,6 +385,34 @@ Public Class Quasi97TestsTests
         Assert.Single(CType(sh.TestPtr, Quasi97.clsProdMonTest).colResults)
     End Sub
 
+    ''' <summary>
+    ''' A gauge put on the production display under a name of its own, the Production Display Control
+    ''' form then closed by its title bar, gives the Production Display test a result of that name.
+    ''' </summary>
+    <Fact>
+    Public Sub ProductionDisplay_ClosedByTitleBarRegistersTheNewNames()
+        Dim seq = CType(Shell("Production").TestPtr, Quasi97.clsTestSeqNET)
+        Dim mon = CType(Shell("Production Display").TestPtr, Quasi97.clsProdMonTest)
+        Dim item As New Quasi97.clsTestSeqNET.ProdDisplayCTRL With {.DisplayName = "Parts Tested", .CallName = "Gauge Under Test"}
+        Dim monitors = seq.ProductionMonitors.ToList
+        seq.RegisterProductionMonitor(True, item.CallName, 4, Nothing, "test")
+        Dim frm = CType(Activator.CreateInstance(GetType(Quasi97.Application).Assembly.GetType("Quasi97.frmProductionDisplayControl"), True), Form)
+        Try
+            frm.Show()
+            seq.ProductionDisplayControlArr.Add(item)
+            frm.Close()
+            Assert.Contains("Parts Tested", mon.colResultNames.Select(Function(r) r.ResultID))
+        Finally
+            seq.ProductionDisplayControlArr.Remove(item)
+            seq.RegisterProductionMonitor(False, item.CallName, 4, Nothing)
+            seq.ProductionMonitors.Clear()
+            seq.ProductionMonitors.AddRange(monitors)
+            mon.ReRegisterResults()
+            frm.Dispose()
+        End Try
+        AssertNoErrors()
+    End Sub
+
     ''' <summary>An empty Write Frequency, which the test allows, runs at the system's write frequency.</summary>
     <Fact>
     Public Sub StaticTests_RunWithAnEmptyWriteFrequency()
@@ -391,5 +440,82 @@ Public Class Quasi97TestsTests
             F.Qst.RemoteMode = 0
             F.Qst.SystemParameters.NumberOfHeads = heads
         End Try
+    End Sub
+
+    ''' <summary>The scope points take the mux addresses the diagnostics pass, e.g. &amp;H201 and &amp;H418.</summary>
+    <Fact>
+    Public Sub ScopePoints_TakeTheMuxAddressesTheCallersPass()
+        Dim hw = F.Qst.QSTHardware
+        Dim sp = {hw.ScopePoint1, hw.ScopePoint2}
+        hw.ScopePoint1 = &H201S
+        hw.ScopePoint2 = &H418S
+        AssertNoErrors()
+        Assert.Equal(&H201S, hw.ScopePoint1)
+        Assert.Equal(&H418S, hw.ScopePoint2)
+        hw.ScopePoint1 = sp(0)
+        hw.ScopePoint2 = sp(1)
+    End Sub
+
+    ''' <summary>
+    ''' With a field offset calibrated, the no-delay field setter sets the field that SetField sets, in
+    ''' either polarity: the field image read back is the field asked for.
+    ''' </summary>
+    <Fact>
+    Public Sub SetFieldNoDelay_WithAFieldOffsetSetsTheFieldAskedFor()
+        Dim hw = F.Qst.QSTHardware
+        Dim ee = F.Qst.MainBoardParameters.MainEE
+        Dim offs = ee.EEGetField(9)
+        Dim pol0 = hw.FieldPolarity
+        Dim field0 = hw.GetField(0)
+        ee.EESetField(9, "2")
+        Try
+            For Each pol As Short In {0, 1}
+                hw.FieldPolarity = pol
+                hw.SetFieldNoDelay(0, 50)
+                Assert.InRange(hw.GetField(0), 49.5F, 50.5F)
+            Next
+        Finally
+            ee.EESetField(9, offs)
+            hw.FieldPolarity = pol0
+            hw.SetFieldNoDelay(0, field0)
+        End Try
+        AssertNoErrors()
+    End Sub
+
+    ''' <summary>Software field reverse mirrors the cycle's forward and reverse columns end for end.</summary>
+    <Fact>
+    Public Sub Transverse_SoftwareFieldReverseMirrorsTheCyclesColumns()
+        Dim t = F.AddTest("Transverse")
+        Dim dt As New DataTable
+        For Each c In {"Field", "F1", "R1"}
+            dt.Columns.Add(c, GetType(Single))
+        Next
+        For i = 0 To 4
+            dt.Rows.Add(i, i, 10 + i)
+        Next
+        GetType(Quasi97.TransferFunctionTest).GetMethod("MirrorTransfer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(t, {dt, 1S})
+        Assert.Equal(New Single() {0, 1, 2, 3, 4}, dt.Rows.Cast(Of DataRow).Select(Function(r) CSng(r(0))))
+        Assert.Equal(New Single() {4, 3, 2, 1, 0}, dt.Rows.Cast(Of DataRow).Select(Function(r) CSng(r(1))))
+        Assert.Equal(New Single() {14, 13, 12, 11, 10}, dt.Rows.Cast(Of DataRow).Select(Function(r) CSng(r(2))))
+    End Sub
+
+    ''' <summary>A COM preamp driver (called late bound, with an xarray) that handles the tester configuration's selection.</summary>
+    Public Class ComPreampHandlingSelect
+        Public Sub PreampControlEvent(ByVal EventName As String, ByVal xarr As Object, ByVal extra As Object)
+            If EventName = "SELECTTHISTESTERCONFIG" Then xarr.Value(0, 1) = True
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' The HSA preamp's select event, raised with a COM driver loaded that handles the selection, reports
+    ''' it handled.
+    ''' </summary>
+    <Fact>
+    Public Sub PreampSelect_HandledByAComDriverIsHandled()
+        Dim p As New Quasi97.clsPreampHSA With {.NETPreamp = False}
+        GetType(Quasi97.clsPreampControl).GetField("PreampDll", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(p, New ComPreampHandlingSelect)
+        Dim handled As Boolean
+        p.RaisePreampSelectEvent(True, handled)
+        Assert.True(handled)
     End Sub
 End Class
