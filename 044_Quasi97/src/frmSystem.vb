@@ -80,7 +80,7 @@ Partial Public Class frmSystem
             ' ResGain is stored first, then AmpGain is written back and the combo re-synced under
             ' the new resistance range.
             SysParams.AmpGain = SysParams.AmpGain
-            cmbAmpGain.SelectedIndex = SysParams.AmpGain + 1
+            If SysParams.AmpGain < cmbAmpGain.Items.Count - 1 Then cmbAmpGain.SelectedIndex = SysParams.AmpGain + 1
         Catch ex As Exception
             ExceptionHandler("cmbResGain_Click", ex, ErrModID)
         End Try
@@ -178,7 +178,7 @@ Partial Public Class frmSystem
             Else
                 cmbResGain.SelectedIndex = 0
             End If
-            If SysParams.AmpGain <= cmbAmpGain.Items.Count - 1 Then
+            If SysParams.AmpGain < cmbAmpGain.Items.Count - 1 Then
                 cmbAmpGain.SelectedIndex = SysParams.AmpGain + 1
             Else
                 cmbAmpGain.SelectedIndex = 1
@@ -316,7 +316,7 @@ Partial Public Class frmSystem
                 Else
                     cmbResGain.SelectedIndex = 0
                 End If
-                If SysParams.AmpGain <= cmbAmpGain.Items.Count - 1 Then
+                If SysParams.AmpGain < cmbAmpGain.Items.Count - 1 Then
                     cmbAmpGain.SelectedIndex = SysParams.AmpGain + 1
                 Else
                     cmbAmpGain.SelectedIndex = 1

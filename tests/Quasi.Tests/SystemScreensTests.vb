@@ -92,6 +92,33 @@ Public Class SystemScreensTests
         End Try
     End Sub
 
+    ''' <summary>HSA/HDA's amplifier gain menu has 3 entries; its highest stored gain (2) is past the menu, which then shows the first gain.</summary>
+    <Fact>
+    Public Sub SystemScreen_AmpGainPastTheMenuOnOpeningAndOnSwitchingConfiguration()
+        Dim sys = F.Qst.SystemParameters
+        Dim cfg = sys.TesterConfigExt
+        Dim gain = sys.AmpGain
+        F.Qst.RemoteMode = 1
+        sys.TesterConfigExt = 1
+        sys.AmpGain = 2
+        Quasi97TestsTests.Errors(F).Nodes.Clear()
+        Dim frm = CType(F.Qst.SpecialForm("FRMSYSTEM"), Windows.Forms.Form)
+        Try
+            frm.Show()
+            Dim cmbCfg = CType(frm.Controls.Find("cmbConfigType", True)(0), Windows.Forms.ComboBox)
+            cmbCfg.SelectedIndex = 1
+            cmbCfg.SelectedIndex = 0
+            Quasi97TestsTests.AssertNoErrors(F)
+            Assert.Equal(1, CType(frm.Controls.Find("cmbAmpGain", True)(0), Windows.Forms.ComboBox).SelectedIndex)
+        Finally
+            frm.Close()
+            sys.TesterConfigExt = cfg
+            sys.AmpGain = gain
+            sys.StoreParameters()
+            F.Qst.RemoteMode = 0
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Timing_StoredAndRestored()
         Dim t = F.Qst.TimingParameters
