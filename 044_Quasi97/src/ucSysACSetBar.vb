@@ -32,11 +32,13 @@ Public Class ucSysACSetBar
         txtGainCorrectionFCTR.Text = SysParams.AdjustGainCorrfactor
         localUpdate = True
         chkAdjustGainForMRRes.Enabled = True
+        chkAdjustGainForMRRes.Checked = SysParams.AdjustGainForMRRes
         localUpdate = False
         RefreshACGainControls()
 
     End Sub
     Private Sub chkAdjustGainForMRRes_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkAdjustGainForMRRes.CheckedChanged
+        If Not localUpdate Then SysParams.AdjustGainForMRRes = chkAdjustGainForMRRes.Checked
         RefreshACGainControls()
     End Sub
 

@@ -200,20 +200,26 @@ Public Class SystemScreensTests
         opt.StoreParameters()
     End Sub
 
-    ''' <summary>The AC Channel panel shows the saved gain correction factor, which it stores again on leaving the box.</summary>
+    ''' <summary>The AC Channel panel shows the saved gain correction factor, which it stores again on leaving the box, and the saved Adjust AC Gain option, which it stores when ticked.</summary>
     <Fact>
-    Public Sub ACChannel_ShowsTheSavedGainCorrectionFactor()
+    Public Sub ACChannel_ShowsTheSavedGainCorrectionFactorAndAdjustGain()
         Dim sys = F.Qst.SystemParameters
         Dim old = sys.AdjustGainCorrfactor
         sys.AdjustGainCorrfactor = "0.8"
+        sys.AdjustGainForMRRes = True
         Dim frm As New Windows.Forms.Form
         frm.Controls.Add(New Quasi97.ucSysACSetBar With {.paramSource = sys})
         frm.Show()
         Try
             Assert.Equal("0.8", frm.Controls.Find("txtGainCorrectionFCTR", True)(0).Text)
+            Dim chk = CType(frm.Controls.Find("chkAdjustGainForMRRes", True)(0), Windows.Forms.CheckBox)
+            Assert.True(chk.Checked)
+            chk.Checked = False
+            Assert.False(sys.AdjustGainForMRRes)
         Finally
             frm.Close()
             sys.AdjustGainCorrfactor = old
+            sys.AdjustGainForMRRes = False
         End Try
     End Sub
 
