@@ -13,17 +13,17 @@ Public Class ucx12SysRead
 
     End Sub
 
-    Private Sub cmbAuxBiasMode_SelectedIndexChanged(ByVal eventSender As System.Windows.Forms.ComboBox, ByVal eventArgs As System.EventArgs) Handles cmbVbias.SelectedIndexChanged
+    Private Sub cmbAuxBiasMode_SelectedIndexChanged(ByVal eventSender As System.Windows.Forms.ComboBox, ByVal eventArgs As System.EventArgs) Handles cmbBiasRange.SelectedIndexChanged
         Try
 
             ' Ignores the index changes made during Load.
             If formLoaded = False Then Exit Sub
 
-            _sys.ShieldBiasMode = cmbVbias.SelectedIndex
-            txtBias.Text = _sys.ShieldVolt(0)
+            _sys.ReadBiasMode = cmbBiasRange.SelectedIndex
+            txtBias.Text = _sys.DefaultReadBiasCh1
 
             ' Mode 1 shows the bias in mV, and every other mode shows it in mA.
-            If SysParams.ShieldBiasMode = 1 Then
+            If SysParams.ReadBiasMode = 1 Then
                 lblBiasCap.Text = "Bias (mV)"
             Else
                 lblBiasCap.Text = "Bias (mA)"

@@ -223,6 +223,28 @@ Public Class SystemScreensTests
         End Try
     End Sub
 
+    ''' <summary>12xHGA's Read Head panel: the VBias mode leaves the shield bias mode alone; the 5000 mV range shows the bias in mV.</summary>
+    <Fact>
+    Public Sub x12ReadHead_VBiasModeLeavesShieldModeAndVoltageRangeShowsMV()
+        Dim sys = F.Qst.SystemParameters
+        Dim keep = {sys.BiasMode, sys.ShieldBiasMode, CShort(sys.ReadBiasMode)}
+        sys.ShieldBiasMode = 0
+        Dim frm As New Windows.Forms.Form
+        frm.Controls.Add(New Quasi97.ucx12SysRead With {.paramSource = sys})
+        frm.Show()
+        Try
+            CType(frm.Controls.Find("cmbVbias", True)(0), Windows.Forms.ComboBox).SelectedIndex = 1
+            Assert.Equal(0S, sys.ShieldBiasMode)
+            CType(frm.Controls.Find("cmbBiasRange", True)(0), Windows.Forms.ComboBox).SelectedIndex = 1
+            Assert.Equal("Bias (mV)", frm.Controls.Find("lblBiasCap", True)(0).Text)
+        Finally
+            frm.Close()
+            sys.BiasMode = keep(0)
+            sys.ShieldBiasMode = keep(1)
+            sys.ReadBiasMode = keep(2)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Features_RandomTestResultsModeReadsRandomSMANFileIntoBlockReads()
         ' frmFeatures and modMain are Friend: reached as frmDiag reaches them.
