@@ -245,7 +245,7 @@ Imports Quasi97.regress
 						MainBrd.BiasSource.setOffset(CalBias.Item(c).Chan, 0.0)
 					Else
 						CurHdw.MRChannel = CShort(CalBias.Item(c).Chan - 1)
-						chan = CShort(c - 1)
+						chan = c
 					End If
 					gStatus.Message = "Calibrating Bias Ch - " & CalBias.Item(c).Chan
 					DoBiasCal(chan, autocal)
@@ -693,6 +693,7 @@ Imports Quasi97.regress
 						CalBias.Item(i).BOffs = CSng(MainBrd.BiasSource.Offset(i))
 					Else
 						CalBiasRes.Item(i).Chan = CByte(CurHdw.MRChannel + 1)
+						CalBias.Item(i).Chan = CByte(CurHdw.MRChannel + 1)
 						CalBiasRes.Item(i).ResOffs = CSng(ChanMan.DCChannel.ResOffset(i))
 						CalBiasRes.Item(i).VOffs = CSng(TConfig.DCVOffset(i))
 					End If
