@@ -2787,7 +2787,7 @@ Public Class TransferFunctionTest
 
             For j = 1 To mvarCycles
 
-                If AbortTest Then Exit Sub
+                If AbortTest Then Exit For
 
                 ' Stress runs before the first cycle, and before every cycle when StressEachCycle
                 ' is set.
@@ -2942,7 +2942,10 @@ Public Class TransferFunctionTest
                 UTILS.SetProgressStatus(j / mvarCycles)
             Next j
 
-            If AbortTest Then Exit Sub
+            If AbortTest Then
+                CurHdw.DualChanMode = DualChanMode
+                Exit Try
+            End If
 
             Results.AddStressParameters(Stress, Stress.ID)
 
@@ -2979,7 +2982,8 @@ Public Class TransferFunctionTest
             If StressEnabled Then
                 Stress.RunStress2(clsStress.StressMode.strrestoreparams)
                 ' Clearing the flag stops the restore after the Try from running a second time;
-                ' that restore runs only if an exception came after stress was stored.
+                ' that restore runs only after an abort in the cycles, or an exception that came after
+                ' stress was stored.
                 StressEnabled = False
             End If
 
@@ -2996,7 +3000,7 @@ Public Class TransferFunctionTest
 
         'replace with default/last
         CurHdw.SetField(CurHdw.FieldChannel, SysParams.DefaultField)
-        ' Reached after normal completion or a caught exception.
+        ' Reached after normal completion, an abort in the cycles or a caught exception.
         CurHdw.SensorsEnabled = True
     End Sub
 

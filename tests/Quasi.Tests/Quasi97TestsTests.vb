@@ -108,6 +108,23 @@ Public Class Quasi97TestsTests
         AssertNoErrors()
     End Sub
 
+    ''' <summary>A run aborted after its first cycle enables the sensors again, as a finished run does.</summary>
+    <Fact>
+    Public Sub Transverse_AbortedBetweenCyclesEnablesTheSensorsAgain()
+        Dim t = CType(F.AddTest("Transverse"), Quasi97.TransferFunctionTest)
+        t.Cycles = 2
+        t.CurvePerCycle = True
+        Dim abort = Sub(a As Integer, b As Integer, c As Integer, d As Integer) t.AbortTest = True
+        AddHandler t.NewDataAvailable, abort
+        Try
+            Run(t)
+        Finally
+            RemoveHandler t.NewDataAvailable, abort
+            t.AbortTest = False
+        End Try
+        Assert.True(F.Qst.Hardware.SensorsEnabled)
+    End Sub
+
     <Fact>
     Public Sub QuasiStatic_StoresRestoresAndRuns()
         Dim t = CType(F.AddTest("Quasi-Static Tests"), Quasi97.QuasiStaticTests)
