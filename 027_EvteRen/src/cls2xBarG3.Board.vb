@@ -408,7 +408,7 @@ Partial Public Class cls2xBarG3
     Public Sub SetClampDACDirect(ByVal dSel As Byte, ByRef predac As Short)
         If dSel > 7 Then Exit Sub
         predac = CShort(Math.Max(0, Math.Min(254, predac)))
-        SetRegBits(REGS.VCLAMPDAC, 1023, dSel * 256 Or predac)
+        SetRegBits(REGS.VCLAMPDAC, 2047, dSel * 256 Or predac)
     End Sub
     Public Property ClampVoltage As Single
         Get

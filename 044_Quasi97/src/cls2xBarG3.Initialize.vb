@@ -122,9 +122,9 @@ Partial Public Class cls2xBarG3
         If (predac < 0) Then predac = 0
         If (predac > (2 ^ 8 - 2)) Then predac = 2 ^ 8 - 2 ''254
         ' Register 40 takes the selector from bit 8 up and the DAC value in the low byte, within
-        ' mask 1023. For example, dSel 2 and predac 100 give 512 Or 100 = 612. The clamp to 0..254
+        ' mask 2047. For example, dSel 2 and predac 100 give 512 Or 100 = 612. The clamp to 0..254
         ' runs first and, since predac is ByRef, the caller sees the clamped value.
-        SetRegBits(REGS.VClampDACREG, 1023, dSel * 256 Or predac)
+        SetRegBits(REGS.VClampDACREG, 2047, dSel * 256 Or predac)
     End Sub
 
     ' compute and send only gain

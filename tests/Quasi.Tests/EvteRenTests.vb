@@ -136,6 +136,15 @@ Public Class EvteRenTests
     End Sub
 
     <Fact>
+    Public Sub ClampDacOfAnUpperSelectorIsWrittenWithThatSelector()
+        LibDataPath()
+        Dim card As New EvteRen.cls2xBarG3
+        ' ELG CH 0 (6) in bits 8 to 10, the DAC value in the low byte.
+        card.SetClampDACDirect(6, 100S)
+        Assert.Equal(&H664US, card.RegValue(&H28US, &HFFFFUS))
+    End Sub
+
+    <Fact>
     Public Sub Si570IsTunedToTheNearestFrequencyItsDividersAndFractionGive()
         Dim synth As New EvteRen.clsSynthDT
         synth.Initialize(New EvteRen.clsRootCOM, 0)
