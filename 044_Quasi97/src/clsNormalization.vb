@@ -664,7 +664,7 @@ Public Class clsNormalization
   Public Sub GetAdaptParam(ByRef TestID$, ByRef Setup As Short, ByRef paramName$, ByRef OriginalValue As Object)
     GetAdaptParam2(TestID, Setup, paramName, OriginalValue)
   End Sub
-  Public Sub GetAdaptParam2(ByVal TestID$, ByVal Setup As Short, ByVal paramName$, ByVal OriginalValue As Object)
+  Public Sub GetAdaptParam2(ByVal TestID$, ByVal Setup As Short, ByVal paramName$, ByRef OriginalValue As Object)
     Dim TestKey As String
     Dim M, B As Double
     Dim MinVal$

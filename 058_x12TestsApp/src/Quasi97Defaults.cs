@@ -22,7 +22,8 @@ namespace x12TestsApp
         }
         public static void GetAdaptParam2(this clsNormalization n, string testID, short setup)
         {
-            n.GetAdaptParam2(testID, setup, "", 0);
+            object value = 0;
+            n.GetAdaptParam2(testID, setup, "", ref value);
         }
         public static int UserMsgBox(this Quasi97.Application a, string prompt)
         {

@@ -385,7 +385,7 @@ namespace x12TestsApp
                 if (modMain.qst.OptionsParameters.AutoClearResults)
                     ClearResults();
                 {
-                    modMain.qst.Normalization.GetAdaptParam2(TestID, Setup, "", 0);
+                    modMain.qst.Normalization.GetAdaptParam2(TestID, Setup);
                 }
                 clsTimer.Reset();
                 // In dual-channel mode this call takes the result prepared by the previous

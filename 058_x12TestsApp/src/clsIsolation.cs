@@ -365,7 +365,7 @@ namespace x12TestsApp
 
                 if (Setup != 0)
                 {
-                    qst.Normalization.GetAdaptParam2(TestID, Setup, "", 0);
+                    qst.Normalization.GetAdaptParam2(TestID, Setup);
                 }
 
                 stopWatch.Reset();

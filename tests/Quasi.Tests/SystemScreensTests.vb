@@ -383,6 +383,22 @@ Public Class SystemScreensTests
     End Sub
 
     <Fact>
+    Public Sub AdaptiveParameter_NamedOneGivesTheCallerItsAdaptedValue()
+        ' A dependent parameter Field = 2 * value + 1, asked for by name, as a sweep point asks.
+        Dim n = F.Qst.Normalization
+        Dim t = F.AddTest("System_Set")
+        Dim ap As New Quasi97.clsNormalization.AdaptParam With {.test_key = t.Key, .Param_name = "Field", .MVal = "2", .BVal = "1", .Enable = True}
+        n.DependentParams.Add(ap)
+        Dim v As Object = 10.0
+        Try
+            n.GetAdaptParam2(t.TestID, t.Setup, "Field", v)
+        Finally
+            n.DependentParams.Remove(ap)
+        End Try
+        Assert.Equal(21.0, CDbl(v))
+    End Sub
+
+    <Fact>
     Public Sub ChannelsScreen_ChannelWithoutBaseShowsNoOtherChannelsInterfaces()
         ' System > Channels: the Probe channel, then a channel whose base is not registered.
         Dim cm = F.Qst.ChannelManager
