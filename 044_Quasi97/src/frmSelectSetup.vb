@@ -159,7 +159,7 @@ Partial Friend Class frmSelectSetup
                     Dim msg = "File already exists. Do you wish to overwrite existing file with new file?"
                     If gUserMsgBox(msg, MsgBoxStyle.YesNo, "Quasi 97", 0) = MsgBoxResult.No Then Exit Sub
                 End If
-                IO.File.Copy(AppDataPath & "\quasi2k.mda", newSetup)
+                IO.File.Copy(AppDataPath & "\quasi2k.mda", newSetup, True)
 
                 AddFiletoArray(newSetup, True)
 
