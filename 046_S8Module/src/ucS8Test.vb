@@ -119,9 +119,9 @@ Public Class ucS8Test
     End Sub
 
     Private Sub txtDenominator_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDenominator.Leave
-        ' Short.Parse throws on empty, non-numeric or out-of-range text, and nothing here catches
-        ' it.
-        OwnerTest.Denominator = Short.Parse(txtDenominator.Text)
+        ' Empty, non-numeric or out-of-range text keeps the stored value.
+        Dim v As Short
+        If Short.TryParse(txtDenominator.Text, v) Then OwnerTest.Denominator = v
         ' Shows the value OwnerTest kept rather than the raw typed text.
         Me.txtDenominator.Text = OwnerTest.Denominator
     End Sub

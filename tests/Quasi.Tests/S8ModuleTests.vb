@@ -36,4 +36,21 @@ Public Class S8ModuleTests
         ' Its screen opens on the result.
         Assert.IsType(Of S8Module.ucS8Test)(F.Qst.GetMainModNew.OpenTestUI(s8))
     End Sub
+
+    ''' <summary>
+    ''' The Heads per Channel box cleared and left on the S8 screen: the screen keeps the stored
+    ''' value and shows it again.
+    ''' </summary>
+    <Fact>
+    Public Sub S8ScreenKeepsDenominatorWhenItsBoxIsCleared()
+        Dim s8 = CType(F.AddTest("S8"), S8Module.clsS8Test)
+        Using ui = CType(F.Qst.GetMainModNew.OpenTestUI(s8), S8Module.ucS8Test)
+            ui.CreateControl()
+            Dim kept = s8.Denominator
+            ui.txtDenominator.Text = ""
+            GetType(S8Module.ucS8Test).GetMethod("txtDenominator_Leave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ui, {ui.txtDenominator, EventArgs.Empty})
+            Assert.Equal(kept, s8.Denominator)
+            Assert.Equal(CStr(kept), ui.txtDenominator.Text)
+        End Using
+    End Sub
 End Class
