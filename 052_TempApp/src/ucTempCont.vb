@@ -415,7 +415,8 @@ Public Class ucTempCont
 
     End Sub
     Public Sub FillResultItems(ByVal TKey As String, ByRef sc As ArrayList)
-        Dim x As Short, ts As TestShell = QST.QuasiParameters.TestListLegacy.Item(TKey)
+        Dim x As Short, ts As TestShell = Nothing
+        QST.QuasiParameters.TestListLegacy.TryGetValue(TKey, ts)
         ' The list is emptied first, so an unknown key leaves it empty.
         sc.Clear()
         If ts Is Nothing Then Exit Sub

@@ -89,4 +89,14 @@ Public Class TempAppTests
         t.QuasiTestsUpdated("K1", "")
         Assert.Empty(t.FailOnParams)
     End Sub
+
+    ''' <summary>The result list of a FailOn row on the blank test entry, as its result cell is edited: empty.</summary>
+    <Fact>
+    Public Sub AFailOnRowOnTheBlankTestOffersNoResults()
+        Watlow96LibTests.AddOption(F)
+        F.LoadModule("TempApp.Application")
+        Dim items As New ArrayList
+        CType(F.Qst.GetMainModNew.OpenTestUI(F.AddTest("Temperature")), TempApp.ucTempCont).FillResultItems("", items)
+        Assert.Empty(items)
+    End Sub
 End Class
