@@ -229,7 +229,8 @@ Public Class ucESD
         OwnerTest = Nothing
     End Sub
     Public Sub FillResultItems(ByVal TKey As String, ByRef sc As ArrayList)
-        Dim tst As TestShell = qst.QuasiParameters.TestListLegacy(TKey)
+        Dim tst As TestShell = Nothing
+        qst.QuasiParameters.TestListLegacy.TryGetValue(TKey, tst)
         sc.Clear()
         If tst Is Nothing Then Exit Sub
         Dim ESDTest As clsQSTTestNET = tst.TestPtr

@@ -50,4 +50,13 @@ Public Class ESDAppTests
         Assert.Equal("ucESD", F.Qst.GetMainModNew.OpenTestUI(ran).GetType.Name)
         Quasi97TestsTests.AssertNoErrors(F)
     End Sub
+
+    ''' <summary>The result list of a FailOn row on the blank test entry, as its result cell is edited: empty.</summary>
+    <Fact>
+    Public Sub AFailOnRowOnTheBlankTestOffersNoResults()
+        F.LoadModule("ESDApp.Application")
+        Dim items As New ArrayList
+        CType(F.Qst.GetMainModNew.OpenTestUI(F.AddTest("ESD System Control")), ESDApp.ucESD).FillResultItems("", items)
+        Assert.Empty(items)
+    End Sub
 End Class
