@@ -64,6 +64,7 @@ Friend Class FrmProberInterface
 			If WaferId = objProber.EOString Then WaferId = "No-ID"
 			Me.LblWafID.Text = "Current Wafer ID:  " & Trim(WaferId) & "  ***   From "
 
+			Call objProber.WaferNumberRequest(CassetteNum, SlotNum, Nothing)
 			If CassetteNum = 5 Or CassetteNum = 6 Then
 				Me.LblWafID.Text = LblWafID.Text & "Inspection Tray"
 			Else
