@@ -119,6 +119,7 @@ Friend Class frmDiagnostics
                     End If
                     txtCapDec(i).Text = Math.Round(Cap, 1)
                 Else
+                    Cap = 0.0#
                     txtCapDec(i).Text = "OVF"
                 End If
 
