@@ -136,27 +136,27 @@ Friend Class frmDiagnostics
     End Sub
 
     Private Sub txtPIDP1_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPIDP1.Leave
-        ' CDbl throws on empty or non-numeric text, unlike the Val used elsewhere. The value goes
-        ' to the device as soon as focus leaves the box.
-        DeviceObj.PropBand1 = CDbl(CType(sender, System.Windows.Forms.TextBox).Text)
+        ' Empty or non-numeric text, on which CDbl throws, is ignored and the device keeps its
+        ' value. A number goes to the device as soon as focus leaves the box.
+        If IsNumeric(CType(sender, System.Windows.Forms.TextBox).Text) Then DeviceObj.PropBand1 = CDbl(CType(sender, System.Windows.Forms.TextBox).Text)
     End Sub
 
     Private Sub txtPIDP2_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPIDP2.Leave
-        DeviceObj.PropBand2 = CDbl(CType(sender, System.Windows.Forms.TextBox).Text)
+        If IsNumeric(CType(sender, System.Windows.Forms.TextBox).Text) Then DeviceObj.PropBand2 = CDbl(CType(sender, System.Windows.Forms.TextBox).Text)
     End Sub
     Private Sub txtPIDD1_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPIDD1.Leave
-        DeviceObj.Derivative1 = CDbl(CType(sender, System.Windows.Forms.TextBox).Text)
+        If IsNumeric(CType(sender, System.Windows.Forms.TextBox).Text) Then DeviceObj.Derivative1 = CDbl(CType(sender, System.Windows.Forms.TextBox).Text)
     End Sub
 
     Private Sub txtPIDD2_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPIDD2.Leave
-        DeviceObj.Derivative2 = CDbl(CType(sender, System.Windows.Forms.TextBox).Text)
+        If IsNumeric(CType(sender, System.Windows.Forms.TextBox).Text) Then DeviceObj.Derivative2 = CDbl(CType(sender, System.Windows.Forms.TextBox).Text)
     End Sub
     Private Sub txtPIDI1_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPIDI1.Leave
-        DeviceObj.Integral1 = CDbl(CType(sender, System.Windows.Forms.TextBox).Text)
+        If IsNumeric(CType(sender, System.Windows.Forms.TextBox).Text) Then DeviceObj.Integral1 = CDbl(CType(sender, System.Windows.Forms.TextBox).Text)
     End Sub
 
     Private Sub txtPIDI2_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPIDI2.Leave
-        DeviceObj.Integral2 = CDbl(CType(sender, System.Windows.Forms.TextBox).Text)
+        If IsNumeric(CType(sender, System.Windows.Forms.TextBox).Text) Then DeviceObj.Integral2 = CDbl(CType(sender, System.Windows.Forms.TextBox).Text)
     End Sub
 
     Private Sub chkRawPowerMode_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkRawPowerMode.CheckedChanged

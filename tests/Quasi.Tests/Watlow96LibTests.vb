@@ -65,6 +65,25 @@ Public Class Watlow96LibTests
         Next
     End Sub
 
+    ''' <summary>A PID box of the diagnostics cleared and left: the controller keeps its value.</summary>
+    <Fact>
+    Public Sub DiagnosticsKeepThePidValueWhenItsBoxIsCleared()
+        Dim opt = AddOption(F)
+        Dim hdw = CType(opt.GetHandle().Hardware, Watlow96Lib.clsWatlow)
+        opt.ShowDiagnostics()
+        Windows.Forms.Application.DoEvents()
+        Dim diag = Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).First(Function(w) w.GetType.FullName = "Watlow96Lib.frmDiagnostics")
+        hdw.PropBand1 = 2.5
+        Dim box = diag.Controls.Find("txtPIDP1", True)(0)
+        box.Text = ""
+        Try
+            diag.GetType.GetMethod("txtPIDP1_Leave", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(diag, {box, EventArgs.Empty})
+            Assert.Equal(2.5, hdw.PropBand1)
+        Finally
+            diag.Hide()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ModbusFrameEndsWithItsCrcLowByteFirst()
         Dim bus As New Watlow96Lib.clsModBus
