@@ -80,11 +80,11 @@ Public Class clsResExtractor
     End Property
 
     ''' <summary>
-    ''' Rewrites subTID and subTSetup with the values the referenced test reports about itself.
+    ''' Selects the test whose key is k: subTID and subTSetup take the values it reports about itself.
     ''' </summary>
     Public Sub SetTestByKey(ByVal k As String)
         With qst.QuasiParameters
-            Dim ts = .TestObj(subTID, subTSetup)
+            Dim ts = .TestListLegacy.Item(k)
             Dim sortest = CType(ts.TestPtr, clsQSTTestNET)
             subTID = sortest.TestID
             subTSetup = sortest.Setup

@@ -241,8 +241,8 @@ Public Class MagneticSensorTests
         src.colResults(1).AddResult2("Amp", 1.5, 1)
 
         Dim t = CType(F.AddTest("ResExtractor"), clsResExtractor)
-        t.subTID = src.TestID
-        t.subTSetup = src.Setup
+        ' Set by the key that the screen's test list holds.
+        t.SetTestByKey(src.Key)
         t.ChannelLabel = "ELG A"
         t.StoreParameters()
         Dim back = F.Reload(t)
