@@ -103,11 +103,16 @@ Friend Class frmDiag
         If curHDW Is Nothing = False Then
             For iEEPROMS = 0 To curHDW.EEPROMS.Count - 1
                 ' The flag is raised only around this chip's send and backup and lowered before
-                ' the next chip.
-                curHDW.EEPROMS.Item(iEEPROMS).EEReadFromFile = True
-                curHDW.EEPROMS.Item(iEEPROMS).EESend()
-                curHDW.EEPROMS.Item(iEEPROMS).BackUPEEPROM()
-                curHDW.EEPROMS.Item(iEEPROMS).EEReadFromFile = False
+                ' the next chip, also when they fail.
+                Try
+                    curHDW.EEPROMS.Item(iEEPROMS).EEReadFromFile = True
+                    curHDW.EEPROMS.Item(iEEPROMS).EESend()
+                    curHDW.EEPROMS.Item(iEEPROMS).BackUPEEPROM()
+                Catch ex As Exception
+                    ExceptionHandler(ex, ErrModID, "cmdBackupAll")
+                Finally
+                    curHDW.EEPROMS.Item(iEEPROMS).EEReadFromFile = False
+                End Try
             Next
         End If
     End Sub

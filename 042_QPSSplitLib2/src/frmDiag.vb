@@ -224,12 +224,17 @@ Public Class frmDiag
     Private Sub cmdBackupAll_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdBackupAll.Click
         Dim i As Integer
         For i = 0 To curHDW.EEPROMS.Count - 1
-            ' EEReadFromFile is True only around the send and the backup of each EEPROM. An
-            ' exception stops the loop and leaves it set for that EEPROM.
-            curHDW.EEPROMS.Item(i).EEReadFromFile = True
-            curHDW.EEPROMS.Item(i).EESend()
-            curHDW.EEPROMS.Item(i).BackUPEEPROM()
-            curHDW.EEPROMS.Item(i).EEReadFromFile = False
+            ' EEReadFromFile is True only around the send and the backup of each EEPROM, also when
+            ' they fail; a failure is reported and the next EEPROM is backed up.
+            Try
+                curHDW.EEPROMS.Item(i).EEReadFromFile = True
+                curHDW.EEPROMS.Item(i).EESend()
+                curHDW.EEPROMS.Item(i).BackUPEEPROM()
+            Catch ex As Exception
+                ExceptionHandler(ex, ErrModID, "cmdBackupAll")
+            Finally
+                curHDW.EEPROMS.Item(i).EEReadFromFile = False
+            End Try
         Next i
     End Sub
 

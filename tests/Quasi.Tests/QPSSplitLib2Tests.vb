@@ -19,6 +19,17 @@ Public Class QPSSplitLib2Tests
     End Sub
 
     <Fact>
+    Public Sub BackupAllThatFailsLeavesNoEepromReadingFromFile()
+        ' The option, created first as the option manager does, sets the data folder.
+        Activator.CreateInstance("QPSSplitLib2", "QPSSplitLib2.clsHOption")
+        Dim hdw As New QPSSplitLib2.clsHardware
+        hdw.InitEEPROM()
+        Using diag As New QPSSplitLib2.frmDiag With {.curHDW = hdw}
+            QPSSplitLibTests.BackupAllFails(diag, "QPSSPlitLib2", hdw.GetType.GetField("EEPROMS", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(hdw))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ThreeAxisMagnetStepsTheFieldLocallyForAZAngle()
         Dim hdw As New QPSSplitLib2.clsHardware
         hdw.InitEEPROM()

@@ -100,6 +100,33 @@ Public Class QPSSplitLibTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Backup All of the diagnostics while the backup file is empty, so that the backup fails: the
+    ''' failure is reported (OK) and no EEPROM is left reading from file. Also used for the second
+    ''' splitter's diagnostics, whose backup file is named by its library.
+    ''' </summary>
+    Friend Shared Sub BackupAllFails(ByVal diag As Form, ByVal libName As String, ByVal eeproms As IEnumerable)
+        Dim backup = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Northwind Test Systems", "Quasi97", "EEPROMS", libName & " - EEPROMS.xml")
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(backup))
+        IO.File.WriteAllText(backup, "")
+        Try
+            CMeterOptTests.Answering(Sub() diag.GetType.GetMethod("cmdBackupAll_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(diag, {diag, EventArgs.Empty}))
+            Assert.All(eeproms.Cast(Of Object), Sub(ee) Assert.False(CBool(ee.EEReadFromFile)))
+        Finally
+            IO.File.Delete(backup)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BackupAllThatFailsLeavesNoEepromReadingFromFile()
+        Dim opt = AddOption(F)
+        opt.ShowDiagnostics()
+        Application.DoEvents()
+        Dim diag = Application.OpenForms.Cast(Of Form).First(Function(w) w.GetType.FullName = "QPSSplitLib.frmDiag")
+        BackupAllFails(diag, "QPSSPlitLib", CType(opt.GetHandle().Hardware, QPSSplitLib.clsHardware).EEPROMS)
+        diag.Hide()
+    End Sub
+
     <Fact>
     Public Sub ChannelSelectOnTheMasterChannelWritesTheDummyMaster()
         Dim intrf As New QPSSplitLib.clsInterface
