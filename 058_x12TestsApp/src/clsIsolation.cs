@@ -269,9 +269,9 @@ namespace x12TestsApp
                     TrimResistance   = Convert.ToSingle(readpoint["TrimResistance"]);
                     newtest.Source   = readpoint["Source"].ToString();
                     newtest.ground   = readpoint["Ground"].ToString();
-                    // The stored range minimum goes through Convert.ToByte, so only whole values
-                    // from 0 to 255 load without an exception.
-                    newtest.eMinReskOhm = Convert.ToByte(readpoint["ResistanceRangeMin"]);
+                    // The stored range minimum is a single, so fractional range labels such as 0.2
+                    // load as stored.
+                    newtest.eMinReskOhm = Convert.ToSingle(readpoint["ResistanceRangeMin"]);
                     newtest.Enable   = Convert.ToBoolean(readpoint["Enable"]);
                     Tests.Add(newtest);
                 }

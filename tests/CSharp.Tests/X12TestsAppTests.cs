@@ -166,8 +166,15 @@ namespace CSharp.Tests
             finally { System.Threading.Thread.CurrentThread.CurrentCulture = culture; }
         }
 
+        /// <summary>
+        /// A pair's range minimum comes back as stored, also a fractional range label.
+        /// </summary>
         [Fact]
-        public void Isolation() { AddStoreRun<clsIsolation>(clsIsolation.SharedTestID, t => { }, b => { }, typeof(ucIsolation)); }
+        public void Isolation()
+        {
+            AddStoreRun<clsIsolation>(clsIsolation.SharedTestID, t => t.Tests.Add(new clsIsolation.clsISOTest("RD-B", "Reader", true, 2.5f)),
+                b => Assert.Equal(2.5f, b.Tests.Last().eMinReskOhm), typeof(ucIsolation));
+        }
 
         [Fact]
         public void LifeCycle()
