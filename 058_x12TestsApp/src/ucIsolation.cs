@@ -292,7 +292,7 @@ namespace x12TestsApp
                 // Each subset's values live in one flat block, so subset k starts at offset Points
                 // * k. Points must already be raised (above) before writing, or the blocks of
                 // later subsets would overlap.
-                Gigasoft.ProEssentials.Api.PEvsetEx(Pe.PeSpecial.HObject, 2140, Pe.PeData.Points * actualSubsetNum, xy.Length + 1, xy, ref v);
+                Gigasoft.ProEssentials.Api.PEvsetEx(Pe.PeSpecial.HObject, 2140, Pe.PeData.Points * actualSubsetNum, xy.Length, xy, ref v);
                 Pe.PeString.SubsetLabels[actualSubsetNum] = rslt.Data.Columns[colIDX].ColumnName;
                 int lType = 0;
                 var c = new Color();

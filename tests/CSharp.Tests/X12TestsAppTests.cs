@@ -167,13 +167,18 @@ namespace CSharp.Tests
         }
 
         /// <summary>
-        /// A pair's range minimum comes back as stored, also a fractional range label.
+        /// A pair's range minimum comes back as stored, also a fractional range label, and the run plots one value per
+        /// result row.
         /// </summary>
         [Fact]
         public void Isolation()
         {
-            AddStoreRun<clsIsolation>(clsIsolation.SharedTestID, t => t.Tests.Add(new clsIsolation.clsISOTest("RD-B", "Reader", true, 2.5f)),
+            var back = AddStoreRun<clsIsolation>(clsIsolation.SharedTestID, t => t.Tests.Add(new clsIsolation.clsISOTest("RD-B", "Reader", true, 2.5f)),
                 b => Assert.Equal(2.5f, b.Tests.Last().eMinReskOhm), typeof(ucIsolation));
+            var screen = (ucIsolation)F.Qst.QuasiParameters.TestControls[back.Key];
+            back.RunTest();
+            System.Windows.Forms.Application.DoEvents();
+            Assert.Equal(back.colResults[0].Results.Rows.Count, screen.grfData.PeData.Y.Count);
         }
 
         [Fact]
