@@ -307,7 +307,7 @@ namespace x12TestsApp
             }
             else
             {
-                retval = temp;
+                retval = StrToParse;
                 StrToParse = "";
             }
 

@@ -182,6 +182,15 @@ namespace CSharp.Tests
         }
 
         [Fact]
+        public void ParseReturnsTheLastField()
+        {
+            string line = "a,b";
+            Assert.Equal("a", modMain.Parse(ref line, ","));
+            Assert.Equal("b", modMain.Parse(ref line, ","));
+            Assert.Equal("", line);
+        }
+
+        [Fact]
         public void LifeCycle()
         {
             var back = AddStoreRun<clsLifeCycle>(clsLifeCycle.SharedTestID,
