@@ -92,6 +92,33 @@ Public Class SystemScreensTests
         End Try
     End Sub
 
+    ''' <summary>HSA/HDA's amplifier gain menu has 3 entries; its highest stored gain (2) is past the menu, which then shows the first gain.</summary>
+    <Fact>
+    Public Sub SystemScreen_AmpGainPastTheMenuOnOpeningAndOnSwitchingConfiguration()
+        Dim sys = F.Qst.SystemParameters
+        Dim cfg = sys.TesterConfigExt
+        Dim gain = sys.AmpGain
+        F.Qst.RemoteMode = 1
+        sys.TesterConfigExt = 1
+        sys.AmpGain = 2
+        Quasi97TestsTests.Errors(F).Nodes.Clear()
+        Dim frm = CType(F.Qst.SpecialForm("FRMSYSTEM"), Windows.Forms.Form)
+        Try
+            frm.Show()
+            Dim cmbCfg = CType(frm.Controls.Find("cmbConfigType", True)(0), Windows.Forms.ComboBox)
+            cmbCfg.SelectedIndex = 1
+            cmbCfg.SelectedIndex = 0
+            Quasi97TestsTests.AssertNoErrors(F)
+            Assert.Equal(1, CType(frm.Controls.Find("cmbAmpGain", True)(0), Windows.Forms.ComboBox).SelectedIndex)
+        Finally
+            frm.Close()
+            sys.TesterConfigExt = cfg
+            sys.AmpGain = gain
+            sys.StoreParameters()
+            F.Qst.RemoteMode = 0
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Timing_StoredAndRestored()
         Dim t = F.Qst.TimingParameters
@@ -173,20 +200,48 @@ Public Class SystemScreensTests
         opt.StoreParameters()
     End Sub
 
-    ''' <summary>The AC Channel panel shows the saved gain correction factor, which it stores again on leaving the box.</summary>
+    ''' <summary>The AC Channel panel shows the saved gain correction factor, which it stores again on leaving the box, and the saved Adjust AC Gain option, which it stores when ticked.</summary>
     <Fact>
-    Public Sub ACChannel_ShowsTheSavedGainCorrectionFactor()
+    Public Sub ACChannel_ShowsTheSavedGainCorrectionFactorAndAdjustGain()
         Dim sys = F.Qst.SystemParameters
         Dim old = sys.AdjustGainCorrfactor
         sys.AdjustGainCorrfactor = "0.8"
+        sys.AdjustGainForMRRes = True
         Dim frm As New Windows.Forms.Form
         frm.Controls.Add(New Quasi97.ucSysACSetBar With {.paramSource = sys})
         frm.Show()
         Try
             Assert.Equal("0.8", frm.Controls.Find("txtGainCorrectionFCTR", True)(0).Text)
+            Dim chk = CType(frm.Controls.Find("chkAdjustGainForMRRes", True)(0), Windows.Forms.CheckBox)
+            Assert.True(chk.Checked)
+            chk.Checked = False
+            Assert.False(sys.AdjustGainForMRRes)
         Finally
             frm.Close()
             sys.AdjustGainCorrfactor = old
+            sys.AdjustGainForMRRes = False
+        End Try
+    End Sub
+
+    ''' <summary>12xHGA's Read Head panel: the VBias mode leaves the shield bias mode alone; the 5000 mV range shows the bias in mV.</summary>
+    <Fact>
+    Public Sub x12ReadHead_VBiasModeLeavesShieldModeAndVoltageRangeShowsMV()
+        Dim sys = F.Qst.SystemParameters
+        Dim keep = {sys.BiasMode, sys.ShieldBiasMode, CShort(sys.ReadBiasMode)}
+        sys.ShieldBiasMode = 0
+        Dim frm As New Windows.Forms.Form
+        frm.Controls.Add(New Quasi97.ucx12SysRead With {.paramSource = sys})
+        frm.Show()
+        Try
+            CType(frm.Controls.Find("cmbVbias", True)(0), Windows.Forms.ComboBox).SelectedIndex = 1
+            Assert.Equal(0S, sys.ShieldBiasMode)
+            CType(frm.Controls.Find("cmbBiasRange", True)(0), Windows.Forms.ComboBox).SelectedIndex = 1
+            Assert.Equal("Bias (mV)", frm.Controls.Find("lblBiasCap", True)(0).Text)
+        Finally
+            frm.Close()
+            sys.BiasMode = keep(0)
+            sys.ShieldBiasMode = keep(1)
+            sys.ReadBiasMode = keep(2)
         End Try
     End Sub
 
@@ -325,6 +380,22 @@ Public Class SystemScreensTests
         Assert.Equal(0.25!, back.BVal)
         n.ResultGrid.Remove(back)
         n.StoreParameters()
+    End Sub
+
+    <Fact>
+    Public Sub AdaptiveParameter_NamedOneGivesTheCallerItsAdaptedValue()
+        ' A dependent parameter Field = 2 * value + 1, asked for by name, as a sweep point asks.
+        Dim n = F.Qst.Normalization
+        Dim t = F.AddTest("System_Set")
+        Dim ap As New Quasi97.clsNormalization.AdaptParam With {.test_key = t.Key, .Param_name = "Field", .MVal = "2", .BVal = "1", .Enable = True}
+        n.DependentParams.Add(ap)
+        Dim v As Object = 10.0
+        Try
+            n.GetAdaptParam2(t.TestID, t.Setup, "Field", v)
+        Finally
+            n.DependentParams.Remove(ap)
+        End Try
+        Assert.Equal(21.0, CDbl(v))
     End Sub
 
     <Fact>
