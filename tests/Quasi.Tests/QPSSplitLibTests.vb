@@ -107,13 +107,21 @@ Public Class QPSSplitLibTests
     ''' </summary>
     Friend Shared Sub BackupAllFails(ByVal diag As Form, ByVal libName As String, ByVal eeproms As IEnumerable)
         Dim backup = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Northwind Test Systems", "Quasi97", "EEPROMS", libName & " - EEPROMS.xml")
-        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(backup))
+        Dim folder = IO.Path.GetDirectoryName(backup)
+        IO.Directory.CreateDirectory(folder)
+        ' The machine-wide EEPROM folder is put back as it was: the backup and the EEPROM files it writes.
+        Dim had = IO.Directory.GetFiles(folder).ToDictionary(Function(path) path, Function(path) IO.File.ReadAllBytes(path))
         IO.File.WriteAllText(backup, "")
         Try
             CMeterOptTests.Answering(Sub() diag.GetType.GetMethod("cmdBackupAll_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(diag, {diag, EventArgs.Empty}))
             Assert.All(eeproms.Cast(Of Object), Sub(ee) Assert.False(CBool(ee.EEReadFromFile)))
         Finally
-            IO.File.Delete(backup)
+            For Each path In IO.Directory.GetFiles(folder)
+                If Not had.ContainsKey(path) Then IO.File.Delete(path)
+            Next
+            For Each path In had.Keys
+                IO.File.WriteAllBytes(path, had(path))
+            Next
         End Try
     End Sub
 

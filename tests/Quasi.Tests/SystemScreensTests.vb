@@ -205,6 +205,7 @@ Public Class SystemScreensTests
     Public Sub ACChannel_ShowsTheSavedGainCorrectionFactorAndAdjustGain()
         Dim sys = F.Qst.SystemParameters
         Dim old = sys.AdjustGainCorrfactor
+        Dim oldAdjust = sys.AdjustGainForMRRes
         sys.AdjustGainCorrfactor = "0.8"
         sys.AdjustGainForMRRes = True
         Dim frm As New Windows.Forms.Form
@@ -219,7 +220,7 @@ Public Class SystemScreensTests
         Finally
             frm.Close()
             sys.AdjustGainCorrfactor = old
-            sys.AdjustGainForMRRes = False
+            sys.AdjustGainForMRRes = oldAdjust
         End Try
     End Sub
 
