@@ -2764,7 +2764,8 @@ Public Class TransferFunctionTest
                 modMain.gUserMsgBox(
                     "TransferFunctionTest: Parameter Validation failed", MsgBoxStyle.Information, "Quasi 97", 0)
                 AbortTest = True
-                Exit Sub
+                CurHdw.DualChanMode = DualChanMode
+                Exit Try
             End If
 
             Results.Data.Columns(0).ColumnName = "Field (Oe)"
@@ -2982,8 +2983,8 @@ Public Class TransferFunctionTest
             If StressEnabled Then
                 Stress.RunStress2(clsStress.StressMode.strrestoreparams)
                 ' Clearing the flag stops the restore after the Try from running a second time;
-                ' that restore runs only after an abort in the cycles, or an exception that came after
-                ' stress was stored.
+                ' that restore runs only after a failed field validation or an abort in the cycles, or an
+                ' exception that came after stress was stored.
                 StressEnabled = False
             End If
 
@@ -3000,7 +3001,8 @@ Public Class TransferFunctionTest
 
         'replace with default/last
         CurHdw.SetField(CurHdw.FieldChannel, SysParams.DefaultField)
-        ' Reached after normal completion, an abort in the cycles or a caught exception.
+        ' Reached after normal completion, a failed field validation, an abort in the cycles or a
+        ' caught exception.
         CurHdw.SensorsEnabled = True
     End Sub
 

@@ -125,6 +125,19 @@ Public Class Quasi97TestsTests
         Assert.True(F.Qst.Hardware.SensorsEnabled)
     End Sub
 
+    ''' <summary>A run whose sweep fails the field limits (checked 1 Oe beyond its end) enables the sensors again.</summary>
+    <Fact>
+    Public Sub Transverse_FailedFieldValidationEnablesTheSensorsAgain()
+        Dim t = CType(F.AddTest("Transverse"), Quasi97.TransferFunctionTest)
+        t.SweepTo = F.Qst.Hardware.MaxField
+        Try
+            Quasi97.TestShell.RunTestNET(t)
+        Finally
+            t.AbortTest = False
+        End Try
+        Assert.True(F.Qst.Hardware.SensorsEnabled)
+    End Sub
+
     <Fact>
     Public Sub QuasiStatic_StoresRestoresAndRuns()
         Dim t = CType(F.AddTest("Quasi-Static Tests"), Quasi97.QuasiStaticTests)
