@@ -160,11 +160,11 @@ Option Explicit On
 
     Public Function isRunTestAllowed(Optional ByRef Quiet As Boolean = False) As Boolean
         Try
-            ' A nonzero ByPassTestNAFlag skips this check. Any exception, such as a missing member
-            ' or a failed cast, counts as allowed.
+            ' A nonzero ByPassTestNAFlag skips this check. Any exception, such as a missing member,
+            ' counts as allowed.
             If ByPassTestNAFlag = 0 AndAlso TestPtr.testnotavailable Then
                 If Not Quiet Then
-                    gUserMsgBox("The " & TestID & "." & UserName & " cannot run here because: " & CType(TestPtr, clsQSTTestNET).TestNAReason, MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal, "Quasi 97", 0)
+                    gUserMsgBox("The " & TestID & "." & UserName & " cannot run here because: " & TryCast(TestPtr, clsQSTTestNET)?.TestNAReason, MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal, "Quasi 97", 0)
                 End If
                 Return False
             Else

@@ -529,6 +529,17 @@ Public Class Quasi97TestsTests
         Assert.Equal(New Single() {14, 13, 12, 11, 10}, dt.Rows.Cast(Of DataRow).Select(Function(r) CSng(r(2))))
     End Sub
 
+    ''' <summary>A COM test (called late bound) that reports itself unavailable.</summary>
+    Public Class ComTestNotAvailable
+        Public ReadOnly Property testnotavailable As Boolean = True
+    End Class
+
+    <Fact>
+    Public Sub RunTestAllowed_NotForAnUnavailableComTest()
+        Dim sh As New Quasi97.TestShell With {.TestPtr = New ComTestNotAvailable}
+        Assert.False(sh.isRunTestAllowed(False))
+    End Sub
+
     ''' <summary>A COM preamp driver (called late bound, with an xarray) that handles the tester configuration's selection.</summary>
     Public Class ComPreampHandlingSelect
         Public Sub PreampControlEvent(ByVal EventName As String, ByVal xarr As Object, ByVal extra As Object)
