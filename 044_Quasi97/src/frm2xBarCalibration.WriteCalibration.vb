@@ -152,7 +152,7 @@ Partial Friend Class frm2xBarCalibration
     End Sub
 
     Private Sub cmdWrCalCalc_Click(sender As Object, e As EventArgs) Handles cmdWrCalCalc.Click
-        If wrCalVals.Count < 0 Then
+        If wrCalVals.Count < 3 Then
             gUserMsgBox("Not enought data points for writer calibration. Please add more points.",
                         MsgBoxStyle.OkOnly, "Quasi 97", 0)
             Exit Sub
@@ -173,7 +173,7 @@ Partial Friend Class frm2xBarCalibration
     End Sub
 
     Private Sub cmdCalcWrCalOne_Click(sender As Object, e As EventArgs) Handles cmdCalcWrCalOne.Click
-        If wrCalVals.Count < 0 Then
+        If wrCalVals.Count < 3 Then
             gUserMsgBox("Not enought data points for writer calibration. Please add more points.",
                         MsgBoxStyle.OkOnly, "Quasi 97", 0)
             Exit Sub

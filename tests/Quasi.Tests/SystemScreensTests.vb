@@ -454,6 +454,23 @@ Public Class SystemScreensTests
         Assert.Equal(2, IO.File.ReadAllLines(csv).Length)
     End Sub
 
+    ''' <summary>2xBar G3 calibration's writer Calc with no points added keeps the stored writer factors.</summary>
+    <Fact>
+    Public Sub BarG3Calibration_WriterCalcWithoutPointsKeepsTheFactors()
+        Dim bar = F.Qst.Barx2G3Parameters
+        Dim stored = bar.WriteCalibrationFactor(0, 0)
+        bar.WriteCalibrationFactor(0, 0) = 0.125F
+        Dim frm = CType(Activator.CreateInstance(GetType(Quasi97.Application).Assembly.GetType("Quasi97.frm2xBarCalibration"), True), Windows.Forms.Form)
+        frm.Show()
+        Try
+            frm.GetType.GetMethod("cmdWrCalCalc_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {Nothing, EventArgs.Empty})
+            Assert.Equal(0.125F, bar.WriteCalibrationFactor(0, 0))
+        Finally
+            frm.Close()
+            bar.WriteCalibrationFactor(0, 0) = stored
+        End Try
+    End Sub
+
     <Fact>
     Public Sub DiagnosticsDriveMagnet_ToggleComesBackUpWhenTheDriveStops()
         ' With the bias off the drive stops at once; a toggle left down would start it on the next click.
