@@ -5,7 +5,7 @@ Imports System.Drawing
 Imports System.ComponentModel
 Imports System.Windows.Forms
 Imports Quasi97.Quasi97Shared
-<ComVisible(False), ClassInterface(ClassInterfaceType.AutoDual)> Public Class clsSubModMain
+<ComVisible(True), ClassInterface(ClassInterfaceType.AutoDual)> Public Class clsSubModMain
 
 
     'Events to Notify all VB6 Modules that uses this object
