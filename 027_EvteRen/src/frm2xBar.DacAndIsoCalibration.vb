@@ -137,7 +137,11 @@ Partial Friend Class frm2xBar
 				End If
 			Else
 				' The channel number shown to the operator is one-based.
-				PrepareInputDevice(False, False, 0, "Connect Amper meter to the " & Me.cmbDacChan.SelectedIndex + 1 & " terminals.")
+				If PrepareInputDevice(False, False, 0, "Connect Amper meter to the " & Me.cmbDacChan.SelectedIndex + 1 & " terminals.") = MsgBoxResult.Cancel Then
+					PrepareInputDevice(True, False, 0, "")
+					Me.cmdCalibrateDACall.Enabled = True
+					Exit Sub
+				End If
 
 			End If
 
@@ -165,7 +169,7 @@ Partial Friend Class frm2xBar
         End Try
 
         ' Runs after a caught exception too, since Catch does not rethrow. The early Exit Sub
-        ' paths above skip it, and the cancel path re-enables the button itself.
+        ' paths above skip it, and the cancel paths re-enable the button themselves.
         DACCalibration.ResetBindings()
         If Not (Me.cmbVoltCur.SelectedIndex = 0) Then
             PrepareInputDevice(True, False, 0, "")

@@ -245,4 +245,34 @@ Public Class EvteRenTests
         mb.SetBias(-100)
         Assert.InRange(mb.GetBias, -100.05F, -99.95F)
     End Sub
+
+    ''' <summary>The 2xBar screen of the simulated rack, with its bias relays taken as switched on.</summary>
+    Private Function BarScreenWithBiasOn(ByVal rack As EvteRen.cls2010, ByVal idx As Integer) As Windows.Forms.Form
+        rack.ShowControlMenu(idx & ",0")
+        Windows.Forms.Application.DoEvents()
+        Dim form = Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Single(Function(w) w.GetType.FullName = "EvteRen.frm2xBar" AndAlso w.Visible)
+        Dim qst = CType(rack.HdwModules(idx), EvteRen.cls2xBarG3).QSTBrd
+        GetType(EvteRen.clsQSTG5).GetField("_RelaysSwitch", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(qst, True)
+        Return form
+    End Function
+
+    <Fact>
+    Public Sub CalibrateAllCancelledAtTheAmmeterPromptKeepsTheCurrentGains()
+        Dim rack = SimulatedRack()
+        Dim idx = rack.HdwModules.FindIndex(Function(m) TypeOf m Is EvteRen.cls2xBarG3)
+        Dim card = CType(rack.HdwModules(idx), EvteRen.cls2xBarG3)
+        card.AuxBiasDACGain(0, EvteRen.cls2xBarG3.EAuxMode.mode50ma, 1) = 0.75F
+        Dim form = BarScreenWithBiasOn(rack, idx)
+        Try
+            Ctl(Of Windows.Forms.ComboBox)(form, "cmbManual").SelectedIndex = 0
+            Ctl(Of Windows.Forms.ComboBox)(form, "cmbVoltCur").SelectedIndex = 1
+            Ctl(Of Windows.Forms.ComboBox)(form, "cmbDacChan").SelectedIndex = 0
+            ConvertMDSLibTests.Answering(Sub() form.GetType.GetMethod("cmdCalibrateDACall_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, {Nothing, EventArgs.Empty}), "Cancel")
+        Finally
+            card.QSTBrd.RelaysSwitch = False
+            form.Close()
+        End Try
+        ' The first range (50 mA) keeps its gain: nothing was measured.
+        Assert.Equal(0.75F, card.AuxBiasDACGain(0, EvteRen.cls2xBarG3.EAuxMode.mode50ma, 1))
+    End Sub
 End Class
