@@ -78,8 +78,8 @@ Partial Friend Class frm2xBar
                         End If
                     End If
                 Case 2
-					' cmdCalibrateDACall_Click uses the automation instance created here and does
-					' not create its own.
+					' cmdCalibrateDACall_Click does not use this instance: in current mode it gets
+					' one from PrepareInputDevice, and voltage mode needs no meter.
 					AgilentTool = VB.CreateObject("AgilentTool.Application")
 					AgilentTool.Initialize()
 					AgilentTool.Accuracy = 2
@@ -148,7 +148,7 @@ Partial Friend Class frm2xBar
             ' Rows 0 to 3 are the current ranges. In voltage mode the single calibration is done
             ' once and the loop exits after row 0.
             For DACRNG = 0 To 3
-                If Me.cmbManual.SelectedIndex = 2 Then
+                If Me.cmbManual.SelectedIndex = 2 AndAlso Me.cmbVoltCur.SelectedIndex <> 0 Then
                     AgilentTool.SetCurrentMeasure(Double.Parse(DACCalibration(DACRNG).Range) / 1000)
                 End If
 

@@ -275,4 +275,22 @@ Public Class EvteRenTests
         ' The first range (50 mA) keeps its gain: nothing was measured.
         Assert.Equal(0.75F, card.AuxBiasDACGain(0, EvteRen.cls2xBarG3.EAuxMode.mode50ma, 1))
     End Sub
+
+    <Fact>
+    Public Sub CalibrateAllInVoltageModeWithTheAutomatedMeterCalibratesTheVoltageDac()
+        Dim rack = SimulatedRack()
+        Dim idx = rack.HdwModules.FindIndex(Function(m) TypeOf m Is EvteRen.cls2xBarG3)
+        Dim form = BarScreenWithBiasOn(rack, idx)
+        Try
+            Ctl(Of Windows.Forms.ComboBox)(form, "cmbManual").SelectedIndex = 2
+            Ctl(Of Windows.Forms.ComboBox)(form, "cmbVoltCur").SelectedIndex = 0
+            Ctl(Of Windows.Forms.ComboBox)(form, "cmbDacChan").SelectedIndex = 0
+            ' The "disconnect all resistors" prompt is answered OK; voltage mode needs no meter.
+            form.GetType.GetMethod("cmdCalibrateDACall_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, {Nothing, EventArgs.Empty})
+            Assert.Contains(Ctl(Of Windows.Forms.ListBox)(form, "lstFeedBack").Items.Cast(Of Object), Function(x) CStr(x).StartsWith("DAC0 V gain"))
+        Finally
+            CType(rack.HdwModules(idx), EvteRen.cls2xBarG3).QSTBrd.RelaysSwitch = False
+            form.Close()
+        End Try
+    End Sub
 End Class
