@@ -141,6 +141,11 @@ Friend Class frmMain
                         slotID = OwnerQST.HdwModules(pIOCardSlot).SlotNumber
                         OwnerQST.HdwModules(pIOCardSlot).ShutDownDevice()
                         OwnerQST.HdwModules.RemoveAt(pIOCardSlot)
+                        ' Tabs are keyed by module index, so the tabs of this module and of those
+                        ' after it, whose indexes shift down, are closed.
+                        For Each evalChild As C1.Win.C1Command.C1DockingTabPage In Me.c1Dock.TabPages.Cast(Of C1.Win.C1Command.C1DockingTabPage).ToList
+                            If evalChild.Tag.ToString <> "q,0" AndAlso Val(evalChild.Tag.ToString) >= pIOCardSlot Then evalChild.Dispose()
+                        Next
 
                         ' An occupied slot's node shows the device name. Resetting it to the slot
                         ' number lets the TryParse below read the slot, so the new device goes

@@ -293,4 +293,49 @@ Public Class EvteRenTests
             form.Close()
         End Try
     End Sub
+
+    Private Shared Function ModuleNode(ByVal nodes As Windows.Forms.TreeNodeCollection, ByVal idx As Integer) As Windows.Forms.TreeNode
+        For Each n As Windows.Forms.TreeNode In nodes
+            If n.Tag.ToString = CStr(idx) Then Return n
+            If ModuleNode(n.Nodes, idx) IsNot Nothing Then Return ModuleNode(n.Nodes, idx)
+        Next
+        Return Nothing
+    End Function
+
+    <Fact>
+    Public Sub NodeSelectedAfterAModuleIsReplacedOpensItsOwnMenuNotAStaleTab()
+        Dim rack = SimulatedRack()
+        Dim opt = CType(F.Qst.HOptionManager.GetPointerByFunctionNET("OBSARIA"), Quasi97.clsHardwareOption)
+        opt.ShowDiagnostics()
+        Windows.Forms.Application.DoEvents()
+        Dim diag = Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Single(Function(w) w.GetType.FullName = "EvteRen.frmMain")
+        Dim tree = Ctl(Of Windows.Forms.TreeView)(diag, "TrBoards")
+        Dim seq = rack.HdwModules.FindIndex(Function(m) TypeOf m Is EvteRen.clsSequencer)
+        Dim devs As New List(Of EvteRen.clsUnknownDevice)
+        rack.InitSupportedDeviceList(devs)
+        ' Select Device answered with a new sequencer (the list starts with "None").
+        Dim pick As EventHandler = Sub()
+                                       For Each d In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(w) w.Modal AndAlso w.Text = "Select Device").ToList
+                                           d.Controls.OfType(Of Windows.Forms.ListBox).Single.SelectedIndex = 1 + devs.FindIndex(Function(m) TypeOf m Is EvteRen.clsSequencer)
+                                           d.Controls.OfType(Of Windows.Forms.Button).Single(Function(b) b.Text = "OK").PerformClick()
+                                       Next
+                                   End Sub
+        Try
+            tree.SelectedNode = ModuleNode(tree.Nodes, seq)
+            AddHandler Windows.Forms.Application.Idle, pick
+            diag.GetType.GetMethod("TrBoards_MouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(diag, {tree, New Windows.Forms.MouseEventArgs(Windows.Forms.MouseButtons.Right, 1, 0, 0, 0)})
+            RemoveHandler Windows.Forms.Application.Idle, pick
+            ' The sequencer went to the end of the list; its index now names the next module.
+            Assert.IsType(Of EvteRen.clsSequencer)(rack.HdwModules.Last)
+            tree.SelectedNode = ModuleNode(tree.Nodes, seq)
+            Dim tabs = Ctl(Of Windows.Forms.TabControl)(diag, "c1Dock")
+            Assert.Equal(rack.HdwModules(seq).GetType.Name.Replace("cls", "frm"), tabs.SelectedTab.Controls(0).GetType.Name)
+        Finally
+            RemoveHandler Windows.Forms.Application.Idle, pick
+            Dim moved = rack.HdwModules.Last
+            rack.HdwModules.Remove(moved)
+            rack.HdwModules.Insert(seq, moved)
+            diag.Close()
+        End Try
+    End Sub
 End Class
