@@ -388,7 +388,7 @@ Friend Class frmWaferSliderMap
             Next j
             If j < .Blocks.Length Then
                 ToIndex = j
-                For j = 0 To .Blocks.Length - 1
+                For j = 0 To cmbBlockList.Items.Count - 1
                     If CrossRefAr(j) = ToIndex Then
                         ' The shown block's BlockPt is turned into the parent's row label and
                         ' column header. Once the parent is selected and the table refilled, those

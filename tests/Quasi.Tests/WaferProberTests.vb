@@ -220,6 +220,48 @@ Public Class TELWaferTests
         Assert.NotNull(frm.tdbWaferSetup.DataSource)
         CloseForms()
     End Sub
+
+    ''' <summary>Die Map screen on a wafer of root A (2x2, child C) and root B (3x3), all pitches positive.</summary>
+    Private Sub OnDieMap(ByVal Job As Action(Of TELWafer.frmWaferSliderMap, TELWafer.clsWaferDesc))
+        JoinDriver("TELWafer.Driver").GetHandle()
+        Dim kept = TELWafer.ModMain.objWaferDesc
+        Dim w As New TELWafer.clsWaferDesc
+        w.SetDBase(NewSetupFile())
+        w.RestoreParameters(-1)
+        With w.GetWaferStructure(0)
+            .StrName = "A" : .Prefix = "A" : .Rows = 2 : .Columns = 2 : .ColPitch = 1000 : .RowPitch = 1000
+        End With
+        With w.AddWFStructure()
+            .StrName = "C" : .ParentStructure = "A" : .Rows = 2 : .Columns = 2 : .ColPitch = 100 : .RowPitch = 100
+        End With
+        With w.AddWFStructure()
+            .StrName = "B" : .Prefix = "B" : .Rows = 3 : .Columns = 3 : .ColPitch = 1000 : .RowPitch = 1000
+        End With
+        w.UpdateWGridsHS()
+        w.BuildWaferMap()
+        TELWafer.ModMain.objWaferDesc = w
+        Dim frm As New TELWafer.frmWaferSliderMap
+        Try
+            frm.Show()
+            Windows.Forms.Application.DoEvents()
+            Job(frm, w)
+        Finally
+            frm.Close()
+            TELWafer.ModMain.objWaferDesc = kept
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DieMapGoesToAParentThatIsFilteredOut()
+        OnDieMap(Sub(frm, w)
+                     ' Unticking A leaves the C blocks and B listed; a C block's parent is block 0.
+                     frm.tvWFBlocks.Nodes("A").Checked = False
+                     frm.cmbBlockList.SelectedIndex = 0
+                     frm.cmdGotoParent.PerformClick()
+                     Assert.Equal(0, frm.cmbBlockList.SelectedIndex)
+                 End Sub)
+    End Sub
+
 End Class
 
 <Collection("Quasi")>
