@@ -223,7 +223,8 @@ Friend Class frmWaferSliderMap
     ''' <summary>
     ''' This is the inverse of CopyToDieMapXAR and reads cells in the same reversed order. The table
     ''' is first trimmed or padded to this block's rows and columns. In the outcome views, only
-    ''' enabled dies take a value, so blank cells for disabled dies are never parsed.
+    ''' enabled dies take a value. A padded cell, or a blank one (a disabled die of a pasted map),
+    ''' leaves its die as it is.
     ''' </summary>
     Private Sub CopyToBlock(ByRef Index As Short)
         Dim I, J, TrueRow, TColOs, ColOs, RowInc, ColInc As Short
@@ -256,8 +257,8 @@ Friend Class frmWaferSliderMap
                 For J = 0 To .About.Columns - 1
                     Dim DiePt As New Point(I, J)
                     If TColOs < 0 Then
-                        .Item(DiePt) = CBool(DieMapXAR.Rows(TrueRow).Item(ColOs))
-                    ElseIf .Item(DiePt) Then
+                        If Not IsDBNull(DieMapXAR.Rows(TrueRow).Item(ColOs)) Then .Item(DiePt) = CBool(DieMapXAR.Rows(TrueRow).Item(ColOs))
+                    ElseIf .Item(DiePt) And DieMapXAR.Rows(TrueRow).Item(ColOs).ToString <> "" Then
                         .TestOutcome(DiePt) = CShort(DieMapXAR.Rows(TrueRow).Item(ColOs))
                     End If
                     ColOs = CShort(ColOs + ColInc)

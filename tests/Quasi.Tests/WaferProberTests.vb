@@ -262,6 +262,26 @@ Public Class TELWaferTests
                  End Sub)
     End Sub
 
+    <Fact>
+    Public Sub DieMapPastesASmallerBlocksMap()
+        OnDieMap(Sub(frm, w)
+                     Dim b = w.Blocks.Length - 1
+                     w.Blocks(0).Item(New Drawing.Point(0, 1)) = False
+                     frm.cmbBlockList.SelectedIndex = 0
+                     frm.cmdCopyMap.PerformClick()
+                     frm.cmbBlockList.SelectedIndex = frm.cmbBlockList.Items.Count - 1
+                     frm.cmdPasteMap.PerformClick()
+                     Assert.False(w.Blocks(b).Item(New Drawing.Point(0, 1)))
+                     Assert.True(w.Blocks(b).Item(New Drawing.Point(2, 2)))
+                     ' In an outcome view the disabled die's blank leaves B's outcome as it was.
+                     w.Blocks(b).TestOutcome(New Drawing.Point(0, 1)) = 3
+                     w.Blocks(b).Item(New Drawing.Point(0, 1)) = True
+                     w.Blocks(0).TestOutcome(New Drawing.Point(0, 0)) = 4
+                     frm.cmbTestOutcome.SelectedIndex = 1
+                     frm.cmdPasteMap.PerformClick()
+                     Assert.Equal({4S, 3S}, {w.Blocks(b).TestOutcome(New Drawing.Point(0, 0)), w.Blocks(b).TestOutcome(New Drawing.Point(0, 1))})
+                 End Sub)
+    End Sub
 End Class
 
 <Collection("Quasi")>
