@@ -997,11 +997,11 @@ Public Class clsWaferDesc
                         Else : SQL.Append("1")  ' and non-skiped at the value 1
                         End If
 
-                        ' Each die's outcome is written as a single hex character from
-                        ' ToString("X1"). This keeps the string the same length as the skip string
-                        ' only for outcomes 0 to 15, because RestoreDieMap reads exactly one
-                        ' character per die.
-                        outcomeStr.Append(.TestOutcome(New Point(i, j)).ToString("X1"))
+                        ' Each die's outcome is written as four hex characters from
+                        ' ToString("X4"), so any outcome (e.g. -1 as FFFF) keeps its die's place.
+                        ' RestoreDieMap reads as many characters per die as the string holds per
+                        ' skip character, so maps stored one character per die still read.
+                        outcomeStr.Append(.TestOutcome(New Point(i, j)).ToString("X4"))
                     Next
                 Next
 
@@ -1101,7 +1101,7 @@ Public Class clsWaferDesc
                             Blocks(tmp_block)(New Point(di_row, di_col)) = (tmp_die(j) = "0")
 
                             Blocks(tmp_block).TestOutcome(New Point(di_row, di_col)) = _
-                                Short.Parse(tmp_TZ(j), Globalization.NumberStyles.HexNumber)
+                                Short.Parse(tmp_TZ.Substring(j * (tmp_TZ.Length \ tmp_die.Length), tmp_TZ.Length \ tmp_die.Length), Globalization.NumberStyles.HexNumber)
                             di_col += 1S
                             j += 1
                         Loop
