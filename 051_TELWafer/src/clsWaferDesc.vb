@@ -561,10 +561,11 @@ Public Class clsWaferDesc
                         Else
                             sb1.Append("1")
                         End If
-                        ' One hex digit per die. An outcome outside 0 to 15 gives more than one
-                        ' character and shifts every later position, because RestoreDieMap reads
-                        ' one character per die.
-                        sb2.Append(.TestOutcome(pt).ToString("X1"))
+                        ' Four hex digits per die, so any outcome (e.g. -1 as FFFF) keeps its
+                        ' die's place. RestoreDieMap reads as many characters per die as the
+                        ' string holds per DieSkip character, so maps stored one digit per die
+                        ' still read.
+                        sb2.Append(.TestOutcome(pt).ToString("X4"))
                     Next
                 Next
             End With
@@ -710,9 +711,9 @@ Public Class clsWaferDesc
                             End If
                             Dim pt As New Point(x, y)
                             ' Any character other than "0" marks the die skipped. TestOutcome must
-                            ' be at least as long as DieSkip, since it is indexed with the same j.
+                            ' hold the same number of characters for each DieSkip character.
                             Blocks(dblk).Item(pt) = (strDieSkip(j) = "0")
-                            Blocks(dblk).TestOutcome(pt) = Short.Parse(strTestOutcome(j), Globalization.NumberStyles.HexNumber)
+                            Blocks(dblk).TestOutcome(pt) = Short.Parse(strTestOutcome.Substring(j * (strTestOutcome.Length \ strDieSkip.Length), strTestOutcome.Length \ strDieSkip.Length), Globalization.NumberStyles.HexNumber)
                             y += 1
                             j += 1
                         End While

@@ -112,6 +112,25 @@ Public Class TELWaferTests
     End Sub
 
     <Fact>
+    Public Sub DieOutcomesOutsideOneHexDigitAreSavedAndReopened()
+        Dim file = NewSetupFile()
+        Dim w As New TELWafer.clsWaferDesc
+        w.SetDBase(file)
+        w.RestoreParameters(-1)
+        w.GetWaferStructure(0).Columns = 3
+        w.BuildWaferMap()
+        w.Blocks(0).TestOutcome(New Drawing.Point(0, 0)) = 18
+        w.Blocks(0).TestOutcome(New Drawing.Point(0, 1)) = -1
+        w.Blocks(0).TestOutcome(New Drawing.Point(0, 2)) = 5
+        w.StoreParameters(-1)
+
+        Dim r As New TELWafer.clsWaferDesc
+        r.SetDBase(file)
+        r.RestoreParameters(-1)
+        Assert.Equal({18S, -1S, 5S}, {0, 1, 2}.Select(Function(c) r.Blocks(0).TestOutcome(New Drawing.Point(0, c))))
+    End Sub
+
+    <Fact>
     Public Sub NextDieSkipsDisabledAndTestedDiesInProductionOrder()
         Dim w As New TELWafer.clsWaferDesc
         w.SetDBase(NewSetupFile())
