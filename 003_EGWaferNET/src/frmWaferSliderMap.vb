@@ -257,8 +257,8 @@ Friend Class frmWaferSliderMap
 
         blk = objWaferDesc.Blocks(Index)
         ' The table is trimmed or padded to this block's size before reading. A map pasted from a
-        ' block with other dimensions keeps only the overlapping cells, and padded cells hold
-        ' whatever a new DataRow holds.
+        ' block with other dimensions keeps only the overlapping cells. A padded cell, or a blank
+        ' one (a disabled die of a pasted map), leaves its die as it is.
         xReDim(DieMapXAR, blk.About.Rows - 1, blk.About.Columns - 1 + 1)
 
         If (blk.About.RowPitch < 0) Then
@@ -292,8 +292,8 @@ Friend Class frmWaferSliderMap
                 ' In outcome view only enabled dies take the table value, so disabled dies keep
                 ' their stored outcome.
                 If outcome < 0 Then
-                    blk.Die(New Point(rowidx, colidx)) = DieMapXAR.Rows(outputrow).Item(outputcols)
-                ElseIf blk.Die(New Point(rowidx, colidx)) Then
+                    If Not IsDBNull(DieMapXAR.Rows(outputrow).Item(outputcols)) Then blk.Die(New Point(rowidx, colidx)) = DieMapXAR.Rows(outputrow).Item(outputcols)
+                ElseIf blk.Die(New Point(rowidx, colidx)) And DieMapXAR.Rows(outputrow).Item(outputcols).ToString <> "" Then
                     blk.TestOutcome(New Point(rowidx, colidx)) = DieMapXAR.Rows(outputrow).Item(outputcols)
                 End If
 

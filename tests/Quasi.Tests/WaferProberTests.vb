@@ -466,6 +466,46 @@ Public Class EGWaferNETTests
     End Sub
 
     <Fact>
+    Public Sub DieMapPastesASmallerBlocksMap()
+        JoinDriver("EGWaferNET.Driver").GetHandle()
+        Dim kept = EGWaferNET.modMain.objWaferDesc
+        Dim w As New EGWaferNET.clsWaferDesc
+        w.SetDBase(NewSetupFile())
+        w.RestoreParameters(-1)
+        With w.GetWaferStructure(0)
+            .StrName = "A" : .Prefix = "A" : .Rows = 2 : .Columns = 2 : .ColPitch = 1000 : .RowPitch = 1000
+        End With
+        With w.AddWFStructure()
+            .StrName = "B" : .Prefix = "B" : .Rows = 3 : .Columns = 3 : .ColPitch = 1000 : .RowPitch = 1000
+        End With
+        w.UpdateWGridsHS()
+        w.BuildWaferMap()
+        w.Blocks(0).Die(New Drawing.Point(0, 1)) = False
+        w.Blocks(0).TestOutcome(New Drawing.Point(0, 0)) = 4
+        w.Blocks(1).TestOutcome(New Drawing.Point(0, 1)) = 3
+        EGWaferNET.modMain.objWaferDesc = w
+        Dim frm As New EGWaferNET.frmWaferSliderMap
+        Try
+            frm.Show()
+            Windows.Forms.Application.DoEvents()
+            ' Outcome view first: A's disabled die (0, 1) is blank and leaves B's outcome as it was.
+            frm.cmbTestOutcome.SelectedIndex = 1
+            frm.cmbBlockList.SelectedIndex = 0
+            frm.cmdCopyMap.PerformClick()
+            frm.cmbBlockList.SelectedIndex = 1
+            frm.cmdPasteMap.PerformClick()
+            Assert.Equal({4S, 3S}, {w.Blocks(1).TestOutcome(New Drawing.Point(0, 0)), w.Blocks(1).TestOutcome(New Drawing.Point(0, 1))})
+            frm.cmbTestOutcome.SelectedIndex = 0
+            frm.cmdPasteMap.PerformClick()
+            Assert.False(w.Blocks(1).Die(New Drawing.Point(0, 1)))
+            Assert.True(w.Blocks(1).Die(New Drawing.Point(2, 2)))
+        Finally
+            frm.Close()
+            EGWaferNET.modMain.objWaferDesc = kept
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SettingsSavedWhenEGSetupIsMissing()
         JoinDriver("EGWaferNET.Driver")
         Dim xml = (EGWaferNET.modMain.AppDataPath & "\EGSetup.xml").Replace("\", Path.DirectorySeparatorChar)
