@@ -177,47 +177,57 @@ Public Class ucESD
     End Sub
     Private Sub txtAfterPulseDelay_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAfterPulseDelay.Leave
         ' Delays are parsed as Short, so only whole seconds are accepted; "0.5", empty or
-        ' non-numeric text throws here before OwnerTest changes.
-        OwnerTest.AfterPulseDelay = Short.Parse(txtAfterPulseDelay.Text)
+        ' non-numeric text keeps the stored value.
+        Dim v As Short
+        If Short.TryParse(txtAfterPulseDelay.Text, v) Then OwnerTest.AfterPulseDelay = v
         ' The box is rewritten from OwnerTest so it shows the value actually kept.
         txtAfterPulseDelay.Text = OwnerTest.AfterPulseDelay
     End Sub
     Private Sub txtFrom_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFrom.Leave
-        ' Single.Parse throws on empty or non-numeric text, leaving the stored value unchanged.
-        OwnerTest.SweepFrom = Single.Parse(txtFrom.Text)
+        ' Empty or non-numeric text keeps the stored value.
+        Dim v As Single
+        If Single.TryParse(txtFrom.Text, v) Then OwnerTest.SweepFrom = v
         txtFrom.Text = OwnerTest.SweepFrom
     End Sub
     Private Sub txtHighInc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtHighInc.Leave
-        OwnerTest.HighInc = Single.Parse(txtHighInc.Text)
+        Dim v As Single
+        If Single.TryParse(txtHighInc.Text, v) Then OwnerTest.HighInc = v
         txtHighInc.Text = OwnerTest.HighInc
     End Sub
     Private Sub txtIntermed_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtIntermed.Leave
-        OwnerTest.SweepIntermed = Single.Parse(txtIntermed.Text)
+        Dim v As Single
+        If Single.TryParse(txtIntermed.Text, v) Then OwnerTest.SweepIntermed = v
         txtIntermed.Text = OwnerTest.SweepIntermed
     End Sub
     Private Sub txtLowInc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtLowInc.Leave
-        OwnerTest.LowInc = Single.Parse(txtLowInc.Text)
+        Dim v As Single
+        If Single.TryParse(txtLowInc.Text, v) Then OwnerTest.LowInc = v
         txtLowInc.Text = OwnerTest.LowInc
     End Sub
     Private Sub txtMFRAmp_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMFRAmp.Leave
-        OwnerTest.MFRAmp = Single.Parse(txtMFRAmp.Text)
+        Dim v As Single
+        If Single.TryParse(txtMFRAmp.Text, v) Then OwnerTest.MFRAmp = v
         txtMFRAmp.Text = OwnerTest.MFRAmp
     End Sub
     Private Sub txtMFRRes_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMFRRes.Leave
-        OwnerTest.MFRRes = Single.Parse(txtMFRRes.Text)
+        Dim v As Single
+        If Single.TryParse(txtMFRRes.Text, v) Then OwnerTest.MFRRes = v
         txtMFRRes.Text = OwnerTest.MFRRes
     End Sub
     Private Sub txtPulseCnt_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtPulseCnt.Leave
-        OwnerTest.PulseCnt = Short.Parse(txtPulseCnt.Text)
+        Dim v As Short
+        If Short.TryParse(txtPulseCnt.Text, v) Then OwnerTest.PulseCnt = v
         txtPulseCnt.Text = OwnerTest.PulseCnt
         cmbTestEvery.Enabled = OwnerTest.PulseCnt > 1
     End Sub
     Private Sub txtPulseDelay_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtPulseDelay.Leave
-        OwnerTest.PulseDelay = Short.Parse(txtPulseDelay.Text)
+        Dim v As Short
+        If Short.TryParse(txtPulseDelay.Text, v) Then OwnerTest.PulseDelay = v
         txtPulseDelay.Text = OwnerTest.PulseDelay
     End Sub
     Private Sub txtTo_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtTo.Leave
-        OwnerTest.SweepTo = Single.Parse(txtTo.Text)
+        Dim v As Single
+        If Single.TryParse(txtTo.Text, v) Then OwnerTest.SweepTo = v
         txtTo.Text = OwnerTest.SweepTo
     End Sub
     Private Sub frmESD_Disposed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Disposed

@@ -59,4 +59,19 @@ Public Class ESDAppTests
         CType(F.Qst.GetMainModNew.OpenTestUI(F.AddTest("ESD System Control")), ESDApp.ucESD).FillResultItems("", items)
         Assert.Empty(items)
     End Sub
+
+    ''' <summary>The sweep's From box cleared and left: the screen keeps the stored value and shows it again.</summary>
+    <Fact>
+    Public Sub EsdScreenKeepsSweepFromWhenItsBoxIsCleared()
+        F.LoadModule("ESDApp.Application")
+        Dim t = CType(F.AddTest("ESD System Control"), ESDApp.ESDTest)
+        Using ui = CType(F.Qst.GetMainModNew.OpenTestUI(t), ESDApp.ucESD)
+            ui.CreateControl()
+            Dim kept = t.SweepFrom
+            ui.txtFrom.Text = ""
+            GetType(ESDApp.ucESD).GetMethod("txtFrom_Leave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ui, {ui.txtFrom, EventArgs.Empty})
+            Assert.Equal(kept, t.SweepFrom)
+            Assert.Equal(CStr(kept), ui.txtFrom.Text)
+        End Using
+    End Sub
 End Class
