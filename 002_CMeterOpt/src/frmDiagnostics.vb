@@ -297,29 +297,30 @@ Friend Class frmDiagnostics
         ' The designer Tag "0".."3" picks the array slot, so each Tag must match its control's
         ' position in txtCapOffset.
         idx = eventSender.tag
-        ' Single.Parse throws on empty or non-numeric text, and nothing here catches it.
-        DeviceObj.CapOffset(idx) = Single.Parse(txtCapOffset(idx).Text)
+        ' Empty or non-numeric text, on which the conversion throws, is ignored and the meter keeps
+        ' its value.
+        If IsNumeric(txtCapOffset(idx).Text) Then DeviceObj.CapOffset(idx) = CSng(txtCapOffset(idx).Text)
     End Sub
 
     Private Sub txtCableOffs_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         Dim idx As Short
         idx = eventSender.tag
-        DeviceObj.CableOffset(idx) = Single.Parse(txtCableOffs(idx).Text)
+        If IsNumeric(txtCableOffs(idx).Text) Then DeviceObj.CableOffset(idx) = CSng(txtCableOffs(idx).Text)
     End Sub
 
     Private Sub txtCCoef_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCCoef.Leave
-        DeviceObj.CapGain = Single.Parse(txtCCoef.Text)
+        If IsNumeric(txtCCoef.Text) Then DeviceObj.CapGain = CSng(txtCCoef.Text)
     End Sub
 
     Private Sub txtCOffs_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCOffs.Leave
-        DeviceObj.CapOffset(4) = Single.Parse(txtCOffs.Text)
+        If IsNumeric(txtCOffs.Text) Then DeviceObj.CapOffset(4) = CSng(txtCOffs.Text)
     End Sub
 
     Private Sub txtRCoef_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtRCoef.Leave
-        DeviceObj.ResGain = Single.Parse(txtRCoef.Text)
+        If IsNumeric(txtRCoef.Text) Then DeviceObj.ResGain = CSng(txtRCoef.Text)
     End Sub
 
     Private Sub txtROffs_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtROffs.Leave
-        DeviceObj.ResOffset = Single.Parse(txtROffs.Text)
+        If IsNumeric(txtROffs.Text) Then DeviceObj.ResOffset = CSng(txtROffs.Text)
     End Sub
 End Class

@@ -96,6 +96,22 @@ Public Class CMeterOptTests
         Next
     End Sub
 
+    ''' <summary>A cable offset box of the diagnostics cleared and left: the meter keeps its offset.</summary>
+    <Fact>
+    Public Sub DiagnosticsKeepTheCableOffsetWhenItsBoxIsCleared()
+        Dim opt = AddOption(F)
+        Dim hdw = CType(opt.GetHandle().Hardware, CMeterOpt.clsHardware)
+        opt.ShowDiagnostics()
+        Dim h = opt.GetHandle()
+        Dim diag = CType(h.GetType.GetField("objFrmDiag", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(h), Windows.Forms.Form)
+        hdw(0) = 1.5!
+        Dim box = CType(diag.GetType.GetProperty("_txtCableOffs_0").GetValue(diag, Nothing), Windows.Forms.TextBox)
+        box.Text = ""
+        diag.GetType.GetMethod("txtCableOffs_Leave", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(diag, {box, EventArgs.Empty})
+        diag.Hide()
+        Assert.Equal(1.5!, hdw(0))
+    End Sub
+
     <Fact>
     Public Sub CableOffsetsComeBackOnlyForTheirToolingSerialNumber()
         Dim hdw = CType(AddOption(F).GetHandle().Hardware, CMeterOpt.clsHardware)
