@@ -946,10 +946,13 @@ Module modTransvCalc
                 ' with the vbuf2 rows.
                 varF(p0) = vbuf2(r, 0)
                 varR(p0) = vbuf2(r, 1)
+                ' vMax and vMin are the extremes of the branch average within the range, which for
+                ' the range of the maximum and minimum are those found above.
+                p = (varF(p0) + varR(p0)) / 2.0#
+                If p0 = 0 OrElse p > vMax Then vMax = p
+                If p0 = 0 OrElse p < vMin Then vMin = p
                 p0 += 1
             Next
-            ' With a numeric FuncArg, vMax and vMin are still zero, so both thresholds below are
-            ' zero.
             v1p = 0.0#
             v2p = 0.0#
             h1p = 0.0#

@@ -338,6 +338,25 @@ Public Class MagneticSensorTests
     End Sub
 
     <Fact>
+    Public Sub FieldParamsOverAFieldRangeAreThoseOfTheWholeCurve()
+        ' A saturating curve on a baseline of 10, its up branch 20 Oe right of its down branch: a
+        ' range of +-200 Oe spans the whole sweep, so Hoffs and Hc are those found from the curve's
+        ' maximum and minimum.
+        Dim vbuf(,) As Double = Nothing
+        Dim fbuf = Curve(200, 1, 0, vbuf)
+        For i = 0 To fbuf.GetUpperBound(0)
+            vbuf(i, 0) = 10 / (1 + Math.Exp(-(fbuf(i) - 10) / 20)) + 10
+            vbuf(i, 1) = 10 / (1 + Math.Exp(-(fbuf(i) + 10) / 20)) + 10
+        Next
+        Dim whole As New Quasi97.ResultNet, range As New Quasi97.ResultNet
+        CalcFieldParams("FieldParams", "", "", fbuf, vbuf, 1, New clsResultsDefinition, 0, whole)
+        CalcFieldParams("FieldParams", "-200,200", "", fbuf, vbuf, 1, New clsResultsDefinition, 0, range)
+        Assert.Equal(Result(whole, "Hoffs (Oe)"), Result(range, "Hoffs (Oe)"))
+        Assert.Equal(Result(whole, "Hc (Oe)"), Result(range, "Hc (Oe)"))
+        Assert.NotEqual(0.0, Result(range, "Hc (Oe)"))
+    End Sub
+
+    <Fact>
     Public Sub AnAnglePatternOfFineStepsSweepsForwardAndBack()
         ' A half turn in 0.02 degree steps: 9001 angles forward, the same angles back.
         Dim setup As New AngPatSetup With {.CoarseSweep = 90, .CoarseInc = 0.02}
