@@ -414,12 +414,10 @@ namespace x12TestsApp
 
                     chIndex++;
 
-                    if (itestSource != null)
+                    if (itestSource != null && itestGround != null)
                     { 
 
                         var itestsn = (Quasi97.x12tconfig.iISOSource)itestSource.chPath.Src;
-                        // Only the source lookup is checked above; a ground name with no matching
-                        // entry in SourcePoints leaves itestGround null here.
                         var itestgnd = (Quasi97.x12tconfig.iISOSource)itestGround.chPath.Src;
 
                         for (dacValue = 1; dacValue <= Cycles; dacValue++)
@@ -460,9 +458,9 @@ namespace x12TestsApp
                                 OneOverResult2 = TrimResistance;
 
                             // Column 0 holds the cycle number, so the running chIndex (starting at
-                            // 1) selects this pair's column; it is counted even when the source is
-                            // not found, which keeps columns aligned with the order in which they
-                            // were added.
+                            // 1) selects this pair's column; it is counted even when the source or
+                            // ground is not found, which keeps columns aligned with the order in
+                            // which they were added.
                             qr.Data.Rows[dacValue-1][chIndex] = OneOverResult2;
                             // The isolation output is returned to none after every cycle, so the
                             // next pair or cycle starts from an unselected source.

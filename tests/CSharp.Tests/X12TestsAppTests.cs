@@ -181,6 +181,20 @@ namespace CSharp.Tests
             Assert.Equal(back.colResults[0].Results.Rows.Count, screen.grfData.PeData.Y.Count);
         }
 
+        /// <summary>A pair whose ground is left empty is skipped; the pairs after it are measured.</summary>
+        [Fact]
+        public void IsolationMeasuresThePairsAfterOneWithAnUnknownGround()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var t = (clsIsolation)F.AddTest(clsIsolation.SharedTestID);
+            t.Tests.Add(new clsIsolation.clsISOTest("RD-B", "", true, 2.5f));
+            t.Tests.Add(new clsIsolation.clsISOTest("RD-B", "Reader", true, 2.5f));
+            F.Qst.QuasiParameters.AbortTest = false;
+            t.RunTest();
+            var data = t.colResults[0].Data;
+            Assert.NotEqual(DBNull.Value, data.Rows[0][data.Columns.Count - 1]);
+        }
+
         [Fact]
         public void ParseReturnsTheLastField()
         {
