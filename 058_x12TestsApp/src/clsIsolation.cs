@@ -452,9 +452,9 @@ namespace x12TestsApp
                             // node's known series resistance is removed; with rp1 = rp2 = 4000 and
                             // a series value of 1040 this gives 2000 - 1040 = 960 Ohm.
                             double OneOverResult2 = 1 / (1 / rp2 + 1 / rp1) - itestSource.KnownInSeriesRes;
-                            // Any value above TrimResistance is clamped down to it, so a
-                            // TrimResistance of 0 caps every result at 0 or below.
-                            if (OneOverResult2 > TrimResistance)
+                            // Any value above TrimResistance is clamped down to it; a
+                            // TrimResistance of 0 (the default) leaves results as measured.
+                            if (TrimResistance > 0 && OneOverResult2 > TrimResistance)
                                 OneOverResult2 = TrimResistance;
 
                             // Column 0 holds the cycle number, so the running chIndex (starting at
