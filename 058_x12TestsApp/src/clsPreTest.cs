@@ -907,7 +907,7 @@ public class clsPreTest : clsQSTTestNET, iStressModule
                 for (i = 0; i <= loopTo; i++)
                 {
                     var ta = FailOns[i];
-                    var tTest = modMain.qst.QuasiParameters.TestListLegacy[ta.pTestkey];
+                    modMain.qst.QuasiParameters.TestListLegacy.TryGetValue(ta.pTestkey, out var tTest);
 
                     if (tTest is object)
                     {
@@ -936,7 +936,7 @@ public class clsPreTest : clsQSTTestNET, iStressModule
                 for (i = 0; i <= loopTo1; i++)
                 {
                     var ta = TestsAr[i];
-                    var tTest = modMain.qst.QuasiParameters.TestListLegacy[ta.pTestkey];
+                    modMain.qst.QuasiParameters.TestListLegacy.TryGetValue(ta.pTestkey, out var tTest);
 
                     if (tTest is object)
                     {

@@ -259,6 +259,21 @@ namespace CSharp.Tests
                 b => { Assert.True(b.PauseOption); Assert.Equal(clsIsolation.SharedTestID, b.TestsAr.Single().pTestID); }, typeof(ucPreTest));
         }
 
+        /// <summary>A fail-on rule whose test is not in the setup is stored, and so are the rows after it.</summary>
+        [Fact]
+        public void PreTestStoresItsListsPastARuleWithoutItsTest()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var iso = F.AddTest(clsIsolation.SharedTestID);
+            var pre = (clsPreTest)F.AddTest(clsPreTest.SharedTestID);
+            pre.FailOns.Add(new clsPreTest.PreTestFE { pTestkey = "", pResult = "R" });
+            pre.TestsAr.Add(new clsPreTest.PreTestTe { pTestkey = iso.Key });
+            pre.StoreParameters();
+            var back = (clsPreTest)F.Reload(pre);
+            Assert.Equal("R", back.FailOns.Single().pResult);
+            Assert.Equal(iso.Key, back.TestsAr.Single().pTestkey);
+        }
+
         [Fact]
         public void PreTestGradeNamesTheLimitCrossed()
         {
