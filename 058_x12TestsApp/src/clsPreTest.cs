@@ -186,9 +186,8 @@ public class clsPreTest : clsQSTTestNET, iStressModule
                             // modifications for update of test objects..
                             try
                             {
-                                // An unknown key or a failing sub-test is swallowed by the empty
-                                // catch, so one bad entry skips that test and the rest of the list
-                                // still runs.
+                                // An unknown key or a failing sub-test is reported, and the rest
+                                // of the list still runs.
                                 tptr = modMain.qst.QuasiParameters.TestListLegacy[TestsAr[ihd].pTestkey];
                                 tTestID = tptr.TestID;
                                 tUserName = tptr.UserName;
@@ -207,8 +206,9 @@ public class clsPreTest : clsQSTTestNET, iStressModule
                                     CopyParameters(tTestID, tUserName, tstTest.colResults[0].Parameters, rslt.Parameters);
                                 }
                             }
-                            catch (Exception)
+                            catch (Exception ex)
                             {
+                                modMain.ExceptionHandler("DoRunSingleIteration", ex, ErrModID);
                             }
 
                         }

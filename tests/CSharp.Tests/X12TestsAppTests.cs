@@ -274,6 +274,30 @@ namespace CSharp.Tests
             Assert.Equal(iso.Key, back.TestsAr.Single().pTestkey);
         }
 
+        /// <summary>A listed test that is not in the setup is reported in the message pane when the pre-test runs.</summary>
+        [Fact]
+        public void PreTestReportsATestItCannotRun()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var pre = (clsPreTest)F.AddTest(clsPreTest.SharedTestID);
+            pre.TestsAr.Add(new clsPreTest.PreTestTe { pTestkey = "" });
+            // Stored, as the run's opening of the test screens restores the lists.
+            pre.StoreParameters();
+            var frm = (System.Windows.Forms.Form)typeof(Quasi97.Application).Assembly.GetType("Quasi97.modMain").GetField("oFrmErrors").GetValue(null);
+            var tree = (System.Windows.Forms.TreeView)frm.Controls.Find("tvErrors", true).Single();
+            Func<int> reported = () => tree.Nodes.Cast<System.Windows.Forms.TreeNode>().SelectMany(n => n.Nodes.Cast<System.Windows.Forms.TreeNode>())
+                .Count(n => Convert.ToString(n.Tag).StartsWith("[DoRunSingleIteration]"));
+            int before = reported();
+            // The test menus' own message on the unknown key is answered with OK.
+            var ok = new System.Windows.Forms.Timer { Interval = 300 };
+            ok.Tick += (s, e) => { foreach (var w in System.Windows.Forms.Application.OpenForms.Cast<System.Windows.Forms.Form>().Where(w => w.Modal).ToArray()) w.Close(); };
+            ok.Start();
+            F.Qst.QuasiParameters.AbortTest = false;
+            F.Qst.QuasiParameters.TestListLegacy[pre.Key].RunTest();
+            ok.Dispose();
+            Assert.True(reported() > before);
+        }
+
         [Fact]
         public void PreTestGradeNamesTheLimitCrossed()
         {
