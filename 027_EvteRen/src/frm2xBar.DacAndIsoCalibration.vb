@@ -78,8 +78,8 @@ Partial Friend Class frm2xBar
                         End If
                     End If
                 Case 2
-					' cmdCalibrateDACall_Click uses the automation instance created here and does
-					' not create its own.
+					' cmdCalibrateDACall_Click does not use this instance: in current mode it gets
+					' one from PrepareInputDevice, and voltage mode needs no meter.
 					AgilentTool = VB.CreateObject("AgilentTool.Application")
 					AgilentTool.Initialize()
 					AgilentTool.Accuracy = 2
@@ -137,14 +137,18 @@ Partial Friend Class frm2xBar
 				End If
 			Else
 				' The channel number shown to the operator is one-based.
-				PrepareInputDevice(False, False, 0, "Connect Amper meter to the " & Me.cmbDacChan.SelectedIndex + 1 & " terminals.")
+				If PrepareInputDevice(False, False, 0, "Connect Amper meter to the " & Me.cmbDacChan.SelectedIndex + 1 & " terminals.") = MsgBoxResult.Cancel Then
+					PrepareInputDevice(True, False, 0, "")
+					Me.cmdCalibrateDACall.Enabled = True
+					Exit Sub
+				End If
 
 			End If
 
             ' Rows 0 to 3 are the current ranges. In voltage mode the single calibration is done
             ' once and the loop exits after row 0.
             For DACRNG = 0 To 3
-                If Me.cmbManual.SelectedIndex = 2 Then
+                If Me.cmbManual.SelectedIndex = 2 AndAlso Me.cmbVoltCur.SelectedIndex <> 0 Then
                     AgilentTool.SetCurrentMeasure(Double.Parse(DACCalibration(DACRNG).Range) / 1000)
                 End If
 
@@ -165,7 +169,7 @@ Partial Friend Class frm2xBar
         End Try
 
         ' Runs after a caught exception too, since Catch does not rethrow. The early Exit Sub
-        ' paths above skip it, and the cancel path re-enables the button itself.
+        ' paths above skip it, and the cancel paths re-enable the button themselves.
         DACCalibration.ResetBindings()
         If Not (Me.cmbVoltCur.SelectedIndex = 0) Then
             PrepareInputDevice(True, False, 0, "")

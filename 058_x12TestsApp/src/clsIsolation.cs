@@ -414,12 +414,10 @@ namespace x12TestsApp
 
                     chIndex++;
 
-                    if (itestSource != null)
+                    if (itestSource != null && itestGround != null)
                     { 
 
                         var itestsn = (Quasi97.x12tconfig.iISOSource)itestSource.chPath.Src;
-                        // Only the source lookup is checked above; a ground name with no matching
-                        // entry in SourcePoints leaves itestGround null here.
                         var itestgnd = (Quasi97.x12tconfig.iISOSource)itestGround.chPath.Src;
 
                         for (dacValue = 1; dacValue <= Cycles; dacValue++)
@@ -454,15 +452,15 @@ namespace x12TestsApp
                             // node's known series resistance is removed; with rp1 = rp2 = 4000 and
                             // a series value of 1040 this gives 2000 - 1040 = 960 Ohm.
                             double OneOverResult2 = 1 / (1 / rp2 + 1 / rp1) - itestSource.KnownInSeriesRes;
-                            // Any value above TrimResistance is clamped down to it, so a
-                            // TrimResistance of 0 caps every result at 0 or below.
-                            if (OneOverResult2 > TrimResistance)
+                            // Any value above TrimResistance is clamped down to it; a
+                            // TrimResistance of 0 (the default) leaves results as measured.
+                            if (TrimResistance > 0 && OneOverResult2 > TrimResistance)
                                 OneOverResult2 = TrimResistance;
 
                             // Column 0 holds the cycle number, so the running chIndex (starting at
-                            // 1) selects this pair's column; it is counted even when the source is
-                            // not found, which keeps columns aligned with the order in which they
-                            // were added.
+                            // 1) selects this pair's column; it is counted even when the source or
+                            // ground is not found, which keeps columns aligned with the order in
+                            // which they were added.
                             qr.Data.Rows[dacValue-1][chIndex] = OneOverResult2;
                             // The isolation output is returned to none after every cycle, so the
                             // next pair or cycle starts from an unselected source.

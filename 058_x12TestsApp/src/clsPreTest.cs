@@ -186,9 +186,8 @@ public class clsPreTest : clsQSTTestNET, iStressModule
                             // modifications for update of test objects..
                             try
                             {
-                                // An unknown key or a failing sub-test is swallowed by the empty
-                                // catch, so one bad entry skips that test and the rest of the list
-                                // still runs.
+                                // An unknown key or a failing sub-test is reported, and the rest
+                                // of the list still runs.
                                 tptr = modMain.qst.QuasiParameters.TestListLegacy[TestsAr[ihd].pTestkey];
                                 tTestID = tptr.TestID;
                                 tUserName = tptr.UserName;
@@ -207,8 +206,9 @@ public class clsPreTest : clsQSTTestNET, iStressModule
                                     CopyParameters(tTestID, tUserName, tstTest.colResults[0].Parameters, rslt.Parameters);
                                 }
                             }
-                            catch (Exception)
+                            catch (Exception ex)
                             {
+                                modMain.ExceptionHandler("DoRunSingleIteration", ex, ErrModID);
                             }
 
                         }
@@ -907,7 +907,7 @@ public class clsPreTest : clsQSTTestNET, iStressModule
                 for (i = 0; i <= loopTo; i++)
                 {
                     var ta = FailOns[i];
-                    var tTest = modMain.qst.QuasiParameters.TestListLegacy[ta.pTestkey];
+                    modMain.qst.QuasiParameters.TestListLegacy.TryGetValue(ta.pTestkey, out var tTest);
 
                     if (tTest is object)
                     {
@@ -936,7 +936,7 @@ public class clsPreTest : clsQSTTestNET, iStressModule
                 for (i = 0; i <= loopTo1; i++)
                 {
                     var ta = TestsAr[i];
-                    var tTest = modMain.qst.QuasiParameters.TestListLegacy[ta.pTestkey];
+                    modMain.qst.QuasiParameters.TestListLegacy.TryGetValue(ta.pTestkey, out var tTest);
 
                     if (tTest is object)
                     {

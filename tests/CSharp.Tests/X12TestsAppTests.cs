@@ -181,6 +181,20 @@ namespace CSharp.Tests
             Assert.Equal(back.colResults[0].Results.Rows.Count, screen.grfData.PeData.Y.Count);
         }
 
+        /// <summary>A pair whose ground is left empty is skipped; the pairs after it are measured.</summary>
+        [Fact]
+        public void IsolationMeasuresThePairsAfterOneWithAnUnknownGround()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var t = (clsIsolation)F.AddTest(clsIsolation.SharedTestID);
+            t.Tests.Add(new clsIsolation.clsISOTest("RD-B", "", true, 2.5f));
+            t.Tests.Add(new clsIsolation.clsISOTest("RD-B", "Reader", true, 2.5f));
+            F.Qst.QuasiParameters.AbortTest = false;
+            t.RunTest();
+            var data = t.colResults[0].Data;
+            Assert.NotEqual(DBNull.Value, data.Rows[0][data.Columns.Count - 1]);
+        }
+
         [Fact]
         public void ParseReturnsTheLastField()
         {
@@ -243,6 +257,45 @@ namespace CSharp.Tests
             AddStoreRun<clsPreTest>(clsPreTest.SharedTestID,
                 t => { t.PauseOption = true; t.TestsAr.Add(new clsPreTest.PreTestTe { pTestkey = iso.Key }); },
                 b => { Assert.True(b.PauseOption); Assert.Equal(clsIsolation.SharedTestID, b.TestsAr.Single().pTestID); }, typeof(ucPreTest));
+        }
+
+        /// <summary>A fail-on rule whose test is not in the setup is stored, and so are the rows after it.</summary>
+        [Fact]
+        public void PreTestStoresItsListsPastARuleWithoutItsTest()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var iso = F.AddTest(clsIsolation.SharedTestID);
+            var pre = (clsPreTest)F.AddTest(clsPreTest.SharedTestID);
+            pre.FailOns.Add(new clsPreTest.PreTestFE { pTestkey = "", pResult = "R" });
+            pre.TestsAr.Add(new clsPreTest.PreTestTe { pTestkey = iso.Key });
+            pre.StoreParameters();
+            var back = (clsPreTest)F.Reload(pre);
+            Assert.Equal("R", back.FailOns.Single().pResult);
+            Assert.Equal(iso.Key, back.TestsAr.Single().pTestkey);
+        }
+
+        /// <summary>A listed test that is not in the setup is reported in the message pane when the pre-test runs.</summary>
+        [Fact]
+        public void PreTestReportsATestItCannotRun()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var pre = (clsPreTest)F.AddTest(clsPreTest.SharedTestID);
+            pre.TestsAr.Add(new clsPreTest.PreTestTe { pTestkey = "" });
+            // Stored, as the run's opening of the test screens restores the lists.
+            pre.StoreParameters();
+            var frm = (System.Windows.Forms.Form)typeof(Quasi97.Application).Assembly.GetType("Quasi97.modMain").GetField("oFrmErrors").GetValue(null);
+            var tree = (System.Windows.Forms.TreeView)frm.Controls.Find("tvErrors", true).Single();
+            Func<int> reported = () => tree.Nodes.Cast<System.Windows.Forms.TreeNode>().SelectMany(n => n.Nodes.Cast<System.Windows.Forms.TreeNode>())
+                .Count(n => Convert.ToString(n.Tag).StartsWith("[DoRunSingleIteration]"));
+            int before = reported();
+            // The test menus' own message on the unknown key is answered with OK.
+            var ok = new System.Windows.Forms.Timer { Interval = 300 };
+            ok.Tick += (s, e) => { foreach (var w in System.Windows.Forms.Application.OpenForms.Cast<System.Windows.Forms.Form>().Where(w => w.Modal).ToArray()) w.Close(); };
+            ok.Start();
+            F.Qst.QuasiParameters.AbortTest = false;
+            F.Qst.QuasiParameters.TestListLegacy[pre.Key].RunTest();
+            ok.Dispose();
+            Assert.True(reported() > before);
         }
 
         [Fact]

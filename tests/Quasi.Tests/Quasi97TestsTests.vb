@@ -125,6 +125,19 @@ Public Class Quasi97TestsTests
         Assert.True(F.Qst.Hardware.SensorsEnabled)
     End Sub
 
+    ''' <summary>A run whose sweep fails the field limits (checked 1 Oe beyond its end) enables the sensors again.</summary>
+    <Fact>
+    Public Sub Transverse_FailedFieldValidationEnablesTheSensorsAgain()
+        Dim t = CType(F.AddTest("Transverse"), Quasi97.TransferFunctionTest)
+        t.SweepTo = F.Qst.Hardware.MaxField
+        Try
+            Quasi97.TestShell.RunTestNET(t)
+        Finally
+            t.AbortTest = False
+        End Try
+        Assert.True(F.Qst.Hardware.SensorsEnabled)
+    End Sub
+
     <Fact>
     Public Sub QuasiStatic_StoresRestoresAndRuns()
         Dim t = CType(F.AddTest("Quasi-Static Tests"), Quasi97.QuasiStaticTests)
@@ -514,6 +527,17 @@ Public Class Quasi97TestsTests
         Assert.Equal(New Single() {0, 1, 2, 3, 4}, dt.Rows.Cast(Of DataRow).Select(Function(r) CSng(r(0))))
         Assert.Equal(New Single() {4, 3, 2, 1, 0}, dt.Rows.Cast(Of DataRow).Select(Function(r) CSng(r(1))))
         Assert.Equal(New Single() {14, 13, 12, 11, 10}, dt.Rows.Cast(Of DataRow).Select(Function(r) CSng(r(2))))
+    End Sub
+
+    ''' <summary>A COM test (called late bound) that reports itself unavailable.</summary>
+    Public Class ComTestNotAvailable
+        Public ReadOnly Property testnotavailable As Boolean = True
+    End Class
+
+    <Fact>
+    Public Sub RunTestAllowed_NotForAnUnavailableComTest()
+        Dim sh As New Quasi97.TestShell With {.TestPtr = New ComTestNotAvailable}
+        Assert.False(sh.isRunTestAllowed(False))
     End Sub
 
     ''' <summary>A COM preamp driver (called late bound, with an xarray) that handles the tester configuration's selection.</summary>

@@ -112,6 +112,25 @@ Public Class TELWaferTests
     End Sub
 
     <Fact>
+    Public Sub DieOutcomesOutsideOneHexDigitAreSavedAndReopened()
+        Dim file = NewSetupFile()
+        Dim w As New TELWafer.clsWaferDesc
+        w.SetDBase(file)
+        w.RestoreParameters(-1)
+        w.GetWaferStructure(0).Columns = 3
+        w.BuildWaferMap()
+        w.Blocks(0).TestOutcome(New Drawing.Point(0, 0)) = 18
+        w.Blocks(0).TestOutcome(New Drawing.Point(0, 1)) = -1
+        w.Blocks(0).TestOutcome(New Drawing.Point(0, 2)) = 5
+        w.StoreParameters(-1)
+
+        Dim r As New TELWafer.clsWaferDesc
+        r.SetDBase(file)
+        r.RestoreParameters(-1)
+        Assert.Equal({18S, -1S, 5S}, {0, 1, 2}.Select(Function(c) r.Blocks(0).TestOutcome(New Drawing.Point(0, c))))
+    End Sub
+
+    <Fact>
     Public Sub NextDieSkipsDisabledAndTestedDiesInProductionOrder()
         Dim w As New TELWafer.clsWaferDesc
         w.SetDBase(NewSetupFile())
@@ -220,6 +239,68 @@ Public Class TELWaferTests
         Assert.NotNull(frm.tdbWaferSetup.DataSource)
         CloseForms()
     End Sub
+
+    ''' <summary>Die Map screen on a wafer of root A (2x2, child C) and root B (3x3), all pitches positive.</summary>
+    Private Sub OnDieMap(ByVal Job As Action(Of TELWafer.frmWaferSliderMap, TELWafer.clsWaferDesc))
+        JoinDriver("TELWafer.Driver").GetHandle()
+        Dim kept = TELWafer.ModMain.objWaferDesc
+        Dim w As New TELWafer.clsWaferDesc
+        w.SetDBase(NewSetupFile())
+        w.RestoreParameters(-1)
+        With w.GetWaferStructure(0)
+            .StrName = "A" : .Prefix = "A" : .Rows = 2 : .Columns = 2 : .ColPitch = 1000 : .RowPitch = 1000
+        End With
+        With w.AddWFStructure()
+            .StrName = "C" : .ParentStructure = "A" : .Rows = 2 : .Columns = 2 : .ColPitch = 100 : .RowPitch = 100
+        End With
+        With w.AddWFStructure()
+            .StrName = "B" : .Prefix = "B" : .Rows = 3 : .Columns = 3 : .ColPitch = 1000 : .RowPitch = 1000
+        End With
+        w.UpdateWGridsHS()
+        w.BuildWaferMap()
+        TELWafer.ModMain.objWaferDesc = w
+        Dim frm As New TELWafer.frmWaferSliderMap
+        Try
+            frm.Show()
+            Windows.Forms.Application.DoEvents()
+            Job(frm, w)
+        Finally
+            frm.Close()
+            TELWafer.ModMain.objWaferDesc = kept
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DieMapGoesToAParentThatIsFilteredOut()
+        OnDieMap(Sub(frm, w)
+                     ' Unticking A leaves the C blocks and B listed; a C block's parent is block 0.
+                     frm.tvWFBlocks.Nodes("A").Checked = False
+                     frm.cmbBlockList.SelectedIndex = 0
+                     frm.cmdGotoParent.PerformClick()
+                     Assert.Equal(0, frm.cmbBlockList.SelectedIndex)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DieMapPastesASmallerBlocksMap()
+        OnDieMap(Sub(frm, w)
+                     Dim b = w.Blocks.Length - 1
+                     w.Blocks(0).Item(New Drawing.Point(0, 1)) = False
+                     frm.cmbBlockList.SelectedIndex = 0
+                     frm.cmdCopyMap.PerformClick()
+                     frm.cmbBlockList.SelectedIndex = frm.cmbBlockList.Items.Count - 1
+                     frm.cmdPasteMap.PerformClick()
+                     Assert.False(w.Blocks(b).Item(New Drawing.Point(0, 1)))
+                     Assert.True(w.Blocks(b).Item(New Drawing.Point(2, 2)))
+                     ' In an outcome view the disabled die's blank leaves B's outcome as it was.
+                     w.Blocks(b).TestOutcome(New Drawing.Point(0, 1)) = 3
+                     w.Blocks(b).Item(New Drawing.Point(0, 1)) = True
+                     w.Blocks(0).TestOutcome(New Drawing.Point(0, 0)) = 4
+                     frm.cmbTestOutcome.SelectedIndex = 1
+                     frm.cmdPasteMap.PerformClick()
+                     Assert.Equal({4S, 3S}, {w.Blocks(b).TestOutcome(New Drawing.Point(0, 0)), w.Blocks(b).TestOutcome(New Drawing.Point(0, 1))})
+                 End Sub)
+    End Sub
 End Class
 
 <Collection("Quasi")>
@@ -277,6 +358,25 @@ Public Class EGWaferNETTests
         Assert.Equal(7.0F, r.GetWaferStructure(0).Radius)
         Assert.False(r.Blocks(0).Die(New Drawing.Point(1, 2)))
         Assert.True(r.Blocks(0).Die(New Drawing.Point(1, 1)))
+    End Sub
+
+    <Fact>
+    Public Sub DieOutcomesOutsideOneHexDigitAreSavedAndReopened()
+        Dim file = NewSetupFile()
+        Dim w As New EGWaferNET.clsWaferDesc
+        w.SetDBase(file)
+        w.RestoreParameters(-1)
+        w.GetWaferStructure(0).Columns = 3
+        w.BuildWaferMap()
+        w.Blocks(0).TestOutcome(New Drawing.Point(0, 0)) = 18
+        w.Blocks(0).TestOutcome(New Drawing.Point(0, 1)) = -1
+        w.Blocks(0).TestOutcome(New Drawing.Point(0, 2)) = 5
+        w.StoreParameters(-1)
+
+        Dim r As New EGWaferNET.clsWaferDesc
+        r.SetDBase(file)
+        r.RestoreParameters(-1)
+        Assert.Equal({18S, -1S, 5S}, {0, 1, 2}.Select(Function(c) r.Blocks(0).TestOutcome(New Drawing.Point(0, c))))
     End Sub
 
     <Fact>
@@ -363,6 +463,46 @@ Public Class EGWaferNETTests
         r.RestoreParameters(-1)
         Assert.Equal(200.5F, r.WaferDiameter)
         Assert.Equal(1000.5F, r.GetWaferStructure(0).ColPitch)
+    End Sub
+
+    <Fact>
+    Public Sub DieMapPastesASmallerBlocksMap()
+        JoinDriver("EGWaferNET.Driver").GetHandle()
+        Dim kept = EGWaferNET.modMain.objWaferDesc
+        Dim w As New EGWaferNET.clsWaferDesc
+        w.SetDBase(NewSetupFile())
+        w.RestoreParameters(-1)
+        With w.GetWaferStructure(0)
+            .StrName = "A" : .Prefix = "A" : .Rows = 2 : .Columns = 2 : .ColPitch = 1000 : .RowPitch = 1000
+        End With
+        With w.AddWFStructure()
+            .StrName = "B" : .Prefix = "B" : .Rows = 3 : .Columns = 3 : .ColPitch = 1000 : .RowPitch = 1000
+        End With
+        w.UpdateWGridsHS()
+        w.BuildWaferMap()
+        w.Blocks(0).Die(New Drawing.Point(0, 1)) = False
+        w.Blocks(0).TestOutcome(New Drawing.Point(0, 0)) = 4
+        w.Blocks(1).TestOutcome(New Drawing.Point(0, 1)) = 3
+        EGWaferNET.modMain.objWaferDesc = w
+        Dim frm As New EGWaferNET.frmWaferSliderMap
+        Try
+            frm.Show()
+            Windows.Forms.Application.DoEvents()
+            ' Outcome view first: A's disabled die (0, 1) is blank and leaves B's outcome as it was.
+            frm.cmbTestOutcome.SelectedIndex = 1
+            frm.cmbBlockList.SelectedIndex = 0
+            frm.cmdCopyMap.PerformClick()
+            frm.cmbBlockList.SelectedIndex = 1
+            frm.cmdPasteMap.PerformClick()
+            Assert.Equal({4S, 3S}, {w.Blocks(1).TestOutcome(New Drawing.Point(0, 0)), w.Blocks(1).TestOutcome(New Drawing.Point(0, 1))})
+            frm.cmbTestOutcome.SelectedIndex = 0
+            frm.cmdPasteMap.PerformClick()
+            Assert.False(w.Blocks(1).Die(New Drawing.Point(0, 1)))
+            Assert.True(w.Blocks(1).Die(New Drawing.Point(2, 2)))
+        Finally
+            frm.Close()
+            EGWaferNET.modMain.objWaferDesc = kept
+        End Try
     End Sub
 
     <Fact>
