@@ -529,6 +529,47 @@ Public Class Quasi97TestsTests
         Assert.Equal(New Single() {14, 13, 12, 11, 10}, dt.Rows.Cast(Of DataRow).Select(Function(r) CSng(r(2))))
     End Sub
 
+    ''' <summary>
+    ''' Transverse's results of one cycle in Units, with max slope on, from a -100..100 Oe sweep whose
+    ''' legs both follow Amp, as a run with a tester calculates them after its capture (the calculation
+    ''' is reached only with the tester present).
+    ''' </summary>
+    Private Function TransferResults(ByVal Units As Quasi97.TransferFunctionTest.eAmpUnits, ByVal Amp As Func(Of Double, Double)) As Quasi97.ResultNet
+        Dim t = CType(F.AddTest("Transverse"), Quasi97.TransferFunctionTest)
+        t.SweepFrom = -100
+        t.SweepTo = 100
+        t.SlopeFieldRange = 10
+        t.MaxSlopeFieldRange = 20
+        t.MaxSlopeVariationFieldRange = 20
+        t.UseDefaultMaxSlopeStep = True
+        t.MaxSlopeEnable = True
+        t.AmpUnits = Units
+        Dim r As New Quasi97.ResultNet
+        r.Data.Columns.Add("F1", GetType(Double))
+        r.Data.Columns.Add("R1", GetType(Double))
+        For x = -100 To 100
+            r.Data.Rows.Add(x, Amp(x), Amp(x))
+        Next
+        Dim calc = {"CalcTransferuV", "CalcTransferRes", "CalcTransfermV"}(Units)
+        Dim hw = GetType(Quasi97.TransferFunctionTest).Assembly.GetType("Quasi97.modMain").GetField("HardwarePresent")
+        Dim present = hw.GetValue(Nothing)
+        hw.SetValue(Nothing, True)
+        Try
+            GetType(Quasi97.TransferFunctionTest).GetMethod(calc, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(t, {r, 5.0!, 50.0!, 1S})
+        Finally
+            hw.SetValue(Nothing, present)
+        End Try
+        AssertNoErrors()
+        Return r
+    End Function
+
+    ''' <summary>A line of 10 mOhm/Oe gives a max slope of 10 mOhm/Oe in ohms.</summary>
+    <Fact>
+    Public Sub Transverse_MaxSlopeInOhmIsThatOfTheLine()
+        Dim r = TransferResults(Quasi97.TransferFunctionTest.eAmpUnits.Ohm, Function(x) 50 + 0.01 * x)
+        Assert.Equal(10.0, CDbl(Row(r, "Max Slope (mOhm/Oe)")(8)), 6)
+    End Sub
+
     ''' <summary>A COM test (called late bound) that reports itself unavailable.</summary>
     Public Class ComTestNotAvailable
         Public ReadOnly Property testnotavailable As Boolean = True
