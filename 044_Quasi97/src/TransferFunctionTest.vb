@@ -2137,7 +2137,7 @@ Public Class TransferFunctionTest
                     MinX = 10000000
                     MaxY = -10000000
                     MaxX = -10000000
-                    For ffieldidx = 1 To FieldBuff
+                    For ffieldidx = 0 To FieldBuff
                         variationidx = i - FieldBuff + ffieldidx
                         revidx = UBound(Fields) - ffieldidx - (i - FieldBuff)
                         FRev(ffieldidx) = Fields(variationidx)

@@ -570,6 +570,13 @@ Public Class Quasi97TestsTests
         Assert.Equal(10.0, CDbl(Row(r, "Max Slope (mOhm/Oe)")(8)), 6)
     End Sub
 
+    ''' <summary>A line of 10 uV/Oe gives a signed max slope of 10 uV/Oe in mV.</summary>
+    <Fact>
+    Public Sub Transverse_MaxSlopeInMVIsThatOfTheLine()
+        Dim r = TransferResults(Quasi97.TransferFunctionTest.eAmpUnits.mV, Function(x) 250 + 0.01 * x)
+        Assert.Equal(10.0, CDbl(Row(r, "Max Slope (Signed) (uV/Oe)")(8)), 6)
+    End Sub
+
     ''' <summary>A COM test (called late bound) that reports itself unavailable.</summary>
     Public Class ComTestNotAvailable
         Public ReadOnly Property testnotavailable As Boolean = True
