@@ -1322,12 +1322,12 @@ Public Class TransferFunctionTest
                     ' ovlpAt. Both stay 0 when no window qualifies or MaxSlopeEnable is off.
                     If Math.Abs(FRev(FieldBuff \ 2)) <= mvarMaxSlopeVariationFieldRange Then
                         If Math.Abs(SlopeFwd - slope) > Math.Abs(GoodVar) Then
-                            GoodVar = MaxSlope - slope
+                            GoodVar = SlopeFwd - slope
                             ovlpAt = FRev(FieldBuff \ 2)
                         End If
 
                         If Math.Abs(SlopeRev - slope) > Math.Abs(GoodVar) Then
-                            GoodVar = MaxSlope - slope
+                            GoodVar = SlopeRev - slope
                             ovlpAt = FRev(FieldBuff \ 2)
                         End If
                     End If
@@ -1750,12 +1750,12 @@ Public Class TransferFunctionTest
 
                     If Math.Abs(FRev(FieldBuff \ 2)) <= mvarMaxSlopeVariationFieldRange Then
                         If Math.Abs(SlopeFwd - slope) > Math.Abs(GoodVar) Then
-                            GoodVar = MaxSlope - slope
+                            GoodVar = SlopeFwd - slope
                             ovlpAt = FRev(FieldBuff \ 2)
                         End If
 
                         If Math.Abs(SlopeRev - slope) > Math.Abs(GoodVar) Then
-                            GoodVar = MaxSlope - slope
+                            GoodVar = SlopeRev - slope
                             ovlpAt = FRev(FieldBuff \ 2)
                         End If
                     End If
@@ -2165,12 +2165,12 @@ Public Class TransferFunctionTest
 
                     If Math.Abs(FRev(FieldBuff \ 2)) <= mvarMaxSlopeVariationFieldRange Then
                         If Math.Abs(SlopeFwd - slope) > Math.Abs(GoodVar) Then
-                            GoodVar = MaxSlope - slope
+                            GoodVar = SlopeFwd - slope
                             ovlpAt = FRev(FieldBuff \ 2)
                         End If
 
                         If Math.Abs(SlopeRev - slope) > Math.Abs(GoodVar) Then
-                            GoodVar = MaxSlope - slope
+                            GoodVar = SlopeRev - slope
                             ovlpAt = FRev(FieldBuff \ 2)
                         End If
                     End If

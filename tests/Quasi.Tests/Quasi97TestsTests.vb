@@ -577,6 +577,19 @@ Public Class Quasi97TestsTests
         Assert.Equal(10.0, CDbl(Row(r, "Max Slope (Signed) (uV/Oe)")(8)), 6)
     End Sub
 
+    ''' <summary>
+    ''' A curve of slope 1 within 10 Oe, 2 out to 60 Oe and 5 beyond: the window at -20 Oe, within the
+    ''' 20 Oe variation range, deviates most (2 against 1), so the variation is 1, not the steepest
+    ''' window's 5 less 1.
+    ''' </summary>
+    <Fact>
+    Public Sub Transverse_SlopeVariationIsThatOfTheWindowInRange()
+        Dim r = TransferResults(Quasi97.TransferFunctionTest.eAmpUnits.uV,
+            Function(x) Math.Sign(x) * If(Math.Abs(x) <= 10, Math.Abs(x), If(Math.Abs(x) <= 60, 2 * Math.Abs(x) - 10, 5 * Math.Abs(x) - 190)))
+        Assert.Equal(5.0, CDbl(Row(r, "Max Slope (uV/Oe)")(8)), 6)
+        Assert.Equal(1.0, CDbl(Row(r, "Max Slope Variation (uV/Oe)")(8)), 6)
+    End Sub
+
     ''' <summary>A COM test (called late bound) that reports itself unavailable.</summary>
     Public Class ComTestNotAvailable
         Public ReadOnly Property testnotavailable As Boolean = True
