@@ -373,7 +373,7 @@ Public Class TransferFunctionTest
                 unVar.MSSigned = "Max Slope (Signed) (uV/Oe)"
                 unVar.BJFwd = "Barkh. Jump Fwd (mV)"
                 unVar.BJRev = "Barkh. Jump Rev (mV)"
-                unVar.MSSlopeVar = "Max Slope Variation (mV/Oe)"
+                unVar.MSSlopeVar = "Max Slope Variation (uV/Oe)"
                 unVar.BJSigned = "Barkh Jump (Signed) (mV)"
                 unVar.MaxHystAtTest = "Max Hyst At Test (mV)"
                 unVar.BJRMS = "BJ RMS (mV)"
@@ -1853,8 +1853,8 @@ Public Class TransferFunctionTest
 
     ''' <summary>
     ''' Uses the same composite layout and windows as CalcTransferuV. DeltaR follows CalcTransferRes
-    ''' (100 * pk-pk / RES), and the signed max slope and slope variation are multiplied by 1000 on
-    ''' output.
+    ''' (100 * pk-pk / RES), and the slopes (slope, max slope, signed max slope and slope variation)
+    ''' are multiplied by 1000 on output, from mV/Oe to the uV/Oe of their labels.
     ''' </summary>
     Private Sub CalcTransfermV(ByRef rslt As ResultNet,
                          ByVal Bias As Single,
@@ -2212,8 +2212,8 @@ Public Class TransferFunctionTest
             ResDef.AddNativeResult(rslt, NR.BiasPt, BiasPtPercent, cycle, Nothing)
             ResDef.AddNativeResult(rslt, NR.DeltaR, DeltaR, cycle, Nothing)
             ResDef.AddNativeResult(rslt, NR.BiasAngle, BiasAngle, cycle, Nothing)
-            ResDef.AddNativeResult(rslt, NR.slope, slope, cycle, Nothing)
-            ResDef.AddNativeResult(rslt, NR.MS, MaxSlope, cycle, Nothing)
+            ResDef.AddNativeResult(rslt, NR.slope, 1000 * slope, cycle, Nothing)
+            ResDef.AddNativeResult(rslt, NR.MS, 1000 * MaxSlope, cycle, Nothing)
             ResDef.AddNativeResult(rslt, NR.MaxSlopePerc, MaxSlopePercent, cycle, Nothing)
             ResDef.AddNativeResult(rslt, NR.MSAmp, MSAmp, cycle, Nothing)
             ResDef.AddNativeResult(rslt, NR.MaxHystAtTest, Math.Round(MaxHystAtTest, 0), cycle, Nothing)

@@ -577,6 +577,14 @@ Public Class Quasi97TestsTests
         Assert.Equal(10.0, CDbl(Row(r, "Max Slope (Signed) (uV/Oe)")(8)), 6)
     End Sub
 
+    ''' <summary>A line of 10 uV/Oe gives a slope and a max slope of 10 uV/Oe in mV, as labelled.</summary>
+    <Fact>
+    Public Sub Transverse_SlopeInMVIsGivenInUVPerOe()
+        Dim r = TransferResults(Quasi97.TransferFunctionTest.eAmpUnits.mV, Function(x) 250 + 0.01 * x)
+        Assert.Equal(10.0, CDbl(Row(r, "Slope (uV/Oe)")(8)), 6)
+        Assert.Equal(10.0, CDbl(Row(r, "Max Slope (uV/Oe)")(8)), 6)
+    End Sub
+
     ''' <summary>
     ''' A curve of slope 1 within 10 Oe, 2 out to 60 Oe and 5 beyond: the window at -20 Oe, within the
     ''' 20 Oe variation range, deviates most (2 against 1), so the variation is 1, not the steepest
