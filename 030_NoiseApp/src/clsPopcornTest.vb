@@ -183,15 +183,15 @@ Public Class clsPopcornTest
         End If
     End Function
     ''' <summary>
-    ''' While digitizing, read plus delay is capped at 25, so read 10 gives a delay limit of 15. A
-    ''' read above 25 leaves the limit at 25. Without digitizing, the limit is 100000.
+    ''' While digitizing, read plus delay must fit the same 250 us window, so read 10 gives a delay
+    ''' limit of 240. Without digitizing, the limit is 100000.
     ''' </summary>
     Public Function DelayDurationMax() As Single
         If DigitizePulse Then
-            If ReadDuration <= 25 Then
-                DelayDurationMax = 25 - ReadDuration
+            If ReadDuration <= 250 Then
+                DelayDurationMax = 250 - ReadDuration
             Else
-                DelayDurationMax = 25
+                DelayDurationMax = 250
             End If
         Else
             DelayDurationMax = 100000

@@ -59,6 +59,15 @@ Public Class NoiseAppTests
         Assert.Single(t.colResults)
     End Sub
 
+    ''' <summary>While digitizing, delay and read share the 250 us window: read 20 leaves delay up to 230.</summary>
+    <Fact>
+    Public Sub Popcorn_DigitizingDelayTakesWhatTheReadLeavesOfTheWindow()
+        Dim t = CType(F.AddTest("Popcorn"), NoiseApp.clsPopcornTest)
+        t.ReadDuration = 20
+        t.DelayDuration = 12
+        Assert.Equal(12.0!, t.DelayDuration)
+    End Sub
+
     ''' <summary>
     ''' Not run: its threshold search lowers the threshold until popcorn events come, which they do
     ''' not with no popcorn board.
