@@ -33,7 +33,7 @@ Public Class OffsetDACCheck
         Dim biasHeld As Boolean = False
         Try
             Dev = CurHdw
-            Dim SetPoint, Meas As Double
+            Dim SetPoint, Meas, Tol As Double
             Dim i As Short
             ' BiasSwitch is held off for the sweep, and its prior value is put back after the last
             ' cycle.
@@ -50,13 +50,16 @@ Public Class OffsetDACCheck
                 ' tested (200 or 201 points).
                 SetPoint = -10
                 Do
+                    ' The band is ±0.1% of the set point but no narrower than one ADC count, so the
+                    ' step at about 0 V is not held to a band of about 0.
+                    Tol = Math.Max(Math.Abs(SetPoint) * 0.001, 1 / Dev.MeasADCRes)
                     Dev.SetOffset(0, SetPoint)
                     Dev.ScopePoint2 = &H418 'high gain
                     Meas = Dev.HReadADC(0, 10, 100)
                     ' Only magnitudes are compared, within ±0.1%. At SetPoint -5, a reading of
                     ' 4.995 to 5.005 of either sign passes.
-                    If Math.Abs(Meas) > Math.Abs(SetPoint) * 1.001 Or _
-                        Math.Abs(Meas) < Math.Abs(SetPoint) * 0.999 Then
+                    If Math.Abs(Meas) > Math.Abs(SetPoint) + Tol Or _
+                        Math.Abs(Meas) < Math.Abs(SetPoint) - Tol Then
                         ' Str puts a leading space before non-negative numbers, and each entry
                         ' ends with "; ".
                         ErrAdd = ErrAdd & Str(SetPoint) & ", " & _
@@ -66,23 +69,23 @@ Public Class OffsetDACCheck
                     Meas = Dev.HReadADC(1, 10, 100)
                     ' Low-gain readings are doubled before the same ±0.1% check, so at SetPoint 5
                     ' a raw reading of 2.4975 to 2.5025 passes.
-                    If Math.Abs(Meas * 2) > Math.Abs(SetPoint) * 1.001 Or _
-                        Math.Abs(Meas * 2) < Math.Abs(SetPoint) * 0.999 Then
+                    If Math.Abs(Meas * 2) > Math.Abs(SetPoint) + Tol Or _
+                        Math.Abs(Meas * 2) < Math.Abs(SetPoint) - Tol Then
                         ErrAdd2 = ErrAdd2 & Str(SetPoint) & ", " & _
                             Str(Meas) & "; "
                     End If
                     Dev.SetOffset(1, SetPoint)
                     Dev.ScopePoint2 = &H420 'high gain
                     Meas = Dev.HReadADC(0, 10, 100)
-                    If Math.Abs(Meas) > Math.Abs(SetPoint) * 1.001 Or _
-                        Math.Abs(Meas) < Math.Abs(SetPoint) * 0.999 Then
+                    If Math.Abs(Meas) > Math.Abs(SetPoint) + Tol Or _
+                        Math.Abs(Meas) < Math.Abs(SetPoint) - Tol Then
                         ErrAdd3 = ErrAdd3 & Str(SetPoint) & ", " & _
                             Str(Meas) & "; "
                     End If
                     Dev.ScopePoint2 = &H408
                     Meas = Dev.HReadADC(0, 10, 100)
-                    If Math.Abs(Meas * 2) > Math.Abs(SetPoint) * 1.001 Or _
-                        Math.Abs(Meas * 2) < Math.Abs(SetPoint) * 0.999 Then
+                    If Math.Abs(Meas * 2) > Math.Abs(SetPoint) + Tol Or _
+                        Math.Abs(Meas * 2) < Math.Abs(SetPoint) - Tol Then
                         ErrAdd4 = ErrAdd4 & Str(SetPoint) & ", " & _
                             Str(Meas) & "; "
                     End If

@@ -90,6 +90,11 @@ Public Class PreampDriversTests
         RunStatic("Pt-Pt Board Tests")
         Assert.Equal("FAIL", LastStaticResult("P/G"))
         Assert.Equal("OK", LastStaticResult("P/G Grounded"))
+        ' Every offset reading is 0 too: only the sweep step at about 0 V (-1.9E-14 after the sums of 0.1) reads within its band.
+        RunStatic("OffsetDACCheck")
+        Dim failedSetPoints = LastStaticResult("DAC 0 Fail (Set,Meas)").Split({"; "}, StringSplitOptions.RemoveEmptyEntries).Select(Function(e) Val(e.Split(","c)(0)))
+        Assert.Equal(200, failedSetPoints.Count)
+        Assert.DoesNotContain(failedSetPoints, Function(v) Math.Abs(v) < 0.05)
     End Sub
 
     ''' <summary>The first cycle of a result of the Static Tests run last.</summary>
