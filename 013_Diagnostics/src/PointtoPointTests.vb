@@ -90,10 +90,11 @@ Public Class PointtoPointTests
 
                             PPResult = (mvarPinArray(PinIndex).InSeriesRes + mvarPinArray(SecondaryPinIndex1).InSeriesRes)
 
-                            ' A True reading on an ordinary pair only logs that pair's resistance
-                            ' under "A+B"; it does not change P/P.
+                            ' A True reading on an ordinary pair is a short: it fails P/P, lists the
+                            ' pair and logs its resistance under "A+B".
                             If CurHdw.HreadPinToPinShortNew(PinNumArray1, PinNumArray2, -1) Then
-
+                                PPResultString = "FAIL"
+                                lngTemp = lngTemp & FirstPinName & "+" & SecondPinName & ";"
                                 test.colResults.Item(1).AddResult((FirstPinName & "+" & SecondPinName), CurHdw.HReadPinToPinRes(PinNumArray1, PinNumArray2), Cycles)
                             End If
 
