@@ -373,7 +373,9 @@ Public Class ESDTest
 
                     ' The delta below is computed from LastV before any sign flip further down, so
                     ' flipping the amplitude never changes the delta.
-                    FailOnParam.LastV = tmpTestPtr.colResults(0).GetResultStatistic(TestResult, FailOnParam.eStat - 1)
+                    ' A non-numeric statistic counts as 0, as a non-numeric baseline does in DoRunTest.
+                    Dim tmpVal = tmpTestPtr.colResults(0).GetResultStatistic(TestResult, FailOnParam.eStat - 1)
+                    FailOnParam.LastV = If(IsNumeric(tmpVal), Double.Parse(tmpVal), 0)
                     ' A zero baseline, including a non-numeric one from DoRunTest, skips the
                     ' delta. LastDelta then keeps its previous value.
                     If FailOnParam.BaseVal <> 0 Then

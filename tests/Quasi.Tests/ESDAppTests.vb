@@ -51,6 +51,27 @@ Public Class ESDAppTests
         Quasi97TestsTests.AssertNoErrors(F)
     End Sub
 
+    ''' <summary>A fail-on on a text result (an AC Spectrum test's "Units"): the sweep reads it as 0, as the baseline does, and runs every voltage.</summary>
+    <Fact>
+    Public Sub EsdSweepRunsEachVoltageWithATextFailOnResult()
+        F.LoadModule("SpectrumApp.Application")
+        Dim sp = F.AddTest("AC Spectrum Test")
+        F.LoadModule("ESDApp.Application")
+        Dim t = CType(F.AddTest("ESD System Control"), ESDApp.ESDTest)
+        t.Polarity = ESDApp.ESDTest.ePolarity.POLPOS
+        t.SweepFrom = 1 : t.SweepIntermed = 2 : t.SweepTo = 3 : t.LowInc = 1 : t.HighInc = 1 : t.PulseCnt = 1
+        t.FailOnParams.Clear()
+        t.FailOnParams.Add(New ESDApp.ESDTest.FailOnItem With {.TestKey = sp.Key, .TestID = sp.TestID, .TestSetup = sp.Setup, .eResult = "Units"})
+        t.StoreParameters()
+        F.Qst.QuasiParameters.AbortTest = False
+        F.Qst.QuasiParameters.CurrentHead = 0
+        Dim shell = F.Qst.QuasiParameters.TestObj(t.TestID, t.Setup)
+        shell.RunTest()
+        Dim r = CType(shell.TestPtr, ESDApp.ESDTest).colResults(0)
+        Assert.Equal({0.0, 1.0, 2.0, 3.0}, r.Data.Rows.Cast(Of DataRow).Select(Function(x) CDbl(x(0))).ToArray)
+        Assert.Equal("Completed", CStr(r.GetResult("Result")))
+    End Sub
+
     ''' <summary>The result list of a FailOn row on the blank test entry, as its result cell is edited: empty.</summary>
     <Fact>
     Public Sub AFailOnRowOnTheBlankTestOffersNoResults()
