@@ -1253,7 +1253,7 @@ ExitLoadWafer1:
             reply = IBRead()
             actString = ProcessStringStripLeftnRight(reply, "Q", EOString)
 
-            If actString = "" Then
+            If actString = "" Or Not success Then
                 success = False
             Else
                 'Possible data received with eco:  Q+001X+000
