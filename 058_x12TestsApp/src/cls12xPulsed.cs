@@ -638,7 +638,8 @@ namespace x12TestsApp
 
                     #region Initialize _stressBias to minimum
                     // On a new start, adjusted elements begin at their minimum so the search
-                    // starts low. Every other case takes the configured bias value.
+                    // starts low; later calls keep the levels found then. Elements not adjusted
+                    // take the configured bias value.
                     for (i = 0; i < 12; i++)
                     {
                         #region RA
@@ -646,7 +647,7 @@ namespace x12TestsApp
                         {
                             _stressBiasRA[i] = ReadBiasMin;
                         }
-                        else
+                        else if (!NeedsBiasAdjust(Device.RDA))
                             _stressBiasRA[i] = BiasRA;
                         #endregion
                         #region RB
@@ -654,7 +655,7 @@ namespace x12TestsApp
                         {
                             _stressBiasRB[i] = ReadBiasMin;
                         }
-                        else
+                        else if (!NeedsBiasAdjust(Device.RDB))
                             _stressBiasRB[i] = BiasRB;
                         #endregion
                         #region RC
@@ -662,7 +663,7 @@ namespace x12TestsApp
                         {
                             _stressBiasRC[i] = ReadBiasMin;
                         }
-                        else
+                        else if (!NeedsBiasAdjust(Device.RDC))
                             _stressBiasRC[i] = BiasRC;
                         #endregion
                         #region Aux
@@ -670,7 +671,7 @@ namespace x12TestsApp
                         {
                             mvarauxbias[i] = (float)modMain.qst.x12HGA.X_ch.Src.Min;
                         }
-                        else
+                        else if (!NeedsBiasAdjust(Device.Aux))
                             mvarauxbias[i] = BiasAux;
                         #endregion
                         #region ELGD
@@ -678,7 +679,7 @@ namespace x12TestsApp
                         {
                             mvarElgDbias[i] = (float)modMain.qst.x12HGA.X_ch.Src.Min;
                         }
-                        else
+                        else if (!NeedsBiasAdjust(Device.ELGD))
                             mvarElgDbias[i] = BiasELGD;
                         #endregion
                         #region ELG
@@ -686,7 +687,7 @@ namespace x12TestsApp
                         {
                             mvarelgbias[i] = (float)modMain.qst.x12HGA.EA_ch.Src.Min;
                         }
-                        else
+                        else if (!NeedsBiasAdjust(Device.ELG))
                             mvarelgbias[i] = BiasELG;
                         #endregion
                     }
@@ -745,17 +746,18 @@ namespace x12TestsApp
                         // from it on a new start and otherwise keeps what it held from the last
                         // new start.
                         objSystemGhost[i].ShieldDefault = Convert.ToInt32(ElgDevice);
-                        objSystemGhost[i].ShieldVolt[0] = stressELG ? BiasELG : 0;
+                        objSystemGhost[i].ShieldVolt[0] = stressELG ? (NeedsBiasAdjust(Device.ELG) && !newStart ? (BiasPercent / 100) * mvarelgbias[i] : BiasELG) : 0;
                         objSystemGhost[i].ShieldVoltEnable = Convert.ToInt32(stressELG);
                         objSystemGhost[i].ShieldBiasOnInReadMode = Convert.ToInt32(stressELG);
                         objSystemGhost[i].ShieldBiasMode = Convert.ToInt16(biasRangeELG);
-                        objSystemGhost[i].ELGDBias = stressELGD ? BiasELGD : 0;
+                        objSystemGhost[i].ELGDBias = stressELGD ? (NeedsBiasAdjust(Device.ELGD) && !newStart ? (BiasPercent / 100) * mvarElgDbias[i] : BiasELGD) : 0;
                         objSystemGhost[i].ELGDBiasMode = Convert.ToInt16(biasRangeELGD);
                         objSystemGhost[i].ELGDRWMode = Convert.ToInt32(stressELGD);
                         objSystemGhost[i].ELGDVoltEnable = Convert.ToInt32(stressELGD);
                         objSystemGhost[i].ReadBiasMode = Convert.ToInt16(biasRangeRA);
                         // Read levels are scaled by BiasPercent here; Aux, ELG, ELGD and write use
-                        // their configured values unscaled. Elements not stressed get 0.
+                        // their configured values unscaled, but after a new start a searched Aux,
+                        // ELG or ELGD gets its level found then. Elements not stressed get 0.
                         objSystemGhost[i].DefaultReadBiasCh1 = stressRA ? (BiasPercent / 100) * _stressBiasRA[i] : 0;
                         objSystemGhost[i].BiasOnInWriteMode = 1;
                         objSystemGhost[i].ClampVoltage = 2;
@@ -766,7 +768,7 @@ namespace x12TestsApp
                         objSystemGhost[i].DefaultWriteCurrent = stressWR ? BiasWR : 0;
                         objSystemGhost[i].AuxBiasOnInReadMode = Convert.ToInt32(stressAux);
                         objSystemGhost[i].AuxBiasMode = Convert.ToInt16(biasRangeAux);
-                        objSystemGhost[i].AuxBiasCurrent[0] = stressAux ? BiasAux : 0;
+                        objSystemGhost[i].AuxBiasCurrent[0] = stressAux ? (NeedsBiasAdjust(Device.Aux) && !newStart ? (BiasPercent / 100) * mvarauxbias[i] : BiasAux) : 0;
                         objSystemGhost[i].AuxBiasEnable = Convert.ToInt32(stressAux);
 
                         // Order matters. The first activation puts the default levels on, so

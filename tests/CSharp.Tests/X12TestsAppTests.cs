@@ -140,6 +140,34 @@ namespace CSharp.Tests
             Assert.Equal(0.2f, Result(t, "Duration (s)"), 3);
         }
 
+        /// <summary>
+        /// A second pulsed stress of the same start, its Aux bias in mV searched per head at the first: head 0 keeps
+        /// the level found then.
+        /// </summary>
+        [Fact]
+        public void Pulsed12xKeepsTheSearchedAuxBiasOnALaterCall()
+        {
+            F.LoadModule("x12TestsApp.Application");
+            var t = (cls12xPulsed)F.AddTest(cls12xPulsed.SharedTestID);
+            t.Cycles = 10;
+            t.stressAux = true;
+            t.biasRangeAux = x12core.x12BiasSource.ERange.idx20mA;
+            t.BiasModeAux = cls12xPulsed.eBiasUnits.mV;
+            t.BiasAux = 200;
+            t.StartDate = DateTime.Now;
+            float found = 0;
+            OnStarted12xHGA(() =>
+            {
+                t.RunStress(1);
+                t.RunStress(-1);
+                found = Result(t, "Aux Bias");
+                t.RunStress(1);
+                t.RunStress(-1);
+            });
+            Assert.NotEqual(t.BiasAux, found);
+            Assert.Equal(found, Result(t, "Aux Bias"));
+        }
+
         [Fact]
         public void Pulsed12x()
         {
