@@ -154,8 +154,8 @@ Public Class ucDCNoiseIB
             lblCapDiscardSamples.Visible = GEnableFieldPattern
             txtDiscardSamples.Visible = GEnableFieldPattern
             If GEnableFieldPattern = False Then
-                ' The last X axis item is dropped before SelectedIndex is set, so stored indexes
-                ' refer to the shortened list.
+                ' The last X axis item is dropped before SelectedIndex is set, so a stored Field
+                ' axis is not in the list; the combo is then left unselected and XAxis kept.
                 cmbXAxis.Items.RemoveAt(cmbXAxis.Items.Count - 1)
             End If
             ' This must run before the controls are filled, because setting SelectedIndex and
@@ -169,7 +169,7 @@ Public Class ucDCNoiseIB
             txtField.Text = OwnerTest.Field
             ' The delay is shown to two decimals, e.g. 12.3456 as 12.35.
             txtFirstPtDelay.Text = Math.Round(OwnerTest.FirstPtDelay, 2)
-            cmbXAxis.SelectedIndex = OwnerTest.XAxis
+            If OwnerTest.XAxis < cmbXAxis.Items.Count Then cmbXAxis.SelectedIndex = OwnerTest.XAxis
             cmbYAxis.SelectedIndex = OwnerTest.YAxis
             chkRunStressAfterDevSelect.Checked = OwnerTest.StressAfterDeviceSelect
             cmbChnl.SelectedIndex = OwnerTest.MRChan

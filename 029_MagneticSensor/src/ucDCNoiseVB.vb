@@ -138,8 +138,8 @@ Public Class ucDCNoiseVB
                 btnStress.Checked = OwnerTest.Stress.HasEnabledStressItems
                 lblCapDiscardSamples.Visible = GEnableFieldPattern
                 txtDiscardSamples.Visible = GEnableFieldPattern
-                ' This drops "Field (Oe)" before the saved XAxis is applied, so that index must
-                ' refer to the shortened list.
+                ' This drops "Field (Oe)" before the saved XAxis is applied, so a saved Field
+                ' axis is not in the list; the combo is then left unselected and XAxis kept.
                 If Not GEnableFieldPattern Then cmbXAxis.Items.RemoveAt(cmbXAxis.Items.Count - 1)
                 ' Parameters must be restored before the controls are filled. Each SelectedIndex
                 ' assignment below fires its handler and writes back into OwnerTest.
@@ -149,7 +149,7 @@ Public Class ucDCNoiseVB
                 txtSamples.Text = OwnerTest.Samples
                 txtSampleTime.Text = OwnerTest.SampleTime
                 txtField.Text = OwnerTest.Field
-                cmbXAxis.SelectedIndex = OwnerTest.XAxis
+                If OwnerTest.XAxis < cmbXAxis.Items.Count Then cmbXAxis.SelectedIndex = OwnerTest.XAxis
                 cmbYAxis.SelectedIndex = OwnerTest.YAxis
                 ' Items run from largest to smallest, so this keeps the last range that still
                 ' covers MeasureRange. For example, 4 matches 325, 150, 50, 15 and 5, and selects

@@ -105,6 +105,24 @@ Public Class MagneticSensorTests
     End Sub
 
     ''' <summary>
+    ''' A DC Noise test saved with Field (Oe) as its X axis, opened with field patterns off (the screens then drop that
+    ''' item): each screen loads the rest of its parameters and keeps the saved axis.
+    ''' </summary>
+    <Fact>
+    Public Sub DCNoiseScreensLoadASavedFieldAxisWithFieldPatternsOff()
+        For Each id In {"DC Noise VBias", "DC Noise IBias"}
+            Dim t As Object = F.AddTest(id)
+            t.XAxis = CByte(2)
+            t.StoreParameters()
+            Using ui = CType(CType(F.Qst.GetMainMod(), Quasi97.clsSubModMain).OpenTestUI(t), Quasi97.ucGenericTestForm)
+                ui.CreateControl()
+                Assert.NotEqual(-1, CInt(CObj(ui).cmbMeasRange.SelectedIndex))
+            End Using
+            Assert.Equal(CByte(2), CByte(t.XAxis))
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Above 256 samples a field point is captured as whole 256-sample blocks: 512 samples less the 12
     ''' discarded keep 500 points of the one field point.
     ''' </summary>
